@@ -1,0 +1,23 @@
+using System;
+
+namespace Core.Models.Enums
+{    
+    /// <summary>
+    /// Values are implicit, 0 to 4. NONE is 4, so default(FileSearchCriteriaPhraseType) is
+    /// FILEID_IN, not NONE.
+    /// </summary>
+    [Serializable()]
+    public enum FileSearchCriteriaPhraseType
+    {
+        /// <summary>FileId IN</summary>
+        FILEID_IN,
+        /// <summary>FileId NOT IN</summary>
+        FILEID_NOT_IN,
+        /// <summary>Exists</summary>
+        EXISTS,
+        /// <summary>NOT Exists</summary>
+        NOT_EXISTS,
+        /// <summary>No phrase type</summary>
+        NONE,
+    }
+}

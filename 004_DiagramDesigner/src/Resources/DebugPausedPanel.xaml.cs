@@ -1,0 +1,39 @@
+using System.Collections.Generic;
+
+namespace DiagramDesigner.Resources {
+    
+    public partial class DebugPausedPanel : System.Windows.Controls.UserControl {
+        
+        public DebugPausedPanel() {
+            this.InitializeComponent();
+        }
+        
+        public DesignerItem AttachedDesignerItem { get; set; }
+        
+        public DesignerCanvas AttachedCanvas { get; set; }
+        
+        public System.Windows.Controls.WrapPanel ButtonsPanel {
+            get {
+                return this.ButtonsStackPanel;
+            }
+        }
+        
+        public System.Windows.Controls.ListBox UserListBox {
+            get {
+                return this.lstUsers;
+            }
+        }
+        
+        /// <summary>
+        /// AttachedCanvas must be set before this button is clicked, or this throws
+        /// NullReferenceException.
+        /// </summary>
+        private void btnExamineProperties_Click(object sender, System.Windows.RoutedEventArgs e) {
+            List<DesignerItem> objects = new List<DesignerItem>();
+            // Only the one attached item is passed, wrapped in a list; a null item is added as it
+            // is.
+            objects.Add(this.AttachedDesignerItem);
+            this.AttachedCanvas.PropertiesDesignerItems(objects);
+        }
+    }
+}

@@ -1,0 +1,13 @@
+namespace CyreRa.FileSearchCriteria
+{
+	/// <summary>
+	/// File date fields that a file search can filter on.
+	/// </summary>
+	public enum FileDateFilterProperty
+	{
+		Created,
+		Changed,
+		Destruction,
+		LabelPrinted
+	}
+}

@@ -1,0 +1,105 @@
+Namespace Conditions
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class DuplicateFileCheckTermUC
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(DuplicateFileCheckTermUC))
+        Me.lv_FileItems = New System.Windows.Forms.ListView()
+        Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
+        Me.txtDescription = New System.Windows.Forms.TextBox()
+        Me.cb_SelectAll = New System.Windows.Forms.CheckBox()
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
+        Me.TableLayoutPanel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'lv_FileItems
+        '
+        resources.ApplyResources(Me.lv_FileItems, "lv_FileItems")
+        Me.lv_FileItems.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.lv_FileItems.CheckBoxes = True
+        Me.lv_FileItems.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1})
+        Me.lv_FileItems.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.None
+        Me.lv_FileItems.HideSelection = False
+        Me.lv_FileItems.LargeImageList = Me.ImageList1
+        Me.lv_FileItems.MultiSelect = False
+        Me.lv_FileItems.Name = "lv_FileItems"
+        Me.lv_FileItems.SmallImageList = Me.ImageList1
+        Me.lv_FileItems.TileSize = New System.Drawing.Size(300, 30)
+        Me.lv_FileItems.UseCompatibleStateImageBehavior = False
+        Me.lv_FileItems.View = System.Windows.Forms.View.Details
+        '
+        'ColumnHeader1
+        '
+        resources.ApplyResources(Me.ColumnHeader1, "ColumnHeader1")
+        '
+        'ImageList1
+        '
+        Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
+        Me.ImageList1.Images.SetKeyName(0, "FB_Labels_16.ico")
+        '
+        'txtDescription
+        '
+        Me.txtDescription.BackColor = System.Drawing.SystemColors.Window
+        Me.txtDescription.BorderStyle = System.Windows.Forms.BorderStyle.None
+        resources.ApplyResources(Me.txtDescription, "txtDescription")
+        Me.txtDescription.Name = "txtDescription"
+        Me.txtDescription.ReadOnly = True
+        '
+        'cb_SelectAll
+        '
+        resources.ApplyResources(Me.cb_SelectAll, "cb_SelectAll")
+        Me.cb_SelectAll.Name = "cb_SelectAll"
+        Me.cb_SelectAll.UseVisualStyleBackColor = True
+        '
+        'TableLayoutPanel1
+        '
+        resources.ApplyResources(Me.TableLayoutPanel1, "TableLayoutPanel1")
+        Me.TableLayoutPanel1.Controls.Add(Me.txtDescription, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.cb_SelectAll, 0, 2)
+        Me.TableLayoutPanel1.Controls.Add(Me.lv_FileItems, 0, 1)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        '
+        'DuplicateFileCheckTermUC
+        '
+        resources.ApplyResources(Me, "$this")
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.SystemColors.Window
+        Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.Name = "DuplicateFileCheckTermUC"
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.TableLayoutPanel1.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Friend WithEvents lv_FileItems As ListView
+    Public WithEvents ImageList1 As ImageList
+    Friend WithEvents ColumnHeader1 As ColumnHeader
+    Friend WithEvents txtDescription As TextBox
+    Friend WithEvents cb_SelectAll As CheckBox
+    Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
+End Class
+End Namespace

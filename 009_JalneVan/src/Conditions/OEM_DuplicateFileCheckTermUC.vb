@@ -1,0 +1,15 @@
+Namespace Conditions
+    ''' <summary>
+    ''' Settings screen for the duplicate check; DataValidate accepts any selection, including none.
+    ''' </summary>
+    Public Class OEM_DuplicateFileCheckTermUC
+
+        Implements ComponentModel.IDataValidatingUserConrol
+
+        Public Function DataValidate(ByRef ErrorMessage As String) As Boolean Implements ComponentModel.IDataValidatingUserConrol.DataValidate
+            Return True
+
+        End Function
+    End Class
+
+End Namespace

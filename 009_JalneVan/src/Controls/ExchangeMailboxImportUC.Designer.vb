@@ -1,0 +1,69 @@
+Namespace Controls
+Partial Class ExchangeMailboxImportUC
+    Inherits System.Windows.Forms.UserControl
+
+    Public WithEvents rdIMAPImportMailboxFolder As System.Windows.Forms.RadioButton
+    Public WithEvents rdIMAPImportInbox As System.Windows.Forms.RadioButton
+    Public WithEvents lblIndexingQueueConversion As System.Windows.Forms.Label
+    Public WithEvents chkIMAPSSL As System.Windows.Forms.CheckBox
+    Public WithEvents btnIMAPTestCon As System.Windows.Forms.Button
+    Public WithEvents txtIMAPMailServer As System.Windows.Forms.TextBox
+    Public WithEvents Label16 As System.Windows.Forms.Label
+    Public WithEvents txtIMAPPassword As System.Windows.Forms.TextBox
+    Public WithEvents Label17 As System.Windows.Forms.Label
+    Public WithEvents txtIMAPUserName As System.Windows.Forms.TextBox
+    Public WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents grpImportFrom As System.Windows.Forms.GroupBox
+    Friend WithEvents radImportInbox As System.Windows.Forms.RadioButton
+    Friend WithEvents radImportInboxSubfolder As System.Windows.Forms.RadioButton
+    Friend WithEvents radImportPublicFolder As System.Windows.Forms.RadioButton
+    Friend WithEvents cboInboxSubfolder As System.Windows.Forms.ComboBox
+    Friend WithEvents cboPublicFolder As System.Windows.Forms.ComboBox
+    Friend WithEvents grpMoveTo As System.Windows.Forms.GroupBox
+    Friend WithEvents btnRunTest As System.Windows.Forms.Button
+    Friend WithEvents cboMoveToFolder As System.Windows.Forms.ComboBox
+    Friend WithEvents radMoveToFolder As System.Windows.Forms.RadioButton
+    Friend WithEvents radMoveToDeletedItems As System.Windows.Forms.RadioButton
+    Friend WithEvents chkSSL As System.Windows.Forms.CheckBox
+    Friend WithEvents btnTestSettings As System.Windows.Forms.Button
+    Friend WithEvents cboExchangeVersion As System.Windows.Forms.ComboBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents txtEmailAddress As System.Windows.Forms.TextBox
+    Friend WithEvents txtServerName As System.Windows.Forms.TextBox
+    Friend WithEvents lblServer As System.Windows.Forms.Label
+    Friend WithEvents lblDomain As System.Windows.Forms.Label
+    Friend WithEvents txtDomain As System.Windows.Forms.TextBox
+    Friend WithEvents txtPassword As System.Windows.Forms.TextBox
+    Friend WithEvents lblUser As System.Windows.Forms.Label
+    Friend WithEvents txtUser As System.Windows.Forms.TextBox
+    Friend WithEvents lblPassword As System.Windows.Forms.Label
+    Friend WithEvents pnlMain As System.Windows.Forms.Panel
+    Friend WithEvents pnlPOPOthers As System.Windows.Forms.Panel
+    Public WithEvents gbPOPO2 As System.Windows.Forms.GroupBox
+    Private WithEvents btnPOPORunTest As System.Windows.Forms.Button
+    Public WithEvents gbPOPO1 As System.Windows.Forms.GroupBox
+    Public WithEvents rdPOPOImportInbox As System.Windows.Forms.RadioButton
+    Public WithEvents Label31 As System.Windows.Forms.Label
+    Public WithEvents chkPOPOSSL As System.Windows.Forms.CheckBox
+    Public WithEvents btnPOPOTestCon As System.Windows.Forms.Button
+    Public WithEvents txtPOPOMailServer As System.Windows.Forms.TextBox
+    Public WithEvents Label32 As System.Windows.Forms.Label
+    Public WithEvents txtPOPOPassword As System.Windows.Forms.TextBox
+    Public WithEvents Label33 As System.Windows.Forms.Label
+    Public WithEvents txtPOPOUserName As System.Windows.Forms.TextBox
+    Public WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents pnlIMAPOthers As System.Windows.Forms.Panel
+    Public WithEvents gbIMAPO2 As System.Windows.Forms.GroupBox
+    Private WithEvents btnIMAPORunTest As System.Windows.Forms.Button
+    Public WithEvents rdIMAPOMoveToMailBoxFolder As System.Windows.Forms.RadioButton
+    Public WithEvents rdIMAPODeletePerm As System.Windows.Forms.RadioButton
+    Public WithEvents cmbIMAPOMoveToMailBoxFolder As System.Windows.Forms.ComboBox
+    Public WithEvents gbIMAPO1 As System.Windows.Forms.GroupBox
+    Public WithEvents cmbIMAPOMailboxFolder As System.Windows.Forms.ComboBox
+    Public WithEvents rdIMAPOImportMailboxFolder As System.Windows.Forms.RadioButton
+    Public WithEvents rdIMAPOImportInbox As System.Windows.Forms.RadioButton
+    Public WithEvents Label27 As System.Windows.Forms.Label
+    Public WithEvents chkIMAPOSSL As System.Windows.Forms.CheckBox
+End Class
+End Namespace

@@ -1,0 +1,3 @@
+Public Class DesignerDocView
+
+End Class

@@ -1,0 +1,5 @@
+Imports JalneVan.EnterpriseDAL.Core
+
+Namespace Filter
+
+End Namespace

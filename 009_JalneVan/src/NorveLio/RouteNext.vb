@@ -1,0 +1,6 @@
+Imports JalneVan
+Namespace Global.NorveLio
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.81.0")>  _
+Public Delegate Sub RouteNextCompletedEventHandler(ByVal sender As Object, ByVal e As RouteNextCompletedEventArgs)
+End Namespace

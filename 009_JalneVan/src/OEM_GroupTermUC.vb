@@ -1,0 +1,6 @@
+''' <summary>
+''' Shows groups in a two-column list: name, then ID.
+''' </summary>
+Public Class OEM_GroupTermUC
+
+End Class

@@ -1,0 +1,6 @@
+''' <summary>
+''' Caption, picture and page layout are all applied from designer resources.
+''' </summary>
+Public Class SizesImportUC_Page
+
+End Class

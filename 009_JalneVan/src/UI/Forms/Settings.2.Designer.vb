@@ -1,0 +1,77 @@
+Namespace UI.Forms
+Partial Class Settings
+    Inherits JalneVan.UI.Forms.BaseControl
+
+    Friend WithEvents Label1 As Label
+    Friend WithEvents TabGeneral As TabPage
+    Friend WithEvents TabSecurity As TabPage
+    Friend WithEvents txtClientName As FBTextBox
+    Friend WithEvents txtSessionTimeout As FBTextBox
+    Friend WithEvents lKeyMask As Label
+    Friend WithEvents chkForcePasswordChange As FBCheckBox
+    Friend WithEvents chkShowAutoLoginButton As FBCheckBox
+    Friend WithEvents chkEnableCookies As FBCheckBox
+    Friend WithEvents chkActiveDirectory As FBCheckBox
+    Friend WithEvents txtAdminEmails As FBTextBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents txtBadLoginDelay As FBTextBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents txtLoginRetries As FBTextBox
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents txtPasswordExpireDays As FBTextBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents grpActiveDirectory As GroupBox
+    Friend WithEvents Label17 As Label
+    Friend WithEvents txtADUserDomains As FBTextBox
+    Friend WithEvents Label16 As Label
+    Friend WithEvents txtADPath As FBTextBox
+    Friend WithEvents FbTextBox2 As FBTextBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents FbTextBox3 As FBTextBox
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents Label11 As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label13 As Label
+    Friend WithEvents FbTextBox4 As FBTextBox
+    Friend WithEvents Label14 As Label
+    Friend WithEvents FbCheckBox1 As FBCheckBox
+    Friend WithEvents FbCheckBox2 As FBCheckBox
+    Friend WithEvents FbCheckBox3 As FBCheckBox
+    Friend WithEvents FbCheckBox4 As FBCheckBox
+    Friend WithEvents FbTextBox5 As FBTextBox
+    Friend WithEvents Label15 As Label
+    Friend WithEvents TabMiscellaneous As TabPage
+    Friend WithEvents txtNetLabels As FBTextBox
+    Friend WithEvents cmbUserTimeZone As FBEnumerationCombo
+    Friend WithEvents cmbServerTimeZone As FBEnumerationCombo
+    Friend WithEvents chkUseNetLabels As FBCheckBox
+    Friend WithEvents chkShowUserPerference As FBCheckBox
+    Friend WithEvents lblNetLabelsAddress As Label
+    Friend WithEvents lblDefaultTimeZone As Label
+    Friend WithEvents lblServerTimeZone As Label
+    Friend WithEvents TabDocLocs As TabPage
+    Friend WithEvents ListView1 As ListView
+    Friend WithEvents colFirstDoc As ColumnHeader
+    Friend WithEvents colDocLocation As ColumnHeader
+    Friend WithEvents cmDocLoc As ContextMenuStrip
+    Friend WithEvents cmDocLoc_Edit As ToolStripMenuItem
+    Friend WithEvents cmDocLoc_Delete As ToolStripMenuItem
+    Friend WithEvents ImageList1 As ImageList
+    Friend WithEvents TabStamps As TabPage
+    Friend WithEvents lvStamps As ListView
+    Friend WithEvents ColumnHeader1 As ColumnHeader
+    Friend WithEvents ColumnHeader2 As ColumnHeader
+    Friend WithEvents ColumnHeader3 As ColumnHeader
+    Friend WithEvents cmStamp As ContextMenuStrip
+    Friend WithEvents cmStamp_Edit As ToolStripMenuItem
+    Friend WithEvents cmStamp_Delete As ToolStripMenuItem
+    Friend WithEvents TabPlugins As TabPage
+    Friend WithEvents lvPlugins As ListView
+    Friend WithEvents ColumnHeader4 As ColumnHeader
+    Friend WithEvents ColumnHeader5 As ColumnHeader
+End Class
+End Namespace

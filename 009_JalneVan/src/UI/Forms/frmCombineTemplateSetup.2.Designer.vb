@@ -1,0 +1,6 @@
+Namespace UI.Forms
+Partial Class frmCombineTemplateSetup
+    Inherits System.Windows.Forms.Form
+
+End Class
+End Namespace

@@ -1,0 +1,8 @@
+Imports JalneVan
+Imports System.Xml.Serialization
+
+Namespace Global.ValidateService
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.7.2556.0")>  _
+Public Delegate Sub GetDevKeysCompletedEventHandler(ByVal sender As Object, ByVal e As GetDevKeysCompletedEventArgs)
+End Namespace

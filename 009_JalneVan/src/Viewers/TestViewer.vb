@@ -1,0 +1,11 @@
+Namespace Viewers
+Partial Public Class TestViewer
+
+	''' <summary>
+	''' Sets the UI culture when the viewer is created, so culture-specific resources are used.
+	''' </summary>
+	Sub New()
+		Call SetRelativeCurrentUICulture()
+	End Sub
+End Class
+End Namespace
