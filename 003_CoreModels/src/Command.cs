@@ -1,6 +1,7 @@
 using System;
 using System.Data;
 using Core.Models.Enums;
+using CommandType = Core.Models.Enums.CommandType;
 using Core.Models;
 using Core.Models.Interfaces;
 using Core.Models.Shared;

@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using System.Data;
+using CommandType = System.Data.CommandType;
 using Core.Models.Enums;
 using Core.Models.Interfaces;
 using Core.Models.Shared;

@@ -1,6 +1,6 @@
 using System;
 using Core.Models.Enums;
-using Core.Models.Enums.VisualReport;
+using static Core.Models.Enums.VisualReport;
 using Core.Models.Interfaces;
 using Core.Models.Shared;
 

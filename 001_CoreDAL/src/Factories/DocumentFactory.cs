@@ -11,6 +11,7 @@ using Core.Models.Enums;
 using Core.Models.Filters;
 using Core.Models;
 using Core.Models.Interfaces;
+using CommandType = System.Data.CommandType;
 namespace Core.DAL.Factories
 {
     public class DocumentFactory

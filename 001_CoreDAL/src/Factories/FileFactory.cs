@@ -11,6 +11,8 @@ using Core.Models;
 using Core.Models.Enums;
 using Core.Models.Filters;
 using Core.Models.Interfaces;
+using CommandType = System.Data.CommandType;
+using FileSearchCriteria = CyreRa.FileSearchCriteria;
 
 namespace Core.DAL.Factories
 {

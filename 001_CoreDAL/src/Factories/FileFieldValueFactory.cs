@@ -1,7 +1,6 @@
 using Core.Models;
 using Dapper;
 using CyreRa;
-using CyreRa.Base;
 using System;
 using System.Collections.Generic;
 using System.Data.SqlClient;

@@ -1,6 +1,7 @@
 using Core.Models;
 using System;
 using System.Globalization;
+using DecimalRoundingEnum = Core.Models.Enums.DecimalRounding;
 
 namespace Core.Extensions.Models
 {

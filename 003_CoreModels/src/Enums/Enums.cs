@@ -60,7 +60,9 @@ namespace Core.Models.Enums
 
         /// <summary>5.5678 --> 5.567 and 5.5634 --> 5.563</summary>
         [Description("Truncate")]
-        Truncate
+        Truncate,
+
+        Rounded = Round
     }
 
     #endregion
@@ -383,6 +385,10 @@ namespace Core.Models.Enums
         DOCUMENTID_NOT_IN = 1,
         EXISTS = 2,
         NOT_EXISTS = 3,
+        OR = 4,
+        AND = 5,
+        Like = 6,
+        Equals = 7,
     }
 
     #endregion
@@ -479,6 +485,16 @@ namespace Core.Models.Enums
 
         [Description("NotRequired - Used only in Reaper")]
         DoNotUse = -1,
+
+        // The names the searches (CyreRa, Core.DAL) give to the grouped statuses above.
+        None = DoNotUse,
+        All = Indexing_All,
+        StatusAllButArchiveDeletedAndRecycled = Indexing_All,
+        Untagged = Indexing_AllIndexable,
+        StatusAllButArchiveAndFileDeletedAndRecycled = Indexing_AllIndexable,
+        StatusAllButArchiveDeleted = Indexing_AllProcessing,
+        Other = ActiveOrArchived,
+        CurrentOrArchived = ActiveOrArchived,
     }
 
     #endregion
@@ -661,6 +677,7 @@ namespace Core.Models.Enums
         DocumentBeingRestored = 6,
         [Description("Full Text Only")]
         FullTextOnly = 7,
+        TextOnly = FullTextOnly,
     }
 
     #endregion

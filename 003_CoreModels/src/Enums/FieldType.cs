@@ -34,5 +34,21 @@ namespace Core.Models.Enums
         ProjectLink = 9,
         [Description("Cascade")]
         Cascade = 10,
+
+        // Storage kinds (FileFieldString/Integer/Decimal/Date) under the names the file search
+        // (Core.DAL) and JalneVan use; each stands for the field type stored that way.
+        STRING = Text,
+        Character = Text,
+        Long = TerminalDigit,
+        DropDownList = OptionList,
+        LargeOrToBeDetermined = Special1,
+        Boolean = Unknown,
+        Related = ProjectLink,
+        Integer = AutoCounter,
+        Numeric = AutoCounter,
+        Decimal = Number,
+        Currency = Number,
+        Date = DateField,
+        Date_ = DateField,
     };
 }

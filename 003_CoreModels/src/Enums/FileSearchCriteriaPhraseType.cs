@@ -19,5 +19,15 @@ namespace Core.Models.Enums
         NOT_EXISTS,
         /// <summary>No phrase type</summary>
         NONE,
+        // The names the criteria (CyreRa) and the file search (Core.DAL) use for the same phrases.
+        Match = FILEID_IN,
+        NoMatch = FILEID_NOT_IN,
+        Exists = EXISTS,
+        NotExists = NOT_EXISTS,
+        Include = FILEID_IN,
+        Or = FILEID_IN,
+        Exclude = FILEID_NOT_IN,
+        Not = FILEID_NOT_IN,
+        Sort = NONE,
     }
 }

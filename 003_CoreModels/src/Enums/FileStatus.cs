@@ -13,6 +13,10 @@ namespace Core.Models.Enums
         /// <summary>File is active (not deleted or archived)</summary>
         [Description("Active")]
         Active = 1,
+        Live = Active,
+        /// <summary>File is archived (the same number as DocumentStatus.Archived)</summary>
+        [Description("Archived")]
+        Archived = 2,
         /// <summary>File is ready to be indexed</summary>
         [Description("Scanned")]
         Scanned = 3,
@@ -37,6 +41,9 @@ namespace Core.Models.Enums
         UnIndexed = -1,
         /// <summary>For future use.</summary>
         [Description("Unknown (for internal use only)")]
-        Unknown = -999
+        Unknown = -999,
+        /// <summary>Search only: files checked out by the filter's users (JalneVan's SQL search).</summary>
+        [Description("Checked out (for internal use only)")]
+        CheckedOut = -3
     }
 }

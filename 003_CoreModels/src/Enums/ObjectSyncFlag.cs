@@ -19,5 +19,22 @@ namespace Core.Models.Enums
         Delete,
         [Description("Restore")]
         Restore,
+
+        // Other names callers (JalneVan) give the same states.
+        None = NoChange,
+        Clean = NoChange,
+        Added = Add,
+        NewlyCreated = Add,
+        Changed = Edit,
+        Update = Edit,
+        UpdateNeeded = Edit,
+        Deleted = Delete,
+        DeleteObject = Delete,
+        DeleteNeeded = Delete,
+        DeleteDbStore = Delete,
+        // Entries to be written by the next Sync (RenvoTec's preconfigured install adds them).
+        Sync = Add,
+        // An object whose changes are not synchronised (JalneVan's viewer tests it on annotations).
+        Disabled = 5,
     }
 }

@@ -16,6 +16,9 @@ namespace Core.Models.Enums
         /// <summary>
         /// Search in descending order.
         /// </summary>
-        DESCENDING = 1
+        DESCENDING = 1,
+
+        Ascending = ASCENDING,
+        Descending = DESCENDING
     }
 }

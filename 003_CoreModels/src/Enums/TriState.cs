@@ -16,5 +16,6 @@ namespace Core.Models.Enums
         False = 0,
         [Description("True")]
         True = 1,
+        TrueValue = True,
     }
 }

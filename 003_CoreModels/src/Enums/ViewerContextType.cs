@@ -31,6 +31,15 @@ namespace Core.Models.Enums
         [Description(@"Portal")]
         Portal = 5,
 
+        // Further contexts the callers (JalneVan) set and test; no stored value uses these numbers.
+        Web = 6,
+        Export = 7,
+        Batch = 8,
+        Security = 9,
+        Internal = 10,
+        DynamicTableContent = 11,
+        SingleFileIndexingPage = 12,
+
         [Description(@"Custom Viewer")]
         CustomViewer = 999,
     }

@@ -1,5 +1,5 @@
 using System;
-using Core.Models.Enums.Plugins;
+using static Core.Models.Enums.Plugins;
 using Core.Models.Interfaces;
 
 namespace Core.Models.Filters

@@ -1,6 +1,7 @@
 using Core.Models.Interfaces;
 using System;
 using System.Data;
+using CommandType = System.Data.CommandType;
 using Core.Models.Enums;
 
 namespace Core.Models.Filters

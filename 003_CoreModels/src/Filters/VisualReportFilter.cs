@@ -3,6 +3,7 @@ using Core.Models.Interfaces;
 
 namespace Core.Models.Filters
 {
+	using VisualReport = Core.Models.Enums.VisualReport;
 	/// <summary>
 	/// Search criteria for visual reports.
 	/// </summary>

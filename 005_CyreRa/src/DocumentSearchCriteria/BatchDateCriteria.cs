@@ -34,7 +34,7 @@ namespace CyreRa.DocumentSearchCriteria
             }
 
             // The whole DateTime is bound, so a time part must match as well as the date.
-            dynamicParameters.Add("BatchDate_" + UniqueID, BatchDate, type: DbType.DateTime);
+            dynamicParameters.Add("BatchDate_" + UniqueID, BatchDate, dbType: DbType.DateTime);
         }
 
         public override string Where()

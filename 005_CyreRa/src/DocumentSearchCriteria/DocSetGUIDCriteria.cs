@@ -40,7 +40,7 @@ namespace CyreRa.DocumentSearchCriteria
             }
 
             // The value is bound as a string, so it must match the stored DocSetGUID text exactly.
-            dynamicParameters.Add("DocSetGUID_" + UniqueID, DocSetGUID, type: DbType.String);
+            dynamicParameters.Add("DocSetGUID_" + UniqueID, DocSetGUID, dbType: DbType.String);
         }
 
         public override string Where()

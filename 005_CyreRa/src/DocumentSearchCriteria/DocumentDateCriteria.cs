@@ -62,12 +62,12 @@ namespace CyreRa.DocumentSearchCriteria
             // Only the bounds that are present are added, matching the branches in Where.
             if (From != null)
             {
-                dynamicParameters.Add(FromParamName, From, type: DbType.DateTime);
+                dynamicParameters.Add(FromParamName, From, dbType: DbType.DateTime);
             }
 
             if (To != null)
             {
-                dynamicParameters.Add(ToParamName, To, type: DbType.DateTime);
+                dynamicParameters.Add(ToParamName, To, dbType: DbType.DateTime);
             }
         }
 

@@ -12,6 +12,10 @@ namespace CyreRa.DocumentSearchCriteria
 		EformDue,
 		Filed,
 		LastViewed,
-		Report
+		Report,
+		// The names JalneVan's searches use.
+		CreatedDate = Created,
+		FileDate = Filed,
+		ViewDate = LastViewed
 	}
 }

@@ -108,7 +108,7 @@ namespace CyreRa.DocumentSearchCriteria
             // operator used.
             if (StartsWithPercent && EndsWithPercent)
             {
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueStartsAnsEndsWithPercent, type: DbType.String);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueStartsAnsEndsWithPercent, dbType: DbType.String);
             }
             else if (ContainsPipe)
             {
@@ -116,25 +116,25 @@ namespace CyreRa.DocumentSearchCriteria
             }
             else if (EndsWithTilde && !StartsWithExclamationPoint)
             {
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValue, type: DbType.String);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValue, dbType: DbType.String);
             }
             else if (EndsWithTilde && StartsWithExclamationPoint)
             {
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValue, type: DbType.String);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValue, dbType: DbType.String);
             }
             else if (StartsWithPercent)
             {
                 // A leading % alone still binds "%abc%", which matches anywhere in the name.
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueStartsAnsEndsWithPercent, type: DbType.String);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueStartsAnsEndsWithPercent, dbType: DbType.String);
             }
             else if (!EndsWithTilde && !StartsWithExclamationPoint)
             {
                 // A plain name with no marker binds "abc%", which is a prefix match.
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueEndsWithPercent, type: DbType.String);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueEndsWithPercent, dbType: DbType.String);
             }
             else if (!EndsWithTilde && StartsWithExclamationPoint)
             {
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValue, type: DbType.String);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValue, dbType: DbType.String);
             }
         }
 

@@ -40,7 +40,7 @@ namespace CyreRa.DocumentSearchCriteria
             }
 
             // The UniqueID suffix keeps this name distinct among the criteria in one query.
-            dynamicParameters.Add("UserCreated_" + UniqueID, UserCreated, type: DbType.Int32);
+            dynamicParameters.Add("UserCreated_" + UniqueID, UserCreated, dbType: DbType.Int32);
         }
 
         public override string Where()

@@ -40,7 +40,7 @@ namespace CyreRa.DocumentSearchCriteria
             }
 
             // The UniqueID suffix keeps this name distinct among the criteria in one query.
-            dynamicParameters.Add("UserFiled_" + UniqueID, UserFiled, type: DbType.Int32);
+            dynamicParameters.Add("UserFiled_" + UniqueID, UserFiled, dbType: DbType.Int32);
         }
 
         public override string Where()

@@ -46,7 +46,7 @@ namespace CyreRa.FieldSearchCriteria
             }
 
             // The suffixed name avoids colliding with MultiIDCriteria or other FieldID criteria.
-            dynamicParameters.Add("FieldID_" + UniqueID, FieldID, type: DbType.Int32);
+            dynamicParameters.Add("FieldID_" + UniqueID, FieldID, dbType: DbType.Int32);
         }
 
         public override string Where()

@@ -46,7 +46,7 @@ namespace CyreRa.FieldSearchCriteria
             }
 
             // The value is bound as a parameter and never concatenated into the SQL.
-            dynamicParameters.Add("Name_" + UniqueID, Name, type: DbType.String);
+            dynamicParameters.Add("Name_" + UniqueID, Name, dbType: DbType.String);
         }
 
         public override string Where()

@@ -46,7 +46,7 @@ namespace CyreRa.FieldSearchCriteria
             }
 
             // UniqueID keeps the name distinct when criteria share one DynamicParameters.
-            dynamicParameters.Add("ProjectID_" + UniqueID, ProjectID, type: DbType.Int32);
+            dynamicParameters.Add("ProjectID_" + UniqueID, ProjectID, dbType: DbType.Int32);
         }
 
         public override string Where()

@@ -44,7 +44,7 @@ namespace CyreRa.FieldSearchCriteria
             }
 
             // Any int is accepted, zero included.
-            dynamicParameters.Add("Status_" + UniqueID, Status, type: DbType.Int32);
+            dynamicParameters.Add("Status_" + UniqueID, Status, dbType: DbType.Int32);
         }
 
         public override string Where()

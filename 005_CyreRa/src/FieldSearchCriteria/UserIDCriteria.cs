@@ -45,7 +45,7 @@ namespace CyreRa.FieldSearchCriteria
                 throw new Exception("UserID property cannot be 0");
             }
 
-            dynamicParameters.Add("UserID_" + UniqueID, UserID, type: DbType.Int32);
+            dynamicParameters.Add("UserID_" + UniqueID, UserID, dbType: DbType.Int32);
         }
 
         public override string Where()

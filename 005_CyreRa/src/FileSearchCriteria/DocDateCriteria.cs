@@ -15,9 +15,9 @@ namespace CyreRa.FileSearchCriteria
         public DateTime? To { get; set; }
         public string FromParamName { get; }
         public string ToParamName { get; }
-        public Core.Models.Enums.DocDateFilterProperty? FilterProperty { get; set; }
+        public DocDateFilterProperty? FilterProperty { get; set; }
 
-        public DocDateCriteria(DateTime? docDateChangedFrom, DateTime? docDateChangedTo, Core.Models.Enums.DocDateFilterProperty? filterProperty)
+        public DocDateCriteria(DateTime? docDateChangedFrom, DateTime? docDateChangedTo, DocDateFilterProperty? filterProperty)
         {
             From = docDateChangedFrom;
             To = docDateChangedTo;
@@ -47,13 +47,13 @@ namespace CyreRa.FileSearchCriteria
             // The column name comes only from the enum branches. An unmapped value leaves it empty
             // and gives an invalid column reference.
             var filterColumnName = string.Empty;
-            if (FilterProperty == Core.Models.Enums.DocDateFilterProperty.Changed)
+            if (FilterProperty == DocDateFilterProperty.ModifiedDate)
                 filterColumnName = "ModifiedDate";
-            else if (FilterProperty == Core.Models.Enums.DocDateFilterProperty.Created)
+            else if (FilterProperty == DocDateFilterProperty.CreatedDate)
                 filterColumnName = "CreatedDate";
-            else if (FilterProperty == Core.Models.Enums.DocDateFilterProperty.DocDate)
+            else if (FilterProperty == DocDateFilterProperty.DocumentDate)
                 filterColumnName = "DocumentDate";
-            else if (FilterProperty == Core.Models.Enums.DocDateFilterProperty.BatchDate)
+            else if (FilterProperty == DocDateFilterProperty.BatchDate)
                 filterColumnName = "BatchDate";
 
             var sql = new StringBuilder();
@@ -62,7 +62,7 @@ namespace CyreRa.FileSearchCriteria
             sql.AppendLine("	WHERE");
             // Batch dates count only for documents with Status 1 or 2. The trailing AND joins this
             // to the range condition on the next line.
-            if (FilterProperty == Core.Models.Enums.DocDateFilterProperty.BatchDate)
+            if (FilterProperty == DocDateFilterProperty.BatchDate)
                 sql.AppendLine("	D.Status IN(1,2) AND");
             // The same inclusive bounds as FileDateCriteria, applied to the Document table.
             if (From == null && To != null)

@@ -5,9 +5,9 @@ namespace CyreRa.FileSearchCriteria
 	/// </summary>
 	public enum DocDateFilterProperty
 	{
-		Created,
-		Changed,
-		DocDate,
+		CreatedDate,
+		ModifiedDate,
+		DocumentDate,
 		BatchDate
 	}
 }

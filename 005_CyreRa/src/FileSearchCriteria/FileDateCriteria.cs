@@ -19,9 +19,9 @@ namespace CyreRa.FileSearchCriteria
         /// </summary>
         public string FromParamName { get; }
         public string ToParamName { get; }
-        public Core.Models.Enums.FileDateFilterProperty? FilterProperty { get; set; }
+        public FileDateFilterProperty? FilterProperty { get; set; }
 
-        public FileDateCriteria(DateTime? fileDateChangedFrom, DateTime? fileDateChangedTo, Core.Models.Enums.FileDateFilterProperty? filterProperty)
+        public FileDateCriteria(DateTime? fileDateChangedFrom, DateTime? fileDateChangedTo, FileDateFilterProperty? filterProperty)
         {
             From = fileDateChangedFrom;
             To = fileDateChangedTo;
@@ -54,13 +54,13 @@ namespace CyreRa.FileSearchCriteria
         public override string Where()
         {
             var filterColumnName = string.Empty;
-            if (FilterProperty == Core.Models.Enums.FileDateFilterProperty.Changed)
+            if (FilterProperty == FileDateFilterProperty.ModifiedDate)
                 filterColumnName = "ModifiedDate";
-            else if (FilterProperty == Core.Models.Enums.FileDateFilterProperty.Created)
+            else if (FilterProperty == FileDateFilterProperty.CreatedDate)
                 filterColumnName = "CreatedDate";
-            else if (FilterProperty == Core.Models.Enums.FileDateFilterProperty.Destruction)
+            else if (FilterProperty == FileDateFilterProperty.DestructionDate)
                 filterColumnName = "DestructionDate";
-            else if (FilterProperty == Core.Models.Enums.FileDateFilterProperty.LabelPrinted)
+            else if (FilterProperty == FileDateFilterProperty.LabelPrintedDate)
                 filterColumnName = "LabelPrintedDate";
 
             var sql = new StringBuilder();

@@ -5,9 +5,9 @@ namespace CyreRa.FileSearchCriteria
 	/// </summary>
 	public enum FileDateFilterProperty
 	{
-		Created,
-		Changed,
-		Destruction,
-		LabelPrinted
+		CreatedDate,
+		ModifiedDate,
+		DestructionDate,
+		LabelPrintedDate
 	}
 }

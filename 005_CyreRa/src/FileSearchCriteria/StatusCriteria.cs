@@ -33,7 +33,7 @@ namespace CyreRa.FileSearchCriteria
             }
 
             // The enum is cast to int so that the bound value matches the Int32 column type.
-            dynamicParameters.Add("Status_" + UniqueID, (int)Status, type: DbType.Int32);
+            dynamicParameters.Add("Status_" + UniqueID, (int)Status, dbType: DbType.Int32);
         }
 
         public override string Where()

@@ -1,0 +1,4 @@
+namespace Core.Models.Criteria.Documents
+{
+    // Imported by DocumentFilter and DividerFilter; the document criteria themselves are in CyreRa.
+}
