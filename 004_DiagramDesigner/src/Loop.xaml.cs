@@ -19,7 +19,10 @@ namespace DiagramDesigner
 			LineItem = 1,
 			RelatedDocs = 2,
 			DocumentsInRoutedFile = 3,
-			CustomList = 4
+			CustomList = 4,
+			// Older diagrams: a document loop, which the loop properties convert to a JalneVan object list.
+			DocumentLoop = 5,
+			JalneVanObjectList = 6
 		}
 		#endregion
 

@@ -90,7 +90,7 @@ namespace DiagramDesigner
 				case PatternType.Weekly: { LoadWeekly(); break; }
 				case PatternType.MonthlyDay: { LoadMonthlyDay(); break; }
 				case PatternType.MonthlyDayOfWeek: { LoadMonthlyDayOfWeek(); break; }
-				case PatternType.MonthlyWeekEndDay: { LoadMonthlyWeekDay(); break; }
+				case PatternType.MonthlyWeekDay: { LoadMonthlyWeekDay(); break; }
 				case PatternType.YearlyDay: { LoadYearlyDay(); break; }
 				case PatternType.YearlyDayOfWeek: { LoadYearlyDayOfWeek(); break; }
 				case PatternType.YearlyWeekDay: { LoadYearlyWeekDay(); break; }
@@ -195,11 +195,11 @@ namespace DiagramDesigner
 		void LoadYearlyWeekDay()
 		{
 			mTaskData.RecurrenceChoice = (int)RecurrenceChoice.Yearly;
-			mTaskData.YearlyChoice = (int)YearlyChoice.DayOfWeek;
+			mTaskData.YearlyChoice = (int)YearlyChoice.WeekDay;
 			mTaskData.YearlyEveryNthYear = GetYearlyInterval().ToString();
 			mTaskData.YearlyDayOccurrence = mRule.BySetPos[0];
 			mTaskData.YearlyWeekDayMonth = mRule.ByMonth[0];
-			mTaskData.YearlyWeekDayType = (int)GetWeekDayType();
+			mTaskData.YearlyWeekDayType = (int)(GetWeekDayType() == DayChoice.WeekDay ? WeekDayType.WeekDay : WeekDayType.WeekendDay);
 		}
 
 		public void Save(TaskDefinition taskData, Task task)

@@ -114,7 +114,7 @@ namespace DiagramDesigner.Resources
 
                         // Any exception from the handler is swallowed, leaving thisDataSet null so
                         // no dialog opens.
-                        this.Event_GetAEData(thisAEF, out thisDataSet);
+                        this.Event_GetAEData(thisAEF, ref thisDataSet);
                     }
                     catch (Exception)
                     {
@@ -204,7 +204,7 @@ namespace DiagramDesigner.Resources
                 System.Data.DataSet thisDataSet = null;
                 try
                 {
-                    this.Event_GetAEData(this.AutomationEventFilter, out thisDataSet);
+                    this.Event_GetAEData(this.AutomationEventFilter, ref thisDataSet);
                 }
                 catch (Exception)
                 {

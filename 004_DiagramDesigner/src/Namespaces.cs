@@ -1,0 +1,16 @@
+// Namespaces that files of the first commit import and that hold nothing the designer uses: each keeps one internal
+// marker type so the imports stand.
+namespace FBDiagramDesigner
+{
+    internal static class NamespaceMarker { }
+}
+
+namespace Branevik_Form_Designer.Dialog
+{
+    internal static class NamespaceMarker { }
+}
+
+namespace DiagramDesigner.Elements
+{
+    internal static class NamespaceMarker { }
+}
