@@ -95,7 +95,7 @@ Public Class frmMain
             ' unset.
             For Each FClass As Field In FBBusiness.Projects(0).Fields
                 If FClass.SortField Then
-                    SortFieldName = FClass.Name
+                    SortFieldName = "Field" & FClass.Number.ToString
                     Exit For
                 End If
             Next

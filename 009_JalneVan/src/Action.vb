@@ -126,7 +126,7 @@ Public Class ActionSerializer
 		Try
 			s.Serialize(writer, m_Action)
 		Catch ex As Exception
-			HandleError(ex, "Error Serializing Action")
+			FBFunctions.HandleError(ex, "Error Serializing Action")
 		End Try
 	End Sub
 End Class

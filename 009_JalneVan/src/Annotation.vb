@@ -411,7 +411,7 @@ Public Class Annotation
     '// Public Method:  Constructor
     '//-------------------------------------------------------------------------
     Public Sub New()
-        Me.m_ObjectType = ObjectType.Annotation
+        Me.m_ObjectType = FBEnumerations.ObjectType.Annotation
         WireCollections()
 
 
@@ -420,7 +420,7 @@ Public Class Annotation
     '// Public Method:  Constructor
     '//-------------------------------------------------------------------------
     Public Sub New(ByVal annotationType As AnnoType, ByVal color As AnnoColor, ByVal opacity As Integer)
-        Me.m_ObjectType = ObjectType.Annotation
+        Me.m_ObjectType = FBEnumerations.ObjectType.Annotation
         WireCollections()
         ' Fields are set directly, so the Type setter's colour override, stamp resizing and
         ' opacity clamping do not run.
@@ -429,7 +429,7 @@ Public Class Annotation
         Me.m_Opacity = opacity
     End Sub
     Public Sub New(ByVal color As AnnoColor, ByVal opacity As Integer, ByVal text As String, ByVal fontName As String, ByVal fontSize As Integer, ByVal fontStyle As AnnoFontStyle)
-        Me.m_ObjectType = ObjectType.Annotation
+        Me.m_ObjectType = FBEnumerations.ObjectType.Annotation
         WireCollections()
         Me.m_Type = AnnoType.Text
         Me.m_Color = color
@@ -520,11 +520,11 @@ Public Class Annotation
 
         Dim FBBus As Business.BaseBusiness = Nothing
         Try
-            Dim CurrentDisk As New JalneVan.IO.Disk
+            Dim CurrentDisk As New JalneVan.FBIO.Disk
             Try
                 ' Failures to find the business parent are ignored, and the file is then read
                 ' without the impersonation step.
-                FBBus = CType(FBFunctions.FindParent(Me, ObjectType.Business), Business.BaseBusiness)
+                FBBus = CType(FBFunctions.FindParent(Me, FBEnumerations.ObjectType.Business), Business.BaseBusiness)
             Catch ex As Exception
             End Try
 
@@ -707,7 +707,7 @@ Public Class Annotation
 
         ' An annotation can only be saved inside a tree with a business object, which supplies the
         ' user.
-        Dim FBBus As Business.BaseBusiness = CType(Me.FindParent(ObjectType.Business), Business.BaseBusiness)
+        Dim FBBus As Business.BaseBusiness = CType(Me.FindParent(FBEnumerations.ObjectType.Business), Business.BaseBusiness)
 
         If FBBus Is Nothing Then
             Throw New FBException(ErrorCodes.Business_Object_Not_In_Parent_Tree, New Exception("Annotation is not associated with a Business object"), FBBus)

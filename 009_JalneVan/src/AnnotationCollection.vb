@@ -324,8 +324,8 @@ Imports JalneVan.Filter
 #Region "Construction / Destruction"
     Public Sub New()
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.Collection_Annotation
-        m_ChildObjectType = FBEnumerations.ObjectType.Data_Annotation
+        m_ObjectType = FBEnumerations.ObjectType.AnnotationCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.Annotation
         m_IsData = True
         m_IsTransactional = False
     End Sub

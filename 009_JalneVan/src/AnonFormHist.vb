@@ -28,7 +28,7 @@ Public Class AnonFormHistCollection
         Dim NewItem As New AnonFormHist, cancel As Boolean = False
         ' When the parent is an AnonVisit, the new item takes its visit ID before ItemAdded
         ' handlers see it. Otherwise AnonVisitID stays "".
-        Dim ChildIDs As Object = FindParent(ObjectType.AnyBase_Or_Business)
+        Dim ChildIDs As Object = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
         If TypeOf (ChildIDs) Is AnonVisit Then
             Dim parentVisit As AnonVisit = ChildIDs
             NewItem.AnonVisitID = parentVisit.AnonVisitID
@@ -72,6 +72,7 @@ Public Class AnonFormHistCollection
                 If IsValidColumn(dr, "RevisionParentID") Then .RevisionParentID = CType(dr("RevisionParentID"), Long)
                 If IsValidColumn(dr, "Status") Then .Status = CType(dr("Status"), Long)
                 If IsValidColumn(dr, "DocumentID") Then .DocumentID = CType(dr("DocumentID"), Long)
+                If IsValidColumn(dr, "FileID") Then .FileID = CType(dr("FileID"), Long)
                 ' Comes after the assignments so freshly loaded rows are not left flagged as Edit.
                 .SyncFlag = ObjectSyncFlag.NoChange
             End With
@@ -90,7 +91,7 @@ Public Class AnonFormHistCollection
         Return Nothing
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("AnonVisitID")
     End Sub
 
@@ -98,7 +99,7 @@ Public Class AnonFormHistCollection
         Dim cnt As Long
         ' Under a parent AnonVisit the filter is always scoped to that visit, overwriting any
         ' AnonVisitID the caller set on it. With no visit parent the filter is used as given.
-        Dim ChildIDs As Object = FindParent(ObjectType.AnyBase_Or_Business)
+        Dim ChildIDs As Object = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
         If TypeOf (ChildIDs) Is AnonVisit Then
             Dim parentVisit As AnonVisit = ChildIDs
             Me.m_Filter.AnonVisitID = parentVisit.AnonVisitID
@@ -121,8 +122,8 @@ Public Class AnonFormHistCollection
     End Property
 
     Public Sub New()
-        m_ObjectType = ObjectType.AnonFormHistCollection
-        m_ChildObjectType = ObjectType.AnonFormHist
+        m_ObjectType = FBEnumerations.ObjectType.AnonFormHistCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.AnonFormHist
         m_IsData = True
         m_IsTransactional = True
     End Sub
@@ -133,7 +134,7 @@ Public Class AnonFormHist
     Inherits Base
 
     Public Sub New()
-        m_ObjectType = ObjectType.AnonFormHist
+        m_ObjectType = FBEnumerations.ObjectType.AnonFormHist
         ' New records start with Status 1. The field is set directly, so SyncFlag is unchanged.
         m_Status = 1
         WireCollections()
@@ -204,6 +205,18 @@ Public Class AnonFormHist
         Set(ByVal Value As Long)
             If m_SyncFlag = ObjectSyncFlag.NoChange Then m_SyncFlag = ObjectSyncFlag.Edit
             m_DocumentID = Value
+        End Set
+    End Property
+
+    ' The file the draft's document was filed to (0 while it is only a draft).
+    Private m_FileID As Long = 0
+    Public Property FileID() As Long
+        Get
+            Return m_FileID
+        End Get
+        Set(ByVal Value As Long)
+            If m_SyncFlag = ObjectSyncFlag.NoChange Then m_SyncFlag = ObjectSyncFlag.Edit
+            m_FileID = Value
         End Set
     End Property
 

@@ -86,7 +86,7 @@ Public Class AnonFormHistStatusCollection
         Return Nothing
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("StatusText")
     End Sub
 
@@ -113,8 +113,8 @@ Public Class AnonFormHistStatusCollection
     End Property
 
     Public Sub New()
-        m_ObjectType = ObjectType.AnonFormHistStatusCollection
-        m_ChildObjectType = ObjectType.AnonFormHistStatus
+        m_ObjectType = FBEnumerations.ObjectType.AnonFormHistStatusCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.AnonFormHistStatus
         m_IsData = True
         m_IsTransactional = True
     End Sub
@@ -125,7 +125,7 @@ Public Class AnonFormHistStatus
     Inherits Base
 
     Public Sub New()
-        m_ObjectType = ObjectType.AnonFormHistStatus
+        m_ObjectType = FBEnumerations.ObjectType.AnonFormHistStatus
         WireCollections()
     End Sub
 

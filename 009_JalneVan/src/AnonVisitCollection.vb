@@ -92,13 +92,13 @@ Public Class AnonVisitCollection
         Return Nothing
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("Email")
     End Sub
 
     Public Overrides Function Fill() As Long
         Dim cnt As Long
-        Dim parentObject As Object = FindParent(ObjectType.AnyBase_Or_Business)
+        Dim parentObject As Object = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
 
         cnt = MyBase.Fill
         ' The filter is reset after the fill when ClearOnFill is set.
@@ -117,8 +117,8 @@ Public Class AnonVisitCollection
     End Property
 
     Public Sub New()
-        m_ObjectType = ObjectType.AnonVisitCollection
-        m_ChildObjectType = ObjectType.AnonVisit
+        m_ObjectType = FBEnumerations.ObjectType.AnonVisitCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.AnonVisit
         m_IsData = True
         m_IsTransactional = True
     End Sub

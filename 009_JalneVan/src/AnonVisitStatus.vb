@@ -87,7 +87,7 @@ Public Class AnonVisitStatusCollection
         Return Nothing
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("StatusText")
     End Sub
 
@@ -111,8 +111,8 @@ Public Class AnonVisitStatusCollection
     End Property
 
     Public Sub New()
-        m_ObjectType = ObjectType.AnonVisitStatusCollection
-        m_ChildObjectType = ObjectType.AnonVisitStatus
+        m_ObjectType = FBEnumerations.ObjectType.AnonVisitStatusCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.AnonVisitStatus
         m_IsData = True
         m_IsTransactional = True
     End Sub
@@ -150,7 +150,7 @@ Public Class AnonVisitStatus
     End Sub
 
     Public Sub New()
-        m_ObjectType = ObjectType.AnonVisitStatus
+        m_ObjectType = FBEnumerations.ObjectType.AnonVisitStatus
         WireCollections()
     End Sub
 

@@ -114,7 +114,7 @@ Public Class ArchiveCollection
         Return Nothing
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("Name")
     End Sub
 

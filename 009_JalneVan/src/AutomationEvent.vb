@@ -387,6 +387,12 @@ Public Class AutomationEvent
         End Set
     End Property
 
+    ''' <summary>
+    ''' Type code of the task, as the list of pending tasks with prices gives it (used by
+    ''' ValidateAutomationEventsBasedOnLicense); not saved.
+    ''' </summary>
+    Public Property TypeCD() As Integer
+
 #End Region
 
 #Region "  Constructors and Clone  "

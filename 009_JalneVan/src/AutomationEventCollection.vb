@@ -169,6 +169,7 @@ Public Class AutomationEventCollection
                 If IsValidColumn(aRow, "ParentRouteName") Then .ParentRouteName = CStr(aRow.Item("ParentRouteName"))
                 If IsValidColumn(aRow, "ParentRouteID") Then .ParentRouteID = CLng(aRow.Item("ParentRouteID"))
                 If IsValidColumn(aRow, "ParentRouteType") Then .ParentRouteType = CInt(aRow.Item("ParentRouteType"))
+                If IsValidColumn(aRow, "TypeCD") Then .TypeCD = CInt(aRow.Item("TypeCD"))
                 ' The setters above may have marked the event Edit, so the flag is set back to
                 ' NoChange last; a freshly loaded event must not look modified.
                 .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange

@@ -186,13 +186,13 @@ Public Class MonitorCollection
         Next
         Return Nothing
     End Function
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         ' Sorts by the property named "Name".
         Sort("Name")
     End Sub
 
     Public Sub New()
-        m_ObjectType = FBEnumerations.ObjectType.CollMonitors
+        m_ObjectType = FBEnumerations.ObjectType.MonitorCollection
         m_ChildObjectType = FBEnumerations.ObjectType.Monitor
     End Sub
     ''' <summary>
@@ -526,7 +526,7 @@ Public Class DocumentRelCollection
 
 
     End Function
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         Sort("SecDate")
     End Sub
     ''' <summary>
@@ -633,7 +633,7 @@ Public Class DocumentRelCollection
         MyBase.New()
 
         'Setup member variables
-        m_ObjectType = FBEnumerations.ObjectType.CollDocumentRels
+        m_ObjectType = FBEnumerations.ObjectType.DocumentRelCollection
         m_ChildObjectType = FBEnumerations.ObjectType.DocumentRel
         m_IsData = True
         m_IsTransactional = False

@@ -709,7 +709,7 @@ Imports JalneVan.Filter
             Case FBEnumerations.ObjectType.IntegrationResource
                 o = New JalneVan.Integration.IntegrationResource
             Case FBEnumerations.ObjectType.Label
-                o = New Label
+                o = New ProjectLabel
             Case FBEnumerations.ObjectType.Monitor
                 o = New Monitor
             Case FBEnumerations.ObjectType.Overlay
@@ -799,7 +799,7 @@ Imports JalneVan.Filter
                 o = New Template
             Case FBEnumerations.ObjectType.FBRegexPattern
                 o = New FBRegexPattern
-            Case FBEnumerations.ObjectType.SamlConfiguration
+            Case FBEnumerations.ObjectType.FBSamlConfiguration
                 o = New FBSamlConfiguration
 
             Case FBEnumerations.ObjectType.DevKey

@@ -142,7 +142,7 @@ Public Class ChecklistDefCollection
 	End Function
 
 
-	Public Sub Sort()
+	Public Overloads Sub Sort()
 		Sort("CheckCode")
 	End Sub
 

@@ -222,7 +222,7 @@ Public Class ChecklistItemCollection
 
     Public Sub New()
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.ChecklistItems
+        m_ObjectType = FBEnumerations.ObjectType.ChecklistItemCollection
         m_ChildObjectType = FBEnumerations.ObjectType.ChecklistItem
         m_IsData = True
         ' Flagged as data but not transactional, unlike CheckoutCollection.

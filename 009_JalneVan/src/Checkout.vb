@@ -191,7 +191,7 @@ Public Class Checkout
 
         ' SetFieldSize runs before anything else touches m_Field.
         SetFieldSize()
-        m_ObjectType = FBEnumerations.ObjectType.Data_Checkout
+        m_ObjectType = FBEnumerations.ObjectType.Checkout
         WireCollections()
     End Sub
 #End Region

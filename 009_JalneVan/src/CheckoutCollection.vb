@@ -395,7 +395,7 @@ Public Class CheckoutCollection
 
     Public Sub New()
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.Checkouts
+        m_ObjectType = FBEnumerations.ObjectType.CheckoutCollection
         m_ChildObjectType = FBEnumerations.ObjectType.Checkout
         m_IsData = True
         ' Flagged as transactional, unlike ChecklistItemCollection.

@@ -123,7 +123,7 @@ Public Class ConditionSerializer
 		Try
 			s.Serialize(writer, m_Condition)
 		Catch ex As Exception
-			HandleError(ex, "Error Serializing Condition")
+			FBFunctions.HandleError(ex, "Error Serializing Condition")
 		End Try
 	End Sub
 End Class

@@ -215,7 +215,7 @@ Public Class CustomStaticReport
                 If Me.m_GeneralParameters.SeparatorList Is Nothing Then
                     ' The first project in the list is used as the default. Its separators are
                     ' loaded only when it has separators enabled.
-                    Dim defaultProject As Models.Project = Me.m_GeneralParameters.ProjectList(0)
+                    Dim defaultProject As Project = Me.m_GeneralParameters.ProjectList(0)
                     If defaultProject IsNot Nothing AndAlso defaultProject.EnableSeparators Then
                         defaultProject.Separators.Fill()
                         Me.m_GeneralParameters.SeparatorList = defaultProject.Separators

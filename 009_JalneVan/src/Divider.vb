@@ -65,7 +65,7 @@ Public Class Divider
                 ' reads back as "FILED " followed by today's short date.
                 If m_Separator.ToUpper.Contains("$$DATE$$") Then
                     Dim sFormat = System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat.ShortDatePattern
-                    Dim parentBusiness As Business.BaseBusiness = FindParent(ObjectType.Business)
+                    Dim parentBusiness As Business.BaseBusiness = FindParent(FBEnumerations.ObjectType.Business)
                     Dim currentDate As Date = GetDateForServerTimeZone(parentBusiness, Date.UtcNow, Nothing, False, sFormat, "")
                     ' The inserted date is formatted by ToShortDateString under the current
                     ' culture.
@@ -88,7 +88,7 @@ Public Class Divider
             Else
                 If m_Name.ToUpper.Contains("$$DATE$$") Then
                     Dim sFormat = System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat.ShortDatePattern
-                    Dim parentBusiness As Business.BaseBusiness = FindParent(ObjectType.Business)
+                    Dim parentBusiness As Business.BaseBusiness = FindParent(FBEnumerations.ObjectType.Business)
                     Dim currentDate As Date = GetDateForServerTimeZone(parentBusiness, Date.UtcNow, Nothing, False, sFormat, "")
                     Return m_Name.ToUpper.Replace("$$DATE$$", currentDate.ToShortDateString())
                 End If
@@ -227,11 +227,11 @@ Public Class Divider
         MyBase.WireCollections()
     End Sub 'WireCollections
     Public Sub New()
-        m_ObjectType = ObjectType.Divider
+        m_ObjectType = FBEnumerations.ObjectType.Divider
         WireCollections()
     End Sub 'New
     Public Sub New(ByVal Name As String)
-        m_ObjectType = ObjectType.Divider
+        m_ObjectType = FBEnumerations.ObjectType.Divider
         ' This assignment bypasses the Name setter, so it neither cleans the text nor changes
         ' the sync flag.
         m_Name = Name
@@ -243,7 +243,7 @@ Public Class Divider
         Return m_Name
     End Function
     Public Overrides Function Save() As Long
-        Dim myBusiness As Business.BaseBusiness = FindParent(ObjectType.Business)
+        Dim myBusiness As Business.BaseBusiness = FindParent(FBEnumerations.ObjectType.Business)
         Dim ParentProject As Project
         Dim NewDividers As DividerCollection
         Dim DividerExists As Divider
@@ -258,7 +258,7 @@ Public Class Divider
         Try
             ' If the project lookup throws, a parent is built from the business instead. A
             ' Nothing result from either path still fails just below.
-            ParentProject = FindParent(ObjectType.Project)
+            ParentProject = FindParent(FBEnumerations.ObjectType.Project)
         Catch ex As Exception
             ParentProject = myBusiness.MakeBaseObjectParent(Me)
         End Try

@@ -119,7 +119,7 @@
         Return Nothing
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("SortOrder,Name")
     End Sub
 

@@ -1777,7 +1777,7 @@ Public Class Document
 
     Try
       '' IO to save binary data 
-      Dim disk As New IO.Disk
+      Dim disk As New FBIO.Disk
       Dim bus As Business.BaseBusiness = Nothing
       Try
         bus = FBFunctions.FindParent(Me, FBEnumerations.ObjectType.Business)
@@ -1848,7 +1848,7 @@ Public Class Document
     Dim bus As Business.BaseBusiness = Nothing
 
     Try
-      Dim disk As New IO.Disk
+      Dim disk As New FBIO.Disk
       Try
         bus = FBFunctions.FindParent(Me, FBEnumerations.ObjectType.Business)
       Catch ex As Exception
@@ -1917,7 +1917,7 @@ Public Class Document
 
     Try
 
-      Dim web As New IO.Web
+      Dim web As New FBIO.Web
       Me.BinaryData = web.GetData(inURL)
       ' An extension that is already set is kept. Only an empty one is taken from the web
       ' response.

@@ -409,7 +409,7 @@ Imports JalneVan.Filter
 
 				' This is set after every field assignment, so a loaded document starts with no
 				' pending sync state.
-				.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None
+				.SyncFlag = FBEnumerations.ObjectSyncFlag.None
 
 			End With
 		Next
@@ -482,8 +482,8 @@ Imports JalneVan.Filter
 	End Function
 
 	Public Sub New()
-		m_ObjectType = FBEnumerations.ObjectType.Collection_Document
-		m_ChildObjectType = FBEnumerations.ObjectType.Base_Document
+		m_ObjectType = FBEnumerations.ObjectType.DocumentCollection
+		m_ChildObjectType = FBEnumerations.ObjectType.Document
 		m_IsData = True
 		m_IsTransactional = False
 	End Sub
@@ -510,7 +510,7 @@ Imports JalneVan.Filter
 
 		For Each objDoc As Document In Me
 			' Documents flagged as deleted are left out of the export.
-			If objDoc.SyncFlag <> Core.Models.Enums.ObjectSyncFlag.Child_Has_Been_Deleted Then
+			If objDoc.SyncFlag <> FBEnumerations.ObjectSyncFlag.Delete Then
 				If objDoc.IsTIFF Then
 					If objDoc.BinaryData Is Nothing Then
 						' Bytes not yet loaded are fetched first, so GetBITMAP has data to read.

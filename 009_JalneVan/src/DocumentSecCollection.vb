@@ -11,7 +11,7 @@
     Public Sub New()
         MyBase.New()
 
-        m_ObjectType = FBEnumerations.ObjectType.DocumentSec_Collection
+        m_ObjectType = FBEnumerations.ObjectType.DocumentSecCollection
         m_ChildObjectType = FBEnumerations.ObjectType.DocumentSec
         m_IsData = True
         m_IsTransactional = False
@@ -185,7 +185,7 @@
 
 #Region " Sort "
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("SecDate")
     End Sub
 

@@ -1,7 +1,7 @@
 Imports System.Drawing
 Imports System.IO
 Imports System.Security.Permissions
-Imports JalneVan.IO
+Imports JalneVan.FBIO
 Imports JalneVan.Business
 
 ''' <summary>
@@ -295,7 +295,7 @@ Public Class DocumentSig
     ''' <returns>true/false</returns>
     ''' <remarks></remarks>
     Public Function SaveToDisk(ByVal outPath As String) As Boolean
-        Dim disk As JalneVan.IO.Disk
+        Dim disk As JalneVan.FBIO.Disk
         Dim bdata As Byte()
         Dim parent As BaseBusiness = Nothing
 
@@ -316,7 +316,7 @@ Public Class DocumentSig
             bdata = Me.BinaryData
 
             ' --- Write block ---
-            disk = New JalneVan.IO.Disk
+            disk = New JalneVan.FBIO.Disk
 
             ' A failed parent lookup is ignored. The write then runs under the current identity,
             ' as when there is no parent.
@@ -380,7 +380,7 @@ Public Class DocumentSig
         Try
 
             ' --- Read data ---
-            Dim disk As New JalneVan.IO.Disk
+            Dim disk As New JalneVan.FBIO.Disk
 
             ' A failed parent lookup is ignored. The read then runs under the current identity, as
             ' when there is no parent.

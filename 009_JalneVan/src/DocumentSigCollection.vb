@@ -11,7 +11,7 @@ Public Class DocumentSigCollection
     Public Sub New()
         MyBase.New()
 
-        m_ObjectType = FBEnumerations.ObjectType.DocumentSig_Collection
+        m_ObjectType = FBEnumerations.ObjectType.DocumentSigCollection
         m_ChildObjectType = FBEnumerations.ObjectType.DocumentSig
         m_IsData = True
         m_IsTransactional = False
@@ -204,7 +204,7 @@ Public Class DocumentSigCollection
 
 #Region " Sort "
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("SignDate")
     End Sub
 

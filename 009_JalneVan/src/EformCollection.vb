@@ -113,7 +113,7 @@
                 If IsValidColumn(r, "RevisionParentID") Then .RevisionParentID = CInt(r("RevisionParentID"))
                 If IsValidColumn(r, "CurrentDocs") Then .CurrentDocs = CInt(r("CurrentDocs"))
                 If IsValidColumn(r, "OfflineEnabled") Then .OfflineEnabled = CBool(r("OfflineEnabled")) AndAlso .Type = FBEnumerations.EformType.Web
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.None
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.None
             End With
         Next
 
@@ -144,7 +144,7 @@
     End Function
 
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         Sort("Name")
     End Sub
 

@@ -131,7 +131,7 @@ Imports JalneVan.Filter
         Return Nothing
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         Sort("Name")
     End Sub
 

@@ -180,7 +180,7 @@ Public Class EformProcessStepCollection
 
    End Function
 
-   Public Shadows Sub Sort()
+   Public Overloads Sub Sort()
 
       MyBase.Sort("Name")
 

@@ -572,6 +572,16 @@ Partial Public Class ExchangeMailboxImportUC
 #End Region
 
 #End Region
-    Friend Delegate Sub SplitPages_RequestEventHandler(ByVal Bytes As Byte(), ByVal Ext As String, ByRef Docs As DocumentCollection)
+    Public Delegate Sub SplitPages_RequestEventHandler(ByVal Bytes As Byte(), ByVal Ext As String, ByRef Docs As DocumentCollection)
+
+    ''' <summary>
+    ''' Depth-first listing: a folder's name is added before the names of its subfolders.
+    ''' </summary>
+    Private Sub GetAllFolders(ByVal FolderName As String, ByVal Client As ImapClient, ByVal FolderList As List(Of String))
+        FolderList.Add(FolderName)
+        For Each subFolder As ImapFolderInfo In Client.ListFolders(FolderName)
+            GetAllFolders(subFolder.Name, Client, FolderList)
+        Next
+    End Sub
 
 End Class

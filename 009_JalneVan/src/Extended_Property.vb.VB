@@ -91,7 +91,7 @@
         Return rowCount
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         Dim o As New CollectionSorter
         o.Sort("PropertyKey", Me.InnerList)
     End Sub
@@ -118,6 +118,13 @@
             End If
         Next
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The first property with this key and value (any reference object and key groups).
+    ''' </summary>
+    Public Function FindExtendedProperty(ByVal PropertyKey As String, ByVal PropertyValue As String) As ExtendedProperty
+        Return FindExtendedProperty(PropertyKey, PropertyValue, 0, 0, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty)
     End Function
 
     Public Function FindExtendedProperty(ByVal PropertyKey As String) As ExtendedProperty
@@ -173,7 +180,7 @@
             Dim bus As Business.BaseBusiness
             bus = CType(obj, Business.BaseBusiness)
 
-            Me.m_Filter.ObjectType = FBEnumerations.ObjectType.System
+            Me.m_Filter.ObjectType = FBEnumerations.ObjectType.Business
             Me.m_Filter.ObjectID = 0
             Me.FB_Sync = New BaseCollection.FB_SyncInternal(AddressOf bus.SyncCollection)
             Me.FB_Search = New BaseCollection.FB_SearchInternal(AddressOf bus.GetCollection)
@@ -227,7 +234,7 @@ End Class
     Private m_OwnerID As Long 'this is the ID of the object. (group, user, settingsets, etc)
     Private m_PropertyKey As String = String.Empty
     Private m_PropertyValue As String = String.Empty
-    Private m_ReferenceObjectType As Long = FBEnumerations.ObjectType.NoObject
+    Private m_ReferenceObjectType As Long = FBEnumerations.ObjectType.Unknown
     Private m_ReferenceObjectID As Long = 0
     Private m_KeyGroup1 As String = String.Empty
     Private m_KeyGroup2 As String = String.Empty

@@ -16,7 +16,7 @@ Option Explicit On
 
     Public Sub New()
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.ExternalDocuments
+        m_ObjectType = FBEnumerations.ObjectType.ExternalDocumentCollection
         m_ChildObjectType = FBEnumerations.ObjectType.ExternalDocument
         m_IsData = True
         m_IsTransactional = False

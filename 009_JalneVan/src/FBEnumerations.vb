@@ -294,6 +294,14 @@ Public Class FBEnumerations
   <Serializable>
   Public Class Group
 
+    ''' <summary>
+    ''' Status of a group; active is 1, as UserStatus.Active.
+    ''' </summary>
+    <Serializable>
+    Public Enum StatusFlag
+      IsActive = 1
+    End Enum
+
     <Serializable>
     Public Enum EditDeleteAnnotationRights
       <System.ComponentModel.Description("No Acccess")> None = 0
@@ -2703,6 +2711,17 @@ Public Class FBEnumerations
     <System.ComponentModel.Description("Edit")> Edit = 2
     <System.ComponentModel.Description("Delete")> Delete = 3
     <System.ComponentModel.Description("Restore")> Restore = 4
+    ' Other names the code uses for the same states.
+    None = NoChange
+    UnChanged = NoChange
+    Synchronized = NoChange
+    Clean = NoChange
+    Unknown = NoChange
+    Added = Add
+    Modified = Edit
+    Deleted = Delete
+    PendingDelete = Delete
+    ForceDelete = Delete
   End Enum
 
   ''' <summary>
@@ -2980,6 +2999,9 @@ Public Class FBEnumerations
 
     <System.ComponentModel.Description("Form Category")> FormCategory = 268
     <System.ComponentModel.Description("Form Category Collection")> FormCategoryCollection = 269
+    ' Named by the activity log of the SQL connector, which logs neither.
+    <System.ComponentModel.Description("Folder")> Folder = 270
+    <System.ComponentModel.Description("Application")> Application = 271
 
   End Enum
 
@@ -3116,6 +3138,57 @@ Public Class FBEnumerations
     <System.ComponentModel.Description("When Data Accessed")> DataAccessed
     <System.ComponentModel.Description("During Scheduled Job")> ScheduledJob
     <System.ComponentModel.Description("Take Server Settings")> MainSettings
+  End Enum
+
+  ''' <summary>
+  ''' Who may see a report, plug-in or widget: None 0, then All 2 and Group 3 as in PluginRights
+  ''' and WidgetRights, and User 4 for reporting users (Admin-only 1 has no name here).
+  ''' </summary>
+  <Serializable>
+  Public Enum ReportRights
+    None = 0
+    All = 2
+    Group = 3
+    User = 4
+  End Enum
+
+  ''' <summary>
+  ''' What a search scope covers, in the order GetScopeDisplayName lists them. The 20 index
+  ''' fields follow File_Indexes without a gap, so File_Indexes To File_Index_20 spans them.
+  ''' </summary>
+  <Serializable>
+  Public Enum ScopeType
+    ProjectName = 1
+    FileNotes = 2
+    File_Indexes = 3
+    File_Index_20 = File_Indexes + 20
+    DocNotes = File_Index_20 + 1
+    SeparatorName = DocNotes + 1
+    DividerName = SeparatorName + 1
+    DocumentName = DividerName + 1
+    Text = DocumentName + 1
+    RoutedItemComments = Text + 1
+    TextAnnotations = RoutedItemComments + 1
+    FormDetails = TextAnnotations + 1
+    FormData = FormDetails + 1
+    FormExtraData = FormData + 1
+    FileKeyField = FormExtraData + 1
+  End Enum
+
+  ''' <summary>
+  ''' UpdateProperty values of an ExtendedUpdate action that change a project or route setting
+  ''' instead of a field (Actions.ExtendedUpdate.ExtendedUpdateProps ends at 39).
+  ''' </summary>
+  Public Enum ExtendedProperties
+    AppliesToProjectSetting = 40
+    AppliesToRouteSetting = 41
+  End Enum
+
+  ''' <summary>
+  ''' Which property a change-log entry is about; None when the entry covers the whole object.
+  ''' </summary>
+  Public Enum ChangeLogFields
+    None = 0
   End Enum
 
   <Serializable>

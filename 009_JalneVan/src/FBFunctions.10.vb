@@ -76,7 +76,7 @@ Partial Public Class FBFunctions
     ''' <summary>
     ''' Changes file in place and returns the same instance.
     ''' </summary>
-    Public Shared Function UnMaskFileValues(file As Business.File, projectId As Long, fbBusiness As Standard) As Business.File
+    Public Shared Function UnMaskFileValues(file As File, projectId As Long, fbBusiness As Business.Standard) As File
         ' unmask non-unmasked file values
         Dim project = CType(fbBusiness.GetObjectItem(FBEnumerations.ObjectType.Project, projectId), Project)
         project.Fields.Fill()
@@ -134,7 +134,7 @@ Partial Public Class FBFunctions
         Return Convert.FromBase64String(base64)
     End Function
 
-    Public Shared Sub MAPIEmail(ByVal project As Project, ByVal files As Business.FileCollection, ByVal documents As DocumentCollection, ByVal subject As String, ByVal body As String, ByVal zipContents As Boolean)
+    Public Shared Sub MAPIEmail(ByVal project As Project, ByVal files As FileCollection, ByVal documents As DocumentCollection, ByVal subject As String, ByVal body As String, ByVal zipContents As Boolean)
         Dim paths() As String = PackagePages(project, files, documents, zipContents)
         Dim InitMAPI As New Mail.MAPI
         With InitMAPI
@@ -326,7 +326,7 @@ Partial Public Class FBFunctions
                     ' Every word gets the owning document's ID and the Removed flag before the
                     ' text is returned.
                     word.DocumentID = CType(doc.Words.Parent, Document).DocumentID
-                    word.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Removed
+                    word.SyncFlag = FBEnumerations.ObjectSyncFlag.Delete
                 Next
             End If
 

@@ -136,7 +136,7 @@ Partial Public Class FBFunctions
 
         nextControl.Enabled = True
 
-        Dim parentBusiness As Standard = childField.FindParent(FBEnumerations.ObjectType.Business)
+        Dim parentBusiness As Business.Standard = childField.FindParent(FBEnumerations.ObjectType.Business)
         Dim ds As System.Data.DataSet = tag.GetCascadeFieldDataSet(parentBusiness, childField.ProjectID, childField.Number, Level1Parent, Level2Parent, Level3Parent, Level4Parent)
         ' The list must already hold one slot per combo box, since the indexer only replaces
         ' entries. FilterCascadeData reads the slot back by the same index. The table stored here

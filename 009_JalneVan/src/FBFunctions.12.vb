@@ -717,7 +717,7 @@ Partial Public Class FBFunctions
         If TypeOf Obj Is Field Then Return CType(Obj, Field).ID
         If TypeOf Obj Is ChecklistDef Then Return CType(Obj, ChecklistDef).ID
         If TypeOf Obj Is FileLabel Then Return CType(Obj, FileLabel).ID
-        If TypeOf Obj Is Label Then Return CType(Obj, Label).ID
+        If TypeOf Obj Is ProjectLabel Then Return CType(Obj, ProjectLabel).ID
         If TypeOf Obj Is Monitor Then Return CType(Obj, Monitor).ID
         If TypeOf Obj Is Overlay Then Return CType(Obj, Overlay).ID
         If TypeOf Obj Is Page Then Return CType(Obj, Page).ID

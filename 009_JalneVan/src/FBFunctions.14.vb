@@ -421,7 +421,7 @@ Partial Public Class FBFunctions
             ' Flagged entries still count in userSettings.Count. Example with a limit of 10 and 12
             ' entries: indexes 0 and 1 are flagged and i ends at 2.
             For i = 0 To userSettings.Count - FBFunctions.RecentFilesCountPerUserPerProject - 1
-               fbBusiness.LoggedInUser.ExtendedProperties(i).SyncFlag = ObjectSyncFlag.Deleted
+               fbBusiness.LoggedInUser.ExtendedProperties(i).SyncFlag = FBEnumerations.ObjectSyncFlag.Deleted
             Next
 
             Dim fc As FileCollection = project.Files
@@ -453,14 +453,14 @@ Partial Public Class FBFunctions
                If projExtendedProperty IsNot Nothing AndAlso
                   projExtendedProperty.Count > 0 Then
                   For Each node As ExtendedProperty In projExtendedProperty
-                     node.SyncFlag = ObjectSyncFlag.Deleted
+                     node.SyncFlag = FBEnumerations.ObjectSyncFlag.Deleted
                   Next
                Else
                   ' i is left by the loop above: 0 when the loop did not run, otherwise Count
                   ' minus the limit. With 12 entries and a limit of 10 this flags index 2, so nine
                   ' survive and the new one makes ten.
                   If userSettings.Count >= FBFunctions.RecentFilesCountPerUserPerProject Then
-                     fbBusiness.LoggedInUser.ExtendedProperties(i).SyncFlag = ObjectSyncFlag.Deleted
+                     fbBusiness.LoggedInUser.ExtendedProperties(i).SyncFlag = FBEnumerations.ObjectSyncFlag.Deleted
                   End If
                End If
                userSettings.Add(New ExtendedProperty With

@@ -423,7 +423,7 @@ Partial Public Class FBFunctions
                     For Each id As String In ids
                         If f.ID = id.Trim Then
                             f.Documents.Fill()
-                            For Each d As Filetype.Document In f.Documents
+                            For Each d As Document In f.Documents
                                 ' A declared record stops the loop with an exception, which is
                                 ' rethrown as FBException with the delete-files code.
                                 If d.IsRecordDeclared = 1 Then
@@ -463,7 +463,7 @@ Partial Public Class FBFunctions
                 ' declared-record check.
                 For Each f As File In Business.LoggedInUser.Clipboard
                     f.Documents.Fill()
-                    For Each d As Filetype.Document In f.Documents
+                    For Each d As Document In f.Documents
                         If d.IsRecordDeclared = 1 Then
                             Throw New Exception("Document in " & f.KeyVisualValue & " has been declared a record and cannot be deleted")
                         Else

@@ -173,7 +173,7 @@ Partial Public Class FBFunctions
 
             docToReplace.Annotations.Fill()
             For Each a As Annotation In docToReplace.Annotations
-                a.SyncFlag = Core.Models.Enums.ObjectSyncFlag.SyncDelete
+                a.SyncFlag = FBEnumerations.ObjectSyncFlag.Delete
             Next
             If docToReplace.Annotations.Count > 0 Then docToReplace.Annotations.Sync()
 
@@ -301,10 +301,10 @@ Partial Public Class FBFunctions
         If rs.UserID = 0 Then Return False
 
         Select Case rs.StepType
-            Case FBEnumerations.RouteStepType.Task,
-                     FBEnumerations.RouteStepType.ReviewModify,
-                     FBEnumerations.RouteStepType.Branch,
-                     FBEnumerations.RouteStepType.FormXML
+            Case FBEnumerations.RouteStepType.MultiAll,
+                     FBEnumerations.RouteStepType.MultiLoad,
+                     FBEnumerations.RouteStepType.MultiQueue,
+                     FBEnumerations.RouteStepType.MultiVote
 
                 If rs.UserID = -7 AndAlso String.IsNullOrEmpty(rs.UserList) Then Return False
         End Select
@@ -391,7 +391,7 @@ Partial Public Class FBFunctions
                     Dim fieldName = workValue.Substring(start + 2)
                     fieldName = fieldName.Substring(0, fieldName.IndexOf("$$", StringComparison.CurrentCulture))
 
-                    For Each mapping In eformData
+                    For Each mapping As Document.FBEFData In eformData
                         If mapping.FieldName.ToUpper = fieldName.ToUpper Then
                             field_value = mapping.FieldValue
                             Exit For
@@ -521,7 +521,7 @@ Partial Public Class FBFunctions
     End Function
 
     Public Shared Function GetDocumentCount(fileIDs As List(Of Long), business As JalneVan.Business.Standard) As List(Of KeyValuePair(Of Long, Long))
-        Dim rpt As New JalneVan.Business.Report
+        Dim rpt As New Report
         business.WireObject(rpt)
         rpt.Name = "Document Counts"
         rpt.Source = "FBReport_GetDocumentCounts"

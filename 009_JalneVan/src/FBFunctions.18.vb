@@ -232,7 +232,7 @@ Partial Public Class FBFunctions
     ''' the proper value.
     ''' </summary>
     ''' <param name="DS">The dataset to count</param>
-    Public Shared Sub CountDataSet(ByVal DS As Data.DataSet)
+    Public Shared Sub CountDataSet(ByVal DS As System.Data.DataSet)
         ' A one-row TotalCount table is added unless one already exists or the dataset has no
         ' tables. The no-tables case must be caught here because the branch below reads Tables(0).
         Dim AlreadyCounted As Boolean = False
@@ -469,18 +469,18 @@ Partial Public Class FBFunctions
     ''' Uses the first form history recorded for the document and returns its visit. Throws
     ''' FBException when either record is missing.
     ''' </summary>
-    Public Shared Function GetAnonVisitFromDocumentID(ByVal business As BaseBusiness, ByVal DocumentID As Int64) As Anonymous.AnonVisit
+    Public Shared Function GetAnonVisitFromDocumentID(ByVal business As BaseBusiness, ByVal DocumentID As Int64) As AnonVisit
 
         If business Is Nothing Then Throw New ArgumentException("business parameter cannot be null", NameOf(business))
         If DocumentID <= 0 Then Throw New ArgumentException("DocumentID must be > 0", NameOf(DocumentID))
 
-        Dim aghc As New Anonymous.AnonFormHistCollection
+        Dim aghc As New AnonFormHistCollection
         aghc.Filter.DocumentID = DocumentID
         business.GetCollection(aghc)
         If aghc.Count = 0 Then Throw New FBException($"Could Not find Anonymous Form Hist for DocumentID {DocumentID}")
         Dim agh As AnonFormHist = aghc.Item(0)
 
-        Dim vc As New Anonymous.AnonVisitCollection
+        Dim vc As New AnonVisitCollection
         vc.Filter.AnonVisitID = agh.AnonVisitID
         business.GetCollection(vc)
         If vc.Count = 0 Then Throw New FBException($"Could Not find Anonymous Visit for GUID {agh.AnonVisitID}")
@@ -498,12 +498,12 @@ Partial Public Class FBFunctions
         If business Is Nothing Then Throw New ArgumentException("business parameter cannot be null", NameOf(business))
         If String.IsNullOrEmpty(visit) Then Throw New ArgumentException("visit cannot be blank", NameOf(visit))
 
-        Dim aghc As New Anonymous.AnonFormHistCollection
+        Dim aghc As New AnonFormHistCollection
         aghc.Filter.AnonVisitID = visit
         business.GetCollection(aghc)
 
         Dim List As New List(Of Object)
-        For Each agh As Anonymous.AnonFormHist In aghc
+        For Each agh As AnonFormHist In aghc
             List.Add(New With {.AnonFormHistID = agh.AnonFormHistID, .EformID = agh.EformID, .RevisionParentID = agh.RevisionParentID, .Status = agh.Status})
         Next
 

@@ -76,7 +76,7 @@ Partial Public Class FBFunctions
             Return FBEnumerations.ObjectType.CheckListDef
         ElseIf TypeOf Obj Is FileLabel Then
             Return FBEnumerations.ObjectType.FileLabel
-        ElseIf TypeOf Obj Is Label Then
+        ElseIf TypeOf Obj Is ProjectLabel Then
             Return FBEnumerations.ObjectType.Label
         ElseIf TypeOf Obj Is Monitor Then
             Return FBEnumerations.ObjectType.Monitor
@@ -374,11 +374,11 @@ Partial Public Class FBFunctions
                     Catch ex As Exception
                         Throw New FBException(FBEnumerations.ErrorCodes.ExtendedProperty_Edit_Custom_Error, ex)
                     End Try
-                Case ObjectSyncFlag.None
+                Case FBEnumerations.ObjectSyncFlag.None
                     'Do nothing
             End Select
             'Set sync flags to None
-            item.SyncFlag = ObjectSyncFlag.None
+            item.SyncFlag = FBEnumerations.ObjectSyncFlag.None
         Next
 
         'Only after successful completion of operation above should we remove

@@ -135,7 +135,7 @@ Partial Public Class FBFunctions
         Return ret
     End Function
 
-    Public Shared Function GetDocumentRangeByFileID(ByVal Business As Standard, ByVal FileID As Long, ByVal rangeBegin As Long,
+    Public Shared Function GetDocumentRangeByFileID(ByVal Business As Business.Standard, ByVal FileID As Long, ByVal rangeBegin As Long,
                                                     ByVal rangeLength As Long, sort As String) As DocumentCollection
         Using documents As New DocumentCollection
             ' All filter fields must be set before GetCollection, which reads them to load only
@@ -157,7 +157,7 @@ Partial Public Class FBFunctions
                 For i As Integer = 0 To documents.Count - 1
                     ' Only users with DocumentSecurityID 0 can supply a name. SingleOrDefault
                     ' throws if two such users share an ID, and gives Nothing if none match.
-                    Dim displayName = users.Cast(Of Core.Models.User).Where(Function(u) u.DocumentSecurityID = 0 AndAlso u.ID = documents(i).UserCreated).Select(Function(u) u.DisplayName).SingleOrDefault()
+                    Dim displayName = users.Cast(Of User).Where(Function(u) u.DocumentSecurityID = 0 AndAlso u.ID = documents(i).UserCreated).Select(Function(u) u.DisplayName).SingleOrDefault()
 
                     ' When no name is found, the document keeps whatever UserNameFiled it already
                     ' had.

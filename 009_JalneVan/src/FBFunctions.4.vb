@@ -67,7 +67,7 @@ Partial Public Class FBFunctions
             Dim document = New DocumentSortItem With {.Document = documents(i)}
 
             'Dividers
-            Dim divider = sortDividers1.FirstOrDefault(Function(x) x.Divider.Equals(document.Document.Divider))
+            Dim divider = sortDividers1.FirstOrDefault(Function(x) x.Name.Equals(document.Document.Divider))
 
             ' Names are matched with an ordinal, case-sensitive string comparison. Unmatched
             ' non-empty names fall into the Adhoc group with the default sort order, so only their
@@ -82,7 +82,7 @@ Partial Public Class FBFunctions
             'Separators
             If (sortSeparatorMode) Then
 
-                Dim separator = sortSeparators1.FirstOrDefault(Function(x) x.Separator.Equals(document.Document.Separator))
+                Dim separator = sortSeparators1.FirstOrDefault(Function(x) x.Name.Equals(document.Document.Separator))
 
                 If Not IsNothing(separator) Then
                     document.SeparatorSortOrder = separator.SortOrder

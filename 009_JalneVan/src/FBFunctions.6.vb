@@ -90,7 +90,7 @@ Partial Public Class FBFunctions
 
         For Each fbDocument As Document In fbDocs
             ' Reference pages produce no output and no CSV row.
-            If fbDocument.SyncFlag <> Core.Models.Enums.ObjectSyncFlag.Reference Then
+            If fbDocument.SyncFlag <> FBEnumerations.ObjectSyncFlag.Delete Then
 
                 RaiseEvent PackagingPage("Page : " & IIf(Not String.IsNullOrEmpty(fbDocument.Name), fbDocument.Name, fbDocument.Divider & "-" & fbDocument.SortOrder.ToString))
                 ' This lets the form show the progress text. User input can also be handled during

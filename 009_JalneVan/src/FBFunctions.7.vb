@@ -73,7 +73,7 @@ Partial Public Class FBFunctions
                     ImgDoc.Notes = Doc.Notes
                     ImgDoc.Status = Doc.Status
                     ImgDoc.PhysicalLocation = Doc.PhysicalLocation
-                    ImgDoc.BinaryData = Core.Models.Library.ImageProcessing.FBImageUtility.BuildJPEGTIFF(Doc.BinaryData)
+                    ImgDoc.BinaryData = FBImageUtility.BuildJPEGTIFF(Doc.BinaryData)
                     ImgDoc.DocumentSize = ImgDoc.BinaryData.Length
                 End If
             End If

@@ -269,7 +269,7 @@ Partial Public Class FBFunctions
     ''' </summary>
     Public Shared Function SaveToMultiPageTIFF(Docs As List(Of Document), ToFile As String) As String
         Try
-            File.WriteAllBytes(ToFile, SaveToMultiPageTIFFwithAnnotation(Docs))
+            System.IO.File.WriteAllBytes(ToFile, SaveToMultiPageTIFFwithAnnotation(Docs))
             Return ToFile
         Catch ex As Exception
             Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Nothing)
@@ -284,7 +284,7 @@ Partial Public Class FBFunctions
     Public Shared Function SaveToMultiPageTIFFwithAnnotation(Docs As List(Of Document), ToFile As String, IncludeAnnotations As Boolean) As String
 
         Try
-            File.WriteAllBytes(ToFile, SaveToMultiPageTIFFwithAnnotation(Docs, IncludeAnnotations))
+            System.IO.File.WriteAllBytes(ToFile, SaveToMultiPageTIFFwithAnnotation(Docs, IncludeAnnotations))
             Return ToFile
         Catch ex As Exception
             Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Nothing)

@@ -46,7 +46,7 @@ Partial Public Class FBFunctions
   Private Shared DocumentIDToPoll As Long = 0
   Private Shared tmrPollingOCRStatus As System.Windows.Forms.Timer
 
-  Public Shared Function Convert(ByVal RawData As Byte(), format As ImageFormat) As Boolean
+  Public Shared Function ConvertImageFormat(ByVal RawData As Byte(), format As ImageFormat) As Boolean
     Dim ms As New System.IO.MemoryStream(RawData.Length)
     ms.Write(RawData, 0, RawData.Length)
     Dim MyBitmap As New Bitmap(ms)
@@ -58,9 +58,9 @@ Partial Public Class FBFunctions
     RawData = LocalStream.ToArray()
     Return True
   End Function
-  Public Shared Function Convert(ByVal Document As Document, format As ImageFormat) As Boolean
+  Public Shared Function ConvertImageFormat(ByVal Document As Document, format As ImageFormat) As Boolean
     Dim bDat As Byte() = Document.BinaryData
-    Convert(bDat, format)
+    ConvertImageFormat(bDat, format)
     Return True
   End Function
 
@@ -222,7 +222,7 @@ Partial Public Class FBFunctions
   ''' </example></param>
   ''' <returns>Returns custom class of the proper FB Object.</returns>
   Public Overloads Shared Function Deserialize(FileName As String, ObjType As Type) As Object
-    Dim D As New JalneVan.IO.Disk()
+    Dim D As New JalneVan.FBIO.Disk()
     Dim arRet As Byte() = D.GetData(FileName, 0, 0)
     Return Deserialize(arRet, ObjType)
   End Function
@@ -388,7 +388,7 @@ Partial Public Class FBFunctions
     Try
       ' The file is created if it does not exist. Each call adds one CRLF-terminated line, and any
       ' failure returns False.
-      File.AppendAllText(FileName, InData & ControlChars.CrLf)
+      System.IO.File.AppendAllText(FileName, InData & ControlChars.CrLf)
       Return True
 
     Catch ex As Exception

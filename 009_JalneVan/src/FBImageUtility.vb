@@ -131,7 +131,7 @@ Public Class FBImageUtility
             If IsJpegEncodedTIFF(FilePath) Then
                 Return TIFFLib.TIFF.GetBytesJPEG(FilePath)
             Else
-                Dim localDisk As New JalneVan.IO.Disk
+                Dim localDisk As New JalneVan.FBIO.Disk
                 Return localDisk.GetData(FilePath, 0, 0)
             End If
         Catch ex As Exception

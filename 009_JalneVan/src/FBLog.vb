@@ -12,7 +12,7 @@ Public Class FBLog
   Private m_logger As log4net.ILog = Nothing
   Private m_Connection As String = String.Empty
 
-  Public ReadOnly Property Logger() As ILog
+  Public ReadOnly Property Logger() As log4net.ILog
     Get
       ' Configuration runs only until the logger exists, so Connection must be set before Logger
       ' is first read.
@@ -37,7 +37,7 @@ Public Class FBLog
         Dim tmpFileInfo As FileInfo
         ' Needs HttpContext.Current; outside a web request this throws and the Catch leaves
         ' log4net unconfigured.
-        tmpFileInfo = New FileInfo(HttpContext.Current.Server.MapPath(Configuration.ConfigurationManager.AppSettings.Item("ErrorLog-Config-File")))
+        tmpFileInfo = New FileInfo(HttpContext.Current.Server.MapPath(System.Configuration.ConfigurationManager.AppSettings.Item("ErrorLog-Config-File")))
 
         ' ConfigureAndWatch reloads on file change; reloaded appenders take their connection
         ' string from the file, not from m_Connection.

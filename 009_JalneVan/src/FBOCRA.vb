@@ -271,11 +271,11 @@ Public Class FBOCRA
 
         If String.IsNullOrEmpty(FName) = False Then
             Dim i As Integer
-            If File.Exists(FName) = True Then
+            If System.IO.File.Exists(FName) = True Then
                 For i = 1 To 5
                     Try
                         'remove temp file if possible
-                        File.Delete(FName)
+                        System.IO.File.Delete(FName)
                     Catch ex As Exception
                         wait()
                         Continue For
@@ -713,7 +713,7 @@ Public Class FBOCRA
             Throw New Exception("Could not OCR document (temp file save failed - " & m_FBTempDoc & ") - " & ex.Message)
         End Try
 
-        If Not File.Exists(m_FBTempDoc) Then
+        If Not System.IO.File.Exists(m_FBTempDoc) Then
             m_FBTempDoc = String.Empty
             Throw New Exception("Temp file not available - " & m_FBTempDoc)
         End If
@@ -818,7 +818,7 @@ Public Class FBOCRA
         Dim TiffWriter As MultipageImageWriter
 
         Dim TempFileName As String = Path.GetTempFileName
-        File.WriteAllBytes(TempFileName, DocBytes)
+        System.IO.File.WriteAllBytes(TempFileName, DocBytes)
         MyDoc.AddImageFile(TempFileName, PrepareImageMode, Nothing)
 
         ' Only the AutoOCR and AutoIndex routes can keep colour; every other route always
@@ -883,7 +883,7 @@ Public Class FBOCRA
         ' unloaded, so the file is complete and no longer held open.
         Try
             Try
-                byteArray = File.ReadAllBytes(TempImageFile)
+                byteArray = System.IO.File.ReadAllBytes(TempImageFile)
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Nothing)
             End Try

@@ -206,7 +206,7 @@ Private m_Filter As New FieldFilter
                     End If
                     ' Set after every property assignment, so each loaded field ends with a None
                     ' sync flag.
-                    .SyncFlag = Core.Models.Enums.ObjectSyncFlag.None
+                    .SyncFlag = FBEnumerations.ObjectSyncFlag.None
                 End With
             Next
         End If
@@ -388,7 +388,7 @@ Private m_Filter As New FieldFilter
         FindField = Nothing
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         ' The default order is by Order, with Number breaking ties.
         Sort("Order,Number")
     End Sub

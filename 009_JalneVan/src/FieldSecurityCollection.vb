@@ -178,7 +178,7 @@ Imports JalneVan.Filter
 
     Public Sub New()
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.FieldSecurities
+        m_ObjectType = FBEnumerations.ObjectType.FieldSecurityCollection
         m_ChildObjectType = FBEnumerations.ObjectType.FieldSecurity
     End Sub
 

@@ -220,7 +220,7 @@ Public Class FormCategory
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub New()
-        m_ObjectType = FBEnumerations.ObjectType.EformCategory
+        m_ObjectType = FBEnumerations.ObjectType.FormCategory
         WireCollections()
     End Sub
 
@@ -230,7 +230,7 @@ Public Class FormCategory
     ''' <param name="Name">The Name of the FormCategory.</param>
     ''' <remarks></remarks>
     Public Sub New(Name As String)
-        m_ObjectType = FBEnumerations.ObjectType.EformCategory
+        m_ObjectType = FBEnumerations.ObjectType.FormCategory
         ' Sets the field directly, so the sync flag is left as it was.
         m_Name = Name
         WireCollections()

@@ -118,7 +118,7 @@
                 If FBFunctions.IsValidColumn(dr, "ModifiedDate") Then .ModifiedDate = CType(dr("ModifiedDate"), Date)
                 If FBFunctions.IsValidColumn(dr, "DisplayOrder") Then .DisplayOrder = CType(dr("DisplayOrder"), Integer)
                 ' Reset last, because each setter above may have marked the item as Edit.
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.Unchanged
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.Unchanged
             End With
         Next
 
@@ -190,8 +190,8 @@
 #Region "New"
 
     Public Sub New()
-        m_ObjectType = FBEnumerations.ObjectType.EformCategoryCollection
-        m_ChildObjectType = FBEnumerations.ObjectType.EformCategory
+        m_ObjectType = FBEnumerations.ObjectType.FormCategoryCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.FormCategory
     End Sub
 
 #End Region

@@ -100,7 +100,7 @@ Public Class FormTokenCollection
         Return NumItems
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("FormTokenID desc")
     End Sub
 

@@ -115,7 +115,7 @@ Public Class FormsReportStructureCollection
                 If IsValidColumn(r, "Type") Then .Type = r("Type")
                 ' Overwrites the Edit flag that the setters above raised, so every loaded
                 ' structure ends with the flag at unknown.
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.unknown
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.unknown
 #Region "Populate FormsReportStructureItem Objects"
                 Dim tbl As DataTable
                 Dim objView As DataView
@@ -172,8 +172,8 @@ Public Class FormsReportStructureCollection
 #Region "Constructors"
     Public Sub New()
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.BT_FORMS_RPT_STR_COLLECTION
-        m_ChildObjectType = FBEnumerations.ObjectType.BT_FORMS_RPT_STR_OBJECT
+        m_ObjectType = FBEnumerations.ObjectType.FormsReportStructureCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.FormsReportStructure
     End Sub
 #End Region
 End Class
@@ -316,7 +316,7 @@ End Class
 #Region "Constructors/Initialization"
     Public Sub New()
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.BT_FORMS_RPT_STR_OBJECT
+        m_ObjectType = FBEnumerations.ObjectType.FormsReportStructure
         ' Wiring in the constructor puts the add handlers in place before any child can be added.
         WireCollections()
     End Sub
@@ -450,7 +450,7 @@ Public Class FormsReportStructureConfigCollection
                 If IsValidColumn(r, "ShowAsPercent") Then .ShowAsPercent = r("ShowAsPercent")
                 ' Overwrites the Edit flag that the setters above raised, so loaded rows end with
                 ' the flag at unknown.
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.unknown
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.unknown
             End With
         Next
 
@@ -480,8 +480,8 @@ Public Class FormsReportStructureConfigCollection
 #Region "Constructors"
     Public Sub New()
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.BT_FORMS_RPT_STR_CONFIG_COLLECTION
-        m_ChildObjectType = FBEnumerations.ObjectType.BT_FORMS_RPT_STR_CONFIG_OBJECT
+        m_ObjectType = FBEnumerations.ObjectType.FormsReportStructureConfigCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.FormsReportStructureConfig
     End Sub
 #End Region
 End Class
@@ -602,7 +602,7 @@ End Class
     Public Sub New()
 
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.BT_FORMS_RPT_STR_CONFIG_OBJECT
+        m_ObjectType = FBEnumerations.ObjectType.FormsReportStructureConfig
         WireCollections()
     End Sub
 
@@ -721,7 +721,7 @@ Public Class FormsReportStructureItemCollection
                 If IsValidColumn(r, "ModifiedDate") Then .ModifiedDate = r("ModifiedDate")
                 ' Overwrites the Edit flag that the setters above raised, so loaded items end with
                 ' the flag at unknown.
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.unknown
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.unknown
             End With
         Next
 
@@ -758,8 +758,8 @@ Public Class FormsReportStructureItemCollection
 #Region "Constructors"
     Public Sub New()
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.BT_FORMS_RPT_STR_ITEM_COLLECTION
-        m_ChildObjectType = FBEnumerations.ObjectType.BT_FORMS_RPT_STR_ITEM_OBJECT
+        m_ObjectType = FBEnumerations.ObjectType.FormsReportStructureItemCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.FormsReportStructureItem
     End Sub
 #End Region
 End Class

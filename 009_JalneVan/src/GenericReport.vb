@@ -1058,11 +1058,11 @@ Public Class GenericReport
                                 FBRP.Value = tb.Text
                             End If
                         Case "CUSTOMCOMBOBOX"
-                            Dim cm = CType(ctrl, ProjectLinkComboBox.CustomComboBox)
-                            Dim descriptionComboBoxItem As ProjectLinkComboBox.DropDownItem
+                            Dim cm = CType(ctrl, BusinessObjects.ProjectLinkComboBox.CustomComboBox)
+                            Dim descriptionComboBoxItem As BusinessObjects.ProjectLinkComboBox.DropDownItem
 
                             If CType(cm, ComboBox).SelectedItem IsNot Nothing Then
-                                descriptionComboBoxItem = CType(CType(cm, ComboBox).SelectedItem, ProjectLinkComboBox.DropDownItem)
+                                descriptionComboBoxItem = CType(CType(cm, ComboBox).SelectedItem, BusinessObjects.ProjectLinkComboBox.DropDownItem)
                                 ' A trailing "~" is appended to the key, for example "1234"
                                 ' becomes "1234~". LoadFilters trims it off again before
                                 ' selecting.
@@ -1178,7 +1178,7 @@ Public Class GenericReport
                             If Not String.IsNullOrWhiteSpace(FBRP.Value) Then
                                 strValue = FBRP.Value.TrimEnd("~"c)
                             End If
-                            Dim cm As ProjectLinkComboBox.CustomComboBox = CType(ctrl, ProjectLinkComboBox.CustomComboBox)
+                            Dim cm As BusinessObjects.ProjectLinkComboBox.CustomComboBox = CType(ctrl, BusinessObjects.ProjectLinkComboBox.CustomComboBox)
                             Me.SelectProjectLinkCombo(cm, strValue)
                         Case "COMBOBOX"
                             Dim combo As ComboBox = CType(ctrl, ComboBox)
@@ -1329,7 +1329,7 @@ Public Class GenericReport
         Dim FLP As FlowLayoutPanel = AddRowLevelFlowLayoutPanel(FBF)
 
         If FBF.Type = FieldType.ProjectLink Then
-            Dim cm As New ProjectLinkComboBox.CustomComboBox
+            Dim cm As New BusinessObjects.ProjectLinkComboBox.CustomComboBox
             With cm
                 ' Wrapping the field makes its control name "FieldN" while ControlHasRange returns
                 ' False for it.
@@ -1398,9 +1398,9 @@ Public Class GenericReport
         End If
     End Sub
 
-    Private Sub CustomComboBox1_FilterList1(ByVal sender As Object, ByVal e As ProjectLinkComboBox.ItemEventArgs)
+    Private Sub CustomComboBox1_FilterList1(ByVal sender As Object, ByVal e As BusinessObjects.ProjectLinkComboBox.ItemEventArgs)
         Try
-            Dim cm As ProjectLinkComboBox.CustomComboBox = CType(sender, ProjectLinkComboBox.CustomComboBox)
+            Dim cm As BusinessObjects.ProjectLinkComboBox.CustomComboBox = CType(sender, BusinessObjects.ProjectLinkComboBox.CustomComboBox)
             Dim plu As ProjectLinkUtilClass = CType(cm.Tag, ProjectLinkUtilClass)
 
             'FILTER THE FILES
@@ -1422,16 +1422,16 @@ Public Class GenericReport
 
             ' The blank entry is added only when the search text is empty or nothing matched.
             If String.IsNullOrEmpty(e.SearchText) OrElse files.Count = 0 Then
-                Dim dList As New ProjectLinkComboBox.DropDownItem
+                Dim dList As New BusinessObjects.ProjectLinkComboBox.DropDownItem
                 dList.KeyValue = String.Empty
                 dList.KeyVisualValue = String.Empty
                 cm.CustomDropDownItems.Add(dList)
             End If
 
             If files.Count > 0 Then
-                Dim item As ProjectLinkComboBox.DropDownItem
+                Dim item As BusinessObjects.ProjectLinkComboBox.DropDownItem
                 For Each f As File In files
-                    item = New ProjectLinkComboBox.DropDownItem()
+                    item = New BusinessObjects.ProjectLinkComboBox.DropDownItem()
                     item.KeyValue = f.KeyValue
                     item.KeyVisualValue = f.GetKeyVisualMaskValue()
                     cm.CustomDropDownItems.Add(item)
@@ -1442,7 +1442,7 @@ Public Class GenericReport
         End Try
     End Sub
 
-    Private Sub FillProjectLinkCombo(ByRef projectLinkCombo As ProjectLinkComboBox.CustomComboBox)
+    Private Sub FillProjectLinkCombo(ByRef projectLinkCombo As BusinessObjects.ProjectLinkComboBox.CustomComboBox)
         Try
             Dim plu As ProjectLinkUtilClass = CType(projectLinkCombo.Tag, ProjectLinkUtilClass)
 
@@ -1455,7 +1455,7 @@ Public Class GenericReport
             projectLinkCombo.CustomDropDownItems.Clear()
 
             'ADD THE BLANK LINE
-            Dim firstItem = New ProjectLinkComboBox.DropDownItem
+            Dim firstItem = New BusinessObjects.ProjectLinkComboBox.DropDownItem
             firstItem.KeyValue = String.Empty
             firstItem.KeyVisualValue = String.Empty
             ' The blank item goes first, and the selection is cleared, so the combo starts with
@@ -1464,9 +1464,9 @@ Public Class GenericReport
             Dim foundFirst As Boolean = False
             CType(projectLinkCombo, ComboBox).SelectedItem = Nothing
 
-            Dim item As ProjectLinkComboBox.DropDownItem
+            Dim item As BusinessObjects.ProjectLinkComboBox.DropDownItem
             For Each f As File In files
-                item = New ProjectLinkComboBox.DropDownItem()
+                item = New BusinessObjects.ProjectLinkComboBox.DropDownItem()
                 item.KeyValue = f.KeyValue
                 item.KeyVisualValue = f.GetKeyVisualMaskValue()
                 projectLinkCombo.CustomDropDownItems.Add(item)
@@ -1475,7 +1475,7 @@ Public Class GenericReport
             Throw ex
         End Try
     End Sub
-    Private Sub SelectProjectLinkCombo(ByRef control As ProjectLinkComboBox.CustomComboBox, ByVal selectedValue As String)
+    Private Sub SelectProjectLinkCombo(ByRef control As BusinessObjects.ProjectLinkComboBox.CustomComboBox, ByVal selectedValue As String)
         Dim plu As ProjectLinkUtilClass = CType(control.Tag, ProjectLinkUtilClass)
         If plu IsNot Nothing Then
             Dim fld As Field = plu.Fld
@@ -1488,13 +1488,13 @@ Public Class GenericReport
 
             Try
 
-                Dim item As ProjectLinkComboBox.DropDownItem
+                Dim item As BusinessObjects.ProjectLinkComboBox.DropDownItem
 
 
                 With control
 
                     'look for item in dropdownitems
-                    item = (From i As ProjectLinkComboBox.DropDownItem In .CustomDropDownItems Where i.KeyValue = autoCompleteValue).FirstOrDefault
+                    item = (From i As BusinessObjects.ProjectLinkComboBox.DropDownItem In .CustomDropDownItems Where i.KeyValue = autoCompleteValue).FirstOrDefault
                     ' A key that is not among the loaded items is looked up and appended to the
                     ' list.
                     If item Is Nothing Then
@@ -1504,7 +1504,7 @@ Public Class GenericReport
 
                         If files IsNot Nothing AndAlso files.Count > 0 Then
 
-                            item = New ProjectLinkComboBox.DropDownItem()
+                            item = New BusinessObjects.ProjectLinkComboBox.DropDownItem()
                             item.KeyValue = files(0).KeyValue
                             item.KeyVisualValue = files(0).GetKeyVisualMaskValue()
                             control.CustomDropDownItems.Add(item)
@@ -1524,7 +1524,7 @@ Public Class GenericReport
                             .Items.Clear()
                             .Items.Add(item)
                             CType(control, ComboBox).SelectedIndex = 0
-                            Dim lst As List(Of ProjectLinkComboBox.DropDownItem) = .CustomDropDownItems.Cast(Of ProjectLinkComboBox.DropDownItem)().ToList()
+                            Dim lst As List(Of BusinessObjects.ProjectLinkComboBox.DropDownItem) = .CustomDropDownItems.Cast(Of BusinessObjects.ProjectLinkComboBox.DropDownItem)().ToList()
                             Dim indx As Integer = lst.IndexOf(item)
                             If indx < 0 Then indx = 0
                             .SelectedIndexInList = indx

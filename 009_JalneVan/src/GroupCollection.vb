@@ -130,7 +130,7 @@
                 If IsValidColumn(dr, "FileShareExternally") Then .FileShareExternally = dr("FileShareExternally")
 
                 ' Rows just loaded are marked as not needing sync.
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.None
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.None
 
             End With
         Next

@@ -82,7 +82,7 @@ Public Class Task
 
     Public ReadOnly Property IsCustom As Boolean
         Get
-            Dim p As New PatternParser
+            Dim p As New Global.DiagramDesigner.PatternParser
             ' A pattern counts as custom whenever PatternParser cannot parse it; this getter does
             ' not check for a missing pattern first.
             Return Not p.Parse(mPattern)

@@ -145,7 +145,7 @@ Imports JalneVan.Business
         Return Nothing
     End Function
 
-    Sub Sort()
+    Overloads Sub Sort()
         ' The default order is divider then page number, the same pair FindOverlay looks up by.
         Sort("Divider,PageNumber")
     End Sub
@@ -170,7 +170,7 @@ Imports JalneVan.Business
 
 
     Public Sub New()
-        m_ObjectType = FBEnumerations.ObjectType.Overlays
+        m_ObjectType = FBEnumerations.ObjectType.OverlayCollection
         m_ChildObjectType = FBEnumerations.ObjectType.Overlay
     End Sub
 
@@ -501,7 +501,7 @@ End Class
         Dim path As String = System.IO.Path.GetDirectoryName(outPath)
 
         Try
-            Dim d As New IO.Disk
+            Dim d As New FBIO.Disk
             ' A failed parent lookup is ignored, and the file is then written with no identity
             ' change.
             Try
@@ -555,7 +555,7 @@ End Class
 
         Dim b As BaseBusiness = Nothing
         Try
-            Dim d As New IO.Disk
+            Dim d As New FBIO.Disk
             Try
                 b = FBFunctions.FindParent(Me, FBEnumerations.ObjectType.Business)
             Catch ex As Exception
@@ -578,7 +578,7 @@ End Class
     End Function
     Public Function LoadFromURL(inURL As String) As Boolean
         Try
-            Dim w As New IO.Web
+            Dim w As New FBIO.Web
             Me.BinaryData = w.GetData(inURL, 0, 0)
             Return True
         Catch ex As Exception

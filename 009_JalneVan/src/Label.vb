@@ -38,8 +38,8 @@ Public Class LabelCollection
 	''' </summary>
 	Public Overrides Sub Add(ByVal NewItem As Object, ByVal Rewire As Boolean)
 		Dim Cancel As Boolean = False
-		If TypeOf (NewItem) Is Label Then
-			RaiseEvent ItemAdded(DirectCast(NewItem, Label), Cancel)
+		If TypeOf (NewItem) Is ProjectLabel Then
+			RaiseEvent ItemAdded(DirectCast(NewItem, ProjectLabel), Cancel)
 			If Not Cancel Then
 				If Rewire Then WireChild(NewItem)
 				MyBase.List.Add(NewItem)
@@ -51,9 +51,9 @@ Public Class LabelCollection
 	End Sub
 
 
-	Public Function AddNew() As Label
+	Public Function AddNew() As ProjectLabel
 		Dim Cancel As Boolean = False
-		Dim NewItem As New Label
+		Dim NewItem As New ProjectLabel
 		RaiseEvent ItemAdded(NewItem, Cancel)
 		If Not Cancel Then
 			WireChild(NewItem)
@@ -70,12 +70,12 @@ Public Class LabelCollection
 	''' Indexes past the end yield Nothing instead of throwing. All other indexes go straight to
 	''' List.Item.
 	''' </summary>
-	Default Public ReadOnly Property Item(ByVal index As Integer) As Label
+	Default Public ReadOnly Property Item(ByVal index As Integer) As ProjectLabel
 		Get
 			If index > List.Count - 1 Then
 				Return Nothing
 			Else
-				Return DirectCast(List.Item(index), Label)
+				Return DirectCast(List.Item(index), ProjectLabel)
 			End If
 		End Get
 	End Property
@@ -94,7 +94,7 @@ Public Class LabelCollection
 		For Each r In ds.Tables(0).Rows
 			l = l + 1
 			' build an item for this "row"
-			Add(New Label)
+			Add(New ProjectLabel)
 			' Item(Count - 1) is the label just added as long as no ItemAdded handler cancels it.
 			With Item(Count - 1)
 				If FBFunctions.IsValidColumn(r, "ProjectID") Then .ProjectID = r("ProjectID")
@@ -121,8 +121,8 @@ Public Class LabelCollection
 	End Function
 
 
-	Public Function FindLabel(ByVal Name As String) As Label
-		Dim lbl As Label
+	Public Function FindLabel(ByVal Name As String) As ProjectLabel
+		Dim lbl As ProjectLabel
 		For Each lbl In Me
 			' The match ignores case and surrounding spaces, and the first match wins.
 			If UCase(Trim(lbl.Name)) = UCase(Trim(Name)) Then
@@ -133,8 +133,8 @@ Public Class LabelCollection
 	End Function
 
 
-	Public Function FindLabel(ByVal Number As Long) As Label
-		Dim lbl As Label
+	Public Function FindLabel(ByVal Number As Long) As ProjectLabel
+		Dim lbl As ProjectLabel
 		For Each lbl In Me
 			' Both sides are the text of a Long, so this is plain numeric equality.
 			If UCase(Trim(CStr(lbl.Number))) = UCase(Trim(CStr(Number))) Then
@@ -145,7 +145,7 @@ Public Class LabelCollection
 	End Function
 
 
-	Public Sub Sort()
+	Public Overloads Sub Sort()
 		Sort("Name")
 	End Sub
 
@@ -179,7 +179,7 @@ End Class
 
 
 <Serializable()> _
-Public Class Label
+Public Class ProjectLabel
 	Inherits Base
 
 	Private m_ProjectID As Long = 0

@@ -29,10 +29,10 @@ Public Class LineCollection
         End If
         For Each myline As Line In Me
             If myline.ToString.Trim = line.ToString.Trim Then
-                If line.Top >= myline.Top - LineFinder.FudgeFactor AndAlso
-                    line.Bottom <= myline.Bottom + LineFinder.FudgeFactor AndAlso
-                    line.Left >= myline.Left - LineFinder.FudgeFactor AndAlso
-                    line.Right <= myline.Right + LineFinder.FudgeFactor Then
+                If line.Top >= myline.Top - Business.LineFinder.FudgeFactor AndAlso
+                    line.Bottom <= myline.Bottom + Business.LineFinder.FudgeFactor AndAlso
+                    line.Left >= myline.Left - Business.LineFinder.FudgeFactor AndAlso
+                    line.Right <= myline.Right + Business.LineFinder.FudgeFactor Then
 
                     Return True
                 End If
@@ -281,8 +281,8 @@ Public Class Line
 
 
                 For i As Integer = 0 To m_WordCollection.Count - 1
-                    If (m_WordCollection(i).Top >= word1.Top - LineFinder.FudgeFactor) AndAlso
-                                (m_WordCollection(i).Top + m_WordCollection(i).Height <= (word1.Top + word1.Height + LineFinder.FudgeFactor)) Then
+                    If (m_WordCollection(i).Top >= word1.Top - Business.LineFinder.FudgeFactor) AndAlso
+                                (m_WordCollection(i).Top + m_WordCollection(i).Height <= (word1.Top + word1.Height + Business.LineFinder.FudgeFactor)) Then
 
                         m_IsValid = True
                         m_Width += m_WordCollection(i).Width

@@ -46,7 +46,7 @@ Public Class MFile
     Public Overrides Sub SaveAs(filename As String)
         ' CreateNew throws if the file already exists. Copying starts at the stream's current
         ' position, so rewind it first.
-        Using fileStream = File.Open(filename, FileMode.CreateNew)
+        Using fileStream = System.IO.File.Open(filename, FileMode.CreateNew)
             _stream.CopyTo(fileStream)
         End Using
     End Sub

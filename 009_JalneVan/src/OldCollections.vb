@@ -69,7 +69,7 @@ Public Class SyncUserGroupCollection
     ''' it. Cancel is never set, so no add is refused here.
     ''' </summary>
     Private Sub SyncUserGroupCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -130,7 +130,7 @@ Public Class SyncGroupProjectCollection
     ''' Only items still flagged None become Add, and every add is allowed.
     ''' </summary>
     Private Sub SyncGroupProjectCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -187,7 +187,7 @@ Public Class SyncGroupReportCollection
 #Region "Event Handlers"
 
     Private Sub SyncGroupReportCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -244,7 +244,7 @@ Public Class SyncServerGroupCollection
 #Region "Event Handlers"
 
     Private Sub SyncGroupUserCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -300,7 +300,7 @@ Public Class SyncGroupServerCollection
 #Region "Event Handlers"
 
     Private Sub SyncGroupUserCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -358,7 +358,7 @@ Public Class SyncGroupUserCollection
 #Region "Event Handlers"
 
     Private Sub SyncGroupUserCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -411,7 +411,7 @@ Public Class SyncGroupDividerCollection
 #Region "Event Handlers"
 
     Private Sub SyncGroupDividerCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -464,7 +464,7 @@ Public Class SyncGroupSeparatorCollection
 #Region "Event Handlers"
 
     Private Sub SyncGroupSeparatorCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -521,7 +521,7 @@ Public Class SyncPluginGroupCollection
 #Region "Event Handlers"
 
     Private Sub SyncPluginGroupCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -574,7 +574,7 @@ Public Class SyncWidgetGroupCollection
 #Region "Event Handlers"
 
     Private Sub SyncWidgetGroupCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -628,7 +628,7 @@ Public Class SyncProjectGroupCollection
 #Region "Event Handlers"
 
     Private Sub SyncProjectGroupCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -682,7 +682,7 @@ Public Class SyncReportGroupCollection
 #Region "Event Handlers"
 
     Private Sub SyncReportGroupCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -740,7 +740,7 @@ Public Class RouteStepChecklistCompletes
     ''' Only items still flagged None are marked Add. Items that already carry a flag keep it.
     ''' </summary>
     Private Sub RouteStepChecklistCompletes_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -817,7 +817,7 @@ Public Class SyncFileRelationGroupCollection
 #Region "Event Handlers"
 
     Private Sub SyncFileRelationGroupCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -874,7 +874,7 @@ Public Class SyncFileCopyRelationGroupCollection
 #Region "Event Handlers"
 
     Private Sub SyncFileRelationGroupCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
 #End Region
@@ -931,7 +931,7 @@ Public Class SyncFormCategoryEformCollection
 #Region "Event Handlers"
 
     Private Sub SyncFormCategoryEformCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 #End Region
 
@@ -988,7 +988,7 @@ Public Class SyncEformFormCategoryCollection
     ''' Only items still flagged None become Add, and every add is allowed.
     ''' </summary>
     Private Sub SyncFormCategoryEformCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
-        If NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
+        If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 #End Region
 

@@ -244,7 +244,7 @@ Public Class Page
     '' Purpose  : Class Constructor.
     ''*************************************************************************************************************
     Public Sub New()
-        m_ObjectType = ObjectType.Page
+        m_ObjectType = FBEnumerations.ObjectType.Page
         WireCollections()
     End Sub
     ''*************************************************************************************************************
@@ -260,7 +260,7 @@ Public Class Page
                     ByVal BinaryData As Byte())
 
         ' As in the other constructors, the object type is set before WireCollections runs.
-        m_ObjectType = ObjectType.Page
+        m_ObjectType = FBEnumerations.ObjectType.Page
 
         m_DocumentID = DocumentID
         m_PageNumber = PageNumber
@@ -304,7 +304,7 @@ Public Class Page
         m_Width = decPercentage * ogif.Width
         m_Height = decPercentage * ogif.Height
 
-        m_ObjectType = ObjectType.Page
+        m_ObjectType = FBEnumerations.ObjectType.Page
 
         m_DocumentID = DocumentID
         m_PageNumber = PageNumber
@@ -333,13 +333,13 @@ Public Class Page
         Dim oRB As BaseBusiness = Nothing
 
         Try
-            Dim oDS As New IO.Disk
+            Dim oDS As New FBIO.Disk
 
             ' A failed lookup is ignored, leaving oRB Nothing so the write runs under the current
             ' identity.
             Try
                 'See if we are using AD for document permissions
-                oRB = CType(FBFunctions.FindParent(Me, ObjectType.Business), BaseBusiness)
+                oRB = CType(FBFunctions.FindParent(Me, FBEnumerations.ObjectType.Business), BaseBusiness)
             Catch ex As Exception
             End Try
 
@@ -433,8 +433,8 @@ Public Class Page
             If LogDocumentView Then
                 ' Logging needs a Business parent, and a missing one fails here as a load error.
                 ' The audit entry names the document, not the page.
-                oRB = CType(Me.FindParent(ObjectType.Business), BaseBusiness)
-                oRB.LogActivityAudit(Me.m_DocumentID, ObjectType.Document, oRB.LoggedInUser.ID, DateTime.Now, ChangeLogType.View)
+                oRB = CType(Me.FindParent(FBEnumerations.ObjectType.Business), BaseBusiness)
+                oRB.LogActivityAudit(Me.m_DocumentID, FBEnumerations.ObjectType.Document, oRB.LoggedInUser.ID, DateTime.Now, ChangeLogType.View)
             End If
 
             Return (True)

@@ -38,8 +38,8 @@ Imports JalneVan.Filter
     '' Purpose  : Class Constructor.
     ''*************************************************************************************************************
     Public Sub New()
-        m_ObjectType = ObjectType.PageCollection
-        m_ChildObjectType = ObjectType.Page
+        m_ObjectType = FBEnumerations.ObjectType.PageCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.Page
         m_IsData = True
         m_IsTransactional = False
     End Sub
@@ -178,7 +178,7 @@ Imports JalneVan.Filter
     ''            overloads Base.Fill.
     ''*************************************************************************************************************
     Public Overrides Function Fill() As Long
-        Dim FindObject As Object = FindParent(ObjectType.AnyBase_Or_Business)
+        Dim FindObject As Object = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
 
         ' Only a Document parent narrows the filter to its pages. Any other parent leaves the
         ' filter as it is.

@@ -135,7 +135,7 @@ Public Class PolicyCollection
                 If FBFunctions.IsValidColumn(row, "TypeOfRules") Then .TypeOfRules = CType(row("TypeOfRules"), JalneVan.FBEnumerations.TypeOfRules)
                 If FBFunctions.IsValidColumn(row, "RecordCount") Then .RecordCount = CType(row("RecordCount"), Long)
                 ' The sync flag is set last, after every column value has been assigned.
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.Normal
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
             End With
         Next
 
@@ -195,7 +195,7 @@ Public Class PolicyCollection
 
     ''' <summary>
     '''   Sort the collection to put the default policy at the top of the list</summary>
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         ' Orders by SortOrder, then by Name.
         MyBase.Sort("SortOrder,Name") 'sort the private datatable object (DataView property)
     End Sub

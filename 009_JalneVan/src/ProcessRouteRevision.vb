@@ -115,7 +115,7 @@ Public Class ProcessRouteRevisionCollection
                     If IsValidColumn(dRow, "ParentRouteType") Then .ParentRouteType = CInt(dRow("ParentRouteType"))
                     ' Set after all fields are assigned, so the loaded revision carries no
                     ' pending sync state.
-                    .SyncFlag = Core.Models.Enums.ObjectSyncFlag.None
+                    .SyncFlag = FBEnumerations.ObjectSyncFlag.None
                 Catch ex As Exception
                 End Try
             End With
@@ -249,7 +249,7 @@ Public Class ProcessRouteRevisionCollection
     Public Sub New()
         MyBase.New()
         m_ObjectType = FBEnumerations.ObjectType.ProcessRouteRevision
-        m_ChildObjectType = FBEnumerations.ObjectType.Process
+        m_ChildObjectType = FBEnumerations.ObjectType.ProcessRouteRevision
     End Sub
 
     Protected Overrides Sub GetDataset()
@@ -540,7 +540,7 @@ Public Class ProcessRouteRevision
     Public Sub New()
         MyBase.New()
 
-        m_ObjectType = FBEnumerations.ObjectType.Process
+        m_ObjectType = FBEnumerations.ObjectType.ProcessRouteRevision
         Me.WireCollections()
     End Sub
 
@@ -686,7 +686,7 @@ Public Class RouteStepChecklistCollection
                 If IsValidColumn(dRow, "ChecklistOrder") Then .ChecklistOrder = CLng(dRow("ChecklistOrder"))
                 ' True only when the stored value equals 1.
                 If IsValidColumn(dRow, "Required") Then .Required = IIf(dRow("Required") = 1, True, False)
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.None
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.None
             End With
         Next
 
@@ -757,6 +757,6 @@ Public Class RouteStepChecklistCollection
     Public Sub New()
         MyBase.New()
         m_ObjectType = FBEnumerations.ObjectType.RouteStepChecklist
-        m_ChildObjectType = FBEnumerations.ObjectType.RouteStepChecklistItem
+        m_ChildObjectType = FBEnumerations.ObjectType.RouteStepChecklist
     End Sub
 End Class

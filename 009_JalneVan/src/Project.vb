@@ -1558,7 +1558,7 @@ Public Class Project
         For Each C As Integration.Integration In Me.Integrations
             If Not C.ProjectID = ID Then C.ProjectID = ID
         Next
-        For Each C As Label In Me.Labels
+        For Each C As ProjectLabel In Me.Labels
             If Not C.ProjectID = ID Then C.ProjectID = ID
         Next
         For Each C As Overlay In Me.Overlays
@@ -1797,8 +1797,8 @@ Public Class Project
             CType(NewObject, File).ProjectID = m_ObjectID
         ElseIf TypeOf NewObject Is Integration.Integration Then
             CType(NewObject, Integration.Integration).ProjectID = m_ObjectID
-        ElseIf TypeOf NewObject Is Label Then
-            CType(NewObject, Label).ProjectID = m_ObjectID
+        ElseIf TypeOf NewObject Is ProjectLabel Then
+            CType(NewObject, ProjectLabel).ProjectID = m_ObjectID
         ElseIf TypeOf NewObject Is Plugin Then
             CType(NewObject, Plugin).ProjectID = m_ObjectID
         ElseIf TypeOf NewObject Is Overlay Then

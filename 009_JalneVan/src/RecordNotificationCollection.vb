@@ -174,7 +174,7 @@ Public Class RecordNotificationCollection
         Return Nothing
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
     End Sub
 
 

@@ -14,7 +14,7 @@ Public Class RecycleBin : Inherits BaseCollection
     ''' table.
     ''' </summary>
     Protected m_Filter As New RecycleBinFilter
-    Protected m_ItemInfo As New List(Of FBHashTable)
+    Protected m_ItemInfo As New List(Of Core.Models.Shared.FBHashTable)
 
     ''' <summary>
     ''' Shadows hides the base Filter. Code that holds this object as BaseCollection reaches the
@@ -32,7 +32,7 @@ Public Class RecycleBin : Inherits BaseCollection
     ''' <summary>
     ''' Returns the live list, not a copy, so changing it changes what GetDataset writes.
     ''' </summary>
-    Public ReadOnly Property ItemInformation() As List(Of FBHashTable)
+    Public ReadOnly Property ItemInformation() As List(Of Core.Models.Shared.FBHashTable)
         Get
             Return m_ItemInfo
         End Get
@@ -238,7 +238,7 @@ Public Class RecycleBin : Inherits BaseCollection
                     ' Only document rows are counted. File rows are loaded but add nothing to
                     ' the returned count.
                     cnt += 1
-                    Dim o As New FBHashTable
+                    Dim o As New Core.Models.Shared.FBHashTable
 
                     If Not IsDBNull(ritbl("DeletedItemType")) Then
                         o("DeletedItemType") = CStr(ritbl("DeletedItemType"))
@@ -353,10 +353,10 @@ Public Class RecycleBin : Inherits BaseCollection
                         If FBFunctions.IsValidColumn(ritbl, "UserNameFiled") Then .UserNameFiled = CStr(ritbl("UserNameFiled"))
                         ' Set after every field so the freshly loaded document is left marked
                         ' Clean.
-                        .SyncFlag = CInt(Core.Models.Enums.ObjectSyncFlag.Clean)
+                        .SyncFlag = CInt(FBEnumerations.ObjectSyncFlag.Clean)
                     End With
                 ElseIf tbl.Columns.Contains("DeletedItemType") AndAlso ritbl("DeletedItemType").ToString.ToUpper = "FILE" Then
-                    Dim o As New FBHashTable
+                    Dim o As New Core.Models.Shared.FBHashTable
 
                     If Not IsDBNull(ritbl("DeletedItemType")) Then
                         o("DeletedItemType") = CStr(ritbl("DeletedItemType"))
@@ -409,7 +409,7 @@ Public Class RecycleBin : Inherits BaseCollection
                         If multi Then fil.CustomSort = 1 ' Set to double check that no creds are checked later. Avoids select/deselect overhead and a function later.
                         ' As for documents, the file is marked Clean only after all fields are
                         ' set.
-                        .SyncFlag = CInt(Core.Models.Enums.ObjectSyncFlag.Clean)
+                        .SyncFlag = CInt(FBEnumerations.ObjectSyncFlag.Clean)
                     End With
                 End If
             Next
@@ -422,7 +422,7 @@ Public Class RecycleBin : Inherits BaseCollection
     Public Overrides Function Fill() As Long
         ' Create a filter and reduce the return set by only a single user.  
         ' Only do this if the the current user is not an administrator.
-        Dim hp As Object = FindParent(ObjectType.AnyBase_Or_Business)
+        Dim hp As Object = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
         If TypeOf hp Is User Then
             Dim hu As User = hp
             ' Set before MyBase.Fill so the query built from the filter sees them. With no
@@ -439,7 +439,7 @@ Public Class RecycleBin : Inherits BaseCollection
         Return retcnt
     End Function
     Public Overloads Function Fill(ByVal Project As Project) As Long
-        Dim u As Object = FindParent(ObjectType.AnyBase_Or_Business)
+        Dim u As Object = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
 
         If TypeOf u Is User Then
             Dim hu As User = u
@@ -464,9 +464,9 @@ Public Class RecycleBin : Inherits BaseCollection
     End Function
 
     Public Sub New()
-        MyBase.m_ObjectType = ObjectType.RecycleBin
+        MyBase.m_ObjectType = FBEnumerations.ObjectType.RecycleBin
         ' Children are typed as Base so that both Document and File fit.
-        MyBase.m_ChildObjectType = ObjectType.Base
+        MyBase.m_ChildObjectType = FBEnumerations.ObjectType.AnyBase
         MyBase.m_IsData = True
         MyBase.m_IsTransactional = False
     End Sub

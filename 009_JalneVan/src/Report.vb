@@ -268,7 +268,7 @@ Public Class Report
         m_Level = Level
         m_ItemLink = ItemLink
 
-        m_ObjectType = FBEnumerations.ObjectType.SyncReport
+        m_ObjectType = FBEnumerations.ObjectType.Report
 
         WireCollections()
 

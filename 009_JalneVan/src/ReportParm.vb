@@ -184,7 +184,7 @@ Public Class ReportParm
     '------------------------------------------------------------------------------------------------------
     Public Sub New()
 
-        m_ObjectType = FBEnumerations.ObjectType.SyncReportParm
+        m_ObjectType = FBEnumerations.ObjectType.ReportParm
 
         WireCollections()
 
@@ -201,7 +201,7 @@ Public Class ReportParm
         m_Size = Size
         m_Value = InValue
 
-        m_ObjectType = FBEnumerations.ObjectType.SyncReportParm
+        m_ObjectType = FBEnumerations.ObjectType.ReportParm
 
         WireCollections()
 

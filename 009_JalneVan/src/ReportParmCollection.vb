@@ -230,8 +230,8 @@ Partial Public Class ReportParmCollection
 
     ' Constructors
     Public Sub New()
-        m_ObjectType = FBEnumerations.ObjectType.SyncReportParmCollection
-        m_ChildObjectType = FBEnumerations.ObjectType.SyncReportParm
+        m_ObjectType = FBEnumerations.ObjectType.ReportParmCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.ReportParm
     End Sub
 
 End Class

@@ -85,7 +85,7 @@ Public Class ReportSort
     ''*************************************************************************************************************
     Public Sub New()
         ' The object type is set before wiring so it is in place when WireCollections runs.
-        m_ObjectType = ObjectType.ReportSort
+        m_ObjectType = FBEnumerations.ObjectType.ReportSort
         WireCollections()
     End Sub
 

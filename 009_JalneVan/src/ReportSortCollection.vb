@@ -36,8 +36,8 @@ Imports JalneVan.Filter
     '' Purpose  : Class Constructor.
     ''*************************************************************************************************************
     Public Sub New()
-        m_ObjectType = ObjectType.ReportSortCollection
-        m_ChildObjectType = ObjectType.ReportSort
+        m_ObjectType = FBEnumerations.ObjectType.ReportSortCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.ReportSort
     End Sub
 #Region "Add"
     Public Overloads Overrides Sub Add(NewItem As Object)
@@ -145,7 +145,7 @@ Imports JalneVan.Filter
     ''            overloads Base.Fill.
     ''*************************************************************************************************************
     Public Overrides Function Fill() As Long
-        Dim T As Object = FindParent(ObjectType.AnyBase_Or_Business)
+        Dim T As Object = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
 
         ' Only a Report parent narrows the filter to that report's sorts. Any other parent leaves
         ' the filter as it is.

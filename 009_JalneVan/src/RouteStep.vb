@@ -631,12 +631,12 @@
             For Each ru As User In Users
                 ' Items flagged Remove are left out of the string even though they are still in
                 ' the collection.
-                If ru.SyncFlag <> Core.Models.Enums.ObjectSyncFlag.Remove Then
+                If ru.SyncFlag <> Core.Models.Enums.ObjectSyncFlag.Delete Then
                     sList.Append("," & ru.UserID)
                 End If
             Next
             For Each g As Group In Groups
-                If g.SyncFlag <> Core.Models.Enums.ObjectSyncFlag.Remove Then
+                If g.SyncFlag <> Core.Models.Enums.ObjectSyncFlag.Delete Then
                     sList.Append(",G" & g.GroupID)
                 End If
             Next

@@ -185,7 +185,7 @@ Public Class RouteStepChecklist
     Sub New()
         ' The object type is set before wiring so it is already in place when WireCollections
         ' runs.
-        m_ObjectType = ObjectType.RouteStepChecklist
+        m_ObjectType = FBEnumerations.ObjectType.RouteStepChecklist
         WireCollections()
     End Sub
 
@@ -207,7 +207,7 @@ Public Class RouteStepChecklist
     ''*************************************************************************************************************
     Public Overloads Overrides Function Save() As Long
         Dim oRouteStep As RouteStep = Nothing
-        Dim oBC As BaseBusiness = CType(FindParent(ObjectType.Business),  _
+        Dim oBC As BaseBusiness = CType(FindParent(FBEnumerations.ObjectType.Business),  _
                     BaseBusiness)
 
 
@@ -218,7 +218,7 @@ Public Class RouteStepChecklist
         ' Any exception from this lookup is taken to mean the route step is not yet in the tree.
         ' The result of either path is still checked for Nothing below.
         Try
-            oRouteStep = CType(FindParent(ObjectType.RouteStep), RouteStep)
+            oRouteStep = CType(FindParent(FBEnumerations.ObjectType.RouteStep), RouteStep)
 
         Catch ex As Exception
             'need to add the tree in if this is the 1st time

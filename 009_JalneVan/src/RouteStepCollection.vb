@@ -101,7 +101,7 @@ Public Class RouteStepCollection
         If ds Is Nothing Then Return -1
         Dim ReturnValue As Long = 0
 
-        For Each dr As Data.DataRow In ds.Tables(0).Rows
+        For Each dr As System.Data.DataRow In ds.Tables(0).Rows
             ' The count is of rows read from the first table, even when a handler cancels the
             ' add, so it can exceed the number of steps added.
             ReturnValue += 1
@@ -152,7 +152,7 @@ Public Class RouteStepCollection
                 If IsValidColumn(dr, "QueueItemsSortOrder") Then .QueueItemsSortOrder = dr("QueueItemsSortOrder")
                 ' Set after every column is copied, so a freshly loaded step ends up with no
                 ' pending sync state.
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.None
+                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
             End With
         Next
         ' The base is given the same DataSet only after all rows have become steps.
@@ -230,7 +230,7 @@ Public Class RouteStepCollection
 
 #End Region
     Public Sub New()
-        m_ObjectType = FBEnumerations.ObjectType.RouteSteps
+        m_ObjectType = FBEnumerations.ObjectType.RouteStepCollection
         m_ChildObjectType = FBEnumerations.ObjectType.RouteStep
     End Sub
 End Class

@@ -9,7 +9,7 @@ Public Class RouteStepFieldUpdate
   Private m_RouteStepID As Long = 0
   Private m_UpdateFieldNumber As Integer = 0
   Private m_UpdateFieldValue As String = String.Empty
-  Private m_FieldUpdateCondition As RouteStepFieldUpdateCondition = RouteStepFieldUpdateCondition.OnStepCompleted
+  Private m_FieldUpdateCondition As Core.Models.Enums.RouteStepFieldUpdateCondition = Core.Models.Enums.RouteStepFieldUpdateCondition.OnStepCompleted
 
   Public Property RouteStepFieldUpdateID() As Long
     Get
@@ -17,7 +17,7 @@ Public Class RouteStepFieldUpdate
     End Get
     Set(ByVal Value As Long)
       ' Only an unchanged item becomes Edit; any other sync state is kept.
-      If m_SyncFlag = ObjectSyncFlag.NoChange Then m_SyncFlag = ObjectSyncFlag.Edit
+      If m_SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange Then m_SyncFlag = FBEnumerations.ObjectSyncFlag.Edit
       m_ObjectID = Value
     End Set
   End Property
@@ -27,7 +27,7 @@ Public Class RouteStepFieldUpdate
       RouteStepID = m_RouteStepID
     End Get
     Set(ByVal Value As Long)
-      If m_SyncFlag = ObjectSyncFlag.NoChange Then m_SyncFlag = ObjectSyncFlag.Edit
+      If m_SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange Then m_SyncFlag = FBEnumerations.ObjectSyncFlag.Edit
       m_RouteStepID = Value
     End Set
   End Property
@@ -37,7 +37,7 @@ Public Class RouteStepFieldUpdate
       UpdateFieldNumber = m_UpdateFieldNumber
     End Get
     Set(ByVal Value As Integer)
-      If m_SyncFlag = ObjectSyncFlag.NoChange Then m_SyncFlag = ObjectSyncFlag.Edit
+      If m_SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange Then m_SyncFlag = FBEnumerations.ObjectSyncFlag.Edit
       m_UpdateFieldNumber = Value
     End Set
   End Property
@@ -50,17 +50,17 @@ Public Class RouteStepFieldUpdate
       UpdateFieldValue = m_UpdateFieldValue
     End Get
     Set(ByVal Value As String)
-      If m_SyncFlag = ObjectSyncFlag.NoChange Then m_SyncFlag = ObjectSyncFlag.Edit
+      If m_SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange Then m_SyncFlag = FBEnumerations.ObjectSyncFlag.Edit
       m_UpdateFieldValue = Value
     End Set
   End Property
 
-  Public Property FieldUpdateCondition() As RouteStepFieldUpdateCondition
+  Public Property FieldUpdateCondition() As Core.Models.Enums.RouteStepFieldUpdateCondition
     Get
       FieldUpdateCondition = m_FieldUpdateCondition
     End Get
-    Set(ByVal Value As RouteStepFieldUpdateCondition)
-      If m_SyncFlag = ObjectSyncFlag.NoChange Then m_SyncFlag = ObjectSyncFlag.Edit
+    Set(ByVal Value As Core.Models.Enums.RouteStepFieldUpdateCondition)
+      If m_SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange Then m_SyncFlag = FBEnumerations.ObjectSyncFlag.Edit
       m_FieldUpdateCondition = Value
     End Set
   End Property
@@ -81,7 +81,7 @@ Public Class RouteStepFieldUpdate
 
     MyBase.New()
 
-    m_ObjectType = ObjectType.RouteStepFieldUpdate
+    m_ObjectType = FBEnumerations.ObjectType.RouteStepFieldUpdate
 
     WireCollections()
 
@@ -110,22 +110,22 @@ Public Class RouteStepFieldUpdate
     Dim oRouteStepFieldUpdate As RouteStepFieldUpdate
 
     ' Saving needs a business object above this item; without one the save throws.
-    Dim SearchObject As BaseBusiness = FindParent(ObjectType.Business)
+    Dim SearchObject As BaseBusiness = FindParent(FBEnumerations.ObjectType.Business)
     If SearchObject Is Nothing Then
-      Throw New FBException(ErrorCodes.Business_Object_Not_In_Parent_Tree, New Exception("Business Object not found in parent tree"), SearchObject)
+      Throw New FBException(FBEnumerations.ErrorCodes.Business_Object_Not_In_Parent_Tree, New Exception("Business Object not found in parent tree"), SearchObject)
     End If
 
     With SearchObject
       Try
         ' If the parent lookup throws, the business object supplies the route step instead.
-        RouteStep = CType(FindParent(ObjectType.RouteStep), RouteStep)
+        RouteStep = CType(FindParent(FBEnumerations.ObjectType.RouteStep), RouteStep)
       Catch ex As Exception
         RouteStep = CType(.MakeBaseObjectParent(Me), RouteStep)
       End Try
 
 
       If RouteStep Is Nothing Then
-        Throw New FBException(ErrorCodes.RouteStep_Object_Not_In_Parent_Tree, New Exception("RouteStepFieldUpdate is not associated with a RouteStep object"), SearchObject)
+        Throw New FBException(FBEnumerations.ErrorCodes.RouteStep_Object_Not_In_Parent_Tree, New Exception("RouteStepFieldUpdate is not associated with a RouteStep object"), SearchObject)
       End If
 
       Dim oRouteStepFieldUpdates As RouteStepFieldUpdateCollection = CType(.MakeObjectItem("RouteStepFieldUpdates", RouteStep), RouteStepFieldUpdateCollection)
@@ -141,7 +141,7 @@ Public Class RouteStepFieldUpdate
       If oRouteStepFieldUpdate Is Nothing OrElse oRouteStepFieldUpdate.RouteStepFieldUpdateID = RouteStepFieldUpdateID Then
         lSaveStatus = MyBase.Save()
       Else
-        Throw New FBException(ErrorCodes.RouteStepFieldUpdate_UpdateFieldNumber_Already_Exists, New Exception("UpdateFieldNumber '" & UpdateFieldNumber & "' already exists."), SearchObject)
+        Throw New FBException(FBEnumerations.ErrorCodes.RouteStepFieldUpdate_UpdateFieldNumber_Already_Exists, New Exception("UpdateFieldNumber '" & UpdateFieldNumber & "' already exists."), SearchObject)
       End If
 
     End With

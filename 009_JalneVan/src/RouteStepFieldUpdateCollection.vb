@@ -39,7 +39,7 @@ Public Class RouteStepFieldUpdateCollection
         m_DataSetDirty = True
       End If
     Else
-      Throw New FBException(ErrorCodes.Error_None, New Exception("Collection does not support this object type"), Nothing)
+      Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception("Collection does not support this object type"), Nothing)
     End If
   End Sub
 
@@ -133,7 +133,7 @@ Public Class RouteStepFieldUpdateCollection
           Next
         Next
         ' Set last because the setters move NoChange to Edit while the columns are copied in.
-        .SyncFlag = ObjectSyncFlag.NoChange
+        .SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
       End With
     Next
 
@@ -194,7 +194,7 @@ Public Class RouteStepFieldUpdateCollection
     Dim ParentObject As Object
     Dim RouteStep As RouteStep
 
-    ParentObject = FindParent(ObjectType.AnyBase_Or_Business)
+    ParentObject = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
 
     If TypeOf (ParentObject) Is RouteStep Then
       RouteStep = CType(ParentObject, RouteStep)
@@ -219,8 +219,8 @@ Public Class RouteStepFieldUpdateCollection
 
   Public Sub New()
     m_Filter = New RouteStepFieldUpdateFilter
-    m_ObjectType = ObjectType.RouteStepFieldUpdateCollection
-    m_ChildObjectType = ObjectType.RouteStepFieldUpdate
+    m_ObjectType = FBEnumerations.ObjectType.RouteStepFieldUpdateCollection
+    m_ChildObjectType = FBEnumerations.ObjectType.RouteStepFieldUpdate
   End Sub
 #End Region
 

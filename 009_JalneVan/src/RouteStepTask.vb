@@ -494,7 +494,7 @@ Public Class RouteStepTask
                 ' ActionNum and RoutedObjectID are narrowed to Integer. A value outside the Int32
                 ' range, such as 3000000000, throws an OverflowException. It is caught below and
                 ' returned as the message, and no workflow action runs.
-                b.RouteStart(FBEnumerations.RouteType.Reject, CType(m_ActionNum, Integer), RoutedItem.RoutedObjectType, CType(RoutedItem.RoutedObjectID, Integer), String.Empty, True, "1990/01/01", RoutedItem.OriginatorID)
+                b.RouteStart(FBEnumerations.RouteType.Regular, CType(m_ActionNum, Integer), RoutedItem.RoutedObjectType, CType(RoutedItem.RoutedObjectID, Integer), String.Empty, True, "1990/01/01", RoutedItem.OriginatorID)
             Catch ex As System.Exception
                 Message = ex.Message
                 Return False

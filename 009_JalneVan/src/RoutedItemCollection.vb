@@ -322,8 +322,8 @@ Partial Public Class RoutedItemCollection
     End Function
 
     Public Sub New()
-        m_ObjectType = FBEnumerations.ObjectType.Collection_RoutedItem
-        m_ChildObjectType = FBEnumerations.ObjectType.RoutdedItem
+        m_ObjectType = FBEnumerations.ObjectType.RoutedItemCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.RoutedItem
         m_IsData = True
         m_IsTransactional = True
     End Sub

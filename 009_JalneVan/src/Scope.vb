@@ -73,7 +73,7 @@ Public Class Scope
 
     MyBase.New()
 
-    m_ObjectType = ObjectType.Scope
+    m_ObjectType = FBEnumerations.ObjectType.Scope
 
     WireCollections()
 

@@ -156,7 +156,7 @@ Public Class ScopeCollection
   Public Overloads Overrides Function Fill() As Long
     Dim ParentObject As Object
 
-    ParentObject = FindParent(ObjectType.AnyBase_Or_Business)
+    ParentObject = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
     Dim c = MyBase.Fill()
     ' With ClearOnFill the filter is reset after loading, so later fills use fresh criteria.
     If Me.Filter.ClearOnFill Then
@@ -171,8 +171,8 @@ Public Class ScopeCollection
 
   Public Sub New()
     m_Filter = New ScopeFilter
-    m_ObjectType = ObjectType.ScopeCollection
-    m_ChildObjectType = ObjectType.Scope
+    m_ObjectType = FBEnumerations.ObjectType.ScopeCollection
+    m_ChildObjectType = FBEnumerations.ObjectType.Scope
   End Sub
 #End Region
 

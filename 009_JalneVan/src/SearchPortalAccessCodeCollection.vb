@@ -151,7 +151,7 @@ Public Class SearchPortalAccessCodeCollection
     Dim ParentObject As Object
     Dim Project As Project
 
-    ParentObject = FindParent(ObjectType.AnyBase_Or_Business)
+    ParentObject = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
 
     If TypeOf (ParentObject) Is Project Then
       Project = CType(ParentObject, Project)
@@ -171,8 +171,8 @@ Public Class SearchPortalAccessCodeCollection
 
   Public Sub New()
     m_Filter = New SearchPortalAccessCodeFilter
-    m_ObjectType = ObjectType.SearchPortalAccessCodeCollection
-    m_ChildObjectType = ObjectType.SearchPortalAccessCode
+    m_ObjectType = FBEnumerations.ObjectType.SearchPortalAccessCodeCollection
+    m_ChildObjectType = FBEnumerations.ObjectType.SearchPortalAccessCode
   End Sub
 
 #End Region

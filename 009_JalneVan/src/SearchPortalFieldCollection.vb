@@ -92,7 +92,7 @@ Public Class SearchPortalFieldCollection
                 If FBFunctions.IsValidColumn(R, "Status") Then .Status = CType(R("Status"), FBEnumerations.SearchPortalFieldStatus)
                 ' Set after the properties, because the setters may have marked the item as
                 ' edited.
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.None
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.None
             End With
         Next
         MyBase.Populate(ds)
@@ -125,7 +125,7 @@ Public Class SearchPortalFieldCollection
         If Me.Filter.ClearOnFill = True Then Me.Filter = New Filter.SearchPortalFieldFilter
         Return lCount
     End Function
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("SortOrder")
     End Sub
 #End Region

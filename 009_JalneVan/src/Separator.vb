@@ -118,7 +118,7 @@ Imports System.Globalization
         Return Nothing
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("SortOrder,Name")
     End Sub
 

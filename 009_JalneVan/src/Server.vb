@@ -60,7 +60,7 @@ Public Class ServerCollection
                 m_DataSetDirty = True
             End If
         Else
-            Throw New FBException(ErrorCodes.Error_None, New Exception("Collection does not support this object type"), Nothing)
+            Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception("Collection does not support this object type"), Nothing)
         End If
 
     End Sub
@@ -125,7 +125,7 @@ Public Class ServerCollection
                 If IsValidColumn(drRow, "MachineName") Then .MachineName = CStr(drRow("MachineName"))
                 If IsValidColumn(drRow, "AffinitySGID") Then .AffinitySGID = CInt(drRow("AffinitySGID"))
                 If IsValidColumn(drRow, "OtherInformation") Then .OtherInformation = CStr(drRow("OtherInformation"))
-                If IsValidColumn(drRow, "Status") Then .Status = CType(drRow("Status"), ServerStatus)
+                If IsValidColumn(drRow, "Status") Then .Status = CType(drRow("Status"), FBEnumerations.ServerStatus)
                 If IsValidColumn(drRow, "CreatedDate") Then .CreatedDate = CDate(drRow("CreatedDate"))
                 If IsValidColumn(drRow, "LastRunDate") Then .LastRunDate = CDate(drRow("LastRunDate"))
                 If IsValidColumn(drRow, "ServerGUID") Then .ServerGUID = CStr(drRow("ServerGUID"))
@@ -165,8 +165,8 @@ Public Class ServerCollection
 
 #Region "Constructor"
     Public Sub New()
-        m_ObjectType = ObjectType.Servers
-        m_ChildObjectType = ObjectType.Server
+        m_ObjectType = FBEnumerations.ObjectType.ServerCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.Server
     End Sub
 #End Region
 
@@ -175,7 +175,7 @@ Public Class ServerCollection
 
         ' When the collection belongs to a ServerGroup, the filter is narrowed to that group's ID
         ' before searching.
-        Dim m_ParentGroup = FindParent(ObjectType.AnyBase_Or_Business)
+        Dim m_ParentGroup = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
         If TypeOf m_ParentGroup Is ServerGroup Then
             Dim SG As ServerGroup = m_ParentGroup
             Me.m_Filter.ServerGroupID = SG.m_ObjectID
@@ -213,7 +213,7 @@ Public Class Server
     Private m_Name As String = String.Empty
     Private m_MachineName As String = String.Empty
     Private m_AffinitySGID As Integer = 0
-    Private m_ServerStatus As ServerStatus = ServerStatus.Available
+    Private m_ServerStatus As FBEnumerations.ServerStatus = FBEnumerations.ServerStatus.Available
     Private m_OtherInformation As String = String.Empty
     ''' <summary>
     ''' Placeholder dates stay in place when a row has no such column.
@@ -283,11 +283,11 @@ Public Class Server
         End Set
     End Property
 
-    Public Property Status() As ServerStatus
+    Public Property Status() As FBEnumerations.ServerStatus
         Get
             Return m_ServerStatus
         End Get
-        Set(ByVal Value As ServerStatus)
+        Set(ByVal Value As FBEnumerations.ServerStatus)
             If m_SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange Then m_SyncFlag = FBEnumerations.ObjectSyncFlag.Edit
             m_ServerStatus = Value
         End Set
@@ -345,7 +345,7 @@ Public Class Server
     End Sub
 
     Public Sub New()
-        m_ObjectType = ObjectType.Server
+        m_ObjectType = FBEnumerations.ObjectType.Server
         WireCollections()
     End Sub
 

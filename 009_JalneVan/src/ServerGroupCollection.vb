@@ -80,7 +80,7 @@ Public Class ServerGroupCollection
                 If FBFunctions.IsValidColumn(R, "ServerGroupName") Then .Name = CStr(R("ServerGroupName"))
                 If FBFunctions.IsValidColumn(R, "Status") Then .Status = CType(R("Status"), FBEnumerations.ServerGroupStatus)
                 If FBFunctions.IsValidColumn(R, "RunAt") Then .RunAt = CType(R("RunAt"), FBEnumerations.ServerGroupRunAt)
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.None
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.None
             End With
         Next
         MyBase.Populate(ds)
@@ -112,7 +112,7 @@ Public Class ServerGroupCollection
     ''' <summary>
     ''' Sorts by ServerGroupID, not by name.
     ''' </summary>
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("ServerGroupID")
     End Sub
     ''' <summary>

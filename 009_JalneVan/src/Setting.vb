@@ -130,7 +130,7 @@ Public Class SettingCollection
 
     End Function
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         Dim m_objSorter As New CollectionSorter
         ' Sorts the inner list in place by key.
         m_objSorter.Sort("PropertyKey", Me.InnerList)
@@ -182,8 +182,8 @@ Public Class SettingCollection
 
 #Region "Constructor"
     Public Sub New()
-        m_ObjectType = ObjectType.Settings
-        m_ChildObjectType = ObjectType.Setting
+        m_ObjectType = FBEnumerations.ObjectType.SettingCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.Setting
     End Sub
 #End Region
 
@@ -257,12 +257,12 @@ Public Class Setting
     End Sub
 
     Public Sub New()
-        m_ObjectType = ObjectType.Setting
+        m_ObjectType = FBEnumerations.ObjectType.Setting
         WireCollections()
     End Sub
 
     Public Sub New(ByVal PropertyKey As String, ByVal PropertyValue As String)
-        m_ObjectType = ObjectType.Setting
+        m_ObjectType = FBEnumerations.ObjectType.Setting
         ' Fields are assigned directly because m_ReadOnlyKeys stays Nothing until WireCollections
         ' runs below.
         m_PropertyKey = PropertyKey

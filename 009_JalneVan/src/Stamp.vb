@@ -247,7 +247,7 @@ Public Class Stamp
         If BinaryData Is Nothing Then Throw New FBException(FBEnumerations.ErrorCodes.Stamp_Save_Error, New Exception("Error saving stamp to disk. Binary data is undefined."))
         Dim Parent As Business.BaseBusiness = Nothing
         Try
-            Dim Disk As JalneVan.IO.Disk = New JalneVan.IO.Disk
+            Dim Disk As JalneVan.FBIO.Disk = New JalneVan.FBIO.Disk
 
             ' Any failure to find the Business parent is ignored, and the write then runs
             ' without reverting impersonation.
@@ -280,7 +280,7 @@ Public Class Stamp
         Dim Parent As Business.BaseBusiness = Nothing
 
         Try
-            Dim Disk As JalneVan.IO.Disk = New JalneVan.IO.Disk
+            Dim Disk As JalneVan.FBIO.Disk = New JalneVan.FBIO.Disk
 
             Try
                 'user impersonation might be being used for security
@@ -310,7 +310,7 @@ Public Class Stamp
     ''' </summary>
     Public Function LoadFromURL(ByVal inURL As String) As Boolean
         Try
-            Dim oIO As JalneVan.IO.Web = New JalneVan.IO.Web
+            Dim oIO As JalneVan.FBIO.Web = New JalneVan.FBIO.Web
             Me.BinaryData = oIO.GetData(inURL, 0, 0)
             Return True
         Catch ex As Exception

@@ -318,8 +318,8 @@ Imports JalneVan.Filter
 
     Public Sub New()
         MyBase.New()
-        m_ObjectType = FBEnumerations.ObjectType.Collection_1_SubDividers
-        m_ChildObjectType = FBEnumerations.ObjectType.SubDivider_Or_ObjectIndex_1
+        m_ObjectType = FBEnumerations.ObjectType.SubDividerCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.SubDivider
     End Sub
 
     Dim _mFullTextDocumentIDs As New ArrayList
@@ -572,7 +572,7 @@ End Class
     End Sub
 
     Public Sub New()
-        m_ObjectType = FBEnumerations.ObjectType.SubDivider_Or_ObjectIndex_1
+        m_ObjectType = FBEnumerations.ObjectType.SubDivider
 
         For FieldIndex As Integer = 0 To _fields.Length - 1
             _fields(FieldIndex) = String.Empty

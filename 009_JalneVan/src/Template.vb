@@ -349,11 +349,11 @@ Public Class Template
                 If Me.IsNewTemplate OrElse FBImageUtility.IsJpegEncodedTIFF(inPath) Then
                     Me.TemplateMap.Document.BinaryData = FBImageUtility.GetBinaryData(inPath)
                 Else
-                    Dim objDisk As New IO.Disk
+                    Dim objDisk As New FBIO.Disk
                     Me.TemplateMap.Document.BinaryData = objDisk.GetData(inPath, 0, 0)
                 End If
             Else
-                Dim objDisk As New IO.Disk
+                Dim objDisk As New FBIO.Disk
                 Me.TemplateMap.Document.BinaryData = objDisk.GetData(inPath, 0, 0)
             End If
 
@@ -381,7 +381,7 @@ Public Class Template
 
         Try
 
-            Dim objDisk As New IO.Disk
+            Dim objDisk As New FBIO.Disk
             ' Writes the bytes exactly as they are held in memory.
             objDisk.PutData(outPath, Me.TemplateMap.Document.BinaryData, 0)
 

@@ -9,7 +9,7 @@ Public Class TemplateCollection
     Inherits JalneVan.BaseCollection
     ' Constructor
     Public Sub New()
-        m_ObjectType = FBEnumerations.ObjectType.Template_Collection
+        m_ObjectType = FBEnumerations.ObjectType.TemplateCollection
         m_ChildObjectType = FBEnumerations.ObjectType.Template
         m_IsData = False
         m_IsTransactional = False

@@ -64,7 +64,7 @@ Public Class TermSerializer
 		Try
 			s.Serialize(writer, m_Term)
 		Catch ex As Exception
-			HandleError(ex, "Error Serializing Term")
+			FBFunctions.HandleError(ex, "Error Serializing Term")
 		End Try
 	End Sub
 

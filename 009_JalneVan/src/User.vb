@@ -575,6 +575,10 @@ Public Class User
             m_DelegateUserID = value
         End Set
     End Property
+    ''' <summary>
+    ''' The document security entry the user stands for (0 for a person).
+    ''' </summary>
+    Public Property DocumentSecurityID() As Int64
 
     Friend Overrides Sub WireCollections()
         If Checkouts Is Nothing Then Checkouts = New CheckoutCollection
@@ -733,7 +737,7 @@ Public Class User
                 FBEvent_PasswordHistory()
                 With PasswordHistory
                     If .Count > 0 Then
-                        Dim containsPwd As Boolean = .Cast(Of Password)().Any(Function(pwd) pwd.PasswordText = EncryText)
+                        Dim containsPwd As Boolean = .Cast(Of Password)().Any(Function(pwd) pwd.Password = EncryText)
                         If containsPwd Then sb.AppendLine(My.Resources.Password_Validation7)
                     End If
                 End With

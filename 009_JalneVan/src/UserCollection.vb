@@ -83,6 +83,7 @@ Partial Public Class UserCollection
                 If FBFunctions.IsValidColumn(dr, "Name") Then .Name = dr("Name")
                 If FBFunctions.IsValidColumn(dr, "DisplayName") Then .DisplayName = dr("DisplayName")
                 If FBFunctions.IsValidColumn(dr, "Email") Then .Email = dr("Email")
+                If FBFunctions.IsValidColumn(dr, "DocumentSecurityID") Then .DocumentSecurityID = CLng(dr("DocumentSecurityID"))
                 If FBFunctions.IsValidColumn(dr, "Address1") Then .Address1 = dr("Address1")
                 If FBFunctions.IsValidColumn(dr, "Address2") Then .Address2 = dr("Address2")
                 If FBFunctions.IsValidColumn(dr, "City") Then .City = dr("City")
@@ -128,7 +129,7 @@ Partial Public Class UserCollection
 
                 ' Set after every column is copied, so each loaded user leaves Populate with
                 ' SyncFlag None.
-                .SyncFlag = Enums.ObjectSyncFlag.None
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.None
 
                 ' CStr on DBNull throws, and the empty Catch swallows that, leaving m_Password as
                 ' it was.
@@ -223,7 +224,7 @@ Partial Public Class UserCollection
 		m_Filter = New Filter.UserFilter
 		With Me
 			.m_ObjectType = FBEnumerations.ObjectType.User
-			.m_ChildObjectType = FBEnumerations.ObjectType.UserSite
+			.m_ChildObjectType = FBEnumerations.ObjectType.User
 		End With
 	End Sub
 

@@ -139,7 +139,7 @@ Public Class UserGridSettingsCollection
     ''' BaseCollection decides what those flags do.
     ''' </summary>
     Public Sub New()
-        m_ObjectType = FBEnumerations.ObjectType.UserGridSettingCollection
+        m_ObjectType = FBEnumerations.ObjectType.UserGridSettingsCollection
         m_ChildObjectType = FBEnumerations.ObjectType.UserGridSetting
         m_IsData = False
         m_IsTransactional = False
@@ -166,7 +166,7 @@ Public Class UserGridSettingsCollection
     ''' <summary>
     ''' Sorts by PropertyKey.
     ''' </summary>
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("PropertyKey")
     End Sub
 #End Region

@@ -229,7 +229,7 @@ Public Class Vendor
  ''' </summary>
  Public Sub AddToGroup(ByVal Group As Group)
   Groups.Add(Group)
-  Group.SyncFlag = FBEnumerations.ObjectSyncFlag.Insert
+  Group.SyncFlag = FBEnumerations.ObjectSyncFlag.Add
  End Sub
  ''' <summary>
  ''' The group is only flagged for deletion and stays in Groups.

@@ -114,7 +114,7 @@ Public Class VisualReportCollection
  End Function
  Public Sub New()
   MyBase.new()
-  m_ObjectType = FBEnumerations.ObjectType.VisualReports
+  m_ObjectType = FBEnumerations.ObjectType.VisualReportCollection
   m_ChildObjectType = FBEnumerations.ObjectType.VisualReport
   m_IsData = False
   m_IsTransactional = False
@@ -134,7 +134,7 @@ Public Class VisualReportCollection
    Throw New Exception("Collection does not support this object type")
   End If
  End Sub
- Public Sub Sort()
+ Public Overloads Sub Sort()
   Sort("Name")
  End Sub
 End Class

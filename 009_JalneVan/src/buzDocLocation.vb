@@ -137,7 +137,7 @@
 
 	Public Sub New()
 		m_Filter = New JalneVan.Filter.DocLocationFilter
-		m_ObjectType = FBEnumerations.ObjectType.DocLoc_Collection
+		m_ObjectType = FBEnumerations.ObjectType.DocLocationCollection
 		m_ChildObjectType = FBEnumerations.ObjectType.DocLocation
 	End Sub
 End Class

@@ -255,7 +255,7 @@ Friend Class ctlGeneral
         ' Reads the saved registry path, not tbLogFilePath, so an edited but unsaved path is not
         ' sent.
         Dim logFilePath = CStr(Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer", "LogFile", String.Empty))
-        If (Not String.IsNullOrWhiteSpace(logFilePath)) AndAlso File.Exists(logFilePath) Then
+        If (Not String.IsNullOrWhiteSpace(logFilePath)) AndAlso System.IO.File.Exists(logFilePath) Then
             Try
                 Dim mm As New Mail.MAPI
 

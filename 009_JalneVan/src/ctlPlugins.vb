@@ -141,7 +141,7 @@ Public Class ctlPlugins
                                     ElseIf MyInterfaces(Interfaces).FullName IsNot Nothing AndAlso MyInterfaces(Interfaces).FullName.ToUpper = "JALNEVAN.INTERFACES.VIEWERS.IDOCVIEWPLUGIN" Then
 
                                         Try
-                                            Dim PluginObj As JalneVan.Interfaces.Viewers.iDocViewPlugin = MyAssembly.CreateInstance(MyType.ToString)
+                                            Dim PluginObj As JalneVan.Interfaces.iDocViewPlugin = MyAssembly.CreateInstance(MyType.ToString)
 
                                             If PluginObj.PluginName <> m_Name Then
                                                 Dim item As New ListViewItem(CStr(IIf(PluginObj.PluginName.Trim = "", "< No Name >", PluginObj.PluginName)))

@@ -17,7 +17,7 @@ Public Class frmErrors
         Dim s As New System.Text.StringBuilder
 		s.Append(RichTextBox1.Text)
 		' Only plain text is copied, so the bold headers are lost.
-		Clipboard.SetData(DataFormats.StringFormat, s.ToString())
+		System.Windows.Forms.Clipboard.SetData(DataFormats.StringFormat, s.ToString())
 	End Sub
 
 	Private Sub frmErrors_Load(sender As Object, e As EventArgs) Handles MyBase.Load

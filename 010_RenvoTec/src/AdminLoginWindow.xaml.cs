@@ -25,7 +25,7 @@ namespace RenvoTec
         /// </summary>
         public string _fbVersion = string.Empty;
 
-        private Standard m_FBBusiness;
+        private JalneVan.Business.Standard m_FBBusiness;
         
         public AdminLoginWindow(string URL)
         {
@@ -67,7 +67,7 @@ namespace RenvoTec
             try
             {
                 Web data = new Web(this.URL + "/");
-                m_FBBusiness = new Standard(data);
+                m_FBBusiness = new JalneVan.Business.Standard(data);
                 m_FBBusiness.Login(this.username, this.password);
                 if (m_FBBusiness.LoggedInUser.Admin)
                     return true;

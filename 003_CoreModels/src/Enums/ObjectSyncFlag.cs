@@ -23,6 +23,7 @@ namespace Core.Models.Enums
         // Other names callers (JalneVan) give the same states.
         None = NoChange,
         Clean = NoChange,
+        Unchanged = NoChange,
         Added = Add,
         NewlyCreated = Add,
         Changed = Edit,
@@ -32,6 +33,8 @@ namespace Core.Models.Enums
         DeleteObject = Delete,
         DeleteNeeded = Delete,
         DeleteDbStore = Delete,
+        Removed = Delete,
+        DeletedDetached = Delete,
         // Entries to be written by the next Sync (RenvoTec's preconfigured install adds them).
         Sync = Add,
         // An object whose changes are not synchronised (JalneVan's viewer tests it on annotations).

@@ -1,5 +1,5 @@
 Imports System.Xml.Serialization
-Imports JalneVan.DiagramDesigner.Resources
+Imports DiagramDesigner.Resources
 Imports JalneVan.Extensions.FileExt
 
 Namespace Actions
@@ -154,7 +154,7 @@ Namespace Actions
             If anonVisits.Count > 0 Then
                 anonVisit = anonVisits(0)
             Else
-                anonVisit = GetAnonVisitFromDocumentID(Context.Business, Context.Document.DocumentID)
+                anonVisit = FBFunctions.GetAnonVisitFromDocumentID(Context.Business, Context.Document.DocumentID)
             End If
 
             ' The evaluated term overwrites the visit's e-mail, or creates a visit when none was

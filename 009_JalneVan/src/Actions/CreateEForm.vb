@@ -1,4 +1,4 @@
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 Imports Core.Models
 Imports Core.Extensions
 
@@ -271,7 +271,7 @@ Public Class CreateEForm
 
 
         If revisions.Count = 0 Then
-            If eform.Published = Enumerations.TriState_WinVbFcs.True Then
+            If eform.Published = FBEnumerations.TriState.True Then
                 Return eform
             End If
             Return Nothing
@@ -282,7 +282,7 @@ Public Class CreateEForm
         ' A revision list that yields no latest published revision is treated like an empty list.
         If pubEform Is Nothing Then
 
-            If eform.Published = Enumerations.TriState_WinVbFcs.True Then
+            If eform.Published = FBEnumerations.TriState.True Then
                 Return eform
             End If
         End If

@@ -233,8 +233,8 @@ Public Class ESign
             _esignCheckReminder.Priority = tmpUC.cbPriority.SelectedItem
         End If
         _makeImportedDocRoutedDoc = tmpUC.chkBoxMakeImportedDocRoutedDoc.Checked
-        If (tmpUC.cbEmailFrom.SelectedItem IsNot Nothing) AndAlso (TypeOf tmpUC.cbEmailFrom.SelectedItem Is DesignatedSender) Then
-            Dim sender As DesignatedSender = tmpUC.cbEmailFrom.SelectedItem
+        If (tmpUC.cbEmailFrom.SelectedItem IsNot Nothing) AndAlso (TypeOf tmpUC.cbEmailFrom.SelectedItem Is DocuSign.DesignatedSender) Then
+            Dim sender As DocuSign.DesignatedSender = tmpUC.cbEmailFrom.SelectedItem
             _emailUserId = sender.UserID
             _emailUserName = sender.FBUserName
         End If
@@ -571,7 +571,7 @@ Public Class ESign
                 Context.RoutedItem.ExtendedProperties.Fill()
                 Dim ep As ExtendedProperty = Context.RoutedItem.ExtendedProperties.FindExtendedProperty(_envelopeGuid)
                 If ep IsNot Nothing Then
-                    ep.SyncFlag = Enums.ObjectSyncFlag.Remove
+                    ep.SyncFlag = Enums.ObjectSyncFlag.Delete
                 End If
                 Context.RoutedItem.ExtendedProperties.Sync()
                 ' This runs after documentSig.Save(), so the stored value is the DocumentSigID of
@@ -792,7 +792,7 @@ Public Class ESign
                     If frmEsignRecipients.ShowDialog = DialogResult.OK Then
                         _listOfHelloSignRoles.Clear()
                         For Each treeNode As Control In frmEsignRecipients.pnlRolePairUCs.Controls
-                            Dim rolePairUC As ESignHelloSignRolePairUC = treeNode
+                            Dim rolePairUC As Conditions.ESignHelloSignRolePairUC = treeNode
                             ' In text-tag mode only, rows with no email term are dropped.
                             If rolePairUC.RolePair.EmailTerm IsNot Nothing Then
                                 _listOfHelloSignRoles.Add(rolePairUC.RolePair)
@@ -812,7 +812,7 @@ Public Class ESign
                     If frmEsignRecipients.ShowDialog = DialogResult.OK Then
                         _listOfHelloSignRoles.Clear()
                         For Each treeNode As Control In frmEsignRecipients.pnlRolePairUCs.Controls
-                            Dim rolePairUC As ESignHelloSignRolePairUC = treeNode
+                            Dim rolePairUC As Conditions.ESignHelloSignRolePairUC = treeNode
                             _listOfHelloSignRoles.Add(rolePairUC.RolePair)
                         Next
                     End If
@@ -871,7 +871,7 @@ Public Class ESign
 
     Private Sub FillDocusignTemplateOptions(cbSelectTemplates As ComboBox)
         InitDocusignHelpers()
-        Dim tmpTemplateCol As TemplateCollection = _docusignHelper.GetTemplates()
+        Dim tmpTemplateCol As DocuSign.TemplateCollection = _docusignHelper.GetTemplates()
 
         cbSelectTemplates.Items.Clear()
         For Each template As EnvelopeTemplate In tmpTemplateCol.envelopeTemplates
@@ -927,7 +927,7 @@ Public Class ESign
         Dim allDesignatedSenders = GetAllDesignatedSenders()
 
         cbEmailFrom.Items.Clear()
-        For Each sender As DesignatedSender In allDesignatedSenders
+        For Each sender As DocuSign.DesignatedSender In allDesignatedSenders
             Dim i As Integer = cbEmailFrom.Items.Add(sender)
             ' The saved sender is found again by user ID.
             If _emailUserId = sender.UserID Then
@@ -940,7 +940,7 @@ Public Class ESign
         Dim allDesignatedSenders = GetAllDesignatedSenders()
 
         cbEmailFrom.Items.Clear()
-        For Each sender As DesignatedSender In allDesignatedSenders
+        For Each sender As DocuSign.DesignatedSender In allDesignatedSenders
             Dim i As Integer = cbEmailFrom.Items.Add(sender)
             If _emailUserId = sender.UserID Then
                 cbEmailFrom.SelectedIndex = i
@@ -952,8 +952,8 @@ Public Class ESign
     ''' Only integration resources whose MiscSetting1 parses as a Long user ID become senders.
     ''' MiscSetting2 is taken as the sender's email. With no integration enabled, the list is empty.
     ''' </summary>
-    Private Function GetAllDesignatedSenders() As List(Of DesignatedSender)
-        Dim designatedSenders As New List(Of DesignatedSender)
+    Private Function GetAllDesignatedSenders() As List(Of DocuSign.DesignatedSender)
+        Dim designatedSenders As New List(Of DocuSign.DesignatedSender)
         Context.Business.Integrations.Fill()
         Dim esignIntegration As Integration.Integration
         If _fbHelperDocuSign.IntegrationEnabled(Context.Business, Context.Project.ProjectID) Then
@@ -966,7 +966,7 @@ Public Class ESign
                 Dim usrID As Long
                 If Long.TryParse(resource.MiscSetting1, usrID) Then
                     Dim usr As User = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.User, usrID), User)
-                    Dim designatedSender As New DesignatedSender
+                    Dim designatedSender As New DocuSign.DesignatedSender
                     designatedSender.DocuSignEmail = resource.MiscSetting2
                     designatedSender.FBUserName = usr.DisplayName
                     designatedSender.UserID = usr.UserID

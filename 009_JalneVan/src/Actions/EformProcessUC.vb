@@ -19,7 +19,7 @@ Public Class EformProcessUC
     ''' </summary>
     Public Function DataValidate(ByRef ErrorMessage As String) As Boolean Implements IDataValidatingUserConrol.DataValidate
 
-        Dim ep As EformProcess
+        Dim ep As JalneVan.EformProcess
         Dim stepNum As Int16
 
         If cboEformProc.SelectedIndex < 0 Then

@@ -6,8 +6,8 @@ Imports System.Globalization
 
 Namespace Actions
   Public Class ExtendedUpdate
-    Inherits JalneVan.Actions.Action
-    Implements JalneVan.Actions.IARR_ExportImport
+    Inherits JalneVan.Action
+    Implements IARR_ExportImport
 
     ''' <summary>
     ''' Saved rules store these numbers, and ConfigSave and ConfigScreen treat them as positions in
@@ -520,13 +520,13 @@ Namespace Actions
     ''' </summary>
     Private Function SetRIUser(evalObj As Object) As Long
       If evalObj Is Nothing Then Return -1000
-      If TypeOf evalObj Is Security.User Then
-        If CType(evalObj, Security.User).Active Then
-          Return CType(evalObj, Security.User).UserID
+      If TypeOf evalObj Is User Then
+        If CType(evalObj, User).Active Then
+          Return CType(evalObj, User).UserID
         End If
         Return -1000
       End If
-      If TypeOf evalObj Is Security.Group Then
+      If TypeOf evalObj Is Group Then
         SetRIUsersAndGroups(evalObj)
         Return -1111
       End If
@@ -535,7 +535,7 @@ Namespace Actions
       ' throwing, and ends in the log with -1000.
       If TypeOf evalObj Is Long Then Return CType(evalObj, Long)
       If TypeOf evalObj Is List(Of Object) Then Return -1111
-      If TypeOf evalObj Is List(Of Security.User) Then Return -1111
+      If TypeOf evalObj Is List(Of User) Then Return -1111
 
       'Is Int?
       Dim intuserid As Integer
@@ -550,7 +550,7 @@ Namespace Actions
         Context.Business.Users.Filter.ProjectID = Context.Project.ProjectID
         Context.Business.Users.Fill()
 
-        Dim filteredUser As Security.User = Context.Business.Users.FindUser(evalObj.ToString)
+        Dim filteredUser As User = Context.Business.Users.FindUser(evalObj.ToString)
         If filteredUser Is Nothing Then
           filteredUser = Context.Business.Users.FindUser(CType(intuserid, Long))
         End If
@@ -562,7 +562,7 @@ Namespace Actions
         Context.Business.Users.Filter.ProjectID = Context.Project.ProjectID
         Context.Business.Users.Filter.Email = evalObj.ToString
         Context.Business.Users.Fill()
-        Dim filteredUser As Security.User = Context.Business.Users.FindUserByEmail(evalObj.ToString)
+        Dim filteredUser As User = Context.Business.Users.FindUserByEmail(evalObj.ToString)
         If filteredUser Is Nothing Then
           Context.Business.Users.Filter = New UserFilter
           Context.Business.Users.Filter.Active = FBEnumerations.UserActiveType.Active
@@ -580,7 +580,7 @@ Namespace Actions
         Context.Business.Users.Filter.ProjectID = Context.Project.ProjectID
         Context.Business.Users.Fill()
 
-        Dim filteredUser As Security.User = Context.Business.Users.FindUser(evalObj.ToString)
+        Dim filteredUser As User = Context.Business.Users.FindUser(evalObj.ToString)
         If filteredUser IsNot Nothing Then Return filteredUser.UserID
       Else
         ' A non-String value reaches this branch. It throws only if its text is not an integer; an
@@ -615,12 +615,12 @@ Namespace Actions
         Context.RouteStep.Users.Clear()
         Context.RouteStep.Groups.Clear()
         For Each UserOrGroupObject As Object In useList
-          If TypeOf UserOrGroupObject Is Security.User Then
+          If TypeOf UserOrGroupObject Is User Then
             Dim userItem As User = UserOrGroupObject
             Context.RouteStep.Users.Add(userItem)
             Continue For
           End If
-          If TypeOf UserOrGroupObject Is Security.Group Then
+          If TypeOf UserOrGroupObject Is Group Then
             Dim groupItem As Group = UserOrGroupObject
             Context.RouteStep.Groups.Add(groupItem)
             Continue For
@@ -634,11 +634,11 @@ Namespace Actions
         Next
         Context.RouteStep.UpdateUserList()
         Context.RouteStep.UserID = 0
-      ElseIf TypeOf evalObj Is List(Of Security.User) Then
+      ElseIf TypeOf evalObj Is List(Of User) Then
         '.Expect a User list
         Context.RouteStep.Users.Clear()
         Context.RouteStep.Groups.Clear()
-        For Each userItem As Security.User In evalObj
+        For Each userItem As User In evalObj
           Context.RouteStep.Users.Add(userItem)
         Next
         Context.RouteStep.UpdateUserList()
@@ -699,7 +699,7 @@ Namespace Actions
         Context.Business.Users.Filter.Active = FBEnumerations.UserActiveType.Active
         Context.Business.Users.Filter.ProjectID = Context.Project.ProjectID
         Context.Business.GetCollection(Context.Business.Users)
-        Dim theuser As Security.User = Context.Business.Users.FindUser(evalObj.ToString)
+        Dim theuser As User = Context.Business.Users.FindUser(evalObj.ToString)
         If theuser IsNot Nothing Then
           SetRIUsersAndGroups(theuser)
           Exit Sub

@@ -1,8 +1,8 @@
 Imports System.IO
 Imports System.Text.RegularExpressions
-Imports JalneVan.DiagramDesigner.Resources
+Imports DiagramDesigner.Resources
 Imports System.ComponentModel
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 
 Namespace Actions
 Public Class FileExportAction
@@ -69,7 +69,7 @@ Public Class FileExportAction
         ' The missing field name is replaced by the field the user mapped it to during import.
         If lineItem.IsMeCheck(ImportErrorLineItem.ErrorType.ProjectFieldDoesNotExist, _selectedCsvName) Then
             Context.Business.GetCollection(Context.Project.Fields)
-            Dim field As Core.Models.Field = Context.Project.Fields.FindField(lineItem.ResolvedID)
+            Dim field As JalneVan.Field = Context.Project.Fields.FindField(lineItem.ResolvedID)
             If Not (field Is Nothing) Then
                 _selectedCsvName = field.Name
                 lineItem.Resolved = True
@@ -131,7 +131,7 @@ Public Class FileExportAction
 
         Context.Project.Fields.Fill()
 
-        For Each field As Core.Models.Field In Context.Project.Fields
+        For Each field As JalneVan.Field In Context.Project.Fields
             nvc.Add(field.Name, field.Name)
         Next
 
@@ -194,7 +194,7 @@ Public Class FileExportAction
         If (_selectedCsvName.Equals(_defaultCsvName)) Then
             filename = Context.File.FileID.ToString
         Else
-            Dim field As Core.Models.Field = Context.Project.Fields.FindField(_selectedCsvName)
+            Dim field As JalneVan.Field = Context.Project.Fields.FindField(_selectedCsvName)
             If Not (field Is Nothing) Then
                 ' The field value becomes the file name, so characters that are invalid in file
                 ' names or paths are removed. For example, A/B:1 becomes AB1.
@@ -208,7 +208,7 @@ Public Class FileExportAction
         End If
 
         For index = 0 To Context.Project.Fields.Count - 1
-            Dim field_l As Core.Models.Field = Context.Project.Fields(index)
+            Dim field_l As JalneVan.Field = Context.Project.Fields(index)
             If (field_l.Type.Equals(FBEnumerations.FieldType.ProjectLink)) Then
                 ' A project-link field holds a key into another project, so the linked file's key
                 ' mask is exported instead of the raw value. When there is no match, an empty
@@ -228,7 +228,7 @@ Public Class FileExportAction
             Context.File.Documents.Filter.FileID = Context.File.FileID
             Context.Business.GetCollection(Context.File.Documents)
             If Context.File.Documents.Count > 0 Then
-                For Each doc As Core.Models.Document In Context.File.Documents
+                For Each doc As JalneVan.Document In Context.File.Documents
                     ' A document with no separator adds a bare delimiter only when the header row
                     ' is on, and nothing otherwise, so the column count of data lines depends on
                     ' that setting.
@@ -252,7 +252,7 @@ Public Class FileExportAction
             listLines.Add(contents.Trim(_columnDelimiter.ToCharArray))
         End If
         ' Headers are taken in the same field order as the values above and are not quoted.
-        For Each field As Core.Models.Field In Context.Project.Fields
+        For Each field As JalneVan.Field In Context.Project.Fields
             headers &= field.Name & _columnDelimiter
         Next
 
@@ -288,7 +288,7 @@ Public Class FileExportAction
         Context.File.Documents.Filter.FileID = Context.File.FileID
         Context.Business.GetCollection(Context.File.Documents)
 
-        For Each doc As Core.Models.Document In Context.File.Documents
+        For Each doc As JalneVan.Document In Context.File.Documents
             ' Each document has its own Try, so one failed document is logged and the rest are
             ' still saved.
             Try

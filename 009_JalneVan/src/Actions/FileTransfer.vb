@@ -4,8 +4,8 @@ Namespace Actions
 ''' </summary>
 ''' <remarks></remarks>
 Public Class FileTransfer
-    Inherits ARR.Action
-    Implements ClientInterface.IARR_ExportImport
+    Inherits JalneVan.Action
+    Implements IARR_ExportImport
 
     ''' <summary>
     ''' These properties are reached below through their implicit backing fields (_copy, _routeId
@@ -108,7 +108,7 @@ Public Class FileTransfer
             Try
                 If Me._destinationProjectId <> 0 Then
                     uc.cmbDestinationProject.SelectedValue = Me._destinationProjectId
-                    destProject = Context.Business.GetObjectItem(ARR.FBEnumerations.ObjectType.Project, Me._destinationProjectId)
+                    destProject = Context.Business.GetObjectItem(FBEnumerations.ObjectType.Project, Me._destinationProjectId)
                 Else
                     uc.cmbDestinationProject.SelectedIndex = -1
                 End If
@@ -141,7 +141,7 @@ Public Class FileTransfer
             If Not destProject Is Nothing Then
                 uc.chkStartProcess.Checked = Me._startRoute
 
-                destProject.Routes.Filter.Type = ARR.FBEnumerations.RouteType.Process
+                destProject.Routes.Filter.Type = FBEnumerations.RouteType.Process
                 destProject.Routes.Fill()
 
                 ' Key 0 with an empty name gives a no-process choice. Published revisions are
@@ -219,8 +219,8 @@ Public Class FileTransfer
     ''' field equals the source value; otherwise a new file is made. With Copy off and a new file,
     ''' the source file itself moves.
     ''' </summary>
-    Public Overrides Function Execute() As ARR.FBEnumerations.RoutingRuleResult
-        Dim destProj As Project = Context.Business.GetObjectItem(ARR.FBEnumerations.ObjectType.Project, Me._destinationProjectId)
+    Public Overrides Function Execute() As FBEnumerations.RoutingRuleResult
+        Dim destProj As Project = Context.Business.GetObjectItem(FBEnumerations.ObjectType.Project, Me._destinationProjectId)
         Dim destFile As File = Nothing
         ' Locking rights are checked before anything is changed.
         Context.Business.CheckLockingRights(Context.File)
@@ -249,7 +249,7 @@ Public Class FileTransfer
 
                 ' if the matched file is the current file there is nothing to transfer
                 If destFile.FileID = Context.File.FileID Then
-                    Return ARR.FBEnumerations.RoutingRuleResult.Normal
+                    Return FBEnumerations.RoutingRuleResult.Normal
                 End If
             End If
         End If
@@ -292,16 +292,16 @@ Public Class FileTransfer
                 destFile.Save()
 
                 If Me._startRoute AndAlso Me._routeId <> 0 Then
-                    Context.Business.RouteStart(ARR.FBEnumerations.RouteType.Process,
+                    Context.Business.RouteStart(FBEnumerations.RouteType.Process,
                                               Me._routeId,
-                                              ARR.FBEnumerations.ObjectType.Document,
+                                              FBEnumerations.ObjectType.Document,
                                               Context.Document.DocumentID,
                                               "",
                                               False,
                                               New DateTime(1990, 1, 1))
                 End If
 
-                Return ARR.FBEnumerations.RoutingRuleResult.Normal
+                Return FBEnumerations.RoutingRuleResult.Normal
 
             End If
         End If
@@ -376,16 +376,16 @@ Public Class FileTransfer
         ' Starts the process on the copied triggering document in Copy mode, or on the same moved
         ' document otherwise.
         If Me._startRoute AndAlso Me._routeId <> 0 Then
-            Context.Business.RouteStart(ARR.FBEnumerations.RouteType.Process,
+            Context.Business.RouteStart(FBEnumerations.RouteType.Process,
                                               Me._routeId,
-                                              ARR.FBEnumerations.ObjectType.Document,
+                                              FBEnumerations.ObjectType.Document,
                                               Me._docIdToRoute,
                                               "",
                                               False,
                                               New DateTime(1990, 1, 1))
         End If
 
-        Return ARR.FBEnumerations.RoutingRuleResult.Normal
+        Return FBEnumerations.RoutingRuleResult.Normal
 
     End Function
 
@@ -411,14 +411,14 @@ Public Class FileTransfer
         End Get
     End Property
 
-    Sub ExportRequest() Implements ClientInterface.IARR_ExportImport.ExportRequest
+    Sub ExportRequest() Implements IARR_ExportImport.ExportRequest
 
     End Sub
 
     ''' <summary>
     ''' Clears the configuration. Nothing sets the Boolean options to False and the IDs to 0.
     ''' </summary>
-    Sub ImportRequest(lineItems As DiagramDesigner.Resources.ImportErrorLineItemCollection, di_Guid As Guid) Implements ClientInterface.IARR_ExportImport.ImportRequest
+    Sub ImportRequest(lineItems As DiagramDesigner.Resources.ImportErrorLineItemCollection, di_Guid As Guid) Implements IARR_ExportImport.ImportRequest
         Me._destinationProjectId = 0
         Me._copy = Nothing
         Me._alwaysCreateNewFile = Nothing
@@ -429,7 +429,7 @@ Public Class FileTransfer
         Me._fieldMappingsString = ""
     End Sub
 
-    Sub ImportResolveRequest(lineItem As DiagramDesigner.Resources.ImportErrorLineItem) Implements ClientInterface.IARR_ExportImport.ImportResolveRequest
+    Sub ImportResolveRequest(lineItem As DiagramDesigner.Resources.ImportErrorLineItem) Implements IARR_ExportImport.ImportResolveRequest
 
     End Sub
 End Class

@@ -306,19 +306,19 @@ Public Class FindAction
             Dim parentRoute As Route = Me.Context.Business.GetObjectItem(FBEnumerations.ObjectType.Route, Me.Context.Route.ParentRouteID)
             If parentRoute.RouteType = FBEnumerations.RouteType.SiteOCR Then
                 StartTime = System.DateTime.Now.ToString
-                Dim docOCRCountReport As New CyreRa.Report
+                Dim docOCRCountReport As New Report
                 docOCRCountReport.Name = "FBReport_DocumentsForOCR2"
                 docOCRCountReport.Source = "FBReport_DocumentsForOCR2"
-                docOCRCountReport.ReportParms.Add(New CyreRa.ReportParm("@RangeLength", "", FBEnumerations.ReportParmType.Number, 0, Me.m_FindDocCount))
-                docOCRCountReport.ReportParms.Add(New CyreRa.ReportParm("@SkipExtensions", "", FBEnumerations.ReportParmType.Text, 250, "HTML,EXTERNALDOC"))
+                docOCRCountReport.ReportParms.Add(New ReportParm("@RangeLength", "", FBEnumerations.ReportParmType.Number, 0, Me.m_FindDocCount))
+                docOCRCountReport.ReportParms.Add(New ReportParm("@SkipExtensions", "", FBEnumerations.ReportParmType.Text, 250, "HTML,EXTERNALDOC"))
                 ' Selection type 2 adds the project ID list. For any other type @MultiID is left
                 ' out.
                 If m_ProjectSelectionType = 2 Then
-                    docOCRCountReport.ReportParms.Add(New CyreRa.ReportParm("@MultiID", "", FBEnumerations.ReportParmType.Text, 0, String.Join(",", Me.ProjectFilterID.ToArray())))
+                    docOCRCountReport.ReportParms.Add(New ReportParm("@MultiID", "", FBEnumerations.ReportParmType.Text, 0, String.Join(",", Me.ProjectFilterID.ToArray())))
                 End If
                 Me.Context.Business.WireObject(docOCRCountReport)
                 docOCRCountReport.Run() 'Necessary to create temp table
-                Dim docsForOCR As New Core.Models.DocumentCollection
+                Dim docsForOCR As New JalneVan.DocumentCollection
                 Me.Context.Business.WireCollection(docsForOCR)
                 docsForOCR.Populate(docOCRCountReport.DataSet)
                 ' The reset comes after the report has used the batch size. From here the field
@@ -439,23 +439,23 @@ Public Class FindAction
                     End If
                     'RecycleBin Items Finder report
                     'Find all files in recycle bin based on User Filter and Project Filter to process.
-                    Dim recycleBinItemReport As New CyreRa.Report
+                    Dim recycleBinItemReport As New Report
                     recycleBinItemReport.Source = "FBReport_RecycleBinItemsFinder"
                     recycleBinItemReport.Name = "Recycle Bin Items Finder"
                     Dim recycleBinItemReportParmCol As New ReportParmCollection
-                    Dim recycleBinItemReportParmPrjIDs As CyreRa.ReportParm = recycleBinItemReportParmCol.AddNew
+                    Dim recycleBinItemReportParmPrjIDs As ReportParm = recycleBinItemReportParmCol.AddNew
                     recycleBinItemReportParmPrjIDs.Name = "ProjectIDs"
                     recycleBinItemReportParmPrjIDs.Value = projIDs
-                    Dim recycleBinItemReportParmUserIDs As CyreRa.ReportParm = recycleBinItemReportParmCol.AddNew
+                    Dim recycleBinItemReportParmUserIDs As ReportParm = recycleBinItemReportParmCol.AddNew
                     recycleBinItemReportParmUserIDs.Name = "UserIDs"
                     recycleBinItemReportParmUserIDs.Value = userIDs
-                    Dim recycleBinItemReportParmduration As CyreRa.ReportParm = recycleBinItemReportParmCol.AddNew
+                    Dim recycleBinItemReportParmduration As ReportParm = recycleBinItemReportParmCol.AddNew
                     recycleBinItemReportParmduration.Name = "Duration"
                     recycleBinItemReportParmduration.Value = durationHrs
-                    Dim recycleBinItemReportParmRangeBegin As CyreRa.ReportParm = recycleBinItemReportParmCol.AddNew
+                    Dim recycleBinItemReportParmRangeBegin As ReportParm = recycleBinItemReportParmCol.AddNew
                     recycleBinItemReportParmRangeBegin.Name = "RangeBegin"
                     recycleBinItemReportParmRangeBegin.Value = 1
-                    Dim recycleBinItemReportParmRangeLength As CyreRa.ReportParm = recycleBinItemReportParmCol.AddNew
+                    Dim recycleBinItemReportParmRangeLength As ReportParm = recycleBinItemReportParmCol.AddNew
                     recycleBinItemReportParmRangeLength.Name = "RangeLength"
                     recycleBinItemReportParmRangeLength.Value = Me.m_FindDocCount
                     recycleBinItemReport.ReportParms.Add(recycleBinItemReportParmUserIDs)
@@ -527,7 +527,7 @@ Public Class FindAction
                                     .Description = Me.Context.RouteStep.Name
                                 End With
                                 Me.Context.Business.SaveObjectItem(recycleBinItemae)
-                                Dim recycleBinFileItem As Core.Models.File = Me.Context.Business.GetObjectItem(FBEnumerations.ObjectType.File, recycleBinItemFileID)
+                                Dim recycleBinFileItem As JalneVan.File = Me.Context.Business.GetObjectItem(FBEnumerations.ObjectType.File, recycleBinItemFileID)
                                 Me.Context.Business.WireObject(recycleBinFileItem)
                                 If recycleBinFileItem.FileID > 0 Then
                                     Dim recycleBinFileItemEP As ExtendedProperty = recycleBinFileItem.ExtendedProperties.AddNew
@@ -669,7 +669,7 @@ Public Class FindAction
                                     'KROUT-2211 Generate eForm and Route: If a file has already been routed and has a eForm attached to it already, don't route it again.
                                     If m_DoNotRouteAgain Then
                                         Dim fileIDList As ArrayList = New ArrayList()
-                                        For Each f As Core.Models.File In scheduledWorkflowFiles
+                                        For Each f As JalneVan.File In scheduledWorkflowFiles
                                             fileIDList.Add(f.FileID)
                                         Next
                                         ' This re-queries only the files already found, now also
@@ -690,7 +690,7 @@ Public Class FindAction
                                     End If
                                     Me.Context.Business.WireCollection(SWRoutedItemFiles)
                                     Dim routedItemDoc As Document
-                                    For Each f As Core.Models.File In SWRoutedItemFiles
+                                    For Each f As JalneVan.File In SWRoutedItemFiles
                                         If Not m_Eform Is Nothing Then
                                             ' The cap is checked before each item. Once the count
                                             ' reaches 1001, the next item stops the loop, so up to
@@ -754,7 +754,7 @@ Public Class FindAction
                                 ElseIf m_RouteAction = FBEnumerations.WorkflowOptions.FirstDocInFile Then
                                     'Set only the First Doc of the File to be routed
                                     Me.Context.Business.WireCollection(scheduledWorkflowFiles)
-                                    For Each file As Core.Models.File In scheduledWorkflowFiles
+                                    For Each file As JalneVan.File In scheduledWorkflowFiles
                                         If m_FindDocCount > 1000 Then
                                             hasStopped = True
                                             Exit For
@@ -783,7 +783,7 @@ Public Class FindAction
                                     Next
                                 ElseIf m_RouteAction = FBEnumerations.WorkflowOptions.EveryPage Then
                                     Me.Context.Business.WireCollection(scheduledWorkflowFiles)
-                                    For Each file As Core.Models.File In scheduledWorkflowFiles
+                                    For Each file As JalneVan.File In scheduledWorkflowFiles
                                         ' The inner loop sets hasStopped but leaves only itself.
                                         ' This test ends the file loop when the next file comes
                                         ' up.
@@ -814,7 +814,7 @@ Public Class FindAction
                                     'Set only those files to be routed, if there is any document 
                                     'with Separator and Divider type as specified in Action Form
                                     Me.Context.Business.WireCollection(scheduledWorkflowFiles)
-                                    For Each file As Core.Models.File In scheduledWorkflowFiles
+                                    For Each file As JalneVan.File In scheduledWorkflowFiles
                                         If m_FindDocCount > 1000 Then
                                             hasStopped = True
                                             Exit For
@@ -858,7 +858,7 @@ Public Class FindAction
                         ElseIf m_TypeSelection = StencilExtensions.FindForm.RoutedObjectType.Document Then
                             'Set docs in the file to be routed
                             Me.Context.Business.WireCollection(scheduledWorkflowFiles)
-                            For Each file As Core.Models.File In scheduledWorkflowFiles
+                            For Each file As JalneVan.File In scheduledWorkflowFiles
                                 file.Documents.Filter = New Filter.DocumentFilter()
                                 ' This is the same two-level stop as above. The inner document
                                 ' loop sets hasStopped, and the file loop exits on its next pass.

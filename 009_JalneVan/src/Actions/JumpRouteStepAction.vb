@@ -1,4 +1,4 @@
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 Namespace Actions
 ''' <summary>
 ''' Workflow action that moves the routed document to a chosen step of the current route by setting

@@ -118,7 +118,7 @@ Namespace Actions
                 ' configuration. CalculateWords set here is overridden before processing.
                 If Context.Business.OCREngine Is Nothing Then
                     EventLog.WriteEntry("OCR Action", "OCREngine was nothing.", EventLogEntryType.Warning)
-                    Context.Business.OCREngine = New Engine.FBOCRA With {
+                    Context.Business.OCREngine = New FBOCRA With {
                         .ApplyDeskew = True,
                         .ApplyDespeckle = True,
                         .ApplyRotation = True,
@@ -126,7 +126,7 @@ Namespace Actions
                 End If
 
                 If Not Context.Business.OCREngine.IsEngineLoaded Then
-                    Context.Business.OCREngine = New Engine.FBOCRA With {
+                    Context.Business.OCREngine = New FBOCRA With {
                         .ApplyDeskew = True,
                         .ApplyDespeckle = True,
                         .ApplyRotation = True,
@@ -366,7 +366,7 @@ Namespace Actions
                                 ' A reloaded file replaces the binary only if it has a page.
                                 ' Otherwise binary saving is turned off and the stored content is
                                 ' kept.
-                                If JalneVan.Utility.FBImageUtility.HasPage(filePath) Then
+                                If FBImageUtility.HasPage(filePath) Then
                                     D.AllowSaveBinaryData = m_OverwriteDocument
                                     D.LoadFromDisk(filePath)
                                 Else

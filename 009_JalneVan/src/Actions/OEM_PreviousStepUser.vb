@@ -22,8 +22,8 @@ Public Class OEM_PreviousStepUser
     Public Overrides Function ConfigSave(ByVal UC As System.Windows.Forms.UserControl) As Boolean
         ValidateContext(ShortDescription)
 
-        Dim tempUC As PreviousStepUserUC
-        tempUC = CType(UC, PreviousStepUserUC)
+        Dim tempUC As OEM_PreviousStepUserUC
+        tempUC = CType(UC, OEM_PreviousStepUserUC)
 
         ' The name is stored exactly as typed, with no trimming.
         Me.m_VariableName = tempUC.tb_VariableName.Text
@@ -33,7 +33,7 @@ Public Class OEM_PreviousStepUser
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
         ValidateContext(ShortDescription)
 
-        Dim UC As New PreviousStepUserUC()
+        Dim UC As New OEM_PreviousStepUserUC()
         ' Appends LongDescription after any text the label already holds. The designer gives it
         ' none.
         UC.dscptLabel.Text = String.Format("{0} {1}", UC.dscptLabel.Text, LongDescription)
@@ -59,7 +59,7 @@ Public Class OEM_PreviousStepUser
         End If
 
         ' The previous step is the routed item's parent. Its UserID is the value stored.
-        Dim previousItem As JalneVan.Core.Models.RoutedItem = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.RoutedItem, Context.RoutedItem.ParentRoutedItemID), JalneVan.Core.Models.RoutedItem)
+        Dim previousItem As RoutedItem = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.RoutedItem, Context.RoutedItem.ParentRoutedItemID), RoutedItem)
         Context.Dictionary.Add(m_VariableName, previousItem.UserID)
 
     End Function

@@ -22,13 +22,13 @@ Public Class OEM_ScriptActionUC
 
     End Function
 
-    Private m_SaveIn As VBScriptAction_SaveResultIn = VBScriptAction_SaveResultIn.Variable
+    Private m_SaveIn As VBScript.VBScriptAction_SaveResultIn = VBScript.VBScriptAction_SaveResultIn.Variable
 
-    Public Property SaveIn() As VBScriptAction_SaveResultIn
+    Public Property SaveIn() As VBScript.VBScriptAction_SaveResultIn
         Get
             Return m_SaveIn
         End Get
-        Set(ByVal value As VBScriptAction_SaveResultIn)
+        Set(ByVal value As VBScript.VBScriptAction_SaveResultIn)
             m_SaveIn = value
             ' Keeps the radios and fields in step when SaveIn is set from code.
             Me.ShowHide()
@@ -37,7 +37,7 @@ Public Class OEM_ScriptActionUC
 
     Private Sub ShowHide()
         Select Case m_SaveIn
-            Case VBScriptAction_SaveResultIn.Variable
+            Case VBScript.VBScriptAction_SaveResultIn.Variable
                 txtDictionaryVariable.Visible = True
                 pnlObjectProp.Visible = False
                 ' Setting Checked raises radVariable_CheckedChanged, which calls ShowHide again;
@@ -45,7 +45,7 @@ Public Class OEM_ScriptActionUC
                 If radVariable.Checked = False Then
                     radVariable.Checked = True
                 End If
-            Case VBScriptAction_SaveResultIn.ObjectProperty
+            Case VBScript.VBScriptAction_SaveResultIn.ObjectProperty
                 txtDictionaryVariable.Visible = False
                 pnlObjectProp.Visible = True
                 ' Same guard as above, for radObjectProperty_CheckedChanged.
@@ -66,14 +66,14 @@ Public Class OEM_ScriptActionUC
 
     Private Sub radVariable_CheckedChanged(sender As Object, e As EventArgs) Handles radVariable.CheckedChanged
         If radVariable.Checked = True Then
-            Me.m_SaveIn = VBScriptAction_SaveResultIn.Variable
+            Me.m_SaveIn = VBScript.VBScriptAction_SaveResultIn.Variable
             ShowHide()
         End If
     End Sub
 
     Private Sub radProperty_CheckedChanged(sender As Object, e As EventArgs) Handles radObjectProperty.CheckedChanged
         If radObjectProperty.Checked = True Then
-            Me.m_SaveIn = VBScriptAction_SaveResultIn.ObjectProperty
+            Me.m_SaveIn = VBScript.VBScriptAction_SaveResultIn.ObjectProperty
             ShowHide()
         End If
     End Sub

@@ -121,7 +121,7 @@ Public Class OEM_SetVariable
     ''' XML serialization writes this element with the TermSerializer type instead of the declared
     ''' Term type.
     ''' </summary>
-    <XmlElement(GetType(JalneVan.Conditions.TermSerializer))>
+    <XmlElement(GetType(JalneVan.TermSerializer))>
     Public Property Term() As JalneVan.Conditions.Term
         Get
             Return m_Term
@@ -171,7 +171,7 @@ Public Class OEM_SetVariable
                 Context.File.ExtendedProperties.Fill()
                 propOld = Context.File.ExtendedProperties.FindExtendedProperty(m_VariableName)
                 If propOld IsNot Nothing Then
-                    propOld.SyncFlag = ObjectSyncFlag.SyncUpdate
+                    propOld.SyncFlag = ObjectSyncFlag.Edit
                 End If
                 Context.File.ExtendedProperties.Sync()
                 Context.File.ExtendedProperties.Add(propX)
@@ -180,7 +180,7 @@ Public Class OEM_SetVariable
                 Context.RoutePath.ExtendedProperties.Fill()
                 propOld = Context.RoutePath.ExtendedProperties.FindExtendedProperty(m_VariableName)
                 If propOld IsNot Nothing Then
-                    propOld.SyncFlag = ObjectSyncFlag.SyncUpdate
+                    propOld.SyncFlag = ObjectSyncFlag.Edit
                 End If
                 Context.RoutePath.ExtendedProperties.Sync()
                 Context.RoutePath.ExtendedProperties.Add(propX)

@@ -3,7 +3,7 @@ Namespace Actions
 Public Class OEM_UpdateValue
     Inherits Action
     Implements JalneVan.Conditions.ITermContextHelpers
-    Implements ProjectLink.IARR_ExportImport
+    Implements IARR_ExportImport
 
     Private m_LineItemsProject As Project
     Private m_Title As String
@@ -665,11 +665,11 @@ Public Class OEM_UpdateValue
             End If
         End If
     End Sub
-    Public Sub ExportRequest() Implements ProjectLink.IARR_ExportImport.ExportRequest
+    Public Sub ExportRequest() Implements IARR_ExportImport.ExportRequest
         ' The term gets this action's context before it exports its own references.
-        If m_UpdateTerm IsNot Nothing AndAlso GetType(ProjectLink.IARR_ExportImport).IsAssignableFrom(m_UpdateTerm.GetType()) Then
+        If m_UpdateTerm IsNot Nothing AndAlso GetType(IARR_ExportImport).IsAssignableFrom(m_UpdateTerm.GetType()) Then
             m_UpdateTerm.Context = Context
-            CType(m_UpdateTerm, ProjectLink.IARR_ExportImport).ExportRequest()
+            CType(m_UpdateTerm, IARR_ExportImport).ExportRequest()
 
         End If
 
@@ -683,10 +683,10 @@ Public Class OEM_UpdateValue
             End If
         Next
     End Sub
-    Public Sub ImportRequest(lineItems As DiagramDesigner.Resources.ImportErrorLineItemCollection, di_Guid As Guid) Implements ProjectLink.IARR_ExportImport.ImportRequest
-        If m_UpdateTerm IsNot Nothing AndAlso GetType(ProjectLink.IARR_ExportImport).IsAssignableFrom(m_UpdateTerm.GetType()) Then
+    Public Sub ImportRequest(lineItems As DiagramDesigner.Resources.ImportErrorLineItemCollection, di_Guid As Guid) Implements IARR_ExportImport.ImportRequest
+        If m_UpdateTerm IsNot Nothing AndAlso GetType(IARR_ExportImport).IsAssignableFrom(m_UpdateTerm.GetType()) Then
             m_UpdateTerm.Context = Context
-            CType(m_UpdateTerm, ProjectLink.IARR_ExportImport).ImportRequest(lineItems, di_Guid)
+            CType(m_UpdateTerm, IARR_ExportImport).ImportRequest(lineItems, di_Guid)
         End If
         ' An empty name means there is no field reference to remap.
         If m_updateobjectName <> "" Then
@@ -712,10 +712,10 @@ Public Class OEM_UpdateValue
             End If
         End If
     End Sub
-    Public Sub ImportResolveRequest(lineItem As DiagramDesigner.Resources.ImportErrorLineItem) Implements ProjectLink.IARR_ExportImport.ImportResolveRequest
-        If m_UpdateTerm IsNot Nothing AndAlso GetType(ProjectLink.IARR_ExportImport).IsAssignableFrom(m_UpdateTerm.GetType()) Then
+    Public Sub ImportResolveRequest(lineItem As DiagramDesigner.Resources.ImportErrorLineItem) Implements IARR_ExportImport.ImportResolveRequest
+        If m_UpdateTerm IsNot Nothing AndAlso GetType(IARR_ExportImport).IsAssignableFrom(m_UpdateTerm.GetType()) Then
             m_UpdateTerm.Context = Context
-            CType(m_UpdateTerm, ProjectLink.IARR_ExportImport).ImportResolveRequest(lineItem)
+            CType(m_UpdateTerm, IARR_ExportImport).ImportResolveRequest(lineItem)
         End If
         If lineItem.IsMeCheck(DiagramDesigner.Resources.ImportErrorLineItem.ErrorType.ARR_REQUIRED_FIELD_NOT_FOUND, m_updateobjectName) Then
             ' ResolvedID is taken as a field number. The item is marked resolved only when "F"

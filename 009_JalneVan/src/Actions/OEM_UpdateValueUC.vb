@@ -8,10 +8,10 @@ Namespace Actions
 Public Class OEM_UpdateValueUC
     Implements IDataValidatingUserConrol
 
-    Private m_Context As BusinessLayer.RoutingRuleContext
+    Private m_Context As RoutingRuleContext
 
     'properties
-    Public Property Context() As BusinessLayer.RoutingRuleContext
+    Public Property Context() As RoutingRuleContext
         Set(ByVal value As RoutingRuleContext)
             m_Context = value
         End Set

@@ -1,6 +1,6 @@
 Namespace Actions
 Public Class RecordsDestructionAction
-    Inherits ARR.Action
+    Inherits JalneVan.Action
     
     Public Overrides Function ConfigSave(ByVal UC As System.Windows.Forms.UserControl) As Boolean
         Return True
@@ -14,7 +14,7 @@ Public Class RecordsDestructionAction
     ''' Throws when there is no routed item. Every other error is written to the event log and the
     ''' rule still returns Normal, so the route goes on.
     ''' </summary>
-    Public Overrides Function Execute() As ARR.FBEnumerations.RoutingRuleResult
+    Public Overrides Function Execute() As FBEnumerations.RoutingRuleResult
 
         If Context.RoutedItem Is Nothing Then
             Throw New Exception("RecordsDestruction : No item found")
@@ -22,7 +22,7 @@ Public Class RecordsDestructionAction
 
         Try
 
-            If Context.RoutedItem.RoutedObjectType = ARR.FBEnumerations.ObjectType.Document Then
+            If Context.RoutedItem.RoutedObjectType = FBEnumerations.ObjectType.Document Then
                 Dim recordsDestructionCount As Integer = 0
                 Dim batchProcessingCount As Integer = 0
 
@@ -58,7 +58,7 @@ Public Class RecordsDestructionAction
 
                         ' clean up
                         ' memory management  - end
-                        Context.Business.CacheTable_Clear(ARR.FBEnumerations.ObjectType.ExtendedPropertyCollection)
+                        Context.Business.CacheTable_Clear(FBEnumerations.ObjectType.ExtendedPropertyCollection)
                     Catch ex As Exception
 
                     End Try
@@ -92,7 +92,7 @@ Public Class RecordsDestructionAction
                                 Context.Business.DeleteObjectItem(rec)
                                 rec.Dispose()
 
-                                Context.Business.CacheTable_Clear(ARR.FBEnumerations.ObjectType.DocumentCollection)
+                                Context.Business.CacheTable_Clear(FBEnumerations.ObjectType.DocumentCollection)
 
                                 batchProcessingCount = batchProcessingCount + 1
                             Next
@@ -103,7 +103,7 @@ Public Class RecordsDestructionAction
 
                         recCol.Dispose()
 
-                        Context.Business.CacheTable_Clear(ARR.FBEnumerations.ObjectType.RecordCollection)
+                        Context.Business.CacheTable_Clear(FBEnumerations.ObjectType.RecordCollection)
 
                         ' Counts deletions across passes, so with a batch size of 100 the forced
                         ' collection runs after the third pass (300).
@@ -118,7 +118,7 @@ Public Class RecordsDestructionAction
 
                     Loop
 
-                    FBFunctions.SetContextVariable("FB_RecordsDestructionCount", recordsDestructionCount.ToString(), ARR.FBEnumerations.ObjectType.RoutePath, Context)
+                    FBFunctions.SetContextVariable("FB_RecordsDestructionCount", recordsDestructionCount.ToString(), FBEnumerations.ObjectType.RoutePath, Context)
 
                 End If
             End If

@@ -23,9 +23,9 @@ Public Class RecycleBinCleanerAction
 
             If Me.Context.RoutedItem.RoutedObjectType = FBEnumerations.ObjectType.File Then
 
-                Dim fileExprop As BusinessLayer.ExtendedProperty = Nothing
+                Dim fileExprop As ExtendedProperty = Nothing
 
-                Dim fileListFileID As New JalneVan.BusinessLayer.FileCollection
+                Dim fileListFileID As New JalneVan.FileCollection
 
                 If Not Me.Context.File Is Nothing Then
 
@@ -44,12 +44,12 @@ Public Class RecycleBinCleanerAction
                         fileListFileID.Fill()
 
                         ' Get the list of files
-                        For Each file As BusinessLayer.File In fileListFileID
+                        For Each file As File In fileListFileID
 
                             file.Documents.Filter.Status = FBEnumerations.DocumentStatus.Unknown
                             file.Documents.Fill()
 
-                            For Each doc As BusinessLayer.Document In file.Documents
+                            For Each doc As Document In file.Documents
 
                                 doc.PageImages.Filter.Status = FBEnumerations.PageStatus.Unknown
 
@@ -61,7 +61,7 @@ Public Class RecycleBinCleanerAction
                                 ' Children go before their parent: pages, then the document, and
                                 ' every document before the file.
                                 If doc.PageImages.Count > 0 Then
-                                    For Each pageItem As BusinessLayer.Page In doc.PageImages
+                                    For Each pageItem As Page In doc.PageImages
                                         pageItem.Delete()
                                     Next
                                 End If
@@ -90,8 +90,8 @@ Public Class RecycleBinCleanerAction
 
             ElseIf Me.Context.RoutedItem.RoutedObjectType = FBEnumerations.ObjectType.Document Then
 
-                Dim docExprop As BusinessLayer.ExtendedProperty = Nothing
-                Dim docList As New JalneVan.BusinessLayer.DocumentCollection
+                Dim docExprop As ExtendedProperty = Nothing
+                Dim docList As New JalneVan.DocumentCollection
 
                 If Not Me.Context.Document Is Nothing Then
 
@@ -107,7 +107,7 @@ Public Class RecycleBinCleanerAction
                         docList.Filter.Status = FBEnumerations.DocumentStatus.Recycle_Processing
                         docList.Fill()
 
-                        For Each doc As JalneVan.BusinessLayer.Document In docList
+                        For Each doc As JalneVan.Document In docList
 
                             doc.PageImages.Filter.Status = FBEnumerations.PageStatus.Unknown
                             doc.PageImages.Filter.DocumentID = doc.DocumentID
@@ -115,7 +115,7 @@ Public Class RecycleBinCleanerAction
                             doc.PageImages.Fill()
 
                             If doc.PageImages.Count > 0 Then
-                                For Each pge As BusinessLayer.Page In doc.PageImages
+                                For Each pge As Page In doc.PageImages
                                     pge.Delete()
                                 Next
                             End If

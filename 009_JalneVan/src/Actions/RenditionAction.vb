@@ -35,7 +35,7 @@ Public Class RenditionAction
             Me.Context.Business.Reports.Fill()
 
             If Me.Context.Business.Reports.Count = 0 Then
-                SetContextVariable("FB_Message", "Renditions Error: Could not find 'Documents to Render' Report.", FBEnumerations.ObjectType.RoutePath, Context)
+                FBFunctions.SetContextVariable("FB_Message", "Renditions Error: Could not find 'Documents to Render' Report.", FBEnumerations.ObjectType.RoutePath, Context)
                 ' Nothing here makes the caller add no documents for this project.
                 Return Nothing
             End If
@@ -162,7 +162,7 @@ Public Class RenditionAction
             End If
 
             'First Loop to itemize all Projects.
-            For Each Project As JalneVan.Business.Project In Me.Context.Business.Projects
+            For Each Project As JalneVan.Project In Me.Context.Business.Projects
 
                 Console.WriteLine("" & DateTime.Now & " - Rendition Project = " & Project.Name)
 
@@ -207,7 +207,7 @@ Public Class RenditionAction
         Catch ex As Exception
             ' Quotes are doubled and line breaks become `" & vbcrlf & "` so the message can sit
             ' inside a double-quoted VB string.
-            SetContextVariable("FB_Message", "Renditions Error: " & ex.Message.Replace("""", """""").Replace(Environment.NewLine, """ & vbcrlf & """), FBEnumerations.ObjectType.RoutePath, Context)
+            FBFunctions.SetContextVariable("FB_Message", "Renditions Error: " & ex.Message.Replace("""", """""").Replace(Environment.NewLine, """ & vbcrlf & """), FBEnumerations.ObjectType.RoutePath, Context)
             Console.WriteLine("" & DateTime.Now & " - Rendition Error: " & ex.Message)
         End Try
 
@@ -242,7 +242,7 @@ Public Class RenditionAction
                 ' PDFs are exempt because they are written to a temp file below; any other type
                 ' whose bytes were not loaded is reported and skipped.
                 If Document.Extension.ToUpper <> "PDF" AndAlso Document.BinaryData Is Nothing Then
-                    SetContextVariable("FB_Message", $"Renditions Error: DocID {Document.DocumentID} : No Binary Data Found.", FBEnumerations.ObjectType.RoutePath, Context)
+                    FBFunctions.SetContextVariable("FB_Message", $"Renditions Error: DocID {Document.DocumentID} : No Binary Data Found.", FBEnumerations.ObjectType.RoutePath, Context)
                     Console.WriteLine("No Binary Data found for Document ID = " & Document.DocumentID.ToString)
                     Continue For
                 End If
@@ -272,7 +272,7 @@ Public Class RenditionAction
                     Dim RenditionFiles As List(Of String) = Me.Context.Business.OCREngine.CreateRenditionForPDF(Document.PhysicalLocation)
                     Dim Index As Integer = 1
                     For Each RenditionFile In RenditionFiles
-                        Dim RenditionFileBinary As Byte() = File.ReadAllBytes(RenditionFile)
+                        Dim RenditionFileBinary As Byte() = System.IO.File.ReadAllBytes(RenditionFile)
                         Dim MS = New MemoryStream()
                         MS.Seek(0, SeekOrigin.Begin)
                         MS.Write(RenditionFileBinary, 0, RenditionFileBinary.Count)
@@ -281,7 +281,7 @@ Public Class RenditionAction
 
                         Dim RenditionImage As JalneVan.Page = New JalneVan.Page(Document.ID, Index, JalneVan.Rendition.ExtensionFromFormatType(RenditionFormatType), FBEnumerations.PageStatus.Active, bmp.Width, bmp.Height, RenditionFileBinary)
                         ' Marks the new page to be inserted when PageImages is synced.
-                        RenditionImage.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Insert
+                        RenditionImage.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
                         RenditionImage.BinarySize = RenditionFileBinary.Length
 
                         Document.PageImages.Add(RenditionImage)
@@ -289,9 +289,9 @@ Public Class RenditionAction
                         Index = Index + 1
                         bmp.Dispose()
                         MS.Flush()
-                        File.Delete(RenditionFile)
+                        System.IO.File.Delete(RenditionFile)
                     Next
-                    File.Delete(Document.PhysicalLocation)
+                    System.IO.File.Delete(Document.PhysicalLocation)
                 Else
                     'Create the Rendition(s) for the Document, supplying the RenditionFormatType which by default is JPG
                     Document.RenderNumberedPages(PageRange, RenditionFormatType, True)
@@ -313,7 +313,7 @@ Public Class RenditionAction
 
             Catch FBEx As System.Exception
                 'Eat the Exception, and add it to the Context Variables
-                SetContextVariable("FB_Message", $"Renditions Error: DocID {Document.DocumentID} : {FBEx.Message.Replace("""", """""").Replace(Environment.NewLine, """ & vbcrlf & """)}", FBEnumerations.ObjectType.RoutePath, Context)
+                FBFunctions.SetContextVariable("FB_Message", $"Renditions Error: DocID {Document.DocumentID} : {FBEx.Message.Replace("""", """""").Replace(Environment.NewLine, """ & vbcrlf & """)}", FBEnumerations.ObjectType.RoutePath, Context)
                 Console.WriteLine("" & DateTime.Now & " - Rendition Error for Document ID = " & Document.DocumentID.ToString & " Error: " & FBEx.Message)
             End Try
 
@@ -322,7 +322,7 @@ Public Class RenditionAction
         RenditionDocumentCollection.Dispose()
 
         'Set ItemsProcessed Context Variable.
-        SetContextVariable("FB_ItemsProcessed", TotalRenditionsPerfromed.ToString, FBEnumerations.ObjectType.RoutePath, Context)
+        FBFunctions.SetContextVariable("FB_ItemsProcessed", TotalRenditionsPerfromed.ToString, FBEnumerations.ObjectType.RoutePath, Context)
         Log_Event($"Renditions has processed {TotalRenditionsPerfromed.ToString}.", False)
         Console.WriteLine(String.Format("" & DateTime.Now & " - Renditions has processed {0}.", TotalRenditionsPerfromed.ToString))
         'Normal Return.

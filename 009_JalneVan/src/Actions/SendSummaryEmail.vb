@@ -8,7 +8,7 @@ Namespace Actions
 ''' records routes build a fixed text, and any other route evaluates the Body term.
 ''' </summary>
 Public Class SendSummaryEmail
-    Inherits Actions.Action
+    Inherits JalneVan.Action
 #Region "Constructors"
 
     Sub New()
@@ -32,7 +32,7 @@ Public Class SendSummaryEmail
             m_Title = value
         End Set
     End Property
-    <System.Xml.Serialization.XmlElement(GetType(JalneVan.Actions.TermSerializer))>
+    <System.Xml.Serialization.XmlElement(GetType(JalneVan.TermSerializer))>
     Public Property ToEmail() As JalneVan.Conditions.Term
         Get
             Return m_ToEmail
@@ -42,7 +42,7 @@ Public Class SendSummaryEmail
             m_ToEmail = value
         End Set
     End Property
-    <System.Xml.Serialization.XmlElement(GetType(JalneVan.Actions.TermSerializer))>
+    <System.Xml.Serialization.XmlElement(GetType(JalneVan.TermSerializer))>
     Public Property Subject() As JalneVan.Conditions.Term
         Get
             Return m_Subject
@@ -53,7 +53,7 @@ Public Class SendSummaryEmail
         End Set
     End Property
 
-    <System.Xml.Serialization.XmlElement(GetType(JalneVan.Actions.TermSerializer))>
+    <System.Xml.Serialization.XmlElement(GetType(JalneVan.TermSerializer))>
     Public Property Body() As JalneVan.Conditions.Term
         Get
             Return m_Body

@@ -256,7 +256,7 @@ Namespace Actions
 
                             Context.RoutePath.ExtendedProperties.Fill()
                             Dim majorPath As ExtendedProperty = Context.RoutePath.ExtendedProperties.FindExtendedProperty(majorNewCode)
-                            If majorPath IsNot Nothing Then majorPath.SyncFlag = ObjectSyncFlag.Remove
+                            If majorPath IsNot Nothing Then majorPath.SyncFlag = ObjectSyncFlag.Delete
                             Context.RoutePath.ExtendedProperties.Sync()
 
                             ' Stores the list entry (a user ID or group name) under the stream's

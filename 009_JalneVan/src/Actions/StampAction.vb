@@ -9,8 +9,8 @@ Imports System.Web.HttpContext
 
 Namespace Actions
 Public Class StampAction
-    Inherits ARR.Action
-    Implements ARR.IARR_ExportImport
+    Inherits JalneVan.Action
+    Implements IARR_ExportImport
     Private m_Title As String
     Private m_StampType As String = ""
     Private m_User As User = Nothing
@@ -632,7 +632,7 @@ Public Class StampAction
         Return True
     End Function
 
-    Public Sub ExportRequest() Implements ARR.IARR_ExportImport.ExportRequest
+    Public Sub ExportRequest() Implements IARR_ExportImport.ExportRequest
         ' The term is handled only when it implements the export interface. Its context is set
         ' first.
         If (m_StampTextTerm IsNot Nothing) AndAlso GetType(IARR_ExportImport).IsAssignableFrom(m_StampTextTerm.GetType) Then
@@ -641,7 +641,7 @@ Public Class StampAction
         End If
     End Sub
 
-    Public Sub ImportRequest(ByVal lineItems As DiagramDesigner.Resources.ImportErrorLineItemCollection, ByVal di_Guid As System.Guid) Implements ARR.IARR_ExportImport.ImportRequest
+    Public Sub ImportRequest(ByVal lineItems As DiagramDesigner.Resources.ImportErrorLineItemCollection, ByVal di_Guid As System.Guid) Implements IARR_ExportImport.ImportRequest
         If (m_StampTextTerm IsNot Nothing) AndAlso GetType(IARR_ExportImport).IsAssignableFrom(m_StampTextTerm.GetType) Then
             m_StampTextTerm.Context = Context
             DirectCast(m_StampTextTerm, IARR_ExportImport).ImportRequest(lineItems, di_Guid)
@@ -690,7 +690,7 @@ Public Class StampAction
         End If
     End Sub
 
-    Public Sub ImportResolveRequest(ByVal lineItem As DiagramDesigner.Resources.ImportErrorLineItem) Implements ARR.IARR_ExportImport.ImportResolveRequest
+    Public Sub ImportResolveRequest(ByVal lineItem As DiagramDesigner.Resources.ImportErrorLineItem) Implements IARR_ExportImport.ImportResolveRequest
         If (m_StampTextTerm IsNot Nothing) AndAlso GetType(IARR_ExportImport).IsAssignableFrom(m_StampTextTerm.GetType) Then
             m_StampTextTerm.Context = Context
             DirectCast(m_StampTextTerm, IARR_ExportImport).ImportResolveRequest(lineItem)

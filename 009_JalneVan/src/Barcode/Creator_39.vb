@@ -76,7 +76,7 @@ Namespace Barcode
             Return tImage
         End Function
 
-        Private Shadows Function GetBar(ByVal Character As String) As String
+        Friend Shadows Function GetBar(ByVal Character As String) As String
             ' ToUpper lets lowercase input use the uppercase patterns.
             Select Case Character.ToUpper
                 Case "0"

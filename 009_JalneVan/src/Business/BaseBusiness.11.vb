@@ -26,7 +26,7 @@ Partial Public MustInherit Class BaseBusiness
         ' A handler that sets Cancel makes the method return No_Barcode_Found without reading the
         ' image. Handled returns the handler's BarcodeType and skips both the built-in parsing and
         ' the after event.
-        Dim bea As New EventArgs.BarcodeEventArgs
+        Dim bea As New FBEventArgs.BarcodeEventArgs
         bea.Cancel = False
         bea.Handled = False
         bea.InDocument = InDocument
@@ -262,7 +262,7 @@ Partial Public MustInherit Class BaseBusiness
 
             ' The after event gets new arguments. Cancel here returns No_Barcode_Found even though
             ' OutFile and OutDocument have already been filled.
-            Dim ace As New EventArgs.BarcodeEventArgs
+            Dim ace As New FBEventArgs.BarcodeEventArgs
             ace.Cancel = False
             ace.Handled = False
             ace.InDocument = InDocument
@@ -606,146 +606,146 @@ Partial Public MustInherit Class BaseBusiness
         ' ObjType returns Nothing.
         Select Case ObjType
             Case FBEnumerations.ObjectType.Annotation
-                Return CType(Obj, JalneVan.Business.Annotation).Serialize
+                Return CType(Obj, Annotation).Serialize
             Case FBEnumerations.ObjectType.ExternalDocument
-                Return CType(Obj, JalneVan.Business.ExternalDocument).Serialize
+                Return CType(Obj, ExternalDocument).Serialize
             Case FBEnumerations.ObjectType.Archive
-                Return CType(Obj, JalneVan.Business.Archive).Serialize
+                Return CType(Obj, Archive).Serialize
             Case FBEnumerations.ObjectType.Audit
-                Return CType(Obj, JalneVan.Business.Audit).Serialize
+                Return CType(Obj, Audit).Serialize
             Case FBEnumerations.ObjectType.AutomationEvent
-                Return CType(Obj, JalneVan.Business.AutomationEvent).Serialize
+                Return CType(Obj, AutomationEvent).Serialize
             Case FBEnumerations.ObjectType.Batch
-                Return CType(Obj, JalneVan.Business.Batch).Serialize
+                Return CType(Obj, Batch).Serialize
             Case FBEnumerations.ObjectType.Box
-                Return CType(Obj, JalneVan.Business.Box).Serialize
+                Return CType(Obj, Box).Serialize
             Case FBEnumerations.ObjectType.CAR
-                Return CType(Obj, JalneVan.Business.CAR).Serialize
+                Return CType(Obj, CAR).Serialize
             Case FBEnumerations.ObjectType.ChecklistItem
-                Return CType(Obj, JalneVan.Business.ChecklistItem).Serialize
+                Return CType(Obj, ChecklistItem).Serialize
             Case FBEnumerations.ObjectType.CheckOut
-                Return CType(Obj, JalneVan.Business.Checkout).Serialize
+                Return CType(Obj, Checkout).Serialize
             Case FBEnumerations.ObjectType.Dashboard
-                Return CType(Obj, JalneVan.Business.Dashboard).Serialize
+                Return CType(Obj, Dashboard).Serialize
             Case FBEnumerations.ObjectType.Divider
-                Return CType(Obj, JalneVan.Business.Divider).Serialize
+                Return CType(Obj, Divider).Serialize
             Case FBEnumerations.ObjectType.DocLocation
-                Return CType(Obj, JalneVan.Business.DocLocation).Serialize
+                Return CType(Obj, DocLocation).Serialize
             Case FBEnumerations.ObjectType.Document
-                Return CType(Obj, JalneVan.Business.Document).Serialize
+                Return CType(Obj, Document).Serialize
             Case FBEnumerations.ObjectType.SubDivider
-                Return CType(Obj, JalneVan.Business.SubDivider).Serialize
+                Return CType(Obj, SubDivider).Serialize
             Case FBEnumerations.ObjectType.DocumentComment
-                Return CType(Obj, JalneVan.Business.DocumentComment).Serialize
+                Return CType(Obj, DocumentComment).Serialize
             Case FBEnumerations.ObjectType.DocumentRel
-                Return CType(Obj, JalneVan.Business.DocumentRel).Serialize
+                Return CType(Obj, DocumentRel).Serialize
             Case FBEnumerations.ObjectType.DocumentSec
-                Return CType(Obj, JalneVan.Business.DocumentSec).Serialize
+                Return CType(Obj, DocumentSec).Serialize
             Case FBEnumerations.ObjectType.DocumentSig
-                Return CType(Obj, JalneVan.Business.DocumentSig).Serialize
+                Return CType(Obj, DocumentSig).Serialize
             Case FBEnumerations.ObjectType.Eform
-                Return CType(Obj, JalneVan.Business.Eform).Serialize
+                Return CType(Obj, Eform).Serialize
             Case FBEnumerations.ObjectType.EformData
-                Return CType(Obj, JalneVan.Business.EformData).Serialize
+                Return CType(Obj, EformData).Serialize
             Case FBEnumerations.ObjectType.EformDetail
-                Return CType(Obj, JalneVan.Business.EformDetail).Serialize
+                Return CType(Obj, EformDetail).Serialize
             Case FBEnumerations.ObjectType.EformProcess
-                Return CType(Obj, JalneVan.Business.EformProcess).Serialize
+                Return CType(Obj, EformProcess).Serialize
             Case FBEnumerations.ObjectType.EformProcessStep
-                Return CType(Obj, JalneVan.Business.EformProcessStep).Serialize
+                Return CType(Obj, EformProcessStep).Serialize
             Case FBEnumerations.ObjectType.ExtendedProperty
-                Return CType(Obj, JalneVan.Business.ExtendedProperty).Serialize
+                Return CType(Obj, ExtendedProperty).Serialize
             Case FBEnumerations.ObjectType.ExtraData
-                Return CType(Obj, JalneVan.Business.ExtraData).Serialize
+                Return CType(Obj, ExtraData).Serialize
             Case FBEnumerations.ObjectType.Field
-                Return CType(Obj, JalneVan.Business.Field).Serialize
+                Return CType(Obj, Field).Serialize
             Case FBEnumerations.ObjectType.FieldSecurity
-                Return CType(Obj, JalneVan.Business.FieldSecurity).Serialize
+                Return CType(Obj, FieldSecurity).Serialize
             Case FBEnumerations.ObjectType.File
-                Return CType(Obj, JalneVan.Business.File).Serialize
+                Return CType(Obj, File).Serialize
             ' FileDef is serialized through the ChecklistDef class.
-            Case FBEnumerations.ObjectType.FileDef
-                Return CType(Obj, JalneVan.Business.ChecklistDef).Serialize
+            Case FBEnumerations.ObjectType.CheckListDef
+                Return CType(Obj, ChecklistDef).Serialize
             Case FBEnumerations.ObjectType.FileLabel
-                Return CType(Obj, JalneVan.Business.FileLabel).Serialize
+                Return CType(Obj, FileLabel).Serialize
             Case FBEnumerations.ObjectType.FileComment
-                Return CType(Obj, JalneVan.Business.FileComment).Serialize
+                Return CType(Obj, FileComment).Serialize
             Case FBEnumerations.ObjectType.FileRelation
-                Return CType(Obj, JalneVan.Business.FileRelation).Serialize
+                Return CType(Obj, FileRelation).Serialize
             Case FBEnumerations.ObjectType.FileSecurity
-                Return CType(Obj, JalneVan.Business.FileSecurity).Serialize
+                Return CType(Obj, FileSecurity).Serialize
             Case FBEnumerations.ObjectType.Group
-                Return CType(Obj, JalneVan.Business.Group).Serialize
+                Return CType(Obj, Group).Serialize
             Case FBEnumerations.ObjectType.Label
-                Return CType(Obj, JalneVan.Business.Label).Serialize
+                Return CType(Obj, ProjectLabel).Serialize
             Case FBEnumerations.ObjectType.Monitor
-                Return CType(Obj, JalneVan.Business.Monitor).Serialize
+                Return CType(Obj, Monitor).Serialize
             Case FBEnumerations.ObjectType.Overlay
-                Return CType(Obj, JalneVan.Business.Overlay).Serialize
+                Return CType(Obj, Overlay).Serialize
             Case FBEnumerations.ObjectType.Page
-                Return CType(Obj, JalneVan.Business.Page).Serialize
+                Return CType(Obj, Page).Serialize
             Case FBEnumerations.ObjectType.Plugin
-                Return CType(Obj, JalneVan.Business.Plugin).Serialize
+                Return CType(Obj, Plugin).Serialize
             Case FBEnumerations.ObjectType.ProcessRouteRevision
-                Return CType(Obj, JalneVan.Business.ProcessRouteRevision).Serialize
+                Return CType(Obj, ProcessRouteRevision).Serialize
             Case FBEnumerations.ObjectType.Project
-                Return CType(Obj, JalneVan.Business.Project).Serialize
+                Return CType(Obj, Project).Serialize
             Case FBEnumerations.ObjectType.Policy
-                Return CType(Obj, JalneVan.Business.Policy).Serialize
+                Return CType(Obj, Policy).Serialize
             Case FBEnumerations.ObjectType.PolicyRule
-                Return CType(Obj, JalneVan.Business.PolicyRule).Serialize
+                Return CType(Obj, PolicyRule).Serialize
             Case FBEnumerations.ObjectType.Record
-                Return CType(Obj, JalneVan.Business.Record).Serialize
+                Return CType(Obj, Record).Serialize
             Case FBEnumerations.ObjectType.RecordNotification
-                Return CType(Obj, JalneVan.Business.RecordNotification).Serialize
+                Return CType(Obj, RecordNotification).Serialize
             Case FBEnumerations.ObjectType.Reason
-                Return CType(Obj, JalneVan.Business.Reason).Serialize
+                Return CType(Obj, Reason).Serialize
             Case FBEnumerations.ObjectType.Report
-                Return CType(Obj, JalneVan.Business.Report).Serialize
+                Return CType(Obj, Report).Serialize
             Case FBEnumerations.ObjectType.ReportParm
-                Return CType(Obj, JalneVan.Business.ReportParm).Serialize
+                Return CType(Obj, ReportParm).Serialize
             Case FBEnumerations.ObjectType.ReportSort
-                Return CType(Obj, JalneVan.Business.ReportSort).Serialize
+                Return CType(Obj, ReportSort).Serialize
             Case FBEnumerations.ObjectType.Request
-                Return CType(Obj, JalneVan.Business.Request).Serialize
+                Return CType(Obj, Request).Serialize
             Case FBEnumerations.ObjectType.Route
-                Return CType(Obj, JalneVan.Business.Route).Serialize
+                Return CType(Obj, Route).Serialize
             Case FBEnumerations.ObjectType.RouteStep
-                Return CType(Obj, JalneVan.Business.RouteStep).Serialize
+                Return CType(Obj, RouteStep).Serialize
             Case FBEnumerations.ObjectType.RouteStepTask
-                Return CType(Obj, JalneVan.Business.RouteStepTask).Serialize
+                Return CType(Obj, RouteStepTask).Serialize
             Case FBEnumerations.ObjectType.RouteStepChecklist
-                Return CType(Obj, JalneVan.Business.RouteStepChecklist).Serialize
+                Return CType(Obj, RouteStepChecklist).Serialize
             Case FBEnumerations.ObjectType.Scope
-                Return CType(Obj, JalneVan.Business.Scope).Serialize
+                Return CType(Obj, Scope).Serialize
             Case FBEnumerations.ObjectType.Separator
-                Return CType(Obj, JalneVan.Business.Separator).Serialize
+                Return CType(Obj, Separator).Serialize
             Case FBEnumerations.ObjectType.Server
-                Return CType(Obj, JalneVan.Business.Server).Serialize
+                Return CType(Obj, Server).Serialize
             Case FBEnumerations.ObjectType.ServerGroup
-                Return CType(Obj, JalneVan.Business.ServerGroup).Serialize
+                Return CType(Obj, ServerGroup).Serialize
             Case FBEnumerations.ObjectType.Setting
-                Return CType(Obj, JalneVan.Business.Setting).Serialize
+                Return CType(Obj, Setting).Serialize
             Case FBEnumerations.ObjectType.Stamp
-                Return CType(Obj, JalneVan.Business.Stamp).Serialize
+                Return CType(Obj, Stamp).Serialize
             Case FBEnumerations.ObjectType.User
-                Return CType(Obj, JalneVan.Business.User).Serialize
+                Return CType(Obj, User).Serialize
             Case FBEnumerations.ObjectType.Vendor
-                Return CType(Obj, JalneVan.Business.Vendor).Serialize
+                Return CType(Obj, Vendor).Serialize
             Case FBEnumerations.ObjectType.VisualReport
-                Return CType(Obj, JalneVan.Business.VisualReport).Serialize
+                Return CType(Obj, VisualReport).Serialize
             Case FBEnumerations.ObjectType.RouteStepFieldUpdate
-                Return CType(Obj, JalneVan.Business.RouteStepFieldUpdate).Serialize
+                Return CType(Obj, RouteStepFieldUpdate).Serialize
             Case FBEnumerations.ObjectType.Widget
-                Return CType(Obj, JalneVan.Business.Widget).Serialize
+                Return CType(Obj, Widget).Serialize
             Case FBEnumerations.ObjectType.Word
-                Return CType(Obj, JalneVan.Business.Word).Serialize
+                Return CType(Obj, Word).Serialize
             Case FBEnumerations.ObjectType.ScheduledJob
-                Return CType(Obj, JalneVan.Business.ScheduledJob).Serialize
+                Return CType(Obj, ScheduledJob).Serialize
             Case FBEnumerations.ObjectType.ScheduledJobExec
-                Return CType(Obj, JalneVan.Business.ScheduledJobExec).Serialize
+                Return CType(Obj, ScheduledJobExec).Serialize
             Case FBEnumerations.ObjectType.Template
-                Return CType(Obj, JalneVan.Business.Template).Serialize
+                Return CType(Obj, Template).Serialize
             Case FBEnumerations.ObjectType.Integration
                 Return CType(Obj, JalneVan.Integration.Integration).Serialize
             Case FBEnumerations.ObjectType.IntegrationResource

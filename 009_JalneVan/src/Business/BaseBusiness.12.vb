@@ -468,7 +468,7 @@ Partial Public MustInherit Class BaseBusiness
             Case (FBColl.IPAddressRange)
                 Obj = New IPAddressRange
             Case (JalneVan.Data.FBColl.Label)
-                Obj = New Label
+                Obj = New ProjectLabel
             Case (JalneVan.Data.FBColl.Monitor)
                 Obj = New Monitor
             Case (JalneVan.Data.FBColl.Overlay)
@@ -766,7 +766,7 @@ Partial Public MustInherit Class BaseBusiness
             Case FBColl.Group
                 Obj = New Group
             Case FBColl.Label
-                Obj = New Label
+                Obj = New ProjectLabel
             Case FBColl.Monitor
                 Obj = New Monitor
             Case FBColl.Overlay

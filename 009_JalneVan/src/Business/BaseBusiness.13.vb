@@ -1,5 +1,5 @@
 Imports System.IO
-Imports JalneVan.EventArgs
+Imports JalneVan.FBEventArgs
 
 Namespace Business
 
@@ -33,51 +33,51 @@ Namespace Business
 				' DeleteObjectItem as Nothing. A new type code needs its own case, with the enum
 				' value and the cast class matching.
 				Case JalneVan.FBEnumerations.ObjectType.Annotation
-					Dim oObj As JalneVan.Annotation.Annotation = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Annotation, ObjectID), JalneVan.Annotation.Annotation)
+					Dim oObj As Annotation = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Annotation, ObjectID), Annotation)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Archive
-					Dim oObj As JalneVan.Archive.Archive = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Archive, ObjectID), JalneVan.Archive.Archive)
+					Dim oObj As Archive = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Archive, ObjectID), Archive)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Audit
-					Dim oObj As JalneVan.Audit.Audit = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Audit, ObjectID), JalneVan.Audit.Audit)
+					Dim oObj As Audit = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Audit, ObjectID), Audit)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.AutomationEvent
-					Dim oObj As JalneVan.Automation.AutomationEvent = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.AutomationEvent, ObjectID), JalneVan.Automation.AutomationEvent)
+					Dim oObj As AutomationEvent = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.AutomationEvent, ObjectID), AutomationEvent)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Batch
-					Dim oObj As JalneVan.Batch.Batch = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Batch, ObjectID), JalneVan.Batch.Batch)
+					Dim oObj As Batch = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Batch, ObjectID), Batch)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Box
-					Dim oObj As JalneVan.Box.Box = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Box, ObjectID), JalneVan.Box.Box)
+					Dim oObj As Box = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Box, ObjectID), Box)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.CAR
-					Dim oObj As JalneVan.CAR.CAR = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.CAR, ObjectID), JalneVan.CAR.CAR)
+					Dim oObj As CAR = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.CAR, ObjectID), CAR)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.ChecklistItem
-					Dim oObj As JalneVan.CheckList.ChecklistItem = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ChecklistItem, ObjectID), JalneVan.CheckList.ChecklistItem)
+					Dim oObj As ChecklistItem = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ChecklistItem, ObjectID), ChecklistItem)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Checkout
-					Dim oObj As JalneVan.Checkout.Checkout = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Checkout, ObjectID), JalneVan.Checkout.Checkout)
+					Dim oObj As Checkout = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Checkout, ObjectID), Checkout)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Dashboard
-					Dim oObj As JalneVan.Dashboard.Dashboard = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Dashboard, ObjectID), JalneVan.Dashboard.Dashboard)
+					Dim oObj As Dashboard = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Dashboard, ObjectID), Dashboard)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Divider
-					Dim oObj As JalneVan.Divider.Divider = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Divider, ObjectID), JalneVan.Divider.Divider)
+					Dim oObj As Divider = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Divider, ObjectID), Divider)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.DocLocation
-					Dim oObj As JalneVan.DocLocation.DocLocation = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DocLocation, ObjectID), JalneVan.DocLocation.DocLocation)
+					Dim oObj As DocLocation = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DocLocation, ObjectID), DocLocation)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Document
@@ -85,239 +85,239 @@ Namespace Business
 					' than this instance, so both the fetch and the delete use the same business
 					' object. In every other case the item is fetched by this instance and only
 					' deleted by FBBusiness.
-					Dim oObj As JalneVan.Document.Document = CType(FBBusiness.GetObjectItem(JalneVan.FBEnumerations.ObjectType.Document, ObjectID), JalneVan.Document.Document)
+					Dim oObj As Document = CType(FBBusiness.GetObjectItem(JalneVan.FBEnumerations.ObjectType.Document, ObjectID), Document)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.DocumentComment
-					Dim oObj As JalneVan.DocumentComment.DocumentComment = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DocumentComment, ObjectID), JalneVan.DocumentComment.DocumentComment)
+					Dim oObj As DocumentComment = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DocumentComment, ObjectID), DocumentComment)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.DocumentRel
-					Dim oObj As JalneVan.DocumentRel.DocumentRel = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DocumentRel, ObjectID), JalneVan.DocumentRel.DocumentRel)
+					Dim oObj As DocumentRel = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DocumentRel, ObjectID), DocumentRel)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.DocumentSec
-					Dim oObj As JalneVan.DocumentSec.DocumentSec = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DocumentSec, ObjectID), JalneVan.DocumentSec.DocumentSec)
+					Dim oObj As DocumentSec = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DocumentSec, ObjectID), DocumentSec)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.DocumentSig
-					Dim oObj As JalneVan.DocumentSig.DocumentSig = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DocumentSig, ObjectID), JalneVan.DocumentSig.DocumentSig)
+					Dim oObj As DocumentSig = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DocumentSig, ObjectID), DocumentSig)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Eform
-					Dim oObj As JalneVan.Eform.Eform = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Eform, ObjectID), JalneVan.Eform.Eform)
+					Dim oObj As Eform = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Eform, ObjectID), Eform)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.EformData
-					Dim oObj As JalneVan.EformData.EformData = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.EformData, ObjectID), JalneVan.EformData.EformData)
+					Dim oObj As EformData = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.EformData, ObjectID), EformData)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.EformProcess
-					Dim oObj As JalneVan.EformProcess.EformProcess = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.EformProcess, ObjectID), JalneVan.EformProcess.EformProcess)
+					Dim oObj As EformProcess = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.EformProcess, ObjectID), EformProcess)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.EformProcessStep
-					Dim oObj As JalneVan.EformProcessStep.EformProcessStep = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.EformProcessStep, ObjectID), JalneVan.EformProcessStep.EformProcessStep)
+					Dim oObj As EformProcessStep = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.EformProcessStep, ObjectID), EformProcessStep)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.ExtendedProperty
-					Dim oObj As JalneVan.ExtendedProperty.ExtendedProperty = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ExtendedProperty, ObjectID), JalneVan.ExtendedProperty.ExtendedProperty)
+					Dim oObj As ExtendedProperty = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ExtendedProperty, ObjectID), ExtendedProperty)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.ExtraData
-					Dim oObj As JalneVan.ExtraData.ExtraData = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ExtraData, ObjectID), JalneVan.ExtraData.ExtraData)
+					Dim oObj As ExtraData = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ExtraData, ObjectID), ExtraData)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Field
-					Dim oObj As JalneVan.Field.Field = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Field, ObjectID), JalneVan.Field.Field)
+					Dim oObj As Field = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Field, ObjectID), Field)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.FBRegexPattern
-					Dim oObj As JalneVan.BaseClasses.FBRegexPattern = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FBRegexPattern, ObjectID), JalneVan.BaseClasses.FBRegexPattern)
+					Dim oObj As FBRegexPattern = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FBRegexPattern, ObjectID), FBRegexPattern)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.FieldSecurity
-					Dim oObj As JalneVan.FieldSecurity.FieldSecurity = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FieldSecurity, ObjectID), JalneVan.FieldSecurity.FieldSecurity)
+					Dim oObj As FieldSecurity = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FieldSecurity, ObjectID), FieldSecurity)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.File
-					Dim oObj As JalneVan.File.File = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.File, ObjectID), JalneVan.File.File)
+					Dim oObj As File = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.File, ObjectID), File)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.FileComment
-					Dim oObj As JalneVan.FileComment.FileComment = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileComment, ObjectID), JalneVan.FileComment.FileComment)
+					Dim oObj As FileComment = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileComment, ObjectID), FileComment)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.FileRelation
-					Dim oObj As JalneVan.FileRelation.FileRelation = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileRelation, ObjectID), JalneVan.FileRelation.FileRelation)
+					Dim oObj As FileRelation = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileRelation, ObjectID), FileRelation)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.FileSecurity
-					Dim oObj As JalneVan.FileSecurity.FileSecurity = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileSecurity, ObjectID), JalneVan.FileSecurity.FileSecurity)
+					Dim oObj As FileSecurity = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileSecurity, ObjectID), FileSecurity)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.CheckListDef
-					Dim oObj As JalneVan.CheckList.ChecklistDef = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.CheckListDef, ObjectID), JalneVan.CheckList.ChecklistDef)
+					Dim oObj As ChecklistDef = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.CheckListDef, ObjectID), ChecklistDef)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.FileLabel
-					Dim oObj As JalneVan.FileLabel.FileLabel = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileLabel, ObjectID), JalneVan.FileLabel.FileLabel)
+					Dim oObj As FileLabel = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileLabel, ObjectID), FileLabel)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Group
-					Dim oObj As JalneVan.Group.Group = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Group, ObjectID), JalneVan.Group.Group)
+					Dim oObj As Group = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Group, ObjectID), Group)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Label
-					Dim oObj As JalneVan.Label.Label = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Label, ObjectID), JalneVan.Label.Label)
+					Dim oObj As ProjectLabel = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Label, ObjectID), ProjectLabel)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Monitor
-					Dim oObj As JalneVan.Monitor.Monitor = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Monitor, ObjectID), JalneVan.Monitor.Monitor)
+					Dim oObj As Monitor = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Monitor, ObjectID), Monitor)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Overlay
-					Dim oObj As JalneVan.Overlay.Overlay = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Overlay, ObjectID), JalneVan.Overlay.Overlay)
+					Dim oObj As Overlay = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Overlay, ObjectID), Overlay)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Page
-					Dim oObj As JalneVan.Page.Page = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Page, ObjectID), JalneVan.Page.Page)
+					Dim oObj As Page = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Page, ObjectID), Page)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Plugin
-					Dim oObj As JalneVan.Plugin.Plugin = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Plugin, ObjectID), JalneVan.Plugin.Plugin)
+					Dim oObj As Plugin = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Plugin, ObjectID), Plugin)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.ProcessRouteRevision
-					Dim oObj As JalneVan.ProcessRouteRevision.ProcessRouteRevision = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ProcessRouteRevision, ObjectID), JalneVan.ProcessRouteRevision.ProcessRouteRevision)
+					Dim oObj As ProcessRouteRevision = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ProcessRouteRevision, ObjectID), ProcessRouteRevision)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Project
-					Dim oObj As JalneVan.Project.Project = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Project, ObjectID), JalneVan.Project.Project)
+					Dim oObj As Project = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Project, ObjectID), Project)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Record
-					Dim oObj As JalneVan.Record.Record = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Record, ObjectID), JalneVan.Record.Record)
+					Dim oObj As Record = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Record, ObjectID), Record)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.RecordNotification
-					Dim oObj As JalneVan.RecordNotification.RecordNotification = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.RecordNotification, ObjectID), JalneVan.RecordNotification.RecordNotification)
+					Dim oObj As RecordNotification = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.RecordNotification, ObjectID), RecordNotification)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Reason
-					Dim oObj As JalneVan.Reason.Reason = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Reason, ObjectID), JalneVan.Reason.Reason)
+					Dim oObj As Reason = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Reason, ObjectID), Reason)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Report
-					Dim oObj As JalneVan.Report.Report = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Report, ObjectID), JalneVan.Report.Report)
+					Dim oObj As Report = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Report, ObjectID), Report)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.ReportParm
-					Dim oObj As JalneVan.ReportParm.ReportParm = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ReportParm, ObjectID), JalneVan.ReportParm.ReportParm)
+					Dim oObj As ReportParm = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ReportParm, ObjectID), ReportParm)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.ReportSort
-					Dim oObj As JalneVan.ReportSort.ReportSort = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ReportSort, ObjectID), JalneVan.ReportSort.ReportSort)
+					Dim oObj As ReportSort = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ReportSort, ObjectID), ReportSort)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Request
-					Dim oObj As JalneVan.Request.Request = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Request, ObjectID), JalneVan.Request.Request)
+					Dim oObj As Request = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Request, ObjectID), Request)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Route
-					Dim oObj As JalneVan.Route.Route = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Route, ObjectID), JalneVan.Route.Route)
+					Dim oObj As Route = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Route, ObjectID), Route)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.RouteStep
-					Dim oObj As JalneVan.RouteStep.RouteStep = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.RouteStep, ObjectID), JalneVan.RouteStep.RouteStep)
+					Dim oObj As RouteStep = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.RouteStep, ObjectID), RouteStep)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.RouteStepChecklist
-					Dim oObj As JalneVan.RouteStepChecklist.RouteStepChecklist = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.RouteStepChecklist, ObjectID), JalneVan.RouteStepChecklist.RouteStepChecklist)
+					Dim oObj As RouteStepChecklist = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.RouteStepChecklist, ObjectID), RouteStepChecklist)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.RouteStepTask
-					Dim oObj As JalneVan.RouteStepTask.RouteStepTask = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.RouteStepTask, ObjectID), JalneVan.RouteStepTask.RouteStepTask)
+					Dim oObj As RouteStepTask = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.RouteStepTask, ObjectID), RouteStepTask)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Scope
-					Dim oObj As JalneVan.Scope.Scope = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Scope, ObjectID), JalneVan.Scope.Scope)
+					Dim oObj As Scope = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Scope, ObjectID), Scope)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Separator
-					Dim oObj As JalneVan.Separator.Separator = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Separator, ObjectID), JalneVan.Separator.Separator)
+					Dim oObj As Separator = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Separator, ObjectID), Separator)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Server
-					Dim oObj As JalneVan.Server.Server = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Server, ObjectID), JalneVan.Server.Server)
+					Dim oObj As Server = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Server, ObjectID), Server)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.ServerGroup
-					Dim oObj As JalneVan.ServerGroup.ServerGroup = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ServerGroup, ObjectID), JalneVan.ServerGroup.ServerGroup)
+					Dim oObj As ServerGroup = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ServerGroup, ObjectID), ServerGroup)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Stamp
-					Dim oObj As JalneVan.Stamp.Stamp = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Stamp, ObjectID), JalneVan.Stamp.Stamp)
+					Dim oObj As Stamp = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Stamp, ObjectID), Stamp)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.User
-					Dim oObj As JalneVan.User.User = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.User, ObjectID), JalneVan.User.User)
+					Dim oObj As User = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.User, ObjectID), User)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.UserGridSetting
-					Dim oObj As JalneVan.UserGridSetting.UserGridSetting = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.UserGridSetting, ObjectID), JalneVan.UserGridSetting.UserGridSetting)
+					Dim oObj As UserGridSetting = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.UserGridSetting, ObjectID), UserGridSetting)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.UserSetting
-					Dim oObj As JalneVan.UserSetting.UserSetting = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.UserSetting, ObjectID), JalneVan.UserSetting.UserSetting)
+					Dim oObj As UserSetting = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.UserSetting, ObjectID), UserSetting)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Vendor
-					Dim oObj As JalneVan.Vendor.Vendor = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Vendor, ObjectID), JalneVan.Vendor.Vendor)
+					Dim oObj As Vendor = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Vendor, ObjectID), Vendor)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.VisualReport
-					Dim oObj As JalneVan.VisualReport.VisualReport = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.VisualReport, ObjectID), JalneVan.VisualReport.VisualReport)
+					Dim oObj As VisualReport = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.VisualReport, ObjectID), VisualReport)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.RouteStepFieldUpdate
-					Dim oObj As JalneVan.RouteStepFieldUpdate.RouteStepFieldUpdate = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.RouteStepFieldUpdate, ObjectID), JalneVan.RouteStepFieldUpdate.RouteStepFieldUpdate)
+					Dim oObj As RouteStepFieldUpdate = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.RouteStepFieldUpdate, ObjectID), RouteStepFieldUpdate)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Widget
-					Dim oObj As JalneVan.Widget.Widget = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Widget, ObjectID), JalneVan.Widget.Widget)
+					Dim oObj As Widget = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Widget, ObjectID), Widget)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Word
-					Dim oObj As JalneVan.Word.Word = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Word, ObjectID), JalneVan.Word.Word)
+					Dim oObj As Word = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Word, ObjectID), Word)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.ScheduledJob
-					Dim oObj As JalneVan.ScheduledJob.ScheduledJob = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ScheduledJob, ObjectID), JalneVan.ScheduledJob.ScheduledJob)
+					Dim oObj As ScheduledJob = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ScheduledJob, ObjectID), ScheduledJob)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.ScheduledJobExec
-					Dim oObj As JalneVan.ScheduledJobExec.ScheduledJobExec = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ScheduledJobExec, ObjectID), JalneVan.ScheduledJobExec.ScheduledJobExec)
+					Dim oObj As ScheduledJobExec = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ScheduledJobExec, ObjectID), ScheduledJobExec)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Template
-					Dim oObj As JalneVan.Template.Template = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Template, ObjectID), JalneVan.Template.Template)
+					Dim oObj As Template = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Template, ObjectID), Template)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.FormToken
-					Dim oObj As JalneVan.FormToken.FormToken = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FormToken, ObjectID), JalneVan.FormToken.FormToken)
+					Dim oObj As FormToken = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FormToken, ObjectID), FormToken)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.SecurityHeader
-					Dim oObj As JalneVan.SecurityHeader.SecurityHeader = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.SecurityHeader, ObjectID), JalneVan.SecurityHeader.SecurityHeader)
+					Dim oObj As SecurityHeader = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.SecurityHeader, ObjectID), SecurityHeader)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.SearchPortalField
-					Dim oObj As JalneVan.SearchPortalField.SearchPortalField = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.SearchPortalField, ObjectID), JalneVan.SearchPortalField.SearchPortalField)
+					Dim oObj As SearchPortalField = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.SearchPortalField, ObjectID), SearchPortalField)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.SearchPortalAccessCode
-					Dim oObj As JalneVan.SearchPortalAccessCode.SearchPortalAccessCode = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.SearchPortalAccessCode, ObjectID), JalneVan.SearchPortalAccessCode.SearchPortalAccessCode)
+					Dim oObj As SearchPortalAccessCode = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.SearchPortalAccessCode, ObjectID), SearchPortalAccessCode)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Integration
@@ -333,44 +333,44 @@ Namespace Business
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.Policy
-					Dim oObj As JalneVan.Policy.Policy = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Policy, ObjectID), JalneVan.Policy.Policy)
+					Dim oObj As Policy = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.Policy, ObjectID), Policy)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.PolicyRule
-					Dim oObj As JalneVan.Policy.PolicyRule = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.PolicyRule, ObjectID), JalneVan.Policy.PolicyRule)
+					Dim oObj As PolicyRule = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.PolicyRule, ObjectID), PolicyRule)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.FormsReportStructure
-					Dim oObj As JalneVan.FormsReportStructure.FormsReportStructure = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FormsReportStructure, ObjectID), JalneVan.FormsReportStructure.FormsReportStructure)
+					Dim oObj As FormsReportStructure = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FormsReportStructure, ObjectID), FormsReportStructure)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.FormsReportStructureItem
-					Dim oObj As JalneVan.FormsReportStructureItem.FormsReportStructureItem = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FormsReportStructureItem, ObjectID), JalneVan.FormsReportStructureItem.FormsReportStructureItem)
+					Dim oObj As FormsReportStructureItem = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FormsReportStructureItem, ObjectID), FormsReportStructureItem)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 				Case JalneVan.FBEnumerations.ObjectType.FormsReportStructureConfig
-					Dim oObj As JalneVan.FormsReportStructureConfig.FormsReportStructureConfig = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FormsReportStructureConfig, ObjectID), JalneVan.FormsReportStructureConfig.FormsReportStructureConfig)
+					Dim oObj As FormsReportStructureConfig = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FormsReportStructureConfig, ObjectID), FormsReportStructureConfig)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 				Case JalneVan.FBEnumerations.ObjectType.FBSamlConfiguration
-					Dim oObj As JalneVan.Saml.FBSamlConfiguration = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FBSamlConfiguration, ObjectID), JalneVan.Saml.FBSamlConfiguration)
+					Dim oObj As FBSamlConfiguration = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FBSamlConfiguration, ObjectID), FBSamlConfiguration)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 				Case JalneVan.FBEnumerations.ObjectType.DevKeyMonitoring
-					Dim oObj As JalneVan.DevKeyMonitoring.DevKeyMonitoring = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DevKeyMonitoring, ObjectID), JalneVan.DevKeyMonitoring.DevKeyMonitoring)
+					Dim oObj As DevKeyMonitoring = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.DevKeyMonitoring, ObjectID), DevKeyMonitoring)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 				Case JalneVan.FBEnumerations.ObjectType.SubDivider
-					Dim oObj As JalneVan.SubDivider.SubDivider = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.SubDivider, ObjectID), JalneVan.SubDivider.SubDivider)
+					Dim oObj As SubDivider = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.SubDivider, ObjectID), SubDivider)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 				Case JalneVan.FBEnumerations.ObjectType.ExternalDocument
-					Dim oObj As JalneVan.ExternalDocument.ExternalDocument = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ExternalDocument, ObjectID), JalneVan.ExternalDocument.ExternalDocument)
+					Dim oObj As ExternalDocument = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.ExternalDocument, ObjectID), ExternalDocument)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 				Case JalneVan.FBEnumerations.ObjectType.FileCopyRelationship
-					Dim oObj As JalneVan.FileCopyRelationship.FileCopyRelationship = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileCopyRelationship, ObjectID), JalneVan.FileCopyRelationship.FileCopyRelationship)
+					Dim oObj As FileCopyRelationship = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileCopyRelationship, ObjectID), FileCopyRelationship)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 				Case JalneVan.FBEnumerations.ObjectType.FileCopyRelationshipMatch
-					Dim oObj As JalneVan.FileCopyRelationshipMatch.FileCopyRelationshipMatch = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileCopyRelationshipMatch, ObjectID), JalneVan.FileCopyRelationshipMatch.FileCopyRelationshipMatch)
+					Dim oObj As FileCopyRelationshipMatch = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileCopyRelationshipMatch, ObjectID), FileCopyRelationshipMatch)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 				Case JalneVan.FBEnumerations.ObjectType.FileCopyRelationshipMapping
-					Dim oObj As JalneVan.FileCopyRelationshipMapping.FileCopyRelationshipMapping = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileCopyRelationshipMapping, ObjectID), JalneVan.FileCopyRelationshipMapping.FileCopyRelationshipMapping)
+					Dim oObj As FileCopyRelationshipMapping = CType(GetObjectItem(JalneVan.FBEnumerations.ObjectType.FileCopyRelationshipMapping, ObjectID), FileCopyRelationshipMapping)
 					bResults = FBBusiness.DeleteObjectItem(oObj)
 
 			End Select
@@ -391,7 +391,7 @@ Namespace Business
 		Public Function WebService_GetRemoteDocument(ByVal ObjectType As Integer, ByRef Obj As Object, ByRef Biz As BaseBusiness) As String
 			Dim sFile As String = String.Empty
 			Dim sDirectory As String = String.Empty
-			Dim doc As JalneVan.Document.Document = CType(Obj, JalneVan.Document.Document)
+			Dim doc As Document = CType(Obj, Document)
 			Dim bDataLocal As Boolean = False
 
 			' Only a local data object is asked for a path. For a remote one, nothing is opened,
@@ -493,11 +493,11 @@ Namespace Business
 		''' Other object types pass through untouched. Cancel is never set, so this handler never
 		''' refuses an addition.
 		''' </summary>
-		Private Sub Items_ItemAdded(ByVal NewObject As Core.Models.Base, ByRef Cancel As Boolean)
-			Dim oExt As ExtendedProperty.ExtendedProperty
+		Private Sub Items_ItemAdded(ByVal NewObject As Base, ByRef Cancel As Boolean)
+			Dim oExt As ExtendedProperty
 
-			If TypeOf (NewObject) Is ExtendedProperty.ExtendedProperty Then
-				oExt = CType(NewObject, ExtendedProperty.ExtendedProperty)
+			If TypeOf (NewObject) Is ExtendedProperty Then
+				oExt = CType(NewObject, ExtendedProperty)
 				oExt.OwnerID = 0
 				oExt.OwnerType = 1
 			End If

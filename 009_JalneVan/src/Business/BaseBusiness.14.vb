@@ -40,7 +40,7 @@ Namespace Business
                 End If
             End If
 
-            Dim myEventArgs As New EventArgs.DataOpEventArgs()
+            Dim myEventArgs As New FBEventArgs.DataOpEventArgs()
             myEventArgs.Handled = False
             If TypeOf Obj Is Eform Then
                 Dim objEform = DirectCast(Obj, Eform)
@@ -89,7 +89,7 @@ Namespace Business
                                             ' From here on Obj is the chosen variant. The events
                                             ' and the returned bytes all refer to it, not the
                                             ' eform passed in.
-                                            Obj = GetObjectItem(Business.FBEnumerations.ObjectType.Eform, userEform.EformID)
+                                            Obj = GetObjectItem(FBEnumerations.ObjectType.Eform, userEform.EformID)
                                             m_DataObject.GetBinaryData(Obj, ByteOffset, ByteCount)
                                             ' Marking the request handled stops the default load
                                             ' below from reading the data a second time.
@@ -103,7 +103,7 @@ Namespace Business
                                         End If
                                         If TypeOf Obj Is Document Then
                                             If skipLogEntry = False Then
-                                                LogActivityAudit(Obj.ID, Business.FBEnumerations.ObjectType.Document, LoggedInUser.UserID, Now, Business.FBEnumerations.ChangeLogType.View)
+                                                LogActivityAudit(Obj.ID, FBEnumerations.ObjectType.Document, LoggedInUser.UserID, Now, FBEnumerations.ChangeLogType.View)
                                             End If
                                         End If
                                     Catch ex As Exception
@@ -178,7 +178,7 @@ Namespace Business
                     ' Apart from web eforms, a view is logged only when some bytes were actually
                     ' returned.
                     If bLogged AndAlso ((Obj.BinaryData IsNot Nothing AndAlso Obj.BinaryData.Length > 0) Or bLogSkipped) Then
-                        LogActivityAudit(Obj.ID, If(TypeOf Obj Is Document, FBEnumerations.ObjectType.Document, FBEnumerations.ObjectType.Page), LoggedInUser.UserID, Now, Business.FBEnumerations.ChangeLogType.View)
+                        LogActivityAudit(Obj.ID, If(TypeOf Obj Is Document, FBEnumerations.ObjectType.Document, FBEnumerations.ObjectType.Page), LoggedInUser.UserID, Now, FBEnumerations.ChangeLogType.View)
                     End If
                 Catch ex As Exception
                     ' Any failure in loading or logging reaches the caller as Data_Commit_Error,
@@ -189,7 +189,7 @@ Namespace Business
                 End Try
             End If
 
-            Dim myeventargsafter As New EventArgs.DataOpEventArgs()
+            Dim myeventargsafter As New FBEventArgs.DataOpEventArgs()
             myeventargsafter.IsLocal = m_DataObject.Local
             myeventargsafter.Cancel = False
             myeventargsafter.ByteOffset = ByteOffset

@@ -1273,7 +1273,7 @@ Partial Public MustInherit Class BaseBusiness
                     WireObject(col(0), True)
                     Return col(0)
                 End If
-            Case FBEnumerations.ObjectType.UserGridSettings
+            Case FBEnumerations.ObjectType.UserGridSetting
                 Dim col As New UserGridSettingsCollection
 
                 ' No RangeBegin or RangeLength is set for UserGridSettings, so the filter's
@@ -1286,7 +1286,7 @@ Partial Public MustInherit Class BaseBusiness
                     WireObject(col(0), True)
                     Return col(0)
                 End If
-            Case FBEnumerations.ObjectType.UserSettings
+            Case FBEnumerations.ObjectType.UserSetting
                 Dim col As New UserSettingsCollection
 
                 ' As with UserGridSettings, no range is set here. Only the first row is used.

@@ -175,8 +175,8 @@ Partial Public MustInherit Class BaseBusiness
                 oBase = Me
             ElseIf TypeOf Sender Is Integration.Integration Then
                 oBase = GetObjectItem(FBEnumerations.ObjectType.Project, CType(Sender, Integration.Integration).ProjectID)
-            ElseIf TypeOf Sender Is Label Then
-                oBase = GetObjectItem(FBEnumerations.ObjectType.Project, CType(Sender, Label).ProjectID)
+            ElseIf TypeOf Sender Is ProjectLabel Then
+                oBase = GetObjectItem(FBEnumerations.ObjectType.Project, CType(Sender, ProjectLabel).ProjectID)
             ElseIf TypeOf Sender Is Monitor Then
                 oBase = Me
             ElseIf TypeOf Sender Is Overlay Then
@@ -433,9 +433,9 @@ Partial Public MustInherit Class BaseBusiness
                 ' FormsReportStructure and a business-level Document report Business with ID 0.
                 ParentType = FBEnumerations.ObjectType.Unknown
                 ParentID = 1
-            ElseIf TypeOf Sender Is Label Then
+            ElseIf TypeOf Sender Is ProjectLabel Then
                 ParentType = FBEnumerations.ObjectType.Project
-                ParentID = CType(Sender, Label).ProjectID
+                ParentID = CType(Sender, ProjectLabel).ProjectID
             ElseIf TypeOf Sender Is Monitor Then
                 ParentType = FBEnumerations.ObjectType.Unknown
                 ParentID = 1

@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Data.Common
 Imports log4net
-Imports JalneVan.EventArgs
+Imports JalneVan.FBEventArgs
 Imports JalneVan.Filter
 Imports JalneVan.Data
 Imports JalneVan.DocViewer
@@ -677,10 +677,10 @@ Partial Public MustInherit Class BaseBusiness
                         ' Several FileSecurity entries on the same field number are combined by
                         ' joining their values with "|". For example, entries "North" and "South"
                         ' on field 4 give fFilter field 4 = "North|South".
-                        If fFilter.Field(fs.FieldNumber) = String.Empty Then
-                            fFilter.Field(fs.FieldNumber) = fs.Indexes
+                        If fFilter.Field(CInt(fs.FieldNumber)) = String.Empty Then
+                            fFilter.Field(CInt(fs.FieldNumber)) = fs.Indexes
                         Else
-                            fFilter.Field(fs.FieldNumber) &= "|" & fs.Indexes
+                            fFilter.Field(CInt(fs.FieldNumber)) &= "|" & fs.Indexes
                         End If
                     Next
 

@@ -223,7 +223,7 @@ Namespace Business
         ''' <returns>Not used</returns>
         Public Overridable Function GetCollection(ByVal Collection As Object) As Long
             CheckLoggedIn(Collection)
-            Dim e As New JalneVan.EventArgs.OpEventArgs
+            Dim e As New JalneVan.FBEventArgs.OpEventArgs
             e.Cancel = False
             e.IsLocal = m_DataObject.Local
             ' A handler can cancel the load. Then 0 is returned and the collection is neither
@@ -642,7 +642,7 @@ Namespace Business
             End Try
 
 
-            Dim e1 As New JalneVan.EventArgs.OpEventArgs
+            Dim e1 As New JalneVan.FBEventArgs.OpEventArgs
             e1.Cancel = False
             e1.IsLocal = m_DataObject.Local
             RaiseEvent FBEvent_After_Get_Collection(Me, CType(Collection, BaseCollection), e1)

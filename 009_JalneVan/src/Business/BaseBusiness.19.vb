@@ -2,7 +2,7 @@ Option Explicit On
 
 Imports System
 Imports JalneVan.Data
-Imports JalneVan.EventArgs
+Imports JalneVan.FBEventArgs
 Imports JalneVan.Data.DAL
 Imports System.Threading
 
@@ -83,7 +83,7 @@ Namespace Business
             End If
 
             'creating the activity logging object
-            Dim eal As New JalneVan.EventArgs.LogActivityEventArgs()
+            Dim eal As New JalneVan.FBEventArgs.LogActivityEventArgs()
             ' ObjectID is an array; ReDim makes it hold exactly one element, at index 0.
             ReDim eal.ObjectID(0)
             With eal
@@ -380,8 +380,8 @@ Namespace Business
                     blnRet = Me.m_DataObject.DeleteObjectItem_IPAddressRange(CType(Sender, IPAddressRange))
                     'remove from cache
                     CacheTable_Clear(FBEnumerations.ObjectType.IPAddressRangeCollection)
-                ElseIf TypeOf Sender Is Label Then
-                    blnRet = Me.m_DataObject.DeleteObjectItem_Label(CType(Sender, Label))
+                ElseIf TypeOf Sender Is ProjectLabel Then
+                    blnRet = Me.m_DataObject.DeleteObjectItem_Label(CType(Sender, ProjectLabel))
                 ElseIf TypeOf Sender Is Monitor Then
                     blnRet = Me.m_DataObject.DeleteObjectItem_Monitor(CType(Sender, Monitor))
                 ElseIf TypeOf Sender Is Overlay Then

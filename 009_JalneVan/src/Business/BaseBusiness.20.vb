@@ -68,7 +68,7 @@ Namespace Business
             Dim Id As Long = 0
             ' Cancelling this event returns 0 before the connection is opened or anything is
             ' written, and no audit entry is made.
-            Dim objevent As New EventArgs.OpEventArgs
+            Dim objevent As New FBEventArgs.OpEventArgs
             objevent.IsLocal = m_DataObject.Local
             objevent.Cancel = False
             objevent.Message = String.Empty
@@ -86,7 +86,7 @@ Namespace Business
             End If
             ' The user and activity type for the audit are captured before the save. The audited
             ' object ID is taken from Sender.ID after the save.
-            Dim log As New EventArgs.LogActivityEventArgs()
+            Dim log As New FBEventArgs.LogActivityEventArgs()
             ' A one-element array, because the audit call takes a list of IDs.
             log.ObjectID = New Long(0) {}
             With log
@@ -505,7 +505,7 @@ Namespace Business
                                 ' revision, and the save itself still goes ahead.
                                 If (m.EnableRevisions AndAlso (m.NumRevisions <> 0)) And (objDoc.SaveStyle = FBEnumerations.DocumentSaveStyle.CreateRevision) Then
                                     If objDoc.ID <> 0 AndAlso objDoc.IsMasterSheet = False Then
-                                        objevent = New EventArgs.OpEventArgs
+                                        objevent = New FBEventArgs.OpEventArgs
                                         objevent.Cancel = False
                                         RaiseEvent FBEvent_Before_Doc_Revision(Me, objDoc, objevent)
                                         If objevent.Cancel = False Then
@@ -531,7 +531,7 @@ Namespace Business
                                                 ' inserted rather than moved.
                                                 If AppliedGroup.AddAndSaveAnnotations Then
                                                     For Each objAnnotation As Annotation In objRevDoc.Annotations
-                                                        If objAnnotation.SyncFlag <> Core.Models.Enums.ObjectSyncFlag.ObjectNeedsDelete Then
+                                                        If objAnnotation.SyncFlag <> FBEnumerations.ObjectSyncFlag.Delete Then
                                                             objAnnotation.ID = 0
                                                             objAnnotation.DocumentID = objRevDoc.ID
                                                             objAnnotation.Save()
@@ -541,7 +541,7 @@ Namespace Business
                                             Catch ex As Exception
                                                 Throw ex
                                             End Try
-                                            objevent = New EventArgs.OpEventArgs
+                                            objevent = New FBEventArgs.OpEventArgs
                                             objevent.Cancel = False
                                             RaiseEvent FBEvent_After_Doc_Revision(Me, objDoc, objevent)
                                             ' Saving an old revision with CreateRevision restores
@@ -562,7 +562,7 @@ Namespace Business
                             End If
                         End If
                     End If
-                    Dim objevArgs As New EventArgs.DataOpEventArgs
+                    Dim objevArgs As New FBEventArgs.DataOpEventArgs
                     objevArgs.IsLocal = m_DataObject.Local
                     objevArgs.Cancel = False
                     objevArgs.Message = String.Empty
@@ -1401,7 +1401,7 @@ Namespace Business
                 ElseIf TypeOf Sender Is IPAddressRange Then
                     Id = m_DataObject.SaveObjectItem_IPAddressRange(Sender)
                     CacheTable_Clear(FBEnumerations.ObjectType.IPAddressRangeCollection)
-                ElseIf TypeOf Sender Is Label Then
+                ElseIf TypeOf Sender Is ProjectLabel Then
                     Id = m_DataObject.SaveObjectItem_Label(Sender)
                 ElseIf TypeOf Sender Is Monitor Then
                     Id = m_DataObject.SaveObjectItem_Monitor(Sender)
@@ -1749,7 +1749,7 @@ Namespace Business
                     m_DataObject.CloseConnection()
                 End If
             End Try
-            Dim objevent2 As New EventArgs.OpEventArgs
+            Dim objevent2 As New FBEventArgs.OpEventArgs
             objevent2.IsLocal = m_DataObject.Local
             objevent2.Message = String.Empty
             ' The ID from the type-specific save is written back before After_Save_Object, so

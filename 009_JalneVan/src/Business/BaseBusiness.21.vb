@@ -24,7 +24,7 @@ Namespace Business
             Dim result As Long
 
             Try
-                Dim aReport As New Report("Get AutoCounter Value", "FBReport_GetAutoCounter", CommandType.StoredProcedure, FBEnumerations.ReportLevel.LevelCustom)
+                Dim aReport As New Report("Get AutoCounter Value", "FBReport_GetAutoCounter", System.Data.CommandType.StoredProcedure, FBEnumerations.ReportLevel.LevelCustom)
                 aReport.ReportParms.Add(New ReportParm("@FieldID", "", FBEnumerations.ReportParmType.Number, 0, CStr(fieldID)))
 
                 Me.WireObject(aReport)
@@ -80,7 +80,7 @@ Namespace Business
                 Dim reConnect As Boolean = False
                 If Not Me.m_DataObject.IsOpen Then reConnect = Me.m_DataObject.OpenConnection()
 
-                Dim args As New JalneVan.EventArgs.PasswordEventArgs
+                Dim args As New JalneVan.FBEventArgs.PasswordEventArgs
                 With args
                     .IsLocal = Me.m_DataObject.Local
                     .Cancel = False
@@ -161,9 +161,9 @@ Namespace Business
                     Dim delete As Boolean = False
                     Dim update As Boolean = False
                     For Each fb As Base In Collection
-                        If fb.SyncFlag = ObjectSyncFlag.Insert And Not update Then update = True
+                        If fb.SyncFlag = FBEnumerations.ObjectSyncFlag.Add And Not update Then update = True
                         If fb.SyncFlag = ObjectSyncFlag.Delete And Not delete Then delete = True
-                        If fb.SyncFlag = ObjectSyncFlag.Update And Not insert Then insert = True
+                        If fb.SyncFlag = FBEnumerations.ObjectSyncFlag.Edit And Not insert Then insert = True
                     Next
 
                     If insert Or update Then
@@ -179,7 +179,7 @@ Namespace Business
             End If
 
             ' set up the new event args
-            Dim args As New JalneVan.EventArgs.OpEventArgs
+            Dim args As New JalneVan.FBEventArgs.OpEventArgs
             With args
                 .IsLocal = Me.m_DataObject.Local
                 .Cancel = False
@@ -259,7 +259,7 @@ Namespace Business
                 End Select
 
                 ' set up the new event args
-                Dim args2 As New JalneVan.EventArgs.OpEventArgs
+                Dim args2 As New JalneVan.FBEventArgs.OpEventArgs
                 With args2
                     .IsLocal = Me.m_DataObject.Local
                     .Message = String.Empty
@@ -308,7 +308,7 @@ Namespace Business
                 Else
 
                     If RouteType = FBEnumerations.RouteType.Regular Then
-                        Dim args As New JalneVan.EventArgs.WorkflowRegularRouteStartingArgs
+                        Dim args As New JalneVan.FBEventArgs.WorkflowRegularRouteStartingArgs
                         With args
                             .IsLocal = Me.m_DataObject.Local
                             .Cancel = False
@@ -327,7 +327,7 @@ Namespace Business
                         Message = args.Message
                         Originator = args.Originator
                     Else
-                        Dim args As New JalneVan.EventArgs.WorkflowAdHocRouteStartingArgs
+                        Dim args As New JalneVan.FBEventArgs.WorkflowAdHocRouteStartingArgs
                         With args
                             .IsLocal = Me.m_DataObject.Local
                             .Cancel = False

@@ -108,7 +108,7 @@ Partial Public MustInherit Class BaseBusiness
 
 		Dim objDebugAction As JalneVan.Actions.DebugAction
 
-		Dim objWorkflowEventArgs As EventArgs.WorkflowEventArgs
+		Dim objWorkflowEventArgs As FBEventArgs.WorkflowEventArgs
 
 		Dim intValueType As FBEnumerations.FieldType
 		Dim blnOpened As Boolean
@@ -156,7 +156,7 @@ Partial Public MustInherit Class BaseBusiness
 				If objRoutedItem.RouteStepID > 0 Then
 					Try
 						objRouteStep = Me.GetObjectItem(FBEnumerations.ObjectType.RouteStep, objRoutedItem.RouteStepID)
-					Catch ex As Core.FBException
+					Catch ex As FBException
 						blnResult = False
 						objException = ex
 					Catch ex As Exception
@@ -173,16 +173,16 @@ Partial Public MustInherit Class BaseBusiness
 
 							' Other route types are run entirely by RouteController; the Return
 							' still passes the Finally below.
-							If objRoute.RouteType <> FBEnumerations.RouteType.Normal AndAlso objRoute.RouteType <> FBEnumerations.RouteType.AdHoc Then
+							If objRoute.RouteType <> FBEnumerations.RouteType.Regular AndAlso objRoute.RouteType <> FBEnumerations.RouteType.AdHoc Then
 								Dim routeCtx As New RoutingRuleContext()
 								routeCtx.RoutedItem = RoutedItem
 								Return RouteController(routeCtx, Direction, Comment, ToStep, Message)
 							End If
 
 
-						Catch ex As Business.NonLoggableException
+						Catch ex As NonLoggableException
 							blnResult = False
-						Catch ex As Core.FBException
+						Catch ex As FBException
 							blnResult = False
 							objException = ex
 						Catch ex As Exception
@@ -500,7 +500,7 @@ Partial Public MustInherit Class BaseBusiness
 							If objRule.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnLeaveStepOnly OrElse _
 								 objRule.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterAndOnLeave Then
 								objRule.Context = ctx
-								For Each objAction As Actions.Action In objRule.Actions
+								For Each objAction As Action In objRule.Actions
 									If TypeOf objAction Is JalneVan.Actions.DebugAction Then
 										objDebugAction = objAction
 										AddHandler objDebugAction.FB_ProcessDebugEvent, AddressOf FireDebugEvent
@@ -560,7 +560,7 @@ Partial Public MustInherit Class BaseBusiness
 				' Items whose comment contains " BYPASSED", in any case, skip the after-step
 				' event. Cancel returns -1 with the caller's Message in Tag.
 				If InStr(UCase(objRoutedItem.Comment & String.Empty), " BYPASSED") = 0 Then
-					objWorkflowEventArgs = New EventArgs.WorkflowEventArgs
+					objWorkflowEventArgs = New FBEventArgs.WorkflowEventArgs
 					objWorkflowEventArgs.IsLocal = Me.m_DataObject.Local
 					objWorkflowEventArgs.Cancel = False
 					objWorkflowEventArgs.ByUser = Me.LoggedInUser
@@ -891,7 +891,7 @@ Partial Public MustInherit Class BaseBusiness
 								' value set for an earlier candidate.
 								If objNextRouteStep.DueField Then
 									If Not objFile Is Nothing Then
-										Dim ci As System.Globalization.CultureInfo = Core.Functions.FBFunctions.GetDatabaseCulture(Me)
+										Dim ci As System.Globalization.CultureInfo = FBFunctions.GetDatabaseCulture(Me)
 										Dim cu As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
 
 
@@ -910,7 +910,7 @@ Partial Public MustInherit Class BaseBusiness
 										' days on, so Saturday lands on Monday and Sunday on
 										' Tuesday.
 										If (objRoute1.ParentRouteType = FBEnumerations.RouteType.Process AndAlso CType(GetObjectItem(FBEnumerations.ObjectType.Route, objRoute1.ParentRouteID), Route).BusinessDays = True) OrElse objRoute1.BusinessDays Then
-											dtRouteDueDate = Core.Functions.FBFunctions.CalculateBusinessDaysFromInputDate(Now, objNextRouteStep.DueDays)
+											dtRouteDueDate = FBFunctions.CalculateBusinessDaysFromInputDate(Now, objNextRouteStep.DueDays)
 											dtRouteDueDate = DateAdd("h", objNextRouteStep.DueHours, dtRouteDueDate)
 											If dtRouteDueDate.DayOfWeek = DayOfWeek.Saturday OrElse dtRouteDueDate.DayOfWeek = DayOfWeek.Sunday Then
 												dtRouteDueDate = dtRouteDueDate.AddDays(2)
@@ -1154,7 +1154,7 @@ Partial Public MustInherit Class BaseBusiness
 
 									Try
 
-										objWorkflowEventArgs = New EventArgs.WorkflowEventArgs
+										objWorkflowEventArgs = New FBEventArgs.WorkflowEventArgs
 										objWorkflowEventArgs.IsLocal = Me.m_DataObject.Local
 										objWorkflowEventArgs.Cancel = False
 										objWorkflowEventArgs.ByUser = Me.LoggedInUser
@@ -1216,7 +1216,7 @@ Partial Public MustInherit Class BaseBusiness
 											For Each objRule As Rule In rules
 												If objRule.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnPreStep Then
 													objRule.Context = ctx
-													For Each objAction As Actions.Action In objRule.Actions
+													For Each objAction As Action In objRule.Actions
 														If TypeOf objAction Is JalneVan.Actions.DebugAction Then
 															objDebugAction = objAction
 															AddHandler objDebugAction.FB_ProcessDebugEvent, AddressOf FireDebugEvent
@@ -1463,7 +1463,7 @@ Partial Public MustInherit Class BaseBusiness
 												If objRule.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly OrElse _
 													 objRule.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterAndOnLeave Then
 													objRule.Context = ctx
-													For Each objAction As Actions.Action In objRule.Actions
+													For Each objAction As Action In objRule.Actions
 														If TypeOf objAction Is JalneVan.Actions.DebugAction Then
 															objDebugAction = objAction
 															AddHandler objDebugAction.FB_ProcessDebugEvent, AddressOf FireDebugEvent

@@ -59,7 +59,7 @@ Partial Public MustInherit Class BaseBusiness
                             ' A file is loaded only for a saved document with a file that has
                             ' moved past Idle or a template match error and is not on an AutoIndex
                             ' route.
-                            If MyContext.Document.ID > 0 AndAlso MyContext.Document.Status <> FBEnumerations.DocumentStatus.Idle _
+                            If MyContext.Document.ID > 0 AndAlso MyContext.Document.Status <> FBEnumerations.DocumentStatus.Indexing_Queued _
                                    AndAlso MyContext.Document.Status <> FBEnumerations.DocumentStatus.Indexing_TemplateMatchError _
                                    AndAlso MyContext.Route IsNot Nothing _
                                    AndAlso MyContext.Route.ParentRouteType <> FBEnumerations.RouteType.AutoIndex _

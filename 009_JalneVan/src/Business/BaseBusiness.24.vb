@@ -71,7 +71,7 @@ Partial Public MustInherit Class BaseBusiness
         Dim mytempcontext As New RoutingRuleContext()
         Dim LoggedInDisplayName As String
 
-        Dim oWFArgs As JalneVan.EventArgs.WorkflowEventArgs
+        Dim oWFArgs As JalneVan.FBEventArgs.WorkflowEventArgs
 
         ' ****************************************************************
         ' Define Context
@@ -192,7 +192,7 @@ Partial Public MustInherit Class BaseBusiness
                 ' Initialize User Lists
                 ' ****************************************************************
 
-                If RouteWaitState < FBEnumerations.RouteWaitState.SkipStep Then
+                If RouteWaitState < FBEnumerations.RouteWaitState.Pending Then
 
                     ' ****************************************************************
                     ' Make Sure Steps Are In The Correct Order
@@ -369,7 +369,7 @@ Partial Public MustInherit Class BaseBusiness
                                 userList = rs.UserList
 
                                 Try
-                                    oWFArgs = New JalneVan.EventArgs.WorkflowEventArgs
+                                    oWFArgs = New JalneVan.FBEventArgs.WorkflowEventArgs
 
                                     ' ****************************************************************
                                     ' Populate Arguments 

@@ -4,7 +4,7 @@ Imports JalneVan.Communication
 Imports JalneVan.Extensions
 Imports System.Text
 Imports System.Xml
-Imports JalneVan.EventArgs
+Imports JalneVan.FBEventArgs
 Imports JalneVan.Workflow.Actions
 Imports JalneVan.Actions
 
@@ -277,7 +277,7 @@ Partial Public MustInherit Class BaseBusiness
             TempRouteStep.ExtendedProperties.Filter.PropertyKey = "FBARR_XML"
             TempRouteStep.ExtendedProperties.Fill()
             Dim ARRobject As New List(Of Rule)
-            Dim ARRString As New Text.StringBuilder
+            Dim ARRString As New System.Text.StringBuilder
             Dim XMLDoc As New XmlDocument
             If TempRouteStep.ExtendedProperties.Count > 0 Then
                 Dim strPropertyValue As String = ""
@@ -309,7 +309,7 @@ Partial Public MustInherit Class BaseBusiness
                         End If
                     End If
                 Catch ex As Exception
-                    Throw New FBException(Business.FBEnumerations.ErrorCodes.Error_None, ex, Me)
+                    Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Me)
                 End Try
 
             End If

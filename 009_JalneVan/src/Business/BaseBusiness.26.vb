@@ -777,7 +777,7 @@ Namespace Business
 
             'BEGIN------------------------------------------------------------------------------------------------------------------
             'Event Handler for Custom Emails
-            Dim ea As New JalneVan.EventArgs.WorkflowEmailEventArgs
+            Dim ea As New JalneVan.FBEventArgs.WorkflowEmailEventArgs
             ea.IsLocal = Me.m_DataObject.Local
             ea.RoutedItem = RI
             ea.Cancel = False
@@ -786,7 +786,7 @@ Namespace Business
             ea.EMail = ToEmail
             ea.EMailFrom = FromEmail
             ea.Subject = sSubject
-            RaiseEvent FBEvent_Workflow_EMailEvent(Me, ea)
+            RaiseEvent FBEvent_Workflow_EMail(Me, ea)
 
             If ea.Cancel Then
                 Return False

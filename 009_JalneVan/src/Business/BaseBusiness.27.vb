@@ -60,7 +60,7 @@ Partial Public MustInherit Class BaseBusiness
 
         Select Case FBRoute.ParentRouteType
 
-            Case RouteType.ActiveDirectory, RouteType.EmailManager, RouteType.FaxManager, RouteType.SiteOCR
+            Case RouteType.ActiveDirectory, RouteType.ExchangeImport, RouteType.FolderImport, RouteType.SiteOCR
             Case Else
                 If LicenseWorkFlow = False Then
                     Throw New FBException(ErrorCodes.Security_Insufficient_Permissions, New Exception("License does not allow Workflow"), Me)
@@ -235,14 +235,14 @@ Partial Public MustInherit Class BaseBusiness
 
 
                     Else
-                        sbFileInfoIncludes.Append(String.Format(tRowTemplate, CheckAlternateRow(bRowCountisEven), HtmlEncodeValue(field.Name), HtmlEncodeValue(MaskValue(File.Field.Item(field.Number), field.Mask))))
-                        sbFileInfoIncludesPlainText.AppendFormat(tPlainTextTemplate, field.Name, MaskValue(File.Field.Item(field.Number), field.Mask), vbNewLine)
+                        sbFileInfoIncludes.Append(String.Format(tRowTemplate, CheckAlternateRow(bRowCountisEven), HtmlEncodeValue(field.Name), HtmlEncodeValue(MaskValue(File.Field(field.Number), field.Mask))))
+                        sbFileInfoIncludesPlainText.AppendFormat(tPlainTextTemplate, field.Name, MaskValue(File.Field(field.Number), field.Mask), vbNewLine)
                     End If
                 Else
                     If field.Type.Equals(FieldType.Cascade) Then
                         ' A cascade field that is not included still records its stored value, so
                         ' included child fields are filtered correctly.
-                        UpdtedFieldArray(iFieldCount) = File.Field.Item(field.Number)
+                        UpdtedFieldArray(iFieldCount) = File.Field(field.Number)
                         iFieldCount += 1
                     End If
                 End If
@@ -280,7 +280,7 @@ Partial Public MustInherit Class BaseBusiness
                         tReplacementValue = Now
 
                     Case "Routed By"
-                        Dim RoutedByUser As User = CType(GetObjectItem(Core.FBEnumerations.ObjectType.User, RoutedItem.ByUserID), User)
+                        Dim RoutedByUser As User = CType(GetObjectItem(FBEnumerations.ObjectType.User, RoutedItem.ByUserID), User)
                         tReplacementValue = RoutedByUser.GetDisplayName
 
                     ' Links go straight into their HTML placeholders. The plain text gets a
@@ -375,7 +375,7 @@ Partial Public MustInherit Class BaseBusiness
             StringToReplace = StringToReplace.Replace("<!--$$AnonFormLinkButton$$-->", tReplacementValue)
             StringToReplace = StringToReplace.Replace("$$RoutedDateTime$$", Now)
             PlainText = PlainText.Replace("$$RoutedDateTime$$", Now)
-            Dim u As User = DirectCast(GetObjectItem(Core.FBEnumerations.ObjectType.User, RoutedItem.ByUserID), User)
+            Dim u As User = DirectCast(GetObjectItem(FBEnumerations.ObjectType.User, RoutedItem.ByUserID), User)
             If u IsNot Nothing Then
                 ' The routing user's name is filled in only when that user exists and is active.
                 If u.Active = True Then

@@ -359,7 +359,7 @@ Namespace Business
         ''' get sent.
         ''' </summary>
         Public Function SendMail(ByVal [To] As String, ByVal [From] As String, ByVal Subject As String, ByVal Message As String, ByVal IP As String, ByVal Port As Integer, Optional ByVal PlainText As String = "") As Boolean
-            Dim e As New JalneVan.EventArgs.WorkflowEmailEventArgs
+            Dim e As New JalneVan.FBEventArgs.WorkflowEmailEventArgs
             e.Cancel = False
             e.EMail = [To]
             e.EMailFrom = [From]

@@ -28,7 +28,7 @@ Partial Public MustInherit Class BaseBusiness
     ''' itself.
     ''' </summary>
     Function SendMail(ByVal [To] As String, ByVal From As String, ByVal Subject As String, ByVal Message As String, ByVal IsHtml As Boolean, ByVal IsDiagnostics As Boolean, SendMailArgs As Mail.SendMailArguments) As Boolean
-        Dim evt As New EventArgs.WorkflowEmailEventArgs
+        Dim evt As New FBEventArgs.WorkflowEmailEventArgs
 
         evt.Cancel = False
         evt.EMail = [To]
@@ -112,8 +112,8 @@ Partial Public MustInherit Class BaseBusiness
         Return False
     End Function
 
-    Public Function SendMail(ByVal [To] As String, ByVal From As String, ByVal Subject As String, ByVal Message As String, ByVal IP As String, ByVal Port As Integer, ByVal Document As JalneVan.Document.Document, Optional PlainText As String = "") As Boolean
-        Dim evt As New EventArgs.WorkflowEmailEventArgs
+    Public Function SendMail(ByVal [To] As String, ByVal From As String, ByVal Subject As String, ByVal Message As String, ByVal IP As String, ByVal Port As Integer, ByVal Document As Document, Optional PlainText As String = "") As Boolean
+        Dim evt As New FBEventArgs.WorkflowEmailEventArgs
 
         evt.Cancel = False
         evt.EMail = [To]
@@ -149,9 +149,9 @@ Partial Public MustInherit Class BaseBusiness
                     ' URL. Any other eform is rendered as its web view and attached as UTF-8 HTML
                     ' bytes.
                     If eform.Type = EformType.Structured Then
-                        Dim file As File = DirectCast(GetObjectItem(ObjectType.File, Document.FileID), File)
+                        Dim file As File = DirectCast(GetObjectItem(FBEnumerations.ObjectType.File, Document.FileID), File)
                         Const urlAction As String = "Output/HTMLEformSubmit.ashx"
-                        Dim retDoc As Document.Document = MergeEform(file, Document, eform, WebURL() + urlAction)
+                        Dim retDoc As Document = MergeEform(file, Document, eform, WebURL() + urlAction)
                         If retDoc.BinaryData Is Nothing Then
                             Throw New Exception("Document not found to attach.")
                         Else
@@ -234,7 +234,7 @@ Partial Public MustInherit Class BaseBusiness
 
     'overload for document conversion sendmail improvising, hacky , but speed is essential here
     Function SendMail(ByVal [To] As String, ByVal From As String, ByVal Subject As String, ByVal Message As String, ByVal IP As String, ByVal Port As Integer, ByVal DocBytes() As Byte, ByVal DocName As String, ByVal DocExtension As String) As Boolean
-        Dim evt As New EventArgs.WorkflowEmailEventArgs
+        Dim evt As New FBEventArgs.WorkflowEmailEventArgs
 
         evt.Cancel = False
         evt.EMail = [To]
@@ -306,7 +306,7 @@ Partial Public MustInherit Class BaseBusiness
     End Function
 
     Public Function SendMail(ByVal [To] As String, ByVal From As String, ByVal Subject As String, ByVal Message As String, ByVal IP As String, ByVal Port As Integer, ByVal Documents As DocumentCollection, Optional Byval PlainText as String = "") As Boolean
-        Dim evt As New EventArgs.WorkflowEmailEventArgs
+        Dim evt As New FBEventArgs.WorkflowEmailEventArgs
 
         evt.Cancel = False
         evt.EMail = [To]
@@ -325,7 +325,7 @@ Partial Public MustInherit Class BaseBusiness
 
         ' Every document is populated before the mail is built, so one failure throws and nothing
         ' is sent. This overload has no eform path.
-        For Each Document As Document.Document In Documents
+        For Each Document As Document In Documents
             If Document.BinaryData Is Nothing Then
                 Document.PopulateDocument(True)
             End If
@@ -370,7 +370,7 @@ Partial Public MustInherit Class BaseBusiness
 
             ' Each document becomes one attachment named Name.Extension, or ID.Extension when the
             ' name is empty. Duplicate names are not changed.
-            For Each Document As Document.Document In Documents
+            For Each Document As Document In Documents
                 Dim bytes() As Byte = Document.BinaryData
                 Dim myStream As New MemoryStream(bytes)
 
@@ -446,7 +446,7 @@ Partial Public MustInherit Class BaseBusiness
             Dim stepcontrol As RouteStep
 
 
-            parent = DirectCast(Me.GetObjectItem(ObjectType.RoutedItem, RoutedItemID), RoutedItem)
+            parent = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.RoutedItem, RoutedItemID), RoutedItem)
             ' These two values are kept because the object is about to be marked Reassign and
             ' Inactive, and the new item must carry the original status and direction.
             Dim lStatus As RoutedItemStatus = parent.Status
@@ -494,7 +494,7 @@ Partial Public MustInherit Class BaseBusiness
 
             stepcontrol = Nothing
             If parent.RouteStepID > 0 Then
-                stepcontrol = DirectCast(Me.GetObjectItem(ObjectType.RouteStep, parent.RouteStepID), RouteStep)
+                stepcontrol = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.RouteStep, parent.RouteStepID), RouteStep)
             End If
 
             'send email optionally
@@ -511,28 +511,28 @@ Partial Public MustInherit Class BaseBusiness
                 Dim route As Route = Nothing
                 Dim project As Project = Nothing
                 Dim file As File = Nothing
-                Dim document As Document.Document = Nothing
+                Dim document As Document = Nothing
                 Dim routePath As RoutePath = Nothing
 
                 ' A failed lookup here throws Workflow_Error_Could_Not_Route after both saves have
                 ' happened, and nothing is undone. With no step loaded, stepcontrol.RouteID throws
                 ' inside this Try and ends up as the same error.
                 Try
-                    routePath = DirectCast(Me.GetObjectItem(ObjectType.RoutePath, parent.RoutePathID), RoutePath)
-                    route = DirectCast(Me.GetObjectItem(ObjectType.Route, stepcontrol.RouteID), Route)
-                    project = DirectCast(Me.GetObjectItem(ObjectType.Project, route.ProjectID), Project)
+                    routePath = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.RoutePath, parent.RoutePathID), RoutePath)
+                    route = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.Route, stepcontrol.RouteID), Route)
+                    project = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.Project, route.ProjectID), Project)
                 Catch ex As Exception
                     Throw New FBException(ErrorCodes.Workflow_Error_Could_Not_Route, ex, Me)
                 End Try
 
                 Select Case parent.RoutedObjectType
-                    Case ObjectType.File
+                    Case FBEnumerations.ObjectType.File
                         Try
-                            file = DirectCast(Me.GetObjectItem(ObjectType.File, parent.RoutedObjectID), File)
+                            file = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.File, parent.RoutedObjectID), File)
                         Catch ex As Exception
                             Throw New FBException(ErrorCodes.Workflow_Error_Could_Not_Route, ex, Me)
                         End Try
-                    Case ObjectType.Document
+                    Case FBEnumerations.ObjectType.Document
                         'report missing
                         'reported routed document rule not applying when using interactive client
                         'a cabinet does not provide a document.
@@ -543,25 +543,25 @@ Partial Public MustInherit Class BaseBusiness
                         'the problem is that the cabinet can not run rules on the document, because the it can not recover it.
                         Try
                             If parent.RoutedObjectID = 0 Then 'meaning no day notes, we can try and see if we have a current document
-                                document = DirectCast(Me.GetObjectItem(ObjectType.Document, -100), Document.Document)
+                                document = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.Document, -100), Document)
                                 'if we came this far, we have to have a current document, no documents should be created on no daynotes environments
                                 If document.FileID = 0 Then
-                                    file = DirectCast(Me.GetObjectItem(ObjectType.File, -100), File)
+                                    file = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.File, -100), File)
                                 End If
                             Else
-                                document = DirectCast(Me.GetObjectItem(ObjectType.Document, parent.RoutedObjectID), Document.Document)
+                                document = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.Document, parent.RoutedObjectID), Document)
                                 ' The file is also loaded for a deleted document with ID 0, in
                                 ' which case document.FileID may be 0.
                                 If document.FileID <> 0 Or
                                     (document.ID = 0 And document.Status = DocumentStatus.Deleted) Then
                                     'should pass the file 
-                                    file = DirectCast(Me.GetObjectItem(ObjectType.File, document.FileID), File)
+                                    file = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.File, document.FileID), File)
                                 End If
                             End If
                         Catch ex As Exception
                             Throw New FBException(ErrorCodes.Workflow_Error_Could_Not_Route, ex, Me)
                         End Try
-                    Case ObjectType.Box
+                    Case FBEnumerations.ObjectType.Box
                         'Report missing.
                         'Eform created with permission box binding not re-routing eform.
                         'Should we return eform on boxes?
@@ -575,7 +575,7 @@ Partial Public MustInherit Class BaseBusiness
                 Dim appliedRules As New List(Of Rule)
                 appliedRules = GetStepRoutingRules(stepcontrol)
                 If appliedRules IsNot Nothing AndAlso appliedRules.Count > 0 Then
-                    Dim RoutingContext As New JalneVan.Rules.RoutingRuleContext
+                    Dim RoutingContext As New RoutingRuleContext
                     RoutingContext.Business = Me
                     RoutingContext.Dictionary = New Hashtable
                     RoutingContext.Document = document
@@ -649,8 +649,8 @@ Partial Public MustInherit Class BaseBusiness
             Dim rItem As RoutedItem
             Dim [step] As RouteStep
 
-            rItem = DirectCast(Me.GetObjectItem(ObjectType.RoutedItem, RoutedItemID), RoutedItem)
-            [step] = DirectCast(Me.GetObjectItem(ObjectType.RouteStep, rItem.RouteStepID), RouteStep)
+            rItem = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.RoutedItem, RoutedItemID), RoutedItem)
+            [step] = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.RouteStep, rItem.RouteStepID), RouteStep)
             'get the item for the logged in user, change it to the logged in user
             'just set routeditemid in the caller
             'multiall assign, would break our assumption of one user only has one pending task for a step, but in current implementation a user can not be assigned 2 multialls from the same step
@@ -744,13 +744,13 @@ Partial Public MustInherit Class BaseBusiness
             Dim allRemoved As Boolean = True
             Dim rItem As RoutedItem
 
-            rItem = DirectCast(Me.GetObjectItem(ObjectType.RoutedItem, RoutedItemID), RoutedItem)
+            rItem = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.RoutedItem, RoutedItemID), RoutedItem)
             ' With no step, nothing is changed, yet the success message and the item ID are still
             ' returned.
             If rItem.RouteStepID > 0 Then
                 Try
                     Dim step1 As RouteStep
-                    step1 = DirectCast(Me.GetObjectItem(ObjectType.RouteStep, rItem.RouteStepID), RouteStep)
+                    step1 = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.RouteStep, rItem.RouteStepID), RouteStep)
                     step1.Users.Fill()
                     'now that my step know about the users that they can.assign
                     '...set my status to active
@@ -792,7 +792,7 @@ Partial Public MustInherit Class BaseBusiness
     Public Function RouteCancel(ByVal RoutedItemID As Long) As Boolean
         CheckLoggedIn()
         Dim ri As RoutedItem
-        ri = DirectCast(GetObjectItem(ObjectType.RoutedItem, RoutedItemID), RoutedItem)
+        ri = DirectCast(GetObjectItem(FBEnumerations.ObjectType.RoutedItem, RoutedItemID), RoutedItem)
         Return RouteCancel(ri)
     End Function
 
@@ -837,7 +837,7 @@ Partial Public MustInherit Class BaseBusiness
             'am I linked to a siba
             If RoutedItem.RouteStepID > 0 And RouteCancel Then
                 Dim rStep As RouteStep
-                rStep = DirectCast(Me.GetObjectItem(ObjectType.RouteStep, RoutedItem.RouteStepID), RouteStep)
+                rStep = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.RouteStep, RoutedItem.RouteStepID), RouteStep)
                 ' For a MultiAll item, every other open sibling is deleted. A delete that throws
                 ' leaves RouteCancel with the cancel already saved.
                 If rStep.StepType = RouteStepType.MultiAll AndAlso RoutedItem.SiblingRoutedItemID <> 0 Then

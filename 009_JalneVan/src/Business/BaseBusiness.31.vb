@@ -16,7 +16,7 @@ Imports Microsoft.Exchange.WebServices.Data
 Imports CyreRa
 Imports JalneVan.Business
 Imports JalneVan.Data.Interfaces
-Imports JalneVan.EventArgs
+Imports JalneVan.FBEventArgs
 Imports JalneVan.DataUtilities
 Imports JalneVan.UI
 Imports JalneVan.Licensing
@@ -37,7 +37,7 @@ Imports S3FileReference = JalneVan.Data.S3FileReference
 Namespace Business
 
     Partial Public MustInherit Class BaseBusiness
-        Implements IDisposable, Core.DAL.ILog
+        Implements IDisposable, ILog
 
 
 #Region " Events "
@@ -240,7 +240,7 @@ Namespace Business
                     'Add EForm Data
                     Document.EformData.Fill()
                     For Each ED As EformData In Document.EformData
-                        If ED.SyncFlag <> ObjectSyncFlag.PendingDelete Then
+                        If ED.SyncFlag <> FBEnumerations.ObjectSyncFlag.PendingDelete Then
                             EformMerge.Data_Add(ED.FieldName, ED.FieldValue)
                         End If
                     Next
@@ -249,7 +249,7 @@ Namespace Business
                     Document.EformDetails.Fill()
                     If RowNumber > 0 Then
                         For Each ED As EformDetail In Document.EformDetails
-                            If ED.SyncFlag <> ObjectSyncFlag.PendingDelete Then
+                            If ED.SyncFlag <> FBEnumerations.ObjectSyncFlag.PendingDelete Then
                                 If ED.Row = RowNumber Then
                                     If EformMerge.Data_GetVal(0, ED.FieldName) <> String.Empty Then
                                         EformMerge.Data_Replace(ED.FieldName, ED.FieldValue)
@@ -261,7 +261,7 @@ Namespace Business
                         Next
                     Else
                         For Each ED As EformDetail In Document.EformDetails
-                            If ED.SyncFlag <> ObjectSyncFlag.PendingDelete Then
+                            If ED.SyncFlag <> FBEnumerations.ObjectSyncFlag.PendingDelete Then
                                 EformMerge.Detail_Add(ED.Row, "URLDETAIL", PostURL & "?FBDocID=" & Document.OriginID.ToString() & "&FBRow=" & ED.Row.ToString())
                                 EformMerge.Detail_Add(ED.Row, "URLDELETE", PostURL & "?FBDocID=" & Document.OriginID.ToString() & "&FBRow=" & ED.Row.ToString() & "&Del=1")
                                 EformMerge.Detail_Add(ED.Row, ED.FieldName, ED.FieldValue)

@@ -416,13 +416,13 @@ Partial Public MustInherit Class BaseBusiness
                         End If
 
                         If Not index < 0 Then
-                            If LIPG.DocManageUnindexed = False And (CheckIndexingRights(CInt(dr(index).Item("Status"))) = True OrElse (CInt(dr(index).Item("Status")) = FBEnumerations.DocumentStatus.Held AndAlso CInt(dr(index).Item("FileID")) = 0)) Then
+                            If LIPG.DocManageUnindexed = False And (CheckIndexingRights(CInt(dr(index).Item("Status"))) = True OrElse (CInt(dr(index).Item("Status")) = FBEnumerations.DocumentStatus.Recycled AndAlso CInt(dr(index).Item("FileID")) = 0)) Then
                                 dr(index).Delete()
                                 index = -1
                             End If
                         End If
                         If Not index < 0 Then
-                            If LIPG.QCFiles = False And (CInt(dr(index).Item("Status")) = FBEnumerations.DocumentStatus.QC AndAlso CInt(dr(index).Item("FileID")) = 0) Then
+                            If LIPG.QCFiles = False And (CInt(dr(index).Item("Status")) = FBEnumerations.DocumentStatus.QualityControl AndAlso CInt(dr(index).Item("FileID")) = 0) Then
                                 dr(index).Delete()
                                 index = -1
                             End If
@@ -473,10 +473,10 @@ Partial Public MustInherit Class BaseBusiness
                                             End If
                                         Next
                                     End If
-                                    If ff.Field(FS.FieldNumber) = String.Empty Then
-                                        ff.Field(FS.FieldNumber) = FS.Indexes
+                                    If ff.Field(CInt(FS.FieldNumber)) = String.Empty Then
+                                        ff.Field(CInt(FS.FieldNumber)) = FS.Indexes
                                     Else
-                                        ff.Field(FS.FieldNumber) &= "|" & FS.Indexes
+                                        ff.Field(CInt(FS.FieldNumber)) &= "|" & FS.Indexes
                                     End If
                                 Next
 
@@ -552,7 +552,7 @@ Partial Public MustInherit Class BaseBusiness
                     ElseIf ObjType = FBEnumerations.ObjectType.Field Then
                         If parentProject.EnableFieldSecurity Then
                             For Each fieldSec As FieldSecurity In LIPG.FieldSecurities
-                                If fieldSec.FieldNumber = CType(o, Field).Number And fieldSec.AccessRights = FBEnumerations.SecurityType.Hide Then
+                                If fieldSec.FieldNumber = CType(o, Field).Number And fieldSec.AccessRights = FBEnumerations.FieldSecurityAccessRights.NoAccess Then
                                     index = FindDataRowbyID(DS.Tables(0), "FieldID", o.m_ObjectID)
                                     If Not index < 0 Then
                                         dr(index).Delete()
@@ -567,7 +567,7 @@ Partial Public MustInherit Class BaseBusiness
                             If parentProject.EnableDividerSecurity Then
                                 Dim currentName As String = dr(index).Item("Name")
                                 Dim masterSheet As Boolean = If(Not IsDBNull(dr(index).Item("MasterSheet")), dr(index).Item("MasterSheet").ToString().ToUpper().Equals("TRUE"), False)
-                                If (Not currentName.IsDate AndAlso currentName.Trim() <> String.Empty AndAlso LIPG.Dividers.FindDivider(currentName) Is Nothing) AndAlso Not masterSheet Then
+                                If (Not currentName.IsDate(Nothing) AndAlso currentName.Trim() <> String.Empty AndAlso LIPG.Dividers.FindDivider(currentName) Is Nothing) AndAlso Not masterSheet Then
                                     dr(index).Delete()
                                     index = -1
                                 End If
@@ -578,7 +578,7 @@ Partial Public MustInherit Class BaseBusiness
                         If Not index < 0 Then
                             If parentProject.EnableDividerSecurity Then
                                 Dim currentName As String = dr(index).Item("Divider")
-                                If (Not currentName.IsDate AndAlso currentName.Trim() <> String.Empty) AndAlso LIPG.Dividers.FindDivider(currentName) Is Nothing Then
+                                If (Not currentName.IsDate(Nothing) AndAlso currentName.Trim() <> String.Empty) AndAlso LIPG.Dividers.FindDivider(currentName) Is Nothing Then
                                     dr(index).Delete()
                                     index = -1
                                 End If
@@ -590,7 +590,7 @@ Partial Public MustInherit Class BaseBusiness
                             If parentProject.EnableSeparatorSecurity Then
                                 'Check to see if the name is a date before using it to compare
                                 Dim currentName As String = dr(index).Item("Name")
-                                If (Not currentName.IsDate AndAlso currentName.Trim <> String.Empty AndAlso LIPG.Separators.FindSeparator(currentName) Is Nothing) Then
+                                If (Not currentName.IsDate(Nothing) AndAlso currentName.Trim <> String.Empty AndAlso LIPG.Separators.FindSeparator(currentName) Is Nothing) Then
                                     dr(index).Delete()
                                     index = -1
                                 End If

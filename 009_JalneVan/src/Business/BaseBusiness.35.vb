@@ -8,7 +8,7 @@ Imports JalneVan.Business
 Imports JalneVan.Commands
 Imports JalneVan.Concurrency
 Imports JalneVan.Data
-Imports JalneVan.EventArgs
+Imports JalneVan.FBEventArgs
 Imports JalneVan.FBEnumerations
 Imports JalneVan.Filter
 
@@ -31,7 +31,6 @@ Partial Public MustInherit Class BaseBusiness
 	''' Kept out of serialization; it must be set before any cache call, because every key is
 	''' computed with it.
 	''' </summary>
-	<NonSerialized()> <System.Xml.Serialization.XmlIgnore()> Private m_HashAlgorithm As HashAlgorithm
 
 	' Only the following as defined by ObjectType will get cached.  More can be added here
 	' to expand caching.
@@ -71,7 +70,7 @@ Partial Public MustInherit Class BaseBusiness
 	Public Sub CheckEndRouting(RI As RoutedItem, result As FBFunctions.HTML2EFormResult)
 		Dim cRIAll As New RoutedItemCollection
 		cRIAll.Filter.RoutePathID = RI.RoutePathID
-		cRIAll.Filter.Status = RoutedItemStatus.InProgress
+		cRIAll.Filter.Status = RoutedItemStatus.Active
 		GetCollection(cRIAll)
 
 		If cRIAll.Count > 0 Then

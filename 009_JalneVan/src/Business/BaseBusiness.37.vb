@@ -333,7 +333,7 @@ Namespace Business
             _TermObj = New Conditions.OEM_ProjectLookupTerm
             m_OEMTermTypes.Add(_TermObj.GetType())
 
-            Dim _arrArgs As New EventArgs.AdvancedRoutingRulesEventArgs
+            Dim _arrArgs As New FBEventArgs.AdvancedRoutingRulesEventArgs
             _arrArgs.Conditions = m_ConditionTypes
             _arrArgs.Actions = m_ActionTypes
             _arrArgs.Terms = m_TermTypes
@@ -393,7 +393,7 @@ Namespace Business
             End Try
         End Function
 
-        Private Sub BaseBusiness_FBEvent_Workflow_Regular_Route_Start(ByVal RouteID As Long, ByVal e As EventArgs.WorkflowRegularRouteStartingArgs)
+        Private Sub BaseBusiness_FBEvent_Workflow_Regular_Route_Start(ByVal RouteID As Long, ByVal e As FBEventArgs.WorkflowRegularRouteStartingArgs)
         End Sub
 
 #End Region

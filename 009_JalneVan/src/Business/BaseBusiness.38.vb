@@ -396,8 +396,8 @@ Partial Public MustInherit Class BaseBusiness
                 psRunSpace = RunspaceFactory.CreateRunspace(initialSessionState)
                 psRunSpace.Open()
 
-                Dim invokeCMD As Pipeline = Nothing
-                invokeCMD = psRunSpace.CreatePipeline(My.Resources.LimitCommands)
+                Dim invokeCMD As PowerShell = Nothing
+                invokeCMD = CreatePipeline(My.Resources.LimitCommands)
                 invokeCMD.Invoke()
             Catch ex As System.ApplicationException
                 Throw New Exception("Error initializing Powershell engine: " & ex.ToString)
@@ -407,7 +407,7 @@ Partial Public MustInherit Class BaseBusiness
         'Declare a given variable in the PS Runspace.
         psRunSpace.SessionStateProxy.SetVariable("Context", Context)
 
-        Dim invokePS As Pipeline = Nothing
+        Dim invokePS As PowerShell = Nothing
 
         Try
             'Set up Dictionary values to the PowerShell object
@@ -482,7 +482,7 @@ Partial Public MustInherit Class BaseBusiness
                 End If
             End If
 
-            invokePS = psRunSpace.CreatePipeline(psGlobalScript & Environment.NewLine & ReplString)
+            invokePS = CreatePipeline(psGlobalScript & Environment.NewLine & ReplString)
 
         Catch ex As System.ApplicationException
             Throw New Exception("Error evaluating Powershell script: " & ex.ToString)
@@ -521,7 +521,7 @@ Partial Public MustInherit Class BaseBusiness
                 sResult = ""
             End If
 
-        Catch excPSSnapIn As PSSnapInException
+        Catch excPSSnapIn As RuntimeException
             Dim err As String = $"Error invoking Powershell script: Line {excPSSnapIn.ErrorRecord.InvocationInfo.Line} Char {excPSSnapIn.ErrorRecord.InvocationInfo.OffsetInLine}, Command:{excPSSnapIn.ErrorRecord.InvocationInfo.MyCommand.Name}{Environment.NewLine} Error: {excPSSnapIn.ErrorRecord.ErrorDetails.Message}{Environment.NewLine} Recommendation: {excPSSnapIn.ErrorRecord.ErrorDetails.RecommendedAction}"
             Throw New Exception(err)
         Catch excPSLoad As PSConsoleLoadException

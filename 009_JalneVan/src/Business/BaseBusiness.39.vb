@@ -321,7 +321,7 @@ Namespace Business
          End If
 
          ' build event args and raise event
-         Dim evArgs As New JalneVan.EventArgs.LogActivityEventArgs()
+         Dim evArgs As New JalneVan.FBEventArgs.LogActivityEventArgs()
          evArgs.Cancel = False
          evArgs.ObjectID = ObjectID
          evArgs.ObjectType = ObjectType
@@ -436,7 +436,7 @@ Namespace Business
          End If
 
          ' build event args and raise event
-         Dim evArgs As New JalneVan.EventArgs.LogActivityEventArgs()
+         Dim evArgs As New JalneVan.FBEventArgs.LogActivityEventArgs()
          evArgs.Cancel = False
          evArgs.ObjectID = ObjectID
          evArgs.ObjectType = ObjectType
@@ -848,11 +848,11 @@ Namespace Business
          Public Parent As Object
       End Structure
 
-      Public Delegate Sub FBEvent_After_BarcodeEventHandler(e As JalneVan.EventArgs.BarcodeEventArgs)
-      Public Delegate Sub FBEvent_After_CacheTable_ClearEventHandler(CacheObjTable As FBHashTable_Objects, ObjType As FBEnumerations.ObjectType, e As JalneVan.EventArgs.CacheTableEventArgs)
-      Public Delegate Sub FBEvent_After_CacheTable_GetEventHandler(CacheObjTable As FBHashTable_Objects, e As JalneVan.EventArgs.CacheTableEventArgs)
-      Public Delegate Sub FBEvent_After_CacheTable_SetEventHandler(CacheObjTable As FBHashTable_Objects, ObjectType As FBEnumerations.ObjectType, e As JalneVan.EventArgs.CacheTableEventArgs)
-      Public Delegate Sub FBEvent_After_Delete_ObjectEventHandler(Business As BaseBusiness, Obj As Base, e As JalneVan.EventArgs.OpEventArgs)
+      Public Delegate Sub FBEvent_After_BarcodeEventHandler(e As JalneVan.FBEventArgs.BarcodeEventArgs)
+      Public Delegate Sub FBEvent_After_CacheTable_ClearEventHandler(CacheObjTable As FBHashTable_Objects, ObjType As FBEnumerations.ObjectType, e As JalneVan.FBEventArgs.CacheTableEventArgs)
+      Public Delegate Sub FBEvent_After_CacheTable_GetEventHandler(CacheObjTable As FBHashTable_Objects, e As JalneVan.FBEventArgs.CacheTableEventArgs)
+      Public Delegate Sub FBEvent_After_CacheTable_SetEventHandler(CacheObjTable As FBHashTable_Objects, ObjectType As FBEnumerations.ObjectType, e As JalneVan.FBEventArgs.CacheTableEventArgs)
+      Public Delegate Sub FBEvent_After_Delete_ObjectEventHandler(Business As BaseBusiness, Obj As Base, e As JalneVan.FBEventArgs.OpEventArgs)
    End Class
 
 

@@ -612,7 +612,7 @@ Namespace Business
             FBUser.ExtendedProperties.Filter.PropertyKey = "ByPassEmailChecks"
             FBUser.ExtendedProperties.Fill()
             If FBUser.ExtendedProperties.Count > 0 Then
-                FBUser.ExtendedProperties.Item(0).SyncFlag = ObjectSyncFlag.Remove
+                FBUser.ExtendedProperties.Item(0).SyncFlag = FBEnumerations.ObjectSyncFlag.Delete
                 FBUser.ExtendedProperties.Sync()
             End If
         End Sub

@@ -18,7 +18,6 @@ Namespace Business
     Partial Public MustInherit Class BaseBusiness
         Implements IDisposable, ILog
 
-        Public ReadOnly Property LoggedInUser As User
 
         Private Function ADSyncAdmin(ByVal ADGroup As DirectoryEntry) As Integer
             Dim ldUsersUpdated As Integer = 0
@@ -492,7 +491,7 @@ Namespace Business
                     If fbGroup IsNot Nothing Then
                         Dim rel As Group = u.Groups.FindGroup(_ADGroup.Name.ToUpper.Replace("CN=", String.Empty))
                         If rel IsNot Nothing Then
-                            rel.SyncFlag = Core.Models.Enums.ObjectSyncFlag.SyncFlagNone
+                            rel.SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
                         Else
                             u.Groups.Add(fbGroup)
                         End If

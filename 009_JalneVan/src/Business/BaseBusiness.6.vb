@@ -18,44 +18,17 @@ Partial Public MustInherit Class BaseBusiness
 	Implements ILog
 
 #Region "Events"
-	Public Event FBEvent_Before_LoadLicense As FBEvent_Before_LoadLicenseEventHandler
-	Public Event FBEvent_After_LoadLicense As FBEvent_After_LoadLicenseEventHandler
 
-	Public Event FBEvent_Before_Login As FBEvent_Before_LoginEventHandler
-	Public Event FBEvent_After_Login As FBEvent_After_LoginEventHandler
 
 #End Region
 
 #Region "Private Members"
-	Private m_Password As String
-	Private m_LoggedInUser As User
-	Private m_LoggedIn As Boolean
-	Private m_License As Hashtable
 #End Region
 
 #Region "Public Objects"
-	Protected m_DataObject As BaseData
-	Public AutomationProcesses As RouteCollection
-	Public Dashboards As DashboardCollection
-	Public DocLocations As DocLocationCollection
-	Public Groups As GroupCollection
-	Public Monitors As MonitorCollection
-	Public Projects As ProjectCollection
-	Public Reports As ReportCollection
-	Public Scopes As ScopeCollection
-	Public Settings As SettingCollection
-	Public Stamps As StampCollection
-	Public Users As UserCollection
-	Public Widgets As WidgetCollection
-	Public FileRelations As FileRelationCollection
-	Public ScheduledJobs As ScheduledJobCollection
-	Public DevKeys As DevKeyCollection
-	Public SecurityHeaders As SecurityHeaderCollection
-	Public IPAddressRanges As IPAddressRangeCollection
 #End Region
 #Region "Login/Logout"
 
-	Private m_LoggingInWithAD As Boolean
 
 	''' <summary>
 	''' Authenticates a user against the JalneVan database.
@@ -502,11 +475,7 @@ Partial Public MustInherit Class BaseBusiness
 
 #End Region
 
-	<NonSerialized>
-	<Xml.Serialization.XmlIgnore>
-	Private m_HashAlgorithm As System.Security.Cryptography.HashAlgorithm
 
-	Private m_IsLicenseExpired As Boolean
 
 End Class
 

@@ -59,7 +59,7 @@ Partial Public MustInherit Class BaseBusiness
 
                             If TypeOf m_DataObject Is Interfaces.iGetAppliedGroup Then
                                 Dim DB As Interfaces.iGetAppliedGroup = CType(m_DataObject, Interfaces.iGetAppliedGroup)
-                                Dim G As Business.GroupCollection = CType(C.Collection, Business.GroupCollection)
+                                Dim G As GroupCollection = CType(C.Collection, GroupCollection)
                                 Dim DS As DataSet = DB.Get_AppliedGroupData(G)
 
                                 RaiseEvent FBEvent_After_Get_AppliedGroupData(Me, G, DS)
@@ -91,7 +91,7 @@ Partial Public MustInherit Class BaseBusiness
                                                     For Each L As Long In BS.ChildIDs
                                                         U.Clipboard.Filter.ProjectID = L
                                                         U.Clipboard.Fill()
-                                                        For Each F As Business.File In U.Clipboard
+                                                        For Each F As File In U.Clipboard
                                                             F.SyncFlag = 3
                                                         Next
                                                     Next
@@ -127,7 +127,7 @@ Partial Public MustInherit Class BaseBusiness
                                                 If BS.SyncAction = FBEnumerations.BatchSyncType.Clear Then
                                                     'Delete all children 
                                                     Box.Files.Fill()
-                                                    For Each F As Business.File In Box.Files
+                                                    For Each F As File In Box.Files
                                                         F.SyncFlag = 3
                                                     Next
                                                 Else
@@ -257,7 +257,7 @@ Partial Public MustInherit Class BaseBusiness
                             DTDocs.Columns.Add(New DataColumn("FileID"))
                             DTDocs.Columns.Add(New DataColumn("DocumentID"))
 
-                            For Each F As Business.File In P.Files
+                            For Each F As File In P.Files
                                 PP.Files.Add(F)
                                 Try
                                     F.Save()
@@ -460,7 +460,7 @@ Partial Public MustInherit Class BaseBusiness
     Public Function VerifyServerDLLVersion(TempFileName As String) As Boolean
         If TypeOf m_DataObject Is Data.Web Then
             If System.IO.File.Exists(TempFileName) Then System.IO.File.Delete(TempFileName)
-            Dim API As New IO.Web
+            Dim API As New FBIO.Web
             Dim bData() As Byte
 
             'Use the new handlers first

@@ -22,7 +22,7 @@ Partial Public MustInherit Class BaseBusiness
 
             Dim serverVersionNumber As Version
             Dim data As Byte()
-            Dim whse As New JalneVan.IO.Web()
+            Dim whse As New JalneVan.FBIO.Web()
             Try
                 data = whse.GetData(m_DataObject.Connection & "Process/GetVersion.ashx", 0, 0)
             Catch
@@ -182,7 +182,7 @@ Partial Public MustInherit Class BaseBusiness
                         errMsg &= f.Name & " is numeric.  Value: '" & file.Field(f.Number) & "' is not." & Environment.NewLine
                     End If
                 Case FieldType.DateField
-                    If file.Field(f.Number).Trim.Length > 0 AndAlso Not file.Field(f.Number).IsDate Then
+                    If file.Field(f.Number).Trim.Length > 0 AndAlso Not file.Field(f.Number).IsDate(Nothing) Then
                         errMsg &= f.Name & " is a date.  Value: '" & file.Field(f.Number) & "' is not a date" & Environment.NewLine
                     End If
             End Select
@@ -203,7 +203,7 @@ Partial Public MustInherit Class BaseBusiness
     '''<para> This method will lock a User to prevent them from logging in.</para>
     ''' <remarks></remarks>
     Public Sub LockUser(ByVal UserName As String)
-        Dim usr As Business.User = New User
+        Dim usr As User = New User
         Dim PreviousLoginState As Boolean = m_LoggedIn
         Dim ConnectionOpened As Boolean = False
 

@@ -133,7 +133,7 @@ Partial Public MustInherit Class BaseBusiness
                 Dim rTable As New Regex("^Table\d+_\d+_\d+$")
                 For Each afhd As AnonFormData In anonFormDraftHist.AnonFormData
                     If rTable.IsMatch(afhd.Key) Then
-                        afhd.SyncFlag = ObjectSyncFlag.ForceDelete
+                        afhd.SyncFlag = FBEnumerations.ObjectSyncFlag.ForceDelete
                         RemoveKeys.Add(afhd)
                     End If
                 Next
@@ -153,7 +153,7 @@ Partial Public MustInherit Class BaseBusiness
                             Changed = True
                         End If
                         ' Clear out delete flags if possible
-                        afDat.SyncFlag = ObjectSyncFlag.SystemValue
+                        afDat.SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
                     End If
                     ' Save only if changed
                     If Changed Then
@@ -173,7 +173,7 @@ Partial Public MustInherit Class BaseBusiness
                 Next
                 'Sync anonFormDraftHist.AnonFormData to remove deleted values.
                 For Each RemoveFrom As AnonFormData In RemoveKeys
-                    If RemoveFrom.SyncFlag = ObjectSyncFlag.ForceDelete Then
+                    If RemoveFrom.SyncFlag = FBEnumerations.ObjectSyncFlag.ForceDelete Then
                         DeleteObjectItem(RemoveFrom)
                     End If
                 Next

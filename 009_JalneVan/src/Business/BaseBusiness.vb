@@ -10,7 +10,7 @@ Imports JalneVan.Core.Extensions
 Namespace Business
 
     <Serializable>
-    <Xml.Serialization.XmlInclude(GetType(BaseBusiness))>
+    <System.Xml.Serialization.XmlInclude(GetType(BaseBusiness))>
     Partial Public MustInherit Class BaseBusiness
         Implements IDisposable, ILog
 
@@ -127,7 +127,7 @@ Namespace Business
         ''' Nothing and must be created again before any hashing.
         ''' </summary>
         <NonSerialized>
-        <Xml.Serialization.XmlIgnore>
+        <System.Xml.Serialization.XmlIgnore>
         Private m_HashAlgorithm As System.Security.Cryptography.HashAlgorithm
 
         ''' <summary>

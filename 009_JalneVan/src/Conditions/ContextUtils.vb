@@ -84,7 +84,7 @@ Public Class ContextUtils
                 End If
 
                 If Not splitAct Is Nothing Then 'and is quazi sorta work queue
-                    If splitAct.SelectedRole = SplitAction.SplitTypeEnum.WorkQueue AndAlso splitAct.MultiStream Then
+                    If splitAct.SelectedRole = FBEnumerations.SplitStencilRole.Split AndAlso splitAct.MultiStream Then
                         If Not Splits.Contains(Conn.Source.ParentDesignerItem) Then
                             Splits.Add(Conn.Source.ParentDesignerItem)
 

@@ -161,7 +161,7 @@ Public Class DocCount
         Dim i As Integer
 
         'Number Evaluator
-        Dim e As DataSet = DatasetFromEnumeration("ARRDocCountNumberEvaluator")
+        Dim e As DataSet = FBFunctions.DatasetFromEnumeration("ARRDocCountNumberEvaluator")
         ' ValueMember and DisplayMember are set before DataSource, so the list is bound once with
         ' the intended columns.
         ScreenToReturn.cbOperCount.ValueMember = "Value"
@@ -178,7 +178,7 @@ Public Class DocCount
         Next
 
         'String Evaluator
-        Dim u As DataSet = DatasetFromEnumeration("ARRDocCountStringEvaluator")
+        Dim u As DataSet = FBFunctions.DatasetFromEnumeration("ARRDocCountStringEvaluator")
         ScreenToReturn.cbOperString.ValueMember = "Value"
         ScreenToReturn.cbOperString.DisplayMember = "Display"
         ScreenToReturn.cbOperString.DataSource = u.Tables(0)
@@ -190,7 +190,7 @@ Public Class DocCount
         Next
 
         'Check Enum
-        Dim p As DataSet = DatasetFromEnumeration("ARRDocCountCheck")
+        Dim p As DataSet = FBFunctions.DatasetFromEnumeration("ARRDocCountCheck")
         ScreenToReturn.cbOperandItem.ValueMember = "Value"
         ScreenToReturn.cbOperandItem.DisplayMember = "Display"
         ScreenToReturn.cbOperandItem.DataSource = p.Tables(0)

@@ -80,7 +80,7 @@ Namespace Conditions
             Dim ep As ExtendedProperty = Context.RoutedItem.ExtendedProperties.FindExtendedProperty(_envelopeGuid)
             Dim dSignID As Int64 = Convert.ToInt64(ep.PropertyValue)
 
-            Dim sig As DocumentSig = CType(Context.Business.GetObjectItem(ObjectType.DocumentSig, dSignID), DocumentSig)
+            Dim sig As DocumentSig = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.DocumentSig, dSignID), DocumentSig)
 
             If _fbHelperDocuSign.IntegrationEnabled(Context.Business, Context.Project.ProjectID) Then
                 Dim envGuid As String = sig.DocuSignEnvelopeID
@@ -117,7 +117,7 @@ Namespace Conditions
                     If allRecipientsCompleted Then
                         ' Guards against downloading and importing again on later evaluations,
                         ' since Imported is set only after the import steps finish.
-                        If sig.SignatureStatus <> DocumentSigSignatureStatus.Imported Then
+                        If sig.SignatureStatus <> FBEnumerations.DocumentSigSignatureStatus.Imported Then
                             Dim doc As DocuSign.Document = dsHelper.GetCompletedDoc(envGuid)
                             Dim sc As New SettingCollection
                             Context.Business.GetCollection(sc)
@@ -149,26 +149,26 @@ Namespace Conditions
                                     Context.RoutedItem.Save()
                                 End If
                             End If
-                            sig.SignatureStatus = DocumentSigSignatureStatus.Imported
+                            sig.SignatureStatus = FBEnumerations.DocumentSigSignatureStatus.Imported
                             sig.Save()
                         End If
                         ' Reported on every completed check, including when the PDF was already
                         ' imported earlier.
-                        SetContextVariable("EsignCheckResult", "Success", ObjectType.AutomationEvent, Context)
+                        FBFunctions.SetContextVariable("EsignCheckResult", "Success", FBEnumerations.ObjectType.AutomationEvent, Context)
                         Return True
                     End If
                 Else
                     ' Declined and voided envelopes end the wait with "Error". Other non-completed
                     ' statuses keep waiting.
                     If env.status = "declined" Then
-                        sig.SignatureStatus = DocumentSigSignatureStatus.Declined
+                        sig.SignatureStatus = FBEnumerations.DocumentSigSignatureStatus.Declined
                         sig.Save()
-                        SetContextVariable("EsignCheckResult", "Error", ObjectType.AutomationEvent, Context)
+                        FBFunctions.SetContextVariable("EsignCheckResult", "Error", FBEnumerations.ObjectType.AutomationEvent, Context)
                         Return True
                     ElseIf env.status = "voided" Then
-                        sig.SignatureStatus = DocumentSigSignatureStatus.Voided
+                        sig.SignatureStatus = FBEnumerations.DocumentSigSignatureStatus.Voided
                         sig.Save()
-                        SetContextVariable("EsignCheckResult", "Error", ObjectType.AutomationEvent, Context)
+                        FBFunctions.SetContextVariable("EsignCheckResult", "Error", FBEnumerations.ObjectType.AutomationEvent, Context)
                         Return True
                     End If
                 End If
@@ -190,21 +190,21 @@ Namespace Conditions
                                 ' The decline reason is appended directly to the existing notes.
                                 Context.Document.Notes = Context.Document.Notes & signature.DeclineReason
                                 Context.Document.Save()
-                                sig.SignatureStatus = DocumentSigSignatureStatus.Declined
+                                sig.SignatureStatus = FBEnumerations.DocumentSigSignatureStatus.Declined
                                 sig.Save()
-                                SetContextVariable("EsignCheckResult", "Error", ObjectType.AutomationEvent, Context)
+                                FBFunctions.SetContextVariable("EsignCheckResult", "Error", FBEnumerations.ObjectType.AutomationEvent, Context)
                                 Return (True)
                             Case "error_unknown", "error_file", "error_component_position", "error_text_tag"
-                                sig.SignatureStatus = DocumentSigSignatureStatus.Unknown
+                                sig.SignatureStatus = FBEnumerations.DocumentSigSignatureStatus.Unknown
                                 sig.Save()
-                                SetContextVariable("EsignCheckResult", "Error", ObjectType.AutomationEvent, Context)
+                                FBFunctions.SetContextVariable("EsignCheckResult", "Error", FBEnumerations.ObjectType.AutomationEvent, Context)
                                 Return True
                         End Select
                     Next
 
                     ' An empty Signatures list gives 0 = 0 and counts as complete.
                     If (signatureCompleteCount = sigReq.Signatures.Count) Then
-                        If sig.SignatureStatus <> DocumentSigSignatureStatus.Imported Then
+                        If sig.SignatureStatus <> FBEnumerations.DocumentSigSignatureStatus.Imported Then
                             Dim firstResult As Byte() = helloSignClient.DownloadSignatureRequestFiles(sig.HelloSignRequestID, CType(1, HelloSign.SignatureRequest.FileType))
                             Dim sc As New SettingCollection
                             Context.Business.GetCollection(sc)
@@ -231,11 +231,11 @@ Namespace Conditions
                                 End If
                             End If
 
-                            sig.SignatureStatus = DocumentSigSignatureStatus.Imported
+                            sig.SignatureStatus = FBEnumerations.DocumentSigSignatureStatus.Imported
                             sig.Save()
                             ' Unlike the DocuSign path, "Success" is set only on the evaluation
                             ' that performs the import.
-                            SetContextVariable("EsignCheckResult", "Success", ObjectType.AutomationEvent, Context)
+                            FBFunctions.SetContextVariable("EsignCheckResult", "Success", FBEnumerations.ObjectType.AutomationEvent, Context)
                         End If
                         Return True
                     End If
@@ -244,12 +244,12 @@ Namespace Conditions
                     ' appended to the notes and reported as "Error".
                     Context.Document.Notes = Context.Document.Notes & ex.Message
                     Context.Document.Save()
-                    SetContextVariable("EsignCheckResult", "Error", ObjectType.AutomationEvent, Context)
+                    FBFunctions.SetContextVariable("EsignCheckResult", "Error", FBEnumerations.ObjectType.AutomationEvent, Context)
                     Return True
                 End Try
             End If
 
-            SetContextVariable("EsignCheckResult", "Waiting", ObjectType.AutomationEvent, Context)
+            FBFunctions.SetContextVariable("EsignCheckResult", "Waiting", FBEnumerations.ObjectType.AutomationEvent, Context)
             Return True
         End Function
 

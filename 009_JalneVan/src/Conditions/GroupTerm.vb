@@ -164,9 +164,9 @@ Public Class GroupTerm
                 ' this name.
                 Dim gc As New GroupCollection
                 gc.Filter.Name = Me.Group.Name
-                Context.Business.GetCollection(Of GroupCollection)(gc)
+                Context.Business.GetCollection(gc)
                 If gc.Count > 0 Then
-                    Dim group As Group = DirectCast(gc(0), Core.BusinessObjects.Group)
+                    Dim group As Group = DirectCast(gc(0), Group)
                     If group IsNot Nothing Then
                         Me.Group.GroupID = group.GroupID
                     End If
@@ -184,7 +184,7 @@ Public Class GroupTerm
         ' with the resolved ID.
         If lineItem.ErrType = DiagramDesigner.Resources.ImportErrorLineItem.ErrorType.Group Or lineItem.ErrType = DiagramDesigner.Resources.ImportErrorLineItem.ErrorType.GroupNotInProject Then
             If lineItem.IsMeCheck(lineItem.ErrType, Me.Group.Name) Then
-                Me.Group = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Group, lineItem.ResolvedID), Core.BusinessObjects.Group)
+                Me.Group = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Group, lineItem.ResolvedID), Group)
             End If
         End If
     End Sub

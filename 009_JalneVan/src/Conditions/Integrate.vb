@@ -3,8 +3,8 @@ Imports System.Text
 
 Namespace Conditions
 Public Class Integrate
-    Inherits JalneVan.Conditions.Condition
-    Implements DiagramDesigner.Resources.IARR_ExportImport
+    Inherits JalneVan.Condition
+    Implements IARR_ExportImport
 
     Public Sub New()
     End Sub
@@ -18,7 +18,7 @@ Public Class Integrate
     Private m_RequestPowershellFunction As String
     Private m_PostprocessResponsePowershell As Boolean
     Private m_ResponsePowershellFunction As String
-    Private m_StorageRule As Workflows.Rule
+    Private m_StorageRule As Rule
 
     Public Property IntegrationID As Long
         Get
@@ -101,11 +101,11 @@ Public Class Integrate
         End Set
     End Property
 
-    Public Property StorageRule As Workflows.Rule
+    Public Property StorageRule As Rule
         Get
             Return m_StorageRule
         End Get
-        Set(value As Workflows.Rule)
+        Set(value As Rule)
             m_StorageRule = value
         End Set
     End Property
@@ -120,7 +120,7 @@ Public Class Integrate
         Me.m_IntegrationResourceDescription = ctrl.cboResource.Text
         Me.StorageRule.Conditions.Add(New AlwaysTrue)
         Me.StorageRule.Actions.Clear()
-        For Each tTerm As Workflows.Term In ctrl.TermList
+        For Each tTerm As Conditions.Term In ctrl.TermList
             Dim extUpdate As New Actions.ExtendedUpdate
             extUpdate.ValueTerm = tTerm
             Me.StorageRule.Actions.Add(extUpdate)
@@ -139,7 +139,7 @@ Public Class Integrate
         ctrl.IntegrationResourceID = Me.IntegrationResourceID
         ctrl.IntegrationType = Me.IntegrationType
         If m_StorageRule Is Nothing Then
-            m_StorageRule = New Workflows.Rule
+            m_StorageRule = New Rule
         End If
         ctrl.Context = Me.Context
         Me.Context.Business.Integrations.Fill()
@@ -199,7 +199,7 @@ Public Class Integrate
                     'Add Header Parameters
                     For Each hp As JalneVan.Integration.NameLocationParameter_REST In myEndpoint.HeaderParameters
                         Dim locationValue As String = hp.Location
-                        Dim term As Workflows.Term = Me.FindTerm(hp.ID)
+                        Dim term As Conditions.Term = Me.FindTerm(hp.ID)
 
                         If term IsNot Nothing Then
                             term.Context = Me.Context 'Context is not known at time of loading field
@@ -227,7 +227,7 @@ Public Class Integrate
                     For Each rp As JalneVan.Integration.NameLocationParameter_REST In myEndpoint.RequestParameters
                         Dim paramRequestValue As String = ""
                         Dim termVal As Object = Nothing
-                        Dim term As Workflows.Term = Me.FindTerm(rp.ID)
+                        Dim term As Conditions.Term = Me.FindTerm(rp.ID)
                         If term IsNot Nothing Then
                             term.Context = Me.Context 'Context is not known at time of loading field
                             termVal = term.Evaluate(paramRequestValue)
@@ -321,7 +321,7 @@ Public Class Integrate
 
                         End Select
 
-                        Dim rTerm As Workflows.Term = Me.FindTerm(term.ID)
+                        Dim rTerm As Conditions.Term = Me.FindTerm(term.ID)
                         If rTerm IsNot Nothing Then
                             rTerm.Context = Me.Context 'Context is not known at time of loading field
                             rTerm.Evaluate(termValue)
@@ -419,7 +419,7 @@ Public Class Integrate
         Dim retValue As String
 
         'Is there a term configured for this value?
-        Dim rtnTerm As Workflows.Term = Me.FindTerm(id)
+        Dim rtnTerm As Conditions.Term = Me.FindTerm(id)
         If rtnTerm IsNot Nothing Then
             rtnTerm.Context = Me.Context
             Dim paramVal As Object = rtnTerm.Evaluate(Nothing)
@@ -433,8 +433,8 @@ Public Class Integrate
         Return retValue
     End Function
 
-    Private Function FindTerm(ruleID As Long) As Workflows.Term
-        Dim retVal As Workflows.Term = Nothing
+    Private Function FindTerm(ruleID As Long) As Conditions.Term
+        Dim retVal As Conditions.Term = Nothing
         For Each ext As Actions.ExtendedUpdate In m_StorageRule.Actions
             If ext.ValueTerm IsNot Nothing Then
                 If ext.ValueTerm.Order = ruleID Then
@@ -445,17 +445,17 @@ Public Class Integrate
         Return retVal
     End Function
 
-    Public Sub ExportRequest() Implements DiagramDesigner.Resources.IARR_ExportImport.ExportRequest
+    Public Sub ExportRequest() Implements IARR_ExportImport.ExportRequest
         'Integrate stores no export data
     End Sub
 
 
-    Public Sub ImportRequest(lineItems As DiagramDesigner.Resources.ImportErrorLineItemCollection, di_Guid As Guid) Implements DiagramDesigner.Resources.IARR_ExportImport.ImportRequest
+    Public Sub ImportRequest(lineItems As DiagramDesigner.Resources.ImportErrorLineItemCollection, di_Guid As Guid) Implements IARR_ExportImport.ImportRequest
         'Integrate stores no import data
 
     End Sub
 
-    Public Sub ImportResolveRequest(lineItem As DiagramDesigner.Resources.ImportErrorLineItem) Implements DiagramDesigner.Resources.IARR_ExportImport.ImportResolveRequest
+    Public Sub ImportResolveRequest(lineItem As DiagramDesigner.Resources.ImportErrorLineItem) Implements IARR_ExportImport.ImportResolveRequest
         'Integrate stores no import data
     End Sub
 

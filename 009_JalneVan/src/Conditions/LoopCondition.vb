@@ -1,4 +1,4 @@
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 
 Namespace Conditions
 ''' <summary>
@@ -8,7 +8,7 @@ Namespace Conditions
 ''' </summary>
 <System.CLSCompliant(False)> _
 Public Class LoopCondition
-    Inherits JalneVan.Conditions.Condition
+    Inherits JalneVan.Condition
 
 
     Private m_LoopOption As FBEnumerations.RoutingRule_LoopOptionEnum
@@ -55,7 +55,7 @@ Public Class LoopCondition
         Me.ValidateContext(Me.ShortDescription)
         ' The form only shows the current option as read-only. Nothing is read back from it after
         ' ShowDialog returns.
-        Dim frm As JalneVan.DiagramDesigner.LoopForm = New JalneVan.DiagramDesigner.LoopForm
+        Dim frm As JalneVan.StencilExtensions.LoopForm = New JalneVan.StencilExtensions.LoopForm
         'Setup the properties we need to populate the form
         frm.txtDescription.Text = Me.ShortDescription & " (Read-Only)"
         frm.LoopOption = Me.m_LoopOption
@@ -119,7 +119,7 @@ Public Class LoopCondition
                             ep.PropertyValue = strIds
                             ' The object type is copied onto FBLOOP_CURITEM when the first
                             ' position is created below.
-                            ep.ReferenceObjectType = Enums.AllJalneVanSystemType.File
+                            ep.ReferenceObjectType = FBEnumerations.ObjectType.File
 
                             Me.Context.RoutePath.ExtendedProperties.Sync()
 
@@ -154,7 +154,7 @@ Public Class LoopCondition
 
                     ep.PropertyKey = "FBLOOP_QUEUE"
                     ep.PropertyValue = strIds
-                    ep.ReferenceObjectType = Enums.AllJalneVanSystemType.Document
+                    ep.ReferenceObjectType = FBEnumerations.ObjectType.Document
 
                     Me.Context.RoutePath.ExtendedProperties.Sync()
 
@@ -222,9 +222,9 @@ Public Class LoopCondition
                 'So we Reset the LoopQueue and CurrentWorkItem and Return False
 
                 'Other Loops may be active so we don't delete them but force them to update
-                LoopCurItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Update
+                LoopCurItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Edit
                 ' The values are not changed here, only flagged for update.
-                If Not LoopQ Is Nothing Then LoopQ.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Update
+                If Not LoopQ Is Nothing Then LoopQ.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Edit
                 Me.Context.RoutePath.ExtendedProperties.Sync()
 
                 ' False ends the loop.

@@ -9,7 +9,7 @@ Namespace Conditions
     ''' Returns True when more than one file in the current project matches the current file on
     ''' every selected field.
     ''' </summary>
-    Public Class OEM_DuplicateFileCheckTerm : Inherits Conditions.Term : Implements Resources.IARR_ExportImport
+    Public Class OEM_DuplicateFileCheckTerm : Inherits Conditions.Term : Implements IARR_ExportImport
 
         ''' <summary>
         ''' Field numbers start at 1, and field N is read at position N - 1 of the project's field
@@ -202,7 +202,7 @@ Namespace Conditions
 
 #Region "Import/Export"
 
-        Public Sub ExportRequest() Implements Resources.IARR_ExportImport.ExportRequest
+        Public Sub ExportRequest() Implements IARR_ExportImport.ExportRequest
             ' Names from any earlier export are replaced with names for the current numbers.
             Me.m_SelectedFieldNames.Clear()
             For Each i As Integer In Me.m_SelectedFieldNums
@@ -215,7 +215,7 @@ Namespace Conditions
         ''' Maps names back to this project's field numbers. Blank names are skipped, and unknown
         ''' names are logged as NotFound and left out.
         ''' </summary>
-        Public Sub ImportRequest(lineItems As Resources.ImportErrorLineItemCollection, ByVal di_Guid As System.Guid) Implements Resources.IARR_ExportImport.ImportRequest
+        Public Sub ImportRequest(lineItems As Resources.ImportErrorLineItemCollection, ByVal di_Guid As System.Guid) Implements IARR_ExportImport.ImportRequest
             Me.m_SelectedFieldNums.Clear()
 
             ' FindField needs the field list to be loaded.
@@ -235,7 +235,7 @@ Namespace Conditions
             Next
         End Sub
 
-        Public Sub ImportResolveRequest(lineItem As Resources.ImportErrorLineItem) Implements Resources.IARR_ExportImport.ImportResolveRequest
+        Public Sub ImportResolveRequest(lineItem As Resources.ImportErrorLineItem) Implements IARR_ExportImport.ImportResolveRequest
             ' Only the stored name is replaced with the chosen field's name; m_SelectedFieldNums
             ' is not changed here.
             If Not lineItem.ResolvedID = Nothing Then

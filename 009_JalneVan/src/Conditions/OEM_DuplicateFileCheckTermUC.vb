@@ -4,9 +4,9 @@ Namespace Conditions
     ''' </summary>
     Public Class OEM_DuplicateFileCheckTermUC
 
-        Implements ComponentModel.IDataValidatingUserConrol
+        Implements IDataValidatingUserConrol
 
-        Public Function DataValidate(ByRef ErrorMessage As String) As Boolean Implements ComponentModel.IDataValidatingUserConrol.DataValidate
+        Public Function DataValidate(ByRef ErrorMessage As String) As Boolean Implements IDataValidatingUserConrol.DataValidate
             Return True
 
         End Function

@@ -11,18 +11,18 @@ Namespace Conditions
         ''' term and Order 2 holds the second term; GetTerms and SetTerms both depend on these
         ''' numbers.
         ''' </summary>
-        Private m_TermsRule As Conditions.Rule
+        Private m_TermsRule As Rule
         Private m_VariableTerm As Conditions.Term
         Private m_NotUsedTerm As Conditions.Term
         Public Sub New()
             MyBase.New()
         End Sub
 
-        Public Property TermsRule() As Conditions.Rule
+        Public Property TermsRule() As Rule
             Get
                 Return m_TermsRule
             End Get
-            Set(ByVal value As Conditions.Rule)
+            Set(ByVal value As Rule)
                 m_TermsRule = value
             End Set
         End Property
@@ -112,7 +112,7 @@ Namespace Conditions
         Private Sub GetTerms()
             If Not m_TermsRule Is Nothing Then
                 If m_VariableTerm Is Nothing Then
-                    For Each a As Actions.Action In m_TermsRule.Actions
+                    For Each a As JalneVan.Action In m_TermsRule.Actions
                         If a.Order = 1 Then
                             Dim exUpdate As JalneVan.Actions.ExtendedUpdate
                             exUpdate = a
@@ -122,7 +122,7 @@ Namespace Conditions
                     Next
                 End If
                 If m_NotUsedTerm Is Nothing Then
-                    For Each a As Actions.Action In m_TermsRule.Actions
+                    For Each a As JalneVan.Action In m_TermsRule.Actions
                         If a.Order = 2 Then
                             Dim exUpdate As JalneVan.Actions.ExtendedUpdate
                             exUpdate = a
@@ -136,7 +136,7 @@ Namespace Conditions
 
         Private Sub SetTerms()
             ' Replaces the whole rule rather than updating the existing actions.
-            m_TermsRule = New Conditions.Rule
+            m_TermsRule = New Rule
             Dim exVariable As New JalneVan.Actions.ExtendedUpdate
             exVariable.Order = 1
             exVariable.ValueTerm = m_VariableTerm

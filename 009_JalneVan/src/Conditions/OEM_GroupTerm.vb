@@ -146,12 +146,12 @@ Namespace Conditions
                 Else    'Get Group Object ID
                     ' The group is in this project, so GroupID is taken from the first group with
                     ' that name.
-                    Dim sgCol As New Core.Models.GroupCollection
+                    Dim sgCol As New JalneVan.GroupCollection
                     sgCol.Filter.Name = Me.Group.Name
                     Me.Context.Business.GetCollection(sgCol)
 
                     If sgCol.Count > 0 Then
-                        Dim gr As Core.Models.Group = sgCol(0)
+                        Dim gr As JalneVan.Group = sgCol(0)
                         If gr IsNot Nothing Then Me.Group.GroupID = gr.GroupID
                     End If
                 End If

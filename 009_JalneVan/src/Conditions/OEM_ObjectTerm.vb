@@ -8,7 +8,7 @@ Namespace Conditions
 ''' </summary>
 Public Class OEM_ObjectTerm
     Inherits Term
-    Implements JalneVan.Resources.IARR_ExportImport
+    Implements IARR_ExportImport
 
 #Region "Private Variables"
 
@@ -255,7 +255,7 @@ Public Class OEM_ObjectTerm
 
 #Region "Export/Import"
 
-    Public Sub ExportRequest() Implements Resources.IARR_ExportImport.ExportRequest
+    Public Sub ExportRequest() Implements IARR_ExportImport.ExportRequest
 
     End Sub
 
@@ -264,7 +264,7 @@ Public Class OEM_ObjectTerm
     ''' one error line is added, carrying the key that ImportResolveRequest later matches on. An
     ''' empty key is not checked.
     ''' </summary>
-    Public Sub ImportRequest(ByVal lineItems As ImportErrorLineItemCollection, di_Guid As System.Guid) Implements Resources.IARR_ExportImport.ImportRequest
+    Public Sub ImportRequest(ByVal lineItems As ImportErrorLineItemCollection, di_Guid As System.Guid) Implements IARR_ExportImport.ImportRequest
         If m_ItemName <> "" Then
             Dim exists As Boolean = False
             Select Case m_ItemName
@@ -283,7 +283,7 @@ Public Class OEM_ObjectTerm
         End If
     End Sub
 
-    Public Sub ImportResolveRequest(ByVal lineItem As ImportErrorLineItem) Implements Resources.IARR_ExportImport.ImportResolveRequest
+    Public Sub ImportResolveRequest(ByVal lineItem As ImportErrorLineItem) Implements IARR_ExportImport.ImportResolveRequest
         If lineItem.IsMeCheck(ImportErrorLineItem.ErrorType.Object, m_ItemName) Then
             ' A ResolvedID of 0 leaves the key unchanged.
             If lineItem.ResolvedID <> 0 Then

@@ -26,7 +26,7 @@ Public Class OEM_ReplaceableTextTerm
     Public Overrides Function ConfigSave(ByVal UC As System.Windows.Forms.UserControl) As Boolean
 
         If TypeOf UC Is OEM_ReplaceableTextTermUC Then
-            Dim ConfigScreen As ReplaceableTextTermUC = CType(UC, ReplaceableTextTermUC)
+            Dim ConfigScreen As OEM_ReplaceableTextTermUC = CType(UC, OEM_ReplaceableTextTermUC)
 
             ' ************************************************************************************
             '

@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
 Imports System.Xml.Serialization
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 
 
 Namespace Conditions

@@ -1,5 +1,5 @@
 Imports JalneVan.Conditions
-Imports JalneVan.DiagramDesigner.Resources
+Imports DiagramDesigner.Resources
 
 Namespace Conditions
 Public Class OEM_UserTerm

@@ -10,7 +10,7 @@ Public Class SubRule
 
   Private m_SubRule As Rule
 
-  Public Property buw() As Rule
+  Public Property ARR() As Rule
     Get
       Return m_SubRule
     End Get

@@ -5,7 +5,7 @@ Public Class SummaryTerm
     Inherits Term
 
     Private m_SummaryText As String
-    Private m_NameValuePairs As FBHashTable
+    Private m_NameValuePairs As Core.Models.Shared.FBHashTable
     Private m_RoutePathID As String
 
     Private m_EvalType As FBEnumerations.RoutingRuleTermEvaluationType = FBEnumerations.RoutingRuleTermEvaluationType.String
@@ -18,11 +18,11 @@ Public Class SummaryTerm
             m_SummaryText = value
         End Set
     End Property
-    Public Property NameValuePairs As FBHashTable
+    Public Property NameValuePairs As Core.Models.Shared.FBHashTable
         Get
             Return m_NameValuePairs
         End Get
-        Set(ByVal value As FBHashTable)
+        Set(ByVal value As Core.Models.Shared.FBHashTable)
             m_NameValuePairs = value
         End Set
     End Property

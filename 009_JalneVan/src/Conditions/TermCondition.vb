@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports System.Xml
 Imports System.Xml.Serialization
-Imports JalneVan.DiagramDesigner.Resources
+Imports DiagramDesigner.Resources
 
 Namespace Conditions
 

@@ -1,4 +1,4 @@
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 
 Namespace Conditions
 ''' <summary>
@@ -6,7 +6,7 @@ Namespace Conditions
 ''' compares each count with NumberofPages using the chosen operator.
 ''' </summary>
 Public Class TermValidation
-    Inherits JalneVan.Conditions.Condition
+    Inherits JalneVan.Condition
     Implements IARR_ExportImport
 
 #Region "Public Enums"

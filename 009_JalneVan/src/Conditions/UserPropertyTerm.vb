@@ -1,6 +1,6 @@
 Imports System.Xml
 Imports System.Xml.Serialization
-Imports JalneVan.DiagramDesigner.Resources
+Imports DiagramDesigner.Resources
 
 Namespace Conditions
 Public Class UserPropertyTerm
@@ -394,7 +394,7 @@ Public Class UserPropertyTerm
                     ' yet, it falls back to the ByUserID of the current routed item.
                     Dim CRIC As New RoutedItemCollection
                     CRIC.Filter.RoutePathID = Context.RoutedItem.RoutePathID
-                    CRIC.Filter.Direction = FBEnumerations.RoutingDirection.Forward
+                    CRIC.Filter.Direction = FBEnumerations.RoutedItemDirection.Forward
                     Context.Business.GetCollection(CRIC)
                     CRIC.Sort("RoutedItemID desc")
                     If CRIC.Count > 0 Then

@@ -81,7 +81,7 @@ Public Class ValueCheckTerm
 
     End Sub
 
-    Public Overrides Function Evaluate(Optional Argument As Object = Nothing) As Object
+    Public Overrides Function Evaluate(Argument As Object) As Object
         ' Every child term gets this term's Context before it is evaluated.
         m_ValueTerm.Context = Me.Context
         Dim _ValueTermResult As Object = m_ValueTerm.Evaluate()

@@ -480,7 +480,7 @@ Namespace Data
         Public MustOverride Function SaveObjectItem_Integration(ByVal integration As JalneVan.Integration.Integration) As Long
         Public MustOverride Function SaveObjectItem_IntegrationResource(ByVal integrationResource As JalneVan.Integration.IntegrationResource) As Long
         Public MustOverride Function SaveObjectItem_IntegrationParam(ByVal integrationParam As JalneVan.Integration.IntegrationParam) As Long
-        Public MustOverride Function SaveObjectItem_Label(ByVal label As Label) As Long
+        Public MustOverride Function SaveObjectItem_Label(ByVal label As ProjectLabel) As Long
         Public MustOverride Function SaveObjectItem_Monitor(ByVal monitor As Monitor) As Long
         Public MustOverride Function SaveObjectItem_Overlay(ByVal overlay As Overlay) As Long
         Public MustOverride Function SaveObjectItem_Page(ByVal page As Page) As Long
@@ -576,7 +576,7 @@ Namespace Data
         Public MustOverride Function DeleteObjectItem_Integration(ByVal integration As JalneVan.Integration.Integration) As Boolean
         Public MustOverride Function DeleteObjectItem_IntegrationResource(ByVal integrationResource As JalneVan.Integration.IntegrationResource) As Boolean
         Public MustOverride Function DeleteObjectItem_IntegrationParam(ByVal integrationParam As JalneVan.Integration.IntegrationParam) As Boolean
-        Public MustOverride Function DeleteObjectItem_Label(ByVal label As Label) As Boolean
+        Public MustOverride Function DeleteObjectItem_Label(ByVal label As ProjectLabel) As Boolean
         Public MustOverride Function DeleteObjectItem_Monitor(ByVal monitor As Monitor) As Boolean
         Public MustOverride Function DeleteObjectItem_Overlay(ByVal overlay As Overlay) As Boolean
         Public MustOverride Function DeleteObjectItem_Page(ByVal page As Page) As Boolean
@@ -800,7 +800,7 @@ Namespace Data
         End Function
 
         Private Function GetBinaryData_Internal(ByVal fileName As String, ByVal altFileName As String, ByVal byteOffset As Long, ByVal byteCount As Long) As Byte()
-            Dim io As New JalneVan.IO.Disk
+            Dim io As New JalneVan.FBIO.Disk
             Dim rtnArray() As Byte
             ' The primary location wins. The alternate is read only when the primary returns
             ' Nothing, not when it returns an empty array.
@@ -830,7 +830,7 @@ Namespace Data
                 ' An empty path fails File.Exists and falls through to Nothing. An unset alternate
                 ' location therefore just yields no data.
                 If System.IO.File.Exists(path) Then
-                    Return (New JalneVan.IO.Disk).GetData(path, byteOffset, byteCount)
+                    Return (New JalneVan.FBIO.Disk).GetData(path, byteOffset, byteCount)
                 End If
             End If
             Return Nothing
@@ -940,7 +940,7 @@ Namespace Data
                     ' The text is the current local date and time in the general format of the
                     ' current culture. It is taken when the stamp is loaded, not when it was
                     ' stored.
-                    anno.Text = FormatDateTime(Now, DateFormat.GeneralDate)
+                    anno.Text = FormatDateTime(Now, Microsoft.VisualBasic.DateFormat.GeneralDate)
                     anno.Color = FBEnumerations.AnnoColor.Black
                     ' The date box is 100 by 40 pixels in the bottom left corner. For a 300 by 200
                     ' stamp it spans x 0 to 100 and y 160 to 200. An image shorter than 40 pixels
@@ -1019,7 +1019,7 @@ Namespace Data
                     Throw New Exception(My.Resources.DocLocation_Empty_ErrorMessage)
                 End If
 
-                Dim io As New JalneVan.IO.Disk
+                Dim io As New JalneVan.FBIO.Disk
 
                 ' -1 is accepted as another way of asking for a write from the start.
                 If byteOffset = -1 Then

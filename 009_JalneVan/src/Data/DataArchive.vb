@@ -171,7 +171,7 @@ Namespace Data
                     Me.SaveFields(Me.m_Fields)
                     ' Every file is written back as Active, so a Deleted status set by
                     ' DeleteObjectItem_File hides the file only until the archive is closed.
-                    For Each Fil As Models.File In Me.m_Files
+                    For Each Fil As File In Me.m_Files
                         Fil.Status = FBEnumerations.FileStatus.Active
                     Next
                     Me.SaveFiles(Me.m_Files)
@@ -401,9 +401,9 @@ Namespace Data
         ''' load another file's documents. With FindBase True, it returns the base document at the
         ''' end of the DocPtr chain.
         ''' </summary>
-        Private Function FindDocument(DocumentID As Long, FindBase As Boolean) As Models.Document
+        Private Function FindDocument(DocumentID As Long, FindBase As Boolean) As Document
 
-            Dim Base As Models.Document = Nothing
+            Dim Base As Document = Nothing
 
             ' ID 0 marks an unsaved document, which has no link to follow.
             If DocumentID = 0 Then Throw New Exception("Document MUST have an ID")
@@ -479,7 +479,7 @@ Namespace Data
             Return False
         End Function
 
-        Public Overrides Function DeleteObjectItem_Document(ByVal Document As Models.Document) As Boolean
+        Public Overrides Function DeleteObjectItem_Document(ByVal Document As Document) As Boolean
 
             Dim Ret As Boolean
             Dim OBJ As Document
@@ -506,7 +506,7 @@ Namespace Data
 
         End Function
 
-        Public Overrides Function RestoreObjectItem_Document(ByVal Document As Models.Document) As Boolean
+        Public Overrides Function RestoreObjectItem_Document(ByVal Document As Document) As Boolean
             Return False
         End Function
 
@@ -617,10 +617,10 @@ Namespace Data
             Return False
         End Function
 
-        Public Overrides Function DeleteObjectItem_File(ByVal File As Models.File) As Boolean
+        Public Overrides Function DeleteObjectItem_File(ByVal File As File) As Boolean
 
             Dim Ret As Boolean
-            Dim OBJ As Models.File
+            Dim OBJ As File
 
             If File.FileID <> 0 Then
                 OBJ = Me.m_Files.FindFile(File.ID)
@@ -639,7 +639,7 @@ Namespace Data
 
         End Function
 
-        Public Overrides Function RestoreObjectItem_File(ByVal File As Models.File) As Boolean
+        Public Overrides Function RestoreObjectItem_File(ByVal File As File) As Boolean
             Return False
         End Function
 
@@ -704,7 +704,7 @@ Namespace Data
 
 #Region "Misc Handling"
 
-        Public Overrides Function DeleteObjectItem_Label(ByVal Label As Label) As Boolean
+        Public Overrides Function DeleteObjectItem_Label(ByVal Label As ProjectLabel) As Boolean
             Return False
         End Function
 
@@ -1014,7 +1014,7 @@ Namespace Data
 
 #Region "Binary Data"
 
-        Public Overrides Function GetBinaryData(ByVal Document As Models.Document, ByVal ByteOffset As Long, ByVal ByteCount As Long) As Long
+        Public Overrides Function GetBinaryData(ByVal Document As Document, ByVal ByteOffset As Long, ByVal ByteCount As Long) As Long
 
             ' ByteOffset and ByteCount are not used; the whole file is read. A document that
             ' already holds bytes has them released and gets 0 back. Only an empty document is
@@ -1094,7 +1094,7 @@ Namespace Data
 
         End Function
 
-        Public Overrides Function GetDocumentFileName(ByVal Document As Models.Document, ByRef docLocAlt As String) As String
+        Public Overrides Function GetDocumentFileName(ByVal Document As Document, ByRef docLocAlt As String) As String
 
             If Me.LogMore = True Then System.IO.File.AppendAllText("c:\archive.log", Environment.TickCount.ToString() & " : Get Document FileName - Begin" & vbNewLine)
 
@@ -1326,6 +1326,10 @@ Namespace Data
 
         Public Overrides Function GetCollection_DevKeyMonitoring(ByVal DevKeyMonitoring As DevKeyMonitoringCollection) As System.Data.DataSet
             Return DevKeyMonitoring.Dataset
+        End Function
+
+        Public Overrides Function GetCollection_ExternalDocuments(ByVal ExternalDocuments As ExternalDocumentsCollection) As System.Data.DataSet
+            Return ExternalDocuments.Dataset
         End Function
 
         Public Overrides Function GetCollection_DevKeys(ByVal DevKeys As DevKeyCollection) As System.Data.DataSet
@@ -1649,7 +1653,7 @@ Namespace Data
                     Me.m_Files.Sort(Files.Filter.Sort)
                 End If
 
-                For Each File As Models.File In Me.m_Files
+                For Each File As File In Me.m_Files
 
                     Dim Add As Boolean = True
 
@@ -1824,11 +1828,11 @@ Namespace Data
                         ' position, among matching files, of the first file returned. TotalCount
                         ' goes up for every match, inside or outside the range, so the TotalCount
                         ' table reports the full result size.
-                        If Files.Filter.RangeBegin = 0 OrElse (TotalCount >= Files.Filter.RangeBegin AndAlso Not RangeCount > Files.Filter.RangeLength) Then
+                        If Files.Filter.RangeBegin = 0 OrElse (TotalCount >= Files.Filter.RangeBegin AndAlso RangeCount < Files.Filter.RangeLength) Then
                             'Use count for range checking so if nothing is passed in '
                             'for the range, we get all the results. '
                             RangeCount += 1
-                            Coll.Add(CType(File.Clone(), Models.File))
+                            Coll.Add(CType(File.Clone(), File))
                         End If
                     End If
 
@@ -2444,6 +2448,10 @@ Namespace Data
             Return 0
         End Function
 
+        Public Overrides Function SaveObjectItem_ExternalDocument(ByVal ExternalDocument As ExternalDocument) As Long
+            Return 0
+        End Function
+
         Public Overrides Function SaveObjectItem_Archive(ByVal Archive As Archive) As Long
             Return 0
         End Function
@@ -2546,7 +2554,7 @@ Namespace Data
             Return 1
         End Function
 
-        Public Overrides Function SaveObjectItem_Document(ByVal Document As Models.Document) As Long
+        Public Overrides Function SaveObjectItem_Document(ByVal Document As Document) As Long
 
             ' Document IDs are not made here; the caller must supply one.
             If Document.DocumentID = 0 Then Throw New Exception("Archives MUST have a valid ID on the objects")
@@ -2745,16 +2753,16 @@ Namespace Data
             Return 0
         End Function
 
-        Public Overrides Function SaveObjectItem_File(ByVal File As Models.File) As Long
+        Public Overrides Function SaveObjectItem_File(ByVal File As File) As Long
 
             Static LastID As Long = 0
-            Dim OBJ As Models.File
+            Dim OBJ As File
 
             If File.FileID <> 0 Then
                 ' With SaveStyle NewFile, a nonzero ID is kept and no stored record is removed.
                 ' The clone is then added next to any record that already has that ID.
                 If Not File.SaveStyle = FBEnumerations.FileSaveStyle.NewFile Then
-                    Dim FileFound As Models.File = Me.m_Files.FindFile(File.ID)
+                    Dim FileFound As File = Me.m_Files.FindFile(File.ID)
                     If FileFound IsNot Nothing Then
                         Me.m_Files.Remove(FileFound)
                     End If
@@ -2768,7 +2776,7 @@ Namespace Data
                     ' value the caller put in the field is overwritten.
                     If AutoFld.Type = FBEnumerations.FieldType.AutoCounter Then
                         Dim AutoCntr As Long = 0
-                        For Each AutoFile As Models.File In Me.m_Files
+                        For Each AutoFile As File In Me.m_Files
                             If IsNumeric(AutoFile.Field(AutoFld.Number)) Then
                                 If CLng(AutoFile.Field(AutoFld.Number)) > AutoCntr Then
                                     AutoCntr = CLng(AutoFile.Field(AutoFld.Number))
@@ -2787,7 +2795,7 @@ Namespace Data
                 File.ID = LastID
             End If
 
-            OBJ = CType(File.Clone(), Models.File)
+            OBJ = CType(File.Clone(), File)
             Me.m_Files.Add(OBJ)
             Return File.FileID
 
@@ -2849,7 +2857,7 @@ Namespace Data
 
 #End Region
 
-        Public Overrides Function SaveObjectItem_Label(ByVal Label As Label) As Long
+        Public Overrides Function SaveObjectItem_Label(ByVal Label As ProjectLabel) As Long
             Return 0
         End Function
 
@@ -3189,7 +3197,7 @@ Namespace Data
 
         End Function
 
-        Public Overrides Function SyncCollection_Words(collection As WordCollection, Document As Models.Document) As Boolean
+        Public Overrides Function SyncCollection_Words(collection As WordCollection, Document As Document) As Boolean
 
             Return True
 

@@ -532,7 +532,7 @@ Namespace Data
         Public Overrides Function DeleteObjectItem_IntegrationResource(ByVal IntegrationResource As JalneVan.Integration.IntegrationResource) As Boolean
             Throw New NotImplementedException
         End Function
-        Public Overrides Function DeleteObjectItem_Label(ByVal Label As Label) As Boolean
+        Public Overrides Function DeleteObjectItem_Label(ByVal Label As ProjectLabel) As Boolean
             Throw New NotImplementedException
         End Function
         Public Overrides Function DeleteObjectItem_Monitor(ByVal Monitor As Monitor) As Boolean
@@ -558,23 +558,23 @@ Namespace Data
             Return True
 
         End Function
-        Public Overrides Function DeleteObjectItem_Policy(ByVal Policy As Models.Policy) As Boolean
+        Public Overrides Function DeleteObjectItem_Policy(ByVal Policy As Policy) As Boolean
             Throw New NotImplementedException()
         End Function
         Public Overrides Function GetCollection_Policy(ByVal Policies As PolicyCollection) As DataSet
             ' Do not throw exception for this routine since would break existing functionality.
             Return m_InternalData.GetCollection_Policy(Policies)
         End Function
-        Public Overrides Function SaveObjectItem_Policy(ByVal Policy As Models.Policy) As Long
+        Public Overrides Function SaveObjectItem_Policy(ByVal Policy As Policy) As Long
             Throw New NotImplementedException()
         End Function
-        Public Overrides Function DeleteObjectItem_PolicyRule(ByVal PolicyRule As Models.PolicyRule) As Boolean
+        Public Overrides Function DeleteObjectItem_PolicyRule(ByVal PolicyRule As PolicyRule) As Boolean
             Throw New NotImplementedException()
         End Function
         Public Overrides Function GetCollection_PolicyRule(ByVal PolicyRules As PolicyRuleCollection) As DataSet
             Return m_InternalData.GetCollection_PolicyRule(PolicyRules)
         End Function
-        Public Overrides Function SaveObjectItem_PolicyRule(ByVal PolicyRule As Models.PolicyRule) As Long
+        Public Overrides Function SaveObjectItem_PolicyRule(ByVal PolicyRule As PolicyRule) As Long
             Throw New NotImplementedException()
         End Function
         Public Overrides Function DeleteObjectItem_Reason(ByVal Reason As Reason) As Boolean
@@ -600,7 +600,7 @@ Namespace Data
             Delete(RouteStep, m_RouteStepsCache)
             Return True
         End Function
-        Public Overrides Function DeleteObjectItem_RouteStepChecklist(ByVal RouteStepChecklist As Models.RouteStepChecklist) As Boolean
+        Public Overrides Function DeleteObjectItem_RouteStepChecklist(ByVal RouteStepChecklist As RouteStepChecklist) As Boolean
             Delete(RouteStepChecklist, m_RouteStepChecklistCache)
             Return True
         End Function
@@ -1477,7 +1477,7 @@ Namespace Data
         Public Overrides Function SaveObjectItem_FormCategory(ByVal FormCategory As FormCategory) As Long
             Throw New NotImplementedException
         End Function
-        Public Overrides Function SaveObjectItem_ErrorLogEntry(ByVal entry As Models.ErrorLogEntry) As Long
+        Public Overrides Function SaveObjectItem_ErrorLogEntry(ByVal entry As ErrorLogEntry) As Long
             Throw New NotImplementedException
         End Function
         Public Overrides Function SaveObjectItem_ExtendedProperty(ByVal ExtendedProperty As ExtendedProperty) As Long
@@ -1538,7 +1538,7 @@ Namespace Data
         Public Overrides Function SaveObjectItem_IntegrationResource(ByVal IntegrationResource As JalneVan.Integration.IntegrationResource) As Long
             Throw New NotImplementedException
         End Function
-        Public Overrides Function SaveObjectItem_Label(ByVal Label As Label) As Long
+        Public Overrides Function SaveObjectItem_Label(ByVal Label As ProjectLabel) As Long
             Throw New NotImplementedException
         End Function
         Public Overrides Function SaveObjectItem_Monitor(ByVal Monitor As Monitor) As Long
@@ -2094,10 +2094,10 @@ Namespace Data
             Return m_InternalData.GetCollection_IPAddressRange(ipaddressranges)
         End Function
 
-        Public Overrides Function SaveObjectItem_IPAddressRange(oIPAddressRange As Models.IPAddressRange) As Long
+        Public Overrides Function SaveObjectItem_IPAddressRange(oIPAddressRange As IPAddressRange) As Long
         End Function
 
-        Public Overrides Function DeleteObjectItem_IPAddressRange(oIPAddressRange As Models.IPAddressRange) As Boolean
+        Public Overrides Function DeleteObjectItem_IPAddressRange(oIPAddressRange As IPAddressRange) As Boolean
         End Function
 
 #End Region

@@ -630,7 +630,7 @@ Namespace Data
             ' dropped in this case. Every other request gets either the query's table or an empty
             ' integer-column table, so callers can rely on the table being present.
             If filter.FileID > 0 Or filter.FileID = -100 Or filter.MultiIDs.Count > 0 Then
-                Dim fileIDs As DataTable = FBFunctions.DataSet_AddTableAndColumnRow(ds, "FullTextDocumentIDs", "DocumentID", String.Empty.GetType, String.Empty)
+                FBFunctions.DataSet_AddTableAndColumnRow(ds, "FullTextDocumentIDs", "DocumentID", String.Empty.GetType, String.Empty)
             ElseIf FieldValuesTable IsNot Nothing Then
                 ds.Tables.Add(FieldValuesTable)
             Else
@@ -1024,7 +1024,7 @@ Namespace Data
                         Dim newVal As String = file.Field(idx)
 
                         If oldVal <> newVal Then
-                            Dim ChangeLogType As FBEnumerations.ChangeLogType = If(NewFile, FBEnumerations.ChangeLogType.Write, FBEnumerations.ChangeLogType.Modify)
+                            Dim ChangeLogType As FBEnumerations.ChangeLogType = If(NewFile, FBEnumerations.ChangeLogType.Add, FBEnumerations.ChangeLogType.Edit)
                             LogObjectChange(file.FileID, FBEnumerations.ObjectType.File, file.ChangedBy, ChangeLogType, idx, oldVal, newVal)
                         End If
                     Next

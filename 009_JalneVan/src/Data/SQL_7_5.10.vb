@@ -79,7 +79,7 @@ Namespace Data
 
                 ' The error code and message given here are what FillDataSet_Int receives for a
                 ' failed fill.
-                Return Me.FillDataSet_Int(dbCOM, policies.Filter, EnumTableNames.Policy.ToString, ErrorCodes.GroupList_Populate_Error, ErrorMsgs_SQL.Populating_Groups)
+                Return Me.FillDataSet_Int(dbCOM, policies.Filter, EnumTableNames.Policy.ToString, ErrorCodes.Group_List_Error, My.Resources.ErrorMsgs_SQL.Populating_Groups)
             End Using
         End Function
         ''' <summary>
@@ -116,7 +116,7 @@ Namespace Data
                 dbCOM.Parameters("Sort").Value = policyRules.Filter.Sort
 
                 ' Passes the same table name and error values as the policy list.
-                Return Me.FillDataSet_Int(dbCOM, policyRules.Filter, EnumTableNames.Policy.ToString, ErrorCodes.GroupList_Populate_Error, ErrorMsgs_SQL.Populating_Groups)
+                Return Me.FillDataSet_Int(dbCOM, policyRules.Filter, EnumTableNames.Policy.ToString, ErrorCodes.Group_List_Error, My.Resources.ErrorMsgs_SQL.Populating_Groups)
             End Using
         End Function
 #End Region

@@ -331,7 +331,7 @@ Partial Public Class SQL_7_5
             mCmd.Parameters("DocSetGUID").Direction = ParameterDirection.Input
             ' Guid.Empty is sent as an empty string; any other GUID is sent in its standard text
             ' form.
-            mCmd.Parameters("DocSetGUID").Value = IIf(document.DocSetGUID = Guid.Empty, String.Empty, document.DocSetGUID.ToString)
+            mCmd.Parameters("DocSetGUID").Value = IIf(document.DocSetGUID = System.Guid.Empty, String.Empty, document.DocSetGUID.ToString)
             mCmd.Parameters.Add("SubDividerID", SqlDbType.Int)
             mCmd.Parameters("SubDividerID").Direction = ParameterDirection.Input
             ' A SubDividerID of 0 is sent as Nothing rather than DBNull. SqlClient then sends the

@@ -180,7 +180,7 @@ Inherits BaseData
     ''' Inserts or updates label settings through FB_Label_Save, with LabelID 0 meaning new. The
     ''' procedure returns the new ID in a column named NetLabelID.
     ''' </summary>
-    Public Overrides Function SaveObjectItem_Label(ByVal label As Label) As Long
+    Public Overrides Function SaveObjectItem_Label(ByVal label As ProjectLabel) As Long
         Using cmd As New SqlCommand
             cmd.Connection = MDataConn
             cmd.CommandTimeout = MCommandTimeout

@@ -8,7 +8,7 @@ Namespace Data
         Implements System.Runtime.Serialization.ISerializable, JalneVan.Interfaces.iGetAppliedGroup
 
 
-        Public Overrides Function SaveObjectItem_Plugin(plugin As Core.Models.Plugin) As Long
+        Public Overrides Function SaveObjectItem_Plugin(plugin As Plugin) As Long
             Using Command As SqlClient.SqlCommand = New SqlClient.SqlCommand
                 Command.Connection = MDataConn
                 Command.CommandTimeout = MCommandTimeout
@@ -103,7 +103,7 @@ Namespace Data
             End Using
         End Function
 
-        Public Overrides Function SaveObjectItem_ProcessRouteRevision(ByVal processRouteRevision As Core.Models.ProcessRouteRevision) As Long
+        Public Overrides Function SaveObjectItem_ProcessRouteRevision(ByVal processRouteRevision As ProcessRouteRevision) As Long
             Using Command As SqlClient.SqlCommand = New SqlClient.SqlCommand
                 Command.Connection = MDataConn
                 Command.CommandTimeout = MCommandTimeout

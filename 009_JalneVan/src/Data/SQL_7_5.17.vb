@@ -441,7 +441,7 @@ Namespace Data
                     File.ProjectID = project.ProjectID
                 Next
 
-                For Each label As Label In project.Labels
+                For Each label As ProjectLabel In project.Labels
                     label.ProjectID = project.ProjectID
                 Next
 

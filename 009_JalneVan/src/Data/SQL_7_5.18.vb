@@ -15,11 +15,6 @@ Partial Public Class SQL_7_5
     Inherits BaseData
     Implements Runtime.Serialization.ISerializable, iGetAppliedGroup
 #Region "Inf Calls - Save"
-    ''' <summary>
-    ''' CommandTimeout is in seconds: 10 * 60 = 600, so each procedure call may run up to ten
-    ''' minutes.
-    ''' </summary>
-    Const MCommandTimeout As Integer = 10 * 60
 
 #Region "Record"
     ''' <summary>

@@ -437,7 +437,7 @@ Partial Public Class SQL_7_5
             cmmd.Parameters("Sort").Direction = ParameterDirection.Input
             cmmd.Parameters("Sort").Value = ipaddressranges.Filter.Sort
 
-            Return FillDataSet_Int(cmmd, ipaddressranges.Filter, "IPAddressRange", ErrorCodes.Data_Populate_IPAddressRange, My.Resources.ErrorMsgs_SQL.Populating_IPAddressRange)
+            Return FillDataSet_Int(cmmd, ipaddressranges.Filter, "IPAddressRange", ErrorCodes.IPAddressRange_List_Error, My.Resources.ErrorMsgs_SQL.Populating_IPAddressRange)
         End Using
     End Function
 
@@ -580,7 +580,7 @@ Partial Public Class SQL_7_5
             cmmd.Parameters("SecurityUser").Direction = ParameterDirection.Input
             cmmd.Parameters("SecurityUser").Value = extdocuments.Filter.SecurityUser
 
-            Return FillDataSet_Int(cmmd, extdocuments.Filter, "ExternalDocuments", ErrorCodes.Data_Populate_ExternalDocuments, My.Resources.ErrorMsgs_SQL.Populating_ExternalDocuments)
+            Return FillDataSet_Int(cmmd, extdocuments.Filter, "ExternalDocuments", ErrorCodes.ExternalDocument_List_Error, My.Resources.ErrorMsgs_SQL.Populating_ExternalDocuments)
         End Using
     End Function
 
@@ -614,7 +614,7 @@ Partial Public Class SQL_7_5
             Next
             cmmd.Parameters("MultiID").Value = multiIDs
 
-            Return FillDataSet_Int(cmmd, annotations.Filter, "Annotations", ErrorCodes.Data_Populate_Annotations, My.Resources.ErrorMsgs_SQL.Populating_Annotations)
+            Return FillDataSet_Int(cmmd, annotations.Filter, "Annotations", ErrorCodes.Annotation_List_Error, My.Resources.ErrorMsgs_SQL.Populating_Annotations)
         End Using
     End Function
 
@@ -645,7 +645,7 @@ Partial Public Class SQL_7_5
             cmmd.Parameters("Email").Direction = ParameterDirection.Input
             cmmd.Parameters("Email").Value = anonVisits.Filter.Email
 
-            Return FillDataSet_Int(cmmd, anonVisits.Filter, "AnonVisit", ErrorCodes.Data_Populate_AnonVisit, My.Resources.ErrorMsgs_SQL.Populating_AnonVisits)
+            Return FillDataSet_Int(cmmd, anonVisits.Filter, "AnonVisit", ErrorCodes.AnonVisit_List_Error, My.Resources.ErrorMsgs_SQL.Populating_AnonVisits)
         End Using
 
     End Function
@@ -665,7 +665,7 @@ Partial Public Class SQL_7_5
             cmmd.Parameters("StatusText").Direction = ParameterDirection.Input
             cmmd.Parameters("StatusText").Value = anonVisitStatus.Filter.StatusText
 
-            Return FillDataSet_Int(cmmd, anonVisitStatus.Filter, "AnonVisitStatus", ErrorCodes.Data_Populate_AnonVisitStatus, My.Resources.ErrorMsgs_SQL.Populating_AnonVisitStatus)
+            Return FillDataSet_Int(cmmd, anonVisitStatus.Filter, "AnonVisitStatus", ErrorCodes.AnonVisitStatus_List_Error, My.Resources.ErrorMsgs_SQL.Populating_AnonVisitStatus)
         End Using
     End Function
 
@@ -692,7 +692,7 @@ Partial Public Class SQL_7_5
             cmmd.Parameters("DocumentID").Direction = ParameterDirection.Input
             cmmd.Parameters("DocumentID").Value = anonFormHist.Filter.DocumentID
 
-            Return FillDataSet_Int(cmmd, anonFormHist.Filter, "AnonFormHist", ErrorCodes.Data_Populate_AnonFormHist, My.Resources.ErrorMsgs_SQL.Populating_AnonFormHist)
+            Return FillDataSet_Int(cmmd, anonFormHist.Filter, "AnonFormHist", ErrorCodes.AnonFormHist_List_Error, My.Resources.ErrorMsgs_SQL.Populating_AnonFormHist)
         End Using
     End Function
 
@@ -711,7 +711,7 @@ Partial Public Class SQL_7_5
             cmmd.Parameters("StatusText").Direction = ParameterDirection.Input
             cmmd.Parameters("StatusText").Value = anonFormHistStatus.Filter.StatusText
 
-            Return FillDataSet_Int(cmmd, anonFormHistStatus.Filter, "AnonVisitStatus", ErrorCodes.Data_Populate_AnonFormHistStatus, My.Resources.ErrorMsgs_SQL.Populating_AnonFormHistStatus)
+            Return FillDataSet_Int(cmmd, anonFormHistStatus.Filter, "AnonVisitStatus", ErrorCodes.AnonFormHistStatus_List_Error, My.Resources.ErrorMsgs_SQL.Populating_AnonFormHistStatus)
         End Using
     End Function
 

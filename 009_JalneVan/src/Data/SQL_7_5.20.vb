@@ -95,7 +95,7 @@ Partial Public Class SQL_7_5
     ''' Sends the separator to FB_Separator_Save and returns its id. A SeparatorID of 0 is replaced
     ''' by the id the procedure returns.
     ''' </summary>
-    Public Overrides Function SaveObjectItem_Separator(ByVal separator As Business.Separator) As Long
+    Public Overrides Function SaveObjectItem_Separator(ByVal separator As Separator) As Long
         ' Save the separator to the database
         Using MCommand As New SqlClient.SqlCommand
             With MCommand
@@ -278,7 +278,7 @@ Partial Public Class SQL_7_5
     ''' <summary>
     ''' Writes one key/value pair through FB_Setting_Save. Nothing is read back from the procedure.
     ''' </summary>
-    Public Overrides Function SaveObjectItem_Setting(ByVal setting As Settings.Setting) As Long
+    Public Overrides Function SaveObjectItem_Setting(ByVal setting As Setting) As Long
         ' Save the setting to the database
         Using MCommand As New SqlClient.SqlCommand
             With MCommand
@@ -366,7 +366,7 @@ Partial Public Class SQL_7_5
 
                     ' Save the binary data to the file
                     If MFileName.ToUpper.StartsWith("S3:") Then
-                        S3SaveBinaryData(stamp.BinaryData, MFileName)
+                        JalneVan.AWS_S3.Functions.S3SaveBinaryData(stamp.BinaryData, MFileName)
                     Else
                         stamp.SaveToDisk(MFileName)
                     End If
@@ -376,7 +376,7 @@ Partial Public Class SQL_7_5
                     ' never attempted.
                     If MAlternateFile <> String.Empty Then
                         If MAlternateFile.ToUpper.StartsWith("S3:") Then
-                            S3SaveBinaryData(stamp.BinaryData, MAlternateFile)
+                            JalneVan.AWS_S3.Functions.S3SaveBinaryData(stamp.BinaryData, MAlternateFile)
                         Else
                             stamp.SaveToDisk(MAlternateFile)
                         End If

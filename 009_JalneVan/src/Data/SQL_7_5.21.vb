@@ -196,7 +196,7 @@ Namespace Data
 
 #End Region
 #Region "Word"
-        Public Overrides Function SaveObjectItem_Word(ByVal word As JalneVan.Business.Word) As Long
+        Public Overrides Function SaveObjectItem_Word(ByVal word As Word) As Long
             Using userCmd As New SqlCommand()
                 userCmd.Connection = MDataConn
                 userCmd.CommandTimeout = MCommandTimeout

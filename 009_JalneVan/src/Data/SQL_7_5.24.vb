@@ -56,11 +56,11 @@ Namespace Data
 
             End Try
 
-            Dim lBaseBusiness As BaseBusiness
+            Dim lBaseBusiness As Business.BaseBusiness
 
             ' FindParent must return a BaseBusiness with a LoggedInUser. Otherwise the next lines
             ' fail after the row is already deleted.
-            lBaseBusiness = CType(securityHeader.FindParent(ObjectType.Business), BaseBusiness)
+            lBaseBusiness = CType(securityHeader.FindParent(ObjectType.Business), Business.BaseBusiness)
 
             ' The loggable value is read from the in-memory object after the row is gone. It is
             ' passed twice to LogObjectChange, once as each of the last two arguments.
@@ -356,7 +356,7 @@ Namespace Data
     ''' This runs FB_Label_Delete for the label's ID. It returns True on success, and every failure
     ''' throws.
     ''' </summary>
-    Public Overrides Function DeleteObjectItem_Label(ByVal label As Label) As Boolean
+    Public Overrides Function DeleteObjectItem_Label(ByVal label As ProjectLabel) As Boolean
 
         Using lCommand As New SqlCommand()
 

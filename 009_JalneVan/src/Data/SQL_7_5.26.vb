@@ -47,7 +47,7 @@ Partial Public Class SQL_7_5
                 cmd.Parameters("SyncFlag").Value = myServerGroup.SyncFlag
                 ' Parameters are filled before this check, but only items with a flag other than
                 ' NoChanges reach the database.
-                If myServerGroup.SyncFlag <> Enums.ObjectSyncFlag.NoChanges Then
+                If myServerGroup.SyncFlag <> Enums.ObjectSyncFlag.NoChange Then
                     Try
                         cmd.ExecuteNonQuery()
                         ' Deleted items are collected here and removed after the loop, so the
@@ -60,7 +60,7 @@ Partial Public Class SQL_7_5
                         ' that item keeps its flag and the loop stops. Earlier items are already
                         ' written and reset, so a retry resends only the failed item and the ones
                         ' after it.
-                        myServerGroup.SyncFlag = Enums.ObjectSyncFlag.NoChanges
+                        myServerGroup.SyncFlag = Enums.ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(ErrorCodes.ServerGroup_Sync_Custom_Error, ex)
                     End Try
@@ -109,14 +109,14 @@ Partial Public Class SQL_7_5
             For Each myServer As Server In servers
                 cmd.Parameters("ServerID").Value = myServer.ServerID
                 cmd.Parameters("SyncFlag").Value = myServer.SyncFlag
-                If myServer.SyncFlag <> Enums.ObjectSyncFlag.NoChanges Then
+                If myServer.SyncFlag <> Enums.ObjectSyncFlag.NoChange Then
                     Try
                         cmd.ExecuteNonQuery()
                         If myServer.SyncFlag = Enums.ObjectSyncFlag.Delete Then
                             removeList.Add(myServer)
                         End If
 
-                        myServer.SyncFlag = Enums.ObjectSyncFlag.NoChanges
+                        myServer.SyncFlag = Enums.ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(ErrorCodes.Server_Sync_Custom_Error, ex)
                     End Try
@@ -159,14 +159,14 @@ Partial Public Class SQL_7_5
             For Each myUser As User In collection
                 cmd.Parameters("UserID").Value = myUser.UserID
                 cmd.Parameters("SyncFlag").Value = myUser.SyncFlag
-                If myUser.SyncFlag <> Enums.ObjectSyncFlag.NoChanges Then
+                If myUser.SyncFlag <> Enums.ObjectSyncFlag.NoChange Then
                     Try
                         cmd.ExecuteNonQuery()
                         If myUser.SyncFlag = Enums.ObjectSyncFlag.Delete Then
                             removeList.Add(myUser)
                         End If
 
-                        myUser.SyncFlag = Enums.ObjectSyncFlag.NoChanges
+                        myUser.SyncFlag = Enums.ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(ErrorCodes.User_Sync_Custom_Error, ex)
                     End Try
@@ -384,7 +384,7 @@ Partial Public Class SQL_7_5
                     cmd.Parameters("Width").Value = myWord.Width()
                     cmd.Parameters("Height").Value = myWord.Height()
                     cmd.Parameters("Page").Value = myWord.Page()
-                    cmd.Parameters("Word").Value = myWord.Word()
+                    cmd.Parameters("Word").Value = myWord.buv()
                     Try
                         cmd.ExecuteNonQuery()
                     Catch ex As Exception
@@ -429,7 +429,7 @@ Partial Public Class SQL_7_5
                 cmd.Parameters("UserID").Value = myChecklistComplete.CreatedBy
                 cmd.Parameters("SyncFlag").Value = myChecklistComplete.SyncFlag
                 cmd.Parameters("RouteStepChecklistID").Value = myChecklistComplete.RouteStepChecklistID
-                If myChecklistComplete.SyncFlag <> Enums.ObjectSyncFlag.NoChanges Then
+                If myChecklistComplete.SyncFlag <> Enums.ObjectSyncFlag.NoChange Then
                     Try
                         cmd.ExecuteNonQuery()
 
@@ -437,7 +437,7 @@ Partial Public Class SQL_7_5
                             removeList.Add(myChecklistComplete)
                         End If
 
-                        myChecklistComplete.SyncFlag = Enums.ObjectSyncFlag.NoChanges
+                        myChecklistComplete.SyncFlag = Enums.ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(ErrorCodes.User_Sync_Custom_Error, ex)
                     End Try
@@ -484,14 +484,14 @@ Partial Public Class SQL_7_5
             For Each myFormCategory As FormCategory In collection
                 cmd.Parameters("FormCategoryID").Value = myFormCategory.FormCategoryID
                 cmd.Parameters("SyncFlag").Value = myFormCategory.SyncFlag
-                If myFormCategory.SyncFlag <> Enums.ObjectSyncFlag.NoChanges Then
+                If myFormCategory.SyncFlag <> Enums.ObjectSyncFlag.NoChange Then
                     Try
                         cmd.ExecuteNonQuery()
                         If myFormCategory.SyncFlag = Enums.ObjectSyncFlag.Delete Then
                             removeList.Add(myFormCategory)
                         End If
 
-                        myFormCategory.SyncFlag = Enums.ObjectSyncFlag.NoChanges
+                        myFormCategory.SyncFlag = Enums.ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(ErrorCodes.FormCategory_Sync_Custom_Error, ex)
                     End Try
@@ -534,14 +534,14 @@ Partial Public Class SQL_7_5
             For Each myEform As Eform In collection
                 cmd.Parameters("EformID").Value = myEform.EformID
                 cmd.Parameters("SyncFlag").Value = myEform.SyncFlag
-                If myEform.SyncFlag <> Enums.ObjectSyncFlag.NoChanges Then
+                If myEform.SyncFlag <> Enums.ObjectSyncFlag.NoChange Then
                     Try
                         cmd.ExecuteNonQuery()
                         If myEform.SyncFlag = Enums.ObjectSyncFlag.Delete Then
                             removeList.Add(myEform)
                         End If
 
-                        myEform.SyncFlag = Enums.ObjectSyncFlag.NoChanges
+                        myEform.SyncFlag = Enums.ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(ErrorCodes.Eform_Sync_Custom_Error, ex)
                     End Try

@@ -24,7 +24,7 @@ Namespace Data
 #End Region
 
 #Region "Public Methods"
-    Public Overrides Function RunReport(report As Models.Report) As DataSet
+    Public Overrides Function RunReport(report As Report) As DataSet
       Using cmd As New SqlCommand
         ' ------------------------------------------------------------------
         ' *** Deprecated - As of FB 7.4 "Text" report type no longer exists
@@ -189,7 +189,7 @@ Namespace Data
     ''' <summary>
     ''' Runs on the shared MDataConn, so OpenConnection must have been called first.
     ''' </summary>
-    Public Function Get_AppliedGroupData(groups As Models.GroupCollection) As System.Data.DataSet Implements iGetAppliedGroup.Get_AppliedGroupData
+    Public Function Get_AppliedGroupData(groups As GroupCollection) As System.Data.DataSet Implements iGetAppliedGroup.Get_AppliedGroupData
       Using cmd As New SqlCommand
         cmd.Connection = MDataConn
         cmd.CommandTimeout = MCommandTimeout
@@ -208,7 +208,7 @@ Namespace Data
     ''' <summary>
     ''' Runs on the shared MDataConn, so OpenConnection must have been called first.
     ''' </summary>
-    Public Function Get_UserGroupsAndProjects(groups As GroupCollection) As DataSet Implements iGetAppliedGroup.Get_UserGroupsAndProjects
+    Public Function Get_UserGroupsAndProjects(groups As GroupCollection) As DataSet
       Using cmd As New SqlCommand
         cmd.Connection = MDataConn
         cmd.CommandTimeout = MCommandTimeout
@@ -285,7 +285,7 @@ Namespace Data
     ''' Unlike the other path lookups, this one creates and opens MDataConn itself if needed and
     ''' leaves it open. The lookup key is document.OriginID.
     ''' </summary>
-    Public Overrides Function GetDocumentFileName(document As JalneVan.Models.Document, ByRef docLocAlt As String) As String
+    Public Overrides Function GetDocumentFileName(document As Document, ByRef docLocAlt As String) As String
       Using cmd As New SqlCommand
         ' Open the connection if it hasn't been opened yet.
         If MDataConn Is Nothing Then
@@ -337,7 +337,7 @@ Namespace Data
     ''' Needs MDataConn to be open already, because this method does not open it. With no row the
     ''' result is empty and altLoc is left unchanged, the same as the other path lookups.
     ''' </summary>
-    Public Overrides Function GetDocumentSigFileName(documentSig As JalneVan.Models.DocumentSig, ByRef altLoc As String) As String
+    Public Overrides Function GetDocumentSigFileName(documentSig As DocumentSig, ByRef altLoc As String) As String
       Using cmd As New SqlCommand
         cmd.Connection = MDataConn
         cmd.CommandTimeout = MCommandTimeout
@@ -371,7 +371,7 @@ Namespace Data
     ''' <summary>
     ''' Needs an open MDataConn. It reads only the first row, the same as GetDocumentSigFileName.
     ''' </summary>
-    Public Overrides Function GetEformFileName(eform As JalneVan.Models.Eform, ByRef altLoc As String) As String
+    Public Overrides Function GetEformFileName(eform As Eform, ByRef altLoc As String) As String
       Using cmd As New SqlCommand
         cmd.Connection = MDataConn
         cmd.CommandTimeout = MCommandTimeout
@@ -405,7 +405,7 @@ Namespace Data
     ''' <summary>
     ''' Needs an open MDataConn. It reads only the first row, the same as GetDocumentSigFileName.
     ''' </summary>
-    Public Overrides Function GetOverlayFileName(overlay As JalneVan.Models.Overlay, ByRef altLoc As String) As String
+    Public Overrides Function GetOverlayFileName(overlay As Overlay, ByRef altLoc As String) As String
       Using cmd As New SqlCommand
         cmd.Connection = MDataConn
         cmd.CommandTimeout = MCommandTimeout
@@ -473,7 +473,7 @@ Namespace Data
     ''' <summary>
     ''' Needs an open MDataConn. It reads only the first row, the same as GetDocumentSigFileName.
     ''' </summary>
-    Public Overrides Function GetStampFileName(stamp As Models.Stamp, ByRef altLoc As String) As String
+    Public Overrides Function GetStampFileName(stamp As Stamp, ByRef altLoc As String) As String
       Using cmd As New SqlCommand
         cmd.Connection = MDataConn
         cmd.CommandTimeout = MCommandTimeout
@@ -541,7 +541,7 @@ Namespace Data
 
 #Region "Activity"
     Private Function PasswordHash(inString As String) As String
-      Return Standard.HashString(inString)
+      Return Encryption.Standard.HashString(inString)
     End Function
 
     Public Overrides Sub CallActivity(code As Integer, activity As String)

@@ -27,6 +27,7 @@ Namespace Data
         Partial Public Class SessionHolder
             Public Property SessionId As Long
             Public Property UserName As String
+            Public Property LoginTime As Date
         End Class
 
 #End Region
@@ -136,13 +137,13 @@ Namespace Data
                                   " ErrorCount=" & GetErrorsCount()
                     ' Values that may contain spaces or "=" are URL-encoded so they cannot break
                     ' the "Name=value" pairs.
-                    strSummary &= " Connection=" & Web.HttpUtility.UrlEncode(Connection)
-                    strSummary &= " MachineName=" & Web.HttpUtility.UrlEncode(Environment.MachineName)
+                    strSummary &= " Connection=" & System.Web.HttpUtility.UrlEncode(Connection)
+                    strSummary &= " MachineName=" & System.Web.HttpUtility.UrlEncode(Environment.MachineName)
                     strSummary &= " FileTrackingCount=" & GetFileTrackingCount()
                     ' HttpContext.Current is Nothing outside a web request, for example in a
                     ' service or a test, so InstallPath is added only when a request is running.
-                    If Not Web.HttpContext.Current Is Nothing Then
-                        strSummary &= " InstallPath=" & Web.HttpUtility.UrlEncode(Web.HttpContext.Current.Server.MapPath("/"))
+                    If Not System.Web.HttpContext.Current Is Nothing Then
+                        strSummary &= " InstallPath=" & System.Web.HttpUtility.UrlEncode(System.Web.HttpContext.Current.Server.MapPath("/"))
                     End If
                 End Using
 

@@ -51,15 +51,15 @@ Partial Public Class SQL_7_5
             ' sends Editing 0 and Viewing 0, ViewOnly sends 0 and 1, and Editable sends 1 and 1.
             ' Editing 1 with Viewing 0 is never sent.
             Select Case fieldSecurities.Filter.AccessRights
-                Case Is = Core.FieldAccessRights.NoAccess
+                Case Is = FBEnumerations.FieldSecurityAccessRights.NoAccess
                     theCommand.Parameters("Editing").Value = 0
                     theCommand.Parameters("Viewing").Value = 0
 
-                Case Is = Core.FieldAccessRights.ViewOnly
+                Case Is = FBEnumerations.FieldSecurityAccessRights.ReadOnlyAccess
                     theCommand.Parameters("Editing").Value = 0
                     theCommand.Parameters("Viewing").Value = 1
 
-                Case Is = Core.FieldAccessRights.Editable
+                Case Is = FBEnumerations.FieldSecurityAccessRights.ReadWriteAccess
                     theCommand.Parameters("Editing").Value = 1
                     theCommand.Parameters("Viewing").Value = 1
 

@@ -26,14 +26,14 @@ Partial Public Class SQL_7_5
         Using sqlComm As New SqlCommand
             ' Deleted entries are gathered here and removed after the loop, so the collection is
             ' not changed while For Each walks it.
-            Dim removeItems As New List(Of Models.File)
+            Dim removeItems As New List(Of File)
 
             'Create the SQL connection string        
             sqlComm.Connection = MDataConn
 
             'Create the SQL Command String
             sqlComm.CommandTimeout = MCommandTimeout
-            sqlComm.CommandType = CommandType.StoredProcedure
+            sqlComm.CommandType = System.Data.CommandType.StoredProcedure
             sqlComm.CommandText = "FB_Clipboard_Sync"
 
             'Set up the SQL Parameters
@@ -49,13 +49,13 @@ Partial Public Class SQL_7_5
             sqlComm.Parameters.Add("SyncFlag", SqlDbType.Int)
             sqlComm.Parameters("SyncFlag").Direction = ParameterDirection.Input
 
-            'Call the proc for each File entry if the SyncFlag is not ObjectSyncFlag.NoFlag
-            For Each docfile As Models.File In collection
+            'Call the proc for each File entry if the SyncFlag is not ObjectSyncFlag.NoChange
+            For Each docfile As File In collection
                 sqlComm.Parameters("FileID").Value = docfile.FileID
                 sqlComm.Parameters("SyncFlag").Value = docfile.SyncFlag
                 ' Values are assigned above for every entry, but only flagged entries reach the
                 ' database.
-                If docfile.SyncFlag <> ObjectSyncFlag.NoFlag Then
+                If docfile.SyncFlag <> ObjectSyncFlag.NoChange Then
                     Try
                         ' Each flagged entry is its own proc call. If one fails, the calls for
                         ' earlier entries have already run.
@@ -70,7 +70,7 @@ Partial Public Class SQL_7_5
                         ' fails keeps its flag. Entries handled before it are already NoFlag, and
                         ' the deleted ones among them stay in the collection because the throw
                         ' skips the removal below.
-                        docfile.SyncFlag = ObjectSyncFlag.NoFlag
+                        docfile.SyncFlag = ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         ' Failures are reported under the same clipboard error code whether the
                         ' flag was an add or a delete. The original exception is kept inside.
@@ -80,7 +80,7 @@ Partial Public Class SQL_7_5
             Next
 
             If removeItems.Count > 0 Then
-                For Each removeItem As Models.File In removeItems
+                For Each removeItem As File In removeItems
                     collection.Remove(removeItem)
                 Next
             End If
@@ -106,7 +106,7 @@ Partial Public Class SQL_7_5
 
             'Create the SQL Command String
             sqlComm.CommandTimeout = MCommandTimeout
-            sqlComm.CommandType = CommandType.StoredProcedure
+            sqlComm.CommandType = System.Data.CommandType.StoredProcedure
             ' This is the same proc as SyncCollection_Clipboard, with an extra DocumentID. Each
             ' row sends a file ID and a document ID together.
             sqlComm.CommandText = "FB_Clipboard_Sync"
@@ -126,13 +126,13 @@ Partial Public Class SQL_7_5
             sqlComm.Parameters("SyncFlag").Direction = ParameterDirection.Input
 
 
-            'Call the proc for each SubDivider entry if the SyncFlag is not ObjectSyncFlag.NoFlag
+            'Call the proc for each SubDivider entry if the SyncFlag is not ObjectSyncFlag.NoChange
             For Each subDivider As SubDivider In collection
                 ' All three values are set for every subdivider, but only flagged ones are sent.
                 sqlComm.Parameters("DocumentID").Value = subDivider.DocumentId
                 sqlComm.Parameters("FileID").Value = subDivider.FileId
                 sqlComm.Parameters("SyncFlag").Value = subDivider.SyncFlag
-                If subDivider.SyncFlag <> ObjectSyncFlag.NoFlag Then
+                If subDivider.SyncFlag <> ObjectSyncFlag.NoChange Then
                     Try
                         sqlComm.ExecuteNonQuery()
 
@@ -143,7 +143,7 @@ Partial Public Class SQL_7_5
 
                         ' This is cleared only on success. On failure, subdividers handled earlier
                         ' are NoFlag and their deleted ones remain in the collection.
-                        subDivider.SyncFlag = ObjectSyncFlag.NoFlag
+                        subDivider.SyncFlag = ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(FBEnumerations.ErrorCodes.Clipboard_Add_Custom_Error, ex)
                     End Try
@@ -176,11 +176,11 @@ Partial Public Class SQL_7_5
 
         dividerChanged = False
 
-        'Build the list from each Divider entry and note whether any SyncFlag is not ObjectSyncFlag.NoFlag
+        'Build the list from each Divider entry and note whether any SyncFlag is not ObjectSyncFlag.NoChange
         For Each divider As Divider In collection
             ' Every entry goes into the list, including unchanged ones with their NoFlag value. A
             ' single changed entry is enough to send the whole list in one call.
-            If divider.SyncFlag <> ObjectSyncFlag.NoFlag Then dividerChanged = True
+            If divider.SyncFlag <> ObjectSyncFlag.NoChange Then dividerChanged = True
             'params are bein passed int he format (dividerID.ActionToDo.Access,)'E.g. "23.1.2," (always delimted with the "." and the ","
             sb.AppendFormat("{0}.{1}.{2},", divider.DividerID, Convert.ToInt32(divider.SyncFlag), Convert.ToInt32(divider.Access))
             If divider.SyncFlag = ObjectSyncFlag.Deleted Then
@@ -189,7 +189,7 @@ Partial Public Class SQL_7_5
             ' Flags are cleared while the list is being built, before the proc runs. If the call
             ' below fails, every entry is already NoFlag and no deleted entry has been removed, so
             ' calling this method again finds nothing changed and sends nothing.
-            divider.SyncFlag = ObjectSyncFlag.NoFlag
+            divider.SyncFlag = ObjectSyncFlag.NoChange
         Next
 
         ' If no entry is flagged, or the collection is empty, no command is created and nothing
@@ -203,7 +203,7 @@ Partial Public Class SQL_7_5
 
                     'Create the SQL Command String
                     sqlComm.CommandTimeout = MCommandTimeout
-                    sqlComm.CommandType = CommandType.StoredProcedure
+                    sqlComm.CommandType = System.Data.CommandType.StoredProcedure
                     sqlComm.CommandText = "FB_Group_Divider_Sync"
 
                     'Set up the SQL Parameters
@@ -255,7 +255,7 @@ Partial Public Class SQL_7_5
 
             'Create the SQL Command String
             sqlComm.CommandTimeout = MCommandTimeout
-            sqlComm.CommandType = CommandType.StoredProcedure
+            sqlComm.CommandType = System.Data.CommandType.StoredProcedure
             sqlComm.CommandText = "FB_Group_User_Sync"
 
             'Set up the SQL Parameters
@@ -273,12 +273,12 @@ Partial Public Class SQL_7_5
             sqlComm.Parameters.Add("GroupAdmin", SqlDbType.Bit)
             sqlComm.Parameters("GroupAdmin").Direction = ParameterDirection.Input
 
-            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoFlag
+            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoChange
             For Each group As Group In collection
                 sqlComm.Parameters("GroupID").Value = group.GroupID
                 sqlComm.Parameters("SyncFlag").Value = group.SyncFlag
                 sqlComm.Parameters("GroupAdmin").Value = group.GroupAdmin
-                If group.SyncFlag <> ObjectSyncFlag.NoFlag Then
+                If group.SyncFlag <> ObjectSyncFlag.NoChange Then
                     Try
                         sqlComm.ExecuteNonQuery()
 
@@ -289,7 +289,7 @@ Partial Public Class SQL_7_5
 
                         ' This is cleared only after a successful call. The group that fails keeps
                         ' its flag, and earlier deleted groups stay in the collection.
-                        group.SyncFlag = ObjectSyncFlag.NoFlag
+                        group.SyncFlag = ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(FBEnumerations.ErrorCodes.Group_Sync_Custom_Error, ex)
                     End Try
@@ -320,7 +320,7 @@ Partial Public Class SQL_7_5
 
             'Create the SQL Command String
             sqlComm.CommandTimeout = MCommandTimeout
-            sqlComm.CommandType = CommandType.StoredProcedure
+            sqlComm.CommandType = System.Data.CommandType.StoredProcedure
             sqlComm.CommandText = "FB_Plugin_Group_Sync"
 
             'Set up the SQL Parameters
@@ -336,11 +336,11 @@ Partial Public Class SQL_7_5
             sqlComm.Parameters.Add("SyncFlag", SqlDbType.Int)
             sqlComm.Parameters("SyncFlag").Direction = ParameterDirection.Input
 
-            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoFlag
+            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoChange
             For Each group As Group In collection
                 sqlComm.Parameters("GroupID").Value = group.GroupID
                 sqlComm.Parameters("SyncFlag").Value = group.SyncFlag
-                If group.SyncFlag <> ObjectSyncFlag.NoFlag Then
+                If group.SyncFlag <> ObjectSyncFlag.NoChange Then
                     Try
                         sqlComm.ExecuteNonQuery()
 
@@ -351,7 +351,7 @@ Partial Public Class SQL_7_5
 
                         ' The group that fails keeps its flag. Earlier groups are already NoFlag,
                         ' and their deleted entries are not removed.
-                        group.SyncFlag = ObjectSyncFlag.NoFlag
+                        group.SyncFlag = ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(FBEnumerations.ErrorCodes.Group_Sync_Custom_Error, ex)
                     End Try
@@ -382,7 +382,7 @@ Partial Public Class SQL_7_5
 
             'Create the SQL Command String
             sqlComm.CommandTimeout = MCommandTimeout
-            sqlComm.CommandType = CommandType.StoredProcedure
+            sqlComm.CommandType = System.Data.CommandType.StoredProcedure
             sqlComm.CommandText = "FB_Widget_Group_Sync"
 
             'Set up the SQL Parameters
@@ -397,11 +397,11 @@ Partial Public Class SQL_7_5
             sqlComm.Parameters.Add("SyncFlag", SqlDbType.Int)
             sqlComm.Parameters("SyncFlag").Direction = ParameterDirection.Input
 
-            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoFlag
+            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoChange
             For Each group As Group In collection
                 sqlComm.Parameters("GroupID").Value = group.GroupID
                 sqlComm.Parameters("SyncFlag").Value = group.SyncFlag
-                If group.SyncFlag <> ObjectSyncFlag.NoFlag Then
+                If group.SyncFlag <> ObjectSyncFlag.NoChange Then
                     Try
                         sqlComm.ExecuteNonQuery()
 
@@ -412,7 +412,7 @@ Partial Public Class SQL_7_5
 
                         ' The group that fails keeps its flag. Earlier deleted groups stay in the
                         ' collection.
-                        group.SyncFlag = ObjectSyncFlag.NoFlag
+                        group.SyncFlag = ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(FBEnumerations.ErrorCodes.Group_Sync_Custom_Error, ex)
                     End Try
@@ -444,7 +444,7 @@ Partial Public Class SQL_7_5
 
             'Create the SQL Command String
             sqlComm.CommandTimeout = MCommandTimeout
-            sqlComm.CommandType = CommandType.StoredProcedure
+            sqlComm.CommandType = System.Data.CommandType.StoredProcedure
             sqlComm.CommandText = "FB_FileRelations_Group_Sync"
 
             'Set up the SQL Parameters
@@ -459,11 +459,11 @@ Partial Public Class SQL_7_5
             sqlComm.Parameters.Add("SyncFlag", SqlDbType.Int)
             sqlComm.Parameters("SyncFlag").Direction = ParameterDirection.Input
 
-            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoFlag
+            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoChange
             For Each group As Group In collection
                 sqlComm.Parameters("GroupID").Value = group.GroupID
                 sqlComm.Parameters("SyncFlag").Value = group.SyncFlag
-                If group.SyncFlag <> ObjectSyncFlag.NoFlag Then
+                If group.SyncFlag <> ObjectSyncFlag.NoChange Then
                     Try
                         sqlComm.ExecuteNonQuery()
 
@@ -474,7 +474,7 @@ Partial Public Class SQL_7_5
 
                         ' The group that fails keeps its flag. Earlier deleted groups are not
                         ' removed.
-                        group.SyncFlag = ObjectSyncFlag.NoFlag
+                        group.SyncFlag = ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(FBEnumerations.ErrorCodes.Group_Sync_Custom_Error, ex)
                     End Try
@@ -506,7 +506,7 @@ Partial Public Class SQL_7_5
 
             'Create the SQL Command String
             sqlComm.CommandTimeout = MCommandTimeout
-            sqlComm.CommandType = CommandType.StoredProcedure
+            sqlComm.CommandType = System.Data.CommandType.StoredProcedure
             sqlComm.CommandText = "FB_EForm_Group_Sync"
 
             'Set up the SQL Parameters
@@ -528,14 +528,14 @@ Partial Public Class SQL_7_5
             sqlComm.Parameters.Add("SyncFlag", SqlDbType.Int)
             sqlComm.Parameters("SyncFlag").Direction = ParameterDirection.Input
 
-            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoFlag
+            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoChange
             For Each eformGroup As EformGroup In collection
                 sqlComm.Parameters("GroupID").Value = eformGroup.GroupID
                 sqlComm.Parameters("EFormID").Value = eformGroup.EformID
                 ' Priority is sent for every flagged row, deletes included.
                 sqlComm.Parameters("Priority").Value = eformGroup.Priority
                 sqlComm.Parameters("SyncFlag").Value = eformGroup.SyncFlag
-                If eformGroup.SyncFlag <> ObjectSyncFlag.NoFlag Then
+                If eformGroup.SyncFlag <> ObjectSyncFlag.NoChange Then
                     Try
                         sqlComm.ExecuteNonQuery()
 
@@ -546,7 +546,7 @@ Partial Public Class SQL_7_5
 
                         ' The entry that fails keeps its flag. Earlier deleted entries stay in the
                         ' collection.
-                        eformGroup.SyncFlag = ObjectSyncFlag.NoFlag
+                        eformGroup.SyncFlag = ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         ' Eform failures use the shared group sync error code.
                         Throw New FBException(FBEnumerations.ErrorCodes.Group_Sync_Custom_Error, ex)
@@ -580,7 +580,7 @@ Partial Public Class SQL_7_5
 
             'Create the SQL Command String
             sqlComm.CommandTimeout = MCommandTimeout
-            sqlComm.CommandType = CommandType.StoredProcedure
+            sqlComm.CommandType = System.Data.CommandType.StoredProcedure
             sqlComm.CommandText = "FB_Report_Group_Sync"
 
             'Set up the SQL Parameters
@@ -595,11 +595,11 @@ Partial Public Class SQL_7_5
             sqlComm.Parameters.Add("SyncFlag", SqlDbType.Int)
             sqlComm.Parameters("SyncFlag").Direction = ParameterDirection.Input
 
-            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoFlag
+            'Call the proc for each Group entry if the SyncFlag is not ObjectSyncFlag.NoChange
             For Each group As Group In collection
                 sqlComm.Parameters("GroupID").Value = group.GroupID
                 sqlComm.Parameters("SyncFlag").Value = group.SyncFlag
-                If group.SyncFlag <> ObjectSyncFlag.NoFlag Then
+                If group.SyncFlag <> ObjectSyncFlag.NoChange Then
                     Try
                         sqlComm.ExecuteNonQuery()
 
@@ -610,7 +610,7 @@ Partial Public Class SQL_7_5
 
                         ' The group that fails keeps its flag. Earlier deleted groups are not
                         ' removed.
-                        group.SyncFlag = ObjectSyncFlag.NoFlag
+                        group.SyncFlag = ObjectSyncFlag.NoChange
                     Catch ex As Exception
                         Throw New FBException(FBEnumerations.ErrorCodes.Group_Sync_Custom_Error, ex)
                     End Try
@@ -641,7 +641,7 @@ Partial Public Class SQL_7_5
 
             'Create the SQL Command String
             sqlComm.CommandTimeout = MCommandTimeout
-            sqlComm.CommandType = CommandType.StoredProcedure
+            sqlComm.CommandType = System.Data.CommandType.StoredProcedure
             ' SyncCollection_Projects calls this same proc with the roles swapped. Here ProjectID
             ' is fixed and MultiID lists group IDs; there GroupID is fixed and MultiID lists
             ' project IDs.
@@ -663,9 +663,9 @@ Partial Public Class SQL_7_5
             Dim changed As Boolean = False
 
 
-            'Build the list from each Group entry and note whether any SyncFlag is not ObjectSyncFlag.NoFlag
+            'Build the list from each Group entry and note whether any SyncFlag is not ObjectSyncFlag.NoChange
             For Each group As Group In collection
-                If group.SyncFlag <> ObjectSyncFlag.NoFlag Then changed = True
+                If group.SyncFlag <> ObjectSyncFlag.NoChange Then changed = True
                 ' Pairs use an underscore, unlike the dot format of the divider list. Groups 7 and
                 ' 9 with flag values 1 and 2 give "7_1,9_2,".
                 sb.AppendFormat("{0}_{1},", group.GroupID, Convert.ToInt32(group.SyncFlag))
@@ -675,7 +675,7 @@ Partial Public Class SQL_7_5
                 ' Flags are cleared before the call. If the call fails, no entry keeps its flag
                 ' and deleted groups stay in the collection, because the exception skips the
                 ' removal below.
-                group.SyncFlag = ObjectSyncFlag.NoFlag
+                group.SyncFlag = ObjectSyncFlag.NoChange
             Next
 
             ' MultiID is added and the proc is called only when at least one group is flagged. An
@@ -718,7 +718,7 @@ Partial Public Class SQL_7_5
 
             'Create the SQL Command String
             sqlComm.CommandTimeout = MCommandTimeout
-            sqlComm.CommandType = CommandType.StoredProcedure
+            sqlComm.CommandType = System.Data.CommandType.StoredProcedure
             sqlComm.CommandText = "FB_Project_Group_Sync"
 
             'Set up the SQL Parameters
@@ -736,9 +736,9 @@ Partial Public Class SQL_7_5
             Dim sb As New System.Text.StringBuilder
             Dim changed As Boolean = False
 
-            'Build the list from each Project entry and note whether any SyncFlag is not ObjectSyncFlag.NoFlag
+            'Build the list from each Project entry and note whether any SyncFlag is not ObjectSyncFlag.NoChange
             For Each project As Project In collection
-                If project.SyncFlag <> ObjectSyncFlag.NoFlag Then changed = True
+                If project.SyncFlag <> ObjectSyncFlag.NoChange Then changed = True
                 ' Projects 3 and 5 with flag values 2 and 0 give "3_2,5_0,". Unchanged projects
                 ' are listed as well.
                 sb.AppendFormat("{0}_{1},", project.ProjectID, Convert.ToInt32(project.SyncFlag))
@@ -747,7 +747,7 @@ Partial Public Class SQL_7_5
                 End If
                 ' Flags are cleared before the proc runs. If the call fails, every project is
                 ' already NoFlag and deleted ones are not removed.
-                project.SyncFlag = ObjectSyncFlag.NoFlag
+                project.SyncFlag = ObjectSyncFlag.NoChange
 
             Next
             ' No flagged project means no MultiID parameter and no call.
@@ -789,11 +789,11 @@ Partial Public Class SQL_7_5
 
         separatorChanged = False
 
-        'Build the list from each Separator entry and note whether any SyncFlag is not ObjectSyncFlag.NoFlag
+        'Build the list from each Separator entry and note whether any SyncFlag is not ObjectSyncFlag.NoChange
         For Each separator As Separator In collection
             ' Every separator goes into the list, including unchanged ones. A single change sends
             ' the whole list.
-            If separator.SyncFlag <> ObjectSyncFlag.NoFlag Then separatorChanged = True
+            If separator.SyncFlag <> ObjectSyncFlag.NoChange Then separatorChanged = True
             'params are bein passed int he format (separatorID.ActionToDo.Access,)'E.g. "23.1.2," (always delimted with the "." and the ","
             sb.AppendFormat("{0}.{1}.{2},", separator.SeparatorID, Convert.ToInt32(separator.SyncFlag), Convert.ToInt32(separator.Access))
             If separator.SyncFlag = ObjectSyncFlag.Deleted Then
@@ -801,7 +801,7 @@ Partial Public Class SQL_7_5
             End If
             ' As in SyncCollection_Dividers, flags are cleared before the proc runs. If the call
             ' fails, every entry is already NoFlag and deleted separators stay in the collection.
-            separator.SyncFlag = ObjectSyncFlag.NoFlag
+            separator.SyncFlag = ObjectSyncFlag.NoChange
         Next
 
         ' If nothing is flagged, or the collection is empty, no command is built and the method
@@ -815,7 +815,7 @@ Partial Public Class SQL_7_5
 
                     'Create the SQL Command String
                     sqlComm.CommandTimeout = MCommandTimeout
-                    sqlComm.CommandType = CommandType.StoredProcedure
+                    sqlComm.CommandType = System.Data.CommandType.StoredProcedure
                     sqlComm.CommandText = "FB_Group_Separator_Sync"
 
                     'Set up the SQL Parameters

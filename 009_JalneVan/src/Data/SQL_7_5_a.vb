@@ -234,7 +234,7 @@ Namespace Data
                             ' A new file logs every differing field as Add, and an existing file
                             ' logs it as Update. The field number i is passed as the changed
                             ' field.
-                            Dim logAction As FBEnumerations.ChangeLogType = If(addFile, FBEnumerations.ChangeLogType.Add, FBEnumerations.ChangeLogType.Update)
+                            Dim logAction As FBEnumerations.ChangeLogType = If(addFile, FBEnumerations.ChangeLogType.Add, FBEnumerations.ChangeLogType.Edit)
                             LogObjectChange(file.FileID, FBEnumerations.ObjectType.File, file.ChangedBy, logAction, i, valueOld, valueCurrent)
                         End If
                     Next
@@ -395,13 +395,13 @@ Namespace Data
                 ' Editing 0 / Viewing 1, and ReadWrite gives 1 / 1. Any other value falls back to
                 ' 1 / 1.
                 Select Case fieldSecurity.AccessRights
-                    Case FieldAccess.Read
+                    Case FBEnumerations.FieldSecurityAccessRights.NoAccess
                         command.Parameters("Editing").Value = 0
                         command.Parameters("Viewing").Value = 0
-                    Case FieldAccess.Write
+                    Case FBEnumerations.FieldSecurityAccessRights.ReadOnlyAccess
                         command.Parameters("Editing").Value = 0
                         command.Parameters("Viewing").Value = 1
-                    Case FieldAccess.ReadWrite
+                    Case FBEnumerations.FieldSecurityAccessRights.ReadWriteAccess
                         command.Parameters("Editing").Value = 1
                         command.Parameters("Viewing").Value = 1
                     Case Else
@@ -530,7 +530,7 @@ Namespace Data
                 Dim valueCurrent As String = If(Not IsNothing(valueSecurityHeader), valueSecurityHeader.GetLoggableValue(), String.Empty)
                 Dim valueNew As String = securityHeader.GetLoggableValue()
                 If valueCurrent <> valueNew Then
-                    Dim logAction As FBEnumerations.ChangeLogType = If(addSecurityHeader, FBEnumerations.ChangeLogType.Add, FBEnumerations.ChangeLogType.Update)
+                    Dim logAction As FBEnumerations.ChangeLogType = If(addSecurityHeader, FBEnumerations.ChangeLogType.Add, FBEnumerations.ChangeLogType.Edit)
                     ' The change is attributed to the logged-in user of the business object rather
                     ' than a field on the header.
                     LogObjectChange(securityHeader.SecurityHeaderID, FBEnumerations.ObjectType.SecurityHeader, mBus.LoggedInUser.UserID, logAction, FBEnumerations.ChangeLogFields.None, valueCurrent, valueNew)

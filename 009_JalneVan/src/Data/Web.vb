@@ -31,7 +31,7 @@ Namespace Data
         ''' Every web-service call in this class goes through this client. InitVariables replaces
         ''' it, so a changed Connection only takes effect after InitVariables runs again.
         ''' </summary>
-        Protected FbWebService As Global.JalneVan.JalneVanService.JalneVanWCFClient
+        Protected FbWebService As Global.JalneVan.JalneVanWCFClient
         Protected MRelativeUrl As String = "Process/JalneVan.svc"
         Protected MDocumentTransferRelativeUrl As String = "Process/DocumentTransfer.svc"
         ''' <summary>
@@ -179,7 +179,7 @@ Namespace Data
         ''' <param name="info">Used to store the data needed to be serialized.</param>
         ''' <param name="context">The streamContext parameter should be a valid System.Runtime.Serialization.StreamingContext structure.</param>
         ''' <remarks></remarks>
-        <Security.Permissions.SecurityPermission(Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)>
+        <System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)>
         Public Overridable Overloads Sub GetObjectData(info As System.Runtime.Serialization.SerializationInfo, context As System.Runtime.Serialization.StreamingContext) Implements System.Runtime.Serialization.ISerializable.GetObjectData
             With info
                 ' The runtime type name is written, so a subclass deserializes as itself. Such a
@@ -2322,9 +2322,9 @@ Namespace Data
             Return ret
         End Function
 
-        Public Overrides Function SaveObjectItem_Label(label As Label) As Long
+        Public Overrides Function SaveObjectItem_Label(label As ProjectLabel) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(label, Label))
+            byteData = FBFunctions.Serialize(CType(label, ProjectLabel))
             Dim ret As Long = FbWebService.SaveObjectItem(27, byteData)
             Return ret
         End Function
@@ -2930,7 +2930,7 @@ Namespace Data
             Return retCode
         End Function
 
-        Public Overrides Function DeleteObjectItem_Label(label As Label) As Boolean
+        Public Overrides Function DeleteObjectItem_Label(label As ProjectLabel) As Boolean
             Dim retCode As Boolean
             retCode = FbWebService.DeleteObjectItem(27, label.LabelID)
             Return retCode
@@ -3241,7 +3241,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3263,7 +3263,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
 
                 For Each Item As Base In deleted
@@ -3272,7 +3272,7 @@ Namespace Data
 
                 ' Every remaining item must be a File, or this loop throws InvalidCastException.
                 For Each item As File In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
 
             End If
@@ -3293,7 +3293,7 @@ Namespace Data
             If collection.Count <= 0 Then Return True
             ' The same "anything not Synced" test as the counting loops in the other sync methods,
             ' written with LINQ.
-            If Not collection.Cast(Of Base)().Any(Function(x) x.SyncFlag <> ObjectSyncFlag.Synced) Then Return True
+            If Not collection.Cast(Of Base)().Any(Function(x) x.SyncFlag <> ObjectSyncFlag.NoChange) Then Return True
 
             Dim byteData() As Byte
 
@@ -3308,7 +3308,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
 
                 For Each Item As Base In deleted
@@ -3316,7 +3316,7 @@ Namespace Data
                 Next
 
                 For Each item As SubDivider In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
 
             End If
@@ -3338,7 +3338,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3354,7 +3354,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3362,7 +3362,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Group In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3382,7 +3382,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3396,7 +3396,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3404,7 +3404,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Group In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3417,7 +3417,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3433,7 +3433,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3441,7 +3441,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Group In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3455,7 +3455,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3470,7 +3470,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3478,7 +3478,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Group In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3498,7 +3498,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3512,7 +3512,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3520,7 +3520,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Project In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3539,7 +3539,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3553,7 +3553,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3561,7 +3561,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As User In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3580,7 +3580,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3594,7 +3594,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3602,7 +3602,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As FormCategory In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3621,7 +3621,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3635,7 +3635,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3643,7 +3643,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Eform In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3663,7 +3663,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3678,7 +3678,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3686,7 +3686,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As EformData In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3705,7 +3705,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3720,7 +3720,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3728,7 +3728,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As EformDetail In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3748,7 +3748,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3764,7 +3764,7 @@ Namespace Data
                 Dim deleted As New ArrayList
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3772,7 +3772,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Word In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3792,7 +3792,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3807,7 +3807,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3815,7 +3815,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Divider In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3835,7 +3835,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3849,7 +3849,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3857,7 +3857,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Separator In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3876,7 +3876,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In serverGroups
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3890,7 +3890,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In serverGroups
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3898,7 +3898,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As ServerGroup In serverGroups
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3917,7 +3917,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In servers
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3931,7 +3931,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In servers
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3939,7 +3939,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Server In servers
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -3960,7 +3960,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -3976,7 +3976,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -3984,7 +3984,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As EformGroup In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -4004,7 +4004,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -4018,7 +4018,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -4026,7 +4026,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Group In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -4048,7 +4048,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -4063,7 +4063,7 @@ Namespace Data
                 Dim deleted As New ArrayList
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -4073,7 +4073,7 @@ Namespace Data
                 ' Items in this collection must be RouteStepChecklist objects for the cast in this
                 ' loop.
                 For Each item As RouteStepChecklist In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -4093,7 +4093,7 @@ Namespace Data
             Else
                 Dim total As Integer = 0
                 For Each item As Base In collection
-                    If item.SyncFlag <> ObjectSyncFlag.Synced Then total += 1
+                    If item.SyncFlag <> ObjectSyncFlag.NoChange Then total += 1
                 Next
                 If total = 0 Then Return True
             End If
@@ -4107,7 +4107,7 @@ Namespace Data
                 Dim deleted As New List(Of Base)
 
                 For Each Item As Base In collection
-                    If Item.SyncFlag = ObjectSyncFlag.ItemDeleted Then deleted.Add(Item)
+                    If Item.SyncFlag = ObjectSyncFlag.Deleted Then deleted.Add(Item)
                 Next
                 If deleted.Count > 0 Then
                     For Each Item As Base In deleted
@@ -4115,7 +4115,7 @@ Namespace Data
                     Next
                 End If
                 For Each item As Group In collection
-                    item.SyncFlag = ObjectSyncFlag.Synced
+                    item.SyncFlag = ObjectSyncFlag.NoChange
                 Next
             End If
             Return ret
@@ -4223,7 +4223,7 @@ Namespace Data
         ''' <param name="routeBack">Determines whether this route will route back or not.</param>
         ''' <returns>Returns the routed item that was started, or Nothing.</returns>
         ''' <remarks></remarks>
-        Public Function RouteStart(routeType As FBEnumerations.RouteType, associateId As Integer, objectType As FBEnumerations.ObjectType, objectId As Integer, ByRef message As String, routeBack As Boolean, dueDate As Date, originator As Long) As RoutedItem
+        Public Function RouteStart(routeType As FBEnumerations.RouteType, associateId As Integer, objectType As FBEnumerations.ObjectType, objectId As Integer, ByRef message As String, routeBack As Boolean, dueDate As Date, originator As Long) As RoutedItem Implements IRemoteWorkflow.RouteStart
             ' The server fills message through ByRef. The enums are sent as plain numbers.
             Dim returnDat() As Byte = FbWebService.RouteStart(CType(routeType, Integer), associateId, CType(objectType, Long), objectId, message, routeBack, dueDate, originator)
             Dim ret As New RoutedItem
@@ -4243,7 +4243,7 @@ Namespace Data
         ''' <param name="routedItemId">The id of the RoutedItem.</param>
         ''' <returns>Returns a Boolean value stating whether the route was canceled or not.</returns>
         ''' <remarks></remarks>
-        Public Function RouteCancel(routedItemId As Long) As Boolean
+        Public Function RouteCancel(routedItemId As Long) As Boolean Implements IRemoteWorkflow.RouteCancel
             Dim returnDat As Boolean = FbWebService.RouteCancel(routedItemId)
             Return returnDat
         End Function
@@ -4257,7 +4257,7 @@ Namespace Data
         ''' <param name="toStep">The identifier for the next step if any.</param>
         ''' <returns>Returns a Long value the next step.</returns>
         ''' <remarks></remarks>
-        Public Function RouteNext(routedItemId As Long, direction As FBEnumerations.RoutedItemDirection, comment As String, toStep As Long, ByRef message As String) As Long
+        Public Function RouteNext(routedItemId As Long, direction As FBEnumerations.RoutedItemDirection, comment As String, toStep As Long, ByRef message As String) As Long Implements IRemoteWorkflow.RouteNext
             ' The server fills message through ByRef, and the direction is sent as its numeric
             ' value.
             Dim returnDat As Long = FbWebService.RouteNext(routedItemId, CType(direction, Integer), comment, toStep, message)
@@ -4272,7 +4272,7 @@ Namespace Data
         ''' <param name="userId">The user to reassign this form to.</param>
         ''' <returns>Returns a Long value the StepId.</returns>
         ''' <remarks></remarks>
-        Public Function RouteReassign(routedItemId As Long, comment As String, userId As Long) As Long
+        Public Function RouteReassign(routedItemId As Long, comment As String, userId As Long) As Long Implements IRemoteWorkflow.RouteReassign
             Dim returnDat As Long = FbWebService.RouteReassign(routedItemId, comment, userId)
             Return returnDat
         End Function
@@ -4340,13 +4340,13 @@ Namespace Data
 
 #End Region
 
-        Public Function MultiAll_AssignToMe(RoutedItemID As Long, ByRef message As String) As Long
+        Public Function MultiAll_AssignToMe(RoutedItemID As Long, ByRef message As String) As Long Implements IRemoteWorkflow.MultiAll_AssignToMe
             ' The server fills message through ByRef.
             Dim returnDat As Long = FbWebService.MultiAll_AssignToMe(RoutedItemID, message)
             Return returnDat
         End Function
 
-        Public Function MultiAll_ReturnToAll(RoutedItemID As Long, ByRef message As String) As Long
+        Public Function MultiAll_ReturnToAll(RoutedItemID As Long, ByRef message As String) As Long Implements IRemoteWorkflow.MultiAll_ReturnToAll
             ' The server fills message through ByRef.
             Dim returnDat As Long = FbWebService.MultiAll_ReturnToAll(RoutedItemID, message)
             Return returnDat

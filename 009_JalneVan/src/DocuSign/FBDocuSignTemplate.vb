@@ -132,7 +132,7 @@ Namespace DocuSign
                 ' Only the first tab of each list counts. Any value set through optional
                 ' beforehand may be replaced. An absent or empty list leaves optional unchanged.
                 If Not IsNothing(m_tabs.InitialHereTabs) Then
-                    For Each tab In m_tabs.InitialHereTabs
+                    For Each tab As InitialHereTab In m_tabs.InitialHereTabs
                         m_optional = tab.Optional
                         Exit For
                     Next
@@ -140,7 +140,7 @@ Namespace DocuSign
                 ' This runs after the initial tabs, so when both lists have a tab, the first
                 ' sign-here tab decides optional.
                 If Not IsNothing(m_tabs.SignHereTabs) Then
-                    For Each tab In m_tabs.SignHereTabs
+                    For Each tab As SignHereTab In m_tabs.SignHereTabs
                         m_optional = tab.Optional
                         Exit For
                     Next

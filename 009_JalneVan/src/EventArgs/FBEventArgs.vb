@@ -1,6 +1,6 @@
 Imports System.Runtime.CompilerServices
 
-Namespace EventArgs
+Namespace FBEventArgs
 
     ''' <summary>
     ''' Carries an event name and an untyped payload. Both are set through the constructor, but the

@@ -26,7 +26,7 @@ Namespace Filter
         ''' CacheKey or Clone. A cloned filter gets a new instance from this initializer when
         ''' XmlSerializer constructs it.
         ''' </summary>
-        <NonSerialized> <XmlIgnore> Private m_HashAlgorithm As HashAlgorithm = New SHA1CryptoServiceProvider
+        <NonSerialized> <XmlIgnore> Private m_HashAlgorithm As System.Security.Cryptography.HashAlgorithm = New SHA1CryptoServiceProvider
         Private m_Cache As Boolean = True
 
         <Description("List of property")>

@@ -335,8 +335,8 @@ Namespace Filter
         Private m_QueuedItems As Boolean
         Private m_ParentRouteId As Long
         Private m_AssignmentManagement As Boolean
-        Private m_Field As FBLibrary.Core.DataTypes.FBHashTable
-        Private m_FieldTo As FBLibrary.Core.DataTypes.FBHashTable
+        Private m_Field As Core.Models.Shared.FBHashTable
+        Private m_FieldTo As Core.Models.Shared.FBHashTable
 
         Public Sub New()
             m_RoutedItemID = 0
@@ -366,8 +366,8 @@ Namespace Filter
             ' Both tables are created here, so Field and FieldTo are never Nothing on a new
             ' filter. The setters still accept Nothing, so after a caller assigns them this no
             ' longer holds.
-            m_Field = New FBLibrary.Core.DataTypes.FBHashTable
-            m_FieldTo = New FBLibrary.Core.DataTypes.FBHashTable
+            m_Field = New Core.Models.Shared.FBHashTable
+            m_FieldTo = New Core.Models.Shared.FBHashTable
         End Sub
 
         ''' <summary>
@@ -588,21 +588,21 @@ Namespace Filter
         ''' and the end date in FieldTo under that field.
         ''' </summary>
         <System.ComponentModel.Description("Find all files that match these field values.For range searches (numeric and date) this holds the from value.")> _
-        Public Property Field() As FBLibrary.Core.DataTypes.FBHashTable
+        Public Property Field() As Core.Models.Shared.FBHashTable
             Get
                 Return m_Field
             End Get
-            Set(value As FBLibrary.Core.DataTypes.FBHashTable)
+            Set(value As Core.Models.Shared.FBHashTable)
                 m_Field = value
             End Set
         End Property
 
         <System.ComponentModel.Description(" Find all files that have values in these fields are less than these field values. This is only for range search (numeric and date).")> _
-        Public Property FieldTo() As FBLibrary.Core.DataTypes.FBHashTable
+        Public Property FieldTo() As Core.Models.Shared.FBHashTable
             Get
                 Return m_FieldTo
             End Get
-            Set(value As FBLibrary.Core.DataTypes.FBHashTable)
+            Set(value As Core.Models.Shared.FBHashTable)
                 m_FieldTo = value
             End Set
         End Property

@@ -1,13 +1,19 @@
 Imports System.IO
 Imports System.Net
 
-Namespace IO
+Namespace FBIO
     <Serializable()>
     Public MustInherit Class BaseIO
         Protected m_Extension As String = ""
 
         Public MustOverride Function GetData(ByVal DataSource As String, ByVal ByteOffset As Long, ByVal ByteCount As Long) As Byte()
         Public MustOverride Function GetDataAsync(ByVal DataSource As String) As Boolean
+        ''' <summary>
+        ''' The whole source (from offset 0, all bytes).
+        ''' </summary>
+        Public Function GetData(ByVal DataSource As String) As Byte()
+            Return GetData(DataSource, 0, 0)
+        End Function
         Public MustOverride Function PutData(ByVal DataDestination As String, ByVal BinaryData() As Byte, ByVal ByteOffset As Long) As Long
         Public ReadOnly Property Extension() As String
             Get

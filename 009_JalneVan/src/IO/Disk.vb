@@ -1,6 +1,6 @@
 Imports System.IO
 
-Namespace IO
+Namespace FBIO
 
     ''' <summary>
     ''' Class representing functionality for dealing with Disk storage

@@ -369,7 +369,7 @@ Namespace Integration
             Return Nothing
         End Function
 
-        Public Sub Sort()
+        Public Overloads Sub Sort()
             Me.Sort("Name")
         End Sub
 

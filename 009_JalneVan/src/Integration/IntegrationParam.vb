@@ -86,7 +86,7 @@ Public Class IntegrationParam
     Public Sub New()
         MyBase.New()
 
-        m_ObjectType = FBEnumerations.ObjectType.Integration_Param
+        m_ObjectType = FBEnumerations.ObjectType.IntegrationParam
         WireCollections()
 
     End Sub

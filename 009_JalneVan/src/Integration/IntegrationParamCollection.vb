@@ -53,12 +53,12 @@ Public Class IntegrationParamCollection
             rowCount = rowCount + 1
             Me.Add(New IntegrationParam())
             With Me.Item(Me.Count - 1)
-                If IsValidColumn(row, "IntegrationResourceID") Then .IntegrationResourceID = CLng(row("IntegrationResourceID"))
-                If IsValidColumn(row, "IntegrationParamID") Then .IntegrationParamID = CLng(row("IntegrationParamID"))
-                If IsValidColumn(row, "Name") Then .Name = CStr(row("Name"))
-                If IsValidColumn(row, "Value") Then .Value = DecryptString(CStr(row("Value")))
-                If IsValidColumn(row, "Type") Then .Type = CType(CInt(row("Type")), FBEnumerations.IntegrationParamType)
-                If IsValidColumn(row, "ParentIntegrationParamID") Then .ParentIntegrationParamID = CLng(row("ParentIntegrationParamID"))
+                If FBFunctions.IsValidColumn(row, "IntegrationResourceID") Then .IntegrationResourceID = CLng(row("IntegrationResourceID"))
+                If FBFunctions.IsValidColumn(row, "IntegrationParamID") Then .IntegrationParamID = CLng(row("IntegrationParamID"))
+                If FBFunctions.IsValidColumn(row, "Name") Then .Name = CStr(row("Name"))
+                If FBFunctions.IsValidColumn(row, "Value") Then .Value = DecryptString(CStr(row("Value")))
+                If FBFunctions.IsValidColumn(row, "Type") Then .Type = CType(CInt(row("Type")), FBEnumerations.IntegrationParamType)
+                If FBFunctions.IsValidColumn(row, "ParentIntegrationParamID") Then .ParentIntegrationParamID = CLng(row("ParentIntegrationParamID"))
                 .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
             End With
         Next
@@ -131,8 +131,8 @@ Public Class IntegrationParamCollection
     Public Sub New()
         MyBase.New()
 
-        m_ObjectType = FBEnumerations.ObjectType.Integration_ParamCollection
-        m_ChildObjectType = FBEnumerations.ObjectType.Integration_Param
+        m_ObjectType = FBEnumerations.ObjectType.IntegrationParamCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.IntegrationParam
         m_IsData = True
         m_IsTransactional = False
     End Sub

@@ -155,7 +155,7 @@ Public Class IntegrationResource
     Public Sub New()
         MyBase.New()
 
-        m_ObjectType = FBEnumerations.ObjectType.Integration_Resource
+        m_ObjectType = FBEnumerations.ObjectType.IntegrationResource
         WireCollections()
     End Sub
     Public Overrides Function ToString() As String

@@ -53,16 +53,16 @@ Public Class IntegrationResourceCollection
             rowCount = rowCount + 1
             Me.Add(New IntegrationResource())
             With Me.Item(Me.Count - 1)
-                If IsValidColumn(row, "IntegrationID") Then .IntegrationID = CLng(row("IntegrationID"))
-                If IsValidColumn(row, "IntegrationResourceID") Then .IntegrationResourceID = CLng(row("IntegrationResourceID"))
-                If IsValidColumn(row, "Name") Then .Name = CStr(row("Name"))
-                If IsValidColumn(row, "MiscSetting1") Then .MiscSetting1 = DecryptString(CStr(row("MiscSetting1")))
-                If IsValidColumn(row, "MiscSetting2") Then .MiscSetting2 = DecryptString(CStr(row("MiscSetting2")))
-                If IsValidColumn(row, "MiscSetting3") Then .MiscSetting3 = DecryptString(CStr(row("MiscSetting3")))
-                If IsValidColumn(row, "MiscSetting4") Then .MiscSetting4 = DecryptString(CStr(row("MiscSetting4")))
-                If IsValidColumn(row, "MiscSetting5") Then .MiscSetting5 = DecryptString(CStr(row("MiscSetting5")))
-                If IsValidColumn(row, "RequestData") Then .RequestData = CStr(row("RequestData"))
-                If IsValidColumn(row, "ResponseData") Then .ResponseData = CStr(row("ResponseData"))
+                If FBFunctions.IsValidColumn(row, "IntegrationID") Then .IntegrationID = CLng(row("IntegrationID"))
+                If FBFunctions.IsValidColumn(row, "IntegrationResourceID") Then .IntegrationResourceID = CLng(row("IntegrationResourceID"))
+                If FBFunctions.IsValidColumn(row, "Name") Then .Name = CStr(row("Name"))
+                If FBFunctions.IsValidColumn(row, "MiscSetting1") Then .MiscSetting1 = DecryptString(CStr(row("MiscSetting1")))
+                If FBFunctions.IsValidColumn(row, "MiscSetting2") Then .MiscSetting2 = DecryptString(CStr(row("MiscSetting2")))
+                If FBFunctions.IsValidColumn(row, "MiscSetting3") Then .MiscSetting3 = DecryptString(CStr(row("MiscSetting3")))
+                If FBFunctions.IsValidColumn(row, "MiscSetting4") Then .MiscSetting4 = DecryptString(CStr(row("MiscSetting4")))
+                If FBFunctions.IsValidColumn(row, "MiscSetting5") Then .MiscSetting5 = DecryptString(CStr(row("MiscSetting5")))
+                If FBFunctions.IsValidColumn(row, "RequestData") Then .RequestData = CStr(row("RequestData"))
+                If FBFunctions.IsValidColumn(row, "ResponseData") Then .ResponseData = CStr(row("ResponseData"))
                 .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
             End With
         Next
@@ -131,8 +131,8 @@ Public Class IntegrationResourceCollection
     Public Sub New()
         MyBase.New()
 
-        m_ObjectType = FBEnumerations.ObjectType.Integration_ResourceCollection
-        m_ChildObjectType = FBEnumerations.ObjectType.Integration_Resource
+        m_ObjectType = FBEnumerations.ObjectType.IntegrationResourceCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.IntegrationResource
         m_IsData = True
         m_IsTransactional = False
     End Sub

@@ -118,9 +118,9 @@ Public Interface iDocView
     ''' </summary>
     Event FB_SetTempFolder_Before(ByRef TempFolder As String)
     Event FB_RightClick(ByVal ClickPoint As System.Drawing.Point, ByVal SelectedText As String)
-    Event FB_WordClick(ByVal e As EventArgs.WordClickEventArgs)
-    Event FB_WordsSelection(ByVal e As EventArgs.WordsClickEventArgs)
-    Event FB_WordOver(ByVal e As EventArgs.WordClickEventArgs)
+    Event FB_WordClick(ByVal e As FBEventArgs.WordClickEventArgs)
+    Event FB_WordsSelection(ByVal e As FBEventArgs.WordsClickEventArgs)
+    Event FB_WordOver(ByVal e As FBEventArgs.WordClickEventArgs)
     Event FB_ImagePaint(ByVal sender As Object, ByVal pe As PaintEventArgs)
     ''' <summary>
     ''' Both Message and Cancel are ByRef, so a handler may reword the message text or set Cancel.

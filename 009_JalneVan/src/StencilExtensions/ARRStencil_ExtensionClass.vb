@@ -325,7 +325,7 @@ Public Class RecordsDestructionStencilExt
         ' The body reuses the failure message text, so the email and the variable text match.
         Dim emailBody = New Conditions.VBScriptTerm With {.VBScriptText = DirectCast(sv.Term, Conditions.VBScriptTerm).VBScriptText, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.String}
         ' Order 2 places the email before the move at order 3.
-        Dim sendAction = New SendEmail With {.Order = 2, .ToEmail = emailTo, .Subject = emailSub, .Body = emailBody}
+        Dim sendAction = New Actions.SendEmail With {.Order = 2, .ToEmail = emailTo, .Subject = emailSub, .Body = emailBody}
         sendAction.IncludeItems = New List(Of String)
         sendAction.IncludeItems.Add("URL Link to Document")
         r.Actions.Add(CType(sendAction, Action))

@@ -86,7 +86,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
             ' reminder form.
             If Not m_Anonymous.RouteStepContent = "" Then
                 Try
-                    RS = CType(Me.Context.Business.TreeRestoreFromString(m_Anonymous.RouteStepContent), Core.Models.RouteStep)
+                    RS = CType(Me.Context.Business.TreeRestoreFromString(m_Anonymous.RouteStepContent), JalneVan.RouteStep)
                 Catch ex As Exception
                     Throw New Exception("Could not Deserialize RouteStep on Anonymous: " & ex.ToString)
                 End Try
@@ -163,7 +163,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
         Dim RS As New RouteStep
         If Not m_Anonymous.RouteStepContent = "" Then
             Try
-                RS = CType(Me.Context.Business.TreeRestoreFromString(m_Anonymous.RouteStepContent), Core.Models.RouteStep)
+                RS = CType(Me.Context.Business.TreeRestoreFromString(m_Anonymous.RouteStepContent), JalneVan.RouteStep)
             Catch ex As Exception
                 Throw New Exception("Could not Deserialize RouteStep on Anonymous: " & ex.ToString)
             End Try
@@ -532,10 +532,10 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
     ''' <summary>
     ''' Called by compiler. It takes the tree backup and repopulates the RS
     ''' </summary>
-    Public Overrides Function Compiler_Restore_RouteStep() As Core.Models.RouteStep
+    Public Overrides Function Compiler_Restore_RouteStep() As JalneVan.RouteStep
         Dim RS As New RouteStep
         Try
-            RS = CType(Me.Context.Business.TreeRestoreFromString(m_Anonymous.RouteStepContent), Core.Models.RouteStep)
+            RS = CType(Me.Context.Business.TreeRestoreFromString(m_Anonymous.RouteStepContent), JalneVan.RouteStep)
         Catch ex As Exception
             Throw New Exception("Could not Deserialize RouteStep on Anonymous: " & ex.ToString)
         End Try
@@ -562,7 +562,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
     ''' <summary>
     ''' Called by compiler to do initialization work for the RS
     ''' </summary>
-    Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As Core.Models.RouteStep, ByVal Rules As List(Of Core.Models.Rule))
+    Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As JalneVan.RouteStep, ByVal Rules As List(Of JalneVan.Rule))
         'turn off buttons active in Workstation, unless otherwise turned on later
         RS.ShowButtonComplete = False
         RS.ShowButtonReject = False
@@ -642,7 +642,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
     ''' m_reminderCount are set there and carried into this method, and Compiler_Finalize_RouteStep
     ''' clears RS.Reminders, so it must run after every child.
     ''' </summary>
-    Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As Core.Models.RouteStep, ByVal Rules As List(Of Core.Models.Rule), ByVal ChildConnection As DiagramDesigner.Connection, ByVal Child As DiagramDesigner.DesignerItem, ByVal ChildRS As Core.Models.RouteStep)
+    Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As JalneVan.RouteStep, ByVal Rules As List(Of JalneVan.Rule), ByVal ChildConnection As DiagramDesigner.Connection, ByVal Child As DiagramDesigner.DesignerItem, ByVal ChildRS As JalneVan.RouteStep)
         'CACTI-18715 Always create a Move Task regardless of Connection Type
         _Children += 1
         _ChildRS = ChildRS
@@ -724,7 +724,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
             End If
 
             'add checklist items
-            For Each ctmp As ChecklistTemp In ChildConnection.Checklist
+            For Each ctmp As DiagramDesigner.ChecklistTemp In ChildConnection.Checklist
                 Dim newcheck As New RouteStepChecklist
                 newcheck.Name = ctmp.Name
                 newcheck.Description = ctmp.Description
@@ -739,7 +739,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
     ''' <summary>
     ''' Called by compiler to do final RS work after children have been added
     ''' </summary>
-    Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As Core.Models.RouteStep, ByVal Rules As List(Of Core.Models.Rule))
+    Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As JalneVan.RouteStep, ByVal Rules As List(Of JalneVan.Rule))
         Dim updateEmailSubjectTerm As Term = Nothing
         Dim updateEmailBodyTerm As Term = Nothing
         Dim routeStepType As Integer = 0
@@ -897,7 +897,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
         Dim RS As New RouteStep
         If Not Me.m_Anonymous.RouteStepContent = "" Then
             Try
-                RS = CType(Me.Context.Business.TreeRestoreFromString(Me.m_Anonymous.RouteStepContent), Core.Models.RouteStep)
+                RS = CType(Me.Context.Business.TreeRestoreFromString(Me.m_Anonymous.RouteStepContent), JalneVan.RouteStep)
             Catch ex As Exception
                 Throw New Exception("Could not Deserialize RouteStep on MultiAll: " & ex.ToString)
             End Try
@@ -927,7 +927,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
         Dim RS As New RouteStep
         If Not Me.m_Anonymous.RouteStepContent = "" Then
             Try
-                RS = CType(Me.Context.Business.TreeRestoreFromString(Me.m_Anonymous.RouteStepContent), Core.Models.RouteStep)
+                RS = CType(Me.Context.Business.TreeRestoreFromString(Me.m_Anonymous.RouteStepContent), JalneVan.RouteStep)
             Catch ex As Exception
                 Throw New Exception("Could not Deserialize RouteStep on MultiAll: " & ex.ToString)
             End Try
@@ -1030,7 +1030,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
 
         If Not Me.m_Anonymous.RouteStepContent = "" Then
             Try
-                RS = CType(Me.Context.Business.TreeRestoreFromString(Me.m_Anonymous.RouteStepContent), Core.Models.RouteStep)
+                RS = CType(Me.Context.Business.TreeRestoreFromString(Me.m_Anonymous.RouteStepContent), JalneVan.RouteStep)
             Catch ex As Exception
                 Throw New Exception("Could not Deserialize RouteStep on Anonymous: " & ex.ToString)
             End Try

@@ -63,7 +63,7 @@ Namespace StencilExtensions
                     conn.ConnectionHasBeenSaved = True
                     cPD.SetChecklistTempForConnection(conn)
                 End If
-            ElseIf conn.StrokeDashStyle = DiagramDesigner.StrokeDashStyleEnum.Dash Then
+            ElseIf conn.StrokeDashStyle = DiagramDesigner.StrokeDashStyleEnum.Dashed Then
                 ' this is a reminder
                 Dim reminderRecord As RouteStep = New RouteStep
                 Dim foundReminder As Reminder = Nothing
@@ -110,7 +110,7 @@ Namespace StencilExtensions
             ' A RouteStep is added to the live route on every call, but content and an empty rule
             ' are stored only for a plain Add.
             Dim RS As RouteStep = R.RouteSteps.AddNew
-            RS.StepType = RouteStepType.Standard
+            RS.StepType = FBEnumerations.RouteStepType.Standard
             If e.Operation = DiagramDesigner.DesignerItemOperation.Add Then
                 Me.AssignableStep.RouteStepContent = RS.TreeBackup
                 ' An empty rule keeps RuleData readable; the readers then find no actions and
@@ -196,7 +196,7 @@ Namespace StencilExtensions
                 End If
             End If
 
-            RS.StepType = RouteStepType.Standard
+            RS.StepType = FBEnumerations.RouteStepType.Standard
             ' The step is added to a clone, so Context.Route itself is not changed by opening the
             ' dialog.
             R = Me.Context.Route.Clone
@@ -282,9 +282,9 @@ Namespace StencilExtensions
                                 ' values are skipped and leave the term unset. The body term is
                                 ' replaced here even when RuleData held one, since this block runs
                                 ' only on a missing subject.
-                                useTerm1 = New LiteralTerm(xprop.PropertyValue, RoutingRuleTermEvaluationType.String)
+                                useTerm1 = New LiteralTerm(xprop.PropertyValue, FBEnumerations.RoutingRuleTermEvaluationType.String)
                             ElseIf xprop.PropertyKey.ToUpper.Equals("CUSTOM_EMAIL_BODY") Then
-                                useTerm3 = New LiteralTerm(xprop.PropertyValue, RoutingRuleTermEvaluationType.String)
+                                useTerm3 = New LiteralTerm(xprop.PropertyValue, FBEnumerations.RoutingRuleTermEvaluationType.String)
                             End If
                         Next
                     End If
@@ -367,7 +367,7 @@ Namespace StencilExtensions
                                         If ar.ActionType = Reminder.ReminderType.MoveToStep Then
                                             Dim actToStep As MoveToStep = ar.Rule.Actions(0)
                                             If actToStep.ID = xConn.ID Then
-                                                xConn.StrokeDashStyle = DiagramDesigner.StrokeDashStyleEnum.Dash
+                                                xConn.StrokeDashStyle = DiagramDesigner.StrokeDashStyleEnum.Dashed
                                                 ' Reminder connections carry no task icon.
                                                 xConn.TaskIconNumber = 0
                                                 xConn.TaskIcon = Nothing
@@ -454,7 +454,7 @@ Namespace StencilExtensions
         End Function
         Public Overrides Sub Compiler_Intialize_RouteStep(RS As RouteStep, ByVal Rules As List(Of Rule))
             ' Compiling a step with no owner stops the whole compile with an exception.
-            If IsUserConfigured(RS) = False Then
+            If FBFunctions.IsUserConfigured(RS) = False Then
                 Throw New Exception(String.Format(My.Resources.Workflow_Stencil_UserNotConfigured, RS.Name))
             End If
             ' Complete and Reject are hidden; the step's buttons come from its outgoing
@@ -466,10 +466,10 @@ Namespace StencilExtensions
             If RS.Reminders.Count > 0 Then
                 Dim alwaysTrueCondit As AlwaysTrue = New AlwaysTrue
                 aeRule = New Rule
-                aeRule.EvaluationType = RoutingRuleEvaluationType.And
+                aeRule.EvaluationType = FBEnumerations.RoutingRuleEvaluationType.And
                 aeRule.Name = "AutomationEvent_Rule"
                 aeRule.Order = 3
-                aeRule.RunWhen = RoutingRuleRunWhen.OnEnterStepOnly
+                aeRule.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
                 aeRule.Conditions.Add(alwaysTrueCondit)
                 For Each R As Reminder In RS.Reminders
                     If Not R.ActionType = Reminder.ReminderType.MoveToStep Then
@@ -478,15 +478,15 @@ Namespace StencilExtensions
                         ' m_reminderCount at 0, two reminders get RuleKey 0 and 1 and Orders 3 and
                         ' 4.
                         Rul.Order = Me.m_reminderCount + 3
-                        Rul.RunWhen = RoutingRuleRunWhen.Automation
+                        Rul.RunWhen = FBEnumerations.RoutingRuleRunWhen.Automation
 
                         'Create under this Rule a Condition:  "IF Given_TERM = True_TERM RunActions
                         Dim conditional As TermCondition = New TermCondition
                         Dim reminder_TERM As LiteralTerm = New LiteralTerm
                         Dim vBSTerm As VBScriptTerm = New VBScriptTerm
 
-                        reminder_TERM.EvalType = RoutingRuleTermEvaluationType.Numeric
-                        vBSTerm.EvalType = RoutingRuleTermEvaluationType.Numeric
+                        reminder_TERM.EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric
+                        vBSTerm.EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric
 
                         reminder_TERM.LiteralValue = Me.m_reminderCount
                         ' The left term is this reminder's number and the right term is the quoted
@@ -525,9 +525,9 @@ Namespace StencilExtensions
         End Sub
         Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(RS As RouteStep, ByVal Rules As List(Of Rule), ChildConnection As DiagramDesigner.Connection, Child As DiagramDesigner.DesignerItem, ChildRS As RouteStep)
             'This is the event handler for EVERY childgren of EVERY StandardStep
-            If Not ChildConnection.StrokeDashStyle = DiagramDesigner.StrokeDashStyleEnum.Dash Then
+            If Not ChildConnection.StrokeDashStyle = DiagramDesigner.StrokeDashStyleEnum.Dashed Then
                 Dim rst As RouteStepTask = RS.RouteStepTasks.AddNew
-                rst.ActionType = RouteStepTaskButtonAction.None
+                rst.ActionType = FBEnumerations.RouteStepTaskButtonAction.None
                 rst.AutoStep = ChildConnection.ConnectionType
                 rst.AutoNum = ChildRS.StepNumber 'The RS is the CHILD routestep in this context, NOT the Assignable Step
                 rst.Caption = ChildConnection.LabelText
@@ -543,7 +543,7 @@ Namespace StencilExtensions
                 Else
                     rst.PromptForNotes = RS.PromptUser
                 End If
-                For Each cL As ChecklistTemp In ChildConnection.Checklist
+                For Each cL As DiagramDesigner.ChecklistTemp In ChildConnection.Checklist
                     Dim rSC As RouteStepChecklist = New RouteStepChecklist
                     rSC.Name = cL.Name
                     rSC.Description = cL.Description
@@ -571,8 +571,8 @@ Namespace StencilExtensions
                                 Dim reminder_TERM As LiteralTerm = New LiteralTerm
                                 Dim vBSTerm As VBScriptTerm = New VBScriptTerm
 
-                                reminder_TERM.EvalType = RoutingRuleTermEvaluationType.Numeric
-                                vBSTerm.EvalType = RoutingRuleTermEvaluationType.Numeric
+                                reminder_TERM.EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric
+                                vBSTerm.EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric
 
                                 reminder_TERM.LiteralValue = Me.m_reminderCount
                                 vBSTerm.VBScriptText = """[RuleKey]"""
@@ -607,10 +607,10 @@ Namespace StencilExtensions
                                 If R.TaskButtonVisible = True Then
                                     'This Task Button is ONLY added if the Reminder has the Tag set to True. This is an option thru the ReminderProperties Dialog
                                     Dim rst As RouteStepTask = RS.RouteStepTasks.AddNew
-                                    rst.ActionType = RouteStepTaskButtonAction.None
+                                    rst.ActionType = FBEnumerations.RouteStepTaskButtonAction.None
                                     ' The optional button always moves to the child step, whatever
                                     ' the connection type.
-                                    rst.AutoStep = RouteStepTaskWorkflowAction.Move
+                                    rst.AutoStep = FBEnumerations.RouteStepTaskWorkflowAction.Move
                                     rst.AutoNum = ChildRS.StepNumber 'The RS is the CHILD routestep in this context, NOT the Assignable Step
                                     rst.Caption = ChildConnection.LabelText
                                     rst.Name = ChildConnection.LabelText & " (AutoGenerated)"
@@ -661,7 +661,7 @@ Namespace StencilExtensions
                                 ' An owner given as a GroupTerm turns a Standard step into
                                 ' GroupApproval.
                                 If TypeOf (eUpd.ValueTerm) Is GroupTerm Then
-                                    stepType = FBEnumerations.RouteStepType.GroupApproval
+                                    stepType = FBEnumerations.RouteStepType.MultiQueue
                                 End If
                             End If
                         End If
@@ -678,9 +678,9 @@ Namespace StencilExtensions
             Dim eU As ExtendedUpdate = New ExtendedUpdate
             Dim eU2 As ExtendedUpdate = New ExtendedUpdate
             ' A step type already set to something other than Standard is kept.
-            If RS.StepType = RouteStepType.Standard Then RS.StepType = stepType
-            If RS.StepType = RouteStepType.Standard Then eU.UpdateProperty = ExtendedUpdate.UpdatePropertyEnum.AssignToUser Else eU.UpdateProperty = ExtendedUpdate.UpdatePropertyEnum.AssignToGroup
-            eU2.UpdateProperty = ExtendedUpdate.UpdatePropertyEnum.DueDate
+            If RS.StepType = FBEnumerations.RouteStepType.Standard Then RS.StepType = stepType
+            If RS.StepType = FBEnumerations.RouteStepType.Standard Then eU.UpdateProperty = ExtendedUpdate.ExtendedUpdateProps.RoutedItem_User Else eU.UpdateProperty = ExtendedUpdate.ExtendedUpdateProps.RoutedStep_UserList
+            eU2.UpdateProperty = ExtendedUpdate.ExtendedUpdateProps.RoutedItem_DueDate
             eU.ValueTerm = useTerm1
             eU.Order = 1
             eU2.ValueTerm = useTerm2
@@ -692,9 +692,9 @@ Namespace StencilExtensions
             rL1.Order = 1
             Dim rL2 As Rule = New Rule
             rL2.Order = 2
-            rL2.RunWhen = RoutingRuleRunWhen.OnEnterStepOnly
+            rL2.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
             ' Group steps assign on pre-step; user steps assign on entering the step.
-            If RS.StepType = RouteStepType.Standard Then rL1.RunWhen = RoutingRuleRunWhen.OnEnterStepOnly Else rL1.RunWhen = RoutingRuleRunWhen.OnPreStep
+            If RS.StepType = FBEnumerations.RouteStepType.Standard Then rL1.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly Else rL1.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnPreStep
             Dim eU3 As ExtendedUpdate = New ExtendedUpdate
             Dim eU4 As ExtendedUpdate = New ExtendedUpdate
             eU3.ValueTerm = useTerm3
@@ -703,7 +703,7 @@ Namespace StencilExtensions
             eU4.Order = 0
             Dim rL3 As Rule = New Rule
             rL3.Order = -1
-            rL3.RunWhen = RoutingRuleRunWhen.OnEnterStepOnly
+            rL3.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
 
             Dim aT As AlwaysTrue = New AlwaysTrue
             ' rL1 and rL2 share one AlwaysTrue instance.
@@ -733,7 +733,7 @@ Namespace StencilExtensions
             If Me.m_AssignableStep.LockDocument = True Then
                 Dim rL As Rule = New Rule
                 rL.Order = 3
-                rL.RunWhen = RoutingRuleRunWhen.OnEnterStepOnly
+                rL.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
                 Dim CDLA As ChangeDocumentLockAction = New ChangeDocumentLockAction
                 CDLA.LockType = ChangeDocumentLockAction.LockTypeEnum.Lock
                 rL.Actions.Add(CDLA)
@@ -749,7 +749,7 @@ Namespace StencilExtensions
                     'Add an always true condition Here
                     'Add a new debugaction with the debugevent set to pause
                     rL.Order = 4
-                    rL.RunWhen = RoutingRuleRunWhen.OnEnterStepOnly
+                    rL.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
                     Dim debugTrue As AlwaysTrue = New AlwaysTrue
                     rL.Conditions.Add(debugTrue)
                     Dim dA As DebugAction = New DebugAction
@@ -767,7 +767,7 @@ Namespace StencilExtensions
             If Me.m_AssignableStep.UnlockDocument = True Then
                 Dim rL As Rule = New Rule
                 rL.Order = 5
-                rL.RunWhen = RoutingRuleRunWhen.OnLeaveStepOnly
+                rL.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnLeaveStepOnly
                 Dim CDLA As ChangeDocumentLockAction = New ChangeDocumentLockAction
                 CDLA.LockType = ChangeDocumentLockAction.LockTypeEnum.Unlock
                 rL.Actions.Add(CDLA)
@@ -797,9 +797,9 @@ Namespace StencilExtensions
             If Not Me.AssignableStep.RuleData = "" Then
                 Try
                     stepRule = New Rule
-                    stepRule = DeserializeFromString(Me.AssignableStep.RuleData, stepRule.GetType)
+                    stepRule = FBFunctions.DeserializeFromString(Me.AssignableStep.RuleData, stepRule.GetType)
                 Catch ex As Exception
-                    HandleError(ex, "Could Not Deserialize Rule")
+                    FBFunctions.HandleError(ex, "Could Not Deserialize Rule")
                 End Try
             End If
             If stepRule IsNot Nothing Then
@@ -814,7 +814,7 @@ Namespace StencilExtensions
                     Next
                 End If
                 'While we export those Action Terms, they may have changed Term SegmentKeys... let's update!
-                Me.AssignableStep.RuleData = SerializeToString(stepRule)
+                Me.AssignableStep.RuleData = FBFunctions.SerializeToString(stepRule)
             End If
 
             Me.AssignableStep.RouteStepContent = RS.TreeBackup
@@ -833,13 +833,13 @@ Namespace StencilExtensions
                 RS = New RouteStep
             End If
             ' Maps user ID to name for the users in this project.
-            Dim dUI As Dictionary(Of Long, String) = UsersInProject(Me.Context)
+            Dim dUI As Dictionary(Of Long, String) = StencilFunctions.UsersInProject(Me.Context)
             If RS.UserID > 0 Then
                 If Not RS.UserName = "" Then
                     ' A user outside the project is reported as missing or as not in the project,
                     ' depending on whether the database knows the name.
                     If Not dUI.ContainsValue(RS.UserName) Then
-                        If Not CheckUserExists(RS.UserName, Me.Context) Then
+                        If Not StencilFunctions.CheckUserExists(RS.UserName, Me.Context) Then
                             'Couldn't find named user in database or View, JalneVan doesn't know what do with it
                             lineItems.Add(New DiagramDesigner.Resources.ImportErrorLineItem(String.Format("Could not find User ""{0}""", RS.UserName), DiagramDesigner.Resources.ImportErrorLineItem.ErrorType.UserDoesNotExist, dItem.ID, RS.UserName, Me.Context.Business.LoggedInUser.Admin))
                         Else
@@ -866,8 +866,8 @@ Namespace StencilExtensions
             End If
             Dim dC As DiagramDesigner.DesignerCanvas = CType(dItem.Parent, DiagramDesigner.DesignerCanvas)
             Dim lstOfDic As List(Of DiagramDesigner.Connection) = DesignCompiler.GetConnections(DesignCompiler.ConnectionType.Children, dItem, dC.Children.OfType(Of DiagramDesigner.Connection).ToList)
-            ConnectionCheckUsers(dItem, lstOfDic, lineItems, Me.Context)
-            ConnectionCheckGroups(dItem, lstOfDic, lineItems, Me.Context)
+            StencilFunctions.ConnectionCheckUsers(dItem, lstOfDic, lineItems, Me.Context)
+            StencilFunctions.ConnectionCheckGroups(dItem, lstOfDic, lineItems, Me.Context)
 
             'Check Reminders
             If RS.Reminders.Count > 0 Then
@@ -901,9 +901,9 @@ Namespace StencilExtensions
             If Not Me.AssignableStep.RuleData = "" Then
                 Try
                     stepRule = New Rule
-                    stepRule = DeserializeFromString(Me.AssignableStep.RuleData, stepRule.GetType)
+                    stepRule = FBFunctions.DeserializeFromString(Me.AssignableStep.RuleData, stepRule.GetType)
                 Catch ex As Exception
-                    HandleError(ex, "Could Not Deserialize Rule")
+                    FBFunctions.HandleError(ex, "Could Not Deserialize Rule")
                 End Try
             End If
             If stepRule IsNot Nothing Then
@@ -946,13 +946,13 @@ Namespace StencilExtensions
                     End If
                     Dim dC As DiagramDesigner.DesignerCanvas = CType(dItem.Parent, DiagramDesigner.DesignerCanvas)
                     Dim lstOfDic As List(Of DiagramDesigner.Connection) = DesignCompiler.GetConnections(DesignCompiler.ConnectionType.Children, dItem, dC.Children.OfType(Of DiagramDesigner.Connection).ToList)
-                    ConnectionFixUser(lstOfDic, lineItem.ItemName, U)
+                    StencilFunctions.ConnectionFixUser(lstOfDic, lineItem.ItemName, U)
                 ElseIf lineItem.ErrType = DiagramDesigner.Resources.ImportErrorLineItem.ErrorType.GroupDoesNotExist Or lineItem.ErrType = DiagramDesigner.Resources.ImportErrorLineItem.ErrorType.GroupNotInProject Then
                     'JalneVan found our Group under a new name and we want to change that old name out with a new name
                     Dim G As Group = Me.Context.Business.GetObjectItem(FBEnumerations.ObjectType.Group, lineItem.ResolvedID)
                     Dim dC As DiagramDesigner.DesignerCanvas = CType(dItem.Parent, DiagramDesigner.DesignerCanvas)
                     Dim lstOfDic As List(Of DiagramDesigner.Connection) = DesignCompiler.GetConnections(DesignCompiler.ConnectionType.Children, dItem, dC.Children.OfType(Of DiagramDesigner.Connection).ToList)
-                    ConnectionFixGroup(lstOfDic, lineItem.ItemName, G)
+                    StencilFunctions.ConnectionFixGroup(lstOfDic, lineItem.ItemName, G)
                 End If
 
                 'Check Reminders
@@ -977,9 +977,9 @@ Namespace StencilExtensions
             If Not Me.AssignableStep.RuleData = "" Then
                 Try
                     stepRule = New Rule
-                    stepRule = DeserializeFromString(Me.AssignableStep.RuleData, stepRule.GetType)
+                    stepRule = FBFunctions.DeserializeFromString(Me.AssignableStep.RuleData, stepRule.GetType)
                 Catch ex As Exception
-                    HandleError(ex, "Could Not Deserialize Rule")
+                    FBFunctions.HandleError(ex, "Could Not Deserialize Rule")
                 End Try
             End If
             If stepRule IsNot Nothing Then
@@ -993,7 +993,7 @@ Namespace StencilExtensions
                 End If
             End If
             'While we resolve those Action Term change out those names we may have changed the Term SegmentKeys... let's update!
-            Me.AssignableStep.RuleData = SerializeToString(stepRule)
+            Me.AssignableStep.RuleData = FBFunctions.SerializeToString(stepRule)
             Me.AssignableStep.RouteStepContent = RS.TreeBackup
         End Sub
 #End Region

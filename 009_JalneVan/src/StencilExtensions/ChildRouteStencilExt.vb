@@ -1,8 +1,8 @@
 Imports System.Windows.Forms
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports Core.Models.Framework
-Imports JalneVan.DiagramDesigner.Resources
+Imports DiagramDesigner.Resources
 Imports JalneVan.Conditions
 Imports JalneVan.Actions
 Imports Core.Models
@@ -15,8 +15,8 @@ Namespace StencilExtensions
     ''' edits its stored rule, and compiles it into routing rules.
     ''' </summary>
     Class ChildRouteStencilExt
-        Inherits JalneVan.StencilExtensions.ARRStencil_ExtensionClass
-        Implements JalneVan.StencilExtensions.IARRStencil_ExportImport
+        Inherits JalneVan.ARRStencil_ExtensionClass
+        Implements JalneVan.IARRStencil_ExportImport
 
         Private m_ChildRouteStencil As DiagramDesigner.ChildRoute
 
@@ -117,7 +117,7 @@ Namespace StencilExtensions
 
                         If TypeOf t Is TextBox Then
                             t.Enabled = False
-                        ElseIf TypeOf t Is Label Then
+                        ElseIf TypeOf t Is System.Windows.Forms.Label Then
                             t.Enabled = False
                         ElseIf TypeOf t Is ComboBox Then
                             t.Enabled = False
@@ -171,7 +171,7 @@ Namespace StencilExtensions
             End If
         End Sub
 
-        Public Overrides Function Compiler_Restore_RouteStep() As Core.Models.RouteStep
+        Public Overrides Function Compiler_Restore_RouteStep() As JalneVan.RouteStep
             Dim RS As New RouteStep
             ' The shape's ChildRouteID becomes the step ID, so the restored step maps back to this
             ' shape.
@@ -182,16 +182,16 @@ Namespace StencilExtensions
             Return RS
         End Function
 
-        Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As Core.Models.RouteStep, ByVal Rules As List(Of Core.Models.Rule))
+        Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As JalneVan.RouteStep, ByVal Rules As List(Of JalneVan.Rule))
             RS.UserID = -999
         End Sub
 
-        Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As Core.Models.RouteStep, ByVal Rules As System.Collections.Generic.List(Of Core.Models.Rule), ByVal ChildConnection As DiagramDesigner.Connection, ByVal Child As DiagramDesigner.DesignerItem, ByVal ChildRS As Core.Models.RouteStep)
+        Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As JalneVan.RouteStep, ByVal Rules As System.Collections.Generic.List(Of JalneVan.Rule), ByVal ChildConnection As DiagramDesigner.Connection, ByVal Child As DiagramDesigner.DesignerItem, ByVal ChildRS As JalneVan.RouteStep)
             _Children += 1
             _ChildRS = ChildRS
             _ChildConnection = ChildConnection
         End Sub
-        Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As Core.Models.RouteStep, ByVal Rules As System.Collections.Generic.List(Of Core.Models.Rule))
+        Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As JalneVan.RouteStep, ByVal Rules As System.Collections.Generic.List(Of JalneVan.Rule))
             ' Finalize depends on Build having reported the outgoing link. Zero or several links
             ' stop the compile.
             If Not _Children = 1 Then

@@ -98,7 +98,7 @@ Friend Class ConvertDocStencilExt
 
     End Function
 
-    Public Overrides Sub Compiler_Intialize_RouteStep(RS As Core.Models.RouteStep, Rules As List(Of Core.Models.Rule))
+    Public Overrides Sub Compiler_Intialize_RouteStep(RS As JalneVan.RouteStep, Rules As List(Of JalneVan.Rule))
         RS.UserID = -999
     End Sub
 
@@ -108,7 +108,7 @@ Friend Class ConvertDocStencilExt
     ''' Called once per outgoing connection before finalize, which checks the count and uses the
     ''' last child step seen.
     ''' </summary>
-    Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(RS As Core.Models.RouteStep, Rules As List(Of Core.Models.Rule), ChildConnection As DiagramDesigner.Connection, Child As DiagramDesigner.DesignerItem, ChildRS As Core.Models.RouteStep)
+    Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(RS As JalneVan.RouteStep, Rules As List(Of JalneVan.Rule), ChildConnection As DiagramDesigner.Connection, Child As DiagramDesigner.DesignerItem, ChildRS As JalneVan.RouteStep)
         _Children += 1
         _ChildRS = ChildRS
 
@@ -118,7 +118,7 @@ Friend Class ConvertDocStencilExt
     ''' Emits one rule run on entering the step: convert (order 1), then move to the child step
     ''' (order 2), so the document is converted before it leaves.
     ''' </summary>
-    Public Overrides Sub Compiler_Finalize_RouteStep(RS As Core.Models.RouteStep, Rules As List(Of Core.Models.Rule))
+    Public Overrides Sub Compiler_Finalize_RouteStep(RS As JalneVan.RouteStep, Rules As List(Of JalneVan.Rule))
         If _Children <> 1 Then
             Throw New Exception("Convert Stencil can have only one out-going connection.")
         End If
@@ -152,7 +152,7 @@ Friend Class ConvertDocStencilExt
         m.ToStepNumber = _ChildRS.StepNumber
         r.Actions.Add(m)
 
-        r.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
+        r.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
         r.Order = 1
         r.Name = "Convert Rule"
         Rules.Add(r)

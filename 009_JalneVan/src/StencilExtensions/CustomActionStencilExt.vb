@@ -78,10 +78,10 @@ Namespace StencilExtensions
             'Ignore
         End Sub
         Public Overrides Sub DesignerItemPropertiesRequest(ByVal dItem As DesignerItem)
-            Dim lstActions As New List(Of JalneVan.Actions.Action)
+            Dim lstActions As New List(Of JalneVan.Action)
             Dim actRule As New Rule
             If String.IsNullOrEmpty(m_CustomActionStencil.RuleData) = False Then
-                actRule = DeserializeFromString(m_CustomActionStencil.RuleData, actRule.GetType)
+                actRule = FBFunctions.DeserializeFromString(m_CustomActionStencil.RuleData, actRule.GetType)
                 If actRule IsNot Nothing Then
                     If actRule.Actions.Count > 0 Then
                         'Build Action List
@@ -92,7 +92,7 @@ Namespace StencilExtensions
                             If _act.GetType Is GetType(JalneVan.Actions.VBScript) Then
                                 Dim SCRIPT As New JalneVan.Actions.ScriptAction
                                 Dim VBScript As JalneVan.Actions.VBScript = _act
-                                SCRIPT.ScriptType = Core.Models.FB.FBEnumerations.RoutingRule_ScriptType.VBScript
+                                SCRIPT.ScriptType = FBEnumerations.RoutingRule_ScriptType.VBScript
                                 SCRIPT.SaveIn = VBScript.SaveIn
                                 SCRIPT.SaveResult = VBScript.SaveResult
                                 SCRIPT.Order = VBScript.Order
@@ -100,7 +100,7 @@ Namespace StencilExtensions
                                 SCRIPT.VariableName = VBScript.VariableName
                                 SCRIPT.ObjectName = VBScript.ObjectName
                                 SCRIPT.PropertyName = VBScript.PropertyName
-                                lstActions.Add(DirectCast(SCRIPT, JalneVan.Actions.Action))
+                                lstActions.Add(DirectCast(SCRIPT, JalneVan.Action))
                             Else
                                 lstActions.Add(_act)
                             End If
@@ -131,7 +131,7 @@ Namespace StencilExtensions
                 lstActions.Clear()
                 m_CustomActionStencil.TitleText = actForm.txtDescription.Text
                 lstActions.Clear()
-                For Each act As JalneVan.Actions.Action In actForm.lstActions.Items.OfType(Of JalneVan.Actions.Action)
+                For Each act As JalneVan.Action In actForm.lstActions.Items.OfType(Of JalneVan.Action)
                     lstActions.Add(act)
                 Next
 
@@ -176,7 +176,7 @@ Namespace StencilExtensions
                 For Each act In lstActions
                     actRule.Actions.Add(act)
                 Next
-                m_CustomActionStencil.RuleData = SerializeToString(actRule)
+                m_CustomActionStencil.RuleData = FBFunctions.SerializeToString(actRule)
                 dItem.IsDirty = True
             End If
         End Sub
@@ -195,11 +195,11 @@ Namespace StencilExtensions
             _Children += 1
             _ChildRS = ChildRS
             _ChildConnection = ChildConnection
-            Dim lstActions As New List(Of JalneVan.Actions.Action)
+            Dim lstActions As New List(Of JalneVan.Action)
             If String.IsNullOrEmpty(m_CustomActionStencil.RuleData) = False Then
                 Try
                     Dim actRule As New Rule
-                    actRule = DeserializeFromString(m_CustomActionStencil.RuleData, actRule.GetType)
+                    actRule = FBFunctions.DeserializeFromString(m_CustomActionStencil.RuleData, actRule.GetType)
                     If actRule IsNot Nothing And actRule.Actions.Count > 0 Then
                         'Build Action List
                         For Each _act In actRule.Actions
@@ -308,21 +308,21 @@ Namespace StencilExtensions
             If m_CustomActionStencil.RuleData <> "" Then
                 Try
                     actRule = New Rule
-                    actRule = DeserializeFromString(m_CustomActionStencil.RuleData, actRule.GetType)
+                    actRule = FBFunctions.DeserializeFromString(m_CustomActionStencil.RuleData, actRule.GetType)
                 Catch ex As Exception
-                    HandleError(ex, "Could Not Deserialize Rule")
+                    FBFunctions.HandleError(ex, "Could Not Deserialize Rule")
                 End Try
             End If
             If actRule IsNot Nothing Then
                 If actRule.Actions.Count > 0 Then
                     For Each act In actRule.Actions
-                        If GetType(JalneVan.Interfaces.IARR_ExportImport).IsAssignableFrom(act.GetType) Then
+                        If GetType(IARR_ExportImport).IsAssignableFrom(act.GetType) Then
                             act.Context = Me.Context
-                            DirectCast(act, JalneVan.Interfaces.IARR_ExportImport).ExportRequest()
+                            DirectCast(act, IARR_ExportImport).ExportRequest()
                         End If
                     Next
                 End If
-                m_CustomActionStencil.RuleData = SerializeToString(actRule)
+                m_CustomActionStencil.RuleData = FBFunctions.SerializeToString(actRule)
             End If
         End Sub
 
@@ -335,17 +335,17 @@ Namespace StencilExtensions
             If m_CustomActionStencil.RuleData <> "" Then
                 Try
                     actRule = New Rule
-                    actRule = DeserializeFromString(m_CustomActionStencil.RuleData, actRule.GetType)
+                    actRule = FBFunctions.DeserializeFromString(m_CustomActionStencil.RuleData, actRule.GetType)
                 Catch ex As Exception
-                    HandleError(ex, "Could Not Deserialize Rule")
+                    FBFunctions.HandleError(ex, "Could Not Deserialize Rule")
                 End Try
             End If
             If actRule IsNot Nothing Then
                 If actRule.Actions.Count > 0 Then
                     For Each act In actRule.Actions
-                        If GetType(JalneVan.Interfaces.IARR_ExportImport).IsAssignableFrom(act.GetType) Then
+                        If GetType(IARR_ExportImport).IsAssignableFrom(act.GetType) Then
                             act.Context = Me.Context
-                            DirectCast(act, JalneVan.Interfaces.IARR_ExportImport).ImportRequest(lineItems, dItem.ID)
+                            DirectCast(act, IARR_ExportImport).ImportRequest(lineItems, dItem.ID)
                         End If
                     Next
                 End If
@@ -361,23 +361,23 @@ Namespace StencilExtensions
             If m_CustomActionStencil.RuleData <> "" Then
                 Try
                     actRule = New Rule
-                    actRule = DeserializeFromString(m_CustomActionStencil.RuleData, actRule.GetType)
+                    actRule = FBFunctions.DeserializeFromString(m_CustomActionStencil.RuleData, actRule.GetType)
                 Catch ex As Exception
-                    HandleError(ex, "Could Not Deserialize Rule")
+                    FBFunctions.HandleError(ex, "Could Not Deserialize Rule")
                 End Try
             End If
             If actRule IsNot Nothing Then
                 If actRule.Actions.Count > 0 Then
                     For Each act In actRule.Actions
-                        If GetType(JalneVan.Interfaces.IARR_ExportImport).IsAssignableFrom(act.GetType) Then
+                        If GetType(IARR_ExportImport).IsAssignableFrom(act.GetType) Then
                             act.Context = Me.Context
-                            DirectCast(act, JalneVan.Interfaces.IARR_ExportImport).ImportResolveRequest(lineItem)
+                            DirectCast(act, IARR_ExportImport).ImportResolveRequest(lineItem)
                         End If
                     Next
                 End If
             End If
             ' Re-serializing stores the resolutions the actions applied.
-            m_CustomActionStencil.RuleData = SerializeToString(actRule)
+            m_CustomActionStencil.RuleData = FBFunctions.SerializeToString(actRule)
         End Sub
 
 #End Region

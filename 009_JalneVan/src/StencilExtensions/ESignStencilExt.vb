@@ -30,7 +30,7 @@ Public Class ESignStencilExt
     Private _Success As Long = 0
     Private _Error As Long = 0
 
-    Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(rs As Core.Models.RouteStep, rules As List(Of Core.Models.Rule), childConnection As DiagramDesigner.Connection, child As DiagramDesigner.DesignerItem, childRouteStep As Core.Models.RouteStep)
+    Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(rs As JalneVan.RouteStep, rules As List(Of JalneVan.Rule), childConnection As DiagramDesigner.Connection, child As DiagramDesigner.DesignerItem, childRouteStep As JalneVan.RouteStep)
 
         Dim start As DesignerItem = rs.Tag
         Dim canvas As DesignerCanvas = start.Parent
@@ -50,7 +50,7 @@ Public Class ESignStencilExt
     ''' (4), and in waiting mode the timer (6, 7) and the completion check with its routing (10 to
     ''' 14).
     ''' </summary>
-    Public Overrides Sub Compiler_Finalize_RouteStep(rs As Core.Models.RouteStep, rules As List(Of Core.Models.Rule))
+    Public Overrides Sub Compiler_Finalize_RouteStep(rs As JalneVan.RouteStep, rules As List(Of JalneVan.Rule))
         If _Success = 0 = True Or _Error = 0 Then
             Throw New Exception("ESign Stencil must have one connection set to Success and one set to Error.")
         End If
@@ -85,7 +85,7 @@ Public Class ESignStencilExt
             la1.ToStepNumber = _Success
             r1.Actions.Add(la1)
 
-            r1.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
+            r1.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
             r1.Order = 2
             r1.Name = "Successful Esign Check"
             rules.Add(r1)
@@ -100,7 +100,7 @@ Public Class ESignStencilExt
         la3.ToStepNumber = _Error
         r3.Actions.Add(la3)
 
-        r3.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
+        r3.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
         r3.Order = 4
         r3.Name = "Error Esign Check"
         rules.Add(r3)
@@ -110,7 +110,7 @@ Public Class ESignStencilExt
             ' this should only happen on synchronous esigning.
             Dim r5 As New Rule
             r5.Order = 6
-            r5.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
+            r5.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
             r5.Name = "Create ESign automation event"
             Dim c2 As New JalneVan.Conditions.AlwaysTrue
             r5.Conditions.Add(c2)
@@ -131,7 +131,7 @@ Public Class ESignStencilExt
             ' RuleKey. It reuses the AlwaysTrue condition instance from the rule above.
             Dim r6 As New Rule
             r6.Order = 7
-            r6.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.Automation
+            r6.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.Automation
             r6.Name = "Reset ESign automation event"
             r6.Conditions.Add(c2)
             Dim la6 As New JalneVan.Actions.SetAutomationEvent
@@ -155,7 +155,7 @@ Public Class ESignStencilExt
 
             Dim r1 As New Rule
             r1.Conditions.Add(cStep1)
-            r1.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.Automation
+            r1.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.Automation
             r1.Order = 10
             r1.Name = "ESgin ES Check Complete Condition"
             rules.Add(r1)
@@ -169,7 +169,7 @@ Public Class ESignStencilExt
             Dim la1 As New JalneVan.Actions.MoveToStep
             la1.ToStepNumber = _Success
             r2.Actions.Add(la1)
-            r2.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.Automation
+            r2.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.Automation
             r2.Order = 12
             r2.Name = "Successful Esign ES Check"
             rules.Add(r2)
@@ -182,7 +182,7 @@ Public Class ESignStencilExt
             Dim la3b As New JalneVan.Actions.MoveToStep
             la3b.ToStepNumber = _Error
             r3b.Actions.Add(la3b)
-            r3b.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.Automation
+            r3b.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.Automation
             r3b.Order = 14
             r3b.Name = "Error Esign ES Check"
             rules.Add(r3b)
@@ -194,7 +194,7 @@ Public Class ESignStencilExt
     ''' The send rule (order 1) is added here, before any child connection is processed. Compile
     ''' throws if the node was never configured.
     ''' </summary>
-    Public Overrides Sub Compiler_Intialize_RouteStep(rs As Core.Models.RouteStep, rules As List(Of Core.Models.Rule))
+    Public Overrides Sub Compiler_Intialize_RouteStep(rs As JalneVan.RouteStep, rules As List(Of JalneVan.Rule))
         rs.UserID = -999
         Dim r As New Rule
         Dim r2 As New Rule
@@ -211,7 +211,7 @@ Public Class ESignStencilExt
         a.Order = 1
         r.Actions.Add(a)
 
-        r.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
+        r.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
         r.Order = 1
         r.Name = "ESign Rule"
         rules.Add(r)

@@ -76,7 +76,7 @@ Friend Class EformStencilExt
         ' Appending Nothing turns a null RuleData into "", so null and empty both mean not yet
         ' configured, and deserializing is skipped.
         If CStr(m_EformStencil.RuleData & Nothing) <> "" Then
-            R = DeserializeFromString(m_EformStencil.RuleData, R.GetType)
+            R = FBFunctions.DeserializeFromString(m_EformStencil.RuleData, R.GetType)
             ' Only the first action is used, and only when it is a CreateEForm; otherwise a new
             ' CreateEForm is appended to the rule.
             If Not R Is Nothing AndAlso R.Actions.Count > 0 AndAlso TypeOf R.Actions(0) Is Actions.CreateEForm Then
@@ -90,14 +90,14 @@ Friend Class EformStencilExt
         ' The context is set before ConfigScreen so the configuration screen can use it.
         CEF.Context = Me.Context
         Dim uc As UserControl = CEF.ConfigScreen()
-        Dim Form As Form = GetEditForm(uc, CEF.ShortDescription)
-        Form.Icon = CreateIcon(CEF.Image16x16)
+        Dim Form As Form = FBFunctions.GetEditForm(uc, CEF.ShortDescription)
+        Form.Icon = FBFunctions.CreateIcon(CEF.Image16x16)
         Dim DR As DialogResult = Form.ShowDialog()
         If DR = DialogResult.OK Then
             ' The screen's values are saved into the action before the rule is serialized;
             ' otherwise the edits would not reach RuleData.
             CEF.ConfigSave(uc)
-            m_EformStencil.RuleData = SerializeToString(R)
+            m_EformStencil.RuleData = FBFunctions.SerializeToString(R)
             ' The default title stays in place when there is no business context to look up the
             ' form name.
             m_EformStencil.TitleText = "Create Form"
@@ -155,7 +155,7 @@ Friend Class EformStencilExt
         Dim CSF As CreateEForm = Nothing
         Dim SR As New Rule
         If CStr(m_EformStencil.RuleData & Nothing) <> "" Then
-            SR = DeserializeFromString(m_EformStencil.RuleData, SR.GetType)
+            SR = FBFunctions.DeserializeFromString(m_EformStencil.RuleData, SR.GetType)
             If Not SR Is Nothing AndAlso SR.Actions.Count > 0 AndAlso TypeOf SR.Actions(0) Is CreateEForm Then
                 CSF = CType(SR.Actions(0), CreateEForm)
             End If
@@ -189,7 +189,7 @@ Friend Class EformStencilExt
         Dim CSF As CreateEForm = Nothing
         Dim R As New Rule
         If CStr(m_EformStencil.RuleData & Nothing) <> "" Then
-            R = DeserializeFromString(m_EformStencil.RuleData, R.GetType)
+            R = FBFunctions.DeserializeFromString(m_EformStencil.RuleData, R.GetType)
             If Not R Is Nothing AndAlso R.Actions.Count > 0 AndAlso TypeOf R.Actions(0) Is CreateEForm Then
                 CSF = CType(R.Actions(0), CreateEForm)
             End If
@@ -201,14 +201,14 @@ Friend Class EformStencilExt
         CSF.Context = Me.Context
         CSF.ExportRequest()
         ' The rule is serialized again so changes made by the export call are kept in RuleData.
-        m_EformStencil.RuleData = SerializeToString(R)
+        m_EformStencil.RuleData = FBFunctions.SerializeToString(R)
     End Sub
 
     Public Sub DesignerItemImportRequest(dItem As DiagramDesigner.DesignerItem, lineItems As ImportErrorLineItemCollection) Implements IARRStencil_ExportImport.DesignerItemImportRequest
         Dim CSF As CreateEForm = Nothing
         Dim R As New Rule
         If CStr(m_EformStencil.RuleData & Nothing) <> "" Then
-            R = DeserializeFromString(m_EformStencil.RuleData, R.GetType)
+            R = FBFunctions.DeserializeFromString(m_EformStencil.RuleData, R.GetType)
             If Not R Is Nothing AndAlso R.Actions.Count > 0 AndAlso TypeOf R.Actions(0) Is CreateEForm Then
                 CSF = CType(R.Actions(0), CreateEForm)
             End If
@@ -220,14 +220,14 @@ Friend Class EformStencilExt
         CSF.Context = Me.Context
         CSF.ImportRequest(lineItems, dItem.ID)
         ' The rule is written back so changes made by the import are kept in RuleData.
-        m_EformStencil.RuleData = SerializeToString(R)
+        m_EformStencil.RuleData = FBFunctions.SerializeToString(R)
     End Sub
 
     Public Sub DesignerItemImportResolveRequest(dItem As DiagramDesigner.DesignerItem, lineItem As ImportErrorLineItem) Implements IARRStencil_ExportImport.DesignerItemImportResolveRequest
         Dim CSF As CreateEForm = Nothing
         Dim R As New Rule
         If CStr(m_EformStencil.RuleData & Nothing) <> "" Then
-            R = DeserializeFromString(m_EformStencil.RuleData, R.GetType)
+            R = FBFunctions.DeserializeFromString(m_EformStencil.RuleData, R.GetType)
             If Not R Is Nothing AndAlso R.Actions.Count > 0 AndAlso TypeOf R.Actions(0) Is CreateEForm Then
                 CSF = CType(R.Actions(0), CreateEForm)
             End If
@@ -238,7 +238,7 @@ Friend Class EformStencilExt
         End If
         CSF.Context = Me.Context
         CSF.ImportResolveRequest(lineItem)
-        m_EformStencil.RuleData = SerializeToString(R)
+        m_EformStencil.RuleData = FBFunctions.SerializeToString(R)
     End Sub
 
 #End Region

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 Namespace StencilExtensions
 Friend Class EndStencilExt
 		Inherits ARRStencil_ExtensionClass

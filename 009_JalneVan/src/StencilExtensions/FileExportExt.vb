@@ -23,7 +23,7 @@ Public Class FileExportExt
     Private _children As Integer = 0
     Private _childRs As RouteStep = Nothing
 
-    Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(RS As Core.Models.RouteStep, Rules As List(Of Core.Models.Rule), ChildConnection As DiagramDesigner.Connection, Child As DiagramDesigner.DesignerItem, ChildRS As Core.Models.RouteStep)
+    Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(RS As JalneVan.RouteStep, Rules As List(Of JalneVan.Rule), ChildConnection As DiagramDesigner.Connection, Child As DiagramDesigner.DesignerItem, ChildRS As JalneVan.RouteStep)
         _children = _children + 1
         _childRs = ChildRS
     End Sub
@@ -31,7 +31,7 @@ Public Class FileExportExt
     ''' <summary>
     ''' Build must have run exactly once, for the single outgoing connection.
     ''' </summary>
-    Public Overrides Sub Compiler_Finalize_RouteStep(RS As Core.Models.RouteStep, Rules As List(Of Core.Models.Rule))
+    Public Overrides Sub Compiler_Finalize_RouteStep(RS As JalneVan.RouteStep, Rules As List(Of JalneVan.Rule))
         If _children <> 1 Then
             Throw New Exception("File Export Stencil can have only one out-going connection.")
         End If
@@ -65,7 +65,7 @@ Public Class FileExportExt
             a.Order = 1
             r0.Actions.Add(a)
 
-            r0.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
+            r0.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
             r0.Order = 1
             r0.Name = "File Export Rule"
             Rules.Add(r0)
@@ -80,14 +80,14 @@ Public Class FileExportExt
         a1.ToStepNumber = _childRs.StepNumber
         r1.Actions.Add(a1)
 
-        r1.RunWhen = Core.Models.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
+        r1.RunWhen = JalneVan.FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
         r1.Order = 2
         r1.Name = "File Export Leave Rule"
         Rules.Add(r1)
 
     End Sub
 
-    Public Overrides Sub Compiler_Intialize_RouteStep(RS As Core.Models.RouteStep, Rules As List(Of Core.Models.Rule))
+    Public Overrides Sub Compiler_Intialize_RouteStep(RS As JalneVan.RouteStep, Rules As List(Of JalneVan.Rule))
         RS.UserID = -999
     End Sub
 

@@ -28,7 +28,7 @@ Namespace StencilExtensions
         'Launch FindForm
         Dim p As New FindForm
         ' Nothing when no settings were saved, which leaves the dialog at its defaults.
-        Dim rule As Core.Models.Process.Rule = FBFunctions.DeserializeFromString(a.RuleData, GetType(Core.Models.Process.Rule))
+        Dim rule As Rule = FBFunctions.DeserializeFromString(a.RuleData, GetType(Rule))
         p.RouteType = Context.Route.RouteType
 
 
@@ -109,7 +109,7 @@ Namespace StencilExtensions
             ' A fresh rule replaces any earlier RuleData and holds only this FindAction.
             Dim action As New JalneVan.Actions.FindAction
             'Pick up project filter action. 
-            Dim rule2 As New Core.Models.Process.Rule
+            Dim rule2 As New Rule
 
             'Set Integer Values Setting
             action.ProjectFilterID = p.ProjectFilterID
@@ -150,14 +150,14 @@ Namespace StencilExtensions
 
     'Each Connection can go to a colorAction or Action. 
     'Because the Connection is an arrow we change its color and the next Action is the MOVETOSTEP Action
-    Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As RouteStep, ByVal Rules As List(Of Core.Models.Process.Rule), ChildConnection As Connection, ByVal Child As DesignerItem, ByVal ChildRS As RouteStep)
+    Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As RouteStep, ByVal Rules As List(Of Rule), ChildConnection As Connection, ByVal Child As DesignerItem, ByVal ChildRS As RouteStep)
         _Children += 1
         _ChildRS = ChildRS
         ' Selector 0 is the Success arrow and 1 is the Exception arrow, matching the Yes/No labels
         ' set in ConnectionAddBeforeRequest.
         If ChildConnection.YesNoComboSelector = 0 Then 'Connect to Success
             _Success = True 'Set a flag to indicate that we found the Success Connection
-            Dim rule As New Core.Models.Process.Rule
+            Dim rule As New Rule
             rule.Conditions.Add(New JalneVan.Conditions.AlwaysTrue)
             Dim NextStep As New JalneVan.Actions.MoveToStep
             NextStep.Order = 2
@@ -172,7 +172,7 @@ Namespace StencilExtensions
             Rules.Add(rule)
         ElseIf ChildConnection.YesNoComboSelector = 1 Then 'Connection to Exception
             _Exception = True 'Set a flag to indicate that we found the Exception Connection
-            Dim rule As New Core.Models.Process.Rule
+            Dim rule As New Rule
 
             Dim condition1 As New JalneVan.Conditions.TermCondition
             Dim NextStep As New JalneVan.Actions.MoveToStep
@@ -218,7 +218,7 @@ Namespace StencilExtensions
         End If
     End Sub
 
-    Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As RouteStep, ByVal Rules As List(Of Core.Models.Process.Rule))
+    Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As RouteStep, ByVal Rules As List(Of Rule))
 
         ' A Find step needs a Success path; an Exception path alone is rejected.
         If _Success = False Then
@@ -257,13 +257,13 @@ Namespace StencilExtensions
         End Try
 
 
-        Dim rule As New Core.Models.Process.Rule
+        Dim rule As New Rule
         rule.Conditions.Add(New JalneVan.Conditions.AlwaysTrue)
 
         Dim FindAction As JalneVan.Actions.FindAction = Nothing
         ' Reloads what the dialog saved; priority, server group and email settings are then laid
         ' over it at compile time.
-        Dim rule2 As Core.Models.Process.Rule = FBFunctions.DeserializeFromString(m_Find.RuleData, GetType(Core.Models.Process.Rule))
+        Dim rule2 As Rule = FBFunctions.DeserializeFromString(m_Find.RuleData, GetType(Rule))
         If Not rule2 Is Nothing Then
             FindAction = rule2.Actions.OfType(Of JalneVan.Actions.FindAction).FirstOrDefault()
             FindAction.Priority = m_Find.Priority
@@ -285,7 +285,7 @@ Namespace StencilExtensions
         Rules.Add(rule)
     End Sub
 
-    Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As Core.Models.Process.RouteStep, ByVal Rules As System.Collections.Generic.List(Of Core.Models.Process.Rule))
+    Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As RouteStep, ByVal Rules As System.Collections.Generic.List(Of Rule))
         'When designing a stencil, Initialize must set the User to the Value -999, since 0 means ANY User
         RS.UserID = -999 'This will force the UI to not show the person as an assignedUser, since Find steps only run on Automation
     End Sub
@@ -329,7 +329,7 @@ Namespace StencilExtensions
         'When a stencil gets added
         CType(m_Find, DiagramDesigner.ProcessStep).TitleText = "Find"
         ' Saves a default FindAction so a newly added stencil already has RuleData to deserialize.
-        Dim rule As New Core.Models.Process.Rule
+        Dim rule As New Rule
         Dim action As New JalneVan.Actions.FindAction
         rule.Actions.Add(action)
         CType(m_Find, DiagramDesigner.ProcessStep).RuleData = FBFunctions.SerializeToString(rule)

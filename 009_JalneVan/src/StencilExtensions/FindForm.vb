@@ -1158,8 +1158,8 @@ Public Class FindForm
                             ElseIf txtControl.Name.ToUpper.Equals("DOCUMENT NOTES") Then
                                 txtControl.Text = FileFilter.DocNotes
                             End If
-                        ElseIf TypeOf fbelement Is ProjectLinkComboBox.CustomComboBox Then
-                            Dim cboControl As ProjectLinkComboBox.CustomComboBox = CType(fbelement, ProjectLinkComboBox.CustomComboBox)
+                        ElseIf TypeOf fbelement Is BusinessObjects.ProjectLinkComboBox.CustomComboBox Then
+                            Dim cboControl As BusinessObjects.ProjectLinkComboBox.CustomComboBox = CType(fbelement, BusinessObjects.ProjectLinkComboBox.CustomComboBox)
                             Dim keyValue As String = FileFilter.Field(cboControl.Name.ToUpper().Replace("FIELD", ""))
                             ' Project-link values are saved with a trailing "~" (see
                             ' SaveFileFilters). The "~" is trimmed before lookup, so "123~" is
@@ -1212,20 +1212,20 @@ Public Class FindForm
     ''' is fetched and appended. The combo then holds only that item. All exceptions are caught
     ''' here, so one link field that fails does not stop the rest from being restored.
     ''' </summary>
-    Private Sub SelectProjectLinkCombo(ByRef linkCombo As ProjectLinkComboBox.CustomComboBox, ByVal selectedValue As String)
-        Dim u = CType(linkCombo.Tag, UI.Forms.FileSearch.ProjectLinkUtilClass)
+    Private Sub SelectProjectLinkCombo(ByRef linkCombo As BusinessObjects.ProjectLinkComboBox.CustomComboBox, ByVal selectedValue As String)
+        Dim u = CType(linkCombo.Tag, Viewers.ProjectLinkUtilClass)
         If u Is Nothing Then Return
         Dim fld As Field = u.Fld
         Dim searchValue As String = selectedValue
         If String.IsNullOrWhiteSpace(searchValue) Then Return
         Dim combo = linkCombo
         Try
-            Dim dItem As ProjectLinkComboBox.DropDownItem = combo.CustomDropDownItems.Cast(Of ProjectLinkComboBox.DropDownItem).Where(Function(x) x.KeyValue = searchValue).FirstOrDefault()
+            Dim dItem As BusinessObjects.ProjectLinkComboBox.DropDownItem = combo.CustomDropDownItems.Cast(Of BusinessObjects.ProjectLinkComboBox.DropDownItem).Where(Function(x) x.KeyValue = searchValue).FirstOrDefault()
             If dItem Is Nothing Then
                 Dim projectFiles As FileCollection
                 projectFiles = fld.GetProjectLinkFiles(m_FBBusiness, fld.ProjectLinkID, String.Empty, False, 1, 1, searchValue, False)
                 If projectFiles IsNot Nothing AndAlso projectFiles.Count > 0 Then
-                    dItem = New ProjectLinkComboBox.DropDownItem
+                    dItem = New BusinessObjects.ProjectLinkComboBox.DropDownItem
                     dItem.KeyValue = projectFiles(0).KeyValue
                     dItem.KeyVisualValue = projectFiles(0).GetKeyVisualMaskValue()
                     linkCombo.CustomDropDownItems.Add(dItem)
@@ -1239,7 +1239,7 @@ Public Class FindForm
                 combo.Items.Clear()
                 combo.Items.Add(dItem)
                 combo.SelectedIndex = 0
-                Dim theList As List(Of ProjectLinkComboBox.DropDownItem) = combo.CustomDropDownItems.Cast(Of ProjectLinkComboBox.DropDownItem).ToList()
+                Dim theList As List(Of BusinessObjects.ProjectLinkComboBox.DropDownItem) = combo.CustomDropDownItems.Cast(Of BusinessObjects.ProjectLinkComboBox.DropDownItem).ToList()
                 Dim theInt As Integer = theList.IndexOf(dItem)
                 ' IndexOf gives -1 only when the item is not in the drop-down list. In that case
                 ' the first position is used.
@@ -1273,10 +1273,10 @@ Public Class FindForm
                             ElseIf txtControl.Name.ToUpper.Equals("DOCUMENT NOTES") Then
                                 frmFileFields_FW.FileFilter.DocNotes = txtControl.Text
                             End If
-                        ElseIf TypeOf fbelement Is ProjectLinkComboBox.CustomComboBox Then
-                            Dim cboControl As ProjectLinkComboBox.CustomComboBox = CType(fbelement, ProjectLinkComboBox.CustomComboBox)
+                        ElseIf TypeOf fbelement Is BusinessObjects.ProjectLinkComboBox.CustomComboBox Then
+                            Dim cboControl As BusinessObjects.ProjectLinkComboBox.CustomComboBox = CType(fbelement, BusinessObjects.ProjectLinkComboBox.CustomComboBox)
                             If cboControl.SelectedItem IsNot Nothing Then
-                                Dim dItem As ProjectLinkComboBox.DropDownItem = CType(cboControl.SelectedItem, ProjectLinkComboBox.DropDownItem)
+                                Dim dItem As BusinessObjects.ProjectLinkComboBox.DropDownItem = CType(cboControl.SelectedItem, BusinessObjects.ProjectLinkComboBox.DropDownItem)
                                 frmFileFields_FW.FileFilter.Field(cboControl.Name.ToUpper().Replace("FIELD", "")) = dItem.KeyValue & "~"
                             Else
                                 frmFileFields_FW.FileFilter.Field(cboControl.Name.ToUpper().Replace("FIELD", "")) = String.Empty

@@ -58,7 +58,7 @@ Namespace StencilExtensions
             ' Settings are a serialized Rule whose Actions(0) is the GlobalSearch. An empty
             ' string, or any other shape, counts as not configured.
             If Not String.IsNullOrEmpty(m_GlobalSearchStencil.RuleData) Then
-                configRule = DirectCast(DeserializeFromString(m_GlobalSearchStencil.RuleData, configRule.GetType), Rule)
+                configRule = DirectCast(FBFunctions.DeserializeFromString(m_GlobalSearchStencil.RuleData, configRule.GetType), Rule)
                 If configRule IsNot Nothing AndAlso configRule.Actions.Count > 0 AndAlso TypeOf configRule.Actions(0) Is JalneVan.Actions.GlobalSearch Then
                     aGSA = CType(configRule.Actions(0), JalneVan.Actions.GlobalSearch)
                 End If
@@ -164,7 +164,7 @@ Namespace StencilExtensions
             Dim configRule As New Rule
 
             If Not String.IsNullOrEmpty(m_GlobalSearchStencil.RuleData) Then
-                configRule = DirectCast(DeserializeFromString(m_GlobalSearchStencil.RuleData, configRule.GetType), Rule)
+                configRule = DirectCast(FBFunctions.DeserializeFromString(m_GlobalSearchStencil.RuleData, configRule.GetType), Rule)
                 If configRule IsNot Nothing AndAlso configRule.Actions.Count > 0 AndAlso TypeOf configRule.Actions(0) Is JalneVan.Actions.GlobalSearch Then
                     gs = CType(configRule.Actions(0), JalneVan.Actions.GlobalSearch)
                 End If
@@ -177,13 +177,13 @@ Namespace StencilExtensions
             End If
             gs.Context = Context
             Dim propertiesControl As UserControl = gs.ConfigScreen()
-            Dim PropertiesScreen As Form = GetEditForm(propertiesControl, gs.ShortDescription)
-            PropertiesScreen.Icon = CreateIcon(gs.Image16x16)
+            Dim PropertiesScreen As Form = FBFunctions.GetEditForm(propertiesControl, gs.ShortDescription)
+            PropertiesScreen.Icon = FBFunctions.CreateIcon(gs.Image16x16)
 
             Dim res As System.Windows.Forms.DialogResult = PropertiesScreen.ShowDialog()
             If res = Windows.Forms.DialogResult.OK Then
                 gs.ConfigSave(propertiesControl)
-                m_GlobalSearchStencil.RuleData = SerializeToString(configRule)
+                m_GlobalSearchStencil.RuleData = FBFunctions.SerializeToString(configRule)
                 ' The title is reset to "Global Search" on every save, replacing any other title.
                 m_GlobalSearchStencil.TitleText = "Global Search"
                 dItem.IsDirty = True

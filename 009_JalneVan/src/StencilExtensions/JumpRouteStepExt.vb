@@ -72,13 +72,13 @@ Namespace StencilExtensions
             Dim uc As UserControl = JumpRouteStepAction.ConfigScreen()
             Dim NewForm As Form = FBFunctions.GetEditForm(uc, JumpRouteStepAction.ShortDescription)
             NewForm.Icon = FBFunctions.CreateIcon(JumpRouteStepAction.Image16x16)
-            Dim dCanvas As DiagramDesigner.DesignerCanvas = CType(dItem.Parent, ProjectLink.DiagramDesigner.DesignerCanvas)
+            Dim dCanvas As DiagramDesigner.DesignerCanvas = CType(dItem.Parent, DiagramDesigner.DesignerCanvas)
             If TypeOf uc Is JumpRouteStepUC Then
                 Dim ucJumpRouteStepUC As JumpRouteStepUC = CType(uc, JumpRouteStepUC)
                 ' The parallel text box is shown only if the canvas holds at least one
                 ' SplitStencil item.
                 Dim dis = dCanvas.Children.OfType(Of DiagramDesigner.DesignerItem)()
-                Dim i = dis.Where(Of DiagramDesigner.DesignerItem)(Function(x) TypeOf x.Content Is DiagramDesigner.SplitStencil).FirstOrDefault
+                Dim i = dis.Where(Function(x) TypeOf x.Content Is DiagramDesigner.SplitStencil).FirstOrDefault
                 ucJumpRouteStepUC.txtParallel.Visible = (i IsNot Nothing)
             End If
             ' In debug mode, term editors stay enabled and are flagged for debugging. The control
@@ -211,7 +211,7 @@ Namespace StencilExtensions
                 Throw New Exception("Jump Route Step Stencil not configured.")
             End If
             Dim CurrentDestinationDesignerItem As DiagramDesigner.DesignerItem = CType(RS.Tag, DiagramDesigner.DesignerItem)
-            Dim dCanvas As DiagramDesigner.DesignerCanvas = CType(CurrentDestinationDesignerItem.Parent, ProjectLink.DiagramDesigner.DesignerCanvas)
+            Dim dCanvas As DiagramDesigner.DesignerCanvas = CType(CurrentDestinationDesignerItem.Parent, DiagramDesigner.DesignerCanvas)
             ' IDCode is compared as text with designer item IDs on this canvas, so it identifies
             ' the target's designer item as well as its route step.
             Dim DesignerItem As DiagramDesigner.DesignerItem = dCanvas.Children.OfType(Of DiagramDesigner.DesignerItem)().Where(Function(i As DiagramDesigner.DesignerItem) i.ID.ToString() = jumpRS.IDCode.ToString()).FirstOrDefault
@@ -224,7 +224,7 @@ Namespace StencilExtensions
             End If
             If TypeOf RS.Tag Is DiagramDesigner.DesignerItem Then
                 Dim StencilDesignerItem As DiagramDesigner.DesignerItem = CType(RS.Tag, DiagramDesigner.DesignerItem)
-                Dim dCanvas2 As DiagramDesigner.DesignerCanvas = CType(StencilDesignerItem.Parent, ProjectLink.DiagramDesigner.DesignerCanvas)
+                Dim dCanvas2 As DiagramDesigner.DesignerCanvas = CType(StencilDesignerItem.Parent, DiagramDesigner.DesignerCanvas)
                 ' The pause rule is added only when the canvas is in debug mode and this item's
                 ' pause button is pressed. With order 2 and enter-only, it comes after the jump
                 ' rule.
@@ -315,14 +315,14 @@ Namespace StencilExtensions
         ''' </summary>
         Sub RecurseConnectionsToStart(DesignerItem As DiagramDesigner.DesignerItem, VisitedDesignerItems As List(Of DiagramDesigner.DesignerItem), ByRef foundStart As Boolean)
             VisitedDesignerItems.Add(DesignerItem)
-            Dim dCanvas As ProjectLink.DiagramDesigner.DesignerCanvas = CType(DesignerItem.Parent, ProjectLink.DiagramDesigner.DesignerCanvas)
-            Dim lst As List(Of DiagramDesigner.Connection) = dCanvas.Children.OfType(Of ProjectLink.DiagramDesigner.Connection)().Where(Function(i As ProjectLink.DiagramDesigner.Connection) i.Sink.ParentDesignerItem.ID.ToString() = DesignerItem.ID.ToString()).ToList
+            Dim dCanvas As DiagramDesigner.DesignerCanvas = CType(DesignerItem.Parent, DiagramDesigner.DesignerCanvas)
+            Dim lst As List(Of DiagramDesigner.Connection) = dCanvas.Children.OfType(Of DiagramDesigner.Connection)().Where(Function(i As DiagramDesigner.Connection) i.Sink.ParentDesignerItem.ID.ToString() = DesignerItem.ID.ToString()).ToList
             For Each c In lst
                 Dim tDesignerItem As DiagramDesigner.DesignerItem = c.Source.ParentDesignerItem
                 ' The visited list keeps cycles in the diagram from recursing forever. An item is
                 ' explored at most once per search.
                 If Not VisitedDesignerItems.Contains(tDesignerItem) Then
-                    If TypeOf tDesignerItem.Content Is ProjectLink.DiagramDesigner.StartStencil Then
+                    If TypeOf tDesignerItem.Content Is DiagramDesigner.StartStencil Then
                         foundStart = True
                         Return
                     Else

@@ -1,4 +1,4 @@
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 Namespace StencilExtensions
 ''' <summary>
 ''' Designer extension for the OCR stencil. It stores the dialog settings on the step as serialized

@@ -1,4 +1,4 @@
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 
 Namespace StencilExtensions
 ''' <summary>

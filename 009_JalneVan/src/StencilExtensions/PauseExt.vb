@@ -424,7 +424,7 @@ Public Class PauseExt
         If Not oldRule Is Nothing Then
             If oldRule.Actions.Count > 0 Then
 
-                Dim a As JalneVan.Actions.Action
+                Dim a As JalneVan.Action
 
                 For Each a In oldRule.Actions
                     Select Case a.Order

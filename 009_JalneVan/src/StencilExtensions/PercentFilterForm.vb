@@ -17,12 +17,12 @@ Public Class PercentFilterForm
         End Set
     End Property
 
-    Private m_Context As Core.Models.RoutingRuleContext
-    Public Property Context() As Core.Models.RoutingRuleContext
+    Private m_Context As JalneVan.RoutingRuleContext
+    Public Property Context() As JalneVan.RoutingRuleContext
         Get
             Return m_Context
         End Get
-        Set(value As Core.Models.RoutingRuleContext)
+        Set(value As JalneVan.RoutingRuleContext)
             m_Context = value
         End Set
     End Property

@@ -1,4 +1,4 @@
-Imports JalneVan.DiagramDesigner
+Imports DiagramDesigner
 Imports System.ComponentModel
 Imports System.Windows.Controls
 Imports System.Windows.Forms

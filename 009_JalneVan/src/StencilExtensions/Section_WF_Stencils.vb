@@ -232,7 +232,7 @@ Namespace StencilExtensions
                 ' Recycled after the cleaner has run, which matches the failure message below.
                 tc.LeftTerm = New DocumentTerm() With {.ItemName = "STATUS"}
                 tc.RightTerm = New LiteralTerm() With {.LiteralValue = FBEnumerations.DocumentStatus.Recycled.ToString, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
-                sv.ContextIndex = FBEnumerations.RuleExtContext.Route
+                sv.ContextIndex = 6
                 sv.VariableName = "FBAUTOMATION_FAILUREMESSAGE"
                 ' The tripled quotes make the script text a quoted string literal, so
                 ' {Route.DisplayName} and {Document.ID} are filled into plain text rather than run
@@ -256,7 +256,7 @@ Namespace StencilExtensions
                     ' The email body copies the failure message text, so the email and
                     ' FBAUTOMATION_FAILUREMESSAGE read the same.
                     Dim sbodyVBS As VBScriptTerm = New VBScriptTerm() With {.VBScriptText = DirectCast(sv.Term, VBScriptTerm).VBScriptText, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.String}
-                    Dim se As New SendEmail() With {.Order = 2, .ToEmail = sLit, .Subject = sSubjectVBS, .Body = sbodyVBS}
+                    Dim se As New Actions.SendEmail() With {.Order = 2, .ToEmail = sLit, .Subject = sSubjectVBS, .Body = sbodyVBS}
                     se.IncludeItems = New List(Of String)
                     se.IncludeItems.Add("URL Link to Document")
                     NewTaskRule1.Actions.Add(se)

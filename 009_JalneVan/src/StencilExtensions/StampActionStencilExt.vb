@@ -39,11 +39,11 @@ Namespace StencilExtensions
         ''' Called once per outgoing connection before Compiler_Finalize_RouteStep. It only records
         ''' the connection; no rules are added here.
         ''' </summary>
-        Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As RouteStep, ByVal Rules As System.Collections.Generic.List(Of ProjectLink.FBAutomated.PL.Rule), ByVal ChildConnection As DiagramDesigner.Connection, ByVal Child As DiagramDesigner.DesignerItem, ByVal ChildRS As ProjectLink.FBAutomated.PL.RouteStep)
+        Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As RouteStep, ByVal Rules As System.Collections.Generic.List(Of Rule), ByVal ChildConnection As DiagramDesigner.Connection, ByVal Child As DiagramDesigner.DesignerItem, ByVal ChildRS As RouteStep)
             _Children += 1
             _ChildRS = ChildRS
         End Sub
-        Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As ProjectLink.FBAutomated.PL.RouteStep, ByVal Rules As System.Collections.Generic.List(Of ProjectLink.FBAutomated.PL.Rule))
+        Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As RouteStep, ByVal Rules As System.Collections.Generic.List(Of Rule))
             ' Zero connections and two or more connections both fail the compile.
             If _Children <> 1 Then
                 Throw New System.Exception("Stamp Action Stencil can have only one out-going connection.")
@@ -56,10 +56,10 @@ Namespace StencilExtensions
             ' In debug mode the stamp rule is left out, so only the leave rule is emitted and an
             ' unconfigured stamp does not stop the compile.
             If canvas.DebugMode = False Then
-                Dim rr As ProjectLink.FBAutomated.PL.Rule = New ProjectLink.FBAutomated.PL.Rule
+                Dim rr As Rule = New Rule
                 rr.Conditions.Add(New Conditions.AlwaysTrue() With {.Order = 1})
                 Dim action As Actions.StampAction = Nothing
-                Dim r As ProjectLink.FBAutomated.PL.Rule = New ProjectLink.FBAutomated.PL.Rule
+                Dim r As Rule = New Rule
                 ' Empty RuleData, or a stored rule whose first action is not a StampAction, leaves
                 ' action as Nothing and the compile throws below.
                 If Not String.IsNullOrEmpty(Me.StampActionStencil.RuleData) Then
@@ -78,7 +78,7 @@ Namespace StencilExtensions
                 rr.Name = "Stamp Action Rule"
                 Rules.Add(rr)
             End If
-            Dim r3 As ProjectLink.FBAutomated.PL.Rule = New ProjectLink.FBAutomated.PL.Rule
+            Dim r3 As Rule = New Rule
             r3.Conditions.Add(New Conditions.AlwaysTrue)
             Dim a As Actions.MoveToStep = New Actions.MoveToStep
             ' With exactly one connection, _ChildRS is that connection's step.
@@ -90,11 +90,11 @@ Namespace StencilExtensions
             Rules.Add(r3)
 
         End Sub
-        Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As RouteStep, ByVal Rules As System.Collections.Generic.List(Of ProjectLink.FBAutomated.PL.Rule))
+        Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As RouteStep, ByVal Rules As System.Collections.Generic.List(Of Rule))
             RS.UserID = -999
         End Sub
-        Public Overrides Function Compiler_Restore_RouteStep() As ProjectLink.FBAutomated.PL.RouteStep
-            Dim r As New ProjectLink.FBAutomated.PL.RouteStep
+        Public Overrides Function Compiler_Restore_RouteStep() As RouteStep
+            Dim r As New RouteStep
             r.Name = Me.StampActionStencil.TitleText
             Return r
         End Function
@@ -136,7 +136,7 @@ Namespace StencilExtensions
         Public Overrides Sub DesignerItemPropertiesRequest(ByVal dItem As DesignerItem)
             Dim action As Actions.StampAction = Nothing
 
-            Dim r As New ProjectLink.FBAutomated.PL.Rule
+            Dim r As New Rule
             If Not String.IsNullOrEmpty(Me.StampActionStencil.RuleData) Then
                 r = FBFunctions.DeserializeFromString(Me.StampActionStencil.RuleData, r.GetType)
                 If r IsNot Nothing AndAlso r.Actions.Count > 0 AndAlso TypeOf (r.Actions(0)) Is Actions.StampAction Then
@@ -151,8 +151,8 @@ Namespace StencilExtensions
             action.Context = Me.Context
             action.Title = Me.StampActionStencil.TitleText
             Dim uc1 As System.Windows.Forms.UserControl = action.ConfigScreen
-            Dim f As System.Windows.Forms.Form = JalneVan.Scripting.FBFunctions.GetEditForm(uc1, action.ShortDescription)
-            f.Icon = JalneVan.Scripting.FBFunctions.CreateIcon(action.Image16x16)
+            Dim f As System.Windows.Forms.Form = FBFunctions.GetEditForm(uc1, action.ShortDescription)
+            f.Icon = FBFunctions.CreateIcon(action.Image16x16)
             Dim result As System.Windows.Forms.DialogResult = f.ShowDialog
             ' On Cancel nothing is written back, so RuleData and the title stay as they were.
             If result = System.Windows.Forms.DialogResult.OK Then
@@ -171,7 +171,7 @@ Namespace StencilExtensions
         ''' </summary>
         Public Sub DesignerItemExportRequest(dItem As DesignerItem) Implements IARRStencil_ExportImport.DesignerItemExportRequest
             Dim action As Actions.StampAction = Nothing
-            Dim r As New ProjectLink.FBAutomated.PL.Rule
+            Dim r As New Rule
             If Not String.IsNullOrEmpty(Me.StampActionStencil.RuleData) Then
                 r = FBFunctions.DeserializeFromString(Me.StampActionStencil.RuleData, r.GetType)
                 If r IsNot Nothing AndAlso r.Actions.Count > 0 AndAlso TypeOf (r.Actions(0)) Is Actions.StampAction Then
@@ -192,7 +192,7 @@ Namespace StencilExtensions
         ''' </summary>
         Public Sub DesignerItemImportRequest(dItem As DesignerItem, lineItems As ImportErrorLineItemCollection) Implements IARRStencil_ExportImport.DesignerItemImportRequest
             Dim action As Actions.StampAction = Nothing
-            Dim r As New ProjectLink.FBAutomated.PL.Rule
+            Dim r As New Rule
             If Not String.IsNullOrEmpty(Me.StampActionStencil.RuleData) Then
                 r = FBFunctions.DeserializeFromString(Me.StampActionStencil.RuleData, r.GetType)
                 If r IsNot Nothing AndAlso r.Actions.Count > 0 AndAlso TypeOf (r.Actions(0)) Is Actions.StampAction Then
@@ -211,7 +211,7 @@ Namespace StencilExtensions
         ''' </summary>
         Public Sub DesignerItemImportResolveRequest(dItem As DesignerItem, ili As ImportErrorLineItem) Implements IARRStencil_ExportImport.DesignerItemImportResolveRequest
             Dim action As Actions.StampAction = Nothing
-            Dim r As New ProjectLink.FBAutomated.PL.Rule
+            Dim r As New Rule
             If Not String.IsNullOrEmpty(Me.StampActionStencil.RuleData) Then
                 r = FBFunctions.DeserializeFromString(Me.StampActionStencil.RuleData, r.GetType)
                 If r IsNot Nothing AndAlso r.Actions.Count > 0 AndAlso TypeOf (r.Actions(0)) Is Actions.StampAction Then

@@ -49,14 +49,14 @@ Namespace StencilExtensions
         Private _ChildRS As RouteStep = Nothing
         Private _Success As Boolean = False
         Private _Exception As Boolean = False
-        Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As RouteStep, ByVal Rules As System.Collections.Generic.List(Of ProjectLink.FBAutomated.PL.Rule), ByVal ChildConnection As DiagramDesigner.Connection, ByVal Child As DiagramDesigner.DesignerItem, ByVal ChildRS As ProjectLink.FBAutomated.PL.RouteStep)
+        Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As RouteStep, ByVal Rules As System.Collections.Generic.List(Of Rule), ByVal ChildConnection As DiagramDesigner.Connection, ByVal Child As DiagramDesigner.DesignerItem, ByVal ChildRS As RouteStep)
             _Children += 1
             ' Overwritten by each connection. Each rule below reads it at once, so every rule
             ' points to its own connection's step.
             _ChildRS = ChildRS
             If ChildConnection.YesNoComboSelector = 0 Then 'the YES
                 _Success = True
-                Dim rr As New ProjectLink.FBAutomated.PL.Rule
+                Dim rr As New Rule
                 rr.Conditions.Add(New Conditions.AlwaysTrue())
                 Dim a As Actions.MoveToStep = New Actions.MoveToStep
                 a.Order = 2
@@ -70,7 +70,7 @@ Namespace StencilExtensions
                 Rules.Add(rr)
             ElseIf ChildConnection.YesNoComboSelector = 1 Then 'the NO
                 _Exception = True
-                Dim rr As New ProjectLink.FBAutomated.PL.Rule
+                Dim rr As New Rule
                 Dim t As New Conditions.TermCondition
                 Dim a As Actions.MoveToStep = New Actions.MoveToStep
                 Dim setM As SetVariable = New SetVariable
@@ -111,7 +111,7 @@ Namespace StencilExtensions
                 Rules.Add(rr)
             End If
         End Sub
-        Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As ProjectLink.FBAutomated.PL.RouteStep, ByVal Rules As System.Collections.Generic.List(Of ProjectLink.FBAutomated.PL.Rule))
+        Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As RouteStep, ByVal Rules As System.Collections.Generic.List(Of Rule))
             ' This is checked before the count, so a step with no connections reports the missing
             ' Success connection.
             If _Success = False Then
@@ -124,7 +124,7 @@ Namespace StencilExtensions
                 Throw New System.Exception("TemplateMatch Stencil could not find RouteStep for child connection.")
             End If
 
-            Dim r As ProjectLink.FBAutomated.PL.Rule = New ProjectLink.FBAutomated.PL.Rule
+            Dim r As Rule = New Rule
             r.Conditions.Add(New Conditions.AlwaysTrue())
             ' The action is built fresh from the stencil's flags each compile; RuleData is not
             ' read here.
@@ -141,11 +141,11 @@ Namespace StencilExtensions
             r.Name = "TemplateMatch Rule"
             Rules.Add(r)
         End Sub
-        Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As ProjectLink.FBAutomated.PL.RouteStep, ByVal Rules As System.Collections.Generic.List(Of ProjectLink.FBAutomated.PL.Rule))
+        Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As RouteStep, ByVal Rules As System.Collections.Generic.List(Of Rule))
             RS.UserID = -999
         End Sub
-        Public Overrides Function Compiler_Restore_RouteStep() As ProjectLink.FBAutomated.PL.RouteStep
-            Dim rs As New ProjectLink.FBAutomated.PL.RouteStep
+        Public Overrides Function Compiler_Restore_RouteStep() As RouteStep
+            Dim rs As New RouteStep
             rs.Name = Me.m_TemplateMatch.TitleText
             ' An empty title falls back to the default name.
             If String.IsNullOrEmpty(rs.Name) Then rs.Name = "Template Match"

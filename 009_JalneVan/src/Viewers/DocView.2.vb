@@ -9,7 +9,7 @@ Namespace Viewers
 
     Partial Public Class DocView
         Inherits UserControl
-        Implements iDocView
+        Implements Interfaces.iDocView
 
 #Region "Members"
 #End Region
@@ -27,7 +27,7 @@ Namespace Viewers
         ''' GotFocus is shadowed as well, so the same rule holds: only handlers added through
         ''' DocView or iDocView receive this event.
         ''' </summary>
-        Public Shadows Event GotFocus As iDocView.GotFocusEventHandler Implements iDocView.GotFocus
+        Public Shadows Event GotFocus As Interfaces.iDocView.GotFocusEventHandler Implements Interfaces.iDocView.GotFocus
 
 #End Region
 

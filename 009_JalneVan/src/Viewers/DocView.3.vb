@@ -5,15 +5,15 @@ Imports JalneVan.Business
 Namespace Viewers
 Partial Public Class DocView
     Inherits System.Windows.Forms.UserControl
-    Implements Interfaces.Viewers.iDocView
+    Implements Interfaces.iDocView
 
 #Region "Private Variables"
 
 #End Region
 
-    Public Event FB_WordOver As Interfaces.Viewers.iDocView.FB_WordOverEventHandler Implements Interfaces.Viewers.iDocView.FB_WordOver
-    Public Event FB_ImagePaint As Interfaces.Viewers.iDocView.FB_ImagePaintEventHandler Implements Interfaces.Viewers.iDocView.FB_ImagePaint
-    Public Event FB_DocView_DocSigs_MessageBox As Interfaces.Viewers.iDocView.FB_DocView_DocSigs_MessageBoxEventHandler Implements Interfaces.Viewers.iDocView.FB_DocView_DocSigs_MessageBox
+    Public Event FB_WordOver As Interfaces.iDocView.FB_WordOverEventHandler Implements Interfaces.iDocView.FB_WordOver
+    Public Event FB_ImagePaint As Interfaces.iDocView.FB_ImagePaintEventHandler Implements Interfaces.iDocView.FB_ImagePaint
+    Public Event FB_DocView_DocSigs_MessageBox As Interfaces.iDocView.FB_DocView_DocSigs_MessageBoxEventHandler Implements Interfaces.iDocView.FB_DocView_DocSigs_MessageBox
 
 #Region "Properties"
 
@@ -25,7 +25,7 @@ Partial Public Class DocView
             Me.m_CurrentPage = value
         End Set
     End Property
-    Public Property Document() As Document Implements Interfaces.Viewers.iDocView.Document
+    Public Property Document() As Document Implements Interfaces.iDocView.Document
         Get
             Return Me.m_Document
         End Get
@@ -40,7 +40,7 @@ Partial Public Class DocView
 
         End Set
     End Property
-    Public Property Project() As Project Implements Interfaces.Viewers.iDocView.Project
+    Public Property Project() As Project Implements Interfaces.iDocView.Project
         Get
             Return Me.m_Project
         End Get
@@ -48,7 +48,7 @@ Partial Public Class DocView
             Me.m_Project = value
         End Set
     End Property
-    Public Property ShowAnnotations() As Boolean Implements Interfaces.Viewers.iDocView.ShowAnnotations
+    Public Property ShowAnnotations() As Boolean Implements Interfaces.iDocView.ShowAnnotations
         Get
             Return Me.m_ShowAnno
         End Get
@@ -67,7 +67,7 @@ Partial Public Class DocView
             Me.m_ShowResizer = value
         End Set
     End Property
-    Public Property ShowOverlay() As Boolean Implements Interfaces.Viewers.iDocView.ShowOverlay
+    Public Property ShowOverlay() As Boolean Implements Interfaces.iDocView.ShowOverlay
         Get
             Return Me.m_ShowOverlay
         End Get
@@ -75,7 +75,7 @@ Partial Public Class DocView
             Me.m_ShowOverlay = value
         End Set
     End Property
-    Public Property ViewMode() As FBEnumerations.ViewModeEnum Implements Interfaces.Viewers.iDocView.ViewMode
+    Public Property ViewMode() As FBEnumerations.ViewModeEnum Implements Interfaces.iDocView.ViewMode
         Get
             Return Me.m_ViewMode
         End Get
@@ -85,12 +85,12 @@ Partial Public Class DocView
             Me.m_ViewMode = value
         End Set
     End Property
-    Public ReadOnly Property TempFolder As String Implements Interfaces.Viewers.iDocView.TempFolder
+    Public ReadOnly Property TempFolder As String Implements Interfaces.iDocView.TempFolder
         Get
             Return Me.m_TempFolder
         End Get
     End Property
-    Public Property FileName() As String Implements Interfaces.Viewers.iDocView.FileName
+    Public Property FileName() As String Implements Interfaces.iDocView.FileName
         Get
             Return Me.m_FileName
         End Get
@@ -98,7 +98,7 @@ Partial Public Class DocView
             Me.m_FileName = value
         End Set
     End Property
-    Public Property CurrentAnnotation() As Annotation Implements Interfaces.Viewers.iDocView.CurrentAnnotation
+    Public Property CurrentAnnotation() As Annotation Implements Interfaces.iDocView.CurrentAnnotation
         Get
             Return Me.m_CurrentAnno
         End Get
@@ -116,7 +116,7 @@ Partial Public Class DocView
             Me.m_DocumentViewer = Value
         End Set
     End Property
-    Public Property DownloadThreshold() As Integer Implements Interfaces.Viewers.iDocView.DownloadThreshold
+    Public Property DownloadThreshold() As Integer Implements Interfaces.iDocView.DownloadThreshold
         Get
             Return Me.m_DownloadThreshold
         End Get
@@ -124,7 +124,7 @@ Partial Public Class DocView
             Me.m_DownloadThreshold = value
         End Set
     End Property
-    Public Property InitZoomToWidth() As Boolean Implements Interfaces.Viewers.iDocView.InitZoomToWidth
+    Public Property InitZoomToWidth() As Boolean Implements Interfaces.iDocView.InitZoomToWidth
         Get
             ' This reads True only for ZoomToWidth, and setting False always stores ZoomToHeight.
             ' Any other InitZoom value reads back as False.
@@ -142,7 +142,7 @@ Partial Public Class DocView
             Me.m_InitZoom = value
         End Set
     End Property
-    Public Property ShowViewerGuide() As Boolean Implements Interfaces.Viewers.iDocView.ShowViewerGuide
+    Public Property ShowViewerGuide() As Boolean Implements Interfaces.iDocView.ShowViewerGuide
         Get
             Return Me.m_ShowViewerGuide
         End Get
@@ -162,7 +162,7 @@ Partial Public Class DocView
             Return Me.ViewPanel.AutoScrollPosition
         End Get
     End Property
-    Public Property HighlightWords() As Boolean Implements Interfaces.Viewers.iDocView.HighlightWords
+    Public Property HighlightWords() As Boolean Implements Interfaces.iDocView.HighlightWords
         Get
             Return Me.m_HighlightWords
         End Get
@@ -170,7 +170,7 @@ Partial Public Class DocView
             Me.m_HighlightWords = value
         End Set
     End Property
-    Public Property FullTextTerms() As String Implements Interfaces.Viewers.iDocView.FullTextTerms
+    Public Property FullTextTerms() As String Implements Interfaces.iDocView.FullTextTerms
         Get
             Return Me.m_FullTextTerms
         End Get
@@ -206,7 +206,7 @@ Partial Public Class DocView
             End Try
         End Set
     End Property
-    Public Property FocusOnHover As Boolean Implements Interfaces.Viewers.iDocView.FocusOnHover
+    Public Property FocusOnHover As Boolean Implements Interfaces.iDocView.FocusOnHover
         Get
             Return Me.m_FocusOnHover
         End Get
@@ -214,14 +214,13 @@ Partial Public Class DocView
             Me.m_FocusOnHover = value
         End Set
     End Property
-    Public Property AppliedGroup As Group Implements Interfaces.Viewers.iDocView.AppliedGroup
-    Public Property FBBusiness As Standard
-    Public ReadOnly Property CurrentWords() As List(Of Annotations.Word)
+    Public Property AppliedGroup As Group Implements Interfaces.iDocView.AppliedGroup
+    Public ReadOnly Property CurrentWords() As List(Of Word)
         Get
             Return Me.m_CurrentWords
         End Get
     End Property
-    Public Property BurnInAll() As Boolean Implements Interfaces.Viewers.iDocView.BurnInAll
+    Public Property BurnInAll() As Boolean Implements Interfaces.iDocView.BurnInAll
         Get
             Return Me._burnInAll
         End Get
@@ -229,7 +228,7 @@ Partial Public Class DocView
             Me._burnInAll = value
         End Set
     End Property
-    Public Overrides Sub Refresh() Implements Interfaces.Viewers.iDocView.Refresh
+    Public Overrides Sub Refresh() Implements Interfaces.iDocView.Refresh
         MyBase.Refresh()
         ' Refresh repaints synchronously, so the resizer is drawn afterwards to stay on top of the
         ' fresh paint.

@@ -12,7 +12,7 @@ Imports System.Text
 Namespace Viewers
 Partial Public Class DocView
     Inherits System.Windows.Forms.UserControl
-    Implements JalneVan.Interfaces.Viewers.iDocView
+    Implements JalneVan.Interfaces.iDocView
 
     ''' <summary>
     ''' Replaces the shown document with m_Document. DocumentClosing2 handlers can veto the switch:
@@ -20,9 +20,9 @@ Partial Public Class DocView
     ''' untouched. Every Exit Function below returns the default False, as does a viewer directory
     ''' that cannot be set.
     ''' </summary>
-    Public Function ShowData() As Boolean Implements JalneVan.Interfaces.Viewers.iDocView.ShowData
+    Public Function ShowData() As Boolean Implements JalneVan.Interfaces.iDocView.ShowData
         If m_OldDocument IsNot Nothing Then
-            Dim e As New JalneVan.EventArgs.DocumentClosingEventArgs
+            Dim e As New JalneVan.FBEventArgs.DocumentClosingEventArgs
 
             e.Cancel = False
             e.FormClosing = False

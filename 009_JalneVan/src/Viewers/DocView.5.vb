@@ -11,7 +11,7 @@ Imports JalneVan.Kernel.Common
 Namespace Viewers
     Partial Public Class DocView
         Inherits UserControl
-        Implements Interfaces.Viewers.iDocView
+        Implements Interfaces.iDocView
 
 #Region " Items and members "
 
@@ -216,7 +216,7 @@ Namespace Viewers
 
 #Region " iDocView Interface "
 
-        Public Sub CloseDocument() Implements Interfaces.Viewers.iDocView.CloseDocument
+        Public Sub CloseDocument() Implements Interfaces.iDocView.CloseDocument
 
             picResize.Visible = False
 
@@ -326,7 +326,7 @@ Namespace Viewers
         ''' With a plugin its result is returned; every other path reaches End Function without
         ''' Return, so the caller gets False.
         ''' </summary>
-        Public Overridable Function UpdateDocument() As Boolean Implements Interfaces.Viewers.iDocView.UpdateDocument
+        Public Overridable Function UpdateDocument() As Boolean Implements Interfaces.iDocView.UpdateDocument
 
             If m_Document Is Nothing Then
             Else
@@ -392,7 +392,7 @@ Namespace Viewers
             End If
         End Function
 
-        Public Sub Repaint() Implements Interfaces.Viewers.iDocView.Repaint
+        Public Sub Repaint() Implements Interfaces.iDocView.Repaint
             If m_ViewPlugin IsNot Nothing Then
                 Try
                     m_ViewPlugin.Repaint()
@@ -411,7 +411,7 @@ Namespace Viewers
             End If
         End Sub
 
-        Public Sub ShowToolbars() Implements Interfaces.Viewers.iDocView.ShowToolbars
+        Public Sub ShowToolbars() Implements Interfaces.iDocView.ShowToolbars
             Try
                 ' With no browser WebBrowser_Doc is Nothing, the call throws and is ignored, so
                 ' this does nothing.
@@ -422,7 +422,7 @@ Namespace Viewers
             End Try
         End Sub
 
-        Public Sub SetViewMode(ByVal ViewMode As FBEnumerations.ViewModeEnum) Implements Interfaces.Viewers.iDocView.SetViewMode
+        Public Sub SetViewMode(ByVal ViewMode As FBEnumerations.ViewModeEnum) Implements Interfaces.iDocView.SetViewMode
             m_ViewMode = ViewMode
             ' Any annotation being added or edited is dropped on every mode change.
             m_CurrentAnno = Nothing
@@ -450,7 +450,7 @@ Namespace Viewers
             End If
         End Sub
 
-        Public Sub AnnoBurnIn() Implements Interfaces.Viewers.iDocView.AnnoBurnIn
+        Public Sub AnnoBurnIn() Implements Interfaces.iDocView.AnnoBurnIn
             Dim cancel As Boolean = False
             ' cancel is only honoured on the built-in image path; a plugin burns in regardless,
             ' and the After event and status are raised in both cases.
@@ -479,11 +479,11 @@ Namespace Viewers
             RaiseEvent StatusChanged("Burned In Annotations")
         End Sub
 
-        Public Function GetBITMAP(ByVal withAnnotations As Boolean) As Bitmap Implements Interfaces.Viewers.iDocView.GetBITMAP
+        Public Function GetBITMAP(ByVal withAnnotations As Boolean) As Bitmap Implements Interfaces.iDocView.GetBITMAP
             Return GetBITMAP(withAnnotations, False)
         End Function
 
-        Public Function GetBITMAP(ByVal withAnnotations As Boolean, ByVal burnIn As Boolean) As Bitmap Implements Interfaces.Viewers.iDocView.GetBITMAP
+        Public Function GetBITMAP(ByVal withAnnotations As Boolean, ByVal burnIn As Boolean) As Bitmap Implements Interfaces.iDocView.GetBITMAP
             Return GetBITMAP(withAnnotations, burnIn, False)
         End Function
 
@@ -492,7 +492,7 @@ Namespace Viewers
         ''' painted on each page; a plugin answers instead when present, and burnIn and printAnno
         ''' are not passed to it.
         ''' </summary>
-        Public Function GetBITMAP(ByVal withAnnotations As Boolean, ByVal burnIn As Boolean, ByVal printAnno As Boolean) As Bitmap Implements Interfaces.Viewers.iDocView.GetBITMAP
+        Public Function GetBITMAP(ByVal withAnnotations As Boolean, ByVal burnIn As Boolean, ByVal printAnno As Boolean) As Bitmap Implements Interfaces.iDocView.GetBITMAP
             RaiseEvent FB_GetBitMap_Before(m_Document, withAnnotations)
 
             If m_ViewPlugin IsNot Nothing Then
@@ -550,7 +550,7 @@ Namespace Viewers
             End If
         End Function
 
-        Public Sub ShowFocus(ByVal MeActive As Boolean) Implements Interfaces.Viewers.iDocView.ShowFocus
+        Public Sub ShowFocus(ByVal MeActive As Boolean) Implements Interfaces.iDocView.ShowFocus
             If MeActive Then
                 Me.BorderStyle = BorderStyle.Fixed3D
                 Me.BackColor = SystemColors.ControlDarkDark
@@ -561,7 +561,7 @@ Namespace Viewers
 
         End Sub
 
-        Public Function GetDocTempPath() As String Implements Interfaces.Viewers.iDocView.GetDocTempPath
+        Public Function GetDocTempPath() As String Implements Interfaces.iDocView.GetDocTempPath
             If m_ViewPlugin IsNot Nothing Then
                 Try
                     ' On a plugin error an empty path is returned rather than the control's own
@@ -575,7 +575,7 @@ Namespace Viewers
             End If
         End Function
 
-        Public Function ShellDocument() As Boolean Implements Interfaces.Viewers.iDocView.ShellDocument
+        Public Function ShellDocument() As Boolean Implements Interfaces.iDocView.ShellDocument
             ' Closing an open OLE document first releases and deletes the previous temporary file.
             If m_Document.IsOLE Then
                 CloseDocument()
@@ -608,7 +608,7 @@ Namespace Viewers
 
         End Function
 
-        Public Overridable Function ClearData() As Boolean Implements Interfaces.Viewers.iDocView.ClearData
+        Public Overridable Function ClearData() As Boolean Implements Interfaces.iDocView.ClearData
             ' Layout is suspended and never resumed and PictureBox1 is disposed, so the control is
             ' not reusable after this call.
             Me.Enabled = False
@@ -670,12 +670,12 @@ Namespace Viewers
             Return True
         End Function
 
-        Public Sub ZoomIn() Implements Interfaces.Viewers.iDocView.ZoomIn
+        Public Sub ZoomIn() Implements Interfaces.iDocView.ZoomIn
             ' Each step enlarges by 10%, so 1000 px wide becomes 1100.
             ZoomTo(1.1F)
         End Sub
 
-        Public Function ZoomTo(ByVal factor As Single) As Boolean Implements Interfaces.Viewers.iDocView.ZoomTo
+        Public Function ZoomTo(ByVal factor As Single) As Boolean Implements Interfaces.iDocView.ZoomTo
 
             ZoomTo = False
             If m_ViewPlugin IsNot Nothing Then

@@ -4,18 +4,18 @@ Imports System.ComponentModel
 Namespace Viewers
 Partial Public Class DocView
     Inherits UserControl
-    Implements iDocView
+    Implements Interfaces.iDocView
 
 
 #Region "DocView Functions"
 #Region "Zoom and Rotate"
     'Sub to offer public methods to allow container to zoom in and out by restricted amount
-    Public Sub ZoomOut() Implements iDocView.ZoomOut
+    Public Sub ZoomOut() Implements Interfaces.iDocView.ZoomOut
         ZoomTo(0.9)
     End Sub
 
     'public sub to zoom to the width of the control.
-    Public Sub ZoomToWidth() Implements iDocView.ZoomtoWidth
+    Public Sub ZoomToWidth() Implements Interfaces.iDocView.ZoomtoWidth
         ' With a plugin set, the plugin does the view work, the picture box is left untouched, and
         ' the plugin's errors are swallowed. The other zoom, rotate and scroll methods follow the
         ' same pattern.
@@ -47,7 +47,7 @@ Partial Public Class DocView
     End Sub
 
     'Zooms to the height of the control
-    Public Sub ZoomToHeight() Implements iDocView.ZoomtoHeight
+    Public Sub ZoomToHeight() Implements Interfaces.iDocView.ZoomtoHeight
         If Not m_ViewPlugin Is Nothing Then
             Try
                 m_ViewPlugin.ZoomToHeight()
@@ -73,7 +73,7 @@ Partial Public Class DocView
     End Sub
 
     'Zooms to actual size
-    Public Sub ZoomToActualSize() Implements iDocView.ZoomtoActualSize
+    Public Sub ZoomToActualSize() Implements Interfaces.iDocView.ZoomtoActualSize
         If Not m_ViewPlugin Is Nothing Then
             Try
                 m_ViewPlugin.ZoomToActualSize()
@@ -104,7 +104,7 @@ Partial Public Class DocView
     End Sub
 
     'zooms to a certain rectangle
-    Public Sub ZoomToRECT(ByVal RECT As Rectangle) Implements iDocView.ZoomToRECT
+    Public Sub ZoomToRECT(ByVal RECT As Rectangle) Implements Interfaces.iDocView.ZoomToRECT
 
         ' Read before the plugin check and outside the Try, so m_Document must be set even when a
         ' plugin handles the zoom.
@@ -162,7 +162,7 @@ Partial Public Class DocView
     End Sub
 
     'returns rectangle of what is currently being displayed
-    Public Function GetZoomRect() As Rectangle Implements iDocView.GetZoomRect
+    Public Function GetZoomRect() As Rectangle Implements Interfaces.iDocView.GetZoomRect
         Dim factor As Single = CSng(PictureBox1.Width / m_Document.GetBITMAP.Width)
         ' AutoScrollPosition is negative, hence Math.Abs. One width-based factor serves both axes.
         ' Example: a 1000 px box over a 2000 px bitmap gives 0.5, so offset (-300, -400) and an
@@ -170,7 +170,7 @@ Partial Public Class DocView
         Return New Rectangle(Math.Abs(ViewPanel.AutoScrollPosition.X) / factor, Math.Abs(ViewPanel.AutoScrollPosition.Y) / factor, ViewPanel.Width / factor, ViewPanel.Height / factor)
     End Function
 
-    Overridable Sub RotateLeft() Implements iDocView.rotateLeft
+    Overridable Sub RotateLeft() Implements Interfaces.iDocView.rotateLeft
         If Not m_ViewPlugin Is Nothing Then
             Try
                 m_ViewPlugin.RotateLeft()
@@ -191,7 +191,7 @@ Partial Public Class DocView
     End Sub
 
     'rotate right
-    Overridable Sub RotateRight() Implements iDocView.rotateRight
+    Overridable Sub RotateRight() Implements Interfaces.iDocView.rotateRight
         If Not m_ViewPlugin Is Nothing Then
             Try
                 m_ViewPlugin.RotateRight()
@@ -209,7 +209,7 @@ Partial Public Class DocView
     End Sub
 
     'scrolls the doc up or down
-    Public Sub ScrollDoc(ByVal Delta As Integer) Implements iDocView.scrollDoc
+    Public Sub ScrollDoc(ByVal Delta As Integer) Implements Interfaces.iDocView.scrollDoc
         If Not m_ViewPlugin Is Nothing Then
             Try
                 m_ViewPlugin.ScrollDoc(Delta)
@@ -281,7 +281,7 @@ Partial Public Class DocView
     Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
         ' Any word selection is dropped on every press, in every mode.
         m_CurrentWords.Clear()
-        Dim dv As iDocView = Me
+        Dim dv As Interfaces.iDocView = Me
         RaiseEvent GotFocus(dv)
 
         m_StartPoint.X = e.X
@@ -484,7 +484,7 @@ Partial Public Class DocView
                         RECT = New Rectangle(m_EndPoint.X, m_EndPoint.Y, m_StartPoint.X - m_EndPoint.X, m_StartPoint.Y - m_EndPoint.Y)
                     End If
                     m_CurrentWords = FindWords(RECT)
-                    Dim WE As New EventArgs.WordsClickEventArgs
+                    Dim WE As New FBEventArgs.WordsClickEventArgs
                     WE.Words = m_CurrentWords
                     WE.Mouse = e
                     WE.Keys = ModifierKeys
@@ -493,7 +493,7 @@ Partial Public Class DocView
                 Else
 
                     Dim w As Word = FindWord(New Point(e.X, e.Y))
-                    Dim WE As New EventArgs.WordClickEventArgs
+                    Dim WE As New FBEventArgs.WordClickEventArgs
                     WE.Word = w
                     WE.Mouse = e
                     WE.Keys = ModifierKeys
@@ -529,7 +529,7 @@ Partial Public Class DocView
                         For n As Long = 0 To gp.PathPoints.Length - 2
                             ' Every point shifts by the same step, so the path moves with its
                             ' position.
-                            newGp.AddLine(gp.PathPoints(n).X + ((e.X - m_StartPoint.X) / (PictureBox1.Width / PictureBox1.Image.Width)), gp.PathPoints(n).Y + ((e.Y - m_StartPoint.Y) / (PictureBox1.Height / PictureBox1.Image.Height)), gp.PathPoints(n + 1).X + ((e.X - m_StartPoint.X) / (PictureBox1.Width / PictureBox1.Image.Width)), gp.PathPoints(n + 1).Y + ((e.Y - m_StartPoint.Y) / (PictureBox1.Height / PictureBox1.Image.Height)))
+                            newGp.AddLine(CSng(gp.PathPoints(n).X + ((e.X - m_StartPoint.X) / (PictureBox1.Width / PictureBox1.Image.Width))), CSng(gp.PathPoints(n).Y + ((e.Y - m_StartPoint.Y) / (PictureBox1.Height / PictureBox1.Image.Height))), CSng(gp.PathPoints(n + 1).X + ((e.X - m_StartPoint.X) / (PictureBox1.Width / PictureBox1.Image.Width))), CSng(gp.PathPoints(n + 1).Y + ((e.Y - m_StartPoint.Y) / (PictureBox1.Height / PictureBox1.Image.Height))))
 
                         Next
                         m_Dragging.SetGraphicsPath(newGp)
@@ -624,7 +624,7 @@ Partial Public Class DocView
                         m_CurrentWords.Clear()
                         m_CurrentWords.Add(ti)
                         PictureBox1.Invalidate()
-                        Dim WE As New EventArgs.WordClickEventArgs
+                        Dim WE As New FBEventArgs.WordClickEventArgs
                         WE.Keys = ModifierKeys
                         WE.Word = ti
                         WE.Mouse = e
@@ -636,7 +636,7 @@ Partial Public Class DocView
                         ti = Nothing
 
                         PictureBox1.Invalidate()
-                        Dim WE As New EventArgs.WordClickEventArgs
+                        Dim WE As New FBEventArgs.WordClickEventArgs
                         WE.Keys = ModifierKeys
                         ' Leaving all words raises one FB_WordOver carrying an empty word on the
                         ' current page with a zero rectangle.

@@ -15,7 +15,7 @@ Imports JalneVan.Framework.Data
 Namespace Viewers
     Partial Public Class DocView
         Inherits System.Windows.Forms.UserControl
-        Implements iDocView
+        Implements Interfaces.iDocView
 
 #Region " Private methods "
 
@@ -423,7 +423,7 @@ Namespace Viewers
 
 #Region " Public methods "
 
-        Public Sub NewAnnotation(ByVal AnnoType As AnnoType) Implements iDocView.NewAnnotation
+        Public Sub NewAnnotation(ByVal AnnoType As AnnoType) Implements Interfaces.iDocView.NewAnnotation
             NewAnnotation(AnnoType, Nothing)
         End Sub
 
@@ -431,7 +431,7 @@ Namespace Viewers
         ''' Only add mode and the draft annotation are set up here; it joins the document when
         ''' AddAnnotation is called.
         ''' </summary>
-        Public Sub NewAnnotation(ByVal AnnoType As AnnoType, ByVal BinaryData() As Byte) Implements iDocView.NewAnnotation
+        Public Sub NewAnnotation(ByVal AnnoType As AnnoType, ByVal BinaryData() As Byte) Implements Interfaces.iDocView.NewAnnotation
             SetViewMode(ViewModeEnum.AnnotationAdd)
             m_CurrentAnno = New Annotation
             m_CurrentAnno.Type = AnnoType
@@ -500,11 +500,11 @@ Namespace Viewers
             End If
         End Sub
 
-        Public Function AddAnnotation() As Annotation Implements iDocView.AddAnnotation
-            Return AddAnnotation(Nothing)
+        Public Function AddAnnotation() As Annotation Implements Interfaces.iDocView.AddAnnotation
+            Return AddAnnotation(CType(Nothing, Byte()))
         End Function
 
-        Public Function AddAnnotation(ByVal binaryData As Byte()) As Annotation Implements iDocView.AddAnnotation
+        Public Function AddAnnotation(ByVal binaryData As Byte()) As Annotation Implements Interfaces.iDocView.AddAnnotation
             ' The capture rectangle becomes the committed position.
             m_CurrentAnno.Position = m_captureR
             m_CurrentAnno.Page = m_CurrentPage
@@ -525,16 +525,16 @@ Namespace Viewers
             Return m_CurrentAnno
         End Function
 
-        Public Function AddAnnotation(ByVal annoType As AnnoType) As Annotation Implements iDocView.AddAnnotation
+        Public Function AddAnnotation(ByVal annoType As AnnoType) As Annotation Implements Interfaces.iDocView.AddAnnotation
             Return AddAnnotation(annoType, Nothing)
         End Function
 
-        Public Function AddAnnotation(ByVal annoType As AnnoType, ByVal binaryData As Byte()) As Annotation Implements iDocView.AddAnnotation
+        Public Function AddAnnotation(ByVal annoType As AnnoType, ByVal binaryData As Byte()) As Annotation Implements Interfaces.iDocView.AddAnnotation
             ' With no position given, the annotation is placed at the page origin at 200 by 200.
             Return AddAnnotation(annoType, binaryData, New Rectangle(0, 0, 200, 200))
         End Function
 
-        Public Function AddAnnotation(ByVal annoType As AnnoType, ByVal binaryData As Byte(), ByVal inPosition As Rectangle) As Annotation Implements iDocView.AddAnnotation
+        Public Function AddAnnotation(ByVal annoType As AnnoType, ByVal binaryData As Byte(), ByVal inPosition As Rectangle) As Annotation Implements Interfaces.iDocView.AddAnnotation
             m_CurrentAnno = New Annotation
             m_CurrentAnno.Type = annoType
             m_CurrentAnno.Page = m_CurrentPage

@@ -237,7 +237,7 @@ Namespace Viewers
             Try
                 ' Reads back the temp copy the external program may have changed. If the file is
                 ' gone, nothing is reloaded but the save event is still raised.
-                If File.Exists(m_FileName) Then
+                If System.IO.File.Exists(m_FileName) Then
                     m_Document.LoadFromDisk(m_FileName, True)
                 End If
                 ' Failures from DocView_DocumentSave handlers are ignored so a handler error does
@@ -263,7 +263,7 @@ Namespace Viewers
             If m_Document.IsWebEform AndAlso WebBrowser_Doc IsNot Nothing Then
                 Dim wb = DirectCast(WebBrowser_Doc, WebBrowser)
 
-                File.WriteAllText(fileName, wb.Document.Body.OuterHtml)
+                System.IO.File.WriteAllText(fileName, wb.Document.Body.OuterHtml)
             Else
                 m_Document.SaveToDisk(fileName)
             End If
@@ -385,7 +385,7 @@ Namespace Viewers
         Private Sub ParentFormClosing(sender As Object, e As FormClosingEventArgs)
             Try
                 If m_OldDocument IsNot Nothing Then
-                    Dim args = New EventArgs.DocumentClosingEventArgs()
+                    Dim args = New FBEventArgs.DocumentClosingEventArgs()
                     args.Cancel = False
                     args.NextDocument = Nothing
                     args.FormClosing = True
@@ -535,7 +535,7 @@ Namespace Viewers
         End Sub
 
         Public Delegate Sub ClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
-        Public Delegate Sub DocumentClosing2EventHandler(DocView As DocView, Document As Document, e As EventArgs.DocumentClosingEventArgs)
+        Public Delegate Sub DocumentClosing2EventHandler(DocView As DocView, Document As Document, e As FBEventArgs.DocumentClosingEventArgs)
         Public Delegate Sub DoubleClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
         Public Delegate Sub FB_After_DrawAnnotationsEventHandler(GraphicsObject As Graphics, Annotations As AnnotationCollection, Factor As Single)
         Public Delegate Sub FB_Before_DrawAnnotationsEventHandler(GraphicsObject As Graphics, Annotations As AnnotationCollection, Factor As Single)

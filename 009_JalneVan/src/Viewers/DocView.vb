@@ -15,7 +15,7 @@ Namespace Viewers
     System.Drawing.ToolboxBitmapAttribute(GetType(System.Windows.Forms.PictureBox))> _
 Partial Public Class DocView
     Inherits System.Windows.Forms.UserControl
-    Implements iDocView
+    Implements Interfaces.iDocView
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
@@ -82,7 +82,7 @@ Partial Public Class DocView
     ''' WithEvents here as well. Plugin events only arrive while a plugin is assigned, and swapping
     ''' plugins rewires the handlers automatically.
     ''' </summary>
-    Private WithEvents m_ViewPlugin As iDocViewPlugin   'Custom Vierwer Plugin for tblImage.
+    Private WithEvents m_ViewPlugin As Interfaces.iDocViewPlugin   'Custom Vierwer Plugin for tblImage.
     Private m_InitZoom As FBEnumerations.ZoomMode = FBEnumerations.ZoomMode.ZoomToWidth '(PDF) Set Inital Zoom Mode
     Private m_ShowViewerGuide As Boolean = False    'Show Viewer Guide
     Private m_ViewerGuideMoving As Boolean = False  'Flag set when Viewer Guide being moved.
@@ -109,40 +109,40 @@ Partial Public Class DocView
     ''' This event has no Implements clause, so a host holding only an iDocView reference cannot
     ''' subscribe to it.
     ''' </summary>
-    Public Event DocViewPluginQuery As iDocView.DocViewPluginQueryEventHandler
+    Public Event DocViewPluginQuery As Interfaces.iDocView.DocViewPluginQueryEventHandler
 
 #End Region
 
 #Region "Events"
 
-    Public Event StatusChanged As iDocView.StatusChangedEventHandler Implements iDocView.StatusChanged
-    Public Shadows Event DocumentShowStart As iDocView.DocumentShowStartEventHandler Implements iDocView.DocumentShowStart
-    Public Shadows Event DocumentShowComplete As iDocView.DocumentShowCompleteEventHandler Implements iDocView.DocumentShowComplete
-    Public Shadows Event DocumentShowError As iDocView.DocumentShowErrorEventHandler Implements iDocView.DocumentShowError
-    Public Shadows Event DocumentSave As iDocView.DocumentSaveEventHandler Implements iDocView.DocumentSave
-    Public Event DocView_DocumentSave As iDocView.DocView_DocumentSaveEventHandler Implements iDocView.DocView_DocumentSave
+    Public Event StatusChanged As Interfaces.iDocView.StatusChangedEventHandler Implements Interfaces.iDocView.StatusChanged
+    Public Shadows Event DocumentShowStart As Interfaces.iDocView.DocumentShowStartEventHandler Implements Interfaces.iDocView.DocumentShowStart
+    Public Shadows Event DocumentShowComplete As Interfaces.iDocView.DocumentShowCompleteEventHandler Implements Interfaces.iDocView.DocumentShowComplete
+    Public Shadows Event DocumentShowError As Interfaces.iDocView.DocumentShowErrorEventHandler Implements Interfaces.iDocView.DocumentShowError
+    Public Shadows Event DocumentSave As Interfaces.iDocView.DocumentSaveEventHandler Implements Interfaces.iDocView.DocumentSave
+    Public Event DocView_DocumentSave As Interfaces.iDocView.DocView_DocumentSaveEventHandler Implements Interfaces.iDocView.DocView_DocumentSave
 
 
-    Public Event MouseWheelMove As iDocView.MouseWheelMoveEventHandler Implements iDocView.MouseWheelMove
-    Public Event AnnotationSelected As iDocView.AnnotationSelectedEventHandler Implements iDocView.AnnotationSelected
-    Public Event DocumentClosing As iDocView.DocumentClosingEventHandler Implements iDocView.DocumentClosing
-    Public Event LogPoint As iDocView.LogPointEventHandler Implements iDocView.LogPoint      'For Debugging
+    Public Event MouseWheelMove As Interfaces.iDocView.MouseWheelMoveEventHandler Implements Interfaces.iDocView.MouseWheelMove
+    Public Event AnnotationSelected As Interfaces.iDocView.AnnotationSelectedEventHandler Implements Interfaces.iDocView.AnnotationSelected
+    Public Event DocumentClosing As Interfaces.iDocView.DocumentClosingEventHandler Implements Interfaces.iDocView.DocumentClosing
+    Public Event LogPoint As Interfaces.iDocView.LogPointEventHandler Implements Interfaces.iDocView.LogPoint      'For Debugging
 
     'New Events
-    Public Event FB_FillDividers_Before As iDocView.FB_FillDividers_BeforeEventHandler Implements iDocView.FB_FillDividers_Before
-    Public Event FB_FillDividers_After As iDocView.FB_FillDividers_AfterEventHandler Implements iDocView.FB_FillDividers_After
-    Public Event FB_PopulateDocument_Before As iDocView.FB_PopulateDocument_BeforeEventHandler Implements iDocView.FB_PopulateDocument_Before
-    Public Event FB_PopulateDocument_After As iDocView.FB_PopulateDocument_AfterEventHandler Implements iDocView.FB_PopulateDocument_After
-    Public Event FB_FillAnnotations_Before As iDocView.FB_FillAnnotations_BeforeEventHandler Implements iDocView.FB_FillAnnotations_Before
-    Public Event FB_FillAnnotations_After As iDocView.FB_FillAnnotations_AfterEventHandler Implements iDocView.FB_FillAnnotations_After
-    Public Event FB_SaveDocToTempFolder_Before As iDocView.FB_SaveDocToTempFolder_BeforeEventHandler Implements iDocView.FB_SaveDocToTempFolder_Before
-    Public Event FB_SaveDocToTempFolder_After As iDocView.FB_SaveDocToTempFolder_AfterEventHandler Implements iDocView.FB_SaveDocToTempFolder_After
-    Public Event FB_AnnotationBurnIn_Before As iDocView.FB_AnnotationBurnIn_BeforeEventHandler Implements iDocView.FB_AnnotationBurnIn_Before
-    Public Event FB_AnnotationBurnIn_After As iDocView.FB_AnnotationBurnIn_AfterEventHandler Implements iDocView.FB_AnnotationBurnIn_After
-    Public Event FB_GetBitMap_Before As iDocView.FB_GetBitMap_BeforeEventHandler Implements iDocView.FB_GetBitMap_Before
-    Public Event FB_GetBitMap_After As iDocView.FB_GetBitMap_AfterEventHandler Implements iDocView.FB_GetBitMap_After
-    Public Event FB_SetTempFolder_Before As iDocView.FB_SetTempFolder_BeforeEventHandler Implements iDocView.FB_SetTempFolder_Before
-    Public Event FB_RightClick As iDocView.FB_RightClickEventHandler Implements iDocView.FB_RightClick
+    Public Event FB_FillDividers_Before As Interfaces.iDocView.FB_FillDividers_BeforeEventHandler Implements Interfaces.iDocView.FB_FillDividers_Before
+    Public Event FB_FillDividers_After As Interfaces.iDocView.FB_FillDividers_AfterEventHandler Implements Interfaces.iDocView.FB_FillDividers_After
+    Public Event FB_PopulateDocument_Before As Interfaces.iDocView.FB_PopulateDocument_BeforeEventHandler Implements Interfaces.iDocView.FB_PopulateDocument_Before
+    Public Event FB_PopulateDocument_After As Interfaces.iDocView.FB_PopulateDocument_AfterEventHandler Implements Interfaces.iDocView.FB_PopulateDocument_After
+    Public Event FB_FillAnnotations_Before As Interfaces.iDocView.FB_FillAnnotations_BeforeEventHandler Implements Interfaces.iDocView.FB_FillAnnotations_Before
+    Public Event FB_FillAnnotations_After As Interfaces.iDocView.FB_FillAnnotations_AfterEventHandler Implements Interfaces.iDocView.FB_FillAnnotations_After
+    Public Event FB_SaveDocToTempFolder_Before As Interfaces.iDocView.FB_SaveDocToTempFolder_BeforeEventHandler Implements Interfaces.iDocView.FB_SaveDocToTempFolder_Before
+    Public Event FB_SaveDocToTempFolder_After As Interfaces.iDocView.FB_SaveDocToTempFolder_AfterEventHandler Implements Interfaces.iDocView.FB_SaveDocToTempFolder_After
+    Public Event FB_AnnotationBurnIn_Before As Interfaces.iDocView.FB_AnnotationBurnIn_BeforeEventHandler Implements Interfaces.iDocView.FB_AnnotationBurnIn_Before
+    Public Event FB_AnnotationBurnIn_After As Interfaces.iDocView.FB_AnnotationBurnIn_AfterEventHandler Implements Interfaces.iDocView.FB_AnnotationBurnIn_After
+    Public Event FB_GetBitMap_Before As Interfaces.iDocView.FB_GetBitMap_BeforeEventHandler Implements Interfaces.iDocView.FB_GetBitMap_Before
+    Public Event FB_GetBitMap_After As Interfaces.iDocView.FB_GetBitMap_AfterEventHandler Implements Interfaces.iDocView.FB_GetBitMap_After
+    Public Event FB_SetTempFolder_Before As Interfaces.iDocView.FB_SetTempFolder_BeforeEventHandler Implements Interfaces.iDocView.FB_SetTempFolder_Before
+    Public Event FB_RightClick As Interfaces.iDocView.FB_RightClickEventHandler Implements Interfaces.iDocView.FB_RightClick
     ''' <summary>
     ''' These events use delegates outside iDocView and implement nothing, so only callers typed as
     ''' DocView can handle them.
@@ -152,11 +152,8 @@ Partial Public Class DocView
     Public Event FB_Image_MouseUp As FB_Image_MouseUpEventHandler
     Public Event FB_Before_DrawAnnotations As FB_Before_DrawAnnotationsEventHandler '(Used to set edit state for PDFs before drawing annotations) 
     Public Event FB_After_DrawAnnotations As FB_After_DrawAnnotationsEventHandler
-    Public Event FB_WordClick As iDocView.FB_WordClickEventHandler Implements iDocView.FB_WordClick
-    Public Event FB_WordsSelection As iDocView.FB_WordsSelectionEventHandler Implements iDocView.FB_WordsSelection
-    Public Event FB_WordOver As iDocView.FB_WordOverEventHandler Implements iDocView.FB_WordOver
-    Public Event FB_ImagePaint As iDocView.FB_ImagePaintEventHandler Implements iDocView.FB_ImagePaint
-    Public Event FB_DocView_DocSigs_MessageBox As iDocView.FB_DocView_DocSigs_MessageBoxEventHandler Implements iDocView.FB_DocView_DocSigs_MessageBox
+    Public Event FB_WordClick As Interfaces.iDocView.FB_WordClickEventHandler Implements Interfaces.iDocView.FB_WordClick
+    Public Event FB_WordsSelection As Interfaces.iDocView.FB_WordsSelectionEventHandler Implements Interfaces.iDocView.FB_WordsSelection
 
     ''' <summary>
     ''' DocumentClosing2 is separate from DocumentClosing. Raising one does not raise the other.
@@ -172,7 +169,6 @@ Partial Public Class DocView
     ''' <summary>
     ''' Auto-property that stays Nothing until the host sets it.
     ''' </summary>
-    Public Property AppliedGroup As Group
 
     ''' <summary>
     ''' Auto-property that stays Nothing until the host sets it. Any use before assignment sees

@@ -41,7 +41,7 @@ Namespace Viewers
 
             Dim val As New Hashtable
             val.Item(My.Resources.Document_Viewer_String65) = m_Document.DocumentID.ToString
-            val.Item(My.Resources.Document_Viewer_String66) = GetContentType(m_Document.Extension) & " (*." & m_Document.Extension.ToLower & ")"
+            val.Item(My.Resources.Document_Viewer_String66) = FBFunctions.GetContentType(m_Document.Extension) & " (*." & m_Document.Extension.ToLower & ")"
             val.Item(My.Resources.Document_Viewer_String67) = m_Document.DocumentSize.ToString
             val.Item(My.Resources.Document_Viewer_String68) = m_Document.Archive
 
@@ -159,7 +159,7 @@ Namespace Viewers
                 End If
 
             Catch ex As Exception
-                HandleError("Full Text Error", ex)
+                FBFunctions.HandleError("Full Text Error", ex)
             End Try
         End Sub
         ''' <summary>
@@ -324,11 +324,11 @@ Namespace Viewers
             RaiseEvent FB_DocumentClosing(Document)
         End Sub
 
-        Public Sub SaveDocViewerSetting() Implements iViewerEvents.SaveDocViewerSetting
+        Public Sub SaveDocViewerSetting()
             SaveSettings()
         End Sub
 #Region " New Events Workspaces "
-        Private Sub Event_DocumentClosing2(DocView As DocView, Document As Document, e As EventArgs.DocumentClosingEventArgs)
+        Private Sub Event_DocumentClosing2(DocView As DocView, Document As Document, e As FBEventArgs.DocumentClosingEventArgs)
             RaiseEvent FB_DocumentClosing2(DocView, Document, e)
         End Sub
         ''' <summary>
@@ -435,7 +435,7 @@ Namespace Viewers
             If btnSplitHorizontal.Checked Then SplitScreenHorizontal() Else SplitScreenSingle()
         End Sub
 
-        Sub SplitScreenSingle()
+        Sub SplitScreenSingle() Implements Interfaces.Viewers.iDocumentViewer.SplitScreenSingle
             ' Returning to one view always makes view 1 current, whichever view had focus.
             m_CurrentDocView = m_DocView1
             m_CurrentDocPanel = pnlZoomBar1
@@ -445,7 +445,7 @@ Namespace Viewers
             btnSplitHorizontal.Checked = False
         End Sub
 
-        Sub SplitScreenHorizontal()
+        Sub SplitScreenHorizontal() Implements Interfaces.Viewers.iDocumentViewer.SplitScreenHorizontal
             ' View 2 opens the current view's document before its panel is shown.
             m_DocView2.Document = m_CurrentDocView.Document
             m_DocView2.ShowData()
@@ -460,7 +460,7 @@ Namespace Viewers
             btnSplitHorizontal.Checked = True
         End Sub
 
-        Sub SplitScreenVertical()
+        Sub SplitScreenVertical() Implements Interfaces.Viewers.iDocumentViewer.SplitScreenVertical
             m_DocView2.Document = m_CurrentDocView.Document
             m_DocView2.ShowData()
             Me.SplitView.Orientation = Orientation.Vertical

@@ -27,7 +27,6 @@ Partial Public Class DocumentViewer
     ''' <summary>
     ''' The file viewer reference is left out of binary and XML serialization.
     ''' </summary>
-    <NonSerialized(), XmlIgnore()> Private m_FileViewer As JalneVan.Interfaces.Viewers.iFileViewer
 #End Region
 
 

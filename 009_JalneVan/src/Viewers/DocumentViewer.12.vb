@@ -17,11 +17,11 @@ Namespace Viewers
             'Cast Sender Object
             Dim s As Button
             s = CType(sender, Button)
-            Dim RSTask As EngineMTO.RouteStepTask
-            RSTask = CType(s.Tag, EngineMTO.RouteStepTask)
+            Dim RSTask As RouteStepTask
+            RSTask = CType(s.Tag, RouteStepTask)
 
             'Call Event
-            Dim EventArgs As New EventArgs.RouteStepTaskEventArgs
+            Dim EventArgs As New FBEventArgs.RouteStepTaskEventArgs
             ' Later branches read AutoStep and ActionType from these args, not from RSTask. A
             ' handler that changes them changes which prompts and actions run, while
             ' RSTask.Execute still gets the task itself.
@@ -54,10 +54,10 @@ Namespace Viewers
             End If
 
             'get an idea of what route I'm in
-            Dim RS As EngineMTO.RouteStep = CType(RSTask.FindParent(FBEnumerations.ObjectType.RouteStep), EngineMTO.RouteStep)
+            Dim RS As RouteStep = CType(RSTask.FindParent(FBEnumerations.ObjectType.RouteStep), RouteStep)
             ' R may be Nothing, so the next condition tests it with AndAlso before reading
             ' RouteType.
-            Dim R As FBBusiness.Route = CType(m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Route, RS.RouteID), FBBusiness.Route)
+            Dim R As Route = CType(m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Route, RS.RouteID), Route)
 
 
             'route step task is just informational - check to see if i need to present a checklist
@@ -133,7 +133,7 @@ Namespace Viewers
                     Dim frmChecklist As Viewers.Forms.frmRouteStepChecklist
                     frmChecklist = New Viewers.Forms.frmRouteStepChecklist
                     frmChecklist.RoutedItemToProcess = RoutedItem
-                    frmChecklist.RouteStep = CType(RSTask.FindParent(FBEnumerations.ObjectType.RouteStep), EngineMTO.RouteStep)
+                    frmChecklist.RouteStep = CType(RSTask.FindParent(FBEnumerations.ObjectType.RouteStep), RouteStep)
                     frmChecklist.ShowDialog()
                 End If
             ElseIf EventArgs.ActionType = FBEnumerations.ActionTypes.Reassign_Routed_Item Then
@@ -164,7 +164,7 @@ Namespace Viewers
                 If Not Notes.Trim = String.Empty Then ExceptionText &= Notes & vbCrLf
 
                 'reapply return message
-                Dim RP As FBBusiness.RoutePath = CType(FBBusiness.GetObjectItem(FBEnumerations.ObjectType.RoutePath, m_RoutedItem.RoutePathID), FBBusiness.RoutePath)
+                Dim RP As RoutePath = CType(FBBusiness.GetObjectItem(FBEnumerations.ObjectType.RoutePath, m_RoutedItem.RoutePathID), RoutePath)
                 ' The filter limits the fill to that key. Only the first property is checked
                 ' again, and it is deleted only when its value is non-empty.
                 RP.ExtendedProperties.Filter.PropertyKey = "RETURN_MESSAGE"
@@ -179,7 +179,7 @@ Namespace Viewers
 
             'Step #3 - Kickoff Autostep action
             If PluginToProcess <> 0 Then
-                Dim p As FBBusiness.Plugin = FBBusiness.Plugins.FindPlugin(PluginToProcess)
+                Dim p As Plugin = FBBusiness.Plugins.FindPlugin(PluginToProcess)
                 If Not p Is Nothing Then
                     StartPlugin(p)
                 End If
@@ -236,8 +236,8 @@ Namespace Viewers
             End If
 
             m_Project.Routes.Sort()
-            Dim rt As Base = New FBBusiness.Route
-            rt = CType(CObj(rt), FBBusiness.Route)
+            Dim rt As Base = New Route
+            rt = CType(CObj(rt), Route)
 
             Dim p As New frmPrompt
             If p.GetListOption(CType(m_Project.Routes, BaseCollection), rt, My.Resources.Document_Viewer_String98) = DialogResult.Cancel Then 'Please select a Route:
@@ -261,7 +261,7 @@ Namespace Viewers
                 ' DoEvents lets the wait cursor appear before the blocking Route call.
                 Application.DoEvents()
                 Try
-                    m_Document.Route(CType(CObj(rt), FBBusiness.Route), Notes)
+                    m_Document.Route(CType(CObj(rt), Route), Notes)
                     SetWorkflow()
                     MessageBox.Show(My.Resources.Document_Viewer_String83, My.Resources.Document_Viewer_String84, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Catch ex As Exception
@@ -305,13 +305,13 @@ Namespace Viewers
             ' loop would change the collection while it is being enumerated. The removal edits the
             ' shared m_FBBusiness.Users, and since Filled stays true they are not fetched again.
             Dim InactiveUsers As New ArrayList
-            For Each u As FBBusiness.User In m_FBBusiness.Users
+            For Each u As User In m_FBBusiness.Users
                 If u.Hidden = True Or u.Active = False Then
                     InactiveUsers.Add(u)
                 End If
             Next
 
-            For Each u As FBBusiness.User In InactiveUsers
+            For Each u As User In InactiveUsers
                 m_FBBusiness.Users.Remove(u)
             Next
 
@@ -319,7 +319,7 @@ Namespace Viewers
 
 
             Dim NewUser As Base = New User
-            NewUser = CType(CObj(NewUser), FBBusiness.User)
+            NewUser = CType(CObj(NewUser), User)
 
             Dim p As New frmPrompt
 
@@ -361,7 +361,7 @@ Namespace Viewers
                 Me.UseWaitCursor = True
                 Application.DoEvents()
                 Try
-                    m_Document.RouteToUser(CType(CObj(NewUser), FBBusiness.User), DeclineReturn, DueDate, Notes)
+                    m_Document.RouteToUser(CType(CObj(NewUser), User), DeclineReturn, DueDate, Notes)
                     SetWorkflow()
                     If Not m_DisableConfirmationPrompt Then
                         MessageBox.Show(My.Resources.Document_Viewer_String83, My.Resources.Document_Viewer_String84, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -398,8 +398,8 @@ Namespace Viewers
         Private Sub SetRecordNotification(Optional ByVal ClearOnly As Boolean = False)
             ' Only record administrators see the notification panel.
             If FBBusiness.LoggedInUser.RecordManagementRights = FBEnumerations.RecordManagementRights.RecordAdministrator Then
-                Dim rn As New FBBusiness.RecordNotificationCollection
-                FBBusiness.WireCollection(CType(rn, EngineMTO.BaseCollection))
+                Dim rn As New RecordNotificationCollection
+                FBBusiness.WireCollection(CType(rn, BaseCollection))
                 rn.Filter.DocumentID = m_Document.DocumentID
                 rn.Fill()
 
@@ -424,7 +424,7 @@ Namespace Viewers
         ''' </summary>
         Private Sub btnApproveRN_Click(sender As Object, e As System.EventArgs) Handles btnApproveRN.Click
             'clear out record notification
-            Dim rn As FBBusiness.RecordNotification = CType(FBBusiness.GetObjectItem(FBEnumerations.ObjectType.RecordNotification, Convert.ToInt64(lblRecordNotificationID.Text)), FBBusiness.RecordNotification)
+            Dim rn As RecordNotification = CType(FBBusiness.GetObjectItem(FBEnumerations.ObjectType.RecordNotification, Convert.ToInt64(lblRecordNotificationID.Text)), RecordNotification)
             rn.Status = FBEnumerations.RecordNotificationStatus.InActive
             rn.Save()
             SetRecordNotification()
@@ -434,7 +434,7 @@ Namespace Viewers
             Dim dd As New frmDismissForDestruction
             If dd.ShowDialog() = DialogResult.OK Then
                 'dismiss the record notification
-                Dim rn As FBBusiness.RecordNotification = CType(FBBusiness.GetObjectItem(FBEnumerations.ObjectType.RecordNotification, Convert.ToInt64(lblRecordNotificationID.Text)), FBBusiness.RecordNotification)
+                Dim rn As RecordNotification = CType(FBBusiness.GetObjectItem(FBEnumerations.ObjectType.RecordNotification, Convert.ToInt64(lblRecordNotificationID.Text)), RecordNotification)
                 rn.Comment = dd.txtReason.Text
                 ' If neither option is chosen, only the reason and the inactive status are saved.
                 If dd.rbAddTime.Checked Then
@@ -488,7 +488,7 @@ Namespace Viewers
             LogPoint_Int("Get Plugins - End")
 
             If FBBusiness.Plugins.Count > 0 Then
-                For Each P As FBBusiness.Plugin In FBBusiness.Plugins
+                For Each P As Plugin In FBBusiness.Plugins
                     'FB-4518 Include enabled only plugins
                     If P.ViewerDisplay <> FBEnumerations.Plugins.ViewerDisplay.DoNotDisplay And P.Hidden <> FBEnumerations.Plugins.PluginVisibility.Hidden And P.EnablePlugin = FBEnumerations.Plugins.PluginEnabledState.FullyEnabled Then
                         Dim btn As New Button
@@ -520,14 +520,14 @@ Namespace Viewers
             End If
             ' This is raised only when plugins were fetched, because the early exits above return
             ' before it.
-            RaiseEvent FB_ViewerEvent(New EventArgs.ViewerEventArgs("FB_GetPluginsAfter", pnlPlugins))
+            RaiseEvent FB_ViewerEvent(New FBEventArgs.ViewerEventArgs("FB_GetPluginsAfter", pnlPlugins))
         End Sub
 
         Private Sub PluginButton(sender As Object, e As System.EventArgs)
             Dim s As Button
             s = CType(sender, Button)
-            Dim P As FBBusiness.Plugin
-            P = CType(s.Tag, FBBusiness.Plugin)
+            Dim P As Plugin
+            P = CType(s.Tag, Plugin)
             StartPlugin(P)
         End Sub
 
@@ -535,7 +535,7 @@ Namespace Viewers
         ''' Opens a plugin's page with the current file, document, routed item and selected document
         ''' IDs. Each ID is 0 when nothing of that kind is loaded.
         ''' </summary>
-        Private Sub StartPlugin(P As FBBusiness.Plugin)
+        Private Sub StartPlugin(P As Plugin)
 
             If m_SiteURL = String.Empty Then
                 MessageBox.Show(My.Resources.Document_Viewer_String103, My.Resources.Document_Viewer_String104, MessageBoxButtons.OK, MessageBoxIcon.Warning)  'Cannot Start Plugin Without Site URL. Please Set the Site URL in the Registry.
@@ -563,7 +563,7 @@ Namespace Viewers
                 docs = FileViewer.GetSelectedDocuments()
 
 
-                For Each d As FBBusiness.Document In docs
+                For Each d As Document In docs
                     ' The trailing comma is cut below. For example, IDs 12 and 15 give "12,15,"
                     ' and then "12,15". With nothing selected, Remove(-1) throws and the catch
                     ' leaves the list empty.
@@ -714,7 +714,7 @@ Namespace Viewers
             FBBusiness.LoggedInUser.Stamps.Sort("Name")
             LogPoint_Int("Get Stamps - End")
             If FBBusiness.LoggedInUser.Stamps.Count > 0 Then
-                For Each S As FBBusiness.Stamp In FBBusiness.LoggedInUser.Stamps
+                For Each S As Stamp In FBBusiness.LoggedInUser.Stamps
                     Dim ts As New ToolStripMenuItem(S.Name)
                     ts.Tag = S
                     AnnoStamp.DropDownItems.Add(ts)

@@ -20,20 +20,8 @@ Partial Public Class DocumentViewer
     Implements iDocumentViewer, iViewerEvents
 
 
-    <System.Xml.Serialization.XmlIgnore()> _
-    <NonSerialized()> _
-    Private m_FileViewer As iFileViewer
 
 
-    <System.Xml.Serialization.XmlIgnore()> _
-    <NonSerialized()> _
-    Private m_CurrentDocView As iDocView
-    <System.Xml.Serialization.XmlIgnore()> _
-    <NonSerialized()> _
-    Private m_DocView1 As iDocView
-    <System.Xml.Serialization.XmlIgnore()> _
-    <NonSerialized()> _
-    Private m_DocView2 As iDocView
 
     ''' <summary>
     ''' Remember is passed in as the initial "don't ask" state and returns the user's final choice.
@@ -125,7 +113,7 @@ Partial Public Class DocumentViewer
                             " "
         End If
         ' Send failures are swallowed and the user gets no message.
-        Dim M As New MAPI
+        Dim M As New Mail.MAPI
         With M
             .Subject = eMailSubject
             .Body = eMailBody
@@ -685,7 +673,7 @@ Partial Public Class DocumentViewer
 
     End Sub
 
-    Private Sub m_FileViewer_FB_FileSelected(ByVal File As Core.Models.File)
+    Private Sub m_FileViewer_FB_FileSelected(ByVal File As File)
         ' Prompts and closes the advanced form only when a different file is selected. The form is
         ' released so the next file opens a new one. Line items are restored and recalculated on
         ' every selection.

@@ -21,8 +21,6 @@ Namespace Viewers
         Implements Interfaces.Viewers.iDocumentViewer
         Implements Interfaces.Viewers.iViewerEvents
 
-        <NonSerialized(), XmlIgnore()>
-        Private m_FileViewer As Interfaces.Viewers.iFileViewer
 
 #Region " Line Item Indexing "
         ''' <summary>
@@ -709,7 +707,7 @@ Namespace Viewers
                             Exit For
                         End If
                     ElseIf Me.m_LineItemFields(FC).Type = FBEnumerations.FieldType.DateField AndAlso F.Field(Me.m_LineItemFields(FC).Number).ToString <> String.Empty Then
-                        If Not IsDate(F.Field(Me.m_LineItemFields(FC).Number).ToString) Then
+                        If Not Information.IsDate(F.Field(Me.m_LineItemFields(FC).Number).ToString) Then
                             MessageBox.Show("Invalid date value in field " & Me.m_LineItemFields(FC).Name & ".", "Invalid date value", MessageBoxButtons.OK, MessageBoxIcon.Stop)
                             Result = False
                             Exit For

@@ -18,8 +18,6 @@ Namespace Viewers
     Partial Public Class DocumentViewer
         Inherits BaseViewer
 
-        <NonSerialized, XmlIgnore()> _
-        Private m_FileViewer As iFileViewer
         Public Shared cascadeLevel1DataSet As List(Of DataSet)
 
 

@@ -18,8 +18,6 @@ Namespace Viewers
 
 #Region "Variables"
 
-        <NonSerialized(), XmlIgnore()>
-        Dim m_FileViewer As iFileViewer
         ''' <summary>
         ''' This is Shared. Index 0 is the source list that every cascade combo filters and rebinds
         ''' from.
@@ -30,7 +28,7 @@ Namespace Viewers
 
 #Region "Events"
 
-        Public Delegate Sub FB_DocumentClosing2EventHandler(DocView As DocView, Document As Document, e As JalneVan.EventArgs.DocumentClosingEventArgs)
+        Public Delegate Sub FB_DocumentClosing2EventHandler(DocView As DocView, Document As Document, e As JalneVan.FBEventArgs.DocumentClosingEventArgs)
         Public Delegate Sub DocView_Refresh_ViewerEventHandler()
 
 #End Region
@@ -529,7 +527,7 @@ Namespace Viewers
                 ' without staying above other windows.
                 m_AdvanceIndexingForm.TopMost = True
                 m_LineItemProject.Fields.Fill()
-                m_AdvanceIndexingForm.ShowData(CType(m_FBBusiness, Standard), m_LineItemProject, m_FileViewer.File, m_FileRelation)
+                m_AdvanceIndexingForm.ShowData(CType(m_FBBusiness, JalneVan.Business.Standard), m_LineItemProject, m_FileViewer.File, m_FileRelation)
                 m_AdvanceIndexingForm.Show()
                 m_AdvanceIndexingForm.BringToFront()
                 m_AdvanceIndexingForm.TopMost = False
@@ -594,6 +592,9 @@ Namespace Viewers
                 _lineitemMode = value
             End Set
         End Property
+        Public Sub New(_fld As Field, _KeyValue As String, _lineitemMode As String)
+            Me.New(_fld, _KeyValue, _lineitemMode, _fld.CascadeLevel)
+        End Sub
         Public Sub New(_fld As Field, _KeyValue As String, _lineitemMode As String, _cascadeLevel As Integer)
             Fields = _fld
             KeyValue = _KeyValue

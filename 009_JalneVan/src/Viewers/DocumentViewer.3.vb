@@ -24,13 +24,11 @@ Partial Public Class DocumentViewer
     ''' This event implements iViewerEvents rather than iDocumentViewer, so code that only knows
     ''' iViewerEvents can still handle it.
     ''' </summary>
-    Public Event FB_ViewerEvent As iViewerEvents.FB_ViewerEventEventHandler Implements iViewerEvents.FB_ViewerEvent
     ''' <summary>
     ''' Private, so code holding a DocumentViewer reference cannot handle this event. It is
     ''' reachable only through an iDocumentViewer reference, where it is named
     ''' FB_DocView_DocumentClosing, so handlers must attach through the interface.
     ''' </summary>
-    Private Event FB_DocumentClosing As iDocumentViewer.FB_DocView_DocumentClosingEventHandler Implements iDocumentViewer.FB_DocView_DocumentClosing
 
 #End Region
 

@@ -19,33 +19,12 @@ Namespace Viewers
     ''' Runtime viewer objects are marked so serialization leaves them out. Only plain settings and
     ''' IDs are meant to be serialized.
     ''' </summary>
-    <NonSerialized()>
-    <Xml.Serialization.XmlIgnore()>
-    Dim m_FileViewer As Interfaces.Viewers.iFileViewer
     ''' <summary>
     ''' Live doc-view objects are excluded from serialization, the same as the file viewer.
     ''' </summary>
-    <NonSerialized()>
-    <Xml.Serialization.XmlIgnore()>
-    Dim m_CurrentDocView As Interfaces.Viewers.iDocView
-    <NonSerialized()>
-    <Xml.Serialization.XmlIgnore()>
-    Dim m_InactiveDocView As Interfaces.Viewers.iDocView
 
     Dim WithEvents m_AdvanceIndexingForm As frmIndexing
 
-    Public Event FB_LoadCustomAssembly As Interfaces.Viewers.iDocumentViewer.FB_LoadCustomAssemblyEventHandler _
-      Implements Interfaces.Viewers.iDocumentViewer.FB_LoadCustomAssembly
-    Public Event FB_DocView_ShowInfo As Interfaces.Viewers.iDocumentViewer.FB_DocView_ShowInfoEventHandler _
-      Implements Interfaces.Viewers.iDocumentViewer.FB_DocView_ShowInfo
-    Public Event FB_DocView_SavedSettings As Interfaces.Viewers.iDocumentViewer.FB_DocView_SavedSettingsEventHandler _
-      Implements Interfaces.Viewers.iDocumentViewer.FB_DocView_SavedSettings
-    Public Event FB_ImagePaint As Interfaces.Viewers.iDocumentViewer.FB_ImagePaintEventHandler _
-      Implements Interfaces.Viewers.iDocumentViewer.FB_ImagePaint
-    Public Event FB_SetShowAnnotations As Interfaces.Viewers.iDocumentViewer.FB_SetShowAnnotationsEventHandler _
-      Implements Interfaces.Viewers.iDocumentViewer.FB_SetShowAnnotations
-    Public Event FB_DocView_WF_MessageBox As Interfaces.Viewers.iDocumentViewer.FB_DocView_WF_MessageBoxEventHandler _
-      Implements Interfaces.Viewers.iDocumentViewer.FB_DocView_WF_MessageBox
     ''' <summary>
     ''' Shadows hides any base-class event of the same name. Handlers attached through a BaseViewer
     ''' reference will not receive these.
@@ -53,9 +32,8 @@ Namespace Viewers
     Public Shadows Event FB_DocumentClosing2 As FB_DocumentClosing2EventHandler
     Public Shadows Event DocView_Refresh_Viewer As DocView_Refresh_ViewerEventHandler
 
-    Public Property VisualWorkflowView As frmVisualWorkflow
 
-    Public Property Document As Document
+    Public Property Document As Document Implements Interfaces.Viewers.iDocumentViewer.Document
       Get
         Return m_Document
       End Get
@@ -70,7 +48,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property DocumentID As Long
+    Public Property DocumentID As Long Implements Interfaces.Viewers.iDocumentViewer.DocumentID
       Get
         Return m_DocumentID
       End Get
@@ -84,7 +62,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property RoutedItemID As Long
+    Public Property RoutedItemID As Long Implements Interfaces.Viewers.iDocumentViewer.RoutedItemID
       Get
         Return m_RoutedItemID
       End Get
@@ -93,25 +71,25 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property CurrentDocView As Interfaces.Viewers.iDocView
+    Public Property CurrentDocView As Interfaces.iDocView Implements Interfaces.Viewers.iDocumentViewer.CurrentDocView
       Get
         Return m_CurrentDocView
       End Get
-      Set(value As Interfaces.Viewers.iDocView)
+      Set(value As Interfaces.iDocView)
         m_CurrentDocView = value
       End Set
     End Property
 
-    Public Property InactiveDocView As Interfaces.Viewers.iDocView
+    Public Property InactiveDocView As Interfaces.iDocView Implements Interfaces.Viewers.iDocumentViewer.InactiveDocView
       Get
         Return m_InactiveDocView
       End Get
-      Set(value As Interfaces.Viewers.iDocView)
+      Set(value As Interfaces.iDocView)
         m_InactiveDocView = value
       End Set
     End Property
 
-    Public Overridable Property File As File
+    Public Overridable Property File As File Implements Interfaces.Viewers.iDocumentViewer.File
       Get
         Return m_File
       End Get
@@ -130,7 +108,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Overridable Property FileID As Long
+    Public Overridable Property FileID As Long Implements Interfaces.Viewers.iDocumentViewer.FileID
       Get
         Return m_FileID
       End Get
@@ -144,7 +122,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property FileViewer As Interfaces.Viewers.iFileViewer
+    Public Property FileViewer As Interfaces.Viewers.iFileViewer Implements Interfaces.Viewers.iDocumentViewer.FileViewer
       Get
         Return m_FileViewer
       End Get
@@ -188,7 +166,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowAnnotations As Boolean
+    Public Property ShowAnnotations As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowAnnotations
       Get
         ' With no active doc view this reports False, and a value set while none exists is
         ' discarded rather than remembered.
@@ -206,7 +184,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ViewMode As FBEnumerations.ViewModeEnum
+    Public Property ViewMode As FBEnumerations.ViewModeEnum Implements Interfaces.Viewers.iDocumentViewer.ViewMode
       Get
         Return m_ViewMode
       End Get
@@ -216,7 +194,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property EnableToolbar As Boolean
+    Public Property EnableToolbar As Boolean Implements Interfaces.Viewers.iDocumentViewer.EnableToolbar
       Get
         Return m_EnableToolbar
       End Get
@@ -228,7 +206,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property EnableAnnotations As Boolean
+    Public Property EnableAnnotations As Boolean Implements Interfaces.Viewers.iDocumentViewer.EnableAnnotations
       Get
         Return m_EnableAnnotations
       End Get
@@ -240,7 +218,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowNotes As Boolean
+    Public Property ShowNotes As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowNotes
       Get
         Return m_ShowNotes
       End Get
@@ -250,7 +228,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowInfo As Boolean
+    Public Property ShowInfo As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowInfo
       Get
         Return m_ShowInfo
       End Get
@@ -259,7 +237,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowPlugins As Boolean
+    Public Property ShowPlugins As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowPlugins
       Get
         Return m_ShowPlugins
       End Get
@@ -268,7 +246,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowRevisions As Boolean
+    Public Property ShowRevisions As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowRevisions
       Get
         Return m_ShowRevisions
       End Get
@@ -277,7 +255,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowRelationships As Boolean
+    Public Property ShowRelationships As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowRelationships
       Get
         Return m_ShowRelationships
       End Get
@@ -286,7 +264,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowSignatures As Boolean
+    Public Property ShowSignatures As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowSignatures
       Get
         Return m_ShowSignatures
       End Get
@@ -295,7 +273,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowToolbar As Boolean
+    Public Property ShowToolbar As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowToolbar
       Get
         Return m_ShowToolbar
       End Get
@@ -304,7 +282,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowToolbarOptions As Boolean
+    Public Property ShowToolbarOptions As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowToolbarOptions
       Get
         Return m_ShowToolbarOptions
       End Get
@@ -313,7 +291,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowToolbarSave As Boolean
+    Public Property ShowToolbarSave As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowToolbarSave
       Get
         Return m_ShowToolbarSave
       End Get
@@ -322,7 +300,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowToolbarPrint As Boolean
+    Public Property ShowToolbarPrint As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowToolbarPrint
       Get
         Return m_ShowToolbarPrint
       End Get
@@ -331,7 +309,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowToolbarEmail As Boolean
+    Public Property ShowToolbarEmail As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowToolbarEmail
       Get
         Return m_ShowToolbarEmail
       End Get
@@ -340,7 +318,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowToolbarWorkflow As Boolean
+    Public Property ShowToolbarWorkflow As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowToolbarWorkflow
       Get
         Return m_ShowToolbarWorkflow
       End Get
@@ -349,7 +327,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowToolbarZoom As Boolean
+    Public Property ShowToolbarZoom As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowToolbarZoom
       Get
         Return m_ShowToolbarZoom
       End Get
@@ -358,7 +336,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowToolbarRotate As Boolean
+    Public Property ShowToolbarRotate As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowToolbarRotate
       Get
         Return m_ShowToolbarRotate
       End Get
@@ -367,7 +345,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowToolbarSplitScreen As Boolean
+    Public Property ShowToolbarSplitScreen As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowToolbarSplitScreen
       Get
         Return m_ShowToolbarSplitScreen
       End Get
@@ -376,7 +354,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ShowToolbarAnnotations As Boolean
+    Public Property ShowToolbarAnnotations As Boolean Implements Interfaces.Viewers.iDocumentViewer.ShowToolbarAnnotations
       Get
         Return m_ShowToolbarAnnotations
       End Get
@@ -385,7 +363,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property SupportLinkAddress As String
+    Public Property SupportLinkAddress As String Implements Interfaces.Viewers.iDocumentViewer.SupportLinkAddress
       Get
         Return m_SupportLinkAddress
       End Get
@@ -394,7 +372,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property RouteStepIDQueue As Long
+    Public Property RouteStepIDQueue As Long Implements Interfaces.Viewers.iDocumentViewer.RouteStepIDQueue
       Get
         Return m_RouteStepIDQueue
       End Get
@@ -403,7 +381,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property FullTextTerms As String
+    Public Property FullTextTerms As String Implements Interfaces.Viewers.iDocumentViewer.FullTextTerms
       Get
         Return m_FullTextTerms
       End Get
@@ -412,14 +390,14 @@ Namespace Viewers
       End Set
     End Property
 
-    Public ReadOnly Property BottomButtons As System.Windows.Forms.ToolStrip
+    Public ReadOnly Property BottomButtons As System.Windows.Forms.ToolStrip Implements Interfaces.Viewers.iDocumentViewer.BottomButtons
       Get
         ' Returns the strip itself, not a copy, so callers can add or change buttons.
         Return BottomToolStrip
       End Get
     End Property
 
-    Public ReadOnly Property RoutedItem As RoutedItem
+    Public ReadOnly Property RoutedItem As RoutedItem Implements Interfaces.Viewers.iDocumentViewer.RoutedItem
       Get
         ' Read-only. Only code inside this class assigns the routed item.
         Return m_RoutedItem
@@ -435,7 +413,7 @@ Namespace Viewers
       End Set
     End Property
 
-    Public Property ServerTimeZoneID As String
+    Public Property ServerTimeZoneID As String Implements Interfaces.Viewers.iDocumentViewer.ServerTimeZoneID
       Get
         Return m_ServerTimeZoneID
       End Get

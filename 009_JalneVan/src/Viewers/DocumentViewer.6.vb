@@ -121,7 +121,7 @@ Namespace Viewers
 #End Region
 
 #Region " Repaint "
-    Public Sub Repaint()
+    Public Sub Repaint() Implements Interfaces.Viewers.iDocumentViewer.Repaint
       m_CurrentDocView.Repaint()
     End Sub
 #End Region
@@ -526,21 +526,21 @@ Namespace Viewers
         End Select
       End If
 
-      Dim ev As New JalneVan.EventArgs.ViewerEventArgs("Viewer Load Complete", Nothing)
+      Dim ev As New JalneVan.FBEventArgs.ViewerEventArgs("Viewer Load Complete", Nothing)
       RaiseEvent FB_ViewerEvent(ev)
 
       Return True
     End Function
 #End Region
 
-    Public Sub CloseDocument()
+    Public Sub CloseDocument() Implements Interfaces.Viewers.iDocumentViewer.CloseDocument
       If m_CurrentDocView IsNot Nothing Then
         m_CurrentDocView.CloseDocument()
       End If
     End Sub
 
 #Region " Refresh Document Info "
-    Public Sub RefreshDocumentInfo()
+    Public Sub RefreshDocumentInfo() Implements Interfaces.Viewers.iDocumentViewer.RefreshDocumentInfo
       SetDocStuff(False)
 
       SetPlugins()
@@ -556,7 +556,7 @@ Namespace Viewers
     ''' <summary>
     ''' With no current view this is a no-op, and errors are swallowed.
     ''' </summary>
-    Public Sub ZoomIn()
+    Public Sub ZoomIn() Implements Interfaces.Viewers.iDocumentViewer.ZoomIn
       Try
         If Not m_CurrentDocView Is Nothing Then
           m_CurrentDocView.ZoomIn()
@@ -568,7 +568,7 @@ Namespace Viewers
     ''' <summary>
     ''' No value is ever assigned, so callers always receive False.
     ''' </summary>
-    Public Function ZoomTo(ByVal factor As Single) As Boolean
+    Public Function ZoomTo(ByVal factor As Single) As Boolean Implements Interfaces.Viewers.iDocumentViewer.ZoomTo
 
       Try
         If Not m_CurrentDocView Is Nothing Then
@@ -578,7 +578,7 @@ Namespace Viewers
 
       End Try
     End Function
-    Public Sub ZoomOut()
+    Public Sub ZoomOut() Implements Interfaces.Viewers.iDocumentViewer.ZoomOut
       Try
         If Not m_CurrentDocView Is Nothing Then
           m_CurrentDocView.ZoomOut()
@@ -588,7 +588,7 @@ Namespace Viewers
       End Try
     End Sub
 
-    Public Sub ZoomToWidth()
+    Public Sub ZoomToWidth() Implements Interfaces.Viewers.iDocumentViewer.ZoomToWidth
       Try
         m_InitZoomToWidth = True
         m_DocView1.InitZoomToWidth = m_InitZoomToWidth
@@ -606,7 +606,7 @@ Namespace Viewers
       End Try
 
     End Sub
-    Public Sub ZoomToHeight()
+    Public Sub ZoomToHeight() Implements Interfaces.Viewers.iDocumentViewer.ZoomToHeight
       Try
         m_InitZoomToWidth = False
         m_DocView1.InitZoomToWidth = m_InitZoomToWidth
@@ -623,7 +623,7 @@ Namespace Viewers
 #End Region
 
 #Region " Rotate "
-    Public Overridable Sub RotateLeft()
+    Public Overridable Sub RotateLeft() Implements Interfaces.Viewers.iDocumentViewer.RotateLeft
       Try
         If Not m_CurrentDocView Is Nothing Then
           m_CurrentDocView.RotateLeft()
@@ -632,7 +632,7 @@ Namespace Viewers
 
       End Try
     End Sub
-    Public Overridable Sub RotateRight()
+    Public Overridable Sub RotateRight() Implements Interfaces.Viewers.iDocumentViewer.RotateRight
       Try
         If Not m_CurrentDocView Is Nothing Then
           m_CurrentDocView.RotateRight()
@@ -644,7 +644,7 @@ Namespace Viewers
 #End Region
 
 #Region " Scroll "
-    Public Sub ScrollDoc(ByVal Delta As Integer)
+    Public Sub ScrollDoc(ByVal Delta As Integer) Implements Interfaces.Viewers.iDocumentViewer.ScrollDoc
       Try
         If Not m_CurrentDocView Is Nothing Then
           m_CurrentDocView.ScrollDoc(Delta)
@@ -659,7 +659,7 @@ Namespace Viewers
     ''' <summary>
     ''' Returns an empty string when no view exists.
     ''' </summary>
-    Public Function GetDocTempPath() As String
+    Public Function GetDocTempPath() As String Implements Interfaces.Viewers.iDocumentViewer.GetDocTempPath
       If Not m_CurrentDocView Is Nothing Then
         Return m_CurrentDocView.GetDocTempPath
       Else
@@ -675,7 +675,7 @@ Namespace Viewers
     ''' The before and after events are raised only when a current view exists, and the after event
     ''' is skipped if opening throws.
     ''' </summary>
-    Public Overridable Sub ShellDocument()
+    Public Overridable Sub ShellDocument() Implements Interfaces.Viewers.iDocumentViewer.ShellDocument
       If m_Document Is Nothing Then
         MessageBox.Show(My.Resources.Resources.Document_Viewer_String9, My.Resources.Resources.Document_Viewer_String10, MessageBoxButtons.OK, MessageBoxIcon.Error)
       Else

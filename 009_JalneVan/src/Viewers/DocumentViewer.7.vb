@@ -53,7 +53,7 @@ Partial Public Class DocumentViewer
         If (handled = True) Then Exit Sub
 
         'BEFORE Event
-        Dim args As New EventArgs.PrintEventArgs
+        Dim args As New FBEventArgs.PrintEventArgs
         args.Cancel = False
         args.Handled = False
         args.PrintAnnotations = PrintAnnotations
@@ -430,7 +430,7 @@ Partial Public Class DocumentViewer
     ''' Always returns a new DocView docked into Panel. Every handler attached here must have a
     ''' matching RemoveHandler in RemoveViewer, or the view keeps this panel reachable.
     ''' </summary>
-    Private Function AddViewer(ByVal Panel As Control) As JalneVan.Interfaces.Viewers.iDocView
+    Private Function AddViewer(ByVal Panel As Control) As JalneVan.Interfaces.iDocView
         AddViewer = Nothing
 
         Dim rocv As New DocView
@@ -487,7 +487,7 @@ Partial Public Class DocumentViewer
     ''' Detaches every handler that AddViewer attached. ViewerControl must be a DocView, or the
     ''' DirectCast below throws InvalidCastException.
     ''' </summary>
-    Private Sub RemoveViewer(ByVal ViewerControl As JalneVan.Interfaces.Viewers.iDocView)
+    Private Sub RemoveViewer(ByVal ViewerControl As JalneVan.Interfaces.iDocView)
 
         RemoveHandler ViewerControl.DocumentShowComplete, AddressOf Event_DocumentShowComplete
         RemoveHandler ViewerControl.DocumentShowError, AddressOf Event_DocumentShowError
@@ -513,7 +513,7 @@ Partial Public Class DocumentViewer
         RemoveHandler ViewerControl.FB_SaveDocToTempFolder_Before, AddressOf Event_DocView_SaveDocToTempFolder_Before
         RemoveHandler ViewerControl.FB_SetTempFolder_Before, AddressOf Event_DocView_SetTempFolder_Before
         RemoveHandler ViewerControl.FB_RightClick, AddressOf Event_DocView_RightClick
-        RemoveHandler ViewerControl.DocViewPluginQuery, AddressOf Event_DocViewPluginQuery
+        RemoveHandler DirectCast(ViewerControl, DocView).DocViewPluginQuery, AddressOf Event_DocViewPluginQuery
         RemoveHandler ViewerControl.FB_ImagePaint, AddressOf Event_DocView_ImagePaint
         RemoveHandler ViewerControl.LogPoint, AddressOf LogPoint_Int
 

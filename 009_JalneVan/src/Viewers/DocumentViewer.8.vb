@@ -260,7 +260,7 @@ Namespace Viewers
             ' A document lock counts only when the project grants more than partial locking. With
             ' no project, a document lock alone does not make it read-only.
             If m_Document.LockedBy <> 0 Then
-                If Not m_Project Is Nothing AndAlso m_Project.LockingRights > Enumerations.LockingRights.PartialLocking Then
+                If Not m_Project Is Nothing AndAlso m_Project.LockingRights > FBEnumerations.LockingRights.PartialDocumentLock Then
                     result = True
                 End If
             End If
@@ -590,7 +590,7 @@ Namespace Viewers
         Private Sub btnWorkflowRoute_Click(sender As Object, e As System.EventArgs) Handles btnWorkflowRoute.Click
             ' The lock check runs before routing. On cancel, a String tag is shown as the reason,
             ' and any other tag cancels silently.
-            Dim args As JalneVan.EventArgs.LockingRightArgs = LockEventRaiser(m_Document)
+            Dim args As JalneVan.FBEventArgs.LockingRightArgs = LockEventRaiser(m_Document)
             If args.Cancel Then
                 If TypeOf args.Tag Is String Then
                     MessageBox.Show(CType(args.Tag, String), My.Resources.Document_Viewer_Locked, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -601,7 +601,7 @@ Namespace Viewers
         End Sub
 
         Private Sub btnWorkflowUser_Click(sender As Object, e As System.EventArgs) Handles btnWorkflowUser.Click
-            Dim args As JalneVan.EventArgs.LockingRightArgs = LockEventRaiser(m_Document)
+            Dim args As JalneVan.FBEventArgs.LockingRightArgs = LockEventRaiser(m_Document)
             If args.Cancel Then
                 If TypeOf args.Tag Is String Then
                     MessageBox.Show(CType(args.Tag, String), My.Resources.Document_Viewer_Locked, MessageBoxButtons.OK, MessageBoxIcon.Error)

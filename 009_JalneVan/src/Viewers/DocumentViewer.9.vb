@@ -70,7 +70,7 @@ Namespace Viewers
 
 #Region " Viewer Functions "
 
-        Public Sub ShowStatus(ByVal StatusText As String)
+        Public Sub ShowStatus(ByVal StatusText As String) Implements Interfaces.Viewers.iDocumentViewer.ShowStatus
 
             ShowStatus(StatusText, False)
 
@@ -381,7 +381,7 @@ Namespace Viewers
 
             ' The lock check runs first. If it is refused, the edited notes are thrown away and
             ' the text box goes back to the stored value.
-            Dim args As EventArgs.LockingRightArgs = LockEventRaiser(m_Document)
+            Dim args As FBEventArgs.LockingRightArgs = LockEventRaiser(m_Document)
 
             If args.Cancel Then
                 txtDocNotes.Text = m_Document.Notes
@@ -578,7 +578,7 @@ Namespace Viewers
         ''' </summary>
         Private Sub picSign_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picSign.Click
 
-            Dim args As EventArgs.LockingRightArgs = LockEventRaiser(m_Document)
+            Dim args As FBEventArgs.LockingRightArgs = LockEventRaiser(m_Document)
 
             If args.Cancel Then
                 If TypeOf args.Tag Is String Then MessageBox.Show(CStr(args.Tag), My.Resources.Document_Viewer_Locked, MessageBoxButtons.OK, MessageBoxIcon.Error)

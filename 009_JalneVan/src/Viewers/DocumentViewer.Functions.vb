@@ -29,9 +29,6 @@ Namespace Viewers
 #End Region
 
 #Region "Member Variables"
-    <NonSerialized()>
-    <Xml.Serialization.XmlIgnore()>
-    Private m_FileViewer As Interfaces.Viewers.iFileViewer
 
 #End Region
 

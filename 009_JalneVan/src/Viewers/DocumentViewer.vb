@@ -82,14 +82,14 @@ Namespace Viewers
         ''' </summary>
         <NonSerialized>
         <XmlIgnore>
-        Private m_CurrentDocView As iDocView
+        Private m_CurrentDocView As Interfaces.iDocView
 
         ''' <summary>
         ''' Excluded from serialization for the same reason as m_CurrentDocView.
         ''' </summary>
         <NonSerialized>
         <XmlIgnore>
-        Private m_InactiveDocView As iDocView
+        Private m_InactiveDocView As Interfaces.iDocView
 
         ''' <summary>
         ''' Holds a Panel and TrackBar from the designer fields above. They are not serialized
@@ -108,11 +108,11 @@ Namespace Viewers
         ''' </summary>
         <NonSerialized>
         <XmlIgnore()>
-        Private m_DocView1 As iDocView
+        Private m_DocView1 As Interfaces.iDocView
 
         <NonSerialized>
         <XmlIgnore()>
-        Private m_DocView2 As iDocView
+        Private m_DocView2 As Interfaces.iDocView
 
         'Split Screen Bar Positions
 #End Region
@@ -137,7 +137,7 @@ Namespace Viewers
         ''' File Relation for setting which items will be displayed from master file in lineitem grid 
         ''' </summary>
         ''' <remarks></remarks>
-        Private m_FileRelation As Classes.FileRelation
+        Private m_FileRelation As FileRelation
 
 #End Region
 #Region " Events "
@@ -212,7 +212,6 @@ Namespace Viewers
         ''' Separate from FB_DocumentClosing2 below; a subscriber to one is not notified by the
         ''' other.
         ''' </summary>
-        Public Event FB_DocumentClosing As iDocumentViewer.FB_DocView_DocumentClosingEventHandler Implements iDocumentViewer.FB_DocumentClosing
 
 #End Region
 

@@ -356,7 +356,7 @@ Partial Public Class FileViewer
     ''' Set the status text in the app.
     ''' </summary>
     ''' <param name="StatusText">The text to be displayed.  A blank string clears the status.</param>
-    Public Sub ShowStatus(StatusText As String)
+    Public Sub ShowStatus(StatusText As String) Implements Interfaces.Viewers.iFileViewer.ShowStatus
         ' An empty text hides the whole status strip.
         If StatusText <> String.Empty Then
             StatusStrip1.Visible = True
@@ -601,7 +601,7 @@ Partial Public Class FileViewer
     ''' <summary>
     ''' Imports a document into the selected page within the jalnevan system.
     ''' </summary>
-    Public Sub ImportDocuments()
+    Public Sub ImportDocuments() Implements Interfaces.Viewers.iFileViewer.ImportDocuments
         If m_File Is Nothing Then
             MessageBox.Show(My.Resources.File_Viewer_String37, My.Resources.File_Viewer_String38, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub

@@ -63,7 +63,7 @@ Namespace Viewers
 
         End Function
 
-        Public Sub EformSelect()
+        Public Sub EformSelect() Implements Interfaces.Viewers.iFileViewer.EformSelect
             If Me.m_File Is Nothing Then
                 MessageBox.Show(My.Resources.File_Viewer_String37, My.Resources.File_Viewer_String38, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
@@ -105,7 +105,7 @@ Namespace Viewers
                 End If
             End If
         End Sub
-        Public Sub EformProcessSelect()
+        Public Sub EformProcessSelect() Implements Interfaces.Viewers.iFileViewer.EformProcessSelect
             If Me.m_File Is Nothing Then
                 MessageBox.Show(My.Resources.File_Viewer_String37, My.Resources.File_Viewer_String38, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
@@ -309,7 +309,7 @@ Namespace Viewers
             Me.ShowPanels()
         End Sub
 
-        Private Sub mnuFileScan_Click(sender As Object, e As System.EventArgs)
+        Private Sub mnuFileScan_Click(sender As Object, e As System.EventArgs) Handles mnuFileScan.Click
             ScanPages()
         End Sub
 

@@ -205,7 +205,7 @@ Namespace Viewers
                             FillProjectLinkCombo(ctrl, m_File)
                         ElseIf ctrl.Tag IsNot Nothing AndAlso TypeOf ctrl Is ComboBox AndAlso TypeOf ctrl.Tag Is ProjectLinkUtilClass Then
                             Dim pro As ProjectLinkUtilClass = ctrl.Tag
-                            Dim fld As Core.Models.Field = pro.Fld
+                            Dim fld As Field = pro.Fld
                             If fld.Type = FBEnumerations.FieldType.Cascade Then
                                 Dim CurrentProDS As New DataSet
                                 ' Each level is queried with the keys of all levels above it. A
@@ -358,11 +358,11 @@ Namespace Viewers
             SaveFile()
         End Sub
 
-        Public Sub SaveFile()
+        Public Sub SaveFile() Implements Interfaces.Viewers.iFileViewer.SaveFile
             SaveFile(True)
         End Sub
 
-        Public Sub SaveFile(ByVal ShowSaveNotification As Boolean)
+        Public Sub SaveFile(ByVal ShowSaveNotification As Boolean) Implements Interfaces.Viewers.iFileViewer.SaveFile
             ' Users with neither FileEdit nor FileEntry rights leave without any message.
             If Not (m_AppliedGroup.FileEdit Or m_AppliedGroup.FileEntry) AndAlso m_File IsNot Nothing Then
                 Exit Sub
@@ -537,7 +537,7 @@ Namespace Viewers
                     If TypeOf ctrl.Tag Is ProjectLinkUtilClass Then
                         CType(ctrl, ProjectLinkComboBox.CustomComboBox).ClearFilterBoxOnOpen = True
                         Dim util As ProjectLinkUtilClass = ctrl.Tag
-                        Dim fld As Core.Models.Field = util.Fld
+                        Dim fld As Field = util.Fld
                         util.FldValue = file.Field(fld.Number)
                         ctrl.Tag = util
                     End If
@@ -671,26 +671,26 @@ Namespace Viewers
         Private Sub MergeProgress(ByVal Status As String, ByVal ElementName As String, ByVal ElementValue As String)
             ShowStatus(ElementName.ToLower & "=" & ElementValue.ToLower)
         End Sub
-        Public Sub SelectScanner()
+        Public Sub SelectScanner() Implements Interfaces.Viewers.iFileViewer.SelectScanner
             ' The scanner is given the window handle before every scanner call.
             FBScanner.Init(Handle)
             FBScanner.SelectScanner()
         End Sub
 
-        Public Sub ScannerSettings()
+        Public Sub ScannerSettings() Implements Interfaces.Viewers.iFileViewer.ScannerSettings
             FBScanner.Init(Handle)
             FBScanner.ScannerSettings()
         End Sub
 
-        Public Sub ScanPages()
+        Public Sub ScanPages() Implements Interfaces.Viewers.iFileViewer.ScanPages
             ScanPages(True)
         End Sub
 
-        Public Sub ScanPages(ByVal ShowDialog As Boolean)
+        Public Sub ScanPages(ByVal ShowDialog As Boolean) Implements Interfaces.Viewers.iFileViewer.ScanPages
             ScanPages(ShowDialog, -1)
         End Sub
 
-        Public Sub ScanPages(ByVal ShowDialog As Boolean, ByVal PageCount As Integer)
+        Public Sub ScanPages(ByVal ShowDialog As Boolean, ByVal PageCount As Integer) Implements Interfaces.Viewers.iFileViewer.ScanPages
             ScanPages(ShowDialog, PageCount, m_Barcodes)
         End Sub
 

@@ -495,7 +495,7 @@ Namespace Viewers
             RaiseEvent FB_GetSelectedDocuments_After(Documents)
         End Sub
 
-        Private Sub FB_UnindexedDocumentAssign_Before_Int(Document As Document, e As JalneVan.EventArgs.UnIndexedDocumentEventArgs)
+        Private Sub FB_UnindexedDocumentAssign_Before_Int(Document As Document, e As JalneVan.FBEventArgs.UnIndexedDocumentEventArgs)
             RaiseEvent FB_UnindexedDocumentAssign_Before(Document, e)
         End Sub
 

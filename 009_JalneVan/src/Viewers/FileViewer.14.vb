@@ -326,7 +326,7 @@ Namespace Viewers
 
         Public Sub OCRDocuments() Implements Interfaces.Viewers.iFileViewer.OCRDocuments
             ' Handlers of the lock event can cancel the operation before any document is touched.
-            Dim lockEvent As Core.Extensions.LockEventArgs = LockEventRaiser(m_Document)
+            Dim lockEvent As JalneVan.FBEventArgs.LockingRightArgs = LockEventRaiser(m_Document)
             If lockEvent.Cancel Then Exit Sub
 
             Dim docs As DocumentCollection = GetSelectedDocuments()

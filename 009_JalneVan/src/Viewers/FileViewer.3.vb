@@ -11,6 +11,7 @@ Partial Public Class FileViewer
     ''' Unlike the events above, this one implements nothing on iFileViewer, so host code that holds
     ''' only the interface cannot subscribe to it and needs a FileViewer reference.
     ''' </summary>
+    Public Delegate Sub FileView_Refresh_ViewerEventHandler()
     Public Event FileView_Refresh_Viewer As FileView_Refresh_ViewerEventHandler
 
 #End Region

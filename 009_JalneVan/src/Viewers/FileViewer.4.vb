@@ -327,7 +327,7 @@ Namespace Viewers
             End Get
         End Property
 
-        Protected m_SubDivider As Divider = Nothing
+        Protected m_SubDivider As SubDivider = Nothing
 
         Protected m_ShowAnnotations As Boolean = True         ' Flag set if Annotations to show page is enabled
         Friend WriteOnly Property ShowAnnotations() As Boolean
@@ -664,7 +664,7 @@ Namespace Viewers
         ''' </summary>
         ''' <param name="FileIDs">ArrayList of File IDs</param>
         ''' <remarks>Used anlong with the AddFile method.</remarks>
-        Public Function AddFiles(ByVal FileIDs As ArrayList) As Long
+        Public Function AddFiles(ByVal FileIDs As ArrayList) As Long Implements Interfaces.Viewers.iFileViewer.AddFiles
             ' A Nothing or empty list returns 0 without querying.
             If FileIDs Is Nothing OrElse FileIDs.Count = 0 Then Return 0
 
@@ -707,7 +707,7 @@ Namespace Viewers
         ''' Handles the ShowData of a file after a new File has been added
         ''' </summary>
         ''' <remarks>Used anlong with the AddFiles method.</remarks>
-        Public Function AddFile() As Long
+        Public Function AddFile() As Long Implements Interfaces.Viewers.iFileViewer.AddFile
             ' The same as AddFile(False): the file is saved without asking for a separator or
             ' divider.
             Return AddFile(False)
@@ -718,7 +718,7 @@ Namespace Viewers
         ''' </summary>
         ''' <param name="AddSepDiv" >Indicates whether to immediately bring up the Add Separator Divider Screen</param>
         ''' <remarks>Used anlong with the AddFiles method.</remarks>
-        Public Function AddFile(ByVal AddSepDiv As Boolean) As Long
+        Public Function AddFile(ByVal AddSepDiv As Boolean) As Long Implements Interfaces.Viewers.iFileViewer.AddFile
             ' Returns the new FileID after a successful save. It returns 0 when the entry dialog
             ' is cancelled, the separator/divider dialog is cancelled, or the save fails.
             Dim newFile As New File()

@@ -119,7 +119,7 @@ Namespace Viewers
 						Next
 						tmpFiles.Filter.Sort = String.Format("Field{0} ASC", Me.Project.Fields.SortField.Number)
 						'INC0021519 & INC0022333 changed tmpfiles.fill to BeginFill
-						tmpFiles.BeginFill(AddressOf SearchFiles, Nothing)
+						tmpFiles.BeginFill(AddressOf SearchFiles, tmpFiles)
 						Return tmpFiles.Count
 
 					Catch ex As Exception
@@ -277,7 +277,7 @@ Namespace Viewers
 
 			Else
 				' Launch BeforePrint event so users can cancel print or set specific properties
-				Dim args As New JalneVan.EventArgs.PrintEventArgs With {
+				Dim args As New JalneVan.FBEventArgs.PrintEventArgs With {
 					.Cancel = False,
 					.Handled = False,
 					.PrintAnnotations = printAnnotations,
@@ -452,7 +452,7 @@ Namespace Viewers
 		End Sub
 
 		'--------------------------------------------------------------------------------------
-		Public Function Prompt(FBDocs As DocumentCollection) As Integer Implements iFileViewer.Prompt
+		Public Function Prompt(FBDocs As DocumentCollection) As Integer
 			'--------------------------------------------------------------------------------------
 			'Returns a number describing whether the selection can be converted
 			'1 = Convertable (also returned when several documents are selected)
@@ -486,7 +486,7 @@ Namespace Viewers
 			Return 0
 
 		End Function
-		Public Sub Export(ZipContents As Boolean) Implements iFileViewer.Export
+		Public Overloads Sub Export(ZipContents As Boolean) Implements iFileViewer.Export
 			Export(ZipContents, m_ShowAnnotations)
 		End Sub
 

@@ -5,7 +5,7 @@ Imports System.Drawing.Printing
 Imports Dynamsoft.Core
 Imports Dynamsoft.Barcode.Enums
 Imports System.IO
-Imports JalneVan.EventArgs
+Imports JalneVan.FBEventArgs
 Imports JalneVan.Collections
 
 
@@ -14,8 +14,6 @@ Partial Public Class FileViewer
     Inherits BaseViewer
     Implements Interfaces.Viewers.iFileViewer
 
-    Public Event FB_PackagingPages_FileViewer As Interfaces.Viewers.iFileViewer.FB_PackagingPages_FileViewerEventHandler Implements Interfaces.Viewers.iFileViewer.FB_PackagingPages_FileViewer
-    Public Event FB_DocExportComplete As Interfaces.Viewers.iFileViewer.FB_DocExportCompleteEventHandler Implements Interfaces.Viewers.iFileViewer.FB_DocExportComplete
 
 
     ''' <summary>
@@ -23,7 +21,7 @@ Partial Public Class FileViewer
     ''' Any master sheet in the selection blocks the whole export, and an empty selection shows a
     ''' message and exits.
     ''' </summary>
-    Public Overloads Sub Export(ZipContents As Boolean, IncludeAnnotations As Boolean)
+    Public Overloads Sub Export(ZipContents As Boolean, IncludeAnnotations As Boolean) Implements Interfaces.Viewers.iFileViewer.Export
         Dim Path As String
         Dim ZipFileName As String
 

@@ -589,7 +589,7 @@ Partial Public Class FileViewer
 
     End Sub
 
-    Public Sub SaveFileViewerSetting() Implements iFileViewer.SaveFileViewerSetting
+    Public Sub SaveFileViewerSetting()
         SaveSettings()
     End Sub
     ''' <summary>

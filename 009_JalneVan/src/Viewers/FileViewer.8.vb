@@ -7,15 +7,13 @@ Imports Interfaces = JalneVan.Interfaces.Viewers
 Namespace Viewers
 Partial Public Class FileViewer
     Inherits BaseViewer
-    Implements Interfaces.iFileViewer
+    Implements Interfaces.Viewers.iFileViewer
 
 
 #Region "Variables"
 
 #End Region
 
-    Public Event FB_Field_GotFocus As Interfaces.iFileViewer.FB_Field_GotFocusEventHandler Implements Interfaces.iFileViewer.FB_Field_GotFocus
-    Public Event FB_Field_LostFocus As Interfaces.iFileViewer.FB_Field_LostFocusEventHandler Implements Interfaces.iFileViewer.FB_Field_LostFocus
 
 #Region " Private Methods "
 

@@ -40,7 +40,7 @@ Partial Public Class FileViewer
     Private Sub SetCurrentFileInfo(F As File, IgnoreBlanks As Boolean)
         RaiseEvent FB_FileSelected(Me.File)
 
-        JalneVan.Library.FBFunctions.AddRecentFile(m_FBBusiness, Me.Project.ProjectID, m_File.FileID)
+        FBFunctions.AddRecentFile(m_FBBusiness, Me.Project.ProjectID, m_File.FileID)
 
         'Using selected file fields data even if opened file in document details viewer.
         If (m_FileViewerPanel Is Nothing) OrElse (m_FileViewerPanel.File Is Nothing) OrElse (m_FileViewerPanel.File.FileID <> F.FileID) Then

@@ -262,7 +262,7 @@ Partial Friend Class FileViewer_TreeView
                     Else
                         If Me.m_Project.Fields.KeyVisualField IsNot Nothing AndAlso
                           Me.m_Project.Fields.KeyVisualField.Mask <> String.Empty Then
-                            FileKeyValue = MaskValue(CurrentFile.KeyVisualValue,
+                            FileKeyValue = FBFunctions.MaskValue(CurrentFile.KeyVisualValue,
                                                            Me.m_Project.Fields.KeyVisualField.Mask)
                         Else
                             FileKeyValue = CurrentFile.KeyVisualValue
@@ -453,7 +453,7 @@ Partial Friend Class FileViewer_TreeView
             Me.DocSelected_Int(d)
         End If
 
-        CheckForRequiredSepDiv(File)
+        iFileViewerPanel_CheckForRequiredSepDiv(File)
     End Sub
 
     Public Sub ShowDocument(Doc As Document, Reload As Boolean) Implements Interfaces.Viewers.iFileViewerPanel.ShowDocument
@@ -810,9 +810,6 @@ End Class
 Partial Class FileViewer_TreeView
     Inherits System.Windows.Forms.UserControl
 
-    Public Event FB_Fields_Before As Interfaces.Viewers.iFileViewerPanel.FB_Fields_BeforeEventHandler Implements Interfaces.Viewers.iFileViewerPanel.FB_Fields_Before
-    Public Event FB_Fields_After As Interfaces.Viewers.iFileViewerPanel.FB_Fields_AfterEventHandler Implements Interfaces.Viewers.iFileViewerPanel.FB_Fields_After
-    Public Event FB_SetFileVisualValue As Interfaces.Viewers.iFileViewerPanel.FB_SetFileVisualValueEventHandler Implements Interfaces.Viewers.iFileViewerPanel.FB_SetFileVisualValue
     Public Event FB_GetSelectedDocuments_Before As Interfaces.Viewers.iFileViewerPanel.FB_GetSelectedDocuments_BeforeEventHandler Implements Interfaces.Viewers.iFileViewerPanel.FB_GetSelectedDocuments_Before
     Public Event FB_GetSelectedDocuments_After As Interfaces.Viewers.iFileViewerPanel.FB_GetSelectedDocuments_AfterEventHandler Implements Interfaces.Viewers.iFileViewerPanel.FB_GetSelectedDocuments_After
     Public Event FB_UnindexedDocumentAssign_Before As Interfaces.Viewers.iFileViewerPanel.FB_UnindexedDocumentAssign_BeforeEventHandler Implements Interfaces.Viewers.iFileViewerPanel.FB_UnindexedDocumentAssign_Before

@@ -80,8 +80,8 @@ Namespace Viewers
 
 
         Private m_AppliedGroup As Group = Nothing 'This should be preset to the main/default group and plug into the select related tables
-        Private m_Project As ProjectLink.Project = Nothing
-        Private m_Files As DAL.FileCollection = Nothing
+        Private m_Project As Project = Nothing
+        Private m_Files As FileCollection = Nothing
         Private m_FileID As Long = 0
         Private m_DocumentID As Long = 0
         Private m_ExpandFilesOnShowData As Boolean = False
@@ -91,11 +91,11 @@ Namespace Viewers
         Private m_FullTextDocumentIDs As New ArrayList
         Private m_FileFilter As JalneVan.Filter.FileFilter
 
-        Private m_File As DAL.File = Nothing
-        Private m_Document As DAL.Document = Nothing
-        Private m_Separator As DAL.Separator_Int
-        Private m_Divider As DAL.Divider_Int
-        Private m_SubDivider As DAL.SubDivider
+        Private m_File As File = Nothing
+        Private m_Document As Document = Nothing
+        Private m_Separator As Separator_Int
+        Private m_Divider As Divider_Int
+        Private m_SubDivider As SubDivider
 
         Private m_LoadingDocument As Boolean = False
 
@@ -112,8 +112,8 @@ Namespace Viewers
         ''' <summary>
         ''' These collections exist from construction, so they are never Nothing unless reassigned.
         ''' </summary>
-        Private m_Dividers As New JalneVan.DAL.DividerCollection
-        Private m_Separators As New JalneVan.DAL.SeparatorCollection
+        Private m_Dividers As New DividerCollection
+        Private m_Separators As New SeparatorCollection
 
 #End Region
 

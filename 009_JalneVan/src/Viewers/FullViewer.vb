@@ -7,37 +7,37 @@ Namespace Viewers
 <System.Drawing.ToolboxBitmap(GetType(System.IO.FileSystemWatcher))> _
 Partial Public Class FullViewer
     Inherits Viewers.BaseViewer
-    Implements Viewers.iFullViewer
+    Implements iFullViewer
 
 #Region " Events "
 
     ' Events bubbled from the File Viewer
     Public Event FB_KeyDown(ByVal e As KeyEventArgs) Implements iFullViewer.FB_KeyDown
     Public Event FB_ShowFilesComplete(ByVal FileViewer As iFileViewer) Implements iFullViewer.FB_ShowFilesComplete
-    Public Event FB_DocSelected(ByVal Document As DataObjects.Document, ByVal Reload As Boolean) Implements iFullViewer.FB_DocSelected
+    Public Event FB_DocSelected(ByVal Document As Document, ByVal Reload As Boolean) Implements iFullViewer.FB_DocSelected
 
     ' Events bubbled from the Document Viewer
     Public Event FB_FileViewer_DocPrint(ByVal SuccessMessage As String, ByVal PrintJobName As String, ByVal ShowDialog As Boolean, ByVal ShowPrintStatus As Boolean) Implements iFullViewer.FB_FileViewer_DocPrint
     Public Event FB_FileViewer_DocShell() Implements iFullViewer.FB_FileViewer_DocShell
-    Public Event FB_FileViewer_PageScanned_BMP(ByVal Document As DataObjects.Document, ByVal bmp As System.Drawing.Bitmap, ByRef Cancel As Boolean) Implements iFullViewer.FB_FileViewer_PageScanned_BMP
-    Public Event FB_FileViewer_PageScanned(ByVal Document As DataObjects.Document, ByRef Cancel As Boolean) Implements iFullViewer.FB_FileViewer_PageScanned
+    Public Event FB_FileViewer_PageScanned_BMP(ByVal Document As Document, ByVal bmp As System.Drawing.Bitmap, ByRef Cancel As Boolean) Implements iFullViewer.FB_FileViewer_PageScanned_BMP
+    Public Event FB_FileViewer_PageScanned(ByVal Document As Document, ByRef Cancel As Boolean) Implements iFullViewer.FB_FileViewer_PageScanned
     ''' <summary>
     ''' Private, yet a host can still subscribe through iFullViewer.FB_FileViewer_PageImported.
     ''' </summary>
-    Private Event FB_FileViewer_Imported(ByVal Document As DataObjects.Document, ByRef Cancel As Boolean) Implements iFullViewer.FB_FileViewer_PageImported
+    Private Event FB_FileViewer_Imported(ByVal Document As Document, ByRef Cancel As Boolean) Implements iFullViewer.FB_FileViewer_PageImported
     Public Event FB_SetMenus(ByVal RootMenu As System.Windows.Forms.ContextMenuStrip, ByVal FileMenu As System.Windows.Forms.ContextMenuStrip, ByVal SeparatorMenu As System.Windows.Forms.ContextMenuStrip, ByVal DividerMenu As System.Windows.Forms.ContextMenuStrip, ByVal PageMenu As System.Windows.Forms.ContextMenuStrip, ByVal MasterSheetMenu As System.Windows.Forms.ContextMenuStrip) Implements iFullViewer.FB_SetMenus
-    Public Event FB_FileViewer_SetRights(ByVal AppliedGroup As DataObjects.Group) Implements iFullViewer.FB_FileViewer_SetRights
-    Public Event FB_Fields_Before(ByVal Project As DataObjects.Project, ByRef Handled As Boolean) Implements iFullViewer.FB_Fields_Before
-    Public Event FB_Fields_After(ByVal Project As DataObjects.Project) Implements iFullViewer.FB_Fields_After
-    Public Event FB_SetFileVisualValue(ByVal Project As DataObjects.Project, ByVal File As DataObjects.File, ByRef TreeValue As String) Implements iFullViewer.FB_SetFileVisualValue
-    Public Event FB_GetSelectedDocuments_Before(ByVal Documents As DataObjects.DocumentCollection, ByRef Handled As Boolean) Implements iFullViewer.FB_GetSelectedDocuments_Before
-    Public Event FB_GetSelectedDocuments_After(ByVal Documents As DataObjects.DocumentCollection) Implements iFullViewer.FB_GetSelectedDocuments_After
+    Public Event FB_FileViewer_SetRights(ByVal AppliedGroup As Group) Implements iFullViewer.FB_FileViewer_SetRights
+    Public Event FB_Fields_Before(ByVal Project As Project, ByRef Handled As Boolean) Implements iFullViewer.FB_Fields_Before
+    Public Event FB_Fields_After(ByVal Project As Project) Implements iFullViewer.FB_Fields_After
+    Public Event FB_SetFileVisualValue(ByVal Project As Project, ByVal File As File, ByRef TreeValue As String) Implements iFullViewer.FB_SetFileVisualValue
+    Public Event FB_GetSelectedDocuments_Before(ByVal Documents As DocumentCollection, ByRef Handled As Boolean) Implements iFullViewer.FB_GetSelectedDocuments_Before
+    Public Event FB_GetSelectedDocuments_After(ByVal Documents As DocumentCollection) Implements iFullViewer.FB_GetSelectedDocuments_After
 
     Private Sub FB_ShowFilesComplete_Int(ByVal FileViewer As iFileViewer)
         RaiseEvent FB_ShowFilesComplete(FileViewer)
     End Sub
 
-    Private Sub FB_DocSelected_Int(ByVal Document As DataObjects.Document, ByVal Reload As Boolean)
+    Private Sub FB_DocSelected_Int(ByVal Document As Document, ByVal Reload As Boolean)
         RaiseEvent FB_DocSelected(Document, Reload)
     End Sub
 
@@ -53,15 +53,15 @@ Partial Public Class FullViewer
     ''' Cancel passes ByRef through this method, so a value a host handler sets comes back to its
     ''' caller. The other ByRef relays here work the same way.
     ''' </summary>
-    Private Sub FB_FileViewer_PageScanned_BMP_Int(ByVal Document As DataObjects.Document, ByVal bmp As System.Drawing.Bitmap, ByRef Cancel As Boolean)
+    Private Sub FB_FileViewer_PageScanned_BMP_Int(ByVal Document As Document, ByVal bmp As System.Drawing.Bitmap, ByRef Cancel As Boolean)
         RaiseEvent FB_FileViewer_PageScanned_BMP(Document, bmp, Cancel)
     End Sub
 
-    Private Sub FB_FileViewer_PageScanned_Int(ByVal Document As DataObjects.Document, ByRef Cancel As Boolean)
+    Private Sub FB_FileViewer_PageScanned_Int(ByVal Document As Document, ByRef Cancel As Boolean)
         RaiseEvent FB_FileViewer_PageScanned(Document, Cancel)
     End Sub
 
-    Private Sub FB_FileViewer_Imported_Int(ByVal Document As DataObjects.Document, ByRef Cancel As Boolean)
+    Private Sub FB_FileViewer_Imported_Int(ByVal Document As Document, ByRef Cancel As Boolean)
         RaiseEvent FB_FileViewer_Imported(Document, Cancel)
     End Sub
 
@@ -69,27 +69,27 @@ Partial Public Class FullViewer
         RaiseEvent FB_SetMenus(RootMenu, FileMenu, SeparatorMenu, DividerMenu, PageMenu, MasterSheetMenu)
     End Sub
 
-    Private Sub FB_FileViewer_SetRights_Int(ByVal AppliedGroup As DataObjects.Group)
+    Private Sub FB_FileViewer_SetRights_Int(ByVal AppliedGroup As Group)
         RaiseEvent FB_FileViewer_SetRights(AppliedGroup)
     End Sub
 
-    Private Sub FB_Fields_Before_Int(ByVal Project As DataObjects.Project, ByRef Handled As Boolean)
+    Private Sub FB_Fields_Before_Int(ByVal Project As Project, ByRef Handled As Boolean)
         RaiseEvent FB_Fields_Before(Project, Handled)
     End Sub
 
-    Private Sub FB_Fields_After_Int(ByVal Project As DataObjects.Project)
+    Private Sub FB_Fields_After_Int(ByVal Project As Project)
         RaiseEvent FB_Fields_After(Project)
     End Sub
 
-    Private Sub FB_SetFileVisualValue_Int(ByVal Project As DataObjects.Project, ByVal File As DataObjects.File, ByRef TreeValue As String)
+    Private Sub FB_SetFileVisualValue_Int(ByVal Project As Project, ByVal File As File, ByRef TreeValue As String)
         RaiseEvent FB_SetFileVisualValue(Project, File, TreeValue)
     End Sub
 
-    Private Sub FB_GetSelectedDocuments_Before_Int(ByVal Documents As DataObjects.DocumentCollection, ByRef Handled As Boolean)
+    Private Sub FB_GetSelectedDocuments_Before_Int(ByVal Documents As DocumentCollection, ByRef Handled As Boolean)
         RaiseEvent FB_GetSelectedDocuments_Before(Documents, Handled)
     End Sub
 
-    Private Sub FB_GetSelectedDocuments_After_Int(ByVal Documents As DataObjects.DocumentCollection)
+    Private Sub FB_GetSelectedDocuments_After_Int(ByVal Documents As DocumentCollection)
         RaiseEvent FB_GetSelectedDocuments_After(Documents)
     End Sub
 
@@ -99,7 +99,7 @@ Partial Public Class FullViewer
     ''' replaced by the exception message, so callers must test Cancel before casting Tag. Other
     ''' exception types are not caught here and reach the caller.
     ''' </summary>
-    Private Sub FB_FileViewer_CheckLockingRights_Int(ByVal Entity As DataObjects.Base, ByVal eArgs As FB.EventArgs.LockingRightArgs)
+    Private Sub FB_FileViewer_CheckLockingRights_Int(ByVal Entity As Base, ByVal eArgs As FB.FBEventArgs.LockingRightArgs)
         Try
             eArgs.Tag = Entity
             eArgs.Handled = True
@@ -116,27 +116,27 @@ Partial Public Class FullViewer
     Public Event FB_ShowDocumentStart() Implements iFullViewer.FB_ShowDocumentStart
     Public Event FB_ShowDocumentComplete() Implements iFullViewer.FB_ShowDocumentComplete
     Public Event FB_ShowDocumentError(ByVal Ex As System.Exception) Implements iFullViewer.FB_ShowDocumentError
-    Public Event FB_SaveDocument(ByVal Document As DataObjects.Document, ByRef Cancel As Boolean) Implements iFullViewer.FB_SaveDocument
+    Public Event FB_SaveDocument(ByVal Document As Document, ByRef Cancel As Boolean) Implements iFullViewer.FB_SaveDocument
     Public Event FB_StatusChanged(ByVal StatusText As String) Implements iFullViewer.FB_StatusChanged
     Public Event FB_NextQueueItem(ByVal FileID As Long, ByVal DocumentID As Long, ByRef Handled As Boolean) Implements iFullViewer.FB_NextQueueItem
-    Public Event FB_DocumentViewer_SetRights(ByVal AppliedGroup As DataObjects.Group) Implements iFullViewer.FB_DocumentViewer_SetRights
+    Public Event FB_DocumentViewer_SetRights(ByVal AppliedGroup As Group) Implements iFullViewer.FB_DocumentViewer_SetRights
     Public Event FB_GetArchivePath(ByRef ArchivePath As String) Implements iFullViewer.FB_GetArchivePath
-    Public Event FB_PrintDocument(ByRef Documents As DataObjects.DocumentCollection, ByRef PrintJobName As String, ByRef ShowDialog As Boolean, ByRef ShowPrintStatus As Boolean, ByRef Cancel As Boolean) Implements iFullViewer.FB_PrintDocument
-    Public Event FB_DocumentClosing(ByVal Document As DataObjects.Document) Implements iFullViewer.FB_DocumentClosing
+    Public Event FB_PrintDocument(ByRef Documents As DocumentCollection, ByRef PrintJobName As String, ByRef ShowDialog As Boolean, ByRef ShowPrintStatus As Boolean, ByRef Cancel As Boolean) Implements iFullViewer.FB_PrintDocument
+    Public Event FB_DocumentClosing(ByVal Document As Document) Implements iFullViewer.FB_DocumentClosing
     
     ' Backup events from iDocumentViewer
-    Public Event FB_FillDividers_Before(ByVal Project As DataObjects.Project, ByRef Handled As Boolean) Implements iFullViewer.FB_FillDividers_Before
-    Public Event FB_FillDividers_After(ByVal Project As DataObjects.Project) Implements iFullViewer.FB_FillDividers_After
+    Public Event FB_FillDividers_Before(ByVal Project As Project, ByRef Handled As Boolean) Implements iFullViewer.FB_FillDividers_Before
+    Public Event FB_FillDividers_After(ByVal Project As Project) Implements iFullViewer.FB_FillDividers_After
     Public Event FB_PopulateDocument_Before(ByVal Document As Document) Implements iFullViewer.FB_PopulateDocument_Before
     Public Event FB_PopulateDocument_After(ByVal Document As Document) Implements iFullViewer.FB_PopulateDocument_After
     Public Event FB_FillAnnotations_Before(ByVal Document As Document, ByRef Handled As Boolean) Implements iFullViewer.FB_FillAnnotations_Before
     Public Event FB_FillAnnotations_After(ByVal Document As Document) Implements iFullViewer.FB_FillAnnotations_After
-    Public Event FB_SaveDocToTempFolder_Before(ByVal Document As DataObjects.Document, ByVal FilePath As String, ByRef Handled As Boolean) Implements iFullViewer.FB_SaveDocToTempFolder_Before
-    Public Event FB_SaveDocToTempFolder_After(ByVal Document As DataObjects.Document, ByVal FilePath As String) Implements iFullViewer.FB_SaveDocToTempFolder_After
-    Public Event FB_AnnotationBurnIn_Before(ByVal Document As DataObjects.Document, ByRef Handled As Boolean) Implements iFullViewer.FB_AnnotationBurnIn_Before
-    Public Event FB_AnnotationBurnIn_After(ByVal Document As DataObjects.Document) Implements iFullViewer.FB_AnnotationBurnIn_After
-    Public Event FB_GetBitMap_Before(ByVal Document As DataObjects.Document, ByVal WithAnnotations As Boolean) Implements iFullViewer.FB_GetBitMap_Before
-    Public Event FB_GetBitMap_After(ByVal Document As DataObjects.Document, ByVal bmp As System.Drawing.Bitmap) Implements iFullViewer.FB_GetBitMap_After
+    Public Event FB_SaveDocToTempFolder_Before(ByVal Document As Document, ByVal FilePath As String, ByRef Handled As Boolean) Implements iFullViewer.FB_SaveDocToTempFolder_Before
+    Public Event FB_SaveDocToTempFolder_After(ByVal Document As Document, ByVal FilePath As String) Implements iFullViewer.FB_SaveDocToTempFolder_After
+    Public Event FB_AnnotationBurnIn_Before(ByVal Document As Document, ByRef Handled As Boolean) Implements iFullViewer.FB_AnnotationBurnIn_Before
+    Public Event FB_AnnotationBurnIn_After(ByVal Document As Document) Implements iFullViewer.FB_AnnotationBurnIn_After
+    Public Event FB_GetBitMap_Before(ByVal Document As Document, ByVal WithAnnotations As Boolean) Implements iFullViewer.FB_GetBitMap_Before
+    Public Event FB_GetBitMap_After(ByVal Document As Document, ByVal bmp As System.Drawing.Bitmap) Implements iFullViewer.FB_GetBitMap_After
     Public Event FB_SetTempFolder_Before(ByRef TempFolder As String) Implements iFullViewer.FB_SetTempFolder_Before
     Public Event FB_LoadCustomSettings(ByVal ViewerSettingsPlugins As System.Collections.Generic.List(Of iViewerSettings)) Implements iFullViewer.FB_LoadCustomSettings
 
@@ -168,7 +168,7 @@ Partial Public Class FullViewer
         RaiseEvent FB_ShowDocumentError(Ex)
     End Sub
 
-    Private Sub FB_SaveDocument_Int(ByVal Document As DataObjects.Document, ByRef Cancel As Boolean)
+    Private Sub FB_SaveDocument_Int(ByVal Document As Document, ByRef Cancel As Boolean)
         RaiseEvent FB_SaveDocument(Document, Cancel)
     End Sub
 
@@ -180,7 +180,7 @@ Partial Public Class FullViewer
         RaiseEvent FB_NextQueueItem(FileID, DocumentID, Handled)
     End Sub
 
-    Private Sub FB_DocumentViewer_SetRights_Int(ByVal AppliedGroup As DataObjects.Group)
+    Private Sub FB_DocumentViewer_SetRights_Int(ByVal AppliedGroup As Group)
         RaiseEvent FB_DocumentViewer_SetRights(AppliedGroup)
     End Sub
 
@@ -188,20 +188,20 @@ Partial Public Class FullViewer
         RaiseEvent FB_GetArchivePath(ArchivePath)
     End Sub
 
-    Private Sub FB_PrintDocument_Int(ByRef Documents As DataObjects.DocumentCollection, ByRef PrintJobName As String, ByRef ShowDialog As Boolean, ByRef ShowPrintStatus As Boolean, ByRef Cancel As Boolean)
+    Private Sub FB_PrintDocument_Int(ByRef Documents As DocumentCollection, ByRef PrintJobName As String, ByRef ShowDialog As Boolean, ByRef ShowPrintStatus As Boolean, ByRef Cancel As Boolean)
         RaiseEvent FB_PrintDocument(Documents, PrintJobName, ShowDialog, ShowPrintStatus, Cancel)
     End Sub
 
-    Private Sub FB_DocumentClosing_Int(ByVal Document As DataObjects.Document)
+    Private Sub FB_DocumentClosing_Int(ByVal Document As Document)
         RaiseEvent FB_DocumentClosing(Document)
     End Sub
 
     ' Backup events from iDocumentViewer
-    Private Sub FB_FillDividers_Before_Int(ByVal Project As DataObjects.Project, ByRef Handled As Boolean)
+    Private Sub FB_FillDividers_Before_Int(ByVal Project As Project, ByRef Handled As Boolean)
         RaiseEvent FB_FillDividers_Before(Project, Handled)
     End Sub
 
-    Private Sub FB_FillDividers_After_Int(ByVal Project As DataObjects.Project)
+    Private Sub FB_FillDividers_After_Int(ByVal Project As Project)
         RaiseEvent FB_FillDividers_After(Project)
     End Sub
 
@@ -221,27 +221,27 @@ Partial Public Class FullViewer
         RaiseEvent FB_FillAnnotations_After(Document)
     End Sub
 
-    Private Sub FB_SaveDocToTempFolder_Before_Int(ByVal Document As DataObjects.Document, ByVal FilePath As String, ByRef Handled As Boolean)
+    Private Sub FB_SaveDocToTempFolder_Before_Int(ByVal Document As Document, ByVal FilePath As String, ByRef Handled As Boolean)
         RaiseEvent FB_SaveDocToTempFolder_Before(Document, FilePath, Handled)
     End Sub
 
-    Private Sub FB_SaveDocToTempFolder_After_Int(ByVal Document As DataObjects.Document, ByVal FilePath As String)
+    Private Sub FB_SaveDocToTempFolder_After_Int(ByVal Document As Document, ByVal FilePath As String)
         RaiseEvent FB_SaveDocToTempFolder_After(Document, FilePath)
     End Sub
 
-    Private Sub FB_AnnotationBurnIn_Before_Int(ByVal Document As DataObjects.Document, ByRef Handled As Boolean)
+    Private Sub FB_AnnotationBurnIn_Before_Int(ByVal Document As Document, ByRef Handled As Boolean)
         RaiseEvent FB_AnnotationBurnIn_Before(Document, Handled)
     End Sub
 
-    Private Sub FB_AnnotationBurnIn_After_Int(ByVal Document As DataObjects.Document)
+    Private Sub FB_AnnotationBurnIn_After_Int(ByVal Document As Document)
         RaiseEvent FB_AnnotationBurnIn_After(Document)
     End Sub
 
-    Private Sub FB_GetBitMap_Before_Int(ByVal Document As DataObjects.Document, ByVal WithAnnotations As Boolean)
+    Private Sub FB_GetBitMap_Before_Int(ByVal Document As Document, ByVal WithAnnotations As Boolean)
         RaiseEvent FB_GetBitMap_Before(Document, WithAnnotations)
     End Sub
 
-    Private Sub FB_GetBitMap_After_Int(ByVal Document As DataObjects.Document, ByVal bmp As System.Drawing.Bitmap)
+    Private Sub FB_GetBitMap_After_Int(ByVal Document As Document, ByVal bmp As System.Drawing.Bitmap)
         RaiseEvent FB_GetBitMap_After(Document, bmp)
     End Sub
 
@@ -328,12 +328,12 @@ Partial Public Class FullViewer
     ''' A filled collection set here is shown without reloading. ShowData then replaces this value
     ''' with the project's own collection.
     ''' </summary>
-    Private m_Files As JalneVan.DataObjects.FileCollection = Nothing
-    Public Overridable Property Files() As JalneVan.DataObjects.FileCollection Implements iFullViewer.Files
+    Private m_Files As FileCollection = Nothing
+    Public Overridable Property Files() As FileCollection Implements iFullViewer.Files
         Get
             Return m_Files
         End Get
-        Set(ByVal Value As JalneVan.DataObjects.FileCollection)
+        Set(ByVal Value As FileCollection)
             m_Files = Value
         End Set
     End Property
@@ -395,7 +395,7 @@ Partial Public Class FullViewer
             AddEventHandlers()
 
             LogPoint_Int("ShowData - Start")
-            Dim Project As JalneVan.DataObjects.Project = Nothing
+            Dim Project As Project = Nothing
 
             ' Panel1 holds the file tree; when it is collapsed, the split-screen toolbar button is
             ' hidden as well.
@@ -515,7 +515,7 @@ Partial Public Class FullViewer
                             ' loaded are not fetched again.
                             If Not m_Files.Parent Is Project Then
                                 For Each File As File In m_Files
-                                    Dim newFile As File = DirectCast(File.Clone, JalneVan.DataObjects.File)
+                                    Dim newFile As File = DirectCast(File.Clone, File)
                                     newFile.Documents = File.Documents ' (RMB-3009) RMSTEST-45 - no need to reload documents again as it was calculated on search grid and added to prefilled documents collection
                                     Project.Files.Add(newFile)
                                 Next
@@ -531,7 +531,7 @@ Partial Public Class FullViewer
                         ' second field with the same number, so each number appears once.
                         Me.FileViewer1.Files.Fields.Clear()
 
-                        For Each sysField As DataObjects.Field In systemFields
+                        For Each sysField As Field In systemFields
                             sysField.Tag = Nothing
                             If FileViewer1.Files.Fields.FindField(sysField.Number) Is Nothing Then
                                 FileViewer1.Files.Fields.Add(sysField.Clone)
@@ -760,6 +760,65 @@ Partial Public Class FullViewer
         Me.DocumentID = DocumentID
         ShowData()
         Handled = True
+    End Sub
+
+    Private m_HandlersAdded As Boolean = False
+
+    ''' <summary>
+    ''' Joins the child viewers' events to the relays above, once (ShowData runs again on queue
+    ''' items and refreshes).
+    ''' </summary>
+    Private Sub AddEventHandlers()
+        If m_HandlersAdded Then Exit Sub
+        m_HandlersAdded = True
+        With FileViewer1
+            AddHandler .FB_ShowFilesComplete, AddressOf FB_ShowFilesComplete_Int
+            AddHandler .FB_DocSelected, AddressOf FB_DocSelected_Int
+            AddHandler .FB_DocPrint, AddressOf FB_FileViewer_DocPrint_Int
+            AddHandler .FB_DocShell, AddressOf FB_FileViewer_DocShell_Int
+            AddHandler .FB_PageScanned_BMP, AddressOf FB_FileViewer_PageScanned_BMP_Int
+            AddHandler .FB_PageScanned, AddressOf FB_FileViewer_PageScanned_Int
+            AddHandler .FB_PageImported, AddressOf FB_FileViewer_Imported_Int
+            AddHandler .FB_SetMenus, AddressOf FB_SetMenus_Int
+            AddHandler .FB_SetRights, AddressOf FB_FileViewer_SetRights_Int
+            AddHandler .FB_Fields_Before, AddressOf FB_Fields_Before_Int
+            AddHandler .FB_Fields_After, AddressOf FB_Fields_After_Int
+            AddHandler .FB_SetFileVisualValue, AddressOf FB_SetFileVisualValue_Int
+            AddHandler .FB_GetSelectedDocuments_Before, AddressOf FB_GetSelectedDocuments_Before_Int
+            AddHandler .FB_GetSelectedDocuments_After, AddressOf FB_GetSelectedDocuments_After_Int
+            AddHandler .FB_CheckLockingRights, AddressOf FB_FileViewer_CheckLockingRights_Int
+        End With
+        With DocumentViewer1
+            AddHandler .FB_SetToolbar, AddressOf FB_SetToolbar_int
+            AddHandler .FB_RunPlugin, AddressOf FB_RunPlugin_Int
+            AddHandler .FB_ShowDocumentStart, AddressOf FB_ShowDocumentStart_Int
+            AddHandler .FB_ShowDocumentComplete, AddressOf FB_ShowDocumentComplete_Int
+            AddHandler .FB_ShowDocumentError, AddressOf FB_ShowDocumentError_Int
+            AddHandler .FB_SaveDocument, AddressOf FB_SaveDocument_Int
+            AddHandler .FB_StatusChanged, AddressOf FB_StatusChanged_Int
+            AddHandler .FB_NextQueueItem, AddressOf FB_NextQueueItem_Int
+            AddHandler .FB_NextQueueItem, AddressOf DocumentViewer1_FB_NextQueueItem
+            AddHandler .FB_SetRights, AddressOf FB_DocumentViewer_SetRights_Int
+            AddHandler .FB_GetArchivePath, AddressOf FB_GetArchivePath_Int
+            AddHandler .FB_PrintDocument, AddressOf FB_PrintDocument_Int
+            AddHandler .FB_DocumentClosing, AddressOf FB_DocumentClosing_Int
+            AddHandler .FB_DocView_FillDividers_Before, AddressOf FB_FillDividers_Before_Int
+            AddHandler .FB_DocView_FillDividers_After, AddressOf FB_FillDividers_After_Int
+            AddHandler .FB_DocView_PopulateDocument_Before, AddressOf FB_PopulateDocument_Before_Int
+            AddHandler .FB_DocView_PopulateDocument_After, AddressOf FB_PopulateDocument_After_Int
+            AddHandler .FB_DocView_FillAnnotations_Before, AddressOf FB_FillAnnotations_Before_Int
+            AddHandler .FB_DocView_FillAnnotations_After, AddressOf FB_FillAnnotations_After_Int
+            AddHandler .FB_DocView_SaveDocToTempFolder_Before, AddressOf FB_SaveDocToTempFolder_Before_Int
+            AddHandler .FB_DocView_SaveDocToTempFolder_After, AddressOf FB_SaveDocToTempFolder_After_Int
+            AddHandler .FB_DocView_AnnotationBurnIn_Before, AddressOf FB_AnnotationBurnIn_Before_Int
+            AddHandler .FB_DocView_AnnotationBurnIn_After, AddressOf FB_AnnotationBurnIn_After_Int
+            AddHandler .FB_DocView_GetBitMap_Before, AddressOf FB_GetBitMap_Before_Int
+            AddHandler .FB_DocView_GetBitMap_After, AddressOf FB_GetBitMap_After_Int
+            AddHandler .FB_DocView_SetTempFolder_Before, AddressOf FB_SetTempFolder_Before_Int
+            AddHandler .FB_LogEvent, AddressOf DocumentViewer1_LogEvent
+            AddHandler .FB_SetShowAnnotations, AddressOf DocumentViewer1_SetShowAnnotations
+            AddHandler .FB_CheckLockingRights, AddressOf FB_FileViewer_CheckLockingRights_Int
+        End With
     End Sub
 
     Private Sub LogPoint_Int(ByVal Message As String)

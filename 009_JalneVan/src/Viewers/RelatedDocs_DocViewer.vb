@@ -1,5 +1,5 @@
 Imports JalneVan.Business
-Imports CommonFunctions = JalneVan.BusinessObjects.CommonFunctions
+Imports CommonFunctions = JalneVan.CommonFunctions
 Imports JalneVan.Utility.Common
 
 Namespace Viewers
@@ -11,7 +11,7 @@ Public Class RelatedDocs_DocViewer
     
 #Region "Variable Declaration - Props"
 
-    Private WithEvents m_FBBusiness As Standard
+    Private WithEvents m_FBBusiness As JalneVan.Business.Standard
     Private WithEvents m_FileViewer As Interfaces.Viewers.iFileViewer
     Private WithEvents m_DocumentViewer As DocumentViewer
     Private m_PanelSetUp As Boolean = False
@@ -77,10 +77,10 @@ Public Class RelatedDocs_DocViewer
 
                         Dim newfile As File      'gets the file for the document
 
-                        newfile = m_FBBusiness.GetObjectItem(ObjectType.File, m_DocumentViewer.Document.FileID)
+                        newfile = m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.File, m_DocumentViewer.Document.FileID)
 
                         Dim newproject As Project
-                        newproject = m_FBBusiness.GetObjectItem(ObjectType.Project, newfile.ProjectID)
+                        newproject = m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Project, newfile.ProjectID)
 
                         ' Load errors are swallowed. The panel stays hosted but empty.
                         Try
@@ -160,8 +160,8 @@ Public Class RelatedDocs_DocViewer
                     Return
                 End If
 
-                Dim newFile As Business.File
-                newFile = m_FBBusiness.GetObjectItem(ObjectType.File, CType(e.Node.Tag, Document).FileID)
+                Dim newFile As File
+                newFile = m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.File, CType(e.Node.Tag, Document).FileID)
 
                 CType(m_WFP, ucRelated).loadRelated(m_FBBusiness, m_FileViewer.Project, newFile)
             Catch
@@ -178,10 +178,10 @@ Public Class RelatedDocs_DocViewer
     ''' Only the task whose name matches the release-holds resource is acted on. Every other task is
     ''' left untouched.
     ''' </summary>
-    Private Sub m_DocumentViewer_FB_DocView_RouteStepTask_Click(ByVal RouteStepTask As Business.RouteStepTask, ByVal Button As System.Windows.Forms.Button, ByRef e As EventArgs.RouteStepTaskEventArgs) Handles m_DocumentViewer.FB_DocView_RouteStepTask_Click
+    Private Sub m_DocumentViewer_FB_DocView_RouteStepTask_Click(ByVal RouteStepTask As RouteStepTask, ByVal Button As System.Windows.Forms.Button, ByRef e As FBEventArgs.RouteStepTaskEventArgs) Handles m_DocumentViewer.FB_DocView_RouteStepTask_Click
         If RouteStepTask.Name = My.Resources.RelatedDocs_ReleaseHolds_Name Then
             ' Get the Document.  If the document is not created then all we can do is display an error and exit.
-            Dim doc As Business.Document = Nothing
+            Dim doc As Document = Nothing
             Try
                 'Get the document from the viewer.
                 doc = Me.m_DocumentViewer.Document
@@ -191,7 +191,7 @@ Public Class RelatedDocs_DocViewer
             End Try
 
             'Grab the file and the project here so we have to work with it
-            Dim FV_file As Business.File = Nothing
+            Dim FV_file As File = Nothing
             Try
                 FV_file = Me.m_DocumentViewer.File
             Catch ex As Exception
@@ -227,7 +227,7 @@ Public Class RelatedDocs_DocViewer
                 ' filled properties.
                 CommonFunctions.cloneEPs(RSs, FV_prj.ExtendedProperties)
 
-                For Each ep As Business.ExtendedProperty In FV_prj.ExtendedProperties
+                For Each ep As ExtendedProperty In FV_prj.ExtendedProperties
                     'if the related item is a file, just ignore it until we can figure out how to restrict the file relationship 
                     'to only hold this file
                     If Not String.IsNullOrEmpty(ep.KeyGroup3) Then
@@ -264,9 +264,9 @@ Public Class RelatedDocs_DocViewer
             End Try
 
             Try
-                For Each docConnect As Business.DocumentConnection In DCs
+                For Each docConnect As DocumentConnection In DCs
                     Dim RelatedDocIdxVals As New ArrayList
-                    Dim RelatedDocProv As Business.Project = Nothing
+                    Dim RelatedDocProv As Project = Nothing
                     Me.m_FBBusiness.Projects.Filter.Name = docConnect.RelProject
                     Me.m_FBBusiness.Projects.Fill()
                     ' The first project matching the relationship's project name is used.
@@ -278,13 +278,13 @@ Public Class RelatedDocs_DocViewer
                     For x As Integer = 0 To 20
                         RelatedDocIdxVals.Add(Nothing)
                     Next
-                    For Each RelatedDocFld As Business.Field In RelatedDocProv.Fields
+                    For Each RelatedDocFld As Field In RelatedDocProv.Fields
                         ' Field numbers must be 0 to 20, because the list has 21 slots. A larger
                         ' number throws, which ends all remaining updates.
                         RelatedDocIdxVals(RelatedDocFld.Number) = RelatedDocFld
                     Next
-                    Dim RelDocFC As JalneVan.Business.FileCollection = CommonFunctions.findRelatedFC(Me.m_FBBusiness, FV_file, RelatedDocProv, docConnect, RelatedDocIdxVals)
-                    For Each RelDoc As Business.File In RelDocFC
+                    Dim RelDocFC As FileCollection = CommonFunctions.findRelatedFC(Me.m_FBBusiness, FV_file, RelatedDocProv, docConnect, RelatedDocIdxVals)
+                    For Each RelDoc As File In RelDocFC
                         Dim holdIdx As Integer = CommonFunctions.determineHold(RelatedDocProv)
                         If holdIdx > 0 Then 'If holdIdx = 0 this project does not include "Hold" in either "Abort" index-values or "Complete" index-values.
                             ' The comparison ignores case, so "hold" and "HOLD" both match.

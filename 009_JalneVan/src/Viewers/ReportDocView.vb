@@ -3,23 +3,23 @@ Imports JalneVan.Interfaces
 
 Namespace Viewers
 Partial Friend Class ReportDocView
-    Implements Interfaces.Viewers.iDocViewPlugin
+    Implements Interfaces.iDocViewPlugin
     Private m_Name As String = My.Resources.Report_Doc_View_String1
     Private m_Document As Document
     Private m_FileTypes As New ArrayList
     Private m_TempFolder As String = String.Empty
     Private m_Locked As Boolean = False
 
-    Public Sub AnnoBurnIn() Implements Interfaces.Viewers.iDocViewPlugin.AnnoBurnIn
+    Public Sub AnnoBurnIn() Implements Interfaces.iDocViewPlugin.AnnoBurnIn
     End Sub
 
-    Public Sub CloseDocument() Implements Interfaces.Viewers.iDocViewPlugin.CloseDocument
+    Public Sub CloseDocument() Implements Interfaces.iDocViewPlugin.CloseDocument
         ' The control is hidden and emptied so the closed report no longer shows.
         RichTextBox1.Visible = False
         RichTextBox1.Text = String.Empty
     End Sub
 
-    Public Property FileTypes() As System.Collections.ArrayList Implements Interfaces.Viewers.iDocViewPlugin.FileTypes
+    Public Property FileTypes() As System.Collections.ArrayList Implements Interfaces.iDocViewPlugin.FileTypes
         Get
             Return m_FileTypes
         End Get
@@ -28,46 +28,46 @@ Partial Friend Class ReportDocView
         End Set
     End Property
 
-    Public Function GetBITMAP(ByVal WithAnnotations As Boolean) As System.Drawing.Bitmap Implements Interfaces.Viewers.iDocViewPlugin.GetBITMAP
+    Public Function GetBITMAP(ByVal WithAnnotations As Boolean) As System.Drawing.Bitmap Implements Interfaces.iDocViewPlugin.GetBITMAP
         'not implemented
         Return Nothing
     End Function
 
-    Public Function GetDocTempPath() As String Implements Interfaces.Viewers.iDocViewPlugin.GetDocTempPath
+    Public Function GetDocTempPath() As String Implements Interfaces.iDocViewPlugin.GetDocTempPath
         Return String.Empty
     End Function
 
-    Public ReadOnly Property PluginName() As String Implements Interfaces.Viewers.iDocViewPlugin.PluginName
+    Public ReadOnly Property PluginName() As String Implements Interfaces.iDocViewPlugin.PluginName
         Get
             Return m_Name
         End Get
     End Property
 
-    Public Sub Repaint() Implements Interfaces.Viewers.iDocViewPlugin.Repaint
+    Public Sub Repaint() Implements Interfaces.iDocViewPlugin.Repaint
     End Sub
 
-    Public Sub RotateLeft() Implements Interfaces.Viewers.iDocViewPlugin.RotateLeft
+    Public Sub RotateLeft() Implements Interfaces.iDocViewPlugin.RotateLeft
     End Sub
 
-    Public Sub RotateRight() Implements Interfaces.Viewers.iDocViewPlugin.RotateRight
+    Public Sub RotateRight() Implements Interfaces.iDocViewPlugin.RotateRight
     End Sub
 
-    Public Sub ScrollDoc(ByVal Delta As Integer) Implements Interfaces.Viewers.iDocViewPlugin.ScrollDoc
+    Public Sub ScrollDoc(ByVal Delta As Integer) Implements Interfaces.iDocViewPlugin.ScrollDoc
     End Sub
 
-    Public Function SecurityBypass(ByVal Business As Business.Standard, ByVal AppliedGroup As Core.DAL.Group) As Boolean Implements Interfaces.Viewers.iDocViewPlugin.SecurityBypass
+    Public Function SecurityBypass(ByVal Business As Business.Standard, ByVal AppliedGroup As Group) As Boolean Implements Interfaces.iDocViewPlugin.SecurityBypass
     End Function
 
-    Public Sub SetViewMode(ByVal ViewMode As FBEnumerations.ViewModeEnum) Implements Interfaces.Viewers.iDocViewPlugin.SetViewMode
+    Public Sub SetViewMode(ByVal ViewMode As FBEnumerations.ViewModeEnum) Implements Interfaces.iDocViewPlugin.SetViewMode
     End Sub
 
-    Public Function ShowDocument(ByVal Document As Core.DAL.Document) As Boolean Implements Interfaces.Viewers.iDocViewPlugin.ShowDocument
+    Public Function ShowDocument(ByVal Document As Document) As Boolean Implements Interfaces.iDocViewPlugin.ShowDocument
         ' ASCIIEncoding turns every byte above 127 into "?".
         Dim enc As New System.Text.ASCIIEncoding
         RichTextBox1.Text = enc.GetString(Document.BinaryData)
     End Function
 
-    Public Property TempFolder() As String Implements Interfaces.Viewers.iDocViewPlugin.TempFolder
+    Public Property TempFolder() As String Implements Interfaces.iDocViewPlugin.TempFolder
         Get
             Return m_TempFolder
         End Get
@@ -76,25 +76,25 @@ Partial Friend Class ReportDocView
         End Set
     End Property
 
-    Public Function UpdateDocument() As Boolean Implements Interfaces.Viewers.iDocViewPlugin.UpdateDocument
+    Public Function UpdateDocument() As Boolean Implements Interfaces.iDocViewPlugin.UpdateDocument
         Dim enc As New System.Text.ASCIIEncoding
         ' Characters outside ASCII are written back as "?".
         m_Document.BinaryData = enc.GetBytes(RichTextBox1.Text)
     End Function
 
-    Public Function ZoomTo(ByVal factor As Single) As Boolean Implements Interfaces.Viewers.iDocViewPlugin.ZoomTo
+    Public Function ZoomTo(ByVal factor As Single) As Boolean Implements Interfaces.iDocViewPlugin.ZoomTo
     End Function
 
-    Public Sub ZoomToHeight() Implements Interfaces.Viewers.iDocViewPlugin.ZoomToHeight
+    Public Sub ZoomToHeight() Implements Interfaces.iDocViewPlugin.ZoomToHeight
     End Sub
 
-    Public Sub ZoomToWidth() Implements Interfaces.Viewers.iDocViewPlugin.ZoomToWidth
+    Public Sub ZoomToWidth() Implements Interfaces.iDocViewPlugin.ZoomToWidth
     End Sub
 
-    Public Sub ZoomToActualSize() Implements Interfaces.Viewers.iDocViewPlugin.ZoomToActualSize
+    Public Sub ZoomToActualSize() Implements Interfaces.iDocViewPlugin.ZoomToActualSize
     End Sub
 
-    Public Sub ZoomToRECT(ByVal RECT As System.Drawing.Rectangle) Implements Interfaces.Viewers.iDocViewPlugin.ZoomToRECT
+    Public Sub ZoomToRECT(ByVal RECT As System.Drawing.Rectangle) Implements Interfaces.iDocViewPlugin.ZoomToRECT
     End Sub
 
     Public Sub HighlightPage(ByVal FieldType As FBEnumerations.FieldType, ByVal ValueFrom As String, ByVal ValueTo As String, ByVal FromCol As Integer, ByVal ToCol As Integer)

@@ -5,7 +5,7 @@ Partial Public Class TestViewer
 	''' Sets the UI culture when the viewer is created, so culture-specific resources are used.
 	''' </summary>
 	Sub New()
-		Call SetRelativeCurrentUICulture()
+		Call FBFunctions.SetRelativeCurrentUICulture()
 	End Sub
 End Class
 End Namespace

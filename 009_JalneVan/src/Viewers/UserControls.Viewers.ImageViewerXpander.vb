@@ -10,7 +10,7 @@ Imports JalneVan.Objects
 Namespace Viewers
 Partial Public Class DocView
     Inherits System.Windows.Forms.UserControl
-    Implements iDocView
+    Implements Interfaces.iDocView
 
 #Region " Events "
 

@@ -2,9 +2,8 @@ using System;
 using System.Windows;
 using System.Windows.Controls;
 using RenvoTec;
-using static RenvoTec.Helpers;
+using RenvoTec.Helpers;
 using System.Collections.Generic;
-using core;
 
 namespace RenvoTec.Controls
 {

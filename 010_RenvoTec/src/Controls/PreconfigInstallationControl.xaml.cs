@@ -298,7 +298,7 @@ namespace RenvoTec.Controls
                                 // Occurrences of FBPROJECTID in the form HTML are given the new
                                 // local project ID.
                                 replacefilelist.Add(new ReplaceField() { FieldName = "FBPROJECTID", NewValue = preconfigProject.ID.ToString()});
-                                HTMLHelper.GetHTMLAttribute(newLocEForm.BinaryData, replacefilelist);
+                                newLocEForm.BinaryData = HTMLHelper.GetHTMLAttribute(newLocEForm.BinaryData, replacefilelist);
                                 
                                 //Finally Saves the EForm on the local site
                                 newLocEForm.Save();

@@ -107,7 +107,7 @@ namespace RenvoTec.Controls
             Action action = () => { lblStatus.Content = "Contacting Preconfig Site..."; };
             this.Dispatcher.Invoke(action);
 
-            Standard fbsrv = new Standard(new Web("https://products.vendor.example/"));
+            JalneVan.Business.Standard fbsrv = new JalneVan.Business.Standard(new Web("https://products.vendor.example/"));
 
 
             fbsrv.Login("<preconfig-user>", "<preconfig-password>");

@@ -13,8 +13,6 @@ using JalneVan.Business;
 using JalneVan.Data;
 using System.Linq;
 using Core.Models;
-using Core.Controllers;
-using Core.Services;
 using ICSharpCode.SharpZipLib.Core;
 using System.Drawing;
 using ICSharpCode.SharpZipLib.Zip;
@@ -486,7 +484,7 @@ namespace RenvoTec.Controls
             // last step, so a run that stops earlier reuses the downloaded file.
             if (!File.Exists(sampleZipPath))
             {
-                Standard sessionBus = new Standard(new Web("https://products.vendor.example/"));
+                JalneVan.Business.Standard sessionBus = new JalneVan.Business.Standard(new Web("https://products.vendor.example/"));
                 bool LoggedIn = false;
                 try
                 {

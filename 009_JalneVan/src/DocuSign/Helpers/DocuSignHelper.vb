@@ -166,12 +166,12 @@ Public Class DocuSignHelper
     ''' <param name="envelopeId">The envelope id to process</param>
     ''' <returns>The completed document</returns>
     ''' <remarks></remarks>
-    Public Function GetCompletedDoc(envelopeId As String) As JalneVan.Document
+    Public Function GetCompletedDoc(envelopeId As String) As DocuSign.Document
 
         Dim path As String = "/envelopes/" & envelopeId & "/documents/combined"
 
         Dim request As HttpWebRequest = _requestHelper.InitializeRequest(path, PathConstants.METHOD_GET, "", "", Nothing, PathConstants.CONTENT_TYPE_APPLICATION_JSON, PathConstants.CONTENT_TYPE_APPLICATION_PDF, "")
-        Dim completedDoc As JalneVan.Document = _requestHelper.GetResponseDocument(request)
+        Dim completedDoc As DocuSign.Document = _requestHelper.GetResponseDocument(request)
         Return completedDoc
 
     End Function

@@ -2,7 +2,7 @@ Imports JalneVan.Business
 
 Namespace Interfaces.Viewers
 Public Interface iBaseViewer
-    Event FB_PackagingPages(ByVal e As EventArgs.PackagePagesEventArgs)
+    Event FB_PackagingPages(ByVal e As FBEventArgs.PackagePagesEventArgs)
     Event FB_SetBusiness(ByVal Business As Business.Standard)
     Event FB_LogEvent(ByVal Message As String, ByVal Tick As Integer)
     ''' <summary>
@@ -14,9 +14,10 @@ Public Interface iBaseViewer
     ''' The args object is the only way this event returns anything, since neither parameter is
     ''' ByRef.
     ''' </summary>
-    Event FB_CheckLockingRights(ByVal Entity As Base, ByVal e As EventArgs.LockingRightArgs)
+    Event FB_CheckLockingRights(ByVal Entity As Base, ByVal e As FBEventArgs.LockingRightArgs)
 
     Property FBBusiness() As Business.BaseBusiness
+    Property Project() As Project
     Property SiteURL() As String
     Property SessionID() As String
     Property GUID() As String

@@ -32,7 +32,7 @@ Public Interface iDocumentViewer
     ''' edit its contents, and can change the job name and both flags.
     ''' </summary>
     Event FB_PrintDocument(ByRef Documents As DocumentCollection, ByRef PrintJobName As String, ByRef ShowDialog As Boolean, ByRef ShowPrintStatus As Boolean, ByRef Cancel As Boolean)
-    Event FB_PrintingDocuments_Before(ByVal Docs As DocumentCollection, ByVal e As JalneVan.EventArgs.PrintEventArgs)
+    Event FB_PrintingDocuments_Before(ByVal Docs As DocumentCollection, ByVal e As JalneVan.FBEventArgs.PrintEventArgs)
     Event FB_PrintingDocuments_After(ByVal Docs As DocumentCollection)
     Event FB_DocumentSignature(ByVal Document As Document, ByRef SigBitMap As System.Drawing.Bitmap, ByRef Cancel As Boolean)
     Event FB_ImagePaint(ByVal sender As Object, ByVal pe As System.Windows.Forms.PaintEventArgs)
@@ -64,7 +64,7 @@ Public Interface iDocumentViewer
     ''' e is ByRef, so a handler may substitute a new RouteStepTaskEventArgs instance rather than
     ''' only setting its properties.
     ''' </summary>
-    Event FB_DocView_RouteStepTask_Click(ByVal RouteStepTask As RouteStepTask, ByVal Button As System.Windows.Forms.Button, ByRef e As JalneVan.EventArgs.RouteStepTaskEventArgs)
+    Event FB_DocView_RouteStepTask_Click(ByVal RouteStepTask As RouteStepTask, ByVal Button As System.Windows.Forms.Button, ByRef e As JalneVan.FBEventArgs.RouteStepTaskEventArgs)
     Event FB_DocView_RightClick(ByVal ClickPoint As System.Drawing.Point)
     Event FB_LoadCustomSettings(ByRef SettingsPlugins As ArrayList)
     ''' <summary>

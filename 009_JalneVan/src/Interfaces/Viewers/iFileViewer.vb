@@ -9,7 +9,7 @@ Public Interface iFileViewer
 
 #Region "Events"
 
-    Event FB_PackagingPages_FileViewer(ByVal e As JalneVan.EventArgs.PackagePagesEventArgs)
+    Event FB_PackagingPages_FileViewer(ByVal e As JalneVan.FBEventArgs.PackagePagesEventArgs)
     Event FB_ShowFilesComplete(ByVal FileViewer As iFileViewer)
     Event FB_FileSelected(ByVal File As File)
     'DOCVIEWER EVENTS
@@ -21,7 +21,7 @@ Public Interface iFileViewer
     Event FB_DocExport(ByRef Pages() As String)
     Event FB_DocExportComplete(ByVal ExportPath As String)
     Event FB_DocPrint(ByVal SuccessMessage As String, ByVal PrintJobName As String, ByVal ShowDialog As Boolean, ByVal ShowPrintStatus As Boolean)
-    Event FB_PrintingDocuments_Before(ByVal Docs As DocumentCollection, ByVal e As JalneVan.EventArgs.PrintEventArgs)
+    Event FB_PrintingDocuments_Before(ByVal Docs As DocumentCollection, ByVal e As JalneVan.FBEventArgs.PrintEventArgs)
     Event FB_PrintingDocuments_After(ByVal Docs As DocumentCollection)
     Event FB_EmailDocument_Before(ByVal Docs As DocumentCollection)
     Event FB_EmailDocument_After(ByVal Docs As DocumentCollection)
@@ -48,9 +48,9 @@ Public Interface iFileViewer
     Event FB_SetFileVisualValue(ByVal Project As Project, ByVal File As File, ByRef TreeValue As String)
     Event FB_GetSelectedDocuments_Before(ByVal Documents As DocumentCollection, ByRef Handled As Boolean)
     Event FB_GetSelectedDocuments_After(ByVal Documents As DocumentCollection)
-    Event FB_UnindexedDocumentAssign_Before(ByVal Document As Document, ByVal e As JalneVan.EventArgs.UnIndexedDocumentEventArgs)
+    Event FB_UnindexedDocumentAssign_Before(ByVal Document As Document, ByVal e As JalneVan.FBEventArgs.UnIndexedDocumentEventArgs)
     Event FB_UnindexedDocumentAssign_After(ByVal Document As Document)
-    Event FB_UnindexedDocumentsView(ByVal Documents As DocumentCollection, ByVal e As JalneVan.EventArgs.UnIndexedDocumentViewEventArgs)
+    Event FB_UnindexedDocumentsView(ByVal Documents As DocumentCollection, ByVal e As JalneVan.FBEventArgs.UnIndexedDocumentViewEventArgs)
 #End Region
 
 #Region "Properties"

@@ -22,7 +22,7 @@ Public Interface iFileViewerPanel
     Event FB_SetFileVisualValue(ByVal Project As Project, ByVal File As File, ByRef TreeValue As String)
     Event FB_GetSelectedDocuments_Before(ByVal Documents As DocumentCollection, ByRef Handled As Boolean)
     Event FB_GetSelectedDocuments_After(ByVal Documents As DocumentCollection)
-    Event FB_UnindexedDocumentAssign_Before(ByVal Document As Document, ByVal e As JalneVan.EventArgs.UnIndexedDocumentEventArgs)
+    Event FB_UnindexedDocumentAssign_Before(ByVal Document As Document, ByVal e As JalneVan.FBEventArgs.UnIndexedDocumentEventArgs)
     Event FB_UnindexedDocumentAssign_After(ByVal Document As Document)
 
     Event FB_FileSelected(ByVal File As File)
@@ -38,12 +38,12 @@ Public Interface iFileViewerPanel
     ''' Each Before/After pair uses the same EventArgs type. e is ByVal here, so handlers can act
     ''' only through the properties of e, not by replacing it.
     ''' </summary>
-    Event FB_DocAddedToContainer_Before(ByVal e As JalneVan.EventArgs.DocAddedEventArgs)
-    Event FB_DocAddedToContainer_After(ByVal e As JalneVan.EventArgs.DocAddedEventArgs)
-    Event FB_DivAddedToContainer_Before(ByVal e As JalneVan.EventArgs.DivAddedEventArgs)
-    Event FB_DivAddedToContainer_After(ByVal e As JalneVan.EventArgs.DivAddedEventArgs)
-    Event FB_SepAddedToContainer_Before(ByVal e As JalneVan.EventArgs.SepAddedEventArgs)
-    Event FB_SepAddedToContainer_After(ByVal e As JalneVan.EventArgs.SepAddedEventArgs)
+    Event FB_DocAddedToContainer_Before(ByVal e As JalneVan.FBEventArgs.DocAddedEventArgs)
+    Event FB_DocAddedToContainer_After(ByVal e As JalneVan.FBEventArgs.DocAddedEventArgs)
+    Event FB_DivAddedToContainer_Before(ByVal e As JalneVan.FBEventArgs.DivAddedEventArgs)
+    Event FB_DivAddedToContainer_After(ByVal e As JalneVan.FBEventArgs.DivAddedEventArgs)
+    Event FB_SepAddedToContainer_Before(ByVal e As JalneVan.FBEventArgs.SepAddedEventArgs)
+    Event FB_SepAddedToContainer_After(ByVal e As JalneVan.FBEventArgs.SepAddedEventArgs)
 
 #End Region
 

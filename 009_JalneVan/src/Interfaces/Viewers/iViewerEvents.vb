@@ -1,4 +1,4 @@
-Imports JalneVan.EventArgs
+Imports JalneVan.FBEventArgs
 
 Namespace Interfaces.Viewers
 

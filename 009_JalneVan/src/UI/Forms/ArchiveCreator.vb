@@ -10,7 +10,7 @@ Public Class ArchiveCreator
     ''' <summary>
     ''' Must be set before the control becomes visible, because Calculate uses it on every show.
     ''' </summary>
-    Private m_Archive As Archive = Nothing
+    Private m_Archive As JalneVan.Archive = Nothing
 
     ''' <summary>
     ''' These totals are read by Calculate after EstimateUsage. m_TotalSizeInKB also drives the
@@ -20,11 +20,11 @@ Public Class ArchiveCreator
     Private m_NumDocuments As Long = 0
     Private m_TotalSizeInKB As Long = 0
 
-    Public Property Archive() As Archive
+    Public Property Archive() As JalneVan.Archive
         Get
             Return m_Archive
         End Get
-        Set(ByVal Value As Archive)
+        Set(ByVal Value As JalneVan.Archive)
             m_Archive = Value
         End Set
     End Property
@@ -218,7 +218,7 @@ Public Class ArchiveCreator
         If (MessageBox.Show(My.Resources.Archive_Creator_String12, Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes) Then
             ' Runs the viewer if the export placed one in the folder, otherwise opens the folder
             ' itself.
-            If File.Exists(strPath + "ArchiveViewer.exe") Then
+            If System.IO.File.Exists(strPath + "ArchiveViewer.exe") Then
                 Process.Start(strPath + "ArchiveViewer.exe")
             Else
                 Process.Start(strPath)

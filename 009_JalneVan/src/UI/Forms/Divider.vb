@@ -30,7 +30,7 @@ Partial Public Class Divider
         End If
 
         'Validate the divider being added does not exsist
-        Dim Proj As Project = m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Project, MyControl.ProjectID)
+        Dim Proj As JalneVan.Project = m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Project, MyControl.ProjectID)
         ' The name filter matches the divider being edited too, so a hit counts as a duplicate
         ' only when its ID differs. Only the first returned row is compared.
         Proj.Dividers.Filter.Name = DividerName.Text

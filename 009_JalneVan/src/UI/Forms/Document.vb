@@ -5,7 +5,7 @@ Namespace UI.Forms
 Public Class Document
     Inherits JalneVan.UI.Forms.BaseControl
 
-    Private m_Project As Project
+    Private m_Project As JalneVan.Project
 
     Private MyControl As JalneVan.Document
 
@@ -132,9 +132,9 @@ Public Class Document
             Else
                 ' A separator is kept only if the user's applied group grants FullAccess to it in
                 ' this project. The result keeps the order of the project list.
-                Dim UserSecuredSeps = (From s As Separator In Me.m_Project.GetAppliedGroup(FBBusiness.LoggedInUser.UserID).Separators
+                Dim UserSecuredSeps = (From s As JalneVan.Separator In Me.m_Project.GetAppliedGroup(FBBusiness.LoggedInUser.UserID).Separators.Cast(Of JalneVan.Separator)
                                        Where s.ProjectID = Me.Project.ProjectID AndAlso s.Access = FBEnumerations.AccessRights.FullAccess).ToList()
-                For Each sep As Separator In m_Project.Separators
+                For Each sep As JalneVan.Separator In m_Project.Separators
                     If UserSecuredSeps.Any(Function(s) s.SeparatorID = sep.SeparatorID) Then
                         m_Separators.Add(sep)
                     End If
@@ -147,9 +147,9 @@ Public Class Document
             If m_Project.EnableDividerSecurity = False Then
                 m_Dividers = m_Project.Dividers
             Else
-                Dim UserSecuredDivs = (From s As Divider In Me.m_Project.GetAppliedGroup(FBBusiness.LoggedInUser.UserID).Dividers
+                Dim UserSecuredDivs = (From s As JalneVan.Divider In Me.m_Project.GetAppliedGroup(FBBusiness.LoggedInUser.UserID).Dividers.Cast(Of JalneVan.Divider)
                                        Where s.ProjectID = Me.Project.ProjectID AndAlso s.Access = FBEnumerations.AccessRights.FullAccess).ToList()
-                For Each projectDiv As Divider In m_Project.Dividers
+                For Each projectDiv As JalneVan.Divider In m_Project.Dividers
                     If UserSecuredDivs.Any(Function(s) s.DividerID = projectDiv.DividerID) Then
                         m_Dividers.Add(projectDiv)
                     End If
@@ -168,7 +168,7 @@ Public Class Document
         ' that name is added so the saved value still appears. When the user is an admin or
         ' divider security is off, m_Dividers is the project's own collection, so the placeholder
         ' is added there too.
-        Dim Div As Divider = m_Dividers.FindDivider(Me.MyControl.Separator, Me.MyControl.Divider)
+        Dim Div As JalneVan.Divider = m_Dividers.FindDivider(Me.MyControl.Separator, Me.MyControl.Divider)
 
         If Div Is Nothing Then
             Div = m_Dividers.AddNew()
@@ -239,7 +239,7 @@ Public Class Document
 
             Dim FilteredSeps As New SeparatorCollection
 
-            For Each itemSep As Separator In m_Separators
+            For Each itemSep As JalneVan.Separator In m_Separators
 
                 If SepRelationValue = "~" Then
                     FilteredSeps.Add(itemSep, False)
@@ -312,7 +312,7 @@ Public Class Document
 
         Try
 
-            Dim itemSeparator As Separator
+            Dim itemSeparator As JalneVan.Separator
             Dim collection As SeparatorCollection
 
             collection = CType(FBBaseCol, SeparatorCollection)
@@ -322,7 +322,7 @@ Public Class Document
             itemSeparator = collection.FindSeparator(Me.MyControl.Separator.ToUpper)
 
             If itemSeparator Is Nothing Then
-                itemSeparator = New Separator
+                itemSeparator = New JalneVan.Separator
                 itemSeparator.Name = Me.MyControl.Separator.ToUpper
                 collection.Add(itemSeparator)
             End If
@@ -400,7 +400,7 @@ Public Class Document
 
         Dim divcol As New DividerCollection
 
-        For Each itemdiv As Divider In m_Dividers
+        For Each itemdiv As JalneVan.Divider In m_Dividers
 
             If itemdiv.Separator.Trim() = String.Empty OrElse
                  (itemdiv.Separator.Trim().ToUpper() = Me.Separators.Text.Trim().ToUpper()) Then
@@ -416,7 +416,7 @@ Public Class Document
 
         ' The document's current divider is kept even when the chosen separator would filter it
         ' out.
-        Dim CurrentDiv As Divider = divcol.FindDivider(MyControl.Divider)
+        Dim CurrentDiv As JalneVan.Divider = divcol.FindDivider(MyControl.Divider)
 
         If CurrentDiv Is Nothing Then
             CurrentDiv = divcol.AddNew()
@@ -438,7 +438,7 @@ Public Class Document
 
         Try
 
-            Dim itemDivider As Divider
+            Dim itemDivider As JalneVan.Divider
             Dim collection As DividerCollection
 
             collection = CType(FBBaseCol, DividerCollection)
@@ -447,7 +447,7 @@ Public Class Document
             itemDivider = collection.FindDivider(MyControl.Divider.ToUpper)
 
             If itemDivider Is Nothing Then
-                itemDivider = New Divider
+                itemDivider = New JalneVan.Divider
 
                 itemDivider.Name = MyControl.Divider.ToUpper
 

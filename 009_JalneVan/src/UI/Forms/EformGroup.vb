@@ -56,7 +56,7 @@ Public Class EformGroup
 
         _GroupTypeList = New ArrayList
         If m_FBBusiness.Groups.Count > 0 Then
-            For Each fbGroup In m_FBBusiness.Groups()
+            For Each fbGroup In m_FBBusiness.Groups
                 _GroupTypeList.Add(New KeyValuePair(Of String, Long)(fbGroup.Name, fbGroup.GroupID))
             Next
 

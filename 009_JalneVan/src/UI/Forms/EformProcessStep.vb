@@ -66,7 +66,7 @@ Public Class EformProcessStep
 			_FBProject.Routes.Filter.Type = FBEnumerations.RouteType.Process
 			_FBProject.Routes.Fill()
 
-			For Each route As Route In _FBProject.Routes
+			For Each route As JalneVan.Route In _FBProject.Routes
 				oList.Add(route.RouteID, route.Name)
 
 				' Only the revision flags are read here, so the diagram is not loaded.

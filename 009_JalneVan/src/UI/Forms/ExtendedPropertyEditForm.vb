@@ -41,7 +41,7 @@ Public Class ExtendedPropertyEditForm
         For Each XP In Me.m_FBBase.ExtendedProperties
             ' Removed properties stay in the record's collection with this flag set; they are
             ' hidden here rather than dropped from the collection.
-            If XP.SyncFlag <> ObjectSyncFlag.DeletedDetached Then
+            If XP.SyncFlag <> Core.Models.Enums.ObjectSyncFlag.DeletedDetached Then
                 Me.lstExtProps.Items.Add(XP)
             End If
         Next XP
@@ -154,7 +154,7 @@ Public Class ExtendedPropertyEditForm
                     Dim XP As ExtendedProperty = DirectCast(Me.lstExtProps.Items(Me.lstExtProps.SelectedIndex), ExtendedProperty)
                     ' Only the first selected item is removed, even when several are selected.
                     Me.lstExtProps.Items.RemoveAt(Me.lstExtProps.SelectedIndex)
-                    XP.SyncFlag = ObjectSyncFlag.DeletedDetached
+                    XP.SyncFlag = Core.Models.Enums.ObjectSyncFlag.DeletedDetached
                 End If
             Else
                 MessageBox.Show(My.Resources.Resources.Ext_Prop_String8, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)

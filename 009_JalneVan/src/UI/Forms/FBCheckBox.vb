@@ -15,7 +15,7 @@ Public Class FBCheckBox
 
 #Region " Interface Implementation "
     <ComponentModel.Description("JalneVan Base Object set at Runtime.")> _
-    Public Property FBObject() As Object Implements UI.Interface.EditControlInterface.FBObject
+    Public Property FBObject() As Object Implements UI.Forms.EditControlInterface.FBObject
         Get
             Return mm_FBBase
         End Get
@@ -27,7 +27,7 @@ Public Class FBCheckBox
     <ComponentModel.Description("JalneVan Property or Collection to Bind and Update.")> _
     <ComponentModel.TypeConverterAttribute( _
     GetType(System.ComponentModel.StringConverter))> _
-    Public Property FBProperty() As Object Implements UI.Interface.EditControlInterface.FBProperty
+    Public Property FBProperty() As Object Implements UI.Forms.EditControlInterface.FBProperty
         Get
             Return mm_FBProperty
         End Get
@@ -37,7 +37,7 @@ Public Class FBCheckBox
     End Property
 
     <ComponentModel.Description("Bind the Control with the JalneVan Property.")> _
-    Public Sub FBBind() Implements UI.Interface.EditControlInterface.FBBind
+    Public Sub FBBind() Implements UI.Forms.EditControlInterface.FBBind
         Dim oProperty() As System.Reflection.PropertyInfo _
         = mm_FBBase.GetType().GetProperties
         Dim blnLoaded As Boolean = False
@@ -120,7 +120,7 @@ Public Class FBCheckBox
     ''' </summary>
     <ComponentModel.Description("Update JalneVan Property with the control value.")> _
     Function FBUpdate() As System.Windows.Forms.DialogResult _
-        Implements UI.Interface.EditControlInterface.FBUpdate
+        Implements UI.Forms.EditControlInterface.FBUpdate
 
         Dim oProperty() As System.Reflection.PropertyInfo = mm_FBBase.GetType().GetProperties
         Dim blnLoaded As Boolean = False

@@ -15,15 +15,15 @@ Public Class FBExceptionConsole
     End Property
 
     Private Sub btnSearch_Click(sender As Object, e As EventArgs) Handles btnSearch.Click
-        Dim rSysErrors As New JalneVan.Core.Models.Report
-        Dim parm As JalneVan.Core.Models.ReportParm
+        Dim rSysErrors As New JalneVan.Report
+        Dim parm As JalneVan.ReportParm
         Dim ds As DataSet
 
         '// Create criteria row
         rSysErrors.Name = "System Errors Report"
         rSysErrors.Source = "FBReport_SystemErrors"
 
-        parm = New JalneVan.Core.Models.ReportParm
+        parm = New JalneVan.ReportParm
 
         parm.Name = "ExceptionID"
         parm.Description = "Filter"
@@ -33,7 +33,7 @@ Public Class FBExceptionConsole
 
         rSysErrors.ReportParms.Add(parm)
 
-        parm = New JalneVan.Core.Models.ReportParm
+        parm = New JalneVan.ReportParm
 
         parm.Name = "StartDate"
         parm.Description = "Filter"
@@ -45,7 +45,7 @@ Public Class FBExceptionConsole
 
         rSysErrors.ReportParms.Add(parm)
 
-        parm = New JalneVan.Core.Models.ReportParm
+        parm = New JalneVan.ReportParm
 
         parm.Name = "EndDate"
         parm.Description = "Filter"
@@ -55,7 +55,7 @@ Public Class FBExceptionConsole
 
         rSysErrors.ReportParms.Add(parm)
 
-        parm = New JalneVan.Core.Models.ReportParm
+        parm = New JalneVan.ReportParm
 
         parm.Name = "MessageText"
         parm.Description = "Filter"

@@ -4,7 +4,7 @@ Namespace UI.Forms
 
 Public Class PauseStep
 
-    Dim m_RouteStep As RouteStep
+    Dim m_RouteStep As JalneVan.RouteStep
 
     Private _context As RoutingRuleContext = Nothing
 
@@ -44,9 +44,9 @@ Public Class PauseStep
         cbBeforeAfter.SelectedIndex = 0
 
         If Me.m_FBObject Is Nothing Then
-            m_RouteStep = New RouteStep
+            m_RouteStep = New JalneVan.RouteStep
         Else
-            m_RouteStep = CType(m_FBObject, RouteStep)
+            m_RouteStep = CType(m_FBObject, JalneVan.RouteStep)
         End If
 
         Dim r As JalneVan.Reminder
@@ -73,7 +73,7 @@ Public Class PauseStep
 
         ' Populate the fields
         ' Copy ServerGroups from the Business entity to the combobox
-        For Each sg As ServerGroup In Me._context.Business.ServerGroups
+        For Each sg As JalneVan.ServerGroup In Me._context.Business.ServerGroups
             cmbServerGroup.Items.Add(sg)
 
             If r IsNot Nothing AndAlso r.ServerGroup IsNot Nothing Then
@@ -125,7 +125,7 @@ Public Class PauseStep
         r.Minutes = CInt(nudMinutes.Value)
         r.Tense = Reminder.TenseTrigger.After
         r.Trigger = Reminder.DateTrigger.StartDate
-        r.ServerGroup = CType(cmbServerGroup.SelectedItem, ServerGroup)
+        r.ServerGroup = CType(cmbServerGroup.SelectedItem, JalneVan.ServerGroup)
         ' The enum member converts to its number, so choosing High stores 10.
         r.Priority = CInt(cbPriority.SelectedItem)
         r.BusinessDays = False

@@ -2,7 +2,7 @@ Option Explicit On
 Option Strict On
 Namespace UI.Forms
 Partial Class Project
-    Inherits JalneVan.UI.BaseControl
+    Inherits JalneVan.UI.Forms.BaseControl
 
     Friend WithEvents TabProject As System.Windows.Forms.TabPage
     Friend WithEvents Label8 As System.Windows.Forms.Label
@@ -21,40 +21,40 @@ Partial Class Project
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents txtProjectName As JalneVan.UI.FBTextBox
-    Friend WithEvents txtFileRoomEmail As JalneVan.UI.FBTextBox
-    Friend WithEvents txtUploadNotification As JalneVan.UI.FBTextBox
-    Friend WithEvents chkImaging As JalneVan.UI.FBCheckBox
-    Friend WithEvents ChkReportViewer As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkFileTracking As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkShowSendEmail As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkEnableBoxTracking As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkMakeBoxMandatory As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkTrackCARData As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkRememberBox As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkAutoAddFiles As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkEnableDocumentRevision As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkEnableReminder As JalneVan.UI.FBCheckBox
-    Friend WithEvents txtNumbeOfRevisions As JalneVan.UI.FBTextBox
-    Friend WithEvents txtProjectID As JalneVan.UI.FBTextBox
-    Friend WithEvents chkEnableFullTextSearch As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkEnableMultiKeySearch As JalneVan.UI.FBCheckBox
-    Friend WithEvents ChkDisplayFileChangeDate As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkEnableFieldSecurity As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkEnableSeparatorSecurity As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkEnableDividerSecurity As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkEnableDocumentLocking As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkTaskManager As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkWorkflowQueueSelection As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkEnableSeparators As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkRememberSparatorsAdded As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkRemberDividersAdded As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkSortSeparatorsDesc As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkSortDividersDesc As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkLockSeparators As JalneVan.UI.FBCheckBox
-    Friend WithEvents chkLockDividers As JalneVan.UI.FBCheckBox
-    Friend WithEvents txtSeparatorLabel As JalneVan.UI.FBTextBox
-    Friend WithEvents txtDividerLabel As JalneVan.UI.FBTextBox
+    Friend WithEvents txtProjectName As JalneVan.UI.Forms.FBTextBox
+    Friend WithEvents txtFileRoomEmail As JalneVan.UI.Forms.FBTextBox
+    Friend WithEvents txtUploadNotification As JalneVan.UI.Forms.FBTextBox
+    Friend WithEvents chkImaging As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents ChkReportViewer As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkFileTracking As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkShowSendEmail As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkEnableBoxTracking As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkMakeBoxMandatory As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkTrackCARData As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkRememberBox As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkAutoAddFiles As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkEnableDocumentRevision As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkEnableReminder As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents txtNumbeOfRevisions As JalneVan.UI.Forms.FBTextBox
+    Friend WithEvents txtProjectID As JalneVan.UI.Forms.FBTextBox
+    Friend WithEvents chkEnableFullTextSearch As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkEnableMultiKeySearch As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents ChkDisplayFileChangeDate As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkEnableFieldSecurity As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkEnableSeparatorSecurity As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkEnableDividerSecurity As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkEnableDocumentLocking As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkTaskManager As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkWorkflowQueueSelection As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkEnableSeparators As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkRememberSparatorsAdded As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkRemberDividersAdded As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkSortSeparatorsDesc As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkSortDividersDesc As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkLockSeparators As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents chkLockDividers As JalneVan.UI.Forms.FBCheckBox
+    Friend WithEvents txtSeparatorLabel As JalneVan.UI.Forms.FBTextBox
+    Friend WithEvents txtDividerLabel As JalneVan.UI.Forms.FBTextBox
     Friend WithEvents TabGroups As System.Windows.Forms.TabPage
     Friend WithEvents FbSelector1 As FBEditCollection
     Friend WithEvents FbEnumerationCombo1 As FBEnumerationCombo

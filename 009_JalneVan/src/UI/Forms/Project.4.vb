@@ -72,7 +72,7 @@ Partial Public Class Project
 
         For Each i As JalneVan.Integration.Integration In MyControl.Integrations
             ' Entries flagged Deleted are still in the collection but are left out of the list.
-            If Not i.SyncFlag = ObjectSyncFlag.Deleted Then
+            If Not i.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Deleted Then
                 Dim v As New System.Windows.Forms.ListViewItem
                 v.Text = i.Name
                 v.SubItems.Add(FBFunctions.GetEnumDescription(i.Type))

@@ -34,7 +34,7 @@ Partial Class Route
         Me.Label23 = New System.Windows.Forms.Label()
         Me.lblProjectName = New System.Windows.Forms.Label()
         Me.tabCustomEmail = New System.Windows.Forms.TabPage()
-        Me.CustomEmail1 = New JalneVan.UI.Forms.CustomEmail()
+        Me.CustomEmail1 = New JalneVan.CustomEmail()
         Me.TabControl1.SuspendLayout()
         Me.tabRouteSettings.SuspendLayout()
         Me.gBox_ExceptionStep.SuspendLayout()

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Core.Models.FBModels
 Imports JalneVan.Utilities
 Imports Core.Models.Utilities
-Imports FBFunctionsMove = Core.Models.Utilities.FBFunctions
+Imports FBFunctionsMove = JalneVan.FBFunctions
 Imports FBFunctionsActions = JalneVan.BusinessLogic.FBFunctions
 
 

@@ -121,12 +121,12 @@ Public Class SendForSignature
         End If
 
         ' Designated Senders
-        Dim helper = New FBHelper()
-        Dim senders As List(Of DesignatedSender) = helper.GetDesignatedSenders(_business, DocuSignInstance)
+        Dim helper = New DocuSign.Helpers.FBHelper()
+        Dim senders As List(Of DocuSign.DesignatedSender) = helper.GetDesignatedSenders(_business, DocuSignInstance)
         If Not IsNothing(senders) AndAlso senders.Any Then
             ddlSenders.ValueMember = "UserID"
             ddlSenders.DisplayMember = "FBUserName"
-            For Each senderItem As DesignatedSender In senders
+            For Each senderItem As DocuSign.DesignatedSender In senders
                 ddlSenders.Items.Add(senderItem)
             Next
         Else
@@ -416,9 +416,9 @@ Public Class SendForSignature
             ' -------------------------------------------------------
 
             ' assign all the user name info to we can search for them
-            Dim _helper As New FBHelper
+            Dim _helper As New DocuSign.Helpers.FBHelper
             If Not IsNothing(ddlSenders.SelectedItem) Then
-                Dim userId = DirectCast(ddlSenders.SelectedItem, DesignatedSender).UserID
+                Dim userId = DirectCast(ddlSenders.SelectedItem, DocuSign.DesignatedSender).UserID
                 ' The sender is resolved from the selected UserID. An empty result blocks the send
                 ' below.
                 DesignatedSender = _helper.GetDesignatedSender(_business, CStr(userId))

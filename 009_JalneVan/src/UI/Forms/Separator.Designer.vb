@@ -1,7 +1,7 @@
 Namespace UI.Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Separator
-    Inherits JalneVan.UI.BaseControl
+    Inherits JalneVan.UI.Forms.BaseControl
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -26,15 +26,15 @@ Partial Class Separator
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.lblOrder = New System.Windows.Forms.Label()
-        Me.Order = New JalneVan.UI.FBTextBox()
-        Me.SeparatorName = New JalneVan.UI.FBTextBox()
-        Me.RelatetoField = New JalneVan.UI.FBTextBox()
-        Me.AliasName = New JalneVan.UI.FBTextBox()
-        Me.Normalized = New JalneVan.UI.FBTextBox()
+        Me.Order = New JalneVan.UI.Forms.FBTextBox()
+        Me.SeparatorName = New JalneVan.UI.Forms.FBTextBox()
+        Me.RelatetoField = New JalneVan.UI.Forms.FBTextBox()
+        Me.AliasName = New JalneVan.UI.Forms.FBTextBox()
+        Me.Normalized = New JalneVan.UI.Forms.FBTextBox()
         Me.Label5 = New System.Windows.Forms.Label()
-        Me.Required = New JalneVan.UI.FBCheckBox()
+        Me.Required = New JalneVan.UI.Forms.FBCheckBox()
         Me.Label6 = New System.Windows.Forms.Label()
-        Me.FBChkDefault = New JalneVan.UI.FBCheckBox()
+        Me.FBChkDefault = New JalneVan.UI.Forms.FBCheckBox()
         Me.Label7 = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         '

@@ -1,7 +1,7 @@
 Namespace UI.Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Server
-    Inherits JalneVan.UI.BaseControl
+    Inherits JalneVan.UI.Forms.BaseControl
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -24,10 +24,10 @@ Partial Class Server
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Server))
-        Me.ServerName = New JalneVan.UI.FBTextBox()
+        Me.ServerName = New JalneVan.UI.Forms.FBTextBox()
         Me.lblServerName = New System.Windows.Forms.Label()
         Me.lblMachineName = New System.Windows.Forms.Label()
-        Me.MachineName = New JalneVan.UI.FBTextBox()
+        Me.MachineName = New JalneVan.UI.Forms.FBTextBox()
         Me.chkbServerAvailable = New System.Windows.Forms.CheckBox()
         Me.cmbAffinity = New System.Windows.Forms.ComboBox()
         Me.Label1 = New System.Windows.Forms.Label()
@@ -92,10 +92,10 @@ Partial Class Server
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents ServerName As JalneVan.UI.FBTextBox
+    Friend WithEvents ServerName As JalneVan.UI.Forms.FBTextBox
     Friend WithEvents lblServerName As System.Windows.Forms.Label
     Friend WithEvents lblMachineName As System.Windows.Forms.Label
-    Friend WithEvents MachineName As JalneVan.UI.FBTextBox
+    Friend WithEvents MachineName As JalneVan.UI.Forms.FBTextBox
     Friend WithEvents chkbServerAvailable As System.Windows.Forms.CheckBox
     Friend WithEvents cmbAffinity As System.Windows.Forms.ComboBox
     Friend WithEvents Label1 As System.Windows.Forms.Label

@@ -1,6 +1,6 @@
 Namespace UI.Forms
     Partial Class Settings
-        Inherits JalneVan.UI.Controls.BaseControl
+        Inherits JalneVan.UI.Forms.BaseControl
 
         Friend WithEvents btnDocLocDelete As System.Windows.Forms.Button
         Friend WithEvents btnDocLocEdit As System.Windows.Forms.Button
@@ -18,14 +18,14 @@ Namespace UI.Forms
         Friend WithEvents ColumnHeader8 As System.Windows.Forms.ColumnHeader
         Public WithEvents TabControl1 As System.Windows.Forms.TabControl
         Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
-        Friend WithEvents txtEncryptionIV As JalneVan.UI.Controls.FBTextBox
+        Friend WithEvents txtEncryptionIV As JalneVan.UI.Forms.FBTextBox
         Friend WithEvents Label24 As System.Windows.Forms.Label
-        Friend WithEvents txtEncryptionKey As JalneVan.UI.Controls.FBTextBox
+        Friend WithEvents txtEncryptionKey As JalneVan.UI.Forms.FBTextBox
         Friend WithEvents Label23 As System.Windows.Forms.Label
         Friend WithEvents Label22 As System.Windows.Forms.Label
-        Friend WithEvents cmbEncryptionType As JalneVan.UI.Controls.FBEnumerationCombo
+        Friend WithEvents cmbEncryptionType As JalneVan.UI.Forms.FBEnumerationCombo
         Friend WithEvents Label25 As System.Windows.Forms.Label
-        Friend WithEvents cmbPasswordLevel As JalneVan.UI.Controls.FBEnumerationCombo
+        Friend WithEvents cmbPasswordLevel As JalneVan.UI.Forms.FBEnumerationCombo
         Friend WithEvents Label26 As System.Windows.Forms.Label
         Friend WithEvents cmbEformUser As System.Windows.Forms.ComboBox
         Friend WithEvents TabLicensing As System.Windows.Forms.TabPage
@@ -36,7 +36,7 @@ Namespace UI.Forms
         Friend WithEvents lblStatus As System.Windows.Forms.Label
         Public WithEvents btnRequestCodeClipboard As System.Windows.Forms.Button
         Friend WithEvents TabLoadedPlugins As System.Windows.Forms.TabPage
-        Friend WithEvents CtlPlugins1 As JalneVan.UI.Forms.ctlPlugins
+        Friend WithEvents CtlPlugins1 As JalneVan.ctlPlugins
         Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
         Public WithEvents btnLicenseLimits As System.Windows.Forms.Button
         Friend WithEvents TabGlobalSearch As System.Windows.Forms.TabPage

@@ -1,6 +1,6 @@
 Namespace UI.Forms
 Partial Class Settings
-    Inherits Controls.BaseControl
+    Inherits JalneVan.UI.Forms.BaseControl
 
     ''' <summary>
     ''' Loads stored settings into the screen. Most reads are wrapped in Try so a missing or

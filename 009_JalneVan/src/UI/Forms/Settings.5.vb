@@ -398,12 +398,12 @@ Namespace UI.Forms
                             ' 0, 1 and 2 match the ProjectSelection values in the comments and are
                             ' stored under FBDriveProjectSelection.
                             tSelection = 0 'FBEnumerations.ProjectSelection.None
-                            For Each proj As Project In MyControl.Projects
+                            For Each proj As JalneVan.Project In MyControl.Projects
                                 proj.EnableFBDrive = False
                             Next
                         Case "rbAllProjects_FBDrive"
                             tSelection = 1 'FBEnumerations.ProjectSelection.All
-                            For Each proj As Project In MyControl.Projects
+                            For Each proj As JalneVan.Project In MyControl.Projects
                                 proj.EnableFBDrive = True
                                 CheckDefaultFBDriveEnabledField(proj)
                             Next
@@ -414,7 +414,7 @@ Namespace UI.Forms
                             ' throws, and the outer Catch then skips the search portal step and
                             ' every project save.
                             For i As Integer = 0 To MyControl.Projects.Count - 1
-                                Dim proj = CType(Me.clbProjects_FBDrive.Items(i), Project)
+                                Dim proj = CType(Me.clbProjects_FBDrive.Items(i), JalneVan.Project)
                                 If Me.clbProjects_FBDrive.GetItemCheckState(i) = CheckState.Checked Then
                                     proj.EnableFBDrive = True
                                     CheckDefaultFBDriveEnabledField(proj)
@@ -427,7 +427,7 @@ Namespace UI.Forms
 
                     MyControl.Settings.SetPropertyValue("FBDriveProjectSelection", CStr(tSelection))
                 Else
-                    For Each proj As Project In MyControl.Projects
+                    For Each proj As JalneVan.Project In MyControl.Projects
                         proj.EnableFBDrive = False
                     Next
                     MyControl.Settings.SetPropertyValue("FBDriveProjectSelection", CStr(0))
@@ -443,25 +443,25 @@ Namespace UI.Forms
                 ' outer Catch skips all project saves, including the FBDrive changes made above.
                 Select Case DirectCast(o_SelectedRadioButton, RadioButton).Name
                     Case "rb_SearchPortal_None"
-                        For Each proj As Project In MyControl.Projects
+                        For Each proj As JalneVan.Project In MyControl.Projects
                             proj.SearchPortal = False
                         Next
                     Case "rb_SearchPortal_All"
                         ProjectSelection = FBEnumerations.ProjectSelection.All
-                        For Each proj As Project In MyControl.Projects
+                        For Each proj As JalneVan.Project In MyControl.Projects
                             proj.SearchPortal = True
                         Next
                     Case "rb_SearchPortal_Selected"
                         ProjectSelection = FBEnumerations.ProjectSelection.Selected
                         For i As Integer = 0 To MyControl.Projects.Count() - 1
-                            Dim proj = CType(Me.clb_SearchPortal_Projects.Items(i), Project)
+                            Dim proj = CType(Me.clb_SearchPortal_Projects.Items(i), JalneVan.Project)
                             proj.SearchPortal = IIf(Me.clb_SearchPortal_Projects.GetItemCheckState(i) = CheckState.Checked, True, False)
                         Next i
                 End Select
 
                 ' Projects are saved once, after both the FBDrive and search portal flags are set,
                 ' so each project's save carries both changes.
-                For Each proj As Project In MyControl.Projects
+                For Each proj As JalneVan.Project In MyControl.Projects
                     proj.Save()
                 Next
 

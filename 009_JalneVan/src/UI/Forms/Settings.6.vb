@@ -595,7 +595,7 @@ Partial Public Class Settings
             MessageBox.Show(msg, My.Resources.Settings_String18, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
             msg = String.Format(My.Resources.Settings_String17, vbCrLf, MyControl.LicenseSummary)
-            Clipboard.SetText(msg)
+            System.Windows.Forms.Clipboard.SetText(msg)
 
             ' The summary is URL-encoded because Base64 can contain "+", "/" and "=", which would
             ' otherwise change the query string.
@@ -614,7 +614,7 @@ Partial Public Class Settings
         MessageBox.Show(msg, My.Resources.Settings_String18, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
         msg = String.Format(My.Resources.Settings_String17, vbCrLf, MyControl.LicenseSummary)
-        Clipboard.SetText(msg)
+        System.Windows.Forms.Clipboard.SetText(msg)
     End Sub
 
 

@@ -119,7 +119,7 @@ Partial Class Settings
         Me.ColumnHeader9 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader6 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.TabLoadedPlugins = New System.Windows.Forms.TabPage()
-        Me.CtlPlugins1 = New JalneVan.UI.Forms.ctlPlugins()
+        Me.CtlPlugins1 = New JalneVan.ctlPlugins()
         Me.TabIndexingQueue = New System.Windows.Forms.TabPage()
         Me.grpQualityControl = New System.Windows.Forms.GroupBox()
         Me.ckbQualityControl = New System.Windows.Forms.CheckBox()

@@ -23,11 +23,11 @@ Partial Class Stamp
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Stamp))
         Me.Label23 = New System.Windows.Forms.Label()
         Me.lblName = New System.Windows.Forms.Label()
-        Me.StampName = New JalneVan.UI.Controls.FBTextBox()
+        Me.StampName = New JalneVan.UI.Forms.FBTextBox()
         Me.picBox = New System.Windows.Forms.PictureBox()
         Me.btnUpload = New System.Windows.Forms.Button()
-        Me.StampID = New JalneVan.UI.Controls.FBTextBox()
-        Me.DateStamp = New JalneVan.UI.Controls.FBCheckBox()
+        Me.StampID = New JalneVan.UI.Forms.FBTextBox()
+        Me.DateStamp = New JalneVan.UI.Forms.FBCheckBox()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.Panel2 = New System.Windows.Forms.Panel()
         CType(Me.picBox, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -154,11 +154,11 @@ Partial Class Stamp
     End Sub
     Friend WithEvents Label23 As System.Windows.Forms.Label
     Friend WithEvents lblName As System.Windows.Forms.Label
-    Friend WithEvents StampName As JalneVan.UI.Controls.FBTextBox
+    Friend WithEvents StampName As JalneVan.UI.Forms.FBTextBox
     Friend WithEvents picBox As System.Windows.Forms.PictureBox
     Friend WithEvents btnUpload As System.Windows.Forms.Button
-    Friend WithEvents StampID As JalneVan.UI.Controls.FBTextBox
-    Friend WithEvents DateStamp As JalneVan.UI.Controls.FBCheckBox
+    Friend WithEvents StampID As JalneVan.UI.Forms.FBTextBox
+    Friend WithEvents DateStamp As JalneVan.UI.Forms.FBCheckBox
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
 

@@ -1204,7 +1204,7 @@ Public Class StandardStep
     ''' compared item and evaluator index. On OK, all of them are replaced.
     ''' </summary>
     Public Sub ShowValCheckConfigureForm()
-        Dim vcf As New Forms.frmSS_ValCheck(Me.RoutingRules1.Context)
+        Dim vcf As New JalneVan.frmSS_ValCheck(Me.RoutingRules1.Context)
         Dim row As DataGridViewRow
         Dim n As Integer
 
@@ -1247,7 +1247,7 @@ Public Class StandardStep
     ''' shown as -∞; an open upper bound is stored as "Z" and shown as ∞.
     ''' </summary>
     Public Sub ShowValRangeConfigureForm()
-        Dim vrf As New Forms.frmSS_ValRange(Me.RoutingRules1.Context)
+        Dim vrf As New JalneVan.frmSS_ValRange(Me.RoutingRules1.Context)
         Dim row As DataGridViewRow
         Dim n As Integer
         For Each xp As ExtendedProperty In Me.m_RouteStep.ExtendedProperties
@@ -1406,7 +1406,7 @@ Public Class StandardStep
             selectedref = fldstr.Replace(" ", String.Empty)
         End If
 
-        For Each cref As Integer In [Enum].GetValues(GetType(SSValueCheckCompareObject))
+        For Each cref As Integer In System.Enum.GetValues(GetType(SSValueCheckCompareObject))
             selectedrefobject = CType(cref, SSValueCheckCompareObject)
             If selectedrefobject.ToString = selectedref Then
                 ParentXP.KeyGroup10 = cref

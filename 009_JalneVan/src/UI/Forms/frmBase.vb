@@ -185,9 +185,16 @@ Public Class BaseControl
 
     End Sub
 
+    ''' <summary>
+    ''' Fills the editor's look-up lists before the controls are bound (GetProperties).
+    ''' </summary>
+    Public Overridable Sub FillLookupControls()
+    End Sub
+
     Protected Overridable Sub GetProperties() _
         Implements UserControlInterface.GetProperties
         InitData()
+        FillLookupControls()
         Try
             For Each ctl As Control In Controls
                 BindControls(ctl, ctl.Controls)

@@ -3,7 +3,7 @@ Option Explicit On
 Imports JalneVan.ImageConversion
 Imports System.ComponentModel
 Imports JalneVan.Viewers
-Imports JalneVan.Interfaces.iScanning
+Imports JalneVan.Interfaces
 Imports System.Management.Automation
 Imports System.Management
 Imports JalneVan.ImageConversion.ImageUtil
@@ -330,7 +330,7 @@ Partial Public Class frmCombineTemplateSetup
     Private _OCRDownloadProgress As Integer
 
     Private Sub btnScan_ButtonClick(sender As Object, e As System.EventArgs) Handles btnScan.ButtonClick
-        ScanPages(True, -1)
+        m_TwainScan.ScanPages(True, -1)
     End Sub
 
     Private Sub mnuScanWithDialog_Click(sender As Object, e As System.EventArgs) Handles mnuScanWithDialog.Click

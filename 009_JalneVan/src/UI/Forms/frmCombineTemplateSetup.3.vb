@@ -158,7 +158,7 @@ Partial Public Class frmCombineTemplateSetup
         End If
         CurrentTemplate.TemplateMap.MatchingValuesDynamic.AddRange(m_MatchingValuesDynamic)
     End Sub
-    Private Function ShowDocument(ByVal Document As Document) As Boolean
+    Private Function ShowDocument(ByVal Document As JalneVan.Document) As Boolean
         Me.DocView1.Document = Document
         Try
             DocView1.ShowData()
@@ -170,7 +170,7 @@ Partial Public Class frmCombineTemplateSetup
     End Function
     Private Sub btnImport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnImport.Click
         Dim FileNames() As String = Nothing
-        Dim dlgOpenFiles As New OpenFileDialog
+        Dim dlgOpenFiles As New System.Windows.Forms.OpenFileDialog
         With dlgOpenFiles
             .Filter =
                 "TIF Files (*.tif)|*.tif|Supported Image Files (*.bmp;*.gif;*.jpg;*.jpeg;*.tif)|*.bmp;*.gif;*.jpg;*.jpeg;*.tif|All Files (*.*)|*.*"
@@ -257,7 +257,7 @@ Partial Public Class frmCombineTemplateSetup
 
             End If
 
-            Dim tempTemplateDocument As Document
+            Dim tempTemplateDocument As JalneVan.Document
 
             If Not CurrentTemplate.TemplateMap.Document.BinaryData Is
                 Nothing Then
@@ -287,7 +287,7 @@ Partial Public Class frmCombineTemplateSetup
 
                 SetViewMode(FBEnumerations.ViewModeEnum.Indexing)
             Else
-                tempTemplateDocument = New Document
+                tempTemplateDocument = New JalneVan.Document
                 tempTemplateDocument.LoadFromDisk(FileName, False)
 
                 tempTemplateDocument.Extension = "TIF"

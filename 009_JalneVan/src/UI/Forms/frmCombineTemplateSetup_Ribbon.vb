@@ -143,9 +143,9 @@ Partial Public Class frmCombineTemplateSetup
         ' The name is fixed, so every conversion reuses the same path and a new conversion
         ' replaces the previous file. If the delete fails, the path is still returned.
         Dim Tempfile As String = GetTempFolder() & "ConvertedTemp." & Extension
-        If File.Exists(Tempfile) Then
+        If System.IO.File.Exists(Tempfile) Then
             Try
-                File.Delete(Tempfile)
+                System.IO.File.Delete(Tempfile)
             Catch ex As Exception
 
             End Try

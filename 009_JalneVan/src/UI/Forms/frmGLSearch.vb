@@ -1,10 +1,10 @@
 Namespace UI.Forms
 Public Class frmGLSearch
 
-    Private GLProject As Project = Nothing
+    Private GLProject As JalneVan.Project = Nothing
     Dim sortFld As String = String.Empty
 
-    Public Sub New(ByVal GLProject As Project)
+    Public Sub New(ByVal GLProject As JalneVan.Project)
         ' This call is required by the designer.
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.

@@ -76,8 +76,8 @@ Partial Public Class frmIndexing
                 If Not cascadeCollection.IndexOf(nxtComboBox) = cascadeCollection.Count - 1 Then
                     cascadeCollection(j).DataSource = Nothing
                     cascadeCollection(j).Items.Clear()
-                    Dim Field As FieldKeyValue
-                    Field = TryCast(c.Tag, FieldKeyValue)
+                    Dim Field As JalneVan.Viewers.FieldKeyValue
+                    Field = TryCast(c.Tag, JalneVan.Viewers.FieldKeyValue)
 
                     Field.KeyValue = String.Empty
                     cascadeCollection(j).Enabled = False
@@ -217,7 +217,7 @@ Partial Public Class frmIndexing
     Public Function PreviouseKeyFieldValue(ByVal comboboxes As List(Of ComboBox), ByVal Index As Integer) As String
         Dim KeyValue As String = String.Empty
         For i As Integer = 0 To comboboxes.Count - 1
-            Dim Field As FieldKeyValue
+            Dim Field As JalneVan.Viewers.FieldKeyValue
             Field = comboboxes(i).Tag
 
             Dim cField As Field = Field.Fields
@@ -258,7 +258,7 @@ Partial Public Class frmIndexing
         Dim cascadeCollection As New List(Of ComboBox)
         Dim cascadefield As Field = Nothing
         For Each ctrl As Control In tlpFields.Controls
-            If Not ctrl.Tag Is Nothing AndAlso TypeOf ctrl.Tag Is FieldKeyValue Then
+            If Not ctrl.Tag Is Nothing AndAlso TypeOf ctrl.Tag Is JalneVan.Viewers.FieldKeyValue Then
                 cascadefield = ctrl.Tag.Fields()
                 If cascadefield.Type = FBEnumerations.FieldType.Cascade Then
                     cascadeCollection.Add(ctrl)
@@ -268,7 +268,7 @@ Partial Public Class frmIndexing
 
         If Not cmb Is Nothing Then
             Try
-                Dim cmbField As FieldKeyValue
+                Dim cmbField As JalneVan.Viewers.FieldKeyValue
                 cmbField = cmb.Tag
 
                 If Not String.IsNullOrEmpty(cmb.Text) Then
@@ -341,7 +341,7 @@ Partial Public Class frmIndexing
         Dim cascadeCollection As New List(Of ComboBox)
         Dim cascadefield As Field = Nothing
         For Each ctrl As Control In tlpFields.Controls
-            If Not ctrl.Tag Is Nothing AndAlso TypeOf ctrl.Tag Is FieldKeyValue Then
+            If Not ctrl.Tag Is Nothing AndAlso TypeOf ctrl.Tag Is JalneVan.Viewers.FieldKeyValue Then
                 cascadefield = ctrl.Tag.Fields()
                 If cascadefield.Type = FBEnumerations.FieldType.Cascade Then
                     cascadeCollection.Add(ctrl)
@@ -350,7 +350,7 @@ Partial Public Class frmIndexing
         Next
 
         If cmb.Text = String.Empty Then
-            Call FillCascadeData(cmb, cascadeCollection, cascadeDataSets, False)
+            Call FBFunctions.FillCascadeData(cmb, cascadeCollection, cascadeDataSets, False)
 
         Else
             If Not filterRegEx.IsMatch(cmb.Text) Then
@@ -409,7 +409,7 @@ Partial Public Class frmIndexing
                 If cmb.Text = String.Empty AndAlso currentIndex + 1 < cascadeCollection.Count Then
                     For i As Integer = currentIndex + 1 To cascadeCollection.Count - 1
                         cascadeCollection(i).Enabled = False
-                        ClearAndBindCombobox(cascadeCollection(i))
+                        FBFunctions.ClearAndBindCombobox(cascadeCollection(i))
                     Next
                 End If
 
@@ -451,7 +451,7 @@ Partial Public Class frmIndexing
                     If Not String.IsNullOrEmpty(c.Text) Then
                         ' CascadeLevel is 1-based and cascadeDataSets is 0-based, so level 3 reads
                         ' slot 2.
-                        ds = IterateOverComboboxItems(c, cascadeDataSets(cascadeField.CascadeLevel - 1), pv)
+                        ds = FBFunctions.IterateOverComboboxItems(c, cascadeDataSets(cascadeField.CascadeLevel - 1), pv)
                     Else
                         ds = cascadeDataSets(cascadeField.CascadeLevel - 1)
                     End If
@@ -474,12 +474,12 @@ Partial Public Class frmIndexing
                             End If
 
                             'If value specified in combo is Empty Nullable then the combo should also get empty or nullable
-                            ClearAndBindCombobox(c)
+                            FBFunctions.ClearAndBindCombobox(c)
 
                             c.DisplayMember = "Visual"
                             c.ValueMember = "Key"
 
-                            FillCombobox(c, pv, cascadeField.Type, ds.Tables("Table"), False)
+                            FBFunctions.FillCombobox(c, pv, cascadeField.Type, ds.Tables("Table"), False)
                         End If
                     End If
                 End If
@@ -749,22 +749,22 @@ Partial Public Class frmIndexing
                         Case 1
                             ds = field.GetCascadeFieldDataSet(Business, field.ProjectID, field.Number, String.Empty, String.Empty, String.Empty, String.Empty)
                         Case 2
-                            cascadeField1 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 1, File))
+                            cascadeField1 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 1, File))
                             ds = field.GetCascadeFieldDataSet(Business, field.ProjectID, field.Number, cascadeField1, String.Empty, String.Empty, String.Empty)
                         Case 3
-                            cascadeField1 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 1, File))
-                            cascadeField2 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 2, File))
+                            cascadeField1 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 1, File))
+                            cascadeField2 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 2, File))
                             ds = field.GetCascadeFieldDataSet(Business, field.ProjectID, field.Number, cascadeField1, cascadeField2, String.Empty, String.Empty)
                         Case 4
-                            cascadeField1 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 1, File))
-                            cascadeField2 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 2, File))
-                            cascadeField3 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 3, File))
+                            cascadeField1 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 1, File))
+                            cascadeField2 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 2, File))
+                            cascadeField3 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 3, File))
                             ds = field.GetCascadeFieldDataSet(Business, field.ProjectID, field.Number, cascadeField1, cascadeField2, cascadeField3, String.Empty)
                         Case 5
-                            cascadeField1 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 1, File))
-                            cascadeField2 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 2, File))
-                            cascadeField3 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 3, File))
-                            cascadeField4 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 4, File))
+                            cascadeField1 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 1, File))
+                            cascadeField2 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 2, File))
+                            cascadeField3 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 3, File))
+                            cascadeField4 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(cascadeFields, 4, File))
                             ds = field.GetCascadeFieldDataSet(Business, field.ProjectID, field.Number, cascadeField1, cascadeField2, cascadeField3, cascadeField4)
                     End Select
 
@@ -785,9 +785,9 @@ Partial Public Class frmIndexing
                 ' The subitem Tag keeps the key only when it was found in the cascade data.
                 ' AssignProjectLinkCascadeKeyValue later writes this key back into the file.
                 If keyValueFound Then
-                    LVi.SubItems(i).Tag = New FieldKeyValue(field, keyValue, String.Empty)
+                    LVi.SubItems(i).Tag = New JalneVan.Viewers.FieldKeyValue(field, keyValue, String.Empty)
                 Else
-                    LVi.SubItems(i).Tag = New FieldKeyValue(field, String.Empty, String.Empty)
+                    LVi.SubItems(i).Tag = New JalneVan.Viewers.FieldKeyValue(field, String.Empty, String.Empty)
                 End If
 
             End If
@@ -831,8 +831,8 @@ Partial Public Class frmIndexing
                 File.Field(field.Number) = keyValue
             ElseIf field IsNot Nothing AndAlso field.Type = FBEnumerations.FieldType.Cascade AndAlso field.Display Then
                 Dim keyValue As String = String.Empty
-                If Not LVi.SubItems(i).Tag Is Nothing AndAlso TypeOf LVi.SubItems(i).Tag Is FieldKeyValue Then
-                    Dim cascadeObj As FieldKeyValue = DirectCast(LVi.SubItems(i).Tag, FieldKeyValue)
+                If Not LVi.SubItems(i).Tag Is Nothing AndAlso TypeOf LVi.SubItems(i).Tag Is JalneVan.Viewers.FieldKeyValue Then
+                    Dim cascadeObj As JalneVan.Viewers.FieldKeyValue = DirectCast(LVi.SubItems(i).Tag, JalneVan.Viewers.FieldKeyValue)
                     keyValue = cascadeObj.KeyValue
                 End If
 

@@ -7,7 +7,7 @@ Imports System.Data
 Imports System.Windows.Forms
 Imports JalneVan.ActiveX
 
-Imports ProjectLinkComboBox = JalneVan.ActiveX.ProjectLinkComboBox
+Imports ProjectLinkComboBox = JalneVan.BusinessObjects.ProjectLinkComboBox
 Imports Core.ViewModels
 Imports System.Linq
 Imports JalneVan.UI.Extensions
@@ -17,7 +17,7 @@ Partial Public Class frmIndexing
     Inherits System.Windows.Forms.Form
 
     Private Business As JalneVan.Business.Standard
-    Private Project As Project
+    Private Project As JalneVan.Project
     Private ParentFile As File
 
     Private m_EditingLVI As ListViewItem
@@ -233,28 +233,28 @@ Partial Public Class frmIndexing
                                                 cascadeDataSets.RemoveAt(0)
                                                 cascadeDataSets.Insert(0, nds)
                                             Case 2
-                                                lvl1 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 1, File))
+                                                lvl1 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 1, File))
                                                 nds = fld.GetCascadeFieldDataSet(Business, fld.ProjectID, fld.Number, lvl1, String.Empty, String.Empty, String.Empty)
                                                 cascadeDataSets.RemoveAt(1)
                                                 cascadeDataSets.Insert(1, nds)
                                             Case 3
-                                                lvl1 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 1, File))
-                                                lvl2 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 2, File))
+                                                lvl1 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 1, File))
+                                                lvl2 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 2, File))
                                                 nds = fld.GetCascadeFieldDataSet(Business, fld.ProjectID, fld.Number, lvl1, lvl2, String.Empty, String.Empty)
                                                 cascadeDataSets.RemoveAt(2)
                                                 cascadeDataSets.Insert(2, nds)
                                             Case 4
-                                                lvl1 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 1, File))
-                                                lvl2 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 2, File))
-                                                lvl3 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 3, File))
+                                                lvl1 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 1, File))
+                                                lvl2 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 2, File))
+                                                lvl3 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 3, File))
                                                 nds = fld.GetCascadeFieldDataSet(Business, fld.ProjectID, fld.Number, lvl1, lvl2, lvl3, String.Empty)
                                                 cascadeDataSets.RemoveAt(3)
                                                 cascadeDataSets.Insert(3, nds)
                                             Case 5
-                                                lvl1 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 1, File))
-                                                lvl2 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 2, File))
-                                                lvl3 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 3, File))
-                                                lvl4 = ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 4, File))
+                                                lvl1 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 1, File))
+                                                lvl2 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 2, File))
+                                                lvl3 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 3, File))
+                                                lvl4 = FBFunctions.ReplaceCharacters(PreviouseKeyFieldValueFromFile(levels, 4, File))
                                                 nds = fld.GetCascadeFieldDataSet(Business, fld.ProjectID, fld.Number, lvl1, lvl2, lvl3, lvl4)
                                                 cascadeDataSets.RemoveAt(4)
                                                 cascadeDataSets.Insert(4, nds)
@@ -466,7 +466,7 @@ Partial Public Class frmIndexing
                 Select Case fld.Type
                     Case FBEnumerations.FieldType.DateField
                         ' A value that fails IsDate is stored empty rather than kept as typed.
-                        If Not strValue.IsDate Then
+                        If Not Information.IsDate(strValue) Then
                             File.Field(fld.Number) = String.Empty
                         Else
                             File.Field(fld.Number) = strValue

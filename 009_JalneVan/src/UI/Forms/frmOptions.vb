@@ -5,7 +5,7 @@ Public Class frmOptions
     ''' Must be set before the form loads; if it is Nothing, both lists stay unbound, and OK needs
     ''' it to save.
     ''' </summary>
-    Public CurrentProject As Project = Nothing
+    Public CurrentProject As JalneVan.Project = Nothing
 
     Private Sub frmOptions_Load(sender As Object, e As EventArgs) Handles Me.Load
         BindDefaultSeparatorList()
@@ -70,7 +70,7 @@ Public Class frmOptions
                 If Not defaultSeparator Is Nothing Then
                     ' The saved value is appended to the list so it can be shown and selected even
                     ' when no project separator has that name.
-                    Dim sep As New Separator(defaultSeparator.PropertyValue)
+                    Dim sep As New JalneVan.Separator(defaultSeparator.PropertyValue)
                     CurrentProject.Separators.Add(sep)
                     currentDefaultSeparator = defaultSeparator.PropertyValue
                 End If
@@ -117,7 +117,7 @@ Public Class frmOptions
                 Dim defaultSeparator As ExtendedProperty = CurrentProject.ExtendedProperties.FindExtendedProperty("FB_DefaultDividerUnMatchedDocuments")
                 defaultSeparator = CurrentProject.ExtendedProperties.FindExtendedProperty("FB_DefaultDividerUnMatchedDocuments")
                 If Not defaultSeparator Is Nothing Then
-                    Dim sep As New Divider(defaultSeparator.PropertyValue)
+                    Dim sep As New JalneVan.Divider(defaultSeparator.PropertyValue)
                     CurrentProject.Dividers.Add(sep)
                     currentDefaultSeparator = defaultSeparator.PropertyValue
                 End If

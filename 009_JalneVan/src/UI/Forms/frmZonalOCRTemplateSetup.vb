@@ -20,7 +20,7 @@ Public Class frmZonalOCRTemplateSetup
     Private TemplateClone As Template
 
     <CLSCompliant(False)> Public _convertPageToTemplate As Boolean = False
-    <CLSCompliant(False)> Public _currentDocumentToTemplate As Document = Nothing
+    <CLSCompliant(False)> Public _currentDocumentToTemplate As JalneVan.Document = Nothing
     <CLSCompliant(False)> Public _templatePages As Integer
     Private m_FBBusiness As Business.Standard
 
@@ -412,7 +412,7 @@ Public Class frmZonalOCRTemplateSetup
         End If
     End Sub
 
-    Private Function GetOCRTemplateDocPath(ByVal Document As Document) As String
+    Private Function GetOCRTemplateDocPath(ByVal Document As JalneVan.Document) As String
         Return Me.ProjectFolder & "\" & "Templates" & "\" & Document.ID.ToString & "." & Document.Extension
     End Function
 

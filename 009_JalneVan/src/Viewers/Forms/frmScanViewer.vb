@@ -48,7 +48,7 @@ Public Class frmScanViewer
         Timer1.Stop()
         Me.BringToFront()
     End Sub
-    Private Sub Scanning1_BatchSaved(ByVal Documents As JalneVan.ScanningCore.Business.DocumentCollection) Handles Scanning1.FB_BatchSaved
+    Private Sub Scanning1_BatchSaved(ByVal Documents As DocumentCollection) Handles Scanning1.FB_BatchSaved
         Me.Close()
     End Sub
     Private Sub frmScanViewer_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

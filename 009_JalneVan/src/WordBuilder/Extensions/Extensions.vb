@@ -6,6 +6,7 @@ Friend Module Extensions
     ''' <summary>
     '''  https://xceeded.com/forum/return-all-paragraphs-in-a-document/
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function AllParagraphs(document As DocX) As IEnumerable
         ' Body paragraphs come first, then headers and footers, each in First, Even, Odd order.
         Dim results = New List(Of Paragraph)()

@@ -1,0 +1,53 @@
+''' <summary>
+''' Business core of 009: licence refusal (J7) on a folder archive, and the form merge and field
+''' calculation rules. Paths are built with backslashes by the code under test (MONO_IOMAP=all).
+''' </summary>
+Public Class CoreTests
+
+    Private Shared Function LoggedIn() As JalneVan.Business.Standard
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "jvcore" & Guid.NewGuid().ToString("N")) & "\"
+        Directory.CreateDirectory(dir)
+        System.IO.File.WriteAllText(dir & "archive.fba", "Claims" & vbCrLf & "1" & vbCrLf & "0" & vbCrLf & "RW")
+        Dim d As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", dir)
+        Dim b As New JalneVan.Business.Standard(d)
+        d.OpenConnection()
+        b.Login("", "")
+        Return b
+    End Function
+
+    <Fact>
+    Public Sub InvalidLicenceCodeIsRefusedAndDemoLimitsStay()
+        Dim b As JalneVan.Business.Standard = LoggedIn()
+        Assert.False(b.ApplyLicense("no-marker"))
+        Assert.False(b.ApplyLicense("c2ln$$FBL$$cGF5bG9hZA=="))
+        Assert.Equal("DEMO LICENSE", b.LicenseCompanyName)
+        Assert.Equal(500, b.LicenseMaxFiles)
+        b.Settings.SetPropertyValue("License", "c2ln$$FBL$$cGF5bG9hZA==")
+        b.Login("", "")
+        Assert.Equal(500, b.LicenseMaxDocuments)
+    End Sub
+
+    <Fact>
+    Public Sub WebFormMergeFillsPlaceholdersIgnoringCase()
+        Dim m As New JalneVan.EformMerge With {.EFormName = "<p>$$name$$ / $$Amount$$ / $$none$$</p>"}
+        m.Data_Add("NAME", "A & B")
+        m.Data_Add("Amount", 5)
+        m.Data_Replace("amount", "$7")
+        Assert.True(m.MergeForm())
+        Assert.Equal("<p>A & B / $7 / $$none$$</p>", m.OutputFile)
+        Assert.Equal("$7", m.Data_GetVal(0, "AMOUNT"))
+    End Sub
+
+    <Fact>
+    Public Sub CalculatedFieldUsesFieldsAndLineItemSum()
+        Dim f As New Core.Models.Field With {.CalculationFormula = "($$F1$$ + $$LISUM$$) * 2"}
+        Dim file As New Core.Models.File With {.Field = {"", "1.5"}}
+        Dim li As New List(Of Core.Models.File) From {
+            New Core.Models.File With {.Field = {"", "", "2"}},
+            New Core.Models.File With {.Field = {"", "", "x"}}}
+        Assert.Equal(7D, JalneVan.FieldCalculator.CalculateField(f, file, li, 2))
+        f.CalculationFormula = "$$F9$$"
+        Assert.Equal(0D, JalneVan.FieldCalculator.CalculateField(f, file, Nothing, 2))
+    End Sub
+
+End Class

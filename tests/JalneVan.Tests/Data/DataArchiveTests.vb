@@ -1,0 +1,81 @@
+''' <summary>
+''' The folder archive (Data.DataArchive) as the archive viewer opens it (J2). Paths are built with
+''' backslashes by the code under test, so these run under Mono with MONO_IOMAP=all.
+''' </summary>
+Public Class DataArchiveTests
+
+    Private Shared Function NewArchive(fba As String) As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "jvarc" & Guid.NewGuid().ToString("N")) & "\"
+        Directory.CreateDirectory(dir)
+        System.IO.File.WriteAllText(dir & "archive.fba", fba)
+        Return dir
+    End Function
+
+    ''' <summary>Writes one field and one file through a read-write archive and closes it.</summary>
+    Private Shared Sub WriteFieldAndFile(dir As String)
+        Dim w As New JalneVan.Data.DataArchive("", dir)
+        w.OpenConnection()
+        w.GetCollection_Projects(New JalneVan.ProjectCollection())
+        w.SaveObjectItem_Field(New JalneVan.Field With {.Name = "Policy", .Number = 1, .ProjectID = 1})
+        Dim fil As New JalneVan.File With {.ProjectID = 1}
+        fil.Field(1) = "A-100"
+        w.SaveObjectItem_File(fil)
+        w.CloseConnection()
+    End Sub
+
+    <Fact>
+    Public Sub ArchiveOpensThroughAutoDataAndLogin()
+        Dim dir As String = NewArchive("Claims" & vbCrLf & "1" & vbCrLf & "0" & vbCrLf & "RW")
+        WriteFieldAndFile(dir)
+
+        Dim d As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", dir)
+        Dim b As New JalneVan.Business.Standard(d)
+        d.OpenConnection()
+        b.Login("", "")
+        b.Projects = b.LoggedInUser.Projects
+        Dim p As JalneVan.Project = b.Projects(0)
+        Assert.Equal("Claims", p.Name)
+        Assert.True(p.EnableSeparators)
+        p.Fields.Fill()
+        Assert.Equal("Policy", p.Fields(0).Name)
+        p.Files.Fill()
+        Assert.Equal(1, p.Files.Count)
+        Assert.Equal("A-100", p.Files(0).Field(1))
+    End Sub
+
+    <Fact>
+    Public Sub ArchiveWithoutRWWritesNothingOnClose()
+        Dim dir As String = NewArchive("Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "1")
+        WriteFieldAndFile(dir)
+        Assert.False(System.IO.File.Exists(dir & "Fields.xml"))
+        Assert.False(System.IO.File.Exists(dir & "Files.xml"))
+    End Sub
+
+    <Fact>
+    Public Sub FileRangeReturnsRangeLengthFilesAndFullCount()
+        Dim a As New JalneVan.Data.DataArchive("", NewArchive("Claims"))
+        a.OpenConnection()
+        For i As Integer = 1 To 3
+            a.SaveObjectItem_File(New JalneVan.File With {.ProjectID = 1})
+        Next
+        Dim files As New JalneVan.FileCollection()
+        files.Filter.RangeBegin = 1
+        files.Filter.RangeLength = 2
+        Dim ds As System.Data.DataSet = a.GetCollection_Files(files)
+        Assert.Equal(2, ds.Tables(0).Rows.Count)
+        Assert.Equal(3, CInt(ds.Tables("TotalCount").Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub UnreadableXmlOpensEmptyExceptDocLinks()
+        Dim dir As String = NewArchive("Claims")
+        System.IO.File.WriteAllText(dir & "Fields.xml", "not xml")
+        Dim a As New JalneVan.Data.DataArchive("", dir)
+        Assert.True(a.OpenConnection())
+        Assert.Equal(0, a.GetCollection_Fields(New JalneVan.FieldCollection()).Tables(0).Rows.Count)
+
+        System.IO.File.WriteAllText(dir & "DocLinks.xml", "not xml")
+        Assert.Throws(Of JalneVan.FBException)(Function() New JalneVan.Data.DataArchive("", dir).OpenConnection())
+    End Sub
+
+End Class

@@ -1,0 +1,74 @@
+Imports System.Drawing
+Imports JalneVan
+
+''' <summary>
+''' Barcode sheets read back (J27) and TIFF to PDF conversion (J50), through the first commit's
+''' Document.ReadBarcodes and FBFunctions.ConvertToPDF.
+''' </summary>
+Public Class IntegrationsTests
+
+    ''' <summary>A white PNG page with one Code 39 barcode per value, drawn by Creator_39.</summary>
+    Private Shared Function BarcodePage(ParamArray values As String()) As Byte()
+        Dim creator As New Barcode.Creator_39
+        Using page As New Bitmap(850, 300 * Math.Max(1, values.Length))
+            Using g As Graphics = Graphics.FromImage(page)
+                g.Clear(Color.White)
+                For i As Integer = 0 To values.Length - 1
+                    g.DrawImage(creator.GetBarcode(values(i)), 60, 60 + 300 * i)
+                Next
+            End Using
+            Dim ms As New MemoryStream
+            page.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+            Return ms.ToArray
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub BarcodesOfASheetAreReadBackFromTheDocument()
+        Dim doc As New Document With {.Extension = "PNG", .BinaryData = BarcodePage("00F00", "INV-42")}
+        Dim texts As List(Of String) = doc.ReadBarcodes("").Select(Function(b) b.Text).OrderBy(Function(t) t).ToList
+        Assert.Equal(New List(Of String) From {"00F00", "INV-42"}, texts)
+    End Sub
+
+    <Fact>
+    Public Sub APageWithoutBarcodesGivesNone()
+        Dim doc As New Document With {.Extension = "PNG", .BinaryData = BarcodePage()}
+        Assert.Empty(doc.ReadBarcodes(""))
+    End Sub
+
+    ''' <summary>An uncompressed black-and-white TIFF of the given number of 200 x 260 pages.</summary>
+    Private Shared Function Tiff(pages As Integer) As Byte()
+        Const W As Integer = 200, H As Integer = 260, RowBytes As Integer = (W + 7) \ 8
+        Dim ms As New MemoryStream
+        Dim bw As New BinaryWriter(ms)
+        bw.Write(New Byte() {&H49, &H49, 42, 0})
+        Dim nextIfd As Long = ms.Position
+        bw.Write(0UI)
+        For p As Integer = 0 To pages - 1
+            Dim dataAt As UInteger = CUInt(ms.Position)
+            For y As Integer = 0 To H - 1
+                For x As Integer = 0 To RowBytes - 1
+                    bw.Write(If(y Mod 40 < 20 AndAlso x = p, CByte(0), CByte(&HFF)))
+                Next
+            Next
+            Dim ifdAt As UInteger = CUInt(ms.Position)
+            ms.Position = nextIfd : bw.Write(ifdAt) : ms.Position = ifdAt
+            Dim tags As UInteger()() = {New UInteger() {256, 4, W}, New UInteger() {257, 4, H}, New UInteger() {258, 3, 1}, New UInteger() {259, 3, 1},
+                New UInteger() {262, 3, 1}, New UInteger() {273, 4, dataAt}, New UInteger() {277, 3, 1}, New UInteger() {278, 4, H}, New UInteger() {279, 4, RowBytes * H}}
+            bw.Write(CUShort(tags.Length))
+            For Each t As UInteger() In tags
+                bw.Write(CUShort(t(0))) : bw.Write(CUShort(t(1))) : bw.Write(1UI)
+                If t(1) = 3 Then bw.Write(CUShort(t(2))) : bw.Write(0US) Else bw.Write(t(2))
+            Next
+            nextIfd = ms.Position
+            bw.Write(0UI)
+        Next
+        Return ms.ToArray
+    End Function
+
+    <Fact>
+    Public Sub AMultiPageTiffBecomesAPdfWithTheSamePageCount()
+        Dim doc As New Document With {.Extension = "TIF", .BinaryData = Tiff(3)}
+        Assert.Equal(3, Rendition.CountPagesPDF(FBFunctions.ConvertToPDF(doc)))
+    End Sub
+End Class

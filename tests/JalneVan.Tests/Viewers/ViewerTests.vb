@@ -1,0 +1,102 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+
+''' <summary>
+''' The archive viewer's window (Viewers.Forms.frmMainViewer with a FullViewer) over a small
+''' folder archive, opened as 008 opens it (J2, J8, J12). Run under Mono with Xvfb and
+''' MONO_IOMAP=all.
+''' </summary>
+Public Class ViewerTests
+
+    ''' <summary>A read-write folder archive with one field, one file and one TIFF page.</summary>
+    Private Shared Function NewArchive() As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "jvview" & Guid.NewGuid().ToString("N")) & "\"
+        Directory.CreateDirectory(dir)
+        System.IO.File.WriteAllText(dir & "archive.fba", "Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
+        Dim w As New JalneVan.Data.DataArchive("", dir)
+        w.OpenConnection()
+        w.GetCollection_Projects(New JalneVan.ProjectCollection())
+        w.SaveObjectItem_Field(New JalneVan.Field With {.Name = "Policy", .Number = 1, .ProjectID = 1})
+        Dim fil As New JalneVan.File With {.ProjectID = 1}
+        fil.Field(1) = "A-100"
+        Dim fileID As Long = w.SaveObjectItem_File(fil)
+        Dim tiff As Byte()
+        Using bmp As New Bitmap(200, 100), ms As New MemoryStream()
+            Graphics.FromImage(bmp).Clear(Color.White)
+            bmp.Save(ms, Imaging.ImageFormat.Tiff)
+            tiff = ms.ToArray()
+        End Using
+        w.SaveObjectItem_Document(New JalneVan.Document With {.DocumentID = 7, .FileID = fileID, .Name = "Page 1", .Extension = "TIF", .BinaryData = tiff})
+        w.CloseConnection()
+        Return dir
+    End Function
+
+    ''' <summary>Opens the archive the way 008 does and pumps messages until the viewer has drawn.</summary>
+    Private Shared Function OpenViewer(dir As String) As JalneVan.Viewers.Forms.frmMainViewer
+        Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", dir)
+        Dim biz As New JalneVan.Business.Standard(data)
+        data.OpenConnection()
+        biz.Login("", "")
+        biz.Projects = biz.LoggedInUser.Projects
+        biz.Projects(0).Fields.Fill()
+        biz.Projects(0).Files.Fill()
+        Dim frm As New JalneVan.Viewers.Forms.frmMainViewer With {.AutoPosition = False}
+        Dim viewer = CType(frm.FullViewer, JalneVan.Viewers.FullViewer)
+        viewer.FBBusiness = biz
+        viewer.Project = biz.Projects(0)
+        viewer.Fields = biz.Projects(0).Fields
+        viewer.Files = biz.Projects(0).Files
+        viewer.ShowFileViewer = True
+        frm.ShowData(False)
+        Dim until As Date = Now.AddSeconds(20)
+        Do While Now < until AndAlso frm.FullViewer.DocumentViewer.Document Is Nothing
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub MainViewerShowsArchiveFileInTreeAndItsPageInDocView()
+        Dim frm = OpenViewer(NewArchive())
+        Try
+            Dim tree = CType(frm.FullViewer.FileViewer.DisplayContainer, TreeView)
+            Dim fileNode As TreeNode = tree.Nodes(0).Nodes(0)
+            Assert.Equal("A-100", fileNode.Text)
+            Dim doc As JalneVan.Document = frm.FullViewer.DocumentViewer.Document
+            Assert.NotNull(doc)
+            Assert.Equal(7L, doc.DocumentID)
+            Assert.NotNull(frm.FullViewer.DocumentViewer.CurrentDocView)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CheckingAFileNodeByMouseChecksItsPages()
+        Dim frm = OpenViewer(NewArchive())
+        Try
+            Dim tree = CType(frm.FullViewer.FileViewer.DisplayContainer, TreeView)
+            tree.CheckBoxes = True
+            Dim fileNode As TreeNode = tree.Nodes(0).Nodes(0)
+            fileNode.Checked = True
+            Dim panel As Object = tree.Parent
+            panel.GetType().GetMethod("TreeView1_AfterCheck", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                .Invoke(panel, New Object() {tree, New TreeViewEventArgs(fileNode, TreeViewAction.ByMouse)})
+            Dim pages As New List(Of TreeNode)
+            Dim stack As New Stack(Of TreeNode)(fileNode.Nodes.Cast(Of TreeNode))
+            Do While stack.Count > 0
+                Dim n = stack.Pop()
+                If TypeOf n.Tag Is JalneVan.Document Then pages.Add(n)
+                For Each c As TreeNode In n.Nodes
+                    stack.Push(c)
+                Next
+            Loop
+            Assert.NotEmpty(pages)
+            Assert.All(pages, Sub(p) Assert.True(p.Checked))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,91 @@
+Imports JalneVan
+Imports JalneVan.Actions
+Imports JalneVan.Conditions
+
+''' <summary>
+''' Routing rules as the routing loop runs them (J33, J35): Rule.Process evaluates the condition
+''' terms, and MoveToStep leaves the target step in GoToStepNumber for RouteMainLoop.
+''' </summary>
+Public Class RuleTests
+
+    Private Shared Function NewContext() As RoutingRuleContext
+        Return New RoutingRuleContext With {.Business = New JalneVan.Business.Standard(), .Project = New Project, .Route = New Route, .Dictionary = New System.Collections.Hashtable}
+    End Function
+
+    ''' <summary>A rule moving to ToStep when Left &gt; Right (numeric terms).</summary>
+    Private Shared Function MoveWhenGreater(left As String, right As String, toStep As Integer) As Rule
+        Dim r As New Rule With {.Name = "Greater", .RunWhen = FBEnumerations.RoutingRuleRunWhen.OnLeaveStepOnly}
+        r.Conditions.Add(New TermCondition With {
+            .LeftTerm = New LiteralTerm(left, FBEnumerations.RoutingRuleTermEvaluationType.Numeric),
+            .RightTerm = New LiteralTerm(right, FBEnumerations.RoutingRuleTermEvaluationType.Numeric),
+            .C_Operator = TermCondition.TermConditionOperator.GreaterThan})
+        r.Actions.Add(New MoveToStep With {.Order = 1, .ToStepNumber = toStep})
+        Return r
+    End Function
+
+    ''' <summary>Runs the rules in order the way the routing loop does, stopping on StopRules.</summary>
+    Private Shared Function RunRules(ctx As RoutingRuleContext, ParamArray rules As Rule()) As FBEnumerations.RoutingRuleResult
+        Dim result As FBEnumerations.RoutingRuleResult
+        For Each r As Rule In rules
+            r.Context = ctx
+            result = r.Process()
+            If result = FBEnumerations.RoutingRuleResult.StopRules OrElse result = FBEnumerations.RoutingRuleResult.StopStep Then Exit For
+        Next
+        Return result
+    End Function
+
+    Private Shared Function Otherwise(toStep As Integer) As Rule
+        Dim r As New Rule With {.Name = "Otherwise"}
+        r.Conditions.Add(New AlwaysTrue)
+        r.Actions.Add(New MoveToStep With {.Order = 1, .ToStepNumber = toStep})
+        Return r
+    End Function
+
+    <Fact>
+    Public Sub TermConditionRoutesFileToNextStep()
+        Dim ctx As RoutingRuleContext = NewContext()
+        Dim result = RunRules(ctx, MoveWhenGreater("5", "3", 2), Otherwise(3))
+        Assert.Equal(FBEnumerations.RoutingRuleResult.StopRules, result)
+        Assert.Equal(2, ctx.GoToStepNumber)
+        ' The routing loop routes to GoToStepNumber when StopStep is 1.
+        Assert.Equal(1, ctx.Dictionary("StopStep"))
+    End Sub
+
+    <Fact>
+    Public Sub FailingTermSendsFileTheOtherWay()
+        Dim ctx As RoutingRuleContext = NewContext()
+        RunRules(ctx, MoveWhenGreater("1", "3", 2), Otherwise(3))
+        Assert.Equal(3, ctx.GoToStepNumber)
+    End Sub
+
+    <Fact>
+    Public Sub RuleWithTermsAndActionsRoundTrips()
+        Dim r As Rule = MoveWhenGreater("5", "3", 4)
+        r.Actions.Add(New SetVariable With {.Order = 2, .VariableName = "Amount", .Term = New LiteralTerm("12", FBEnumerations.RoutingRuleTermEvaluationType.Numeric)})
+        Dim back As Rule = CType(FBFunctions.DeserializeFromString(FBFunctions.SerializeToString(r), GetType(Rule)), Rule)
+
+        Dim tc As TermCondition = Assert.IsType(Of TermCondition)(back.Conditions(0))
+        Assert.Equal("5", Assert.IsType(Of LiteralTerm)(tc.LeftTerm).LiteralValue)
+        Assert.Equal(TermCondition.TermConditionOperator.GreaterThan, tc.C_Operator)
+        Assert.Equal(4, Assert.IsType(Of MoveToStep)(back.Actions(0)).ToStepNumber)
+        Dim sv As SetVariable = Assert.IsType(Of SetVariable)(back.Actions(1))
+        Assert.Equal("12", CType(sv.Term, LiteralTerm).LiteralValue)
+        Assert.Equal(FBEnumerations.RoutingRuleRunWhen.OnLeaveStepOnly, back.RunWhen)
+    End Sub
+
+    <Fact>
+    Public Sub AnyRuleWithoutConditionsRunsNoAction()
+        Dim ctx As RoutingRuleContext = NewContext()
+        Dim r As New Rule With {.EvaluationType = FBEnumerations.RoutingRuleEvaluationType.Or}
+        r.Actions.Add(New MoveToStep With {.ToStepNumber = 7})
+        RunRules(ctx, r)
+        Assert.NotEqual(7, ctx.GoToStepNumber)
+    End Sub
+
+    <Fact>
+    Public Sub UnknownTermTypeIsRejectedOnLoad()
+        Dim xml As String = FBFunctions.SerializeToString(MoveWhenGreater("5", "3", 2)).Replace("JalneVan.Conditions.LiteralTerm", "JalneVan.Rule")
+        ' A term element naming a type that is not a Term makes the whole rule unreadable.
+        Assert.Null(FBFunctions.DeserializeFromString(xml, GetType(Rule)))
+    End Sub
+End Class
