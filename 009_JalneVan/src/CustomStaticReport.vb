@@ -159,7 +159,7 @@ Public Class CustomStaticReport
         End Set
     End Property
 
-    Public Property FBReport As Report
+    Public Property FBReport As Report Implements Interfaces.iAutomationReport.FBReport
         Get
             Return m_Report
         End Get

@@ -163,6 +163,17 @@ Public Class FBEnumerations
     End Enum
 
     ''' <summary>
+    ''' The document viewer's names for the PluginViewerDisplay values: not shown, shown in the
+    ''' viewer, opened in the browser, opened as a popup.
+    ''' </summary>
+    Public Enum ViewerDisplay
+      DoNotDisplay = PluginViewerDisplay.None
+      MinimizeCurrentWindowExternal = PluginViewerDisplay.InBrowser
+      DisplayCurrentWindow = PluginViewerDisplay.InViewer
+      MinimizeCurrentWindowInline = PluginViewerDisplay.Passive
+    End Enum
+
+    ''' <summary>
     ''' Unknown 0, Hidden 1, Visible 2.
     ''' </summary>
     <Serializable>
@@ -3191,6 +3202,77 @@ Public Class FBEnumerations
     None = 0
   End Enum
 
+  ''' <summary>
+  ''' Names the viewer and the admin screens use for existing values: task buttons
+  ''' (RouteStepTaskButtonAction), search scope objects (ObjectType), field security
+  ''' (FieldSecurityAccessRights), queue sort (SortDirection) and template screens
+  ''' (TemplateScreenMode).
+  ''' </summary>
+  Public Enum ActionTypes
+    DoNothing = RouteStepTaskButtonAction.None
+    Print_Document = RouteStepTaskButtonAction.Print
+    Execute_Plugin = RouteStepTaskButtonAction.PlugIn
+    Display_Checklist = RouteStepTaskButtonAction.ShowChecklist
+    Reassign_Routed_Item = RouteStepTaskButtonAction.ReassignToUser
+    Assign_or_Return = RouteStepTaskButtonAction.AssignToMe
+  End Enum
+
+  Public Enum ScopeObject As Long
+    Project = ObjectType.Project
+    File = ObjectType.File
+    Document = ObjectType.Document
+    EForm = ObjectType.Eform
+    EFormData = ObjectType.EformData
+  End Enum
+
+  Public Enum EditSecure
+    Read_Only = FieldSecurityAccessRights.ReadOnlyAccess
+    Hidden = FieldSecurityAccessRights.NoAccess
+  End Enum
+
+  Public Enum QueueItemsSortType
+    Ascending = SortDirection.Ascending
+    Descending = SortDirection.Descending
+  End Enum
+
+  Public Enum TemplateScreen
+    MatchingValues = TemplateScreenMode.MatchZones
+    FieldsSetup = TemplateScreenMode.IndexZones
+  End Enum
+
+  ''' <summary>
+  ''' Users a route step may name instead of a real one (negative user IDs): Author -2 is the
+  ''' originator and CreatingUser -3 the user who filed the document, as routing resolves them;
+  ''' NoQueue -1 leaves the item in no one's queue.
+  ''' </summary>
+  Public Enum ReservedUsers As Long
+    NoQueue = -1
+    Author = -2
+    CreatingUser = -3
+  End Enum
+
+  ''' <summary>
+  ''' Which way a document connection links, in the order the connection settings offer them.
+  ''' </summary>
+  Public Enum DocumentConnectionDirection
+    ConnectionToRelated = 0
+    Unrelated = 1
+    RelatedToConnection = 2
+  End Enum
+
+  ''' <summary>
+  ''' Automatic steps of a route step task as the document viewer tests them. None is the
+  ''' task action None; the others name no RouteStepTaskWorkflowAction value, so no stored task
+  ''' takes them in this client.
+  ''' </summary>
+  Public Enum AutoStep
+    None = RouteStepTaskWorkflowAction.None
+    InformOnly = -1
+    ReturnIfUserPicklist = -2
+    ReturnIfTextElementsAre = -3
+    ReturnIfMonetaryRange = -4
+  End Enum
+
   <Serializable>
   Public Enum ReportLevel
     <System.ComponentModel.Description("All")> LevelAll = 0
@@ -3393,6 +3475,10 @@ Public Class FBEnumerations
     <System.ComponentModel.Description("Records Declaration")> RecordsDeclaration
     <System.ComponentModel.Description("Records Destruction")> RecordsDestruction
     <System.ComponentModel.Description("Workflow Summary Emails")> WorkflowSummaryEmails
+    <System.ComponentModel.Description("Email Manager")> EmailManager
+    <System.ComponentModel.Description("Fax Manager")> FaxManager
+    ' The viewer's name for a route of no known type.
+    None = Unknown
 
   End Enum
 
@@ -3672,6 +3758,8 @@ Public Class FBEnumerations
   Public Enum TemplateScreenMode
     MatchZones
     IndexZones
+    MatchingValues = MatchZones
+    IndexFields = IndexZones
   End Enum
 
   ''' <summary>
@@ -3820,6 +3908,8 @@ Public Class FBEnumerations
     <System.ComponentModel.Description("Scan Viewer")> ScanViewer
     <System.ComponentModel.Description("Report Viewer")> ReportViewer
     <System.ComponentModel.Description("Portal")> Portal
+    ' Same number as Core.Models.Enums.ViewerContextType.Internal.
+    <System.ComponentModel.Description("Internal")> Internal = 10
     <System.ComponentModel.Description("Custom Viewer")> CustomViewer = 999
   End Enum
 

@@ -47,7 +47,7 @@ Partial Public Class FBFunctions
         If TypeOf currentControl.Tag Is Field Then
             tag = CType(currentControl.Tag, Field)
         Else
-            If TypeOf currentControl.Tag Is UI.Forms.frmIndexing.FieldKeyValue Then
+            If TypeOf currentControl.Tag Is Viewers.FieldKeyValue Then
                 tag = currentControl.Tag.Fields
             Else
                 tag = currentControl.Tag.fld
@@ -82,7 +82,7 @@ Partial Public Class FBFunctions
                 If TypeOf comboBox.Tag Is Field Then
                     currentComboBoxField = CType(comboBox.Tag, Field)
                 Else
-                    If TypeOf comboBox.Tag Is UI.Forms.frmIndexing.FieldKeyValue Then
+                    If TypeOf comboBox.Tag Is Viewers.FieldKeyValue Then
                         currentComboBoxField = comboBox.Tag.Fields
                     Else
                         currentComboBoxField = comboBox.Tag.Fld
@@ -126,7 +126,7 @@ Partial Public Class FBFunctions
             If TypeOf (nextControl.Tag) Is Field Then
                 childField = CType(nextControl.Tag, Field)
             Else
-                If TypeOf (nextControl.Tag) Is UI.Forms.frmIndexing.FieldKeyValue Then
+                If TypeOf (nextControl.Tag) Is Viewers.FieldKeyValue Then
                     childField = nextControl.Tag.Fields
                 Else
                     childField = nextControl.Tag.Fld
@@ -169,7 +169,7 @@ Partial Public Class FBFunctions
         If TypeOf currentControl.Tag Is Field Then
             tag = CType(currentControl.Tag, Field)
         Else
-            If TypeOf (currentControl.Tag) Is UI.Forms.frmIndexing.FieldKeyValue Then
+            If TypeOf (currentControl.Tag) Is Viewers.FieldKeyValue Then
                 tag = currentControl.Tag.Fields
             Else
                 tag = currentControl.Tag.fld
@@ -435,7 +435,7 @@ Partial Public Class FBFunctions
                 If TypeOf _comboBox.Tag Is Field Then
                     tag = CType(_comboBox.Tag, Field)
                 Else
-                    If TypeOf currentControl.Tag Is UI.Forms.frmIndexing.FieldKeyValue Then
+                    If TypeOf currentControl.Tag Is Viewers.FieldKeyValue Then
                         tag = _comboBox.Tag.Fields
                     Else
                         tag = _comboBox.Tag.fld

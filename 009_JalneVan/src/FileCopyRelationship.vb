@@ -83,11 +83,24 @@ Public Class FileCopyRelationship
     End Property
 
 
+    ''' <summary>
+    ''' The field mappings and the matches of this relationship; their Fill is limited to it.
+    ''' </summary>
+    Public Property FileCopyRelationshipMapping As New FileCopyRelationshipMappingCollection
+    Public Property FileCopyRelationshipMatch As New FileCopyRelationshipMatchCollection
+
     Public Overrides Sub UpdateChildIDs()
+    End Sub
+
+    Friend Overrides Sub WireCollections()
+        MyBase.WireCollection(FileCopyRelationshipMapping)
+        MyBase.WireCollection(FileCopyRelationshipMatch)
+        MyBase.WireCollections()
     End Sub
 
     Public Sub New()
         m_ObjectType = FBEnumerations.ObjectType.FileCopyRelationship
+        WireCollections()
     End Sub
 
 End Class

@@ -161,7 +161,7 @@ Public Class GenericReport
         End Set
     End Property
 
-    Public Property FBReport() As Report
+    Public Property FBReport() As Report Implements Interfaces.iAutomationReport.FBReport
         Get
             Return m_Report
         End Get

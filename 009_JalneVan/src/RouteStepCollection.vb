@@ -206,7 +206,7 @@ Public Class RouteStepCollection
         Next
         Return Nothing
     End Function
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("Name")
     End Sub
 

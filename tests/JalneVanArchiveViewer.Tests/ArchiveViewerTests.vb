@@ -77,6 +77,9 @@ Public Module Harness
                         f.Invoke(New Action(Sub() If PrintNodes(f) > 0 Then f.Close()))
                     ElseIf Not TypeOf f Is JalneVan.ArchiveViewer.frmSplash AndAlso Not TypeOf f Is JalneVan.ArchiveViewer.frmMain Then
                         f.Invoke(New Action(Sub()
+                                                Dim fi = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                                If fi IsNot Nothing Then Console.WriteLine("  MSG: " & CStr(fi.GetValue(f)))
+                                                Console.WriteLine(Environment.StackTrace)
                                                 For Each c As Control In f.Controls
                                                     Console.WriteLine("  " & c.Text)
                                                 Next

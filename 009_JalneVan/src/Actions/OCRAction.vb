@@ -544,7 +544,7 @@ Namespace Actions
                 Dim tempWord As New Word With {
                     .Height = 10,
                     .Left = 0,
-                    .Text = "No OCR",
+                    .buv = "No OCR",
                     .Top = 0,
                     .Width = 10}
 

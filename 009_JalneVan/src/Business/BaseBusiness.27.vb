@@ -60,7 +60,7 @@ Partial Public MustInherit Class BaseBusiness
 
         Select Case FBRoute.ParentRouteType
 
-            Case RouteType.ActiveDirectory, RouteType.ExchangeImport, RouteType.FolderImport, RouteType.SiteOCR
+            Case RouteType.ActiveDirectory, RouteType.EmailManager, RouteType.FaxManager, RouteType.SiteOCR
             Case Else
                 If LicenseWorkFlow = False Then
                     Throw New FBException(ErrorCodes.Security_Insufficient_Permissions, New Exception("License does not allow Workflow"), Me)

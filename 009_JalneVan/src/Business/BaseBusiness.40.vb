@@ -1,5 +1,3 @@
-Imports JalneVan.FBEventArgs
-
 Namespace Business
     Partial Public MustInherit Class BaseBusiness
         Implements IDisposable, ILog
@@ -131,6 +129,80 @@ Namespace Business
                 Throw New FBException(FBEnumerations.ErrorCodes.Security_License_Limits_Exceeded, New Exception("The licence allows " & Allowed & " files."), Me)
             End If
         End Sub
+
+        ''' <summary>
+        ''' Licence state for the settings screen: Unlicensed without a valid licence code,
+        ''' LicenseExpired past its expiry date, else LicensedButInvalidValidation, since only the
+        ''' validation service (ValidateLicense) can confirm an installation. Detail says why.
+        ''' </summary>
+        Public Function LicenseLevel(ByRef Detail As String, ByVal LicenseCode As String) As FBEnumerations.SystemLicenseLevel
+            If Not LoadLicense() Then
+                Detail = "No valid licence is installed."
+                Return FBEnumerations.SystemLicenseLevel.Unlicensed
+            End If
+            If m_License.ContainsKey("ExpirationDate") Then
+                Try
+                    If DateTime.Now >= GetLicenseExpirationDate(CStr(m_License("ExpirationDate"))) Then
+                        Detail = "The licence has expired."
+                        Return FBEnumerations.SystemLicenseLevel.LicenseExpired
+                    End If
+                Catch ex As Exception
+                    Detail = "The licence expiry date cannot be read."
+                    Return FBEnumerations.SystemLicenseLevel.LicensedButInvalidValidation
+                End Try
+            End If
+            Detail = "The installation has not been validated."
+            Return FBEnumerations.SystemLicenseLevel.LicensedButInvalidValidation
+        End Function
+
+        Public Function GetLicenseValidationExpiresString() As String
+            Return "Validation required"
+        End Function
+
+        ''' <summary>
+        ''' Documents in the data object, from its licence summary (as GetErrorCount reads errors).
+        ''' </summary>
+        Public Function GetDocumentCount() As Long
+            Dim td As New Encryption.TripleDES
+            td.IV = "<license-iv>"
+            td.Key = "<license-key>"
+            Dim Summary As String = td.DecryptString(System.Convert.FromBase64String(m_DataObject.LicenseSummary))
+            Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(Summary, "(?:^|\s)DocCount=(\d+)")
+            If Not m.Success Then Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception("Error reading Document Count.  Possible version mismatch."), Me)
+            Return CLng(m.Groups(1).Value)
+        End Function
+
+        ''' <summary>
+        ''' Asks the validation service to validate this installation's licence. Message and
+        ''' Detail carry its answer; any failure to reach it is a refusal with its message.
+        ''' </summary>
+        Public Function ValidateLicense(ByRef Message As String, ByRef Detail As String) As Boolean
+            Try
+                Dim SQLDatabase As String = String.Empty
+                Dim SQLInstance As String = String.Empty
+                SQLDatabaseAndInstance(SQLDatabase, SQLInstance)
+                Dim Hash As String = Encryption.Standard.HashString_ByAlogrithm(FBEnumerations.HashAlgorithm.SHA1, Settings.GetPropertyValue("License"))
+                Dim Service As New ValidateService.ValidateService()
+                Return Service.ValidateCheck73(Message, Detail, Hash, DateTime.Now, VersionNumber(), SQLInstance, 0, 0, 0, 0, 0, CInt(LicenseMaxUsers), 0, SQLDatabase)
+            Catch ex As Exception
+                Message = ex.Message
+                Return False
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' Sends the customer details for a licence the validation service could not match.
+        ''' </summary>
+        Public Function ValidateLicenseNoMatch(ByRef Message As String, ByVal License As String, ByVal ClientName As String, ByVal ContactFirstName As String, ByVal ContactLastName As String,
+                                               ByVal ContactEmail As String, ByVal ContactPhone As String, ByVal PurchaseReseller As String, ByVal PurchaseDate As Date) As Boolean
+            Try
+                Dim Service As New ValidateService.ValidateService()
+                Return Service.RecordNoMatch(Message, Encryption.Standard.HashString_ByAlogrithm(FBEnumerations.HashAlgorithm.SHA1, License), 0, ClientName, ContactFirstName, ContactLastName, ContactEmail, ContactPhone, PurchaseReseller, PurchaseDate)
+            Catch ex As Exception
+                Message = ex.Message
+                Return False
+            End Try
+        End Function
 
         ''' <summary>
         ''' After a SQL Server login: a licence holds only for the database and instance it was

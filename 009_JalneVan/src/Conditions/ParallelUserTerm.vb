@@ -100,7 +100,7 @@ Public Class ParallelUserTerm
                     splitAction = routingRule.Actions(0)
                 End If
             End If
-            If Not splitAction Is Nothing AndAlso splitAction.SelectedRole = DiagramDesigner.EditStreamRoleWindow.RoleType.Parallel AndAlso splitAction.MultiStream Then
+            If Not splitAction Is Nothing AndAlso splitAction.SelectedRole = FBEnumerations.SplitStencilRole.Split AndAlso splitAction.MultiStream Then
                 multiStreamCodes.Add(splitAction.Code)
             End If
         Next

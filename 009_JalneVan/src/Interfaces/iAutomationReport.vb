@@ -1,6 +1,7 @@
 Namespace Interfaces
 Public Interface iAutomationReport
     Property FBBusiness() As Business.BaseBusiness
+    Property FBReport() As Report
     Property RouteID() As Int32
     Sub LoadControls(ByVal targetControl As System.Windows.Forms.Control)
     Sub Init()

@@ -621,7 +621,8 @@ Namespace Viewers
             End If
             ' No handle is shown without a current annotation, for annotations with sync disabled,
             ' or for text annotations.
-            If Not m_CurrentAnno Is Nothing Then
+            ' Mono repaints (Refresh) when Enabled changes, also while ClearData runs without a page image.
+            If Not m_CurrentAnno Is Nothing AndAlso PictureBox1.Image IsNot Nothing Then
                 If Not (m_CurrentAnno.SyncFlag = Global.Core.Models.Enums.ObjectSyncFlag.Disabled) Then
                     If Not (m_CurrentAnno.Type = AnnoType.Text) Then
                         picResize.Visible = False

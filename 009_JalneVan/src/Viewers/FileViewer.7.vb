@@ -583,7 +583,8 @@ Partial Public Class FileViewer
         Catch ex As Exception
 
         Finally
-            MyBase.Dispose()
+            ' Mono raises Disposed from every Dispose call, with IsDisposed already set: this stops the loop.
+            If Not Me.IsDisposed Then MyBase.Dispose()
 
         End Try
 

@@ -12,7 +12,7 @@ Partial Friend Class FileViewer_TreeView
     ''' <summary>
     ''' The file current in the tree (set as nodes are chosen).
     ''' </summary>
-    Public ReadOnly Property File As File
+    Public ReadOnly Property File As File Implements Interfaces.Viewers.iFileViewerPanel.File
         Get
             Return m_File
         End Get

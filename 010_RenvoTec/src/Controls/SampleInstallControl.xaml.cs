@@ -12,7 +12,6 @@ using System.Runtime.Remoting.Lifetime;
 using JalneVan.Business;
 using JalneVan.Data;
 using System.Linq;
-using Core.Models;
 using ICSharpCode.SharpZipLib.Core;
 using System.Drawing;
 using ICSharpCode.SharpZipLib.Zip;

@@ -15,7 +15,6 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
 using System.Windows.Media.Imaging;
-using Core.Models;
 using System.Windows.Media;
 
 namespace RenvoTec.Controls

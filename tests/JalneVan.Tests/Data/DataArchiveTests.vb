@@ -1,6 +1,6 @@
 ''' <summary>
-''' The folder archive (Data.DataArchive) as the archive viewer opens it (J2). Paths are built with
-''' backslashes by the code under test, so these run under Mono with MONO_IOMAP=all.
+''' The folder archive (Data.DataArchive) as the archive viewer opens it (J2). The code under test joins
+''' paths with backslashes: run under Mono with MONO_IOMAP=all, as the programs are, so the archive is a folder.
 ''' </summary>
 Public Class DataArchiveTests
 

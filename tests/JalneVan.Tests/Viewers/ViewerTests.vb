@@ -72,6 +72,40 @@ Public Class ViewerTests
         End Try
     End Sub
 
+    Private Shared Function Friendly(owner As Object, name As String) As Object
+        Return owner.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(owner)
+    End Function
+
+    ''' <summary>J13: AnnoRect, a drag on the page, a colour item and AnnoSave.</summary>
+    <Fact>
+    Public Sub RectangleDrawnThroughAnnoRectIsSavedWithItsColour()
+        Dim frm = OpenViewer(NewArchive())
+        Try
+            Dim dv As Object = frm.FullViewer.DocumentViewer
+            Dim view As Object = dv.CurrentDocView
+            Dim pic = CType(Friendly(view, "PictureBox1"), PictureBox)
+            Dim until As Date = Now.AddSeconds(20)
+            Do While Now < until AndAlso pic.Image Is Nothing
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+            CType(Friendly(dv, "AnnoRect"), ToolStripItem).PerformClick()
+            For Each m In {"PictureBox1_MouseDown", "PictureBox1_MouseMove", "PictureBox1_MouseUp"}
+                Dim x As Integer = If(m.EndsWith("Down"), 10, 60)
+                view.GetType().GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                    .Invoke(view, New Object() {pic, New MouseEventArgs(MouseButtons.Left, 1, x, x, 0)})
+            Next
+            CType(Friendly(dv, "BlueToolStripMenuItem"), ToolStripItem).PerformClick()
+            CType(Friendly(dv, "AnnoSave"), ToolStripItem).PerformClick()
+            Dim anno As JalneVan.Annotation = dv.Document.Annotations(0)
+            Assert.Equal(JalneVan.FBEnumerations.AnnoType.Rectangle, anno.Type)
+            Assert.Equal(JalneVan.FBEnumerations.AnnoColor.Blue, anno.Color)
+            Assert.NotEqual(0L, anno.ID)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CheckingAFileNodeByMouseChecksItsPages()
         Dim frm = OpenViewer(NewArchive())

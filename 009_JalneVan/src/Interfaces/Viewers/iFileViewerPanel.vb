@@ -54,6 +54,7 @@ Public Interface iFileViewerPanel
     Property Files As FileCollection
     Property FileID As Long
     Property DocumentID As Long
+    ReadOnly Property File As File
 
     Property ExpandFilesOnShowData As Boolean
     Property ExpandAllOnShowData As Boolean

@@ -70,16 +70,21 @@ Namespace UI.Forms
         ''' Set by the workflow file search form (frmWFFileSearch).
         ''' </summary>
         Public Property ApplyVariables As Boolean
-        Private pnlFields As New TableLayoutPanel
+        ''' <summary>
+        ''' One FlowLayoutPanel a field, holding its label and the boxes FIELDn and FIELDTOn (the
+        ''' workflow find form reads and fills them by these names).
+        ''' </summary>
+        Friend WithEvents FlowLayoutPanel1 As New FlowLayoutPanel
         Private m_Boxes As New Dictionary(Of Integer, TextBox())
 
         Public Sub New()
             Me.FBCaptionTitle = "Find File"
             Me.Size = New Size(520, 360)
-            pnlFields.Dock = DockStyle.Fill
-            pnlFields.AutoScroll = True
-            pnlFields.ColumnCount = 3
-            Me.Controls.Add(pnlFields)
+            FlowLayoutPanel1.Dock = DockStyle.Fill
+            FlowLayoutPanel1.AutoScroll = True
+            FlowLayoutPanel1.FlowDirection = FlowDirection.TopDown
+            FlowLayoutPanel1.WrapContents = False
+            Me.Controls.Add(FlowLayoutPanel1)
         End Sub
 
         Private Sub FileSearch_Load(sender As Object, e As System.EventArgs) Handles Me.Load
@@ -88,15 +93,15 @@ Namespace UI.Forms
                 Dim Lbl As New System.Windows.Forms.Label
                 Lbl.Text = Fld.Name
                 Lbl.AutoSize = True
-                Dim Boxes() As TextBox = {New TextBox With {.Width = 170}, New TextBox With {.Width = 170}}
+                Dim Boxes() As TextBox = {New TextBox With {.Width = 170, .Name = "FIELD" & Fld.Number}, New TextBox With {.Width = 170, .Name = "FIELDTO" & Fld.Number}}
                 If FileFilter IsNot Nothing Then
                     Boxes(0).Text = FileFilter.Field(Fld.Number)
                     Boxes(1).Text = FileFilter.FieldTo(Fld.Number)
                 End If
                 m_Boxes(Fld.Number) = Boxes
-                pnlFields.Controls.Add(Lbl)
-                pnlFields.Controls.Add(Boxes(0))
-                pnlFields.Controls.Add(Boxes(1))
+                Dim Row As New FlowLayoutPanel With {.AutoSize = True, .WrapContents = False}
+                Row.Controls.AddRange(New Control() {Lbl, Boxes(0), Boxes(1)})
+                FlowLayoutPanel1.Controls.Add(Row)
             Next
         End Sub
 

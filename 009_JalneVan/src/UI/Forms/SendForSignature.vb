@@ -16,7 +16,7 @@ Public Class SendForSignature
     Public EmailSubject As String = ""
     Public EmailBody As String = ""
     Public IsTemplateChecked As Boolean = False
-    Public Templates As TemplateCollection = Nothing
+    Public Templates As DocuSign.TemplateCollection = Nothing
     Public DocuSignInstance As DocuSignHelper = Nothing
 
     ' this is a list of Signers entered by the person who is sending the envelope for signature
