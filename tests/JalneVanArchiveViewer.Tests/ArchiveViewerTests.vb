@@ -52,7 +52,8 @@ End Class
 ''' <summary>
 ''' Runs the viewer's Main with the given arguments and, on a second thread, prints the type of every
 ''' form that opens. Other forms than the program's own (a folder dialog, a message box) are closed
-''' at once; frmMainViewer is closed once its tree holds nodes, after their text is printed.
+''' at once; frmMainViewer is closed, after the text of its tree nodes is printed, once the tree has
+''' held nodes for ten polls (about 3 s).
 ''' </summary>
 Public Module Harness
     <STAThread>
@@ -61,6 +62,8 @@ Public Module Harness
         Watcher.Start()
         GetType(JalneVan.ArchiveViewer.frmMain).Assembly.EntryPoint.Invoke(Nothing, New Object() {Args})
     End Sub
+
+    Private Shown As Integer
 
     Private Sub Watch()
         Dim Seen As New List(Of Form)
@@ -74,12 +77,17 @@ Public Module Harness
                         Console.WriteLine("form: " & f.GetType().FullName & " " & f.Text)
                     End If
                     If TypeOf f Is JalneVan.Viewers.Forms.frmMainViewer Then
-                        f.Invoke(New Action(Sub() If PrintNodes(f) > 0 Then f.Close()))
+                        ' Closed on the tenth poll that finds nodes: the tree fills while the viewer's
+                        ' load timer still runs, and closing it inside that tick breaks the tick.
+                        f.Invoke(New Action(Sub()
+                                                If CountNodes(f) > 0 Then Shown += 1
+                                                If Shown = 10 Then
+                                                    CountNodes(f, True)
+                                                    f.Close()
+                                                End If
+                                            End Sub))
                     ElseIf Not TypeOf f Is JalneVan.ArchiveViewer.frmSplash AndAlso Not TypeOf f Is JalneVan.ArchiveViewer.frmMain Then
                         f.Invoke(New Action(Sub()
-                                                Dim fi = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                                If fi IsNot Nothing Then Console.WriteLine("  MSG: " & CStr(fi.GetValue(f)))
-                                                Console.WriteLine(Environment.StackTrace)
                                                 For Each c As Control In f.Controls
                                                     Console.WriteLine("  " & c.Text)
                                                 Next
@@ -92,20 +100,20 @@ Public Module Harness
         Loop
     End Sub
 
-    Private Function PrintNodes(ByVal Parent As Control) As Integer
+    Private Function CountNodes(ByVal Parent As Control, Optional ByVal Print As Boolean = False) As Integer
         Dim n As Integer = 0
         For Each c As Control In Parent.Controls
-            If TypeOf c Is TreeView Then n += PrintNodes(CType(c, TreeView).Nodes)
-            n += PrintNodes(c)
+            If TypeOf c Is TreeView Then n += CountNodes(CType(c, TreeView).Nodes, Print)
+            n += CountNodes(c, Print)
         Next
         Return n
     End Function
 
-    Private Function PrintNodes(ByVal Nodes As TreeNodeCollection) As Integer
+    Private Function CountNodes(ByVal Nodes As TreeNodeCollection, ByVal Print As Boolean) As Integer
         Dim n As Integer = Nodes.Count
         For Each t As TreeNode In Nodes
-            Console.WriteLine("node: " & t.Text)
-            n += PrintNodes(t.Nodes)
+            If Print Then Console.WriteLine("node: " & t.Text)
+            n += CountNodes(t.Nodes, Print)
         Next
         Return n
     End Function

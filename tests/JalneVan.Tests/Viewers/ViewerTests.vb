@@ -97,10 +97,12 @@ Public Class ViewerTests
             Next
             CType(Friendly(dv, "BlueToolStripMenuItem"), ToolStripItem).PerformClick()
             CType(Friendly(dv, "AnnoSave"), ToolStripItem).PerformClick()
-            Dim anno As JalneVan.Annotation = dv.Document.Annotations(0)
+            Dim saved As New JalneVan.AnnotationCollection()
+            CType(dv.Document.FindParent(JalneVan.FBEnumerations.ObjectType.Business), JalneVan.Business.BaseBusiness).WireCollection(saved)
+            saved.Fill()
+            Dim anno As JalneVan.Annotation = Assert.Single(saved.Cast(Of JalneVan.Annotation))
             Assert.Equal(JalneVan.FBEnumerations.AnnoType.Rectangle, anno.Type)
             Assert.Equal(JalneVan.FBEnumerations.AnnoColor.Blue, anno.Color)
-            Assert.NotEqual(0L, anno.ID)
         Finally
             frm.Close()
         End Try
