@@ -1214,7 +1214,7 @@ Namespace Data
 
                     'Filter the new collection by the passed filter'Determine how the file should be added
                     If Annotations.Filter.AnnotationID <> 0 AndAlso Annotation.AnnotationID <> Annotations.Filter.AnnotationID Then Add = False
-                    If Annotations.Filter.DocumentID <> 0 AndAlso Annotation.DocumentID <> Annotations.Filter.DocumentID Then Add = False
+                    If Annotations.Filter.DocumentID <> 0 AndAlso Annotations.Filter.DocumentID <> -999 AndAlso Annotation.DocumentID <> Annotations.Filter.DocumentID Then Add = False
                     If Annotations.Filter.MultiIDs.Count > 0 AndAlso Annotations.Filter.MultiIDs.Contains(Annotation.ID) = False Then Add = False
                     ' -999 means any page, since 0 is a page a caller may ask for.
                     If Annotations.Filter.Page <> -999 AndAlso Annotation.Page <> Annotations.Filter.Page Then Add = False
@@ -2420,7 +2420,7 @@ Namespace Data
             OBJ = CType(Annotation.Clone(), Annotation)
             Me.m_Annotations.Add(OBJ)
 
-            Return Ret
+            Return Annotation.AnnotationID
 
         End Function
 

@@ -64,10 +64,26 @@ Public Class FBHelper
 
     ''' <summary>The designated sender's email for a JalneVan user ID, or an empty string.</summary>
     Public Function GetDesignatedSender(business As Business.BaseBusiness, userId As String) As String
-        For Each sender As DesignatedSender In GetDesignatedSenders(business, Nothing)
+        For Each sender As DesignatedSender In GetDesignatedSenders(business, CType(Nothing, JalneVan.Integration.Integration))
             If CStr(sender.UserID) = userId Then Return sender.DocuSignEmail
         Next
         Return String.Empty
+    End Function
+
+    ''' <summary>The integration's designated senders whose email is an open user of the DocuSign account.</summary>
+    Public Function GetDesignatedSenders(business As Business.BaseBusiness, docuSign As DocuSignHelper) As List(Of DesignatedSender)
+        Dim users As UserInfoCollection = docuSign.GetUserList(False)
+        Return GetDesignatedSenders(business, CType(Nothing, JalneVan.Integration.Integration)).Where(Function(s) users.users.Any(Function(u) String.Equals(u.email, s.DocuSignEmail, StringComparison.OrdinalIgnoreCase))).ToList()
+    End Function
+
+    ''' <summary>"email;JalneVan user name" of the designated sender who created the envelope (audit log UserId), or an empty string.</summary>
+    Public Function GetDesignatedSenderFromEnvelope(business As Business.BaseBusiness, docuSign As DocuSignHelper, envelopeId As String) As String
+        Dim created As AuditEvent = docuSign.GetEnvelopeAuditEvents(envelopeId, "", "").auditEvents.FirstOrDefault(Function(a) a.eventFields.Any(Function(f) f.name = "Action" AndAlso f.value.StartsWith("Envelope Created")))
+        Dim userId As EventField = If(created Is Nothing, Nothing, created.eventFields.FirstOrDefault(Function(f) f.name = "UserId"))
+        If userId Is Nothing Then Return String.Empty
+        Dim email As String = docuSign.GetUserInformation(userId.value).email
+        Dim sender As DesignatedSender = GetDesignatedSenders(business, CType(Nothing, JalneVan.Integration.Integration)).FirstOrDefault(Function(s) String.Equals(s.DocuSignEmail, email, StringComparison.OrdinalIgnoreCase))
+        Return If(sender Is Nothing, String.Empty, sender.DocuSignEmail & ";" & sender.FBUserName)
     End Function
 End Class
 End Namespace
