@@ -195,6 +195,8 @@ Namespace Viewers.Forms
                 m_Editor.Dispose()
                 m_Editor = Nothing
             End If
+            ' The project editor reads the fields as they are: a project selected before it was expanded has them filled here.
+            If TypeOf e.Node.Tag Is Project AndAlso Not CType(e.Node.Tag, Project).Fields.Filled Then CType(e.Node.Tag, Project).Fields.Fill()
             m_Editor = EditorFor(e.Node.Tag)
             If m_Editor IsNot Nothing Then
                 Grid.Visible = False

@@ -1,0 +1,81 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' The mail import settings control (J28) under Mono and Xvfb, and the auto-update command
+''' file that 009 writes and 007 reads (J1).
+''' </summary>
+Public Class MailAndUpdateTests
+
+    Private Shared Function Friendly(owner As Object, name As String) As Object
+        Return owner.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(owner)
+    End Function
+
+    <Fact>
+    Public Sub MailServerTypeShowsItsPanelAndAFailedImapTestIsReported()
+        Dim uc As New JalneVan.ExchangeMailboxImportUC With {.Dock = DockStyle.Fill}
+        Dim frm As New Form
+        frm.Controls.Add(uc)
+        frm.Show()
+        Try
+            Dim tabs = CType(Friendly(uc, "TabControl1"), TabControl)
+            tabs.SelectedTab = CType(Friendly(uc, "TabPageExchange"), TabPage)
+            CType(Friendly(uc, "cmbTypeMailServer"), ComboBox).SelectedItem = "Gmail"
+            Application.DoEvents()
+            For Each p In {"pnlExchangeServer", "pnlPOP3", "pnlIMAP", "pnlIMAPY", "pnlIMAPOthers", "pnlPOPOthers"}
+                Assert.Equal(p = "pnlIMAP", CType(Friendly(uc, p), Panel).Visible)
+            Next
+
+            ' Gmail's test uses port 993; nothing listens there on 127.0.0.1.
+            CType(Friendly(uc, "txtIMAPMailServer"), TextBox).Text = "127.0.0.1"
+            CType(Friendly(uc, "txtIMAPUserName"), TextBox).Text = "user"
+            CType(Friendly(uc, "txtIMAPPassword"), TextBox).Text = "pw"
+            CType(Friendly(uc, "chkIMAPSSL"), CheckBox).Checked = True
+            ' The handler reports through MessageBox: a timer reads the box's text and closes it.
+            Dim shown As String = Nothing
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                       If f.GetType().Name.Contains("MessageBox") Then
+                                           Dim fld = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                           shown = If(fld IsNot Nothing, CStr(fld.GetValue(f)), f.Text)
+                                           f.Close()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            CType(Friendly(uc, "btnIMAPTestCon"), Button).PerformClick()
+            t.Stop()
+            Assert.StartsWith("Error Testing Settings", shown)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    ''' <summary>J1: the command list 009 serializes is read back by 007's own Functions.Deserialize.</summary>
+    <Fact>
+    Public Sub AutoUpdateCommandsWrittenBy009AreReadBy007()
+        Dim list As New JalneVan.AutoUpdate.AutoUpdateCommandCollection
+        list.Add(New JalneVan.AutoUpdate.AutoUpdateFileDelete("C:\App\JalneVan.DLL", True))
+        list.Add(New JalneVan.AutoUpdate.AutoUpdateFileCopy("C:\Tmp\JalneVan.dll", "C:\App\JalneVan.DLL", False))
+        list.Add(New JalneVan.AutoUpdate.AutoUpdateAppStart("C:\App\App.exe", "/x", False))
+
+        Dim root As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until Directory.Exists(Path.Combine(root.FullName, "007_FBAutoUpdateEXE"))
+            root = root.Parent
+        Loop
+        Dim exe As Assembly = Assembly.LoadFrom(Path.Combine(root.FullName, "007_FBAutoUpdateEXE", "src", "bin", "Debug", "net48", "FBAutoUpdateEXE.exe"))
+        Dim read = CType(exe.GetType("FBAutoUpdateEXE.Functions").GetMethod("Deserialize").Invoke(Nothing,
+            New Object() {list.Serialize(), exe.GetType("FBAutoUpdateEXE.AutoUpdateCommandCollection")}), Collections.IList)
+
+        Assert.Equal({"AutoUpdateFileDelete", "AutoUpdateFileCopy", "AutoUpdateAppStart"}, read.Cast(Of Object).Select(Function(c) c.GetType().Name))
+        Assert.True(read(0).IgnoreErrors)
+        Assert.Equal("C:\App\JalneVan.DLL", read(0).SourceFile)
+        Assert.Equal("C:\Tmp\JalneVan.dll", read(1).SourceFile)
+        Assert.Equal("C:\App\JalneVan.DLL", read(1).DestinationFile)
+        Assert.False(read(1).IgnoreErrors)
+        Assert.Equal("C:\App\App.exe", read(2).AppToStart)
+        Assert.Equal("/x", read(2).AppCommandLine)
+    End Sub
+
+End Class

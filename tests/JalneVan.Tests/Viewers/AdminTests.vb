@@ -1,0 +1,43 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' Central administration (J51): frmMainAdminViewer over a small folder archive fills a project's
+''' branches when it is expanded, then opens its editor, UI.Forms.Project, which lists the
+''' project's fields. Run under Mono with Xvfb and MONO_IOMAP=all.
+''' </summary>
+Public Class AdminTests
+
+    <Fact>
+    Public Sub ChoosingAProjectOpensItsEditorListingTheArchiveFields()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "jvadmin" & Guid.NewGuid().ToString("N")) & "\"
+        Directory.CreateDirectory(dir)
+        System.IO.File.WriteAllText(dir & "archive.fba", "Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
+        Dim w As New JalneVan.Data.DataArchive("", dir)
+        w.OpenConnection()
+        w.GetCollection_Projects(New JalneVan.ProjectCollection())
+        w.SaveObjectItem_Field(New JalneVan.Field With {.Name = "Policy", .Number = 1, .ProjectID = 1})
+        w.SaveObjectItem_Field(New JalneVan.Field With {.Name = "Claimant", .Number = 2, .ProjectID = 1})
+        w.CloseConnection()
+
+        Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", dir)
+        Dim biz As New JalneVan.Business.Standard(data)
+        data.OpenConnection()
+        biz.Login("", "")
+        biz.Projects = biz.LoggedInUser.Projects
+        Dim frm As New JalneVan.Viewers.Forms.frmMainAdminViewer With {.AutoPosition = False, .FBBusiness = biz}
+        Try
+            frm.ShowData()
+            Dim tree = CType(frm.Controls.Find("AdminViewer", True)(0), JalneVan.Viewers.Forms.AdminViewer).TreeView
+            Dim projectNode As TreeNode = tree.Nodes(0).Nodes(0)
+            tree.SelectedNode = projectNode
+            Application.DoEvents()
+            Dim grid = CType(frm.Controls.Find("dgvFields", True)(0), DataGridView)
+            Dim names = grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("FieldName").Value)).ToList()
+            Assert.Contains("Policy", names)
+            Assert.Contains("Claimant", names)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+End Class
