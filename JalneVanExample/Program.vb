@@ -27,6 +27,7 @@ Public Module Program
             If FBBusiness Is Nothing Then MessageBox.Show(Refusal, Login.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Loop
         FBBusiness.Projects = FBBusiness.LoggedInUser.Projects
+        Dim Project As Project = FBBusiness.Projects(0)
 
         Dim Window As Form
         Select Case If(Args.Length > 0, Args(0).ToLower, "viewer")
@@ -38,21 +39,21 @@ Public Module Program
             Case "scan"
                 Dim Scan As New frmScanViewer
                 Scan.Scanning1.FBBusiness = FBBusiness
-                Scan.Scanning1.Project = FBBusiness.Projects(0)
+                Scan.Scanning1.Project = Project
                 If Not Scan.ShowData() Then Return
                 Window = Scan
             Case "report"
                 Dim Report As New frmMainReportViewer
                 Report.ReportViewer.FBBusiness = FBBusiness
-                Report.ReportViewer.Project = FBBusiness.Projects(0)
-                FBBusiness.Projects(0).Files.Fill()
-                Report.ReportViewer.File = FBBusiness.Projects(0).Files(0)
+                Report.ReportViewer.Project = Project
+                Project.Files.Fill()
+                Report.ReportViewer.File = Project.Files(0)
                 Report.ShowData()
                 Window = Report
             Case Else
                 Dim Viewer As New frmMainViewer
                 Viewer.FullViewer.FBBusiness = FBBusiness
-                Viewer.FullViewer.Project = FBBusiness.Projects(0)
+                Viewer.FullViewer.Project = Project
                 Viewer.FullViewer.ShowFileViewer = True
                 Viewer.ShowData()
                 Window = Viewer
