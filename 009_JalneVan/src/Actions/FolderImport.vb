@@ -4,7 +4,10 @@ Namespace Actions
 ''' when TraverseSubFolders) as documents of the indexing queue of ProjectID, filed by UserID when
 ''' set. Each imported file is copied to BackUpLocation when one is set, then removed from the
 ''' watched folder so that it is imported once. FB_ItemsProcessed gets the count.
-''' BreakingType keeps the chosen document breaking (0 none, 1 blank page, 2 barcode).
+''' BreakingType keeps the chosen document breaking (0 none, 1 blank page, 2 barcode): as the mail
+''' import breaks attachments, a PDF or TIFF is split into pages, and a page at or under
+''' ByteThreshold bytes (6000 when not a number) or carrying the 00F00 barcode ends a document; the
+''' break page opens the next one unless DiscardBreakPage.
 ''' </summary>
 Public Class FolderImport
     Inherits Action
@@ -32,14 +35,22 @@ Public Class FolderImport
                 doc.Name = System.IO.Path.GetFileNameWithoutExtension(path)
                 doc.Extension = System.IO.Path.GetExtension(path).TrimStart("."c).ToUpper
                 doc.BinaryData = System.IO.File.ReadAllBytes(path)
-                doc.RelProjectID = ProjectID
-                doc.Status = If(doc.IsAutoIndexable, FBEnumerations.DocumentStatus.Unindexed, FBEnumerations.DocumentStatus.Indexing_Manual)
-                If UserID > 0 Then
-                    doc.UserCreated = UserID
-                    doc.UserFiled = UserID
-                    doc.SaveStyle = FBEnumerations.DocumentSaveStyle.OverrideUser
+                If BreakingType <> FBEnumerations.BreakTypeEnum.NoBreaking AndAlso {"PDF", "TIF", "TIFF"}.Contains(doc.Extension) Then
+                    Dim pages As New List(Of Document)
+                    For Each page As Document In New ExchangeMailboxImport().SplitPagesByType(doc.BinaryData, doc.Extension, FBEnumerations.DocSetRole.None)
+                        If (BreakingType = FBEnumerations.BreakTypeEnum.BreakOnBlankPage AndAlso page.BinaryData.Length <= If(IsNumeric(ByteThreshold), CInt(ByteThreshold), 6000)) OrElse
+                            (BreakingType = FBEnumerations.BreakTypeEnum.BreakOnJalneVanBarcode AndAlso page.ReadBarcodes("{AE46C2BA-775E-4e64-BD81-6E07A853E776}").Any(Function(b) b.Text = "00F00")) Then
+                            SaveDocumentSet(pages, doc.Name)
+                            pages = New List(Of Document)
+                            If Not DiscardBreakPage Then pages.Add(page)
+                        Else
+                            pages.Add(page)
+                        End If
+                    Next
+                    SaveDocumentSet(pages, doc.Name)
+                Else
+                    SaveToQueue(doc)
                 End If
-                Context.Business.SaveObjectItem(doc)
                 If Not String.IsNullOrEmpty(BackUpLocation) Then
                     System.IO.File.Copy(path, System.IO.Path.Combine(BackUpLocation, System.IO.Path.GetFileName(path)), OverwriteBackup)
                 End If
@@ -50,6 +61,35 @@ Public Class FolderImport
         FBFunctions.SetContextVariable("FB_ItemsProcessed", count.ToString, FBEnumerations.ObjectType.RoutePath, Context)
         Return FBEnumerations.RoutingRuleResult.Normal
     End Function
+
+    ''' <summary>
+    ''' Saves the pages of one broken-off document as one document set of the queue, as the mail
+    ''' import does: the first page FirstDoc_Included, the others Siblings, in page order. No pages
+    ''' save nothing.
+    ''' </summary>
+    Private Sub SaveDocumentSet(ByVal pages As List(Of Document), ByVal name As String)
+        Dim setGuid As Guid = Guid.NewGuid
+        Dim batchDate As Date = Now
+        For i As Integer = 0 To pages.Count - 1
+            pages(i).Name = name
+            pages(i).DocSetRole = If(i = 0, FBEnumerations.DocSetRole.FirstDoc_Included, FBEnumerations.DocSetRole.Sibling)
+            pages(i).DocSetGUID = setGuid
+            pages(i).SortOrder = i + 1
+            pages(i).BatchDate = batchDate
+            SaveToQueue(pages(i))
+        Next
+    End Sub
+
+    Private Sub SaveToQueue(ByVal doc As Document)
+        doc.RelProjectID = ProjectID
+        doc.Status = If(doc.IsAutoIndexable, FBEnumerations.DocumentStatus.Unindexed, FBEnumerations.DocumentStatus.Indexing_Manual)
+        If UserID > 0 Then
+            doc.UserCreated = UserID
+            doc.UserFiled = UserID
+            doc.SaveStyle = FBEnumerations.DocumentSaveStyle.OverrideUser
+        End If
+        Context.Business.SaveObjectItem(doc)
+    End Sub
 
     Public Overrides Function ConfigSave(ByVal UC As System.Windows.Forms.UserControl) As Boolean
         Dim ctl As FolderImportActionUC = CType(UC, FolderImportActionUC)

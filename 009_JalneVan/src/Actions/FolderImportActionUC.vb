@@ -128,6 +128,30 @@ Public Class FolderImportActionUC
         Return True
     End Function
 
+    ''' <summary>
+    ''' Runs the import's checks in frmRunTests, as the mail import's Run Test does: each watched
+    ''' folder is found and up to 10 of its files the import would take are listed, then the backup
+    ''' location is found.
+    ''' </summary>
+    Private Sub btnRunTest_Click(sender As Object, e As EventArgs) Handles btnRunTest.Click
+        Dim frm As New frmRunTests
+        frm.Show()
+        Dim opt As IO.SearchOption = If(chkTraverseSubFolders.Checked, IO.SearchOption.AllDirectories, IO.SearchOption.TopDirectoryOnly)
+        For Each folder As String In lstFolder.Items.Cast(Of Object).Select(Function(x) x.ToString)
+            Dim found As Boolean = IO.Directory.Exists(folder)
+            Dim itm As ListViewItem = frm.ListView1.Items.Add("Finding folder " & folder, If(found, "Pass", "Fail"))
+            itm.SubItems.Add(If(found, "Passed", "Could not find folder"))
+            If Not found Then Continue For
+            For Each path As String In IO.Directory.EnumerateFiles(folder, If(txtFileNameWCard.Text = "", "*.*", txtFileNameWCard.Text), opt).Take(10)
+                frm.ListView1.Items.Add(path, "Pass").SubItems.Add("File Found")
+            Next
+        Next
+        If txtBackUpLocation.Text <> "" Then
+            Dim found As Boolean = IO.Directory.Exists(txtBackUpLocation.Text)
+            frm.ListView1.Items.Add("Finding backup location", If(found, "Pass", "Fail")).SubItems.Add(If(found, "Passed", "Could not find folder"))
+        End If
+    End Sub
+
     Private Sub btnTestSizes_Click(sender As Object, e As EventArgs) Handles btnTestSizes.Click
         Dim od As New OpenFileDialog()
         od.Multiselect = False

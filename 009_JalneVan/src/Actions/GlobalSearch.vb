@@ -2,7 +2,9 @@ Namespace Actions
 ''' <summary>
 ''' Global Search indexing step: the scopes to index and whether each run is a full or an
 ''' incremental update (items changed since LastUpdated). The indexing itself is done by the
-''' Enterprise Service on the server, so a run in this process reports that it cannot index.
+''' Global Search Enterprise Service on the server: a run hands the scopes on to it as an automation
+''' event, with the server group and priority of the process's schedule (the rule's Set Automation
+''' Event) when the rule has one.
 ''' </summary>
 Public Class GlobalSearch
     Inherits Action
@@ -13,7 +15,22 @@ Public Class GlobalSearch
 
     Public Overrides Function Execute() As FBEnumerations.RoutingRuleResult
         ValidateContext(ShortDescription)
-        Throw New FBException(FBEnumerations.ErrorCodes.Workflow_Error_Could_Not_Route, New NotSupportedException("Global Search indexing is performed by the Enterprise Service."), Context.Business)
+        Dim schedule As SetAutomationEvent = Context.ExecutingRule?.Actions.OfType(Of SetAutomationEvent).FirstOrDefault
+        Dim ae As New AutomationEvent
+        ae.RoutedItemID = Context.RoutedItem.RoutedItemID
+        If Context.RouteStep IsNot Nothing Then ae.RouteStepID = Context.RouteStep.RouteStepID
+        If schedule IsNot Nothing Then
+            ae.ServerGroupID = schedule.ServerGroupID
+            ae.Priority = schedule.Priority
+        End If
+        ae.Status = FBEnumerations.AutomationEventStatus.Pending
+        ae.StartTime = Now
+        ae.ExpireDate = New Date(9999, 12, 31)
+        ' The scope IDs, then "Full" or the date items must have changed since, e.g. "3,7|Full".
+        ae.OtherInformation = String.Join(",", ScopeIDs) & "|" & If(FullUpdate, "Full", LastUpdated.ToString("s"))
+        ae.Description = ShortDescription
+        Context.Business.SaveObjectItem(ae)
+        Return FBEnumerations.RoutingRuleResult.Normal
     End Function
 
     Public Overrides Function ConfigSave(ByVal UC As System.Windows.Forms.UserControl) As Boolean

@@ -1,11 +1,17 @@
 Namespace Actions
 ''' <summary>
-''' Holds the routed item at its step: StopStep ends the rules and the routing of this pass.
+''' Holds the routed item at its step: StopStep ends the rules and the routing of this pass. Left in
+''' the rules run on leaving a step, the "StopStep" flag and the step's own number make the process
+''' loop (RouteController) route the item back to that step instead of on.
 ''' </summary>
 Public Class HaltWF
     Inherits Action
 
     Public Overrides Function Execute() As FBEnumerations.RoutingRuleResult
+        If Context.ExecutingRule?.CurrentRunWhen = FBEnumerations.RoutingRuleRunWhen.OnLeaveStepOnly AndAlso Context.Dictionary IsNot Nothing Then
+            Context.GoToStepNumber = CInt(Context.RouteStep.StepNumber)
+            Context.Dictionary("StopStep") = 1
+        End If
         Return FBEnumerations.RoutingRuleResult.StopStep
     End Function
 
@@ -14,7 +20,9 @@ Public Class HaltWF
     End Function
 
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
-        Return Nothing
+        Dim uc As New NoSettingsActionUC
+        uc.lblDescription.Text = LongDescription
+        Return uc
     End Function
 
     Public Overrides Function Validate(ByRef message As String) As Boolean

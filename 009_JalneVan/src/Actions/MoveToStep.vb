@@ -38,14 +38,19 @@ Public Class MoveToStep
     End Function
 
     Public Overrides Function ConfigSave(ByVal UC As System.Windows.Forms.UserControl) As Boolean
+        m_ToStepNumber = CType(UC, RouteStepActionUC).StepNumber
         Return True
     End Function
 
     ''' <summary>
-    ''' Set by the process designer from its connections; there is no screen.
+    ''' The process designer sets the step from its connections; the rule editors pick it here.
     ''' </summary>
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
-        Return Nothing
+        ValidateContext(ShortDescription)
+        Dim ctl As New RouteStepActionUC
+        ctl.lblDescription.Text = LongDescription
+        ctl.ShowSteps(Context.Route, m_ToStepNumber, Nothing)
+        Return ctl
     End Function
 
     Public Overrides Function Validate(ByRef message As String) As Boolean

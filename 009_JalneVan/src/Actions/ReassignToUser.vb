@@ -32,11 +32,23 @@ Public Class ReassignToUser
     End Function
 
     Public Overrides Function ConfigSave(ByVal UC As System.Windows.Forms.UserControl) As Boolean
+        Dim ctl As ReassignToUserUC = CType(UC, ReassignToUserUC)
+        If TypeOf ctl.cboUsers.SelectedItem Is User Then m_UserID = CType(ctl.cboUsers.SelectedItem, User).UserID
+        m_Comment = ctl.txtComment.Text
         Return True
     End Function
 
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
-        Return Nothing
+        ValidateContext(ShortDescription)
+        Dim ctl As New ReassignToUserUC
+        ctl.lblDescription.Text = LongDescription
+        If Not Context.Business.Users.Filled Then Context.Business.Users.Fill()
+        For Each u As User In Context.Business.Users
+            Dim i As Integer = ctl.cboUsers.Items.Add(u)
+            If u.UserID = m_UserID Then ctl.cboUsers.SelectedIndex = i
+        Next
+        ctl.txtComment.Text = m_Comment
+        Return ctl
     End Function
 
     Public Overrides Function Validate(ByRef message As String) As Boolean

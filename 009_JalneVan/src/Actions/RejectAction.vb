@@ -1,14 +1,17 @@
 Namespace Actions
 ''' <summary>
-''' Sends the routed item back: to the step's RejectToStep when set, else to the step before the
-''' current one. On the first step there is nowhere to go back to and routing goes on as normal.
+''' Sends the routed item back: to ToStepNumber when set, else to the step's RejectToStep when set,
+''' else to the step before the current one. On the first step there is nowhere to go back to and
+''' routing goes on as normal.
 ''' </summary>
 Public Class RejectAction
     Inherits Action
 
+    Public Property ToStepNumber As Integer
+
     Public Overrides Function Execute() As FBEnumerations.RoutingRuleResult
         ValidateContext(ShortDescription)
-        Dim toStep As Integer = Context.RouteStep.RejectToStep
+        Dim toStep As Integer = If(ToStepNumber <> 0, ToStepNumber, CInt(Context.RouteStep.RejectToStep))
         If toStep = 0 Then
             If Context.Route.RouteSteps.Count = 0 Then Context.Route.RouteSteps.Fill()
             For Each rs As RouteStep In Context.Route.RouteSteps
@@ -22,11 +25,16 @@ Public Class RejectAction
     End Function
 
     Public Overrides Function ConfigSave(ByVal UC As System.Windows.Forms.UserControl) As Boolean
+        ToStepNumber = CType(UC, RouteStepActionUC).StepNumber
         Return True
     End Function
 
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
-        Return Nothing
+        ValidateContext(ShortDescription)
+        Dim ctl As New RouteStepActionUC
+        ctl.lblDescription.Text = LongDescription
+        ctl.ShowSteps(Context.Route, ToStepNumber, "(the step's reject step, else the previous step)")
+        Return ctl
     End Function
 
     Public Overrides Function Validate(ByRef message As String) As Boolean

@@ -14,7 +14,9 @@ Public Class StopRules
     End Function
 
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
-        Return Nothing
+        Dim uc As New NoSettingsActionUC
+        uc.lblDescription.Text = LongDescription
+        Return uc
     End Function
 
     Public Overrides Function Validate(ByRef message As String) As Boolean

@@ -521,6 +521,8 @@ Partial Public MustInherit Class BaseBusiness
 						If enumLeaveRuleResult = FBEnumerations.RoutingRuleResult.StopStep Then
 							Return lngID
 						End If
+						' Move, reject and complete actions set the step to route to, as for RouteController.
+						If ctx.Dictionary("StopStep") = 1 Then ToStep = ctx.GoToStepNumber
 					End If
 				Catch exc As Exception
 					Throw New FBException(FBEnumerations.ErrorCodes.Workflow_Error_Could_Not_Route, exc, Me)
