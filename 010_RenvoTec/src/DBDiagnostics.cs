@@ -26,7 +26,8 @@ namespace RenvoTec
                 conn.Open();
                 result.Fragmentation = Convert.ToInt32(Scalar(conn,
                     "SELECT COUNT(*) FROM sys.dm_db_index_physical_stats(DB_ID(), NULL, NULL, NULL, 'LIMITED') " +
-                    "WHERE page_count > " + FragmentationMinPages + " AND avg_fragmentation_in_percent > " + FragmentationPercent)) > 0;
+                    "WHERE page_count > @MinPages AND avg_fragmentation_in_percent > @Percent",
+                    new SqlParameter("@MinPages", FragmentationMinPages), new SqlParameter("@Percent", FragmentationPercent))) > 0;
                 result.HighCPULoad = Convert.ToDouble(Scalar(conn,
                     "SELECT ISNULL(100.0 * SUM(signal_wait_time_ms) / NULLIF(SUM(wait_time_ms), 0), 0) FROM sys.dm_os_wait_stats")) > SignalWaitPercent;
                 object ple = Scalar(conn,
@@ -40,10 +41,13 @@ namespace RenvoTec
             return result;
         }
 
-        private static object Scalar(SqlConnection conn, string sql)
+        private static object Scalar(SqlConnection conn, string sql, params SqlParameter[] parameters)
         {
             using (var cmd = new SqlCommand(sql, conn))
+            {
+                cmd.Parameters.AddRange(parameters);
                 return cmd.ExecuteScalar();
+            }
         }
     }
 }

@@ -1,10 +1,11 @@
-// Stand-in for Aspose.BarCode (paid licence, not to be used): BarCodeBuilder draws barcodes with ZXing.Net;
+// Stand-in for Aspose.BarCode (paid licence, not to be used): BarCodeBuilder encodes barcodes with ZXing.Net
+// and draws the symbol itself, so that the wide to narrow ratio, the unit and the sizing the callers set hold;
 // types ZXing cannot write fail with NotSupportedException.
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.IO;
 using ZXing;
-using ZXing.Common;
 
 namespace Aspose.BarCode
 {
@@ -12,7 +13,6 @@ namespace Aspose.BarCode
     public class License
     {
         public void SetLicense(Stream licenseStream) { }
-        public void SetLicense(string licenseName) { }
     }
 
     public enum CodeLocation { Below, Above, None }
@@ -27,33 +27,95 @@ namespace Aspose.BarCode
 
     public class BarCodeBuilder
     {
-        /// <summary>The stand-in draws without a licence of its own.</summary>
-        public bool IsLicensed => true;
+        /// <summary>The images are drawn at this resolution; sizes in other units are turned into its pixels.</summary>
+        private const float Dpi = 96;
+        /// <summary>Width in pixels of a narrow bar or of one module.</summary>
+        private const float Module = 2;
+
+        /// <summary>No licence of the product is ever loaded here: False, as the product answers without one.</summary>
+        public bool IsLicensed => false;
         public Generation.SymbologyEncodeType EncodeType { get; set; } = Generation.EncodeTypes.Code128;
         public string CodeText { get; set; } = "";
         public CodeLocation CodeLocation { get; set; } = CodeLocation.Below;
         public Color BackColor { get; set; } = Color.White;
-        public Color ForeColor { get; set; } = Color.Black;
+        /// <summary>Bar height (linear codes) or symbol height, in GraphicsUnit.</summary>
         public float ImageHeight { get; set; } = 50;
+        /// <summary>Space around the symbol, in GraphicsUnit.</summary>
         public MarginsF Margins { get; } = new MarginsF();
+        /// <summary>True: the image grows to hold the symbol, its text and margins. False: the image is ImageHeight high and all of it fits inside.</summary>
         public bool AutoSize { get; set; } = true;
         public GraphicsUnit GraphicsUnit { get; set; } = GraphicsUnit.Pixel;
+        /// <summary>Width of a wide bar over a narrow one, for the codes built of two bar widths (Code 39, Codabar).</summary>
         public float WideNarrowRatio { get; set; } = 3;
+
+        private float Pixels(float value)
+        {
+            switch (GraphicsUnit)
+            {
+                case GraphicsUnit.Point: return value * Dpi / 72;
+                case GraphicsUnit.Inch: return value * Dpi;
+                case GraphicsUnit.Document: return value * Dpi / 300;
+                case GraphicsUnit.Millimeter: return value * Dpi / 25.4f;
+                default: return value;
+            }
+        }
 
         public Bitmap GenerateBarCodeImage()
         {
             if (EncodeType.Format == null) throw new NotSupportedException("Writing " + EncodeType.Name + " barcodes is not supported here.");
-            var writer = new BarcodeWriterPixelData
+            var format = EncodeType.Format.Value;
+            var matrix = new MultiFormatWriter().encode(CodeText ?? "", format, 0, 0, new Dictionary<EncodeHintType, object> { { EncodeHintType.MARGIN, 0 } });
+            bool linear = matrix.Height == 1;
+
+            // Left edge and width of each dark bar in modules; in Code 39 and Codabar ZXing writes a wide bar or space as two modules.
+            bool twoWidths = format == BarcodeFormat.CODE_39 || format == BarcodeFormat.CODABAR;
+            var bars = new List<KeyValuePair<float, float>>();
+            float x = 0;
+            for (int start = 0; start < matrix.Width;)
             {
-                Format = EncodeType.Format.Value,
-                Options = new EncodingOptions { Height = Math.Max(1, (int)ImageHeight), Margin = (int)Margins.Left, PureBarcode = CodeLocation == CodeLocation.None }
-            };
-            var pixels = writer.Write(CodeText ?? "");
-            var bmp = new Bitmap(pixels.Width, pixels.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
-            for (int y = 0; y < pixels.Height; y++)
-                for (int x = 0; x < pixels.Width; x++)
-                    bmp.SetPixel(x, y, pixels.Pixels[(y * pixels.Width + x) * 4] == 0 ? ForeColor : BackColor);
-            return bmp;
+                int end = start;
+                while (end < matrix.Width && matrix[end, 0] == matrix[start, 0]) end++;
+                float width = twoWidths && end - start > 1 ? WideNarrowRatio : end - start;
+                if (matrix[start, 0]) bars.Add(new KeyValuePair<float, float>(x, width));
+                x += width;
+                start = end;
+            }
+
+            float left = Pixels(Margins.Left), right = Pixels(Margins.Right), top = Pixels(Margins.Top), bottom = Pixels(Margins.Bottom);
+            bool text = CodeLocation != CodeLocation.None && linear;
+            using (var font = new Font(FontFamily.GenericSansSerif, 9f, GraphicsUnit.Pixel))
+            {
+                float textHeight = text ? font.GetHeight() + 2 : 0;
+                // With AutoSize the symbol is ImageHeight high and the image grows around it; else the whole image is.
+                float symbolHeight = Pixels(ImageHeight);
+                if (!AutoSize) symbolHeight -= top + bottom + textHeight;
+                symbolHeight = Math.Max(1, symbolHeight);
+                float symbolWidth = linear ? x * Module : matrix.Width * symbolHeight / matrix.Height;
+                var bmp = new Bitmap(Math.Max(1, (int)Math.Ceiling(left + symbolWidth + right)), Math.Max(1, (int)Math.Ceiling(top + textHeight + symbolHeight + bottom)), System.Drawing.Imaging.PixelFormat.Format32bppArgb);
+                bmp.SetResolution(Dpi, Dpi);
+                using (var g = Graphics.FromImage(bmp))
+                {
+                    g.Clear(BackColor);
+                    float y = top + (CodeLocation == CodeLocation.Above ? textHeight : 0);
+                    if (linear)
+                        foreach (var bar in bars)
+                            g.FillRectangle(Brushes.Black, left + bar.Key * Module, y, bar.Value * Module, symbolHeight);
+                    else
+                    {
+                        float w = symbolWidth / matrix.Width, h = symbolHeight / matrix.Height;
+                        for (int row = 0; row < matrix.Height; row++)
+                            for (int col = 0; col < matrix.Width; col++)
+                                if (matrix[col, row]) g.FillRectangle(Brushes.Black, left + col * w, y + row * h, w, h);
+                    }
+                    if (text)
+                    {
+                        float textTop = CodeLocation == CodeLocation.Above ? top : y + symbolHeight + 2;
+                        using (var centred = new StringFormat { Alignment = StringAlignment.Center })
+                            g.DrawString(CodeText ?? "", font, Brushes.Black, new RectangleF(left, textTop, symbolWidth, textHeight), centred);
+                    }
+                }
+                return bmp;
+            }
         }
     }
 }
@@ -63,9 +125,8 @@ namespace Aspose.BarCode.Generation
     public class SymbologyEncodeType
     {
         internal SymbologyEncodeType(string name, BarcodeFormat? format) { Name = name; Format = format; }
-        public string Name { get; }
+        internal string Name { get; }
         internal BarcodeFormat? Format { get; }
-        public override string ToString() => Name;
     }
 
     public static class EncodeTypes

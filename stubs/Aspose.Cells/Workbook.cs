@@ -1,6 +1,6 @@
 // Stand-in for Aspose.Cells (paid licence, not to be used): workbooks (XLSX, XLSM) are read and written
-// with ClosedXML. There is no print layout engine here: a sheet's used range is one page; PDF output goes
-// through the Aspose.Pdf stand-in (PDFsharp), images draw the cells' text in a grid with System.Drawing.
+// with ClosedXML. A sheet's used range is laid out on letter-sized pages in cells of one size (Worksheet.Pages);
+// PDF output goes through the Aspose.Pdf stand-in (PDFsharp), images draw the cells' text in a grid with System.Drawing.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -17,12 +17,11 @@ namespace Aspose.Cells
     public class License
     {
         public void SetLicense(Stream licenseStream) { }
-        public void SetLicense(string licenseName) { }
     }
 
     public enum SaveFormat { Unknown = 0, CSV = 1, Xlsx = 6, Xlsm = 7, Xltx = 8, Excel97To2003 = 5, TabDelimited = 11, Pdf = 13 }
 
-    public class Workbook : IDisposable
+    public class Workbook
     {
         internal readonly XLWorkbook X;
 
@@ -44,7 +43,6 @@ namespace Aspose.Cells
         }
 
         public void Save(string fileName, TxtSaveOptions options) => Save(fileName, options.SaveFormat);
-        public void Save(Stream output, TxtSaveOptions options) => Save(output, options.SaveFormat);
 
         public void Save(Stream output, SaveFormat format)
         {
@@ -62,35 +60,30 @@ namespace Aspose.Cells
                 case SaveFormat.Pdf:
                     var pdf = new Aspose.Pdf.Document();
                     foreach (Worksheet ws in Worksheets)
-                    {
-                        var table = new Aspose.Pdf.Table();
-                        foreach (var row in ws.Rows()) { var r = table.Rows.Add(); foreach (var v in row) r.Cells.Add(v); }
-                        pdf.Pages.Add().Paragraphs.Add(table);
-                    }
+                        foreach (var page in ws.Pages(false))
+                        {
+                            var table = new Aspose.Pdf.Table();
+                            foreach (var row in page) { var r = table.Rows.Add(); foreach (var v in row) r.Cells.Add(v); }
+                            pdf.Pages.Add().Paragraphs.Add(table);
+                        }
                     pdf.Save(output); break;
                 default:
                     throw new NotSupportedException("Saving as " + format + " is not supported here.");
             }
         }
-
-        public void Dispose() => X.Dispose();
     }
 
     public class TxtSaveOptions
     {
-        public TxtSaveOptions() { SaveFormat = SaveFormat.CSV; }
         public TxtSaveOptions(SaveFormat saveFormat) { SaveFormat = saveFormat; }
-        public SaveFormat SaveFormat { get; }
-        public char Separator { get; set; }
+        internal SaveFormat SaveFormat { get; }
     }
 
     public class WorksheetCollection : IEnumerable<Worksheet>
     {
         private readonly List<Worksheet> _sheets;
         internal WorksheetCollection(Workbook book) { _sheets = book.X.Worksheets.Select((w, i) => new Worksheet(w, i)).ToList(); }
-        public int Count => _sheets.Count;
         public Worksheet this[int index] => _sheets[index];
-        public Worksheet this[string name] => _sheets.FirstOrDefault(s => s.Name == name);
         public IEnumerator<Worksheet> GetEnumerator() => _sheets.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -100,7 +93,6 @@ namespace Aspose.Cells
         internal readonly IXLWorksheet X;
         internal Worksheet(IXLWorksheet x, int index) { X = x; Index = index; Cells = new Cells(x); }
         public int Index { get; }
-        public string Name => X.Name;
         public Cells Cells { get; }
 
         /// <summary>The used range as rows of cell text.</summary>
@@ -110,14 +102,28 @@ namespace Aspose.Cells
             if (range == null) return new List<List<string>>();
             return range.Rows().Select(r => r.Cells().Select(c => c.GetFormattedString()).ToList()).ToList();
         }
+
+        /// <summary>Cells per page: a letter page less half-inch margins holds 7 columns of one inch and 40 rows of a quarter inch.</summary>
+        internal const int ColumnsPerPage = 7, RowsPerPage = 40;
+
+        /// <summary>The used range cut into pages, down, then across; or whole on one page.</summary>
+        internal List<List<List<string>>> Pages(bool onePagePerSheet)
+        {
+            var rows = Rows();
+            if (onePagePerSheet || rows.Count == 0) return new List<List<List<string>>> { rows };
+            int columns = rows.Max(r => r.Count);
+            var pages = new List<List<List<string>>>();
+            for (int left = 0; left < Math.Max(1, columns); left += ColumnsPerPage)
+                for (int top = 0; top < rows.Count; top += RowsPerPage)
+                    pages.Add(rows.Skip(top).Take(RowsPerPage).Select(r => r.Skip(left).Take(ColumnsPerPage).ToList()).ToList());
+            return pages;
+        }
     }
 
     public class Cells : IEnumerable<Cell>
     {
         private readonly IXLWorksheet _sheet;
         internal Cells(IXLWorksheet sheet) { _sheet = sheet; }
-        public Cell this[int row, int column] => new Cell(_sheet.Cell(row + 1, column + 1));
-        public Cell this[string name] => new Cell(_sheet.Cell(name));
         public IEnumerator<Cell> GetEnumerator() => _sheet.CellsUsed().Select(c => new Cell(c)).ToList().GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -127,8 +133,6 @@ namespace Aspose.Cells
         private readonly IXLCell _cell;
         internal Cell(IXLCell cell) { _cell = cell; }
         public object Value => _cell.Value.IsBlank ? (object)"" : _cell.Value.ToString();
-        public string StringValue => _cell.GetFormattedString();
-        public string Name => _cell.Address.ToString();
         public void PutValue(object value) => _cell.Value = XLCellValue.FromObject(value);
     }
 
@@ -137,15 +141,14 @@ namespace Aspose.Cells
     public class FileFontSource : FontSourceBase
     {
         public FileFontSource(string filePath) { FilePath = filePath; }
-        public string FilePath { get; }
+        internal string FilePath { get; }
     }
 
     /// <summary>Fonts used when drawing; the stand-in draws with the machine's fonts and only keeps the list.</summary>
     public static class FontConfigs
     {
-        private static FontSourceBase[] _sources = new FontSourceBase[0];
-        public static void SetFontSources(FontSourceBase[] sources) { _sources = sources ?? new FontSourceBase[0]; }
-        public static FontSourceBase[] GetFontSources() => _sources;
+        internal static FontSourceBase[] Sources { get; private set; } = new FontSourceBase[0];
+        public static void SetFontSources(FontSourceBase[] sources) { Sources = sources ?? new FontSourceBase[0]; }
     }
 }
 
@@ -163,24 +166,28 @@ namespace Aspose.Cells.Rendering
         public bool OnePagePerSheet { get; set; }
     }
 
-    /// <summary>Draws a sheet's used range as one page: the cells' text in a grid.</summary>
+    /// <summary>Draws a sheet's pages (Worksheet.Pages): the cells' text in a grid, on letter-sized pages or, with
+    /// OnePagePerSheet, on one page as large as the used range.</summary>
     public class SheetRender
     {
-        private readonly Worksheet _sheet;
         private readonly ImageOrPrintOptions _options;
+        private readonly List<List<List<string>>> _pages;
 
-        public SheetRender(Worksheet sheet, ImageOrPrintOptions options) { _sheet = sheet; _options = options ?? new ImageOrPrintOptions(); }
+        public SheetRender(Worksheet sheet, ImageOrPrintOptions options)
+        {
+            _options = options ?? new ImageOrPrintOptions();
+            _pages = sheet.Pages(_options.OnePagePerSheet);
+        }
 
-        public int PageCount => 1;
+        public int PageCount => _pages.Count;
 
-        public void ToImage(int pageIndex, Stream output) => Draw(pageIndex).Save(output, _options.ImageFormat);
-        public void ToImage(int pageIndex, string fileName) { using (var b = Draw(pageIndex)) b.Save(fileName, _options.ImageFormat); }
+        public void ToImage(int pageIndex, Stream output) { using (var b = Draw(pageIndex)) b.Save(output, _options.ImageFormat); }
 
         internal Bitmap Draw(int pageIndex)
         {
-            if (pageIndex != 0) throw new ArgumentOutOfRangeException(nameof(pageIndex));
+            if (pageIndex < 0 || pageIndex >= _pages.Count) throw new ArgumentOutOfRangeException(nameof(pageIndex));
             float dx = _options.HorizontalResolution, dy = _options.VerticalResolution;
-            var rows = _sheet.Rows();
+            var rows = _pages[pageIndex];
             int cols = Math.Max(1, rows.Count == 0 ? 1 : rows.Max(r => r.Count));
             float cw = dx, rh = dy / 4;
             var bmp = new Bitmap((int)Math.Max(8.5 * dx, cw * cols + dx), (int)Math.Max(11 * dy, rh * rows.Count + dy));
@@ -201,7 +208,7 @@ namespace Aspose.Cells.Rendering
         }
     }
 
-    /// <summary>Draws every sheet, one page each; a TIFF holds them all as frames.</summary>
+    /// <summary>Draws every page of every sheet; a TIFF holds them all as frames.</summary>
     public class WorkbookRender
     {
         private readonly Workbook _book;
@@ -209,14 +216,16 @@ namespace Aspose.Cells.Rendering
 
         public WorkbookRender(Workbook book, ImageOrPrintOptions options) { _book = book; _options = options ?? new ImageOrPrintOptions(); }
 
-        public int PageCount => _book.Worksheets.Count;
-
         public void ToImage(string fileName) { using (var fs = File.Create(fileName)) ToImage(fs); }
 
         public void ToImage(Stream output)
         {
             var pages = new List<Bitmap>();
-            foreach (Worksheet ws in _book.Worksheets) pages.Add(new SheetRender(ws, _options).Draw(0));
+            foreach (Worksheet ws in _book.Worksheets)
+            {
+                var render = new SheetRender(ws, _options);
+                for (int i = 0; i < render.PageCount; i++) pages.Add(render.Draw(i));
+            }
             try
             {
                 if (!_options.ImageFormat.Equals(ImageFormat.Tiff)) { pages[0].Save(output, _options.ImageFormat); return; }

@@ -14,15 +14,13 @@ namespace Aspose.Email
     public class License
     {
         public void SetLicense(Stream licenseStream) { }
-        public void SetLicense(string licenseName) { }
     }
 
     public class MailAddress
     {
-        public MailAddress(string address) : this(address, null) { }
-        public MailAddress(string address, string displayName) { Address = address; DisplayName = displayName; }
+        internal MailAddress(string address, string displayName) { Address = address; DisplayName = displayName; }
         public string Address { get; }
-        public string DisplayName { get; }
+        private string DisplayName { get; }
         public override string ToString() => string.IsNullOrEmpty(DisplayName) ? Address : DisplayName + " <" + Address + ">";
     }
 
@@ -36,7 +34,6 @@ namespace Aspose.Email
         internal Attachment(MimePart part)
         {
             Name = part.FileName ?? part.ContentType?.Name;
-            ContentId = part.ContentId;
             ContentType = new System.Net.Mime.ContentType(part.ContentType?.MimeType ?? "application/octet-stream");
             var ms = new MemoryStream();
             part.Content?.DecodeTo(ms);
@@ -44,30 +41,22 @@ namespace Aspose.Email
             ContentStream = ms;
         }
 
-        public string Name { get; set; }
-        public string ContentId { get; set; }
+        public string Name { get; }
         public System.Net.Mime.ContentType ContentType { get; }
-        public Stream ContentStream { get; }
+        private Stream ContentStream { get; }
 
         public void Save(Stream output)
         {
             ContentStream.Position = 0;
             ContentStream.CopyTo(output);
         }
-
-        public void Save(string fileName)
-        {
-            using (var fs = File.Create(fileName)) Save(fs);
-        }
     }
 
     public class AttachmentCollection : List<Attachment> { }
 
-    public class MailMessage : IDisposable
+    public class MailMessage
     {
         private readonly MimeMessage _mime;
-
-        public MailMessage() : this(new MimeMessage()) { }
 
         internal MailMessage(MimeMessage mime)
         {
@@ -81,21 +70,16 @@ namespace Aspose.Email
 
         /// <summary>Reads a message file (EML/MIME).</summary>
         public static MailMessage Load(string fileName) => new MailMessage(MimeMessage.Load(fileName));
-        public static MailMessage Load(Stream input) => new MailMessage(MimeMessage.Load(input));
 
-        public string Subject { get => _mime.Subject ?? ""; set => _mime.Subject = value; }
+        public string Subject => _mime.Subject ?? "";
         public string Body => _mime.TextBody ?? _mime.HtmlBody ?? "";
-        public string HtmlBody => _mime.HtmlBody ?? "";
-        public MailAddress From { get; set; }
+        public MailAddress From { get; }
         public MailAddressCollection To { get; } = new MailAddressCollection();
         public MailAddressCollection CC { get; } = new MailAddressCollection();
         public DateTime Date => _mime.Date.UtcDateTime;
         public AttachmentCollection Attachments { get; } = new AttachmentCollection();
 
         public void Save(Stream output) => _mime.WriteTo(output);
-        public void Save(string fileName) => _mime.WriteTo(fileName);
-
-        public void Dispose() => _mime.Dispose();
     }
 }
 
@@ -109,9 +93,9 @@ namespace Aspose.Email.Clients
         protected MailClientBase() { }
         protected MailClientBase(string host, string username, string password) { Host = host; Username = username; Password = password; }
 
-        public string Host { get; set; }
-        public string Username { get; set; }
-        public string Password { get; set; }
+        protected string Host { get; }
+        protected string Username { get; }
+        protected string Password { get; }
         public int Port { get; set; }
         public SecurityOptions SecurityOptions { get; set; } = SecurityOptions.Auto;
 
@@ -135,7 +119,6 @@ namespace Aspose.Email.Clients.Imap
         internal IMailFolder Folder { get; }
         public string Name => Folder.FullName;
         public int TotalMessageCount => Folder.Count;
-        public bool Selectable => !Folder.Attributes.HasFlag(FolderAttributes.NoSelect);
     }
 
     public class ImapFolderInfoCollection : List<ImapFolderInfo> { }
@@ -144,9 +127,6 @@ namespace Aspose.Email.Clients.Imap
     {
         public int SequenceNumber { get; internal set; }
         public string Subject { get; internal set; }
-        public string From { get; internal set; }
-        public DateTime Date { get; internal set; }
-        public string UniqueId { get; internal set; }
     }
 
     public class ImapMessageInfoCollection : List<ImapMessageInfo> { }
@@ -198,11 +178,6 @@ namespace Aspose.Email.Clients.Imap
             return new ImapFolderInfo(f);
         }
 
-        public bool ExistFolder(string folderName)
-        {
-            try { Find(folderName); return true; } catch (FolderNotFoundException) { return false; }
-        }
-
         public void CreateFolder(string folderName) => Client.GetFolder(Client.PersonalNamespaces[0]).Create(folderName, true);
 
         public void SelectFolder(string folderName)
@@ -228,15 +203,8 @@ namespace Aspose.Email.Clients.Imap
             var list = new ImapMessageInfoCollection();
             var folder = Selected;
             if (folder.Count == 0) return list;
-            foreach (var s in folder.Fetch(0, -1, MessageSummaryItems.Envelope | MessageSummaryItems.UniqueId))
-                list.Add(new ImapMessageInfo
-                {
-                    SequenceNumber = s.Index + 1,
-                    Subject = s.Envelope?.Subject ?? "",
-                    From = s.Envelope?.From?.ToString() ?? "",
-                    Date = s.Envelope?.Date?.UtcDateTime ?? DateTime.MinValue,
-                    UniqueId = s.UniqueId.ToString()
-                });
+            foreach (var s in folder.Fetch(0, -1, MessageSummaryItems.Envelope))
+                list.Add(new ImapMessageInfo { SequenceNumber = s.Index + 1, Subject = s.Envelope?.Subject ?? "" });
             return list;
         }
 

@@ -36,14 +36,14 @@ namespace Aspose.Email.Calendar.Recurrences
     /// </summary>
     public class ByDay
     {
-        public ByDay(int nthOccurrence, DayOfWeek dayOfWeek)
+        internal ByDay(int nthOccurrence, DayOfWeek dayOfWeek)
         {
             NthOccurrence = nthOccurrence;
             DayOfWeek = dayOfWeek;
         }
 
-        public int NthOccurrence { get; set; }
-        public DayOfWeek DayOfWeek { get; set; }
+        public int NthOccurrence { get; }
+        public DayOfWeek DayOfWeek { get; }
 
         public override string ToString()
         {
@@ -77,7 +77,7 @@ namespace Aspose.Email.Calendar.Recurrences
         int mCount;
         DateTime mUntil;
 
-        public RecurrenceRule()
+        internal RecurrenceRule()
         {
             Interval = 1;
             ByDay = new ByDayCollection();
@@ -89,7 +89,7 @@ namespace Aspose.Email.Calendar.Recurrences
         /// <summary>
         /// Reads the value of an RRULE line, e.g. "FREQ=WEEKLY;INTERVAL=2;BYDAY=MO,WE;COUNT=10".
         /// </summary>
-        public RecurrenceRule(string rule)
+        internal RecurrenceRule(string rule)
             : this()
         {
             foreach (string part in rule.Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries))

@@ -1,11 +1,13 @@
 // Stand-in for Aspose.Pdf (paid licence, not to be used): Document, Page, PageCollection, paragraphs
 // (Image, Text.TextFragment, Table) and stamps. PDF reading and writing hand on to PDFsharp: loaded pages
-// are imported, new pages are drawn with XGraphics when the document is saved.
-// Coordinates follow the PDF convention the callers use: points, origin at the bottom left.
+// are imported, new pages are drawn with XGraphics when the document is saved, and every FlateDecode stream is
+// written as a whole zlib stream (ZlibStreams). Coordinates follow the PDF convention the callers use: points,
+// origin at the bottom left.
 using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.IO;
+using System.IO.Compression;
 using PdfSharp.Drawing;
 using PdfSharp.Pdf;
 using PdfSharp.Pdf.IO;
@@ -16,7 +18,6 @@ namespace Aspose.Pdf
     public class License
     {
         public void SetLicense(Stream licenseStream) { }
-        public void SetLicense(string licenseName) { }
     }
 
     public class Document : IDisposable
@@ -32,13 +33,11 @@ namespace Aspose.Pdf
             foreach (PdfPage p in _source.Pages) Pages.AddLoaded(p);
         }
 
-        public Document(string fileName) : this(new MemoryStream(System.IO.File.ReadAllBytes(fileName))) { }
-
         public PageCollection Pages { get; }
 
         public void Save(Stream output)
         {
-            using (var pdf = Build()) pdf.Save(output, false);
+            using (var pdf = Build()) ZlibStreams.Save(pdf, output);
         }
 
         public void Save(string fileName)
@@ -107,15 +106,6 @@ namespace Aspose.Pdf
             foreach (Page p in pages) Add(p);
         }
 
-        public Page Insert(int pageNumber)
-        {
-            var page = new Page();
-            _pages.Insert(pageNumber - 1, page);
-            return page;
-        }
-
-        public void Delete(int pageNumber) => _pages.RemoveAt(pageNumber - 1);
-
         internal void AddLoaded(PdfPage source)
         {
             var page = new Page { Source = source };
@@ -130,8 +120,6 @@ namespace Aspose.Pdf
 
     public class MarginInfo
     {
-        public MarginInfo() { }
-        public MarginInfo(double left, double bottom, double right, double top) { Left = left; Bottom = bottom; Right = right; Top = top; }
         public double Left { get; set; } = 90;
         public double Right { get; set; } = 90;
         public double Top { get; set; } = 72;
@@ -143,18 +131,17 @@ namespace Aspose.Pdf
         /// <summary>A4 in points.</summary>
         public double Width { get; set; } = 595;
         public double Height { get; set; } = 842;
-        public MarginInfo Margin { get; set; } = new MarginInfo();
+        public MarginInfo Margin { get; } = new MarginInfo();
         public bool IsLandscape
         {
-            get => Width > Height;
-            set { if (value != IsLandscape) { var w = Width; Width = Height; Height = w; } }
+            set { if (value != Width > Height) { var w = Width; Width = Height; Height = w; } }
         }
     }
 
     public class Paragraphs : IEnumerable
     {
         private readonly List<BaseParagraph> _items = new List<BaseParagraph>();
-        public int Count => _items.Count;
+        internal int Count => _items.Count;
         public void Add(BaseParagraph paragraph) => _items.Add(paragraph);
         public IEnumerator GetEnumerator() => _items.GetEnumerator();
     }
@@ -164,7 +151,9 @@ namespace Aspose.Pdf
         internal PdfPage Source;
         internal readonly List<Stamp> Stamps = new List<Stamp>();
 
-        public PageInfo PageInfo { get; set; } = new PageInfo();
+        internal Page() { }
+
+        public PageInfo PageInfo { get; private set; } = new PageInfo();
         public Paragraphs Paragraphs { get; } = new Paragraphs();
 
         public void AddStamp(Stamp stamp) => Stamps.Add(stamp);
@@ -206,7 +195,6 @@ namespace Aspose.Pdf
     public abstract class BaseParagraph
     {
         public HorizontalAlignment HorizontalAlignment { get; set; } = HorizontalAlignment.Left;
-        public MarginInfo Margin { get; set; }
 
         /// <summary>Draws the paragraph at (x, top) in page coordinates (from the top); returns the next top.</summary>
         internal abstract double Draw(XGraphics gfx, double x, double top, double width, double bottom);
@@ -215,12 +203,11 @@ namespace Aspose.Pdf
     public class Image : BaseParagraph
     {
         public Stream ImageStream { get; set; }
-        public string File { get; set; }
         public double FixWidth { get; set; }
         public double FixHeight { get; set; }
         public bool IsBlackWhite { get; set; }
 
-        internal Stream Open() => ImageStream ?? (Stream)new MemoryStream(System.IO.File.ReadAllBytes(File));
+        internal Stream Open() => ImageStream;
 
         private int _frames;
 
@@ -266,6 +253,60 @@ namespace Aspose.Pdf
                 png.Position = 0;
                 return XImage.FromStream(png);
             }
+        }
+    }
+
+    /// <summary>
+    /// PDFsharp writes its FlateDecode streams without the Adler-32 checksum a zlib stream ends with. Saving goes
+    /// through here: the document PDFsharp wrote is read back and each such stream written again as a whole zlib
+    /// stream (header, deflate data, checksum). Filters after FlateDecode and predictors are left as they are.
+    /// </summary>
+    internal static class ZlibStreams
+    {
+        internal static void Save(PdfDocument pdf, Stream output)
+        {
+            var written = new MemoryStream();
+            pdf.Save(written, false);
+            written.Position = 0;
+            using (var doc = PdfReader.Open(written, PdfDocumentOpenMode.Modify))
+            {
+                foreach (var item in doc.Internals.GetAllObjects())
+                    if (item is PdfDictionary dict && dict.Stream != null && FlateFirst(dict))
+                    {
+                        dict.Stream.Value = Deflate(Inflate(dict.Stream.Value));
+                        dict.Elements.SetInteger("/Length", dict.Stream.Value.Length);
+                    }
+                doc.Save(output, false);
+            }
+        }
+
+        private static bool FlateFirst(PdfDictionary dict)
+        {
+            var filter = dict.Elements["/Filter"];
+            if (filter is PdfSharp.Pdf.Advanced.PdfReference reference) filter = reference.Value;
+            if (filter is PdfArray array) filter = array.Elements.Count > 0 ? array.Elements[0] : null;
+            return filter is PdfName name && name.Value == "/FlateDecode";
+        }
+
+        private static byte[] Inflate(byte[] zlib)
+        {
+            var result = new MemoryStream();
+            using (var inflate = new DeflateStream(new MemoryStream(zlib, 2, zlib.Length - 2), CompressionMode.Decompress))
+                inflate.CopyTo(result);
+            return result.ToArray();
+        }
+
+        private static byte[] Deflate(byte[] data)
+        {
+            var result = new MemoryStream();
+            result.WriteByte(0x78); result.WriteByte(0x9C);
+            using (var deflate = new DeflateStream(result, CompressionMode.Compress, true))
+                deflate.Write(data, 0, data.Length);
+            uint a = 1, b = 0;
+            foreach (byte d in data) { a = (a + d) % 65521; b = (b + a) % 65521; }
+            uint adler = (b << 16) | a;
+            result.Write(new[] { (byte)(adler >> 24), (byte)(adler >> 16), (byte)(adler >> 8), (byte)adler }, 0, 4);
+            return result.ToArray();
         }
     }
 }

@@ -1,18 +1,22 @@
-// Stand-in for Aspose.Pdf (paid licence, not to be used): Facades (PdfFileInfo, PdfConverter) and Devices
-// (Resolution, TiffSettings, TiffDevice). Page counts hand on to PDFsharp, page images to Docnet.Core (PDFium).
+// Stand-in for Aspose.Pdf (paid licence, not to be used): Facades (PdfFileInfo, PdfConverter, Form) and Devices
+// (Resolution, TiffSettings, TiffDevice). Page counts and form fields hand on to PDFsharp, page images to
+// Docnet.Core (PDFium).
 using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
+using System.Linq;
 using System.Runtime.InteropServices;
 using Docnet.Core;
 using Docnet.Core.Models;
+using PdfSharp.Pdf;
+using PdfSharp.Pdf.AcroForms;
 using PdfSharp.Pdf.IO;
 
 namespace Aspose.Pdf.Facades
 {
-    public class PdfFileInfo : IDisposable
+    public class PdfFileInfo
     {
         public PdfFileInfo(Stream input)
         {
@@ -20,10 +24,60 @@ namespace Aspose.Pdf.Facades
             using (var pdf = PdfReader.Open(input, PdfDocumentOpenMode.InformationOnly)) NumberOfPages = pdf.PageCount;
         }
 
-        public PdfFileInfo(string fileName) : this(new MemoryStream(File.ReadAllBytes(fileName))) { }
-
         public int NumberOfPages { get; }
-        public void Dispose() { }
+    }
+
+    /// <summary>
+    /// The fields of a PDF form (AcroForm), by their full names (parent.child). A text field takes the text; a check box
+    /// is checked by "1", "true", "on", "yes" or the name of its checked state, and cleared by anything else; any other
+    /// field takes the text as its value. Viewers are asked to draw the fields anew from their values.
+    /// </summary>
+    public class Form
+    {
+        private readonly PdfDocument _pdf;
+        private readonly Dictionary<string, PdfAcroField> _fields = new Dictionary<string, PdfAcroField>();
+
+        public Form(string srcFileName)
+        {
+            _pdf = PdfReader.Open(new MemoryStream(File.ReadAllBytes(srcFileName)), PdfDocumentOpenMode.Modify);
+            if (_pdf.AcroForm != null) Collect(_pdf.AcroForm.Fields, "");
+        }
+
+        /// <summary>Terminal fields: those whose kids, if any, are only their widgets (no names of their own).</summary>
+        private void Collect(PdfAcroField.PdfAcroFieldCollection fields, string prefix)
+        {
+            for (int i = 0; i < fields.Count; i++)
+            {
+                var field = fields[i];
+                string name = prefix + field.Name;
+                bool named = false;
+                if (field.HasKids)
+                    for (int k = 0; k < field.Fields.Count; k++) named |= !string.IsNullOrEmpty(field.Fields[k].Name);
+                if (named) Collect(field.Fields, name + ".");
+                else _fields[name] = field;
+            }
+        }
+
+        public string[] FieldNames => _fields.Keys.ToArray();
+
+        public bool FillField(string fieldName, string fieldValue)
+        {
+            if (!_fields.TryGetValue(fieldName, out var field)) return false;
+            fieldValue = fieldValue ?? "";
+            if (field is PdfTextField text)
+                text.Elements.SetString(PdfAcroField.Keys.V, fieldValue);
+            else if (field is PdfCheckBoxField box)
+                box.Checked = new[] { "1", "TRUE", "ON", "YES", box.CheckedName.TrimStart('/').ToUpperInvariant() }.Contains(fieldValue.Trim().ToUpperInvariant());
+            else
+                field.Elements.SetString(PdfAcroField.Keys.V, fieldValue);
+            _pdf.AcroForm.Elements.SetBoolean(PdfAcroForm.Keys.NeedAppearances, true);
+            return true;
+        }
+
+        public void Save(string destFile)
+        {
+            using (var fs = File.Create(destFile)) ZlibStreams.Save(_pdf, fs);
+        }
     }
 
     /// <summary>
@@ -52,37 +106,23 @@ namespace Aspose.Pdf.Facades
 
         public void BindPdf(string fileName) { using (var fs = File.OpenRead(fileName)) BindPdf(fs); }
 
-        public void BindPdf(Document document)
-        {
-            var ms = new MemoryStream();
-            document.Save(ms);
-            BindPdf(ms);
-        }
-
         private int LastPage => EndPage > 0 ? Math.Min(EndPage, _pageCount) : _pageCount;
 
         public void DoConvert() => _next = Math.Max(1, StartPage);
         public bool HasNextImage() => _next >= 1 && _next <= LastPage;
-        public void GetNextImage(Stream output) => GetNextImage(output, ImageFormat.Png);
-
-        public void GetNextImage(Stream output, ImageFormat format)
+        /// <summary>The next page as a PNG image.</summary>
+        public void GetNextImage(Stream output)
         {
             if (!HasNextImage()) throw new InvalidOperationException("No more pages to convert.");
-            using (var bmp = PageRenderer.Render(_pdf, _next - 1, Resolution)) bmp.Save(output, format);
+            using (var bmp = PageRenderer.Render(_pdf, _next - 1, Resolution)) bmp.Save(output, ImageFormat.Png);
             _next++;
         }
 
-        public void SaveAsTIFF(Stream output, Devices.TiffSettings settings) => SaveAsTIFF(output, settings, null);
-        public void SaveAsTIFF(Stream output) => SaveAsTIFF(output, new Devices.TiffSettings(), null);
-        public void SaveAsTIFF(string fileName, Devices.TiffSettings settings) => SaveAsTIFF(fileName, settings, null);
+        /// <summary>All pages StartPage to EndPage as one multi-page TIFF.</summary>
         public void SaveAsTIFF(string fileName, Devices.TiffSettings settings, Devices.IIndexBitmapConverter converter)
         {
-            using (var fs = File.Create(fileName)) SaveAsTIFF(fs, settings, converter);
+            using (var fs = File.Create(fileName)) PageRenderer.WriteTiff(_pdf, Math.Max(1, StartPage), LastPage, Resolution, settings, fs);
         }
-
-        /// <summary>All pages StartPage to EndPage as one multi-page TIFF.</summary>
-        public void SaveAsTIFF(Stream output, Devices.TiffSettings settings, Devices.IIndexBitmapConverter converter) =>
-            PageRenderer.WriteTiff(_pdf, Math.Max(1, StartPage), LastPage, Resolution, settings, output);
 
         public void Close() { }
         public void Dispose() { }
@@ -156,9 +196,8 @@ namespace Aspose.Pdf.Devices
     public class Resolution
     {
         public Resolution(int value) { X = value; Y = value; }
-        public Resolution(int x, int y) { X = x; Y = y; }
-        public int X { get; set; }
-        public int Y { get; set; }
+        internal int X { get; }
+        internal int Y { get; }
     }
 
     public class TiffSettings
@@ -169,22 +208,15 @@ namespace Aspose.Pdf.Devices
         public bool SkipBlankPages { get; set; }
     }
 
+    /// <summary>Renders pages at 150 dpi, in grey.</summary>
     public class TiffDevice
     {
-        public TiffDevice() { }
-        public TiffDevice(Resolution resolution) { Resolution = resolution; }
-        public TiffDevice(Resolution resolution, TiffSettings settings) { Resolution = resolution; Settings = settings; }
-        public TiffDevice(TiffSettings settings) { Settings = settings; }
-        public Resolution Resolution { get; set; }
-        public TiffSettings Settings { get; set; }
-
         /// <summary>Renders the pages fromPage to toPage (1-based) of the document into one TIFF.</summary>
         public void Process(Document document, int fromPage, int toPage, Stream output)
         {
             var ms = new MemoryStream();
             document.Save(ms);
-            Aspose.Pdf.Facades.PageRenderer.WriteTiff(ms.ToArray(), fromPage, toPage, Resolution ?? new Resolution(150), Settings, output);
+            Aspose.Pdf.Facades.PageRenderer.WriteTiff(ms.ToArray(), fromPage, toPage, new Resolution(150), null, output);
         }
-        public void Process(Document document, Stream output) => Process(document, 1, document.Pages.Count, output);
     }
 }

@@ -19,7 +19,6 @@ namespace Aspose.Words
     public class License
     {
         public void SetLicense(Stream licenseStream) { }
-        public void SetLicense(string licenseName) { }
     }
 
     public enum SaveFormat { Unknown = 0, Doc = 10, Dot = 11, Docx = 20, Docm = 21, Dotx = 22, Dotm = 23, Pdf = 40, Text = 70, Html = 50, Rtf = 30, Tiff = 100, Png = 101, Bmp = 102, Jpeg = 104, Gif = 105 }
@@ -77,19 +76,15 @@ namespace Aspose.Words
 
         public int PageCount => PageTexts().Count;
 
-        public override string ToString() => ToString(SaveFormat.Text);
-
         public string ToString(SaveFormat format)
         {
             if (format != SaveFormat.Text) throw new NotSupportedException("Only plain text is written to a string here.");
             return string.Join("\f", PageTexts());
         }
 
-        public void Save(string fileName) => Save(fileName, FormatOf(fileName));
-
-        public void Save(string fileName, SaveFormat format)
+        public void Save(string fileName)
         {
-            using (var fs = System.IO.File.Create(fileName)) Save(fs, format);
+            using (var fs = System.IO.File.Create(fileName)) Save(fs, FormatOf(fileName));
         }
 
         public void Save(string fileName, Saving.SaveOptions options)
@@ -212,8 +207,6 @@ namespace Aspose.Words
 
         public Fields.FormFieldCollection FormFields => new Fields.FormFieldCollection(_doc);
 
-        public string Text => string.Join("\f", _doc.PageTexts());
-
         /// <summary>Replaces each match inside a text run; the callback, if any, gives the replacement.</summary>
         public int Replace(Regex pattern, string replacement, Replacing.FindReplaceOptions options)
         {
@@ -238,8 +231,6 @@ namespace Aspose.Words
             return count;
         }
 
-        public int Replace(string pattern, string replacement, Replacing.FindReplaceOptions options) =>
-            Replace(new Regex(Regex.Escape(pattern)), replacement, options);
     }
 }
 
@@ -282,8 +273,6 @@ namespace Aspose.Words.Replacing
     public class FindReplaceOptions
     {
         public IReplacingCallback ReplacingCallback { get; set; }
-        public bool MatchCase { get; set; }
-        public bool FindWholeWordsOnly { get; set; }
     }
 }
 
@@ -331,14 +320,6 @@ namespace Aspose.Words.Fields
 
         public bool Checked
         {
-            get => Read(ff =>
-            {
-                var cb = ff.GetFirstChild<W.CheckBox>();
-                var c = cb?.GetFirstChild<W.Checked>() ?? (DocumentFormat.OpenXml.OpenXmlElement)cb?.GetFirstChild<W.DefaultCheckBoxFormFieldState>();
-                if (c is W.Checked ck) return ck.Val == null || ck.Val.Value;
-                if (c is W.DefaultCheckBoxFormFieldState df) return df.Val == null || df.Val.Value;
-                return false;
-            });
             set => Write(ff =>
             {
                 var cb = ff.GetFirstChild<W.CheckBox>();

@@ -75,7 +75,6 @@ namespace Dynamsoft.Core
     {
         internal readonly List<Bitmap> Images = new List<Bitmap>();
         public short CurrentImageIndexInBuffer { get; internal set; } = -1;
-        public short HowManyImagesInBuffer => (short)Images.Count;
         public Bitmap GetBitmap(short index) => new Bitmap(Images[index]);
     }
 

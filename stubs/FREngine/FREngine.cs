@@ -24,18 +24,18 @@ namespace FREngine
     }
     public interface FRDocument
     {
-        object Pages { get; } object PageFlushingPolicy { get; set; } string TempDir { get; set; } object PlainText { get; }
+        object Pages { get; } object PageFlushingPolicy { get; set; } string TempDir { set; } object PlainText { get; }
         void AddImageFile(string imagePath, object prepareMode, object pageIndices); void AnalyzeAndRecognize(object pageProcessingParams, object pageIndices); void Close();
     }
     public interface FRPage
     {
-        object ImageDocument { get; } object Document { get; } object Layout { get; } string SourceImagePath { get; }
+        object ImageDocument { get; } object Document { get; } object Layout { get; }
         void FlushExt(bool isSaveRequired); object DetectOrientation(object region, object objectsExtractionParams, object recognizerParams);
     }
     public interface ImageDocument
     {
-        object ColorImage { get; } bool IsSkewCorrected { get; } object SourceImageFileFormat { get; }
-        void CorrectSkew(object strategy); void Transform(object rotation, bool mirrorHorizontal, bool mirrorVertical); void Modify(object modification); void RemoveGarbage(object region, int garbageSize); void ChangeResolution(int resolution);
+        object ColorImage { get; } bool IsSkewCorrected { get; }
+        void CorrectSkew(object strategy); void Transform(object rotation, bool mirrorHorizontal, bool mirrorVertical); void Modify(object modification); void RemoveGarbage(object region, int garbageSize);
     }
     public interface ImageModification
     {
@@ -43,7 +43,7 @@ namespace FREngine
     }
     public interface MultipageImageWriter
     {
-        void AddPage(object image); void Close();
+        void AddPage(object image);
     }
     public interface TextBlock
     {
@@ -71,7 +71,7 @@ namespace FREngine
     }
     public interface WordRecognitionVariants
     {
-        int Count { get; } object Item(int index);
+        object Item(int index);
     }
     public interface TextOrientation
     {
@@ -79,7 +79,7 @@ namespace FREngine
     }
     public interface PrepareImageMode
     {
-        object Rotation { get; set; } object ImageCompression { get; set; } bool DiscardColorImage { get; set; }
+        object Rotation { set; } object ImageCompression { set; } bool DiscardColorImage { set; }
     }
     public interface PageProcessingParams
     {

@@ -9,9 +9,7 @@ namespace HelloSign
 {
     public class Client
     {
-        private readonly string _apiKey;
-
-        public Client(string apiKey) { _apiKey = apiKey; }
+        public Client(string apiKey) { }
 
         private static WebException Unreachable() =>
             new WebException("The HelloSign signature service cannot be reached from this machine.", WebExceptionStatus.ConnectFailure);
@@ -28,69 +26,67 @@ namespace HelloSign
     {
         public enum FileType { PDF = 0, ZIP = 1 }
 
-        public string SignatureRequestId { get; set; }
+        public string SignatureRequestId { get; }
         public string Subject { get; set; }
         public string Message { get; set; }
         public bool AllowDecline { get; set; }
         public bool UseTextTags { get; set; }
         public bool HideTextTags { get; set; }
         public bool TestMode { get; set; }
-        public List<Signature> Signatures { get; set; } = new List<Signature>();
-        public List<Signer> Signers { get; } = new List<Signer>();
-        public List<FileInfo> Files { get; } = new List<FileInfo>();
+        public List<Signature> Signatures { get; } = new List<Signature>();
+        private readonly List<Signer> _signers = new List<Signer>();
+        private readonly List<FileInfo> _files = new List<FileInfo>();
 
         public void AddSigner(string emailAddress, string name, int order) =>
-            Signers.Add(new Signer { EmailAddress = emailAddress, Name = name, Order = order });
+            _signers.Add(new Signer { EmailAddress = emailAddress, Name = name, Order = order });
 
         public void AddFile(byte[] data, string fileName, string contentType) =>
-            Files.Add(new FileInfo { Data = data, FileName = fileName, ContentType = contentType });
+            _files.Add(new FileInfo { Data = data, FileName = fileName, ContentType = contentType });
 
-        public class Signer
+        internal class Signer
         {
-            public string EmailAddress { get; set; }
-            public string Name { get; set; }
-            public string Role { get; set; }
-            public int Order { get; set; }
+            internal string EmailAddress;
+            internal string Name;
+            internal string Role;
+            internal int Order;
         }
 
-        public class FileInfo
+        private class FileInfo
         {
-            public byte[] Data { get; set; }
-            public string FileName { get; set; }
-            public string ContentType { get; set; }
+            internal byte[] Data;
+            internal string FileName;
+            internal string ContentType;
         }
     }
 
     public class TemplateSignatureRequest
     {
-        public List<string> TemplateIds { get; } = new List<string>();
+        private readonly List<string> _templateIds = new List<string>();
+        private readonly List<SignatureRequest.Signer> _signers = new List<SignatureRequest.Signer>();
         public string Subject { get; set; }
         public string Message { get; set; }
         public bool AllowDecline { get; set; }
         public bool TestMode { get; set; }
-        public List<SignatureRequest.Signer> Signers { get; } = new List<SignatureRequest.Signer>();
         public List<CustomField> CustomFields { get; } = new List<CustomField>();
 
-        public void AddTemplate(string templateId) => TemplateIds.Add(templateId);
+        public void AddTemplate(string templateId) => _templateIds.Add(templateId);
 
         public void AddSigner(string role, string emailAddress, string name) =>
-            Signers.Add(new SignatureRequest.Signer { Role = role, EmailAddress = emailAddress, Name = name });
+            _signers.Add(new SignatureRequest.Signer { Role = role, EmailAddress = emailAddress, Name = name });
     }
 
     public class Signature
     {
-        public string SignatureId { get; set; }
-        public string SignerEmailAddress { get; set; }
-        public string StatusCode { get; set; }
-        public string DeclineReason { get; set; }
+        public string StatusCode { get; }
+        public string DeclineReason { get; }
     }
 
     public class Template
     {
-        public string TemplateId { get; set; }
-        public string Title { get; set; }
-        public List<SignerRole> SignerRoles { get; set; } = new List<SignerRole>();
-        public List<CustomField> CustomFields { get; set; } = new List<CustomField>();
+        public string TemplateId { get; }
+        public string Title { get; }
+        public List<SignerRole> SignerRoles { get; } = new List<SignerRole>();
+        public List<CustomField> CustomFields { get; } = new List<CustomField>();
     }
 
     public class SignerRole

@@ -43,7 +43,6 @@ namespace Microsoft.Web.Administration
         protected readonly List<T> Items = new List<T>();
         public T this[int index] => Items[index];
         public T Add(T element) { Items.Add(element); return element; }
-        public bool Contains(T element) => element != null && Items.Contains(element);
         public IEnumerator<T> GetEnumerator() => Items.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }

@@ -5,13 +5,13 @@ using System.Text;
 
 namespace Script64
 {
-    public class ScriptEngine : IDisposable
+    public class ScriptEngine
     {
         private readonly StringBuilder _code = new StringBuilder();
 
         public ScriptEngine(string language) { Language = language; }
 
-        public string Language { get; }
+        private string Language { get; }
 
         /// <summary>Adds global code (functions) to the script engine.</summary>
         public void Parse(string code) { _code.AppendLine(code); }
@@ -21,7 +21,5 @@ namespace Script64
         {
             throw new NotSupportedException("No " + Language + " script engine is installed on this machine.");
         }
-
-        public void Dispose() { }
     }
 }

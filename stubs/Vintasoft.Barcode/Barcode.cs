@@ -54,7 +54,7 @@ namespace Vintasoft.Barcode
 
     public class BarcodeWriter
     {
-        public WriterSettings Settings { get; set; } = new WriterSettings();
+        public WriterSettings Settings { get; } = new WriterSettings();
 
         /// <summary>The dark modules of the barcode as rectangles, in pixels.</summary>
         public System.Drawing.Drawing2D.GraphicsPath GetBarcodeAsGraphicsPath()

@@ -19,8 +19,6 @@ namespace Xceed.Words.NET
     public class Formatting
     {
         public bool? Hidden { get; set; }
-        public bool? Bold { get; set; }
-        public bool? Italic { get; set; }
     }
 
     public class DocX : IDisposable
@@ -40,7 +38,6 @@ namespace Xceed.Words.NET
         }
 
         public static DocX Load(Stream input) => new DocX(input);
-        public static DocX Load(string fileName) { using (var fs = File.OpenRead(fileName)) return new DocX(fs); }
 
         public List<Paragraph> Paragraphs =>
             _doc.MainDocumentPart.Document.Body.Descendants<W.Paragraph>().Select(p => new Paragraph(p)).ToList();
@@ -55,9 +52,8 @@ namespace Xceed.Words.NET
             copy.Dispose();
         }
 
-        public void SaveAs(string fileName) { using (var fs = File.Create(fileName)) SaveAs(fs); }
-
         public void Dispose() => _doc.Dispose();
+
     }
 
     /// <summary>First, Even and Odd (default) headers or footers of the document's first section.</summary>
@@ -123,8 +119,6 @@ namespace Xceed.Words.NET
         }
 
         public void InsertText(int index, string value, bool trackChanges, Formatting formatting) => Insert(index, value ?? "");
-
-        public void InsertText(string value) => Insert(Text.Length, value ?? "");
 
         /// <summary>Removes count characters from index, across runs.</summary>
         private void Remove(int index, int count)

@@ -1,6 +1,7 @@
 // Stand-in for Xceed Zip for .NET (commercial: Xceed.Zip, Xceed.FileSystem, Xceed.Compression): zip
 // archives on disk or in streams, handed on to System.IO.Compression; entries added with an encryption
-// password are written by SharpZipLib (traditional PKZIP encryption), which System.IO.Compression cannot do.
+// password are written by SharpZipLib (traditional PKZIP encryption), which System.IO.Compression cannot do, and
+// archives are read by SharpZipLib, with the archive's password for encrypted entries.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -10,7 +11,6 @@ using System.Linq;
 namespace Xceed.Compression
 {
     public enum CompressionMethod { Stored = 0, Deflated = 8, Deflated64 = 9, BZip2 = 12 }
-    public enum CompressionLevel { None = 0, Lowest = 1, Normal = 6, Highest = 9 }
 }
 
 namespace Xceed.Zip
@@ -31,7 +31,6 @@ namespace Xceed.Zip
         public Xceed.Compression.CompressionMethod DefaultCompressionMethod { get; set; } = Xceed.Compression.CompressionMethod.Deflated;
         public string DefaultEncryptionPassword { get; set; } = "";
         public bool AllowSpanning { get; set; }
-        public override string Name => _file.Name;
 
         internal void Add(string entryName, Stream content, bool replace)
         {
@@ -86,18 +85,18 @@ namespace Xceed.Zip
             });
         }
 
-        public override Xceed.FileSystem.AbstractFile[] GetFiles(bool recursive)
+        private Xceed.FileSystem.AbstractFile[] GetFiles(bool recursive)
         {
             var list = new List<Xceed.FileSystem.AbstractFile>();
             using (var stream = _file.OpenRead())
-            using (var zip = new System.IO.Compression.ZipArchive(stream, ZipArchiveMode.Read))
-                foreach (var e in zip.Entries.Where(e => e.Name.Length > 0 && (recursive || !e.FullName.Contains("/"))))
-                    using (var s = e.Open())
-                    {
-                        var ms = new MemoryStream();
-                        s.CopyTo(ms);
-                        list.Add(new Xceed.FileSystem.MemoryFile(e.FullName, ms.ToArray()));
-                    }
+            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipFile(stream, true) { Password = DefaultEncryptionPassword })
+                foreach (ICSharpCode.SharpZipLib.Zip.ZipEntry e in zip)
+                {
+                    if (!e.IsFile || (!recursive && e.Name.Contains("/"))) continue;
+                    var ms = new MemoryStream();
+                    using (var s = zip.GetInputStream(e)) s.CopyTo(ms);
+                    list.Add(new Xceed.FileSystem.MemoryFile(e.Name, ms.ToArray()));
+                }
             return list.ToArray();
         }
 
@@ -116,9 +115,7 @@ namespace Xceed.FileSystem
     public abstract class AbstractFile
     {
         public abstract string Name { get; }
-        public abstract bool Exists { get; }
         public abstract Stream OpenRead();
-        public abstract void Create();
         /// <summary>Hands the file's content to an action as a read/write stream and keeps what it writes.</summary>
         internal abstract void Update(Action<Stream> change);
 
@@ -130,19 +127,17 @@ namespace Xceed.FileSystem
 
     public abstract class AbstractFolder
     {
-        public virtual string Name => "";
-        public abstract AbstractFile[] GetFiles(bool recursive);
         internal abstract void Receive(string name, Stream content, bool replace);
     }
 
     public class DiskFile : AbstractFile
     {
         public DiskFile(string fullName) { FullName = fullName; }
-        public string FullName { get; }
+        private string FullName { get; }
         public override string Name => Path.GetFileName(FullName);
-        public override bool Exists => File.Exists(FullName);
+        public bool Exists => File.Exists(FullName);
         public override Stream OpenRead() => File.OpenRead(FullName);
-        public override void Create() { using (File.Create(FullName)) { } }
+        public void Create() { using (File.Create(FullName)) { } }
 
         internal override void Update(Action<Stream> change)
         {
@@ -155,7 +150,6 @@ namespace Xceed.FileSystem
         private readonly Stream _stream;
         public StreamFile(Stream stream) { _stream = stream; }
         public override string Name => "";
-        public override bool Exists => true;
         public override Stream OpenRead()
         {
             if (_stream.CanSeek) _stream.Position = 0;
@@ -164,23 +158,20 @@ namespace Xceed.FileSystem
             ms.Position = 0;
             return ms;
         }
-        public override void Create() { }
         internal override void Update(Action<Stream> change) { if (_stream.CanSeek) _stream.Position = 0; change(_stream); }
     }
 
-    public class MemoryFile : AbstractFile
+    internal class MemoryFile : AbstractFile
     {
         private byte[] _data;
-        public MemoryFile(string name, byte[] data) { FullName = name; _data = data; }
-        public string FullName { get; }
+        internal MemoryFile(string name, byte[] data) { FullName = name; _data = data; }
+        private string FullName { get; }
         public override string Name => Path.GetFileName(FullName);
-        public override bool Exists => _data != null;
-        public override Stream OpenRead() => new MemoryStream(_data ?? new byte[0], false);
-        public override void Create() { _data = new byte[0]; }
+        public override Stream OpenRead() => new MemoryStream(_data, false);
         internal override void Update(Action<Stream> change)
         {
             var ms = new MemoryStream();
-            if (_data != null) ms.Write(_data, 0, _data.Length);
+            ms.Write(_data, 0, _data.Length);
             ms.Position = 0;
             change(ms);
             _data = ms.ToArray();
@@ -191,7 +182,7 @@ namespace Xceed.FileSystem
     {
         private readonly List<MemoryFile> _files = new List<MemoryFile>();
 
-        public override AbstractFile[] GetFiles(bool recursive) => _files.ToArray();
+        public AbstractFile[] GetFiles(bool recursive) => _files.ToArray();
 
         internal override void Receive(string name, Stream content, bool replace)
         {

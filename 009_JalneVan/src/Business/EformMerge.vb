@@ -2,8 +2,10 @@
 ''' Fills a form template with data (BaseBusiness.MergeEform). Each value added under a name
 ''' replaces the placeholder $$NAME$$ (case is ignored). EFormName is the template file, or for a
 ''' web form the template HTML itself; MergeForm then writes the result to OutputFile, or for a
-''' web form puts the merged HTML into OutputFile. Templates other than text (HTML, TXT, XML, RTF,
-''' CSV) are copied unchanged. Detail rows are kept for handlers (Detail_...) and not merged.
+''' web form puts the merged HTML into OutputFile. A PDF form gets its fields, a Word form its form
+''' fields filled: a field takes the value added under its name (case is ignored), a Word field also the
+''' value whose $$NAME$$ it shows. Other templates are copied unchanged. Detail rows are kept for
+''' handlers (Detail_...) and not merged.
 ''' </summary>
 Public Class EformMerge
 
@@ -71,10 +73,60 @@ Public Class EformMerge
         Return m_Detail.Count
     End Function
 
+    ''' <summary>
+    ''' The first value added under Name, ignoring case.
+    ''' </summary>
+    Private Function TryGetData(ByVal Name As String, ByRef Value As String) As Boolean
+        For Each kv As KeyValuePair(Of String, String) In m_Data
+            If String.Equals(kv.Key, Name, StringComparison.OrdinalIgnoreCase) Then
+                Value = kv.Value
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    Private Sub MergePdfForm()
+        Dim form As New Aspose.Pdf.Facades.Form(EFormName)
+        For Each name As String In form.FieldNames
+            Dim value As String = Nothing
+            If TryGetData(name, value) AndAlso form.FillField(name, value) Then RaiseEvent MergeProgress("Merged", name, value)
+        Next
+        form.Save(OutputFile)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the legacy form fields; a check box is checked by 1 or True.
+    ''' </summary>
+    Private Sub MergeWordForm()
+        Dim doc As New Aspose.Words.Document(EFormName)
+        For Each formField As Aspose.Words.Fields.FormField In doc.Range.FormFields
+            Dim value As String = Nothing
+            Dim shown As String = formField.Result
+            If Not TryGetData(formField.Name, value) AndAlso
+                Not (shown.Length > 4 AndAlso shown.StartsWith("$$") AndAlso shown.EndsWith("$$") AndAlso TryGetData(shown.Substring(2, shown.Length - 4), value)) Then Continue For
+            If formField.Type = Aspose.Words.Fields.FieldType.FieldFormCheckBox Then
+                formField.Checked = value = "1" OrElse value.ToUpper = "TRUE"
+            Else
+                formField.Result = value
+            End If
+            RaiseEvent MergeProgress("Merged", formField.Name, value)
+        Next
+        doc.Save(OutputFile)
+    End Sub
+
     Public Function MergeForm() As Boolean
         Try
             Dim isFile As Boolean = EFormName.Length < 260 AndAlso System.IO.File.Exists(EFormName)
             Dim isText As Boolean = Not isFile OrElse New String() {"HTM", "HTML", "TXT", "XML", "RTF", "CSV"}.Contains(Extension.ToUpper)
+            If isFile AndAlso Extension.ToUpper = "PDF" Then
+                MergePdfForm()
+                Return True
+            End If
+            If isFile AndAlso New String() {"DOC", "DOCX", "DOT", "DOTX", "DOCM", "DOTM"}.Contains(Extension.ToUpper) Then
+                MergeWordForm()
+                Return True
+            End If
             If isFile AndAlso Not isText Then
                 System.IO.File.Copy(EFormName, OutputFile, True)
                 RaiseEvent Status("Form copied without merge (" & Extension & ")")

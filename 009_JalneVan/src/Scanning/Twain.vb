@@ -35,15 +35,18 @@ Namespace Scanning
                 m_TWAIN = New DynamicsTwainWrapper
                 AddHandler m_TWAIN.PageScanned, AddressOf PageScanned_DynamicSupport
                 AddHandler m_TWAIN.BatchComplete, AddressOf BatchComplete_Int
+                AddHandler m_TWAIN.ScanError, AddressOf ScanError_Int
             ElseIf m_TWAIN.IsTwainLoaded = False Then
                 ' A wrapper whose TWAIN is not loaded is replaced by a new one, and the handlers
                 ' are attached to the new instance.
                 m_TWAIN = New DynamicsTwainWrapper
                 RemoveHandler m_TWAIN.PageScanned, AddressOf PageScanned_DynamicSupport
                 RemoveHandler m_TWAIN.BatchComplete, AddressOf BatchComplete_Int
+                RemoveHandler m_TWAIN.ScanError, AddressOf ScanError_Int
 
                 AddHandler m_TWAIN.PageScanned, AddressOf PageScanned_DynamicSupport
                 AddHandler m_TWAIN.BatchComplete, AddressOf BatchComplete_Int
+                AddHandler m_TWAIN.ScanError, AddressOf ScanError_Int
             End If
         End Sub
 
