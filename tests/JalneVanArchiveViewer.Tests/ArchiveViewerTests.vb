@@ -7,7 +7,7 @@ Public Class ArchiveViewerTests
         Dim Out As String = Run(Dir)
         Assert.Contains("form: JalneVan.Viewers.Forms.frmMainViewer", Out)
         ' Field 1 is the archive's sort field: INV-1001 comes first although Files.xml lists it second.
-        Dim First As Integer = Out.IndexOf("INV-1001"), Second As Integer = Out.IndexOf("INV-1002")
+        Dim First As Integer = Out.IndexOf("node: INV-1001"), Second As Integer = Out.IndexOf("node: INV-1002")
         Assert.True(First > 0 AndAlso Second > First, Out)
     End Sub
 

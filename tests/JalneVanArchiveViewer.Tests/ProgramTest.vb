@@ -39,9 +39,11 @@ End Class
 
 ''' <summary>
 ''' Runs a program's Main with the given arguments and, on a second thread, prints the type of every
-''' form that opens. A form that Answer takes is left to it; a viewer window (IsViewer) is closed, after
-''' the text of its tree nodes is printed, once its trees have held nodes for ten polls (about 3 s);
-''' any other form (a folder dialog, a message box) has its controls' text printed and is closed at once.
+''' form that opens. A form that Answer takes is left to it; in a viewer window (IsViewer) the second
+''' file of the tree is picked as a click picks it once its trees have held nodes for ten polls (about
+''' 3 s), and ten polls later the text of its tree nodes and filled text boxes is printed and it is
+''' closed; any other form (a folder dialog, a message box) has its controls' text printed and is closed
+''' at once.
 ''' </summary>
 Public Module FormWatcher
     Private Shown As Integer
@@ -69,7 +71,8 @@ Public Module FormWatcher
                         ' load timer still runs, and closing it inside that tick breaks the tick.
                         f.Invoke(New Action(Sub()
                                                 If CountNodes(f) > 0 Then Shown += 1
-                                                If Shown = 10 Then
+                                                If Shown = 10 Then PickSecondFile(f)
+                                                If Shown = 20 Then
                                                     CountNodes(f, True)
                                                     f.Close()
                                                 End If
@@ -88,10 +91,18 @@ Public Module FormWatcher
         Loop
     End Sub
 
+    ''' <summary>A click on a node selects it, then raises AfterSelect by mouse.</summary>
+    Private Sub PickSecondFile(ByVal Viewer As Control)
+        Dim Tree As TreeView = CType(Viewer.Controls.Find("TreeView1", True)(0), TreeView)
+        Tree.SelectedNode = Tree.Nodes(0).Nodes(1)
+        GetType(TreeView).GetMethod("OnAfterSelect", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tree, New Object() {New TreeViewEventArgs(Tree.SelectedNode, TreeViewAction.ByMouse)})
+    End Sub
+
     Private Function CountNodes(ByVal Parent As Control, Optional ByVal Print As Boolean = False) As Integer
         Dim n As Integer = 0
         For Each c As Control In Parent.Controls
             If TypeOf c Is TreeView Then n += CountNodes(CType(c, TreeView).Nodes, Print)
+            If Print AndAlso TypeOf c Is TextBox AndAlso c.Text <> "" Then Console.WriteLine("text: " & c.Text)
             n += CountNodes(c, Print)
         Next
         Return n

@@ -7,6 +7,9 @@ Public Class ExampleTests
         Dim Out As String = Run("viewer", Dir)
         Assert.Contains("form: JalneVan.Viewers.Forms.frmMainViewer", Out)
         Assert.Contains("node: INV-1001", Out)
+        ' J8: the second file picked in the tree shows its document and its index fields.
+        Assert.Contains("node: Invoice INV-1002", Out)
+        Assert.Contains("text: Blue Ltd", Out)
         Assert.EndsWith("exit 0", Out)
     End Sub
 

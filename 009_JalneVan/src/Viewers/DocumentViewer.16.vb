@@ -22,7 +22,7 @@ Namespace Viewers
         ''' This is Shared. Index 0 is the source list that every cascade combo filters and rebinds
         ''' from.
         ''' </summary>
-        Public Shared cascadeDataSets As List(Of DataSet)
+        Public Shared cascadeDataSets As New List(Of DataSet)
 
 #End Region
 

@@ -147,7 +147,7 @@ Namespace Viewers
         ''' or removed through one viewer is seen by every other open viewer. The field starts as
         ''' Nothing until it is assigned.
         ''' </summary>
-        Public Shared cascadeDataSets As List(Of DataSet)
+        Public Shared cascadeDataSets As New List(Of DataSet)
         ''' <summary>
         ''' Shared means one reference for all FileViewer instances. Whichever viewer assigns it
         ''' last determines the combo box seen by every viewer.

@@ -29,7 +29,7 @@ Partial Public Class frmIndexing
     ''' slot, so the list must already hold an entry for every level that gets refilled, or RemoveAt
     ''' throws.
     ''' </summary>
-    Public Shared cascadeDataSets As List(Of DataSet)
+    Public Shared cascadeDataSets As New List(Of DataSet)
 
     Friend WithEvents tlpFields As TableLayoutPanel
     Public WithEvents lvLineItems As ListView
