@@ -4,9 +4,10 @@ Namespace Viewers.Forms
 
     ''' <summary>
     ''' Central administration (hosted by frmMainAdminViewer): a tree of the repository's projects
-    ''' (with their fields, separators, dividers and routes), users, groups, servers, vendors,
-    ''' widgets and system settings. Choosing an item opens its editor from UI.Forms on the right;
-    ''' Save writes it back.
+    ''' (with the lists each holds), users, groups, automation processes and events, servers,
+    ''' vendors, widgets and system settings with the error console. Choosing an item opens its
+    ''' editor from UI.Forms on the right; Save writes it back. A right click raises the
+    ''' FB_...MenuOpening event of the kind chosen, for the host to fill the menu.
     ''' </summary>
     Public Class AdminViewer
         Inherits BaseViewer
@@ -54,7 +55,8 @@ Namespace Viewers.Forms
         Private ToolStrip1 As New ToolStrip
         Private WithEvents btnSave As New ToolStripButton("Save")
         Private WithEvents mnuTree As New ContextMenuStrip
-        Private m_Editor As UI.Forms.BaseControl
+        Private WithEvents mnuGrid As New ContextMenuStrip
+        Private m_Editor As Control
 
         Public Sub New()
             Split.Dock = DockStyle.Fill
@@ -62,6 +64,7 @@ Namespace Viewers.Forms
             Tree.Dock = DockStyle.Fill
             Tree.HideSelection = False
             Tree.ContextMenuStrip = mnuTree
+            Grid.ContextMenuStrip = mnuGrid
             Grid.Dock = DockStyle.Fill
             Grid.ReadOnly = True
             Grid.Visible = False
@@ -111,79 +114,128 @@ Namespace Viewers.Forms
             If Not SetupConnection() Then Return False
             Tree.BeginUpdate()
             Tree.Nodes.Clear()
-            Dim Root As TreeNode = AddBranch(Tree.Nodes, "Projects", "PROJECTS", m_FBBusiness.Projects)
-            For Each ProjectNode As TreeNode In Root.Nodes
-                Dim P As Project = CType(ProjectNode.Tag, Project)
-                ProjectNode.Nodes.Add(New TreeNode("Fields") With {.Tag = "FIELDS"})
-                ProjectNode.Nodes.Add(New TreeNode("Separators") With {.Tag = "SEPARATORS"})
-                ProjectNode.Nodes.Add(New TreeNode("Dividers") With {.Tag = "DIVIDERS"})
-                ProjectNode.Nodes.Add(New TreeNode("Routes") With {.Tag = "ROUTES"})
-            Next
-            AddBranch(Tree.Nodes, "Users", "USERS", m_FBBusiness.Users)
-            AddBranch(Tree.Nodes, "Groups", "GROUPS", m_FBBusiness.Groups)
-            AddBranch(Tree.Nodes, "Automation Servers", "SERVERS", m_FBBusiness.Servers)
-            AddBranch(Tree.Nodes, "Automation Server Groups", "SERVERGROUPS", m_FBBusiness.ServerGroups)
-            AddBranch(Tree.Nodes, "Vendors", "VENDORS", m_FBBusiness.Vendors)
-            AddBranch(Tree.Nodes, "Widgets", "WIDGETS", m_FBBusiness.Widgets)
-            Tree.Nodes.Add(New TreeNode("System Settings") With {.Tag = "SETTINGS"})
+            Dim Root As TreeNode = AddBranch(Tree.Nodes, "Projects", m_FBBusiness.Projects)
+            AddBranch(Tree.Nodes, "Users", m_FBBusiness.Users)
+            AddBranch(Tree.Nodes, "Groups", m_FBBusiness.Groups)
+            m_FBBusiness.AutomationProcesses.Filter.Type = FBEnumerations.RouteType.AllAutomation
+            AddBranch(Tree.Nodes, "Automation", m_FBBusiness.AutomationProcesses).Nodes.Add(New TreeNode("Automation Events") With {.Tag = "EVENTS"})
+            AddBranch(Tree.Nodes, "Automation Servers", m_FBBusiness.Servers)
+            AddBranch(Tree.Nodes, "Automation Server Groups", m_FBBusiness.ServerGroups)
+            AddBranch(Tree.Nodes, "Vendors", m_FBBusiness.Vendors)
+            AddBranch(Tree.Nodes, "Widgets", m_FBBusiness.Widgets)
+            Dim Settings As TreeNode = Tree.Nodes.Add("System Settings")
+            Settings.Tag = "SETTINGS"
+            Settings.Nodes.Add(New TreeNode("Error Console") With {.Tag = "ERRORS"})
             Root.Expand()
             Tree.EndUpdate()
             Return True
         End Function
 
-        Private Function AddBranch(ByVal Nodes As TreeNodeCollection, ByVal Text As String, ByVal Key As String, ByVal Items As BaseCollection) As TreeNode
+        ''' <summary>
+        ''' A list branch holds its collection as Tag.
+        ''' </summary>
+        Private Function AddBranch(ByVal Nodes As TreeNodeCollection, ByVal Text As String, ByVal Items As BaseCollection) As TreeNode
             Dim Branch As TreeNode = Nodes.Add(Text)
-            Branch.Tag = Key
-            If Items Is Nothing Then Return Branch
-            Try
-                If Not Items.Filled Then Items.Fill()
-            Catch ex As Exception
-                Return Branch
-            End Try
-            For Each Item As Base In Items
-                Branch.Nodes.Add(New TreeNode(Item.ToString) With {.Tag = Item})
-            Next
+            Branch.Tag = Items
+            FillBranch(Branch)
             Return Branch
         End Function
 
         ''' <summary>
-        ''' A project's list branches are filled when opened.
+        ''' Lists a branch's items, each with the empty branches of the lists it holds (Branches).
         ''' </summary>
-        Private Sub Tree_BeforeExpand(sender As Object, e As TreeViewCancelEventArgs) Handles Tree.BeforeExpand
-            For Each Child As TreeNode In e.Node.Nodes
-                If Child.Nodes.Count > 0 OrElse Not TypeOf e.Node.Tag Is Project Then Continue For
-                Dim P As Project = CType(e.Node.Tag, Project)
-                Dim Items As BaseCollection = Nothing
-                Select Case CStr(Child.Tag)
-                    Case "FIELDS" : Items = P.Fields
-                    Case "SEPARATORS" : Items = P.Separators
-                    Case "DIVIDERS" : Items = P.Dividers
-                    Case "ROUTES" : Items = P.Routes
-                End Select
-                If Items Is Nothing Then Continue For
-                Try
-                    Items.Fill()
-                Catch ex As Exception
-                    Continue For
-                End Try
-                For Each Item As Base In Items
-                    Child.Nodes.Add(New TreeNode(Item.ToString) With {.Tag = Item})
+        Private Sub FillBranch(ByVal Branch As TreeNode)
+            Dim Items As BaseCollection = CType(Branch.Tag, BaseCollection)
+            Try
+                If Not Items.Filled Then Items.Fill()
+            Catch ex As Exception
+                Exit Sub
+            End Try
+            For Each Item As Base In Items
+                Dim Node As TreeNode = Branch.Nodes.Add(Item.ToString)
+                Node.Tag = Item
+                Dim Lists As Object() = Branches(Item)
+                For i As Integer = 0 To Lists.Length - 1 Step 2
+                    Node.Nodes.Add(New TreeNode(CStr(Lists(i))) With {.Tag = Lists(i + 1)})
                 Next
             Next
         End Sub
 
-        Private Function EditorFor(ByVal Item As Object) As UI.Forms.BaseControl
+        ''' <summary>
+        ''' The lists an item holds, as text and collection pairs: a project's (its files are the
+        ''' indexing queue), a route's steps and revisions, a form process's steps, a form's groups.
+        ''' </summary>
+        Private Function Branches(ByVal Item As Base) As Object()
+            If TypeOf Item Is Project Then
+                With CType(Item, Project)
+                    Return New Object() {"Fields", .Fields, "Separators", .Separators, "Dividers", .Dividers, "Labels", .Labels,
+                        "Routes", .Routes, "Forms", .Eforms, "Form Processes", .EformProcesses, "Checklists", .Checklist,
+                        "Overlays", .Overlays, "Batches", .Batches, "Reasons", .Reasons, "Plugins", .Plugins,
+                        "Archives", .Archives, "Indexing Queue", .Files}
+                End With
+            End If
+            If TypeOf Item Is Route Then Return New Object() {"Steps", CType(Item, Route).RouteSteps, "Revisions", CType(Item, Route).Revisions}
+            If TypeOf Item Is JalneVan.EformProcess Then Return New Object() {"Steps", CType(Item, JalneVan.EformProcess).Steps}
+            If TypeOf Item Is Eform Then Return New Object() {"Groups", CType(Item, Eform).Groups}
+            Return New Object() {}
+        End Function
+
+        ''' <summary>
+        ''' An item's list branches are filled when it is opened.
+        ''' </summary>
+        Private Sub Tree_BeforeExpand(sender As Object, e As TreeViewCancelEventArgs) Handles Tree.BeforeExpand
+            If Not TypeOf e.Node.Tag Is Base Then Exit Sub
+            For Each Child As TreeNode In e.Node.Nodes
+                If Child.Nodes.Count = 0 AndAlso TypeOf Child.Tag Is BaseCollection Then FillBranch(Child)
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The editor of an item from UI.Forms. The archive list edits a new archive of the project's
+        ''' documents (ArchiveCreator); items without an editor of their own show their properties (ExtProp).
+        ''' </summary>
+        Private Function EditorFor(ByVal Item As Object) As Control
             If TypeOf Item Is Project Then Return New UI.Forms.Project
             If TypeOf Item Is User Then Return New UI.Forms.User
             If TypeOf Item Is Route Then Return New UI.Forms.Route
+            If TypeOf Item Is RouteStep Then Return New UI.Forms.RouteStep
             If TypeOf Item Is Separator Then Return New UI.Forms.Separator
             If TypeOf Item Is Divider Then Return New UI.Forms.Divider
+            If TypeOf Item Is ChecklistDef Then Return New UI.Forms.CheckListDef
+            If TypeOf Item Is Overlay Then Return New UI.Forms.ColdOverlays
+            If TypeOf Item Is JalneVan.EformProcess Then Return New UI.Forms.EformProcess
+            If TypeOf Item Is JalneVan.EformProcessStep Then Return New UI.Forms.EformProcessStep
+            If TypeOf Item Is JalneVan.EformGroup Then Return New UI.Forms.EformGroup
+            If TypeOf Item Is Reason Then Return New UI.Forms.Reason
+            If TypeOf Item Is Plugin Then Return New UI.Forms.Plugin
+            If TypeOf Item Is Archive Then Return New UI.Forms.Archive
+            If TypeOf Item Is ArchiveCollection Then Return New UI.Forms.ArchiveCreator With {.Archive = ProjectArchive(CType(CType(Item, ArchiveCollection).FindParent(FBEnumerations.ObjectType.Project), Project))}
             If TypeOf Item Is Server Then Return New UI.Forms.Server
-            If TypeOf Item Is ServerGroup Then Return New UI.Forms.ServerGroup
+            If TypeOf Item Is ServerGroup Then Return New UI.Forms.ServerGroup With {.MyBiz = CType(m_FBBusiness, Business.Standard)}
             If TypeOf Item Is Vendor Then Return New UI.Forms.Vendor
             If TypeOf Item Is Widget Then Return New UI.Forms.Widget
+            If TypeOf Item Is Field OrElse TypeOf Item Is Group OrElse TypeOf Item Is ProjectLabel OrElse TypeOf Item Is Batch OrElse TypeOf Item Is Eform OrElse TypeOf Item Is ProcessRouteRevision Then Return New UI.Forms.ExtProp
             If TypeOf Item Is String AndAlso CStr(Item) = "SETTINGS" Then Return New UI.Forms.Settings
+            If TypeOf Item Is String AndAlso CStr(Item) = "ERRORS" Then Return New UI.Forms.FBExceptionConsole(m_FBBusiness)
+            If TypeOf Item Is String AndAlso CStr(Item) = "EVENTS" Then Return New UI.Forms.AutomationEvent With {.Context = New RoutingRuleContextAE With {.Business = m_FBBusiness, .AutomationEventFilter = New Filter.AutomationEventFilter}}
             Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' A new archive of every document of the project, as ArchiveCreator writes it.
+        ''' </summary>
+        Private Function ProjectArchive(ByVal P As Project) As Archive
+            Dim A As New Archive With {.Name = P.Name, .ProjectID = P.ProjectID}
+            m_FBBusiness.WireObject(A)
+            If Not P.Files.Filled Then P.Files.Fill()
+            For Each F As File In P.Files
+                If Not F.Documents.Filled Then F.Documents.Fill()
+                For Each D As Document In F.Documents
+                    A.Documents.Add(D, False)
+                Next
+            Next
+            A.Documents.SetFilled(True)
+            Return A
         End Function
 
         ''' <summary>
@@ -200,10 +252,13 @@ Namespace Viewers.Forms
             m_Editor = EditorFor(e.Node.Tag)
             If m_Editor IsNot Nothing Then
                 Grid.Visible = False
-                m_Editor.FBBusiness = m_FBBusiness
-                m_Editor.FBObject = If(TypeOf e.Node.Tag Is String, CObj(m_FBBusiness), e.Node.Tag)
+                If TypeOf m_Editor Is UI.Forms.BaseControl Then
+                    CType(m_Editor, UI.Forms.BaseControl).FBBusiness = m_FBBusiness
+                    CType(m_Editor, UI.Forms.BaseControl).FBObject = If(TypeOf e.Node.Tag Is Base, e.Node.Tag, CObj(m_FBBusiness))
+                End If
                 m_Editor.Dock = DockStyle.Fill
                 Split.Panel2.Controls.Add(m_Editor)
+                If TypeOf m_Editor Is UI.Forms.AutomationEvent Then CType(m_Editor, UI.Forms.AutomationEvent).Bind()
             Else
                 Dim Rows As New List(Of Base)
                 For Each Child As TreeNode In e.Node.Nodes
@@ -212,13 +267,50 @@ Namespace Viewers.Forms
                 Grid.DataSource = Rows
                 Grid.Visible = Rows.Count > 0
             End If
-            btnSave.Enabled = m_Editor IsNot Nothing
+            btnSave.Enabled = TypeOf m_Editor Is UI.Forms.BaseControl
+        End Sub
+
+        ''' <summary>
+        ''' A double click opens the form that serves the node: the fields' display order, the documents
+        ''' waiting at a route's steps, a file's line items (indexing queue), a server group's test run.
+        ''' </summary>
+        Private Sub Tree_NodeMouseDoubleClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles Tree.NodeMouseDoubleClick
+            Dim Tag As Object = e.Node.Tag
+            Dim Frm As Form = Nothing
+            If TypeOf Tag Is FieldCollection Then
+                Frm = New UI.Forms.frmFieldDisplayOrder(CType(Tag, FieldCollection))
+            ElseIf TypeOf Tag Is RouteStepCollection Then
+                Dim R As Route = CType(e.Node.Parent.Tag, Route)
+                Dim P As Project = CType(m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Project, R.ProjectID), Project)
+                Dim Docs As New DocumentCollection
+                R.RoutedItems.Fill()
+                For Each RI As RoutedItem In R.RoutedItems
+                    Docs.Add(RI.GetRoutedItemObject, False)
+                Next
+                If Not P.Files.Filled Then P.Files.Fill()
+                Frm = New frmDocumentsInProcess(m_FBBusiness, R, P, R.RoutedItems, Docs, P.Files)
+            ElseIf TypeOf Tag Is File AndAlso TypeOf e.Node.Parent.Tag Is FileCollection Then
+                Dim P As Project = CType(e.Node.Parent.Parent.Tag, Project)
+                Dim Indexing As New UI.Forms.frmIndexing
+                Indexing.ShowData(CType(m_FBBusiness, Business.Standard), P, CType(Tag, File), New FileRelation With {.ProjectID = P.ProjectID, .RelatedProjectID = P.ProjectID})
+                Frm = Indexing
+            ElseIf TypeOf Tag Is ServerGroup Then
+                Dim Tests As New WindowsUI.frmRunAutomationTests With {.FBBusiness = m_FBBusiness, .ServerGroupID = CType(Tag, ServerGroup).ServerGroupID}
+                Tests.LoadServerGroupControl(m_FBBusiness)
+                Frm = Tests
+            End If
+            If Frm Is Nothing Then Exit Sub
+            If Frm.ShowDialog(Me) = DialogResult.OK AndAlso TypeOf Tag Is FieldCollection Then
+                For Each F As Field In CType(Tag, FieldCollection)
+                    F.Save()
+                Next
+            End If
         End Sub
 
         Private Sub btnSave_Click(sender As Object, e As System.EventArgs) Handles btnSave.Click
-            If m_Editor Is Nothing Then Exit Sub
+            If Not TypeOf m_Editor Is UI.Forms.BaseControl Then Exit Sub
             Try
-                If m_Editor.FBObjectUpdate() = DialogResult.OK AndAlso Tree.SelectedNode IsNot Nothing AndAlso TypeOf Tree.SelectedNode.Tag Is Base Then
+                If CType(m_Editor, UI.Forms.BaseControl).FBObjectUpdate() = DialogResult.OK AndAlso Tree.SelectedNode IsNot Nothing AndAlso TypeOf Tree.SelectedNode.Tag Is Base Then
                     Tree.SelectedNode.Text = Tree.SelectedNode.Tag.ToString
                 End If
             Catch ex As Exception
@@ -227,41 +319,57 @@ Namespace Viewers.Forms
         End Sub
 
         ''' <summary>
-        ''' The host fills the tree's menu for the kind of item right-clicked.
+        ''' The host fills the tree's menu for the kind of item (or list of items) right-clicked.
         ''' </summary>
         Private Sub mnuTree_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles mnuTree.Opening
             mnuTree.Items.Clear()
             Dim Tag As Object = If(Tree.SelectedNode Is Nothing, Nothing, Tree.SelectedNode.Tag)
-            If TypeOf Tag Is Project Then
-                RaiseEvent FB_ProjectMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is User Then
-                RaiseEvent FB_UserMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is Group Then
-                RaiseEvent FB_GroupMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is Field Then
-                RaiseEvent FB_FieldMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is Separator Then
-                RaiseEvent FB_SeparatorMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is Divider Then
-                RaiseEvent FB_DividerMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is Route Then
-                RaiseEvent FB_RouteMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is Server Then
-                RaiseEvent FB_AutomationServerMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is ServerGroup Then
-                RaiseEvent FB_AutomationServerGroupMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is Vendor Then
-                RaiseEvent FB_VendorMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is Widget Then
-                RaiseEvent FB_WidgetMenuOpening(mnuTree)
-            ElseIf TypeOf Tag Is String Then
-                Select Case CStr(Tag)
-                    Case "PROJECTS" : RaiseEvent FB_ProjectsMenuOpening(mnuTree)
-                    Case "ROUTES" : RaiseEvent FB_RoutesMenuOpening(mnuTree)
-                    Case Else : RaiseEvent FB_MainOptionsMenuOpening(mnuTree)
+            If Tag Is m_FBBusiness.AutomationProcesses OrElse (TypeOf Tag Is String AndAlso CStr(Tag) = "EVENTS") Then
+                RaiseEvent FB_AutomationMenuOpening(mnuTree)
+            ElseIf TypeOf Tag Is String OrElse Tag Is Nothing Then
+                RaiseEvent FB_MainOptionsMenuOpening(mnuTree)
+            Else
+                Select Case TypeName(Tag)
+                    Case "ProjectCollection" : RaiseEvent FB_ProjectsMenuOpening(mnuTree)
+                    Case "Project" : RaiseEvent FB_ProjectMenuOpening(mnuTree)
+                    Case "RouteCollection" : RaiseEvent FB_RoutesMenuOpening(mnuTree)
+                    Case "Route" : RaiseEvent FB_RouteMenuOpening(mnuTree)
+                    Case "ArchiveCollection", "Archive" : RaiseEvent FB_ArchiveMenuOpening(mnuTree)
+                    Case "FileCollection", "File" : RaiseEvent FB_IndexingQueueMenuOpening(mnuTree)
+                    Case "ProcessRouteRevisionCollection", "ProcessRouteRevision" : RaiseEvent FB_RevisionMenuOpening(mnuTree)
+                    Case "RouteStepCollection", "RouteStep" : RaiseEvent FB_RouteStepMenuOpening(mnuTree)
+                    Case "FieldCollection", "Field" : RaiseEvent FB_FieldMenuOpening(mnuTree)
+                    Case "EformCollection", "Eform" : RaiseEvent FB_EformMenuOpening(mnuTree)
+                    Case "EformProcessCollection", "EformProcess" : RaiseEvent FB_EformProcessMenuOpening(mnuTree)
+                    Case "EformProcessStepCollection", "EformProcessStep" : RaiseEvent FB_EformProcessStepMenuOpening(mnuTree)
+                    Case "ChecklistDefCollection", "ChecklistDef" : RaiseEvent FB_ChecklistDefMenuOpening(mnuTree)
+                    Case "OverlayCollection", "Overlay" : RaiseEvent FB_OverlayMenuOpening(mnuTree)
+                    Case "BatchCollection", "Batch" : RaiseEvent FB_BatchMenuOpening(mnuTree)
+                    Case "SeparatorCollection", "Separator" : RaiseEvent FB_SeparatorMenuOpening(mnuTree)
+                    Case "DividerCollection", "Divider" : RaiseEvent FB_DividerMenuOpening(mnuTree)
+                    Case "LabelCollection", "ProjectLabel" : RaiseEvent FB_LabelMenuOpening(mnuTree)
+                    Case "PluginCollection", "Plugin" : RaiseEvent FB_PluginMenuOpening(mnuTree)
+                    Case "ReasonCollection", "Reason" : RaiseEvent FB_ReasonMenuOpening(mnuTree)
+                    Case "UserCollection", "User" : RaiseEvent FB_UserMenuOpening(mnuTree)
+                    Case "GroupCollection", "Group" : RaiseEvent FB_GroupMenuOpening(mnuTree)
+                    Case "ServerCollection", "Server" : RaiseEvent FB_AutomationServerMenuOpening(mnuTree)
+                    Case "ServerGroupCollection", "ServerGroup" : RaiseEvent FB_AutomationServerGroupMenuOpening(mnuTree)
+                    Case "VendorCollection", "Vendor" : RaiseEvent FB_VendorMenuOpening(mnuTree)
+                    Case "WidgetCollection", "Widget" : RaiseEvent FB_WidgetMenuOpening(mnuTree)
                 End Select
             End If
             e.Cancel = mnuTree.Items.Count = 0
+        End Sub
+
+        ''' <summary>
+        ''' The grid's menu, when it lists projects or form processes.
+        ''' </summary>
+        Private Sub mnuGrid_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles mnuGrid.Opening
+            mnuGrid.Items.Clear()
+            Dim Tag As Object = If(Tree.SelectedNode Is Nothing, Nothing, Tree.SelectedNode.Tag)
+            If TypeOf Tag Is ProjectCollection Then RaiseEvent FB_ProjectGridMenuOpening(mnuGrid)
+            If TypeOf Tag Is EformProcessCollection Then RaiseEvent FB_EformProcessGridMenuOpening(mnuGrid)
+            e.Cancel = mnuGrid.Items.Count = 0
         End Sub
 
         ''' <summary>
@@ -271,7 +379,7 @@ Namespace Viewers.Forms
         Public Sub ShowScreen(ByVal Parameters As ArrayList)
             If Parameters Is Nothing OrElse Parameters.Count < 2 Then Exit Sub
             Dim Item As Object = m_FBBusiness.GetObjectItem(CType(Parameters(0), FBEnumerations.ObjectType), CLng(Parameters(1)))
-            Dim Editor As UI.Forms.BaseControl = EditorFor(Item)
+            Dim Editor As UI.Forms.BaseControl = TryCast(EditorFor(Item), UI.Forms.BaseControl)
             If Editor Is Nothing Then Exit Sub
             Using Frm As New Form
                 Dim Buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 34}

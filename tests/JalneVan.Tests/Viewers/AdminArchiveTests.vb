@@ -1,0 +1,59 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' J3 from central administration: the admin tree of the sample archive has the project's archive
+''' branch, which opens UI.Forms.ArchiveCreator; Create writes an archive that opens as 008 opens it.
+''' Run under Mono with Xvfb and MONO_IOMAP=all.
+''' </summary>
+Public Class AdminArchiveTests
+
+    Private Shared Function Login(ByVal Dir As String) As JalneVan.Business.Standard
+        Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", Dir)
+        Dim biz As New JalneVan.Business.Standard(data)
+        data.OpenConnection()
+        biz.Login("", "")
+        biz.Projects = biz.LoggedInUser.Projects
+        Return biz
+    End Function
+
+    <Fact>
+    Public Sub ArchiveBranchCreatesAnArchiveOfTheProject()
+        Dim Sample As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../samples/archive"))
+        Dim Dir As String = Path.Combine(Path.GetTempPath(), "jvadmarc" & Guid.NewGuid().ToString("N")) & "/"
+        For Each f As String In Directory.GetFiles(Sample, "*", SearchOption.AllDirectories)
+            Dim Target As String = Dir & "in/" & f.Substring(Sample.Length + 1)
+            Directory.CreateDirectory(Path.GetDirectoryName(Target))
+            System.IO.File.Copy(f, Target)
+        Next
+        Directory.CreateDirectory(Dir & "out")
+
+        Dim frm As New JalneVan.Viewers.Forms.frmMainAdminViewer With {.AutoPosition = False, .FBBusiness = Login(Dir & "in/")}
+        ' The creator's questions (open the new archive?) are answered No by closing them.
+        Dim Answer As New Timer With {.Interval = 200}
+        AddHandler Answer.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                        If f IsNot frm Then f.Close()
+                                    Next
+                                End Sub
+        Try
+            frm.ShowData()
+            Dim tree = CType(frm.Controls.Find("AdminViewer", True)(0), JalneVan.Viewers.Forms.AdminViewer).TreeView
+            Dim archives As TreeNode = tree.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Archives")
+            tree.SelectedNode = archives
+            Application.DoEvents()
+            frm.Controls.Find("txtLocation", True)(0).Text = Dir & "out"
+            Answer.Start()
+            CType(frm.Controls.Find("cmdCreate", True)(0), Button).PerformClick()
+        Finally
+            Answer.Stop()
+            frm.Close()
+        End Try
+
+        Dim Archive = Login(Dir & "out/")
+        Assert.Equal("Sample Archive", Archive.Projects(0).Name)
+        Archive.Projects(0).Files.Fill()
+        Assert.Equal(2, Archive.Projects(0).Files.Count)
+        Directory.Delete(Dir, True)
+    End Sub
+
+End Class
