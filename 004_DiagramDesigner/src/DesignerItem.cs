@@ -122,8 +122,15 @@ namespace DiagramDesigner
         {
             base.OnMouseLeftButtonDown(e);
             DesignerCanvas canvas = Parent as DesignerCanvas;
-            if (canvas == null || canvas.DebugMode || e.Handled)
+            if (canvas == null || e.Handled)
                 return;
+            if (canvas.DebugMode)
+            {
+                // In the debugger a click sets or clears the pause mark: the debug compile pauses at marked steps.
+                PauseButtonPressed = !PauseButtonPressed;
+                e.Handled = true;
+                return;
+            }
             if (e.ClickCount == 2)
             {
                 canvas.PropertiesDesignerItems(new List<DesignerItem> { this });

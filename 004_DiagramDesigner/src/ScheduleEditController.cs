@@ -297,7 +297,7 @@ namespace DiagramDesigner
 			{
 				// A MonthlyDay of -1 from the day list means the last day of the month.
 				case MonthlyChoice.Day: { mRule.ByMonthDay.Add(mTaskData.MonthlyDay); break; }
-				case MonthlyChoice.DayOfWeek: { SetMonthlyWeekDay((DayChoice)mTaskData.MonthlyDayOfWeek); break; }
+				case MonthlyChoice.DayOfWeek: { SetMonthlyWeekDay((DayChoice)mTaskData.MonthlyDayOfWeek, mTaskData.MonthlyNthOccurrence); break; }
 				default: throw new Exception("Unknown monthly choice.");
 			}
 		}
@@ -323,14 +323,14 @@ namespace DiagramDesigner
 						{
 							mRule.Frequency = Frequency.Yearly;
 							mRule.Interval = Int32.Parse(mTaskData.YearlyEveryNthYear);
-							SetMonthlyWeekDay((DayChoice)mTaskData.YearlyDayOfWeek);
+							SetMonthlyWeekDay((DayChoice)mTaskData.YearlyDayOfWeek, mTaskData.YearlyNthOccurrence);
 							mRule.ByMonth.Add(mTaskData.YearlyWeekDayMonth);
 						}
 						else
 						{
 							mRule.Frequency = Frequency.Monthly;
 							SetYearlyInterval(Int32.Parse(mTaskData.YearlyEveryNthYear));
-							SetMonthlyWeekDay((DayChoice)mTaskData.YearlyDayOfWeek);
+							SetMonthlyWeekDay((DayChoice)mTaskData.YearlyDayOfWeek, mTaskData.YearlyNthOccurrence);
 							mRule.ByMonth.Add(mTaskData.YearlyDayOfWeekMonth);
 						}
 						break;
@@ -373,12 +373,12 @@ namespace DiagramDesigner
 			mRule.ByDay.Add(DayOfWeek.Thursday);
 			mRule.ByDay.Add(DayOfWeek.Friday);
 		}
-		void SetMonthlyWeekDay(DayChoice dayChoice)
+		/// <summary>
+		/// The nth day of the given kind: the monthly screen passes its MonthlyNthOccurrence, the
+		/// yearly one its YearlyNthOccurrence (which LoadYearlyDayOfWeek fills).
+		/// </summary>
+		void SetMonthlyWeekDay(DayChoice dayChoice, int occurrence)
 		{
-			// The occurrence is always read from MonthlyNthOccurrence, whichever choice is passed
-			// in.
-			int occurrence = mTaskData.MonthlyNthOccurrence;
-
 			switch (dayChoice)
 			{
 				// For Day the occurrence is used as the day of the month, so -1 is the last day.

@@ -145,6 +145,24 @@ namespace DiagramDesigner
             OpenDiagramSetTitle();
         }
 
+        /// <summary>
+        /// Raised by the design toolbar for the host: save the diagram, export or import it, show the
+        /// monitoring panels. Its Schedule button asks for the schedule screen (InvokeScheduleScreen).
+        /// </summary>
+        public event EventHandler SaveRequest, ExportRequest, ImportRequest, MonitorRequest;
+
+        void Raise(EventHandler handler)
+        {
+            if (handler != null)
+                handler(this, EventArgs.Empty);
+        }
+
+        private void SaveButton_Click(object sender, RoutedEventArgs e) { Raise(SaveRequest); }
+        private void ScheduleButton_Click(object sender, RoutedEventArgs e) { designerCanvas.InvokeScheduleScreen(); }
+        private void ExportButton_Click(object sender, RoutedEventArgs e) { Raise(ExportRequest); }
+        private void ImportButton_Click(object sender, RoutedEventArgs e) { Raise(ImportRequest); }
+        private void MonitorButton_Click(object sender, RoutedEventArgs e) { Raise(MonitorRequest); }
+
         public void SetCanvasBusy(bool isBusy)
         {
             busyIndicator.IsBusy = isBusy;

@@ -46,6 +46,8 @@ Public Class ARRStencil_ExtensionClassFactory
         ' Nothing even though it shows on the diagram.
         If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.AssignableStep Then Return New AssignableStepExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
 
+        If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.SetValue Then Return New SetValueStencilExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
+        If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.ProjectLookup Then Return New ProjectLookupStencilExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
         If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.UpdateValue Then Return New UpdateValueExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
         If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.GlobalSearch Then Return New GlobalSearchExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
         If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.Renditions Then Return New RenditionsExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)

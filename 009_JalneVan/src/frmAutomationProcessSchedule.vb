@@ -52,6 +52,20 @@ Public Class frmAutomationProcessSchedule
         End Get
     End Property
 
+    ''' <summary>
+    ''' Shows the dialog over the process designer window whose schedule it edits.
+    ''' </summary>
+    Public Overloads Function ShowDialog(ByVal DesignerWindow As DiagramDesigner.Window1) As DialogResult
+        m_DesignerWindow = DesignerWindow
+        Dim Owner As New NativeWindow
+        Owner.AssignHandle(New System.Windows.Interop.WindowInteropHelper(DesignerWindow).Handle)
+        Try
+            Return ShowDialog(Owner)
+        Finally
+            Owner.ReleaseHandle()
+        End Try
+    End Function
+
     Private Sub frmAutomationProcessSchedule_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Dim ctl As Control = Me.Controls(2)
 
@@ -59,6 +73,8 @@ Public Class frmAutomationProcessSchedule
         If m_FBBusiness IsNot Nothing Then
             Me.EditSchedTaskUC1.LoadServerGroupData(m_FBBusiness)
         End If
+        Me.EditSchedTaskUC1.ServerGroupID = m_ServerGroup
+        Me.EditSchedTaskUC1.Priority = m_Priority
     End Sub
 
 

@@ -110,9 +110,27 @@ Public Class frmAutomationProcessSetup
         End Get
     End Property
 
+    ''' <summary>
+    ''' Shows the dialog over the process designer window whose schedule it edits.
+    ''' </summary>
+    Public Overloads Function ShowDialog(ByVal DesignerWindow As DiagramDesigner.Window1) As DialogResult
+        m_DesignerWindow = DesignerWindow
+        Dim Owner As New NativeWindow
+        Owner.AssignHandle(New System.Windows.Interop.WindowInteropHelper(DesignerWindow).Handle)
+        Try
+            Return ShowDialog(Owner)
+        Finally
+            Owner.ReleaseHandle()
+        End Try
+    End Function
+
     Private Sub frmAutomationProcessName_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
         tbName.Focus()
         tbName.SelectAll()
+        ' The schedule control starts from the server group and priority the caller set.
+        If m_FBBusiness IsNot Nothing Then EditSchedTaskUC1.LoadServerGroupData(m_FBBusiness)
+        EditSchedTaskUC1.ServerGroupID = m_ServerGroup
+        EditSchedTaskUC1.Priority = m_Priority
 
         ' Email is offered only on first load and for routes other than WorkflowSummaryEmails.
         ' Clearing the hidden box makes the email check pass and stores an empty Email.

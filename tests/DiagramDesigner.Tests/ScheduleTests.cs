@@ -105,6 +105,22 @@ namespace DiagramDesigner.Tests
         }
 
         [Fact]
+        public void YearlySecondTuesdayOfMarchKeepsItsOccurrence()
+        {
+            TaskDefinition form = Form();
+            form.RecurrenceChoice = (int)RecurrenceChoice.Yearly;
+            form.YearlyChoice = (int)YearlyChoice.DayOfWeek;
+            form.YearlyDayOfWeek = (int)DayChoice.Tuesday;
+            form.YearlyDayOfWeekMonth = 3;
+            form.YearlyNthOccurrence = 2;
+
+            TaskDefinition loaded = Controller.LoadTask(SaveAndReload(form));
+            Assert.Equal((int)DayChoice.Tuesday, loaded.YearlyDayOfWeek);
+            Assert.Equal(3, loaded.YearlyDayOfWeekMonth);
+            Assert.Equal(2, loaded.YearlyNthOccurrence);
+        }
+
+        [Fact]
         public void PatternOfAnotherShapeIsCustomAndIsNotLoaded()
         {
             Task task = new Task("1", "Odd", "DTSTART:20240501T093000\r\nRRULE:FREQ=DAILY;BYMONTH=1");

@@ -1,4 +1,6 @@
 using System;
+using System.Collections;
+using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using System.Data;
@@ -19,6 +21,22 @@ namespace DiagramDesigner.Resources
         /// DataSet the window reads.
         /// </summary>
         public event Event_GetData_Delegate Event_GetAEData;
+        /// <summary>
+        /// The menu actions: the host applies them to the events of the chosen rows.
+        /// </summary>
+        public event Event_SetData_Delegate Event_SetAEData;
+
+        /// <summary>
+        /// Hands the selected rows, or all rows of the grid, to the host with the action.
+        /// </summary>
+        void Apply(string action, bool all)
+        {
+            IEnumerable items = all ? (IEnumerable)dataGrid1.Items : dataGrid1.SelectedItems;
+            var rows = items.OfType<DataRowView>().Select(v => v.Row).ToList();
+            if (Event_SetAEData != null && rows.Count > 0)
+                Event_SetAEData(action, rows);
+            dataGrid1.Items.Refresh();
+        }
         void DefeatWarning()
         {
             DataSet ds = new DataSet();
@@ -106,42 +124,42 @@ namespace DiagramDesigner.Resources
 
         private void mnuReQueueSelected_Click(object sender, RoutedEventArgs e)
         {
-
+            Apply("REQUEUE", false);
         }
 
         private void mnuReQueueAll_Click(object sender, RoutedEventArgs e)
         {
-
+            Apply("REQUEUE", true);
         }
 
         private void mnuCancelSelected_Click(object sender, RoutedEventArgs e)
         {
-
+            Apply("CANCEL", false);
         }
 
         private void mnuCancelAll_Click(object sender, RoutedEventArgs e)
         {
-
+            Apply("CANCEL", true);
         }
 
         private void mnuResetPrioritySelected_Click(object sender, RoutedEventArgs e)
         {
-
+            Apply("RESETPRIORITY", false);
         }
 
         private void mnuResetPriorityAll_Click(object sender, RoutedEventArgs e)
         {
-
+            Apply("RESETPRIORITY", true);
         }
 
         private void mnuChangeServerGroupSelected_Click(object sender, RoutedEventArgs e)
         {
-
+            Apply("CHANGESERVERGROUP", false);
         }
 
         private void mnuChangeServerGroupAll_Click(object sender, RoutedEventArgs e)
         {
-
+            Apply("CHANGESERVERGROUP", true);
         }
 
 

@@ -16,6 +16,7 @@ namespace DiagramDesigner.Resources
         /// The Event fired when more data is requested for the Graph
         /// </summary>
         public event Event_GetData_Delegate Event_GetAEData;
+        public event Event_SetData_Delegate Event_SetAEData;
         /// <summary>
         /// Collection of Graph Information to show
         /// </summary>
@@ -95,6 +96,7 @@ namespace DiagramDesigner.Resources
                         // handler, so its own queries go to the host directly.
                         evu.AutomationEventFilter = this.AutomationEventFilter;
                         evu.Event_GetAEData += this.Event_GetAEData;
+                        evu.Event_SetAEData += this.Event_SetAEData;
                         evu.ShowDialog();
                     }
                 }

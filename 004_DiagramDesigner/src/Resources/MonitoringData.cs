@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Data;
 using System.Windows.Controls;
@@ -10,6 +11,12 @@ namespace DiagramDesigner.Resources
     /// or leaves it null when it has nothing.
     /// </summary>
     public delegate void Event_GetData_Delegate(AutomationEventFilterShell filter, ref DataSet data);
+
+    /// <summary>
+    /// Asks the host to apply a menu action of the automation events window to the events of the rows: "REQUEUE",
+    /// "CANCEL", "RESETPRIORITY" or "CHANGESERVERGROUP". The host writes what it changed back into the rows.
+    /// </summary>
+    public delegate void Event_SetData_Delegate(string action, IList<DataRow> events);
 
     /// <summary>
     /// The criteria for automation events that the graphs pass to the host. EndTime_From is the newer bound and

@@ -25,6 +25,7 @@ namespace DiagramDesigner.Resources
         public SPGraph StepsGraphQueued { get { return spGraphQueued; } }
 
         public event Event_GetData_Delegate Event_GetAEData;
+        public event Event_SetData_Delegate Event_SetAEData;
 
         /// <summary>
         /// Shows the pie view and hides the cylinder view on all three graphs.
@@ -137,6 +138,7 @@ namespace DiagramDesigner.Resources
                         // handler, so its own reloads run against this panel's summary filter.
                         thisBox.AutomationEventFilter = this.AutomationEventFilter;
                         thisBox.Event_GetAEData += this.Event_GetAEData;
+                        thisBox.Event_SetAEData += this.Event_SetAEData;
                         thisBox.ShowDialog();
                     }
                 }

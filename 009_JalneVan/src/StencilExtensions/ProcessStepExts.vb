@@ -338,6 +338,31 @@ Public Class SplitStencilExt
 End Class
 
 <CLSCompliant(False)>
+Public Class ProjectLookupStencilExt
+    Inherits ActionStepExt
+    Public Sub New(ByVal [Step] As DiagramDesigner.ProjectLookup)
+        MyBase.New([Step])
+    End Sub
+    Protected Overrides Function NewAction() As Action
+        Return New Actions.ProjectLookup
+    End Function
+End Class
+
+''' <summary>
+''' The Set Value stencil sets a variable (SetVariable).
+''' </summary>
+<CLSCompliant(False)>
+Public Class SetValueStencilExt
+    Inherits ActionStepExt
+    Public Sub New(ByVal [Step] As DiagramDesigner.SetValue)
+        MyBase.New([Step])
+    End Sub
+    Protected Overrides Function NewAction() As Action
+        Return New Actions.SetVariable
+    End Function
+End Class
+
+<CLSCompliant(False)>
 Public Class EformProcStencilExt
     Inherits ActionStepExt
     Public Sub New(ByVal [Step] As DiagramDesigner.EFormProcess)

@@ -272,7 +272,8 @@ Namespace Viewers.Forms
 
         ''' <summary>
         ''' A double click opens the form that serves the node: the fields' display order, the documents
-        ''' waiting at a route's steps, a file's line items (indexing queue), a server group's test run.
+        ''' waiting at a route's steps, a file's line items (indexing queue), a server group's test run;
+        ''' a route or automation process opens in the process designer, their branches a new one.
         ''' </summary>
         Private Sub Tree_NodeMouseDoubleClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles Tree.NodeMouseDoubleClick
             Dim Tag As Object = e.Node.Tag
@@ -298,6 +299,10 @@ Namespace Viewers.Forms
                 Dim Tests As New WindowsUI.frmRunAutomationTests With {.FBBusiness = m_FBBusiness, .ServerGroupID = CType(Tag, ServerGroup).ServerGroupID}
                 Tests.LoadServerGroupControl(m_FBBusiness)
                 Frm = Tests
+            ElseIf TypeOf Tag Is Route Then
+                OpenDesigner(CType(Tag, Route))
+            ElseIf TypeOf Tag Is RouteCollection Then
+                NewRoute(e.Node)
             End If
             If Frm Is Nothing Then Exit Sub
             If Frm.ShowDialog(Me) = DialogResult.OK AndAlso TypeOf Tag Is FieldCollection Then
@@ -305,6 +310,43 @@ Namespace Viewers.Forms
                     F.Save()
                 Next
             End If
+        End Sub
+
+        ''' <summary>
+        ''' Opens a route in the process designer. Kept apart so the tree's handlers compile without
+        ''' WPF (Mono has none); there the designer reports that it cannot open.
+        ''' </summary>
+        Private Sub OpenDesigner(ByVal R As Route)
+            Try
+                OpenHost(R)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
+        End Sub
+
+        <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+        Private Sub OpenHost(ByVal R As Route)
+            ProcessDesignerHost.Open(m_FBBusiness, R, Tree)
+        End Sub
+
+        ''' <summary>
+        ''' A new route of the project, or on the automation branch a new process of the type
+        ''' frmAutomationProcessSelector picks, drawn in the process designer; once saved it joins the branch.
+        ''' </summary>
+        Private Sub NewRoute(ByVal Branch As TreeNode)
+            Dim R As New Route With {.Name = "New Route", .RouteType = FBEnumerations.RouteType.Regular}
+            If Branch.Tag Is m_FBBusiness.AutomationProcesses Then
+                Dim Selector As New UI.Forms.frmAutomationProcessSelector With {.FBBusiness = m_FBBusiness}
+                If Selector.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+                R.RouteType = Selector.SelectedType
+                R.Name = Selector.SelectedType.ToString
+                R.ProjectID = m_FBBusiness.Projects(0).ProjectID
+            Else
+                R.ProjectID = CType(Branch.Parent.Tag, Project).ProjectID
+            End If
+            m_FBBusiness.WireObject(R)
+            OpenDesigner(R)
+            If R.RouteID <> 0 Then Branch.Nodes.Add(New TreeNode(R.ToString) With {.Tag = R})
         End Sub
 
         Private Sub btnSave_Click(sender As Object, e As System.EventArgs) Handles btnSave.Click
