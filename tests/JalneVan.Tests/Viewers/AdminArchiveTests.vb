@@ -52,7 +52,7 @@ Public Class AdminArchiveTests
         Dim Archive = Login(Dir & "out/")
         Assert.Equal("Sample Archive", Archive.Projects(0).Name)
         Archive.Projects(0).Files.Fill()
-        Assert.Equal(2, Archive.Projects(0).Files.Count)
+        Assert.Equal(3, Archive.Projects(0).Files.Count)
         Directory.Delete(Dir, True)
     End Sub
 
