@@ -60,7 +60,8 @@ Namespace Viewers.Forms
 
         Public Sub New()
             Split.Dock = DockStyle.Fill
-            Split.SplitterDistance = 250
+            ' The tree keeps its width when the window is sized; the editors take the rest.
+            Split.FixedPanel = FixedPanel.Panel1
             Tree.Dock = DockStyle.Fill
             Tree.HideSelection = False
             Tree.ContextMenuStrip = mnuTree
@@ -112,6 +113,7 @@ Namespace Viewers.Forms
 
         Public Overrides Function ShowData() As Boolean
             If Not SetupConnection() Then Return False
+            Split.SplitterDistance = 250
             Tree.BeginUpdate()
             Tree.Nodes.Clear()
             Dim Root As TreeNode = AddBranch(Tree.Nodes, "Projects", m_FBBusiness.Projects)
@@ -249,13 +251,22 @@ Namespace Viewers.Forms
             End If
             ' The project editor reads the fields as they are: a project selected before it was expanded has them filled here.
             If TypeOf e.Node.Tag Is Project AndAlso Not CType(e.Node.Tag, Project).Fields.Filled Then CType(e.Node.Tag, Project).Fields.Fill()
-            m_Editor = EditorFor(e.Node.Tag)
-            If m_Editor IsNot Nothing Then
-                Grid.Visible = False
+            ' An editor that cannot be built or read its item (settings a connection does not hold) is reported, not shown.
+            Try
+                m_Editor = EditorFor(e.Node.Tag)
                 If TypeOf m_Editor Is UI.Forms.BaseControl Then
                     CType(m_Editor, UI.Forms.BaseControl).FBBusiness = m_FBBusiness
                     CType(m_Editor, UI.Forms.BaseControl).FBObject = If(TypeOf e.Node.Tag Is Base, e.Node.Tag, CObj(m_FBBusiness))
                 End If
+            Catch ex As Exception
+                If m_Editor IsNot Nothing Then m_Editor.Dispose()
+                m_Editor = Nothing
+                btnSave.Enabled = False
+                FBFunctions.HandleError(ex, ex.Message, m_FBBusiness)
+                Return
+            End Try
+            If m_Editor IsNot Nothing Then
+                Grid.Visible = False
                 m_Editor.Dock = DockStyle.Fill
                 Split.Panel2.Controls.Add(m_Editor)
                 If TypeOf m_Editor Is UI.Forms.AutomationEvent Then CType(m_Editor, UI.Forms.AutomationEvent).Bind()
