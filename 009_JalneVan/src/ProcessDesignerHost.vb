@@ -18,6 +18,19 @@ Public Class ProcessDesignerHost
     Private ReadOnly m_Window As Window1
 
     ''' <summary>
+    ''' Shows a schedule dialog over the designer window whose schedule it edits.
+    ''' </summary>
+    Friend Shared Function ShowOver(ByVal Dialog As Form, ByVal DesignerWindow As DiagramDesigner.Window1) As DialogResult
+        Dim Owner As New NativeWindow
+        Owner.AssignHandle(New System.Windows.Interop.WindowInteropHelper(DesignerWindow).Handle)
+        Try
+            Return Dialog.ShowDialog(Owner)
+        Finally
+            Owner.ReleaseHandle()
+        End Try
+    End Function
+
+    ''' <summary>
     ''' Opens the route in the designer until its window is closed; the close prompt's Yes saves.
     ''' </summary>
     Public Shared Sub Open(ByVal Business As Business.BaseBusiness, ByVal Route As Route, ByVal Tree As TreeView)

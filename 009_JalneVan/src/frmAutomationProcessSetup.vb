@@ -115,13 +115,7 @@ Public Class frmAutomationProcessSetup
     ''' </summary>
     Public Overloads Function ShowDialog(ByVal DesignerWindow As DiagramDesigner.Window1) As DialogResult
         m_DesignerWindow = DesignerWindow
-        Dim Owner As New NativeWindow
-        Owner.AssignHandle(New System.Windows.Interop.WindowInteropHelper(DesignerWindow).Handle)
-        Try
-            Return ShowDialog(Owner)
-        Finally
-            Owner.ReleaseHandle()
-        End Try
+        Return ProcessDesignerHost.ShowOver(Me, DesignerWindow)
     End Function
 
     Private Sub frmAutomationProcessName_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
