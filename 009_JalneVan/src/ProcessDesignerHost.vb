@@ -11,7 +11,7 @@ Imports DiagramDesigner.Resources
 ''' into the route's steps, each with its rules.
 ''' </summary>
 <CLSCompliant(False)>
-Public Class ProcessDesignerHost
+Partial Public Class ProcessDesignerHost
 
     Private ReadOnly m_Context As RoutingRuleContext
     Private ReadOnly m_Tree As TreeView
@@ -54,6 +54,7 @@ Public Class ProcessDesignerHost
             AddHandler Canvas.ConnectionPropertiesRequest, Sub(s, e) Extension(CType(s, Connection).Source.ParentDesignerItem)?.ConnectionPropertiesRequest(CType(s, Connection))
             AddHandler Canvas.DebugRequest, AddressOf Canvas_DebugRequest
         Next
+        InitializeDebug()
         AddHandler m_Window.designerCanvas.DiagramChanged, AddressOf Canvas_DiagramChanged
         AddHandler m_Window.designerCanvas.ScheduleScreenRequest, AddressOf Canvas_ScheduleScreenRequest
         AddHandler m_Window.SaveRequest, Sub(s, e) Save()
@@ -135,29 +136,6 @@ Public Class ProcessDesignerHost
         m_Window.ScheduledAt = If(StartItem.Schedule, "Not Scheduled")
         m_Window.IsScheduled = Not String.IsNullOrEmpty(iCalendar)
         m_Window.designerCanvas.IsDirty = True
-    End Sub
-
-    ''' <summary>
-    ''' The debug tab: the design canvas's request puts the diagram on the debugger canvas; the
-    ''' debugger canvas's own request (as it loads) asks for the sample document the debug run uses
-    ''' and lists it. A click on a debugged step sets its pause mark (DesignerItem.PauseButtonPressed),
-    ''' which the extensions compile into a pause.
-    ''' </summary>
-    Private Sub Canvas_DebugRequest(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim Debugger As DesignerCanvas = m_Window.debuggerCanvas
-        If sender Is m_Window.designerCanvas Then
-            Debugger.DebugMode = True
-            Debugger.LoadDiagram(m_Window.designerCanvas.GetDiagramXml())
-            Exit Sub
-        End If
-        Dim StartItem As StartStencil = Start(Debugger)
-        Dim Pick As New frmWFDebugDocSelect(m_Window.DesignerMode) With {.Project = m_Context.Project}
-        If StartItem Is Nothing OrElse Pick.ShowDialog() <> DialogResult.OK Then Exit Sub
-        Dim Doc As Document = Pick.selectedDocs(0)
-        StartItem.DebugDocs = Doc.DocumentID.ToString
-        m_Context.Document = Doc
-        m_Window.debuggerDocumentList.Items.Clear()
-        m_Window.debuggerDocumentList.Items.Add(New DebuggerDocSelectHelper With {.Text = Doc.ToString, .Tag = Doc})
     End Sub
 
     ''' <summary>

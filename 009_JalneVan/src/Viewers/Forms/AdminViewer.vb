@@ -9,7 +9,7 @@ Namespace Viewers.Forms
     ''' editor from UI.Forms on the right; Save writes it back. A right click raises the
     ''' FB_...MenuOpening event of the kind chosen, for the host to fill the menu.
     ''' </summary>
-    Public Class AdminViewer
+    Partial Public Class AdminViewer
         Inherits BaseViewer
         Implements iAdminViewer
 
@@ -306,14 +306,8 @@ Namespace Viewers.Forms
                 Dim Indexing As New UI.Forms.frmIndexing
                 Indexing.ShowData(CType(m_FBBusiness, Business.Standard), P, CType(Tag, File), New FileRelation With {.ProjectID = P.ProjectID, .RelatedProjectID = P.ProjectID})
                 Frm = Indexing
-            ElseIf TypeOf Tag Is ServerGroup Then
-                Dim Tests As New WindowsUI.frmRunAutomationTests With {.FBBusiness = m_FBBusiness, .ServerGroupID = CType(Tag, ServerGroup).ServerGroupID}
-                Tests.LoadServerGroupControl(m_FBBusiness)
-                Frm = Tests
-            ElseIf TypeOf Tag Is Route Then
-                OpenDesigner(CType(Tag, Route))
-            ElseIf TypeOf Tag Is RouteCollection Then
-                NewRoute(e.Node)
+            ElseIf ProcessNodeDoubleClick(e.Node) Then
+                Exit Sub
             End If
             If Frm Is Nothing Then Exit Sub
             If Frm.ShowDialog(Me) = DialogResult.OK AndAlso TypeOf Tag Is FieldCollection Then
@@ -321,43 +315,6 @@ Namespace Viewers.Forms
                     F.Save()
                 Next
             End If
-        End Sub
-
-        ''' <summary>
-        ''' Opens a route in the process designer. Kept apart so the tree's handlers compile without
-        ''' WPF (Mono has none); there the designer reports that it cannot open.
-        ''' </summary>
-        Private Sub OpenDesigner(ByVal R As Route)
-            Try
-                OpenHost(R)
-            Catch ex As Exception
-                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            End Try
-        End Sub
-
-        <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
-        Private Sub OpenHost(ByVal R As Route)
-            ProcessDesignerHost.Open(m_FBBusiness, R, Tree)
-        End Sub
-
-        ''' <summary>
-        ''' A new route of the project, or on the automation branch a new process of the type
-        ''' frmAutomationProcessSelector picks, drawn in the process designer; once saved it joins the branch.
-        ''' </summary>
-        Private Sub NewRoute(ByVal Branch As TreeNode)
-            Dim R As New Route With {.Name = "New Route", .RouteType = FBEnumerations.RouteType.Regular}
-            If Branch.Tag Is m_FBBusiness.AutomationProcesses Then
-                Dim Selector As New UI.Forms.frmAutomationProcessSelector With {.FBBusiness = m_FBBusiness}
-                If Selector.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-                R.RouteType = Selector.SelectedType
-                R.Name = Selector.SelectedType.ToString
-                R.ProjectID = m_FBBusiness.Projects(0).ProjectID
-            Else
-                R.ProjectID = CType(Branch.Parent.Tag, Project).ProjectID
-            End If
-            m_FBBusiness.WireObject(R)
-            OpenDesigner(R)
-            If R.RouteID <> 0 Then Branch.Nodes.Add(New TreeNode(R.ToString) With {.Tag = R})
         End Sub
 
         Private Sub btnSave_Click(sender As Object, e As System.EventArgs) Handles btnSave.Click
@@ -377,6 +334,8 @@ Namespace Viewers.Forms
         Private Sub mnuTree_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles mnuTree.Opening
             mnuTree.Items.Clear()
             Dim Tag As Object = If(Tree.SelectedNode Is Nothing, Nothing, Tree.SelectedNode.Tag)
+            AddItemMenuItems(mnuTree, Tree.SelectedNode)
+            AddProcessMenuItems(mnuTree, Tree.SelectedNode)
             If Tag Is m_FBBusiness.AutomationProcesses OrElse (TypeOf Tag Is String AndAlso CStr(Tag) = "EVENTS") Then
                 RaiseEvent FB_AutomationMenuOpening(mnuTree)
             ElseIf TypeOf Tag Is String OrElse Tag Is Nothing Then
