@@ -47,6 +47,8 @@ Public Class ARRStencil_ExtensionClassFactory
         If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.AssignableStep Then Return New AssignableStepExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
 
         If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.SetValue Then Return New SetValueStencilExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
+        If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.SetOriginator Then Return New SetOriginatorStencilExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
+        If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.PickUser Then Return New PickUserStencilExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
         If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.ProjectLookup Then Return New ProjectLookupStencilExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
         If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.UpdateValue Then Return New UpdateValueExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
         If TypeOf CType(DesignerItem, DiagramDesigner.DesignerItem).Content Is DiagramDesigner.GlobalSearch Then Return New GlobalSearchExt(CType(DesignerItem, DiagramDesigner.DesignerItem).Content)
