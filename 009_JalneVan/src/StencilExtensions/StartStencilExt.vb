@@ -2,8 +2,9 @@ Imports DiagramDesigner
 
 Namespace StencilExtensions
 ''' <summary>
-''' The start stencil contributes no route step and no rules. Its compile, connection and item hooks
-''' do nothing.
+''' The start stencil contributes no route step. Its properties are the process's global script
+''' functions (StartStencilForm); its compile gives them to the route as a GlobalFuncs action run on
+''' leaving the start. Its connection and item hooks do nothing.
 ''' </summary>
 Friend Class StartStencilExt
     Inherits ARRStencil_ExtensionClass
@@ -26,7 +27,15 @@ Friend Class StartStencilExt
         m_StartStencil = StartStencil
     End Sub
 
+    ''' <summary>
+    ''' Edits the process's global script functions; OK keeps them on the stencil.
+    ''' </summary>
     Public Overrides Sub DesignerItemPropertiesRequest(ByVal dItem As DesignerItem)
+        Dim frm As New StartStencilForm With {.GlobalFunctions = m_StartStencil.GlobalFuncs}
+        If frm.ShowDialog() = DialogResult.OK Then
+            m_StartStencil.GlobalFuncs = frm.GlobalFunctions
+            dItem.IsDirty = True
+        End If
     End Sub
 
     Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As RouteStep, ByVal Rules As List(Of Rule), _
@@ -34,8 +43,16 @@ Friend Class StartStencilExt
     End Sub
     Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As RouteStep, ByVal Rules As List(Of Rule))
     End Sub
+    ''' <summary>
+    ''' The global functions reach the route as the GlobalFuncs action carries them, run on leaving
+    ''' the start so the scripts of the steps after it can call them.
+    ''' </summary>
     Public Overrides Sub Compiler_Intialize_RouteStep(ByVal RS As RouteStep, ByVal Rules As List(Of Rule))
-
+        If String.IsNullOrEmpty(m_StartStencil.GlobalFuncs) Then Exit Sub
+        Dim r As New Rule With {.Name = "Global Functions", .Order = 0, .RunWhen = FBEnumerations.RoutingRuleRunWhen.OnLeaveStepOnly}
+        r.Conditions.Add(New Conditions.AlwaysTrue)
+        r.Actions.Add(New Actions.GlobalFuncs With {.Order = 1, .Functions = m_StartStencil.GlobalFuncs})
+        Rules.Add(r)
     End Sub
     ''' <summary>
     ''' Nothing means no RouteStep is restored for the start item.

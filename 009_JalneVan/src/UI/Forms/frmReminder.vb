@@ -2,7 +2,8 @@ Namespace UI.Forms
 
     ''' <summary>
     ''' Edits a route step reminder: its name, when it fires (days, hours and minutes before or
-    ''' after a date, business days only), its priority and what it does (GBACTION group).
+    ''' after a date, business days only), its priority and what it does (GBACTION group); its
+    ''' Advanced button picks the server group that runs it and its priority (frmReminderAdvanced).
     ''' On OK the values go into Reminder.
     ''' </summary>
     Public Class frmReminder
@@ -28,6 +29,8 @@ Namespace UI.Forms
         Private chkTaskButton As New CheckBox With {.Text = "Show as task button", .AutoSize = True}
         Private WithEvents btnOK As New Button With {.Text = "OK"}
         Private btnCancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
+        Private WithEvents btnAdvanced As New Button With {.Text = "Advanced..."}
+        Private m_ServerGroup As JalneVan.ServerGroup
 
         Public Sub New(ByVal Reminder As Reminder, ByVal Connections As List(Of DiagramDesigner.Connection), ByVal Context As RoutingRuleContext)
             Me.Reminder = Reminder
@@ -52,7 +55,7 @@ Namespace UI.Forms
             ActionPanel.Controls.AddRange(New Control() {cmbAction, chkTaskButton})
             GBACTION.Controls.Add(ActionPanel)
             Dim Buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 34}
-            Buttons.Controls.AddRange(New Control() {btnCancel, btnOK})
+            Buttons.Controls.AddRange(New Control() {btnCancel, btnOK, btnAdvanced})
             Me.AcceptButton = btnOK
             Me.CancelButton = btnCancel
             Me.Controls.Add(GBACTION)
@@ -71,6 +74,19 @@ Namespace UI.Forms
             nudPriority.Value = Math.Max(0, Math.Min(nudPriority.Maximum, Reminder.Priority))
             cmbAction.SelectedItem = Reminder.ActionType
             chkTaskButton.Checked = Reminder.TaskButtonVisible
+            m_ServerGroup = Reminder.ServerGroup
+        End Sub
+
+        ''' <summary>
+        ''' The server group and priority of the reminder (frmReminderAdvanced); they go into
+        ''' Reminder with OK.
+        ''' </summary>
+        Private Sub btnAdvanced_Click(sender As Object, e As System.EventArgs) Handles btnAdvanced.Click
+            If Not Context.Business.ServerGroups.Filled Then Context.Business.ServerGroups.Fill()
+            Dim Advanced As New frmReminderAdvanced(Context.Business.ServerGroups, m_ServerGroup, CInt(nudPriority.Value))
+            If Advanced.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            m_ServerGroup = Advanced.ServerGroup
+            nudPriority.Value = Math.Max(0, Math.Min(nudPriority.Maximum, Advanced.Priority))
         End Sub
 
         Private Sub btnOK_Click(sender As Object, e As System.EventArgs) Handles btnOK.Click
@@ -86,6 +102,7 @@ Namespace UI.Forms
             Reminder.Trigger = CType(cmbTrigger.SelectedItem, Reminder.DateTrigger)
             Reminder.BusinessDays = chkBusinessDays.Checked
             Reminder.Priority = CInt(nudPriority.Value)
+            Reminder.ServerGroup = m_ServerGroup
             Reminder.ActionType = CType(cmbAction.SelectedItem, Reminder.ReminderType)
             Reminder.TaskButtonVisible = chkTaskButton.Checked
             Me.DialogResult = DialogResult.OK
