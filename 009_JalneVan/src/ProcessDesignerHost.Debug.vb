@@ -7,16 +7,31 @@ Imports DiagramDesigner.Resources
 Partial Public Class ProcessDesignerHost
 
     ''' <summary>
-    ''' Joins the debug tab's requests (called as the host is made).
+    ''' The hidden route the debugger canvas is compiled into while a debug run goes on, its steps,
+    ''' the routed item the run last stopped on and the pause panel shown on its designer item.
+    ''' </summary>
+    Private m_DebugRoute As Route
+    Private m_DebugSteps As List(Of RouteStep)
+    Private m_DebugItem As RoutedItem
+    Private m_DebugPanel As DebugPausedPanel
+
+    ''' <summary>
+    ''' Joins the debug tab's requests (called as the host is made): a double click on the listed
+    ''' document starts the run; leaving the debug tab or closing the window drops the debug route.
     ''' </summary>
     Private Sub InitializeDebug()
+        AddHandler m_Window.debuggerDocumentList.MouseDoubleClick, AddressOf DebuggerDocumentList_MouseDoubleClick
+        AddHandler m_Window.designTab.GotFocus, AddressOf DesignTab_GotFocus
+        AddHandler m_Window.Closing, AddressOf Window_Closing
     End Sub
 
     ''' <summary>
     ''' The debug tab: the design canvas's request puts the diagram on the debugger canvas; the
     ''' debugger canvas's own request (as it loads) asks for the sample document the debug run uses
-    ''' and lists it. A click on a debugged step sets its pause mark (DesignerItem.PauseButtonPressed),
-    ''' which the extensions compile into a pause.
+    ''' and lists it. A click on a step of the debugger canvas sets or clears its pause mark
+    ''' (DesignerItem.PauseButtonPressed); a double click on the listed document compiles the
+    ''' debugger canvas, where the extensions make a pause of each mark, and runs the document
+    ''' through it (Diagram_Debug_Start).
     ''' </summary>
     Private Sub Canvas_DebugRequest(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim Debugger As DesignerCanvas = m_Window.debuggerCanvas
@@ -33,6 +48,251 @@ Partial Public Class ProcessDesignerHost
         m_Context.Document = Doc
         m_Window.debuggerDocumentList.Items.Clear()
         m_Window.debuggerDocumentList.Items.Add(New DebuggerDocSelectHelper With {.Text = Doc.ToString, .Tag = Doc})
+    End Sub
+
+    Private Sub DebuggerDocumentList_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs)
+        Dim Picked As DebuggerDocSelectHelper = TryCast(m_Window.debuggerDocumentList.SelectedItem, DebuggerDocSelectHelper)
+        If Picked Is Nothing Then Exit Sub
+        Diagram_Debug_Start(CType(Picked.Tag, Document))
+    End Sub
+
+    Private Sub DesignTab_GotFocus(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
+        DropDebugRoute()
+    End Sub
+
+    Private Sub Window_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        DropDebugRoute()
+    End Sub
+
+    ''' <summary>
+    ''' Compiles the debugger canvas (DebugMode: the marked steps pause) into a new hidden debug
+    ''' route and starts the document on it; each pause of the run comes back as the business's
+    ''' FBEvent_Workflow_DebugEvent (Business_DebugEvent). A run already going on is dropped first.
+    ''' </summary>
+    Private Sub Diagram_Debug_Start(ByVal Doc As Document)
+        DropDebugRoute()
+        Try
+            Dim Steps As Dictionary(Of RouteStep, List(Of Rule)) = Compile(m_Window.debuggerCanvas)
+            m_DebugRoute = SaveDebugRoute(m_Context.Business, m_Context.Route, Steps)
+            m_DebugSteps = Steps.Keys.ToList()
+            AddHandler m_Context.Business.FBEvent_Workflow_DebugEvent, AddressOf Business_DebugEvent
+            Dim Message As String = String.Empty
+            m_Context.Business.RouteStart(FBEnumerations.RouteType.Regular, CInt(m_DebugRoute.RouteID), FBEnumerations.ObjectType.Document, CInt(Doc.DocumentID), Message, False, Now)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Window1.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Saves compiled steps with their rules as a new hidden route of the route's project (the
+    ''' debug route): each step as a new step of it (the same IDCode as its designer item), its rules
+    ''' in the chunked FBARR_XML extended properties that BaseBusiness.GetStepRoutingRules reads.
+    ''' </summary>
+    Friend Shared Function SaveDebugRoute(ByVal Business As Business.BaseBusiness, ByVal Route As Route, ByVal Steps As Dictionary(Of RouteStep, List(Of Rule))) As Route
+        Dim DebugRoute As New Route With {.Name = Route.Name & " (Debug)", .ProjectID = Route.ProjectID, .RouteType = FBEnumerations.RouteType.Regular, .Hidden = True}
+        Business.WireObject(DebugRoute)
+        DebugRoute.Save()
+        For Each RS As RouteStep In Steps.Keys
+            Dim Rules As List(Of Rule) = Steps(RS)
+            RS.RouteStepID = 0
+            RS.RouteID = DebugRoute.RouteID
+            Business.WireObject(RS)
+            RS.Save()
+            Rules.Sort(Function(x, y) x.Order.CompareTo(y.Order))
+            Dim Xml As String = If(Rules.Count = 0, String.Empty, FBFunctions.SerializeToString(Rules))
+            For i As Integer = 0 To Xml.Length - 1 Step 1500
+                Dim XP As ExtendedProperty = RS.ExtendedProperties.AddNew()
+                XP.PropertyKey = "FBARR_XML"
+                XP.KeyGroup1 = (i \ 1500 + 1).ToString("00000000")
+                XP.PropertyValue = Xml.Substring(i, Math.Min(1500, Xml.Length - i))
+            Next
+            RS.ExtendedProperties.Sync()
+        Next
+        Return DebugRoute
+    End Function
+
+    ''' <summary>
+    ''' A debug action of the debug run: the details tabs show the item where it is; a pause stops
+    ''' the step (StopStep) and shows the pause panel on the step's designer item, a continue lets
+    ''' the run go on.
+    ''' </summary>
+    Private Sub Business_DebugEvent(ByVal Act As Action, ByVal DebugEv As Actions.DebugAction.DebugEventEnum, ByRef ReturnResult As FBEnumerations.RoutingRuleResult)
+        Dim Ctx As RoutingRuleContext = Act.Context
+        If m_DebugRoute Is Nothing OrElse Ctx.Route Is Nothing OrElse Ctx.Route.RouteID <> m_DebugRoute.RouteID Then Exit Sub
+        m_DebugItem = Ctx.RoutedItem
+        Dim Item As DesignerItem = Items(m_Window.debuggerCanvas).FirstOrDefault(Function(i) i.IDCode = Ctx.RouteStep.IDCode)
+        ShowDebugDetails(Ctx, Item)
+        If DebugEv <> Actions.DebugAction.DebugEventEnum.Pause OrElse Item Is Nothing Then
+            ReturnResult = FBEnumerations.RoutingRuleResult.Normal
+            Exit Sub
+        End If
+        ShowPausedPanel(CType(Act, Actions.DebugAction), Item)
+        ReturnResult = FBEnumerations.RoutingRuleResult.StopStep
+    End Sub
+
+    ''' <summary>
+    ''' The pause panel beside the paused item: the action's text, the step, the step's users
+    ''' (DebugUserListPanel) and a button for each connection leaving the item.
+    ''' </summary>
+    Private Sub ShowPausedPanel(ByVal Act As Actions.DebugAction, ByVal Item As DesignerItem)
+        Dim Debugger As DesignerCanvas = m_Window.debuggerCanvas
+        RemovePausedPanel()
+        m_DebugPanel = New DebugPausedPanel With {.AttachedDesignerItem = Item, .AttachedCanvas = Debugger, .PausedDescription = Act.PausedPanelText, .RouteStepInfo = Act.Context.RouteStep.Name}
+        For Each StepUser As User In StepUsers(Act.Context.RouteStep)
+            m_DebugPanel.UserListBox.Items.Add(StepUser)
+        Next
+        For Each Conn As Connection In Debugger.GetConnections(Item, False)
+            Dim ResumeButton As New System.Windows.Controls.Button With {.Content = ConnectionText(Conn, Conn.Sink.ParentDesignerItem), .Tag = Conn, .Margin = New System.Windows.Thickness(2)}
+            AddHandler ResumeButton.Click, AddressOf DebugResumeButtonClick
+            m_DebugPanel.ButtonsPanel.Children.Add(ResumeButton)
+        Next
+        System.Windows.Controls.Canvas.SetLeft(m_DebugPanel, System.Windows.Controls.Canvas.GetLeft(Item) + Item.ActualWidth + 10)
+        System.Windows.Controls.Canvas.SetTop(m_DebugPanel, System.Windows.Controls.Canvas.GetTop(Item))
+        System.Windows.Controls.Panel.SetZIndex(m_DebugPanel, Integer.MaxValue)
+        Debugger.Children.Add(m_DebugPanel)
+    End Sub
+
+    Private Sub RemovePausedPanel()
+        If m_DebugPanel Is Nothing Then Exit Sub
+        m_Window.debuggerCanvas.Children.Remove(m_DebugPanel)
+        m_DebugPanel = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' A button of the pause panel: the paused item goes on to the step its connection leads to,
+    ''' held by the user picked in the panel (when one is).
+    ''' </summary>
+    Private Sub DebugResumeButtonClick(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
+        Dim Conn As Connection = CType(CType(sender, System.Windows.Controls.Button).Tag, Connection)
+        Dim Target As RouteStep = m_DebugSteps.First(Function(s) s.IDCode = Conn.Sink.ParentDesignerItem.IDCode)
+        Dim Picked As User = TryCast(m_DebugPanel.UserListBox.SelectedItem, User)
+        RemovePausedPanel()
+        Try
+            If Picked IsNot Nothing Then
+                m_DebugItem.UserID = Picked.UserID
+                m_DebugItem.Save()
+            End If
+            Dim Message As String = String.Empty
+            m_Context.Business.RouteNext(m_DebugItem.RoutedItemID, FBEnumerations.RoutedItemDirection.Forward, String.Empty, Target.StepNumber, Message)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Window1.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Ends the debug run: the item still active on the debug route is cancelled, then the debug
+    ''' route and its steps are deleted.
+    ''' </summary>
+    Private Sub DropDebugRoute()
+        RemovePausedPanel()
+        If m_DebugRoute Is Nothing Then Exit Sub
+        RemoveHandler m_Context.Business.FBEvent_Workflow_DebugEvent, AddressOf Business_DebugEvent
+        Try
+            If m_DebugItem IsNot Nothing AndAlso m_DebugItem.Status = FBEnumerations.RoutedItemStatus.Active Then m_Context.Business.RouteCancel(m_DebugItem.RoutedItemID)
+            For Each RS As RouteStep In m_DebugSteps
+                RS.Delete()
+            Next
+            m_DebugRoute.Delete()
+        Finally
+            m_DebugRoute = Nothing
+            m_DebugSteps = Nothing
+            m_DebugItem = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The users of a route step: its user and those of its user list (",5,12,G3": users, and
+    ''' groups with their members).
+    ''' </summary>
+    Private Function StepUsers(ByVal RS As RouteStep) As List(Of User)
+        Dim Business As Business.BaseBusiness = m_Context.Business
+        Dim Found As New List(Of User)
+        If RS.UserID > 0 Then Found.Add(CType(Business.GetObjectItem(FBEnumerations.ObjectType.User, RS.UserID), User))
+        For Each Entry As String In If(RS.UserList, String.Empty).Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
+            If Entry.StartsWith("G") Then
+                Dim StepGroup As Group = CType(Business.GetObjectItem(FBEnumerations.ObjectType.Group, CLng(Entry.Substring(1))), Group)
+                StepGroup.Users.Fill()
+                Found.AddRange(StepGroup.Users.Cast(Of User)())
+            Else
+                Found.Add(CType(Business.GetObjectItem(FBEnumerations.ObjectType.User, CLng(Entry)), User))
+            End If
+        Next
+        Return Found.Where(Function(u) u IsNot Nothing).GroupBy(Function(u) u.UserID).Select(Function(g) g.First()).ToList()
+    End Function
+
+    ''' <summary>
+    ''' A connection's label, or the title of the item at its other end when it has none.
+    ''' </summary>
+    Private Shared Function ConnectionText(ByVal Conn As Connection, ByVal Other As DesignerItem) As String
+        If Not String.IsNullOrEmpty(Conn.LabelText) Then Return Conn.LabelText
+        Return TryCast(Other.Content, ProcessStep)?.TitleText
+    End Function
+
+    ''' <summary>
+    ''' The debug tab's key value and details tabs for the routed item where the run is: the file's
+    ''' index fields, the document, the step, the item's connections in and out, the step's
+    ''' escalations (reminders) and checklist.
+    ''' </summary>
+    Private Sub ShowDebugDetails(ByVal Ctx As RoutingRuleContext, ByVal Item As DesignerItem)
+        Dim Debugger As DesignerCanvas = m_Window.debuggerCanvas
+        Dim Indexes As New List(Of KeyValuePair(Of String, String))
+        If Ctx.File IsNot Nothing AndAlso Ctx.Project IsNot Nothing Then
+            m_Window.keyValueText.Text = Ctx.File.KeyValue
+            For Each IndexField As Field In Ctx.Project.Fields
+                Indexes.Add(New KeyValuePair(Of String, String)(IndexField.Name, Ctx.File.Field(IndexField.Number)))
+            Next
+        End If
+        FillDebugGrid(m_Window.debuggerFileIndexes, Indexes)
+        Dim DocInfo As New List(Of KeyValuePair(Of String, String))
+        If Ctx.Document IsNot Nothing Then
+            DocInfo.Add(New KeyValuePair(Of String, String)("Document", Ctx.Document.ToString))
+            DocInfo.Add(New KeyValuePair(Of String, String)("Document ID", Ctx.Document.DocumentID.ToString))
+            DocInfo.Add(New KeyValuePair(Of String, String)("Status", Ctx.Document.Status.ToString))
+            DocInfo.Add(New KeyValuePair(Of String, String)("Notes", Ctx.Document.Notes))
+        End If
+        FillDebugGrid(m_Window.debuggerDocInfo, DocInfo)
+        Dim RS As RouteStep = Ctx.RouteStep
+        FillDebugGrid(m_Window.debuggerStepInfo, New List(Of KeyValuePair(Of String, String)) From {
+            New KeyValuePair(Of String, String)("Step", RS.Name),
+            New KeyValuePair(Of String, String)("Step number", RS.StepNumber.ToString),
+            New KeyValuePair(Of String, String)("Step type", RS.StepType.ToString),
+            New KeyValuePair(Of String, String)("Users", String.Join(", ", StepUsers(RS).Select(Function(u) u.ToString)))})
+        Dim ConnectionsIn As New List(Of KeyValuePair(Of String, String))
+        Dim ConnectionsOut As New List(Of KeyValuePair(Of String, String))
+        If Item IsNot Nothing Then
+            For Each Conn As Connection In Debugger.GetConnections(Item, True)
+                ConnectionsIn.Add(New KeyValuePair(Of String, String)(ConnectionText(Conn, Conn.Source.ParentDesignerItem), TryCast(Conn.Source.ParentDesignerItem.Content, ProcessStep)?.TitleText))
+            Next
+            For Each Conn As Connection In Debugger.GetConnections(Item, False)
+                ConnectionsOut.Add(New KeyValuePair(Of String, String)(ConnectionText(Conn, Conn.Sink.ParentDesignerItem), TryCast(Conn.Sink.ParentDesignerItem.Content, ProcessStep)?.TitleText))
+            Next
+        End If
+        FillDebugGrid(m_Window.debuggerConnectionsIn, ConnectionsIn)
+        FillDebugGrid(m_Window.debuggerConnectionsOut, ConnectionsOut)
+        FillDebugGrid(m_Window.debuggerEscalations, RS.Reminders.Select(Function(r) New KeyValuePair(Of String, String)(r.DisplayName, String.Format("{0}d {1}h {2}m", r.Days, r.Hours, r.Minutes))))
+        RS.Checklist.Fill()
+        FillDebugGrid(m_Window.debuggerChecklistItems, RS.Checklist.Cast(Of RouteStepChecklist)().Select(Function(c) New KeyValuePair(Of String, String)(c.Name, c.Description)))
+    End Sub
+
+    ''' <summary>
+    ''' Shows name and value pairs as the rows of a details grid.
+    ''' </summary>
+    Private Shared Sub FillDebugGrid(ByVal Grid As System.Windows.Controls.Grid, ByVal Rows As IEnumerable(Of KeyValuePair(Of String, String)))
+        Grid.Children.Clear()
+        Grid.RowDefinitions.Clear()
+        Grid.ColumnDefinitions.Clear()
+        Grid.ColumnDefinitions.Add(New System.Windows.Controls.ColumnDefinition With {.Width = System.Windows.GridLength.Auto})
+        Grid.ColumnDefinitions.Add(New System.Windows.Controls.ColumnDefinition)
+        For Each Row As KeyValuePair(Of String, String) In Rows
+            Grid.RowDefinitions.Add(New System.Windows.Controls.RowDefinition With {.Height = System.Windows.GridLength.Auto})
+            Dim Name As New System.Windows.Controls.TextBlock With {.Text = Row.Key, .FontWeight = System.Windows.FontWeights.Bold, .Margin = New System.Windows.Thickness(2, 1, 10, 1)}
+            Dim Value As New System.Windows.Controls.TextBlock With {.Text = Row.Value, .Margin = New System.Windows.Thickness(2, 1, 2, 1)}
+            System.Windows.Controls.Grid.SetRow(Name, Grid.RowDefinitions.Count - 1)
+            System.Windows.Controls.Grid.SetRow(Value, Grid.RowDefinitions.Count - 1)
+            System.Windows.Controls.Grid.SetColumn(Value, 1)
+            Grid.Children.Add(Name)
+            Grid.Children.Add(Value)
+        Next
     End Sub
 
 End Class

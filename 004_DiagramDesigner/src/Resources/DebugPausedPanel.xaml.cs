@@ -18,9 +18,36 @@ namespace DiagramDesigner.Resources {
             }
         }
         
+        /// <summary>
+        /// The list of the paused step's users, on the right (DebugUserListPanel).
+        /// </summary>
         public System.Windows.Controls.ListBox UserListBox {
             get {
-                return this.lstUsers;
+                return this.UserListPanel.UserListBox;
+            }
+        }
+        
+        /// <summary>
+        /// The text at the top that says the process is paused and what to do.
+        /// </summary>
+        public string PausedDescription {
+            get {
+                return this.TextBoxPausedDescription.Text;
+            }
+            set {
+                this.TextBoxPausedDescription.Text = value;
+            }
+        }
+        
+        /// <summary>
+        /// The line under the buttons that names the paused route step.
+        /// </summary>
+        public object RouteStepInfo {
+            get {
+                return this.txtRouteStepInfo.Content;
+            }
+            set {
+                this.txtRouteStepInfo.Content = value;
             }
         }
         
