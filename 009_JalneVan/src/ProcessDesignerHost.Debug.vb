@@ -7,12 +7,9 @@ Imports DiagramDesigner.Resources
 Partial Public Class ProcessDesignerHost
 
     ''' <summary>
-    ''' The hidden route the debugger canvas is compiled into while a debug run goes on, its steps,
-    ''' the routed item the run last stopped on and the pause panel shown on its designer item.
+    ''' The debug run going on (its hidden route) and the pause panel shown on its paused item.
     ''' </summary>
-    Private m_DebugRoute As Route
-    Private m_DebugSteps As List(Of RouteStep)
-    Private m_DebugItem As RoutedItem
+    Private m_DebugRun As ProcessDebugRun
     Private m_DebugPanel As DebugPausedPanel
 
     ''' <summary>
@@ -72,44 +69,13 @@ Partial Public Class ProcessDesignerHost
     Private Sub Diagram_Debug_Start(ByVal Doc As Document)
         DropDebugRoute()
         Try
-            Dim Steps As Dictionary(Of RouteStep, List(Of Rule)) = Compile(m_Window.debuggerCanvas)
-            m_DebugRoute = SaveDebugRoute(m_Context.Business, m_Context.Route, Steps)
-            m_DebugSteps = Steps.Keys.ToList()
+            m_DebugRun = New ProcessDebugRun(m_Context.Business, m_Context.Route, Compile(m_Window.debuggerCanvas))
             AddHandler m_Context.Business.FBEvent_Workflow_DebugEvent, AddressOf Business_DebugEvent
-            Dim Message As String = String.Empty
-            m_Context.Business.RouteStart(FBEnumerations.RouteType.Regular, CInt(m_DebugRoute.RouteID), FBEnumerations.ObjectType.Document, CInt(Doc.DocumentID), Message, False, Now)
+            m_DebugRun.Start(Doc)
         Catch ex As Exception
             MessageBox.Show(ex.Message, Window1.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
-
-    ''' <summary>
-    ''' Saves compiled steps with their rules as a new hidden route of the route's project (the
-    ''' debug route): each step as a new step of it (the same IDCode as its designer item), its rules
-    ''' in the chunked FBARR_XML extended properties that BaseBusiness.GetStepRoutingRules reads.
-    ''' </summary>
-    Friend Shared Function SaveDebugRoute(ByVal Business As Business.BaseBusiness, ByVal Route As Route, ByVal Steps As Dictionary(Of RouteStep, List(Of Rule))) As Route
-        Dim DebugRoute As New Route With {.Name = Route.Name & " (Debug)", .ProjectID = Route.ProjectID, .RouteType = FBEnumerations.RouteType.Regular, .Hidden = True}
-        Business.WireObject(DebugRoute)
-        DebugRoute.Save()
-        For Each RS As RouteStep In Steps.Keys
-            Dim Rules As List(Of Rule) = Steps(RS)
-            RS.RouteStepID = 0
-            RS.RouteID = DebugRoute.RouteID
-            Business.WireObject(RS)
-            RS.Save()
-            Rules.Sort(Function(x, y) x.Order.CompareTo(y.Order))
-            Dim Xml As String = If(Rules.Count = 0, String.Empty, FBFunctions.SerializeToString(Rules))
-            For i As Integer = 0 To Xml.Length - 1 Step 1500
-                Dim XP As ExtendedProperty = RS.ExtendedProperties.AddNew()
-                XP.PropertyKey = "FBARR_XML"
-                XP.KeyGroup1 = (i \ 1500 + 1).ToString("00000000")
-                XP.PropertyValue = Xml.Substring(i, Math.Min(1500, Xml.Length - i))
-            Next
-            RS.ExtendedProperties.Sync()
-        Next
-        Return DebugRoute
-    End Function
 
     ''' <summary>
     ''' A debug action of the debug run: the details tabs show the item where it is; a pause stops
@@ -118,8 +84,8 @@ Partial Public Class ProcessDesignerHost
     ''' </summary>
     Private Sub Business_DebugEvent(ByVal Act As Action, ByVal DebugEv As Actions.DebugAction.DebugEventEnum, ByRef ReturnResult As FBEnumerations.RoutingRuleResult)
         Dim Ctx As RoutingRuleContext = Act.Context
-        If m_DebugRoute Is Nothing OrElse Ctx.Route Is Nothing OrElse Ctx.Route.RouteID <> m_DebugRoute.RouteID Then Exit Sub
-        m_DebugItem = Ctx.RoutedItem
+        If m_DebugRun Is Nothing OrElse Ctx.Route Is Nothing OrElse Ctx.Route.RouteID <> m_DebugRun.Route.RouteID Then Exit Sub
+        m_DebugRun.Item = Ctx.RoutedItem
         Dim Item As DesignerItem = Items(m_Window.debuggerCanvas).FirstOrDefault(Function(i) i.IDCode = Ctx.RouteStep.IDCode)
         ShowDebugDetails(Ctx, Item)
         If DebugEv <> Actions.DebugAction.DebugEventEnum.Pause OrElse Item Is Nothing Then
@@ -164,39 +130,26 @@ Partial Public Class ProcessDesignerHost
     ''' </summary>
     Private Sub DebugResumeButtonClick(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
         Dim Conn As Connection = CType(CType(sender, System.Windows.Controls.Button).Tag, Connection)
-        Dim Target As RouteStep = m_DebugSteps.First(Function(s) s.IDCode = Conn.Sink.ParentDesignerItem.IDCode)
         Dim Picked As User = TryCast(m_DebugPanel.UserListBox.SelectedItem, User)
         RemovePausedPanel()
         Try
-            If Picked IsNot Nothing Then
-                m_DebugItem.UserID = Picked.UserID
-                m_DebugItem.Save()
-            End If
-            Dim Message As String = String.Empty
-            m_Context.Business.RouteNext(m_DebugItem.RoutedItemID, FBEnumerations.RoutedItemDirection.Forward, String.Empty, Target.StepNumber, Message)
+            m_DebugRun.MoveOn(Conn.Sink.ParentDesignerItem.IDCode, Picked)
         Catch ex As Exception
             MessageBox.Show(ex.Message, Window1.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
     ''' <summary>
-    ''' Ends the debug run: the item still active on the debug route is cancelled, then the debug
-    ''' route and its steps are deleted.
+    ''' Ends the debug run going on and drops its debug route.
     ''' </summary>
     Private Sub DropDebugRoute()
         RemovePausedPanel()
-        If m_DebugRoute Is Nothing Then Exit Sub
+        If m_DebugRun Is Nothing Then Exit Sub
         RemoveHandler m_Context.Business.FBEvent_Workflow_DebugEvent, AddressOf Business_DebugEvent
         Try
-            If m_DebugItem IsNot Nothing AndAlso m_DebugItem.Status = FBEnumerations.RoutedItemStatus.Active Then m_Context.Business.RouteCancel(m_DebugItem.RoutedItemID)
-            For Each RS As RouteStep In m_DebugSteps
-                RS.Delete()
-            Next
-            m_DebugRoute.Delete()
+            m_DebugRun.Drop()
         Finally
-            m_DebugRoute = Nothing
-            m_DebugSteps = Nothing
-            m_DebugItem = Nothing
+            m_DebugRun = Nothing
         End Try
     End Sub
 
@@ -293,6 +246,116 @@ Partial Public Class ProcessDesignerHost
             Grid.Children.Add(Name)
             Grid.Children.Add(Value)
         Next
+    End Sub
+
+End Class
+
+''' <summary>
+''' A debug run of a process diagram, kept apart from the designer's WPF window so that it runs
+''' wherever the business does: the compiled steps saved as a new hidden route of the route's
+''' project (the debug route), the document started on it, the item the run stopped on moved on
+''' to a chosen step, and at the end that item cancelled and the debug route deleted.
+''' </summary>
+Friend NotInheritable Class ProcessDebugRun
+
+    Private ReadOnly m_Business As Business.BaseBusiness
+    Private ReadOnly m_Route As Route
+    Private ReadOnly m_Steps As List(Of RouteStep)
+    Private m_Item As RoutedItem
+
+    ''' <summary>
+    ''' Saves the compiled steps as the steps of a new hidden debug route: each a new step (the
+    ''' same IDCode as its designer item), its rules in the chunked FBARR_XML extended properties
+    ''' that BaseBusiness.GetStepRoutingRules reads.
+    ''' </summary>
+    Friend Sub New(ByVal Business As Business.BaseBusiness, ByVal Route As Route, ByVal Compiled As Dictionary(Of RouteStep, List(Of Rule)))
+        m_Business = Business
+        Dim Proj As Project = CType(Business.GetObjectItem(FBEnumerations.ObjectType.Project, Route.ProjectID), Project)
+        m_Route = Proj.Routes.AddNew()
+        m_Route.Name = Route.Name & " (Debug)"
+        m_Route.ProjectID = Route.ProjectID
+        m_Route.RouteType = FBEnumerations.RouteType.Regular
+        m_Route.Hidden = True
+        m_Route.Save()
+        m_Steps = Compiled.Keys.ToList()
+        For Each RS As RouteStep In m_Steps
+            Dim Rules As List(Of Rule) = Compiled(RS)
+            RS.RouteStepID = 0
+            RS.RouteID = m_Route.RouteID
+            m_Route.RouteSteps.Add(RS)
+            RS.Save()
+            Rules.Sort(AddressOf CompareRuleOrder)
+            Dim Xml As String = If(Rules.Count = 0, String.Empty, FBFunctions.SerializeToString(Rules))
+            For i As Integer = 0 To Xml.Length - 1 Step 1500
+                Dim XP As ExtendedProperty = RS.ExtendedProperties.AddNew()
+                XP.PropertyKey = "FBARR_XML"
+                XP.KeyGroup1 = (i \ 1500 + 1).ToString("00000000")
+                XP.PropertyValue = Xml.Substring(i, Math.Min(1500, Xml.Length - i))
+            Next
+            RS.ExtendedProperties.Sync()
+        Next
+    End Sub
+
+    Private Shared Function CompareRuleOrder(ByVal x As Rule, ByVal y As Rule) As Integer
+        Return x.Order.CompareTo(y.Order)
+    End Function
+
+    Friend ReadOnly Property Route() As Route
+        Get
+            Return m_Route
+        End Get
+    End Property
+
+    Friend ReadOnly Property Steps() As List(Of RouteStep)
+        Get
+            Return m_Steps
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The routed item the run last stopped on (from the debug event's context).
+    ''' </summary>
+    Friend Property Item() As RoutedItem
+        Get
+            Return m_Item
+        End Get
+        Set(ByVal value As RoutedItem)
+            m_Item = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Starts the document on the debug route.
+    ''' </summary>
+    Friend Sub Start(ByVal Doc As Document)
+        Dim Message As String = String.Empty
+        m_Business.RouteStart(FBEnumerations.RouteType.Regular, CInt(m_Route.RouteID), FBEnumerations.ObjectType.Document, CInt(Doc.DocumentID), Message, False, Now)
+    End Sub
+
+    ''' <summary>
+    ''' Moves the stopped item on to the debug route's step made from the designer item IDCode,
+    ''' held by Holder when one is given.
+    ''' </summary>
+    Friend Sub MoveOn(ByVal IDCode As String, ByVal Holder As User)
+        Dim Target As RouteStep = m_Steps.First(Function(s) s.IDCode = IDCode)
+        If Holder IsNot Nothing Then
+            m_Item.UserID = Holder.UserID
+            m_Item.Save()
+        End If
+        Dim Message As String = String.Empty
+        m_Business.RouteNext(m_Item.RoutedItemID, FBEnumerations.RoutedItemDirection.Forward, String.Empty, Target.StepNumber, Message)
+    End Sub
+
+    ''' <summary>
+    ''' Cancels the item still active on the debug route, then deletes the route's steps and the
+    ''' route.
+    ''' </summary>
+    Friend Sub Drop()
+        If m_Item IsNot Nothing AndAlso m_Item.Status = FBEnumerations.RoutedItemStatus.Active Then m_Business.RouteCancel(m_Item.RoutedItemID)
+        For Each RS As RouteStep In m_Steps
+            RS.Delete()
+        Next
+        m_Route.Delete()
     End Sub
 
 End Class
