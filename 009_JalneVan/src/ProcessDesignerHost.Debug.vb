@@ -148,6 +148,8 @@ Partial Public Class ProcessDesignerHost
         RemoveHandler m_Context.Business.FBEvent_Workflow_DebugEvent, AddressOf Business_DebugEvent
         Try
             m_DebugRun.Drop()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Window1.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             m_DebugRun = Nothing
         End Try
