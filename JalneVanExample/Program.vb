@@ -4,7 +4,9 @@
 ''' the window its first argument names with the logged-in business object:
 '''   JalneVanExample.exe viewer|admin|scan|report [connection]
 ''' A refused login, or a connection such as a folder that is no archive where the user finds no
-''' project, shows why and asks again; Cancel ends the program.
+''' project, shows why and asks again; Cancel ends the program. When the window closes, the
+''' connection opened at login is closed (a folder archive writes its XML files then) and the
+''' program ends.
 ''' </summary>
 Public Module Program
     <STAThread>
@@ -12,12 +14,13 @@ Public Module Program
         Application.EnableVisualStyles()
         Dim Login As New UI.Forms.frmLogin
         If Args.Length > 1 Then Login.Connection = Args(1)
+        Dim FBData As Data.BaseData = Nothing
         Dim FBBusiness As Business.Standard = Nothing
         Do While FBBusiness Is Nothing
             If Login.ShowLogin() <> DialogResult.OK Then Return
             Dim Refusal As String = "No project of this connection is open to this user."
             Try
-                Dim FBData As Data.BaseData = FBFunctions.AutoData(String.Empty, Login.Connection)
+                FBData = FBFunctions.AutoData(String.Empty, Login.Connection)
                 Dim Candidate As New Business.Standard(FBData)
                 FBData.OpenConnection()
                 If Candidate.Login(Login.UserName, Login.Password) > 0 AndAlso Candidate.LoggedInUser.Projects.Count > 0 Then FBBusiness = Candidate
@@ -59,5 +62,10 @@ Public Module Program
                 Window = Viewer
         End Select
         Application.Run(Window)
+        Try
+            FBData.CloseConnection()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Login.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 End Module

@@ -154,7 +154,7 @@ Namespace Viewers.Forms
                 Exit Sub
             End Try
             For Each Item As Base In Items
-                Dim Node As TreeNode = Branch.Nodes.Add(Item.ToString)
+                Dim Node As TreeNode = Branch.Nodes.Add(NodeText(Item))
                 Node.Tag = Item
                 Dim Lists As Object() = Branches(Item)
                 For i As Integer = 0 To Lists.Length - 1 Step 2
@@ -164,8 +164,23 @@ Namespace Viewers.Forms
         End Sub
 
         ''' <summary>
+        ''' An item's text in the tree: its ToString, or for a form and a plug-in (whose ToString is
+        ''' the class name) its name, for a form's group the name of its user group.
+        ''' </summary>
+        Private Function NodeText(ByVal Item As Base) As String
+            If TypeOf Item Is Eform Then Return CType(Item, Eform).Name
+            If TypeOf Item Is Plugin Then Return CType(Item, Plugin).Name
+            If TypeOf Item Is JalneVan.EformGroup Then
+                Dim G As Group = m_FBBusiness.Groups.FindGroup(CType(Item, JalneVan.EformGroup).GroupID)
+                Return If(G Is Nothing, CStr(CType(Item, JalneVan.EformGroup).GroupID), G.ToString)
+            End If
+            Return Item.ToString
+        End Function
+
+        ''' <summary>
         ''' The lists an item holds, as text and collection pairs: a project's (its files are the
-        ''' indexing queue), a route's steps and revisions, a form process's steps, a form's groups.
+        ''' indexing queue, its templates the zonal OCR and document-type templates), a route's
+        ''' steps and revisions, a form process's steps, a form's groups.
         ''' </summary>
         Private Function Branches(ByVal Item As Base) As Object()
             If TypeOf Item Is Project Then
@@ -173,7 +188,7 @@ Namespace Viewers.Forms
                     Return New Object() {"Fields", .Fields, "Separators", .Separators, "Dividers", .Dividers, "Labels", .Labels,
                         "Routes", .Routes, "Forms", .Eforms, "Form Processes", .EformProcesses, "Checklists", .Checklist,
                         "Overlays", .Overlays, "Batches", .Batches, "Reasons", .Reasons, "Plugins", .Plugins,
-                        "Archives", .Archives, "Indexing Queue", .Files}
+                        "Templates", .Templates, "Archives", .Archives, "Indexing Queue", .Files}
                 End With
             End If
             If TypeOf Item Is Route Then Return New Object() {"Steps", CType(Item, Route).RouteSteps, "Revisions", CType(Item, Route).Revisions}
@@ -268,7 +283,11 @@ Namespace Viewers.Forms
             If m_Editor IsNot Nothing Then
                 Grid.Visible = False
                 m_Editor.Dock = DockStyle.Fill
+                ' Added hidden and then shown, so that an editor that fills itself when it becomes
+                ' visible (ArchiveCreator's sizes) does so.
+                m_Editor.Visible = False
                 Split.Panel2.Controls.Add(m_Editor)
+                m_Editor.Visible = True
                 If TypeOf m_Editor Is UI.Forms.AutomationEvent Then CType(m_Editor, UI.Forms.AutomationEvent).Bind()
             Else
                 Dim Rows As New List(Of Base)
@@ -283,8 +302,9 @@ Namespace Viewers.Forms
 
         ''' <summary>
         ''' A double click opens the form that serves the node: the fields' display order, the documents
-        ''' waiting at a route's steps, a file's line items (indexing queue), a server group's test run;
-        ''' a route or automation process opens in the process designer, their branches a new one.
+        ''' waiting at a route's steps, a file's line items (indexing queue), a template's setup, a
+        ''' server group's test run; a route or automation process opens in the process designer,
+        ''' their branches a new one.
         ''' </summary>
         Private Sub Tree_NodeMouseDoubleClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles Tree.NodeMouseDoubleClick
             Dim Tag As Object = e.Node.Tag
@@ -306,6 +326,8 @@ Namespace Viewers.Forms
                 Dim Indexing As New UI.Forms.frmIndexing
                 Indexing.ShowData(CType(m_FBBusiness, Business.Standard), P, CType(Tag, File), New FileRelation With {.ProjectID = P.ProjectID, .RelatedProjectID = P.ProjectID})
                 Frm = Indexing
+            ElseIf TypeOf Tag Is Template Then
+                Frm = TemplateSetup(CType(e.Node.Parent.Parent.Tag, Project), CType(Tag, Template), FBEnumerations.Operation.Edit)
             ElseIf ProcessNodeDoubleClick(e.Node) Then
                 Exit Sub
             End If
@@ -317,11 +339,36 @@ Namespace Viewers.Forms
             End If
         End Sub
 
+        ''' <summary>
+        ''' The zonal OCR or document-type template setup of a project's template, in the given
+        ''' operation (Add for a new template, Edit for one of the Templates branch).
+        ''' </summary>
+        Private Function TemplateSetup(ByVal P As Project, ByVal T As Template, ByVal Operation As FBEnumerations.Operation) As UI.Forms.frmZonalOCRTemplateSetup
+            Dim Setup As New UI.Forms.frmZonalOCRTemplateSetup
+            Setup.FBBusiness = CType(m_FBBusiness, Business.Standard)
+            Setup.CurrentProject = P
+            Setup.CurrentTemplate = T
+            Setup.TemplateID = CInt(T.TemplateID)
+            Setup.Operation = Operation.ToString
+            Return Setup
+        End Function
+
+        ''' <summary>
+        ''' Writes the editor back into its item (FBObjectUpdate) and saves the item through its
+        ''' business object, as an editor's dialog and its caller do (frmMain, then the item's Save).
+        ''' An editor that refuses (Cancel, Abort or Retry) has shown why; a refused save (a
+        ''' read-only archive) shows its message.
+        ''' </summary>
         Private Sub btnSave_Click(sender As Object, e As System.EventArgs) Handles btnSave.Click
             If Not TypeOf m_Editor Is UI.Forms.BaseControl Then Exit Sub
             Try
-                If CType(m_Editor, UI.Forms.BaseControl).FBObjectUpdate() = DialogResult.OK AndAlso Tree.SelectedNode IsNot Nothing AndAlso TypeOf Tree.SelectedNode.Tag Is Base Then
-                    Tree.SelectedNode.Text = Tree.SelectedNode.Tag.ToString
+                Select Case CType(m_Editor, UI.Forms.BaseControl).FBObjectUpdate()
+                    Case DialogResult.Cancel, DialogResult.Abort, DialogResult.Retry
+                        Exit Sub
+                End Select
+                If Tree.SelectedNode IsNot Nothing AndAlso TypeOf Tree.SelectedNode.Tag Is Base Then
+                    CType(Tree.SelectedNode.Tag, Base).Save()
+                    Tree.SelectedNode.Text = NodeText(CType(Tree.SelectedNode.Tag, Base))
                 End If
             Catch ex As Exception
                 MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
