@@ -1,0 +1,54 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' Central administration (issue 30): a field renamed in its editor and saved with the admin
+''' viewer's Save is in the folder archive's Fields.xml once the window has closed and the
+''' connection opened at login is closed after it, as the example host joins them. Run under Mono
+''' with Xvfb and MONO_IOMAP=all.
+''' </summary>
+Public Class AdminSaveTests
+
+    <Fact>
+    Public Sub ARenamedFieldSavedInTheAdminViewerIsInFieldsXmlAfterTheWindowCloses()
+        Dim Sample As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../samples/archive"))
+        Dim Dir As String = Path.Combine(Path.GetTempPath(), "jvadmsave" & Guid.NewGuid().ToString("N")) & "/"
+        For Each f As String In Directory.GetFiles(Sample, "*", SearchOption.AllDirectories)
+            Dim Target As String = Dir & f.Substring(Sample.Length + 1)
+            Directory.CreateDirectory(Path.GetDirectoryName(Target))
+            System.IO.File.Copy(f, Target)
+        Next
+        ' A writable copy: line 4 of user.fba reads RW.
+        Dim Lines As String() = System.IO.File.ReadAllLines(Dir & "user.fba")
+        Lines(3) = "RW"
+        System.IO.File.WriteAllText(Dir & "user.fba", String.Join(vbCrLf, Lines) & vbCrLf)
+
+        Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", Dir)
+        Dim biz As New JalneVan.Business.Standard(data)
+        data.OpenConnection()
+        biz.Login("", "")
+        biz.Projects = biz.LoggedInUser.Projects
+        Dim frm As New JalneVan.Viewers.Forms.frmMainAdminViewer With {.AutoPosition = False, .FBBusiness = biz}
+        Try
+            frm.ShowData()
+            Dim viewer = CType(frm.Controls.Find("AdminViewer", True)(0), JalneVan.Viewers.Forms.AdminViewer)
+            Dim project As TreeNode = viewer.TreeView.Nodes(0).Nodes(0)
+            project.Expand()
+            Dim fields As TreeNode = project.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Fields")
+            viewer.TreeView.SelectedNode = fields.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Customer")
+            Application.DoEvents()
+            ' The field's editor (ExtProp) renames it in its property grid.
+            Dim grid = CType(frm.Controls.Find("PropertyGrid1", True)(0), PropertyGrid)
+            System.ComponentModel.TypeDescriptor.GetProperties(grid.SelectedObject)("Name").SetValue(grid.SelectedObject, "Client")
+            viewer.Controls.OfType(Of ToolStrip)().Single().Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Save").PerformClick()
+        Finally
+            frm.Close()
+        End Try
+        data.CloseConnection()
+
+        Dim Xml As String = System.IO.File.ReadAllText(Dir & "Fields.xml")
+        Assert.Contains("<Name>Client</Name>", Xml)
+        Assert.DoesNotContain("<Name>Customer</Name>", Xml)
+        Directory.Delete(Dir, True)
+    End Sub
+
+End Class
