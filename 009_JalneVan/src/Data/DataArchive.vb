@@ -2091,7 +2091,7 @@ Namespace Data
                 If Lines.Length >= 4 Then
                     ' Line four has two uses: "1" marks dividers as required and "RW" opens the
                     ' archive for writing, so one file cannot ask for both. SaveObjectItem_Project
-                    ' always writes "1" or "0" on this line, which replaces an RW marker. Without
+                    ' keeps an RW marker on this line. Without
                     ' an RW marker MIsReadOnly stays True, and CloseConnection writes nothing
                     ' back.
                     If Lines(3).Trim() = "RW" Then
@@ -2925,17 +2925,20 @@ Namespace Data
 
         Public Overrides Function SaveObjectItem_Project(ByVal Project As Project) As Long
 
-            Dim FileName As String = MyBase.Connection & "archive.fba"
+            ' The file GetCollection_Projects reads: user.fba when it exists; its RW marker stays.
+            Dim FileName As String = MyBase.Connection & If(System.IO.File.Exists(MyBase.Connection & "user.fba"), "user.fba", "archive.fba")
+            Dim KeepRW As Boolean = False
             If System.IO.File.Exists(FileName) Then
+                Dim OldLines As String() = System.IO.File.ReadAllLines(FileName)
+                KeepRW = OldLines.Length >= 4 AndAlso OldLines(3).Trim() = "RW"
                 System.IO.File.Delete(FileName)
             End If
-            ' archive.fba is deleted and rewritten as four lines: name, separators enabled,
-            ' separators required and dividers required, each flag as 1 or 0. user.fba is not
-            ' touched, and GetCollection_Projects reads user.fba first when it exists.
+            ' The file is deleted and rewritten as four lines: name, separators enabled,
+            ' separators required and dividers required, each flag as 1 or 0 (an RW marker kept).
             System.IO.File.AppendAllText(FileName, Project.Name & vbNewLine)
             System.IO.File.AppendAllText(FileName, IIf(Project.EnableSeparators, "1", "0") & vbNewLine)
             System.IO.File.AppendAllText(FileName, IIf(Project.SeparatorRequired, "1", "0") & vbNewLine)
-            System.IO.File.AppendAllText(FileName, IIf(Project.DividerRequired, "1", "0") & vbNewLine)
+            System.IO.File.AppendAllText(FileName, If(KeepRW, "RW", IIf(Project.DividerRequired, "1", "0")) & vbNewLine)
 
             Return 1
 
