@@ -941,6 +941,24 @@ Namespace My.Resources
                 Return ResourceManager.GetString("ZonalOCRTemplateTitle", resourceCulture)
             End Get
         End Property
+        
+        Friend ReadOnly Property Admin_Viewer_DeleteItem_Msg() As String
+            Get
+                Return ResourceManager.GetString("Admin_Viewer_DeleteItem_Msg", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Admin_Viewer_DeleteItem_Caption() As String
+            Get
+                Return ResourceManager.GetString("Admin_Viewer_DeleteItem_Caption", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Admin_Viewer_DeleteItem_Failed() As String
+            Get
+                Return ResourceManager.GetString("Admin_Viewer_DeleteItem_Failed", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
 
