@@ -34,21 +34,20 @@ Namespace Viewers.Forms
         ''' processes and server groups are served by the process menus).
         ''' </summary>
         Private Function TakesNew(ByVal Items As Object) As Boolean
-            Select Case TypeName(Items)
-                Case "ProjectCollection", "FieldCollection", "SeparatorCollection", "DividerCollection", "LabelCollection",
-                    "EformCollection", "EformGroupCollection", "EformProcessCollection", "EformProcessStepCollection",
-                    "ChecklistDefCollection", "ReasonCollection", "PluginCollection", "UserCollection", "GroupCollection",
-                    "VendorCollection", "WidgetCollection", "ServerCollection"
-                    Return True
-            End Select
-            Return False
+            Return TypeOf Items Is ProjectCollection OrElse TypeOf Items Is FieldCollection OrElse TypeOf Items Is SeparatorCollection OrElse
+                TypeOf Items Is DividerCollection OrElse TypeOf Items Is LabelCollection OrElse TypeOf Items Is EformCollection OrElse
+                TypeOf Items Is EFormGroupCollection OrElse TypeOf Items Is EformProcessCollection OrElse TypeOf Items Is EformProcessStepCollection OrElse
+                TypeOf Items Is ChecklistDefCollection OrElse TypeOf Items Is ReasonCollection OrElse TypeOf Items Is PluginCollection OrElse
+                TypeOf Items Is UserCollection OrElse TypeOf Items Is GroupCollection OrElse TypeOf Items Is VendorCollection OrElse
+                TypeOf Items Is WidgetCollection OrElse TypeOf Items Is ServerCollection
         End Function
 
         ''' <summary>
-        ''' A right click acts on the node clicked: it is selected before its menu opens.
+        ''' A right click acts on the node clicked: it is selected when the button goes down, before
+        ''' its menu opens (Mono opens the menu before it raises NodeMouseClick).
         ''' </summary>
-        Private Sub Tree_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles Tree.NodeMouseClick
-            If e.Button = MouseButtons.Right Then Tree.SelectedNode = e.Node
+        Private Sub Tree_MouseDown(sender As Object, e As MouseEventArgs) Handles Tree.MouseDown
+            If e.Button = MouseButtons.Right AndAlso Tree.GetNodeAt(e.Location) IsNot Nothing Then Tree.SelectedNode = Tree.GetNodeAt(e.Location)
         End Sub
 
         ''' <summary>
@@ -65,7 +64,10 @@ Namespace Viewers.Forms
             Dim Item As Base = Items.AddNew()
             If Item Is Nothing Then Exit Sub
             Branch.Expand()
-            Tree.SelectedNode = AddItemNode(Branch, Item)
+            Dim Node As TreeNode = AddItemNode(Branch, Item)
+            ' A new item has no name yet: its node reads as the menu item until Save names it.
+            If Node.Text = String.Empty Then Node.Text = CType(sender, ToolStripItem).Text
+            Tree.SelectedNode = Node
         End Sub
 
         ''' <summary>
@@ -75,6 +77,8 @@ Namespace Viewers.Forms
         Private Sub NewProject(ByVal Branch As TreeNode)
             Dim P As Project = CType(Branch.Tag, ProjectCollection).AddNew()
             If P Is Nothing Then Exit Sub
+            ' A project not yet saved has no fields (a fill by project ID 0 would list every project's).
+            P.Fields.SetFilled(True)
             Dim Designer As New Designers.ProjectDesigner With {.Project = P, .Dock = DockStyle.Fill}
             Using Frm As New Form
                 Frm.Text = "New Project"
