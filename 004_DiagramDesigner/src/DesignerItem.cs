@@ -64,7 +64,7 @@ namespace DiagramDesigner
         }
 
         /// <summary>
-        /// In debug mode, set when the user pressed the pause button of this step so the debugger stops here.
+        /// In debug mode, set (and cleared) by a click on this step, marking a pause where the debugger stops.
         /// </summary>
         public bool PauseButtonPressed
         {

@@ -145,24 +145,6 @@ namespace DiagramDesigner
             OpenDiagramSetTitle();
         }
 
-        /// <summary>
-        /// Raised by the design toolbar for the host: save the diagram, export or import it, show the
-        /// monitoring panels. Its Schedule button asks for the schedule screen (InvokeScheduleScreen).
-        /// </summary>
-        public event EventHandler SaveRequest, ExportRequest, ImportRequest, MonitorRequest;
-
-        void Raise(EventHandler handler)
-        {
-            if (handler != null)
-                handler(this, EventArgs.Empty);
-        }
-
-        private void SaveButton_Click(object sender, RoutedEventArgs e) { Raise(SaveRequest); }
-        private void ScheduleButton_Click(object sender, RoutedEventArgs e) { designerCanvas.InvokeScheduleScreen(); }
-        private void ExportButton_Click(object sender, RoutedEventArgs e) { Raise(ExportRequest); }
-        private void ImportButton_Click(object sender, RoutedEventArgs e) { Raise(ImportRequest); }
-        private void MonitorButton_Click(object sender, RoutedEventArgs e) { Raise(MonitorRequest); }
-
         public void SetCanvasBusy(bool isBusy)
         {
             busyIndicator.IsBusy = isBusy;
@@ -290,6 +272,32 @@ namespace DiagramDesigner
                 ScrollViewer s = i.Content as ScrollViewer;
                 Grid g = s.Content as Grid;
                 return g;
+            }
+        }
+
+        /// <summary>
+        /// Fills a details grid (designerStepInfo, designerConnectionsIn...) with one row a line, one
+        /// column a value of the line; the grid's earlier rows are taken out.
+        /// </summary>
+        public static void FillDetailGrid(Grid grid, System.Collections.Generic.IEnumerable<string[]> lines)
+        {
+            grid.Children.Clear();
+            grid.RowDefinitions.Clear();
+            grid.ColumnDefinitions.Clear();
+            int row = 0;
+            foreach (string[] line in lines)
+            {
+                grid.RowDefinitions.Add(new RowDefinition { Height = GridLength.Auto });
+                for (int column = 0; column < line.Length; column++)
+                {
+                    if (grid.ColumnDefinitions.Count <= column)
+                        grid.ColumnDefinitions.Add(new ColumnDefinition { Width = GridLength.Auto });
+                    TextBlock text = new TextBlock { Text = line[column], Margin = new Thickness(4, 1, 12, 1) };
+                    Grid.SetRow(text, row);
+                    Grid.SetColumn(text, column);
+                    grid.Children.Add(text);
+                }
+                row++;
             }
         }
 

@@ -223,6 +223,32 @@ Public Class ProcessRouteRevisionCollection
         Return LatestRoute
     End Function
 
+    ''' <summary>
+    ''' Keeps a diagram as the route's revision, numbered, dated and signed as GetLatestRevision
+    ''' and the readers of the latest published revision read them: the latest revision takes it
+    ''' while it is not published; else a new revision, one major version after the latest (the
+    ''' first is 1.0), created now by the logged-in user. The route must be saved first.
+    ''' </summary>
+    Public Function SaveDiagram(ByVal Diagram As String) As ProcessRouteRevision
+        Dim Route As Route = CType(Me.FindParent(FBEnumerations.ObjectType.Route), Route)
+        Dim Business As Business.BaseBusiness = CType(Me.FindParent(FBEnumerations.ObjectType.Business), Business.BaseBusiness)
+        If Not Me.Filled AndAlso Route.RouteID <> 0 Then Me.Fill()
+        Dim Latest As ProcessRouteRevision = GetLatestRevision()
+        Dim Revision As ProcessRouteRevision = Latest
+        If Revision Is Nothing OrElse Revision.Published Then
+            Revision = AddNew()
+            Revision.Major = If(Latest Is Nothing, 0, Latest.Major) + 1
+            Revision.Minor = 0
+            Revision.Created = Now
+            Revision.CreatedByUserID = Business.LoggedInUser.UserID
+            Revision.CreatedByUserName = Business.LoggedInUser.Name
+        End If
+        Revision.RouteID = Route.RouteID
+        Revision.Diagram = Diagram
+        Revision.Save()
+        Return Revision
+    End Function
+
     Public Overloads Sub Sort()
         Me.Sort("MajorVersion,MinorVersion")
     End Sub
@@ -594,6 +620,55 @@ Public Class ProcessRouteRevision
         m_DocumentsInProcess = iDocumentsInProcess
 
         Return iDocumentsInProcess
+    End Function
+
+    ''' <summary>
+    ''' Publishes the revision (frmPublishProcess): a new route of type PublishedProcess under the
+    ''' revision's route, named DisplayName, takes the compiled steps, each with its rules (the
+    ''' chunked FBARR_XML extended properties that BaseBusiness.GetStepRoutingRules reads). The
+    ''' revision is marked published on it, so the readers of the latest published revision route
+    ''' documents there. HidePublished hides the routes that earlier revisions published.
+    ''' </summary>
+    Public Function Publish(ByVal Steps As Dictionary(Of RouteStep, List(Of Rule)), ByVal DisplayName As String, ByVal HidePublished As Boolean) As Route
+        Dim Business As Business.BaseBusiness = CType(Me.FindParent(FBEnumerations.ObjectType.Business), Business.BaseBusiness)
+        Dim Process As Route = CType(Me.FindParent(FBEnumerations.ObjectType.Route), Route)
+        Dim PublishedRoute As New Route With {.Name = DisplayName, .DisplayName = DisplayName, .RouteType = FBEnumerations.RouteType.PublishedProcess, .ProjectID = Process.ProjectID,
+            .ParentRouteID = Process.RouteID, .ParentRouteName = Process.Name, .ParentRouteType = Process.RouteType, .BusinessDays = Process.BusinessDays}
+        Business.WireObject(PublishedRoute)
+        PublishedRoute.Save()
+        For Each RS As RouteStep In Steps.Keys
+            Dim Rules As List(Of Rule) = Steps(RS)
+            ' Each published route keeps steps of its own.
+            RS.RouteStepID = 0
+            RS.RouteID = PublishedRoute.RouteID
+            Business.WireObject(RS)
+            RS.Save()
+            Rules.Sort(Function(x, y) x.Order.CompareTo(y.Order))
+            Dim Xml As String = If(Rules.Count = 0, String.Empty, FBFunctions.SerializeToString(Rules))
+            For i As Integer = 0 To Xml.Length - 1 Step 1500
+                Dim XP As ExtendedProperty = RS.ExtendedProperties.AddNew()
+                XP.PropertyKey = "FBARR_XML"
+                XP.KeyGroup1 = (i \ 1500 + 1).ToString("00000000")
+                XP.PropertyValue = Xml.Substring(i, Math.Min(1500, Xml.Length - i))
+            Next
+            RS.ExtendedProperties.Sync()
+            PublishedRoute.RouteSteps.Add(RS, False)
+        Next
+        If HidePublished Then
+            For Each Earlier As ProcessRouteRevision In Process.Revisions
+                If Earlier Is Me OrElse Earlier.PublishedRouteID = 0 Then Continue For
+                Dim EarlierRoute As Route = CType(Business.GetObjectItem(FBEnumerations.ObjectType.Route, Earlier.PublishedRouteID), Route)
+                EarlierRoute.Hidden = True
+                EarlierRoute.Save()
+                Earlier.Hidden = True
+                Earlier.Save()
+            Next
+        End If
+        m_Published = True
+        m_PublishedRouteID = PublishedRoute.RouteID
+        m_DisplayName = DisplayName
+        Me.Save()
+        Return PublishedRoute
     End Function
 
 End Class

@@ -5,7 +5,6 @@ Imports JalneVan.Business
 ''' </summary>
 Public Class frmAutomationProcessSchedule
 
-    Private m_DesignerWindow As DiagramDesigner.Window1
     Private m_FBBusiness As BaseBusiness = Nothing
 
     Public WriteOnly Property FBBusiness() As BaseBusiness
@@ -56,7 +55,6 @@ Public Class frmAutomationProcessSchedule
     ''' Shows the dialog over the process designer window whose schedule it edits.
     ''' </summary>
     Public Overloads Function ShowDialog(ByVal DesignerWindow As DiagramDesigner.Window1) As DialogResult
-        m_DesignerWindow = DesignerWindow
         Return ProcessDesignerHost.ShowOver(Me, DesignerWindow)
     End Function
 
@@ -69,6 +67,7 @@ Public Class frmAutomationProcessSchedule
         End If
         Me.EditSchedTaskUC1.ServerGroupID = m_ServerGroup
         Me.EditSchedTaskUC1.Priority = m_Priority
+        Me.EditSchedTaskUC1.ShowCal(m_iCalendar)
     End Sub
 
 

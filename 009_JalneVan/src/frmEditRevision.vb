@@ -67,6 +67,7 @@ Public Class frmEditRevision
         lblInfo.Text = My.Resources.Resources.Admin_Viewer_String221
         ' NewDisplayName must be set before the form is shown; it seeds the text box.
         txtDisplayName.Text = Me.m_NewDisplayName  'Get/Set value for Display Name
+        chkHidden.Checked = m_HidePublished
         ' Sets the initial enabled state of the publish button, since TextChanged may not fire if
         ' the text is unchanged.
         CheckValidName() 'checks valid name before form is visible

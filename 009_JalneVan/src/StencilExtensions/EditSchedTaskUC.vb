@@ -66,4 +66,26 @@ Public Class EditSchedTaskUC
     Public Sub RefreshCal()
         iCalendarText.Text = String.Format("DTSTART:{0:yyyyMMdd'T'HHmmss}{1}RRULE:FREQ={2};INTERVAL={3}", dtStart.Value, vbCrLf, cmbFrequency.SelectedItem, CInt(nudInterval.Value))
     End Sub
+
+    ''' <summary>
+    ''' Shows a schedule kept as iCalendar text (the DTSTART and RRULE lines RefreshCal writes):
+    ''' its start, frequency and interval on the control, the text in iCalendarText.
+    ''' </summary>
+    Public Sub ShowCal(ByVal iCalendar As String)
+        iCalendarText.Text = iCalendar
+        If String.IsNullOrEmpty(iCalendar) Then Exit Sub
+        For Each Line As String In iCalendar.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            If Line.StartsWith("DTSTART:") Then
+                Dim Start As Date
+                If Date.TryParseExact(Line.Substring(8), "yyyyMMdd'T'HHmmss", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, Start) Then dtStart.Value = Start
+            ElseIf Line.StartsWith("RRULE:") Then
+                For Each Part As String In Line.Substring(6).Split(";"c)
+                    Dim Pair As String() = Part.Split("="c)
+                    If Pair.Length <> 2 Then Continue For
+                    If Pair(0) = "FREQ" AndAlso Frequencies.Contains(Pair(1)) Then cmbFrequency.SelectedItem = Pair(1)
+                    If Pair(0) = "INTERVAL" AndAlso IsNumeric(Pair(1)) Then nudInterval.Value = Math.Max(nudInterval.Minimum, Math.Min(nudInterval.Maximum, CDec(Pair(1))))
+                Next
+            End If
+        Next
+    End Sub
 End Class

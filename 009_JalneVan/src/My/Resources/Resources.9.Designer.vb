@@ -941,6 +941,48 @@ Namespace My.Resources
                 Return ResourceManager.GetString("ZonalOCRTemplateTitle", resourceCulture)
             End Get
         End Property
+        
+        Friend ReadOnly Property Process_Designer_NoRevision() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_NoRevision", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_NoStartToSchedule() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_NoStartToSchedule", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_NotScheduled() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_NotScheduled", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_NoStart() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_NoStart", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_StepNotCompiled() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_StepNotCompiled", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_DiagramFilter() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_DiagramFilter", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_ProcessStarted() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_ProcessStarted", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
 
