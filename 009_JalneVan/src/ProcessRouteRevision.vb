@@ -634,14 +634,20 @@ Public Class ProcessRouteRevision
         Dim Process As Route = CType(Me.FindParent(FBEnumerations.ObjectType.Route), Route)
         Dim PublishedRoute As New Route With {.Name = DisplayName, .DisplayName = DisplayName, .RouteType = FBEnumerations.RouteType.PublishedProcess, .ProjectID = Process.ProjectID,
             .ParentRouteID = Process.RouteID, .ParentRouteName = Process.Name, .ParentRouteType = Process.RouteType, .BusinessDays = Process.BusinessDays}
-        Business.WireObject(PublishedRoute)
+        ' Beside the process route, in its project's routes where it has one, so saving it finds the project.
+        Dim Project As Project = CType(Process.FindParent(FBEnumerations.ObjectType.Project), Project)
+        If Project Is Nothing Then
+            Business.WireObject(PublishedRoute)
+        Else
+            Project.Routes.Add(PublishedRoute)
+        End If
         PublishedRoute.Save()
         For Each RS As RouteStep In Steps.Keys
             Dim Rules As List(Of Rule) = Steps(RS)
             ' Each published route keeps steps of its own.
             RS.RouteStepID = 0
             RS.RouteID = PublishedRoute.RouteID
-            Business.WireObject(RS)
+            PublishedRoute.RouteSteps.Add(RS)
             RS.Save()
             Rules.Sort(Function(x, y) x.Order.CompareTo(y.Order))
             Dim Xml As String = If(Rules.Count = 0, String.Empty, FBFunctions.SerializeToString(Rules))
@@ -652,7 +658,6 @@ Public Class ProcessRouteRevision
                 XP.PropertyValue = Xml.Substring(i, Math.Min(1500, Xml.Length - i))
             Next
             RS.ExtendedProperties.Sync()
-            PublishedRoute.RouteSteps.Add(RS, False)
         Next
         If HidePublished Then
             For Each Earlier As ProcessRouteRevision In Process.Revisions

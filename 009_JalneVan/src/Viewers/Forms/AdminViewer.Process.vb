@@ -293,12 +293,18 @@ Namespace Viewers.Forms
                 R.RouteType = Selector.SelectedType
                 R.Name = Selector.SelectedType.ToString
                 R.ProjectID = m_FBBusiness.Projects(0).ProjectID
+                m_FBBusiness.WireObject(R)
             Else
+                ' In the project's routes, so that saving it finds its project.
                 R.ProjectID = CType(Branch.Parent.Tag, Project).ProjectID
+                CType(Branch.Tag, RouteCollection).Add(R)
             End If
-            m_FBBusiness.WireObject(R)
             OpenDesigner(R, Nothing)
-            If R.RouteID <> 0 Then Branch.Nodes.Add(New TreeNode(R.ToString) With {.Tag = R})
+            If R.RouteID <> 0 Then
+                Branch.Nodes.Add(New TreeNode(R.ToString) With {.Tag = R})
+            ElseIf Branch.Tag IsNot m_FBBusiness.AutomationProcesses Then
+                CType(Branch.Tag, RouteCollection).Remove(R)
+            End If
         End Sub
 
         ''' <summary>
