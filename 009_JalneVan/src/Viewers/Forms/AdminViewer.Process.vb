@@ -37,13 +37,6 @@ Namespace Viewers.Forms
         End Sub
 
         ''' <summary>
-        ''' TEMPORARY copy of AdminViewer.Menus.vb's AddMenuItem (branch work-h30b), until it is merged.
-        ''' </summary>
-        Friend Sub AddMenuItem(ByVal Menu As ContextMenuStrip, ByVal Text As String, ByVal Click As EventHandler)
-            Menu.Items.Add(Text, Nothing, Click)
-        End Sub
-
-        ''' <summary>
         ''' A double click on a process node: a route or automation process opens in the process
         ''' designer, their branches a new one. False for other nodes.
         ''' </summary>
