@@ -24,6 +24,7 @@ Namespace Viewers
             lvEnvelopes.Columns.Add("Signer", 150)
             lvEnvelopes.Columns.Add("Signed", 130)
             Me.Controls.Add(lvEnvelopes)
+            AddHandler lvEnvelopes.DoubleClick, AddressOf lvEnvelopes_DoubleClick
         End Sub
 
         ''' <summary>
@@ -42,6 +43,34 @@ Namespace Viewers
                 Item.Tag = Sig
                 lvEnvelopes.Items.Add(Item)
             Next
+        End Sub
+
+        ''' <summary>
+        ''' A double click on a DocuSign envelope shows its audit history from the signature service
+        ''' (the helper built as Conditions.ESignCheckComplete builds it).
+        ''' </summary>
+        Private Sub lvEnvelopes_DoubleClick(sender As Object, e As System.EventArgs)
+            If lvEnvelopes.SelectedItems.Count = 0 Then Exit Sub
+            Dim Sig As DocumentSig = CType(lvEnvelopes.SelectedItems(0).Tag, DocumentSig)
+            If String.IsNullOrEmpty(Sig.DocuSignEnvelopeID) Then Exit Sub
+            Dim AuditEventModel As New DocuSign.AuditEventsModel
+            Try
+                Dim fbHelper As New DocuSign.Helpers.FBHelper
+                Dim AI As DocuSign.AccountInfo = fbHelper.GetDocuSignAccountInfo(Business)
+                Dim dsHelper As New DocuSign.Helpers.DocuSignHelper(AI)
+                Dim UDF As String = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern & " " & System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
+                Dim SZT As String = Business.Settings.GetPropertyValue("ServerTimeZone")
+                AuditEventModel.EnvelopeID = Sig.DocuSignEnvelopeID
+                AuditEventModel.Status = Sig.SignatureStatus.ToString
+                AuditEventModel.AuditEventCollection = dsHelper.GetEnvelopeAuditEvents(Sig.DocuSignEnvelopeID, UDF, SZT)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, My.Resources.File_Viewer_String121, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End Try
+            Using Frm As New CheckSignatureStatus
+                Frm.AuditEventModel = AuditEventModel
+                Frm.ShowDialog(Me)
+            End Using
         End Sub
 
     End Class

@@ -205,6 +205,13 @@ Namespace Viewers
         Private Sub AnnoBurnInAll_Click(sender As Object, e As System.EventArgs) Handles AnnoBurnInAll.Click
             If m_CurrentDocView Is Nothing OrElse m_Document Is Nothing Then Exit Sub
             If LockEventRaiser(m_Document).Cancel Then Exit Sub
+            ' Sticky notes are not burned in: warn first unless the user chose not to be shown it
+            ' again (frmStickNoteWarning stores "False").
+            If CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer", "Anno-ShowStickyNoteWarning", "True")) <> "False" Then
+                Using Warning As New frmStickNoteWarning
+                    Warning.ShowDialog(Me)
+                End Using
+            End If
             m_CurrentDocView.BurnInAll = True
             m_CurrentDocView.AnnoBurnIn()
         End Sub

@@ -16,10 +16,21 @@ Partial Public Class FileViewer
             ShowStatus("No files found.")
             Exit Sub
         End If
+        ' With more than one file found the user picks the ones to open; Cancel opens none.
+        If Found.Count > 1 Then
+            Using Results As New frmSearchResults
+                Results.Project = m_Project
+                Results.Files = Found
+                Results.Business = m_FBBusiness
+                If Results.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            End Using
+        End If
         For Each F As File In Found
             If m_Files.FindFile(F.FileID) Is Nothing Then m_Files.Add(F)
         Next
         m_File = Found(0)
+        ' The panel is given the found file first, so ShowData selects it rather than its old one.
+        m_FileViewerPanel.FileID = m_File.FileID
         m_FileViewerPanel.ShowData()
         m_FileViewerPanel.ShowFile(m_File)
     End Sub
@@ -47,7 +58,7 @@ Partial Public Class FileViewer
             If String.Equals(R.Name, ReportName, StringComparison.OrdinalIgnoreCase) Then Rpt = R
         Next
         If Rpt Is Nothing Then
-            MessageBox.Show(ReportName, My.Resources.File_Viewer_String121, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(String.Format(My.Resources.File_Viewer_ReportNotFound, ReportName), My.Resources.File_Viewer_String121, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
         For Each Pair As String In Parameters.Split("&"c)

@@ -144,8 +144,8 @@ Namespace Viewers
 
         ''' <summary>
         ''' Shared means one list for the whole AppDomain, not one per FileViewer. Any entry added
-        ''' or removed through one viewer is seen by every other open viewer. The field starts as
-        ''' Nothing until it is assigned.
+        ''' or removed through one viewer is seen by every other open viewer. The list is made where
+        ''' it is declared, so it is never Nothing.
         ''' </summary>
         Public Shared cascadeDataSets As New List(Of DataSet)
         ''' <summary>

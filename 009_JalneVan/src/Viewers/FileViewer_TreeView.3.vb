@@ -360,7 +360,9 @@ Partial Friend Class FileViewer_TreeView
                     SelectFirstDocument()
                 Else
                     'Select the file.
+                    m_LoadingDocument = True
                     Me.TreeView1.SelectedNode = FilesNode.Nodes("F" & m_FileID.ToString)
+                    m_LoadingDocument = False
 
                     If Not m_ShowFirstDoc Then
                         Dim d As Document = Nothing
@@ -381,9 +383,9 @@ Partial Friend Class FileViewer_TreeView
 
         'Get the first Document - if master sheet then first document.
         RootLevel = Me.TreeView1.Nodes(0)
-        ' Only the first file node under the root is searched. The tree must hold a root and at
-        ' least one file node, or this throws.
-        FirstDocument = RootLevel.Nodes(0) 'File level
+        ' Only the current file's node (m_FileID, the file m_File holds) is searched. The tree must
+        ' hold a root and that file's node, or this throws.
+        FirstDocument = RootLevel.Nodes("F" & m_FileID.ToString) 'File level
 
         For Each node As TreeNode In FirstDocument.Nodes
             ' A master-sheet node is chosen only if it has children and the current file has an
@@ -795,7 +797,10 @@ Partial Friend Class FileViewer_TreeView
     Private Sub SelectNode(ByRef Node As TreeNode)
         ' Selection requests are ignored entirely while a document is loading.
         If Not m_LoadingDocument Then
+            ' The flag keeps AfterSelect from loading again what this selection loads below.
+            m_LoadingDocument = True
             Me.TreeView1.SelectedNode = Node
+            m_LoadingDocument = False
             Node.Expand()
 
             SetObjects(Node)

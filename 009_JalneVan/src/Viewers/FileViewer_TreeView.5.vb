@@ -226,11 +226,12 @@ Partial Friend Class FileViewer_TreeView
     End Sub
 
     ''' <summary>
-    ''' A node chosen by the user becomes the current file, separator, divider and document; code
-    ''' selecting nodes (SelectNode) does this itself.
+    ''' A node chosen by the user, with the mouse or the keyboard (Mono reports a keyboard move as
+    ''' TreeViewAction.Unknown), becomes the current file, separator, divider and document; code
+    ''' selecting nodes (SelectNode) does this itself and sets m_LoadingDocument meanwhile.
     ''' </summary>
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TreeView1.AfterSelect
-        If e.Action = TreeViewAction.Unknown OrElse m_LoadingDocument Then Exit Sub
+        If m_LoadingDocument Then Exit Sub
         CheckForLoadingFile(e.Node)
         SetObjects(e.Node)
         DocSelected_Int(m_Document)

@@ -941,6 +941,12 @@ Namespace My.Resources
                 Return ResourceManager.GetString("ZonalOCRTemplateTitle", resourceCulture)
             End Get
         End Property
+
+        Friend ReadOnly Property File_Viewer_ReportNotFound() As String
+            Get
+                Return ResourceManager.GetString("File_Viewer_ReportNotFound", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
 

@@ -47,8 +47,11 @@ Friend Class frmChecklist
 
         Next
 
-        ' Replaces the provisional width set above with the width of the widest description.
+        ' Replaces the provisional width set above with the width of the widest description; the
+        ' provisional width stays the least, so the header shows even when the list is empty.
+        Dim MinWidth As Integer = ID.Width
         ID.AutoResize(ColumnHeaderAutoResizeStyle.ColumnContent)
+        If ID.Width < MinWidth Then ID.Width = MinWidth
 
     End Sub
 

@@ -52,7 +52,8 @@ Public Class frmMainReportViewer
     End Sub
 
     Private Sub frmMainReportViewer_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
-
+        ' Disposed once closed: disposing while it closes keeps Application.Run from returning.
+        Me.Dispose()
     End Sub
 
     Private Sub frmMainReportViewer_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -68,8 +69,6 @@ Public Class frmMainReportViewer
             ' Stored as the enum's integer value: Normal = 0, Minimized = 1, Maximized = 2.
             Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\ReportViewer", "LastViewState", CType(Me.WindowState, Integer).ToString)
         End If
-
-        Me.Dispose()
     End Sub
 
     Private Sub frmMainReportViewer_Load(sender As Object, e As EventArgs) Handles Me.Load
