@@ -8,8 +8,9 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class ViewerTests
 
-    ''' <summary>A read-write folder archive with one field, one file and one TIFF page.</summary>
-    Private Shared Function NewArchive() As String
+    ''' <summary>A read-write folder archive with one field, one file and one TIFF page (and a second
+    ''' file, SecondPolicy, with page 8 when given).</summary>
+    Private Shared Function NewArchive(Optional SecondPolicy As String = Nothing) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "jvview" & Guid.NewGuid().ToString("N")) & "\"
         Directory.CreateDirectory(dir)
         System.IO.File.WriteAllText(dir & "archive.fba", "Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
@@ -27,6 +28,12 @@ Public Class ViewerTests
             tiff = ms.ToArray()
         End Using
         w.SaveObjectItem_Document(New JalneVan.Document With {.DocumentID = 7, .FileID = fileID, .Name = "Page 1", .Extension = "TIF", .BinaryData = tiff})
+        If SecondPolicy IsNot Nothing Then
+            Dim second As New JalneVan.File With {.ProjectID = 1}
+            second.Field(1) = SecondPolicy
+            Dim secondID As Long = w.SaveObjectItem_File(second)
+            w.SaveObjectItem_Document(New JalneVan.Document With {.DocumentID = 8, .FileID = secondID, .Name = "Page 1", .Extension = "TIF", .BinaryData = tiff})
+        End If
         w.CloseConnection()
         Return dir
     End Function
@@ -67,6 +74,43 @@ Public Class ViewerTests
             Assert.NotNull(doc)
             Assert.Equal(7L, doc.DocumentID)
             Assert.NotNull(frm.FullViewer.DocumentViewer.CurrentDocView)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Find File (FileViewer.FindFile) with the other file's policy typed into its dialog: the viewer
+    ''' moves to the file found and shows its page.
+    ''' </summary>
+    <Fact>
+    Public Sub FileFoundThroughFindIsShown()
+        Dim frm = OpenViewer(NewArchive("B-200"))
+        Try
+            Dim shownFirst As Long = frm.FullViewer.DocumentViewer.Document.DocumentID
+            Dim wanted As Long = If(shownFirst = 7, 8L, 7L)
+            Dim typing As New Timer With {.Interval = 200}
+            AddHandler typing.Tick,
+                Sub()
+                    For Each f As Form In Application.OpenForms
+                        If Not TypeOf f Is JalneVan.UI.Forms.frmMain Then Continue For
+                        Dim boxes = f.Controls.Find("FIELD1", True)
+                        If boxes.Length = 0 Then Continue For
+                        typing.Stop()
+                        boxes(0).Text = If(wanted = 8, "B-200", "A-100")
+                        CType(f.AcceptButton, Button).PerformClick()
+                        Exit For
+                    Next
+                End Sub
+            typing.Start()
+            frm.FullViewer.FileViewer.FindFile()
+            Dim until As Date = Now.AddSeconds(20)
+            Do While Now < until AndAlso frm.FullViewer.DocumentViewer.Document.DocumentID <> wanted
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+            typing.Stop()
+            Assert.Equal(wanted, frm.FullViewer.DocumentViewer.Document.DocumentID)
         Finally
             frm.Close()
         End Try
