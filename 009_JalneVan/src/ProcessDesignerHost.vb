@@ -276,7 +276,7 @@ Partial Public Class ProcessDesignerHost
     ''' <summary>
     ''' The diagram's route steps with their rules: from the start stencil along the connections
     ''' (DesignCompiler.GetConnections), each item's extension restores its step (a new one of the
-    ''' item's title where it keeps none; the start stencil makes none), then builds its rules:
+    ''' item's title where it keeps none; the start stencil's is step 0), then builds its rules:
     ''' Compiler_Intialize_RouteStep, Compiler_Build_RouteStep_ChildConnection for each child
     ''' connection, Compiler_Finalize_RouteStep. A step's Tag is its designer item, as the
     ''' extensions read it.
@@ -287,7 +287,8 @@ Partial Public Class ProcessDesignerHost
         If StartItem Is Nothing Then Throw New Exception(My.Resources.Process_Designer_NoStart)
         Dim Order As New List(Of DesignerItem) From {StartItem}
         Dim Exts As New Dictionary(Of DesignerItem, IARRStencil_ExtensionClass)
-        Dim Steps As New Dictionary(Of DesignerItem, RouteStep) From {{StartItem, New RouteStep With {.Tag = StartItem}}}
+        ' The start stencil is step 0, where RouteStart sets a document out; its rules run as it leaves.
+        Dim Steps As New Dictionary(Of DesignerItem, RouteStep) From {{StartItem, New RouteStep With {.Name = CType(StartItem.Content, ProcessStep).TitleText, .StepNumber = 0, .IDCode = StartItem.IDCode, .Tag = StartItem}}}
         Dim n As Integer = 0
         Do While n < Order.Count
             Dim Item As DesignerItem = Order(n)
@@ -314,7 +315,7 @@ Partial Public Class ProcessDesignerHost
                 Exts(Item).Compiler_Build_RouteStep_ChildConnection(Steps(Item), Rules, Child, Child.Sink.ParentDesignerItem, Steps(Child.Sink.ParentDesignerItem))
             Next
             Exts(Item).Compiler_Finalize_RouteStep(Steps(Item), Rules)
-            If Item IsNot StartItem Then Compiled(Steps(Item)) = Rules
+            Compiled(Steps(Item)) = Rules
         Next
         Return Compiled
     End Function

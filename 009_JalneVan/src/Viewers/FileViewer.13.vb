@@ -34,7 +34,7 @@ Namespace Viewers
                         MessageBox.Show(
                             String.Format(My.Resources.Resources.Doc_View_FileLocked,
                                           FBBusiness.Users.FindUser(lockedBy).DisplayName),
-                            My.Resources.Resources.Doc_View_FileLocked, MessageBoxButtons.OK,
+                            My.Resources.Resources.Doc_View_FileLockedCaption, MessageBoxButtons.OK,
                             MessageBoxIcon.Information)
 
                     Case FBEnumerations.LockingRights.FullDocumentLock

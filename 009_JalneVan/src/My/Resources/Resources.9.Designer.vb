@@ -1001,6 +1001,12 @@ Namespace My.Resources
                 Return ResourceManager.GetString("Process_Designer_ProcessStarted", resourceCulture)
             End Get
         End Property
+        
+        Friend ReadOnly Property File_Viewer_ReportNotFound() As String
+            Get
+                Return ResourceManager.GetString("File_Viewer_ReportNotFound", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
 

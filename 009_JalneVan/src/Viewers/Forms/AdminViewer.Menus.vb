@@ -99,7 +99,7 @@ Namespace Viewers.Forms
         ''' An item's node in its list, with the empty branches of the lists it holds.
         ''' </summary>
         Private Function AddItemNode(ByVal Branch As TreeNode, ByVal Item As Base) As TreeNode
-            Dim Node As TreeNode = Branch.Nodes.Add(Item.ToString)
+            Dim Node As TreeNode = Branch.Nodes.Add(NodeText(Item))
             Node.Tag = Item
             Dim Lists As Object() = Branches(Item)
             For i As Integer = 0 To Lists.Length - 1 Step 2
@@ -141,13 +141,7 @@ Namespace Viewers.Forms
         ''' A new zonal OCR template or document type of the branch's project, in the template editor.
         ''' </summary>
         Private Sub NewTemplate(ByVal Branch As TreeNode, ByVal IsDocumentType As Boolean)
-            Dim Setup As New UI.Forms.frmZonalOCRTemplateSetup
-            Setup.FBBusiness = CType(m_FBBusiness, Business.Standard)
-            Setup.CurrentProject = CType(Branch.Parent.Tag, Project)
-            Setup.CurrentTemplate = New Template With {.IsDocumentType = IsDocumentType}
-            Setup.TemplateID = 0
-            Setup.Operation = FBEnumerations.Operation.Add.ToString
-            Setup.ShowDialog(Me)
+            TemplateSetup(CType(Branch.Parent.Tag, Project), New Template With {.IsDocumentType = IsDocumentType}, FBEnumerations.Operation.Add).ShowDialog(Me)
         End Sub
 
     End Class

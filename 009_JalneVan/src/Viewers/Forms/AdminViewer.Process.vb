@@ -280,23 +280,24 @@ Namespace Viewers.Forms
         ''' </summary>
         Private Sub NewRoute(ByVal Branch As TreeNode)
             Dim R As New Route With {.Name = "New Route", .DisplayName = "New Route", .RouteType = FBEnumerations.RouteType.Process}
+            Dim Owner As Project
             If Branch.Tag Is m_FBBusiness.AutomationProcesses Then
                 Dim Selector As New UI.Forms.frmAutomationProcessSelector With {.FBBusiness = m_FBBusiness, .IndexingTemplatesFound = TemplatesFound()}
                 If Selector.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
                 R.RouteType = Selector.SelectedType
                 R.Name = Selector.SelectedType.ToString
-                R.ProjectID = m_FBBusiness.Projects(0).ProjectID
-                m_FBBusiness.WireObject(R)
+                Owner = m_FBBusiness.Projects(0)
             Else
-                ' In the project's routes, so that saving it finds its project.
-                R.ProjectID = CType(Branch.Parent.Tag, Project).ProjectID
-                CType(Branch.Tag, RouteCollection).Add(R)
+                Owner = CType(Branch.Parent.Tag, Project)
             End If
+            ' In the project's routes, so that saving it finds its project.
+            R.ProjectID = Owner.ProjectID
+            Owner.Routes.Add(R)
             OpenDesigner(R, Nothing)
             If R.RouteID <> 0 Then
                 Branch.Nodes.Add(New TreeNode(R.ToString) With {.Tag = R})
-            ElseIf Branch.Tag IsNot m_FBBusiness.AutomationProcesses Then
-                CType(Branch.Tag, RouteCollection).Remove(R)
+            Else
+                Owner.Routes.Remove(R)
             End If
         End Sub
 

@@ -154,12 +154,7 @@ Namespace Viewers.Forms
                 Exit Sub
             End Try
             For Each Item As Base In Items
-                Dim Node As TreeNode = Branch.Nodes.Add(NodeText(Item))
-                Node.Tag = Item
-                Dim Lists As Object() = Branches(Item)
-                For i As Integer = 0 To Lists.Length - 1 Step 2
-                    Node.Nodes.Add(New TreeNode(CStr(Lists(i))) With {.Tag = Lists(i + 1)})
-                Next
+                AddItemNode(Branch, Item)
             Next
         End Sub
 
@@ -398,7 +393,7 @@ Namespace Viewers.Forms
                     Case "ProcessRouteRevisionCollection", "ProcessRouteRevision" : RaiseEvent FB_RevisionMenuOpening(mnuTree)
                     Case "RouteStepCollection", "RouteStep" : RaiseEvent FB_RouteStepMenuOpening(mnuTree)
                     Case "FieldCollection", "Field" : RaiseEvent FB_FieldMenuOpening(mnuTree)
-                    Case "EformCollection", "Eform" : RaiseEvent FB_EformMenuOpening(mnuTree)
+                    Case "EformCollection", "Eform", "EFormGroupCollection", "EformGroup" : RaiseEvent FB_EformMenuOpening(mnuTree)
                     Case "EformProcessCollection", "EformProcess" : RaiseEvent FB_EformProcessMenuOpening(mnuTree)
                     Case "EformProcessStepCollection", "EformProcessStep" : RaiseEvent FB_EformProcessStepMenuOpening(mnuTree)
                     Case "ChecklistDefCollection", "ChecklistDef" : RaiseEvent FB_ChecklistDefMenuOpening(mnuTree)
