@@ -280,27 +280,8 @@ Friend NotInheritable Class ProcessDebugRun
         m_Route.Hidden = True
         m_Route.Save()
         m_Steps = Compiled.Keys.ToList()
-        For Each RS As RouteStep In m_Steps
-            Dim Rules As List(Of Rule) = Compiled(RS)
-            RS.RouteStepID = 0
-            RS.RouteID = m_Route.RouteID
-            m_Route.RouteSteps.Add(RS)
-            RS.Save()
-            Rules.Sort(AddressOf CompareRuleOrder)
-            Dim Xml As String = If(Rules.Count = 0, String.Empty, FBFunctions.SerializeToString(Rules))
-            For i As Integer = 0 To Xml.Length - 1 Step 1500
-                Dim XP As ExtendedProperty = RS.ExtendedProperties.AddNew()
-                XP.PropertyKey = "FBARR_XML"
-                XP.KeyGroup1 = (i \ 1500 + 1).ToString("00000000")
-                XP.PropertyValue = Xml.Substring(i, Math.Min(1500, Xml.Length - i))
-            Next
-            RS.ExtendedProperties.Sync()
-        Next
+        ProcessRouteRevision.SaveSteps(m_Route, Compiled)
     End Sub
-
-    Private Shared Function CompareRuleOrder(ByVal x As Rule, ByVal y As Rule) As Integer
-        Return x.Order.CompareTo(y.Order)
-    End Function
 
     Friend ReadOnly Property Route() As Route
         Get

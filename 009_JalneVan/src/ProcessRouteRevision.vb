@@ -623,6 +623,29 @@ Public Class ProcessRouteRevision
     End Function
 
     ''' <summary>
+    ''' Saves compiled steps as new steps of a route (each route keeps steps of its own), each with
+    ''' its rules in the chunked FBARR_XML extended properties that BaseBusiness.GetStepRoutingRules reads.
+    ''' </summary>
+    Friend Shared Sub SaveSteps(ByVal R As Route, ByVal Steps As Dictionary(Of RouteStep, List(Of Rule)))
+        For Each RS As RouteStep In Steps.Keys
+            Dim Rules As List(Of Rule) = Steps(RS)
+            RS.RouteStepID = 0
+            RS.RouteID = R.RouteID
+            R.RouteSteps.Add(RS)
+            RS.Save()
+            Rules.Sort(Function(x, y) x.Order.CompareTo(y.Order))
+            Dim Xml As String = If(Rules.Count = 0, String.Empty, FBFunctions.SerializeToString(Rules))
+            For i As Integer = 0 To Xml.Length - 1 Step 1500
+                Dim XP As ExtendedProperty = RS.ExtendedProperties.AddNew()
+                XP.PropertyKey = "FBARR_XML"
+                XP.KeyGroup1 = (i \ 1500 + 1).ToString("00000000")
+                XP.PropertyValue = Xml.Substring(i, Math.Min(1500, Xml.Length - i))
+            Next
+            RS.ExtendedProperties.Sync()
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Publishes the revision (frmPublishProcess): a new route of type PublishedProcess under the
     ''' revision's route, named DisplayName, takes the compiled steps, each with its rules (the
     ''' chunked FBARR_XML extended properties that BaseBusiness.GetStepRoutingRules reads). The
@@ -642,23 +665,7 @@ Public Class ProcessRouteRevision
             Project.Routes.Add(PublishedRoute)
         End If
         PublishedRoute.Save()
-        For Each RS As RouteStep In Steps.Keys
-            Dim Rules As List(Of Rule) = Steps(RS)
-            ' Each published route keeps steps of its own.
-            RS.RouteStepID = 0
-            RS.RouteID = PublishedRoute.RouteID
-            PublishedRoute.RouteSteps.Add(RS)
-            RS.Save()
-            Rules.Sort(Function(x, y) x.Order.CompareTo(y.Order))
-            Dim Xml As String = If(Rules.Count = 0, String.Empty, FBFunctions.SerializeToString(Rules))
-            For i As Integer = 0 To Xml.Length - 1 Step 1500
-                Dim XP As ExtendedProperty = RS.ExtendedProperties.AddNew()
-                XP.PropertyKey = "FBARR_XML"
-                XP.KeyGroup1 = (i \ 1500 + 1).ToString("00000000")
-                XP.PropertyValue = Xml.Substring(i, Math.Min(1500, Xml.Length - i))
-            Next
-            RS.ExtendedProperties.Sync()
-        Next
+        SaveSteps(PublishedRoute, Steps)
         If HidePublished Then
             For Each Earlier As ProcessRouteRevision In Process.Revisions
                 If Earlier Is Me OrElse Earlier.PublishedRouteID = 0 Then Continue For
