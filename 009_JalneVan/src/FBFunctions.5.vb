@@ -195,7 +195,14 @@ Partial Public Class FBFunctions
         ' not found, and Nothing is returned.
         appasm = Reflection.Assembly.GetExecutingAssembly
 
-        For Each enume As Type In appasm.GetTypes
+        Dim appTypes As Type()
+        Try
+            appTypes = appasm.GetTypes
+        Catch ex As Reflection.ReflectionTypeLoadException
+            ' Types that cannot load (WPF under Mono) stand as Nothing; the others are searched.
+            appTypes = ex.Types.Where(Function(t) t IsNot Nothing).ToArray()
+        End Try
+        For Each enume As Type In appTypes
             ' The match uses the simple type name, is case-sensitive, and ignores namespace. The
             ' first type found with that name wins.
             If enume.Name = Source And Not enume.BaseType Is Nothing Then

@@ -39,6 +39,7 @@ namespace Aspose.Pdf.Facades
 
         public Form(string srcFileName)
         {
+            FontResolver.Install();
             _pdf = PdfReader.Open(new MemoryStream(File.ReadAllBytes(srcFileName)), PdfDocumentOpenMode.Modify);
             if (_pdf.AcroForm != null) Collect(_pdf.AcroForm.Fields, "");
         }

@@ -336,11 +336,32 @@ namespace Aspose.Words.Fields
             set => Write(ff =>
             {
                 var texts = ResultTexts(ff);
-                if (texts.Count == 0) return;
+                if (texts.Count == 0) { AddResult(ff, value ?? ""); return; }
                 texts[0].Text = value ?? "";
                 texts[0].Space = DocumentFormat.OpenXml.SpaceProcessingModeValues.Preserve;
                 foreach (var t in texts.Skip(1)) t.Text = "";
             });
+        }
+
+        /// <summary>
+        /// An empty field: a run of the value, formatted as the field's first run, goes in before its end mark,
+        /// after a separate mark (added when the field has none).
+        /// </summary>
+        private static void AddResult(W.FormFieldData ff, string value)
+        {
+            var run = ff.Ancestors<W.Run>().FirstOrDefault();
+            bool separated = false;
+            for (var el = run?.NextSibling(); el != null; el = el.NextSibling())
+            {
+                var fc = el.GetFirstChild<W.FieldChar>();
+                if (fc != null && fc.FieldCharType?.Value == W.FieldCharValues.Separate) separated = true;
+                if (fc == null || fc.FieldCharType?.Value != W.FieldCharValues.End) continue;
+                if (!separated) el.InsertBeforeSelf(new W.Run(new W.FieldChar { FieldCharType = W.FieldCharValues.Separate }));
+                var result = new W.Run(new W.Text(value) { Space = DocumentFormat.OpenXml.SpaceProcessingModeValues.Preserve });
+                if (run.RunProperties != null) result.PrependChild(run.RunProperties.CloneNode(true));
+                el.InsertBeforeSelf(result);
+                return;
+            }
         }
 
         private static List<W.Text> ResultTexts(W.FormFieldData ff)

@@ -29,13 +29,13 @@ namespace FREngine
     }
     public interface FRPage
     {
-        object ImageDocument { get; } object Document { get; } object Layout { get; }
+        object ImageDocument { get; } object Document { get; } object Layout { get; } string SourceImagePath { get; }
         void FlushExt(bool isSaveRequired); object DetectOrientation(object region, object objectsExtractionParams, object recognizerParams);
     }
     public interface ImageDocument
     {
-        object ColorImage { get; } bool IsSkewCorrected { get; }
-        void CorrectSkew(object strategy); void Transform(object rotation, bool mirrorHorizontal, bool mirrorVertical); void Modify(object modification); void RemoveGarbage(object region, int garbageSize);
+        object ColorImage { get; } bool IsSkewCorrected { get; } object SourceImageFileFormat { get; }
+        void CorrectSkew(object strategy); void Transform(object rotation, bool mirrorHorizontal, bool mirrorVertical); void Modify(object modification); void RemoveGarbage(object region, int garbageSize); void ChangeResolution(int resolution);
     }
     public interface ImageModification
     {

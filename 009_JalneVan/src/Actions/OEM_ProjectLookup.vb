@@ -153,7 +153,7 @@ Namespace Actions
     Public Overrides Function ConfigSave(UC As System.Windows.Forms.UserControl) As Boolean
 
       ValidateContext(ShortDescription)
-      Dim sUC As ProjectLookupUC = CType(UC, ProjectLookupUC)
+      Dim sUC As OEM_ProjectLookupUC = CType(UC, OEM_ProjectLookupUC)
 
       m_toProjID = sUC.cbSelectProject.SelectedValue
 
@@ -208,8 +208,8 @@ Namespace Actions
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
 
       ValidateContext(ShortDescription)
-      ''''''''''''''''''''''''Define a new ProjectLookupUC user control and set its current context''''''''''''''''''''''''''''
-      Dim uc As New ProjectLookupUC()
+      ''''''''''''''''''''''''Define a new OEM_ProjectLookupUC user control and set its current context''''''''''''''''''''''''''''
+      Dim uc As New OEM_ProjectLookupUC()
       uc.UCContext = Context
       uc.Label4.Text = String.Format("Description: {0}", LongDescription)
 

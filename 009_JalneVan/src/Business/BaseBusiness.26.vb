@@ -530,7 +530,7 @@ Namespace Business
                 DelegateUserID = UserID
             Else
                 'Make sure we have a Delegate User and dont get suck in an infinite loop of auth.
-                If User_Create_Delegate.OutOfOffice = True And User_Create_Delegate.DelegateUserID > 0 And Context.Route.Delegation Then
+                If User_Create_Delegate.OutOfOffice = True And User_Create_Delegate.DelegateUserID > 0 AndAlso Context IsNot Nothing AndAlso Context.Route.Delegation Then
                     ' The counter starts at 1 for the original user and adds one for each further
                     ' delegate who is also out of office with a delegate set. It throws on
                     ' reaching 5, so A→B→C→D→E fails if E is out of office too. If B, C and D are

@@ -119,6 +119,7 @@ Public Class ArchiveCreator
             cmdBrowse.Enabled = True
             cmdCreate.Enabled = True
             FBFunctions.HandleError(My.Resources.Archive_Creator_String2)
+            Exit Sub
         End If
 
         'Show creation starting
