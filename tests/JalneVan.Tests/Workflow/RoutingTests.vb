@@ -1,0 +1,93 @@
+Imports JalneVan
+
+''' <summary>
+''' Routing a file on a three-step Regular route (J33): RouteNext to a step assigned to a user
+''' leaves an active item for that user at that step. The folder archive keeps no routes, so the
+''' route, its steps and path, and the items routed are held in memory by the archive below.
+''' </summary>
+Public Class RoutingTests
+
+    ''' <summary>The sample archive, with one route of three steps and the items routed on it.</summary>
+    Private Class RouteArchive
+        Inherits JalneVan.Data.DataArchive
+
+        Public ReadOnly Route As New Route With {.RouteID = 7, .ProjectID = 1, .Name = "Invoices", .RouteType = FBEnumerations.RouteType.Regular}
+        Public ReadOnly Steps As New List(Of RouteStep)
+        Public ReadOnly FilePath As New RoutePath With {.RoutePathID = 5}
+        Public ReadOnly Items As New List(Of RoutedItem)
+
+        Public Sub New(ByVal Dir As String)
+            MyBase.New("", Dir)
+            For n As Integer = 1 To 3
+                Steps.Add(New RouteStep With {.RouteStepID = 70 + n, .RouteID = 7, .StepNumber = n, .Name = "Step " & n, .UserID = 1})
+            Next
+        End Sub
+
+        Public Overrides Function GetCollection_Routes(ByVal Routes As RouteCollection) As DataSet
+            Dim Found As New RouteCollection
+            If Routes.Filter.RouteID = Route.RouteID OrElse Routes.Filter.ProjectID = Route.ProjectID Then Found.Add(Route)
+            Return Found.Dataset
+        End Function
+
+        Public Overrides Function GetCollection_Routesteps(ByVal RouteSteps As RouteStepCollection) As DataSet
+            Dim Found As New RouteStepCollection
+            For Each s As RouteStep In Steps
+                If s.RouteStepID = RouteSteps.Filter.RouteStepID OrElse (RouteSteps.Filter.RouteStepID <= 0 AndAlso s.RouteID = RouteSteps.Filter.RouteID) Then Found.Add(s)
+            Next
+            Return Found.Dataset
+        End Function
+
+        Public Overrides Function GetCollection_RoutePaths(ByVal RoutePaths As RoutePathCollection) As DataSet
+            Dim Found As New RoutePathCollection
+            If RoutePaths.Filter.RoutePathID = FilePath.RoutePathID Then Found.Add(FilePath)
+            Return Found.Dataset
+        End Function
+
+        Public Overrides Function GetCollection_RoutedItems(ByVal RoutedItems As RoutedItemCollection) As DataSet
+            Dim Found As New RoutedItemCollection
+            For Each i As RoutedItem In Items
+                If RoutedItems.Filter.RoutedItemID <= 0 OrElse i.RoutedItemID = RoutedItems.Filter.RoutedItemID Then Found.Add(i)
+            Next
+            Return Found.Dataset
+        End Function
+
+        Public Overrides Function SaveObjectItem_RoutedItem(ByVal RoutedItem As RoutedItem) As Long
+            If RoutedItem.RoutedItemID = 0 Then
+                RoutedItem.RoutedItemID = 100 + Items.Count
+                Items.Add(RoutedItem)
+            End If
+            Return RoutedItem.RoutedItemID
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub RoutingToAUsersStepLeavesTheItemWithThatUser()
+        Dim Sample As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../samples/archive"))
+        Dim Dir As String = Path.Combine(Path.GetTempPath(), "jvroute" & Guid.NewGuid().ToString("N")) & "/"
+        For Each f As String In Directory.GetFiles(Sample, "*", SearchOption.AllDirectories)
+            Dim Target As String = Dir & f.Substring(Sample.Length + 1)
+            Directory.CreateDirectory(Path.GetDirectoryName(Target))
+            System.IO.File.Copy(f, Target)
+        Next
+        Dim Lines As String() = System.IO.File.ReadAllText(Dir & "user.fba").Split({vbCrLf}, StringSplitOptions.None)
+        Lines(3) = "RW"
+        System.IO.File.WriteAllText(Dir & "user.fba", String.Join(vbCrLf, Lines))
+
+        Dim Data As New RouteArchive(Dir)
+        Dim Biz As New JalneVan.Business.Standard(Data)
+        Data.OpenConnection()
+        Biz.Login("", "")
+        Dim Item As New RoutedItem With {.RoutedItemID = 90, .RoutedObjectID = 3, .RoutedObjectType = FBEnumerations.ObjectType.File,
+            .UserID = 1, .ByUserID = 1, .RouteStepID = 71, .RoutePathID = 5, .Status = FBEnumerations.RoutedItemStatus.Active}
+        Data.Items.Add(Item)
+
+        Dim Message As String = String.Empty
+        Biz.RouteNext(Item, FBEnumerations.RoutedItemDirection.Forward, "to step 3", 3, Message)
+
+        Dim Routed As RoutedItem = Assert.Single(Data.Items.Where(Function(i) i.RouteStepID = 73))
+        Assert.Equal(1L, Routed.UserID)
+        Assert.Equal(FBEnumerations.RoutedItemStatus.Active, Routed.Status)
+        Directory.Delete(Dir, True)
+    End Sub
+
+End Class
