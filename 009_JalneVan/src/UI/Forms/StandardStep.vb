@@ -1149,7 +1149,7 @@ Public Class StandardStep
             Me.RoutingRules1.Rules = New List(Of Rule)
         End If
         ' Present the user interface
-        Dim uc As JalneVan.Actions.ProjectLookupUC = DirectCast(ao.ConfigScreen(), JalneVan.Actions.ProjectLookupUC)
+        Dim uc As JalneVan.Actions.OEM_ProjectLookupUC = DirectCast(ao.ConfigScreen(), JalneVan.Actions.OEM_ProjectLookupUC)
         ' The value and user choices are hidden with user forced on, the variable tab is removed,
         ' and the variable name is fixed to SS_ProjLUVar.
         uc.rbValue.Visible = False
