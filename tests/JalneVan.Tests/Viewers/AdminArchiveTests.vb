@@ -7,15 +7,6 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class AdminArchiveTests
 
-    Private Shared Function Login(ByVal Dir As String) As JalneVan.Business.Standard
-        Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", Dir)
-        Dim biz As New JalneVan.Business.Standard(data)
-        data.OpenConnection()
-        biz.Login("", "")
-        biz.Projects = biz.LoggedInUser.Projects
-        Return biz
-    End Function
-
     <Fact>
     Public Sub ArchiveBranchCreatesAnArchiveOfTheProject()
         Dim Sample As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../samples/archive"))

@@ -10,17 +10,7 @@ Public Class AdminSaveTests
 
     <Fact>
     Public Sub ARenamedFieldSavedInTheAdminViewerIsInFieldsXmlAfterTheWindowCloses()
-        Dim Sample As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../samples/archive"))
-        Dim Dir As String = Path.Combine(Path.GetTempPath(), "jvadmsave" & Guid.NewGuid().ToString("N")) & "/"
-        For Each f As String In Directory.GetFiles(Sample, "*", SearchOption.AllDirectories)
-            Dim Target As String = Dir & f.Substring(Sample.Length + 1)
-            Directory.CreateDirectory(Path.GetDirectoryName(Target))
-            System.IO.File.Copy(f, Target)
-        Next
-        ' A writable copy: line 4 of user.fba reads RW.
-        Dim Lines As String() = System.IO.File.ReadAllLines(Dir & "user.fba")
-        Lines(3) = "RW"
-        System.IO.File.WriteAllText(Dir & "user.fba", String.Join(vbCrLf, Lines) & vbCrLf)
+        Dim Dir As String = SampleArchive.WritableCopy("jvadmsave")
 
         Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", Dir)
         Dim biz As New JalneVan.Business.Standard(data)

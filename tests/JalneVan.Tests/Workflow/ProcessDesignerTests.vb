@@ -12,22 +12,7 @@ Imports JalneVan.Actions
 Public Class ProcessDesignerTests
 
     Private Shared Function Login() As JalneVan.Business.Standard
-        Dim Sample As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../samples/archive"))
-        Dim Dir As String = Path.Combine(Path.GetTempPath(), "jvprocess" & Guid.NewGuid().ToString("N")) & "/"
-        For Each f As String In Directory.GetFiles(Sample, "*", SearchOption.AllDirectories)
-            Dim Target As String = Dir & f.Substring(Sample.Length + 1)
-            Directory.CreateDirectory(Path.GetDirectoryName(Target))
-            System.IO.File.Copy(f, Target)
-        Next
-        ' Writable: line 4 of user.fba reads RW.
-        Dim Lines As String() = System.IO.File.ReadAllText(Dir & "user.fba").Split(New String() {vbCrLf}, StringSplitOptions.None)
-        Lines(3) = "RW"
-        System.IO.File.WriteAllText(Dir & "user.fba", String.Join(vbCrLf, Lines))
-        Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", Dir)
-        Dim biz As New JalneVan.Business.Standard(data)
-        data.OpenConnection()
-        biz.Login("", "")
-        biz.Projects = biz.LoggedInUser.Projects
+        Dim biz As JalneVan.Business.Standard = SampleArchive.Login(SampleArchive.WritableCopy("jvprocess"))
         AddHandler biz.FBEvent_After_Save_Object, AddressOf NumberNewRow
         Return biz
     End Function

@@ -62,16 +62,7 @@ Public Class RoutingTests
 
     <Fact>
     Public Sub RoutingToAUsersStepLeavesTheItemWithThatUser()
-        Dim Sample As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../samples/archive"))
-        Dim Dir As String = Path.Combine(Path.GetTempPath(), "jvroute" & Guid.NewGuid().ToString("N")) & "/"
-        For Each f As String In Directory.GetFiles(Sample, "*", SearchOption.AllDirectories)
-            Dim Target As String = Dir & f.Substring(Sample.Length + 1)
-            Directory.CreateDirectory(Path.GetDirectoryName(Target))
-            System.IO.File.Copy(f, Target)
-        Next
-        Dim Lines As String() = System.IO.File.ReadAllText(Dir & "user.fba").Split({vbCrLf}, StringSplitOptions.None)
-        Lines(3) = "RW"
-        System.IO.File.WriteAllText(Dir & "user.fba", String.Join(vbCrLf, Lines))
+        Dim Dir As String = SampleArchive.WritableCopy("jvroute")
 
         Dim Data As New RouteArchive(Dir)
         Dim Biz As New JalneVan.Business.Standard(Data)
