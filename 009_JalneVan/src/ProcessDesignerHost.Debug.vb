@@ -178,9 +178,9 @@ Partial Public Class ProcessDesignerHost
     ''' <summary>
     ''' A connection's label, or the title of the item at its other end when it has none.
     ''' </summary>
-    Private Shared Function ConnectionText(ByVal Conn As Connection, ByVal Other As DesignerItem) As String
+    Private Function ConnectionText(ByVal Conn As Connection, ByVal Other As DesignerItem) As String
         If Not String.IsNullOrEmpty(Conn.LabelText) Then Return Conn.LabelText
-        Return TryCast(Other.Content, ProcessStep)?.TitleText
+        Return Title(Other)
     End Function
 
     ''' <summary>
@@ -190,64 +190,43 @@ Partial Public Class ProcessDesignerHost
     ''' </summary>
     Private Sub ShowDebugDetails(ByVal Ctx As RoutingRuleContext, ByVal Item As DesignerItem)
         Dim Debugger As DesignerCanvas = m_Window.debuggerCanvas
-        Dim Indexes As New List(Of KeyValuePair(Of String, String))
+        Dim Indexes As New List(Of String())
         If Ctx.File IsNot Nothing AndAlso Ctx.Project IsNot Nothing Then
             m_Window.keyValueText.Text = Ctx.File.KeyValue
             For Each IndexField As Field In Ctx.Project.Fields
-                Indexes.Add(New KeyValuePair(Of String, String)(IndexField.Name, Ctx.File.Field(IndexField.Number)))
+                Indexes.Add(New String() {IndexField.Name, Ctx.File.Field(IndexField.Number)})
             Next
         End If
-        FillDebugGrid(m_Window.debuggerFileIndexes, Indexes)
-        Dim DocInfo As New List(Of KeyValuePair(Of String, String))
+        Window1.FillDetailGrid(m_Window.debuggerFileIndexes, Indexes)
+        Dim DocInfo As New List(Of String())
         If Ctx.Document IsNot Nothing Then
-            DocInfo.Add(New KeyValuePair(Of String, String)("Document", Ctx.Document.ToString))
-            DocInfo.Add(New KeyValuePair(Of String, String)("Document ID", Ctx.Document.DocumentID.ToString))
-            DocInfo.Add(New KeyValuePair(Of String, String)("Status", Ctx.Document.Status.ToString))
-            DocInfo.Add(New KeyValuePair(Of String, String)("Notes", Ctx.Document.Notes))
+            DocInfo.Add(New String() {"Document", Ctx.Document.ToString})
+            DocInfo.Add(New String() {"Document ID", Ctx.Document.DocumentID.ToString})
+            DocInfo.Add(New String() {"Status", Ctx.Document.Status.ToString})
+            DocInfo.Add(New String() {"Notes", Ctx.Document.Notes})
         End If
-        FillDebugGrid(m_Window.debuggerDocInfo, DocInfo)
+        Window1.FillDetailGrid(m_Window.debuggerDocInfo, DocInfo)
         Dim RS As RouteStep = Ctx.RouteStep
-        FillDebugGrid(m_Window.debuggerStepInfo, New List(Of KeyValuePair(Of String, String)) From {
-            New KeyValuePair(Of String, String)("Step", RS.Name),
-            New KeyValuePair(Of String, String)("Step number", RS.StepNumber.ToString),
-            New KeyValuePair(Of String, String)("Step type", RS.StepType.ToString),
-            New KeyValuePair(Of String, String)("Users", String.Join(", ", StepUsers(RS).Select(Function(u) u.ToString)))})
-        Dim ConnectionsIn As New List(Of KeyValuePair(Of String, String))
-        Dim ConnectionsOut As New List(Of KeyValuePair(Of String, String))
+        Window1.FillDetailGrid(m_Window.debuggerStepInfo, New List(Of String()) From {
+            New String() {"Step", RS.Name},
+            New String() {"Step number", RS.StepNumber.ToString},
+            New String() {"Step type", RS.StepType.ToString},
+            New String() {"Users", String.Join(", ", StepUsers(RS).Select(Function(u) u.ToString))}})
+        Dim ConnectionsIn As New List(Of String())
+        Dim ConnectionsOut As New List(Of String())
         If Item IsNot Nothing Then
             For Each Conn As Connection In Debugger.GetConnections(Item, True)
-                ConnectionsIn.Add(New KeyValuePair(Of String, String)(ConnectionText(Conn, Conn.Source.ParentDesignerItem), TryCast(Conn.Source.ParentDesignerItem.Content, ProcessStep)?.TitleText))
+                ConnectionsIn.Add(New String() {ConnectionText(Conn, Conn.Source.ParentDesignerItem), Title(Conn.Source.ParentDesignerItem)})
             Next
             For Each Conn As Connection In Debugger.GetConnections(Item, False)
-                ConnectionsOut.Add(New KeyValuePair(Of String, String)(ConnectionText(Conn, Conn.Sink.ParentDesignerItem), TryCast(Conn.Sink.ParentDesignerItem.Content, ProcessStep)?.TitleText))
+                ConnectionsOut.Add(New String() {ConnectionText(Conn, Conn.Sink.ParentDesignerItem), Title(Conn.Sink.ParentDesignerItem)})
             Next
         End If
-        FillDebugGrid(m_Window.debuggerConnectionsIn, ConnectionsIn)
-        FillDebugGrid(m_Window.debuggerConnectionsOut, ConnectionsOut)
-        FillDebugGrid(m_Window.debuggerEscalations, RS.Reminders.Select(Function(r) New KeyValuePair(Of String, String)(r.DisplayName, String.Format("{0}d {1}h {2}m", r.Days, r.Hours, r.Minutes))))
+        Window1.FillDetailGrid(m_Window.debuggerConnectionsIn, ConnectionsIn)
+        Window1.FillDetailGrid(m_Window.debuggerConnectionsOut, ConnectionsOut)
         RS.Checklist.Fill()
-        FillDebugGrid(m_Window.debuggerChecklistItems, RS.Checklist.Cast(Of RouteStepChecklist)().Select(Function(c) New KeyValuePair(Of String, String)(c.Name, c.Description)))
-    End Sub
-
-    ''' <summary>
-    ''' Shows name and value pairs as the rows of a details grid.
-    ''' </summary>
-    Private Shared Sub FillDebugGrid(ByVal Grid As System.Windows.Controls.Grid, ByVal Rows As IEnumerable(Of KeyValuePair(Of String, String)))
-        Grid.Children.Clear()
-        Grid.RowDefinitions.Clear()
-        Grid.ColumnDefinitions.Clear()
-        Grid.ColumnDefinitions.Add(New System.Windows.Controls.ColumnDefinition With {.Width = System.Windows.GridLength.Auto})
-        Grid.ColumnDefinitions.Add(New System.Windows.Controls.ColumnDefinition)
-        For Each Row As KeyValuePair(Of String, String) In Rows
-            Grid.RowDefinitions.Add(New System.Windows.Controls.RowDefinition With {.Height = System.Windows.GridLength.Auto})
-            Dim Name As New System.Windows.Controls.TextBlock With {.Text = Row.Key, .FontWeight = System.Windows.FontWeights.Bold, .Margin = New System.Windows.Thickness(2, 1, 10, 1)}
-            Dim Value As New System.Windows.Controls.TextBlock With {.Text = Row.Value, .Margin = New System.Windows.Thickness(2, 1, 2, 1)}
-            System.Windows.Controls.Grid.SetRow(Name, Grid.RowDefinitions.Count - 1)
-            System.Windows.Controls.Grid.SetRow(Value, Grid.RowDefinitions.Count - 1)
-            System.Windows.Controls.Grid.SetColumn(Value, 1)
-            Grid.Children.Add(Name)
-            Grid.Children.Add(Value)
-        Next
+        Window1.FillDetailGrid(m_Window.debuggerEscalations, ReminderLines(RS))
+        Window1.FillDetailGrid(m_Window.debuggerChecklistItems, ChecklistLines(RS))
     End Sub
 
 End Class

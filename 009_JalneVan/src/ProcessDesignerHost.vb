@@ -208,8 +208,8 @@ Partial Public Class ProcessDesignerHost
             If RS IsNot Nothing Then
                 Info.Add(New String() {"Step", RS.Name})
                 Info.Add(New String() {"Description", RS.Description})
-                If RS.Reminders IsNot Nothing Then Reminders.AddRange(RS.Reminders.Select(Function(r) New String() {r.DisplayName, String.Format("{0}d {1}h {2}m", r.Days, r.Hours, r.Minutes)}))
-                If RS.Checklist IsNot Nothing Then Checklist.AddRange(RS.Checklist.OfType(Of RouteStepChecklist)().Select(Function(c) New String() {c.Name, c.Description}))
+                If RS.Reminders IsNot Nothing Then Reminders.AddRange(ReminderLines(RS))
+                If RS.Checklist IsNot Nothing Then Checklist.AddRange(ChecklistLines(RS))
             End If
             For Each C As Connection In m_Window.designerCanvas.GetConnections(Item, True)
                 ConnectionsIn.Add(New String() {Title(C.Source.ParentDesignerItem), C.LabelText})
@@ -224,6 +224,20 @@ Partial Public Class ProcessDesignerHost
         Window1.FillDetailGrid(m_Window.designerEscalations, Reminders)
         Window1.FillDetailGrid(m_Window.designerChecklistItems, Checklist)
     End Sub
+
+    ''' <summary>
+    ''' A step's reminders (escalations) as detail lines: name, then days, hours and minutes.
+    ''' </summary>
+    Private Shared Function ReminderLines(ByVal RS As RouteStep) As IEnumerable(Of String())
+        Return RS.Reminders.Select(Function(r) New String() {r.DisplayName, String.Format("{0}d {1}h {2}m", r.Days, r.Hours, r.Minutes)})
+    End Function
+
+    ''' <summary>
+    ''' A step's checklist items as detail lines: name and description.
+    ''' </summary>
+    Private Shared Function ChecklistLines(ByVal RS As RouteStep) As IEnumerable(Of String())
+        Return RS.Checklist.OfType(Of RouteStepChecklist)().Select(Function(c) New String() {c.Name, c.Description})
+    End Function
 
     Private Function Title(ByVal Item As DesignerItem) As String
         Dim Content As ProcessStep = TryCast(Item.Content, ProcessStep)
