@@ -295,7 +295,7 @@ Namespace Viewers.Forms
             Owner.Routes.Add(R)
             OpenDesigner(R, Nothing)
             If R.RouteID <> 0 Then
-                Branch.Nodes.Add(New TreeNode(R.ToString) With {.Tag = R})
+                AddItemNode(Branch, R)
             Else
                 Owner.Routes.Remove(R)
             End If
