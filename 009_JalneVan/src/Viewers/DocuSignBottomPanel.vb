@@ -39,7 +39,7 @@ Namespace Viewers
                 Dim Item As New ListViewItem(Request)
                 Item.SubItems.Add(Sig.SignatureStatus.ToString)
                 Item.SubItems.Add(Sig.UserName)
-                Item.SubItems.Add(If(Sig.SignDate = Date.MinValue, String.Empty, Sig.SignDate.ToString))
+                Item.SubItems.Add(If(Sig.SignDate = New Date(1990, 1, 1), String.Empty, Sig.SignDate.ToString))
                 Item.Tag = Sig
                 lvEnvelopes.Items.Add(Item)
             Next

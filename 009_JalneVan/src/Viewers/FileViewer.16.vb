@@ -13,9 +13,11 @@ Partial Public Class FileViewer
         LogPoint_Int("Find File - End")
         Dim Found As FileCollection = TryCast(Result.AsyncState, FileCollection)
         If Found Is Nothing OrElse Found.Count = 0 Then
-            ShowStatus("No files found.")
+            ShowStatus(My.Resources.File_Viewer_NoFilesFound)
             Exit Sub
         End If
+        ' Files were found, so an earlier search's "no files" message goes.
+        ShowStatus(String.Empty)
         ' With more than one file found the user picks the ones to open; Cancel opens none.
         If Found.Count > 1 Then
             Using Results As New frmSearchResults

@@ -1007,6 +1007,12 @@ Namespace My.Resources
                 Return ResourceManager.GetString("File_Viewer_ReportNotFound", resourceCulture)
             End Get
         End Property
+        
+        Friend ReadOnly Property File_Viewer_NoFilesFound() As String
+            Get
+                Return ResourceManager.GetString("File_Viewer_NoFilesFound", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
 
