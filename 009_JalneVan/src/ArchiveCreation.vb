@@ -380,6 +380,8 @@ Friend Class ArchiveCreation
         If Not IO.File.Exists(ArchiveFolder & "ArchiveViewer.exe") Then
             RaiseEvent CreateStatus("Copying ArchiveViewer.exe")
             FBFunctions.WriteFile(ArchiveFolder & "ArchiveViewer.exe", My.Resources.ArchiveViewer)
+            ' The viewer's own .config (its binding redirects for the DLLs copied above) goes beside it.
+            FBFunctions.WriteFile(ArchiveFolder & "ArchiveViewer.exe.config", My.Resources.ArchiveViewerConfig)
         End If
         RaiseEvent CreateStatus("Archive Creation Complete")
     End Sub

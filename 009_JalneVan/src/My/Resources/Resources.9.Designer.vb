@@ -1007,6 +1007,13 @@ Namespace My.Resources
                 Return ResourceManager.GetString("File_Viewer_ReportNotFound", resourceCulture)
             End Get
         End Property
+        
+        Friend ReadOnly Property ArchiveViewerConfig() As Byte()
+            Get
+                Dim obj As Object = ResourceManager.GetObject("ArchiveViewerConfig", resourceCulture)
+                Return CType(obj,Byte())
+            End Get
+        End Property
     End Module
 End Namespace
 
