@@ -1007,6 +1007,12 @@ Namespace My.Resources
                 Return ResourceManager.GetString("File_Viewer_ReportNotFound", resourceCulture)
             End Get
         End Property
+        
+        Friend ReadOnly Property Admin_Viewer_NewProject_OneProject() As String
+            Get
+                Return ResourceManager.GetString("Admin_Viewer_NewProject_OneProject", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
 

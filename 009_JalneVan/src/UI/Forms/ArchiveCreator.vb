@@ -29,6 +29,12 @@ Public Class ArchiveCreator
         End Set
     End Property
 
+    ''' <summary>
+    ''' When set, makes the archive each Create writes: a Create spends its archive (ArchiveCreation
+    ''' disposes each document once written), so a second Create needs a new one.
+    ''' </summary>
+    Public Property NewArchive As Func(Of JalneVan.Archive)
+
 #End Region
 
 #Region "Public Events"
@@ -184,6 +190,7 @@ Public Class ArchiveCreator
 
         'Export it
         If Directory.Exists(strPath) Then
+            If NewArchive IsNot Nothing Then m_Archive = NewArchive.Invoke()
             ' Handlers are attached only while Create runs and removed on both the success and the
             ' failure path. Repeated exports therefore never stack duplicate handlers that would
             ' raise each status or progress twice.

@@ -53,13 +53,16 @@ Public Class ProjectDesigner
 
     End Sub
 
-    Private Sub SaveProject()
+    ''' <summary>
+    ''' False when the project has no name (the message shown), so the window stays open.
+    ''' </summary>
+    Private Function SaveProject() As Boolean
 
         ' Validate
         If String.IsNullOrEmpty(txtProjectName.Text.Trim) Then
             MessageBox.Show("You must enter a project name", "Project Information Incomplete", MessageBoxButtons.OK, MessageBoxIcon.Error)
             txtProjectName.Focus()
-            Exit Sub
+            Return False
         End If
 
         With m_Project
@@ -80,8 +83,9 @@ Public Class ProjectDesigner
             Next
 
         End With
+        Return True
 
-    End Sub
+    End Function
 
     Private Sub ProjectDesigner_ParentChanged(sender As Object, e As EventArgs) Handles Me.ParentChanged
 
@@ -113,7 +117,7 @@ Public Class ProjectDesigner
             ElseIf res = DialogResult.Yes Then
                 Try
                     ' Save project
-                    SaveProject()
+                    e.Cancel = Not SaveProject()
                 Catch ex As Exception
                     MessageBox.Show("Error saving project (" & ex.Message & ")", "Project Save Failed", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     e.Cancel = True
@@ -272,7 +276,7 @@ Public Class ProjectDesigner
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         Try
             ' Save the project
-            SaveProject()
+            If Not SaveProject() Then Exit Sub
         Catch ex As Exception
             MessageBox.Show("Error saving project (" & ex.Message & ")", "Project Save Failed", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub

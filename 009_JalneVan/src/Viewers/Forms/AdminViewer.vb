@@ -6,8 +6,9 @@ Namespace Viewers.Forms
     ''' Central administration (hosted by frmMainAdminViewer): a tree of the repository's projects
     ''' (with the lists each holds), users, groups, automation processes and events, servers,
     ''' vendors, widgets and system settings with the error console. Choosing an item opens its
-    ''' editor from UI.Forms on the right; Save writes it back. A right click raises the
-    ''' FB_...MenuOpening event of the kind chosen, for the host to fill the menu.
+    ''' editor from UI.Forms on the right; Save writes it back. A right click fills the menu with
+    ''' the viewer's own items (New, Delete, the process items), then raises the FB_...MenuOpening
+    ''' event of the kind chosen, for the host to add its own.
     ''' </summary>
     Partial Public Class AdminViewer
         Inherits BaseViewer
@@ -166,6 +167,8 @@ Namespace Viewers.Forms
             If TypeOf Item Is Eform Then Return CType(Item, Eform).Name
             If TypeOf Item Is Plugin Then Return CType(Item, Plugin).Name
             If TypeOf Item Is JalneVan.EformGroup Then
+                ' A new one (no user group yet) has no text, so it reads as the other new items.
+                If CType(Item, JalneVan.EformGroup).GroupID = 0 Then Return String.Empty
                 Dim G As Group = m_FBBusiness.Groups.FindGroup(CType(Item, JalneVan.EformGroup).GroupID)
                 Return If(G Is Nothing, CStr(CType(Item, JalneVan.EformGroup).GroupID), G.ToString)
             End If
@@ -221,7 +224,11 @@ Namespace Viewers.Forms
             If TypeOf Item Is Reason Then Return New UI.Forms.Reason
             If TypeOf Item Is Plugin Then Return New UI.Forms.Plugin
             If TypeOf Item Is Archive Then Return New UI.Forms.Archive
-            If TypeOf Item Is ArchiveCollection Then Return New UI.Forms.ArchiveCreator With {.Archive = ProjectArchive(CType(CType(Item, ArchiveCollection).FindParent(FBEnumerations.ObjectType.Project), Project))}
+            If TypeOf Item Is ArchiveCollection Then
+                ' Create spends its archive (its documents are disposed once written): each Create makes a new one.
+                Dim P As Project = CType(CType(Item, ArchiveCollection).FindParent(FBEnumerations.ObjectType.Project), Project)
+                Return New UI.Forms.ArchiveCreator With {.Archive = ProjectArchive(P), .NewArchive = Function() ProjectArchive(P)}
+            End If
             If TypeOf Item Is Server Then Return New UI.Forms.Server
             If TypeOf Item Is ServerGroup Then Return New UI.Forms.ServerGroup With {.MyBiz = CType(m_FBBusiness, Business.Standard)}
             If TypeOf Item Is Vendor Then Return New UI.Forms.Vendor
@@ -234,14 +241,15 @@ Namespace Viewers.Forms
         End Function
 
         ''' <summary>
-        ''' A new archive of every document of the project, as ArchiveCreator writes it.
+        ''' A new archive of every document of the project, as ArchiveCreator writes it. The documents
+        ''' are read afresh: those of an archive already created were disposed.
         ''' </summary>
         Private Function ProjectArchive(ByVal P As Project) As Archive
             Dim A As New Archive With {.Name = P.Name, .ProjectID = P.ProjectID}
             m_FBBusiness.WireObject(A)
             If Not P.Files.Filled Then P.Files.Fill()
             For Each F As File In P.Files
-                If Not F.Documents.Filled Then F.Documents.Fill()
+                F.Documents.Fill()
                 For Each D As Document In F.Documents
                     A.Documents.Add(D, False)
                 Next
@@ -350,9 +358,10 @@ Namespace Viewers.Forms
 
         ''' <summary>
         ''' Writes the editor back into its item (FBObjectUpdate) and saves the item through its
-        ''' business object, as an editor's dialog and its caller do (frmMain, then the item's Save).
-        ''' An editor that refuses (Cancel, Abort or Retry) has shown why; a refused save (a
-        ''' read-only archive) shows its message.
+        ''' business object, as an editor's dialog and its caller do (frmMain, then the item's Save);
+        ''' a form's group is saved through its form's groups (EformGroupCollection.Sync), as 009
+        ''' saves them. An editor that refuses (Cancel, Abort or Retry) has shown why; a refused
+        ''' save (a read-only archive) shows its message.
         ''' </summary>
         Private Sub btnSave_Click(sender As Object, e As System.EventArgs) Handles btnSave.Click
             If Not TypeOf m_Editor Is UI.Forms.BaseControl Then Exit Sub
@@ -362,7 +371,11 @@ Namespace Viewers.Forms
                         Exit Sub
                 End Select
                 If Tree.SelectedNode IsNot Nothing AndAlso TypeOf Tree.SelectedNode.Tag Is Base Then
-                    CType(Tree.SelectedNode.Tag, Base).Save()
+                    If TypeOf Tree.SelectedNode.Tag Is JalneVan.EformGroup Then
+                        CType(Tree.SelectedNode.Parent.Tag, EFormGroupCollection).Sync()
+                    Else
+                        CType(Tree.SelectedNode.Tag, Base).Save()
+                    End If
                     Tree.SelectedNode.Text = NodeText(CType(Tree.SelectedNode.Tag, Base))
                 End If
             Catch ex As Exception
