@@ -1020,6 +1020,12 @@ Namespace My.Resources
                 Return CType(obj,Byte())
             End Get
         End Property
+        
+        Friend ReadOnly Property Admin_Viewer_NewProject_OneProject() As String
+            Get
+                Return ResourceManager.GetString("Admin_Viewer_NewProject_OneProject", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
 
