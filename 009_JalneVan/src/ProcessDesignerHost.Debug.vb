@@ -200,18 +200,18 @@ Partial Public Class ProcessDesignerHost
         Window1.FillDetailGrid(m_Window.debuggerFileIndexes, Indexes)
         Dim DocInfo As New List(Of String())
         If Ctx.Document IsNot Nothing Then
-            DocInfo.Add(New String() {"Document", Ctx.Document.ToString})
-            DocInfo.Add(New String() {"Document ID", Ctx.Document.DocumentID.ToString})
-            DocInfo.Add(New String() {"Status", Ctx.Document.Status.ToString})
-            DocInfo.Add(New String() {"Notes", Ctx.Document.Notes})
+            DocInfo.Add(New String() {My.Resources.Document_String1, Ctx.Document.ToString})
+            DocInfo.Add(New String() {My.Resources.Document_Viewer_String65, Ctx.Document.DocumentID.ToString})
+            DocInfo.Add(New String() {My.Resources.Process_Designer_Status, Ctx.Document.Status.ToString})
+            DocInfo.Add(New String() {My.Resources.Document_Viewer_String111, Ctx.Document.Notes})
         End If
         Window1.FillDetailGrid(m_Window.debuggerDocInfo, DocInfo)
         Dim RS As RouteStep = Ctx.RouteStep
         Window1.FillDetailGrid(m_Window.debuggerStepInfo, New List(Of String()) From {
-            New String() {"Step", RS.Name},
-            New String() {"Step number", RS.StepNumber.ToString},
-            New String() {"Step type", RS.StepType.ToString},
-            New String() {"Users", String.Join(", ", StepUsers(RS).Select(Function(u) u.ToString))}})
+            New String() {My.Resources.Process_Designer_Step, RS.Name},
+            New String() {My.Resources.Process_Designer_StepNumber, RS.StepNumber.ToString},
+            New String() {My.Resources.Process_Designer_StepType, RS.StepType.ToString},
+            New String() {My.Resources.Process_Designer_Users, String.Join(", ", StepUsers(RS).Select(Function(u) u.ToString))}})
         Dim ConnectionsIn As New List(Of String())
         Dim ConnectionsOut As New List(Of String())
         If Item IsNot Nothing Then
@@ -235,7 +235,7 @@ End Class
 ''' A debug run of a process diagram, kept apart from the designer's WPF window so that it runs
 ''' wherever the business does: the compiled steps saved as a new hidden route of the route's
 ''' project (the debug route), the document started on it, the item the run stopped on moved on
-''' to a chosen step, and at the end that item cancelled and the debug route deleted.
+''' to a chosen step, and at the end the items active on it cancelled and the debug route deleted.
 ''' </summary>
 Friend NotInheritable Class ProcessDebugRun
 
@@ -265,12 +265,6 @@ Friend NotInheritable Class ProcessDebugRun
     Friend ReadOnly Property Route() As Route
         Get
             Return m_Route
-        End Get
-    End Property
-
-    Friend ReadOnly Property Steps() As List(Of RouteStep)
-        Get
-            Return m_Steps
         End Get
     End Property
 
@@ -309,11 +303,16 @@ Friend NotInheritable Class ProcessDebugRun
     End Sub
 
     ''' <summary>
-    ''' Cancels the item still active on the debug route, then deletes the route's steps and the
-    ''' route.
+    ''' Cancels the items the run left active on the debug route, then deletes the route's steps
+    ''' and the route.
     ''' </summary>
     Friend Sub Drop()
-        If m_Item IsNot Nothing AndAlso m_Item.Status = FBEnumerations.RoutedItemStatus.Active Then m_Business.RouteCancel(m_Item.RoutedItemID)
+        Dim Active As New RoutedItemCollection
+        Active.Filter.RouteID = m_Route.RouteID
+        m_Business.GetCollection(Active)
+        For Each RI As RoutedItem In Active
+            m_Business.RouteCancel(RI)
+        Next
         For Each RS As RouteStep In m_Steps
             RS.Delete()
         Next

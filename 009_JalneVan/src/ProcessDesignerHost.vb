@@ -201,13 +201,13 @@ Partial Public Class ProcessDesignerHost
         Dim Reminders As New List(Of String()), Checklist As New List(Of String())
         If Item IsNot Nothing Then
             Dim Content As ProcessStep = TryCast(Item.Content, ProcessStep)
-            Info.Add(New String() {"Title", If(Content Is Nothing, String.Empty, Content.TitleText)})
-            Info.Add(New String() {"Type", Item.Content.GetType.Name})
+            Info.Add(New String() {My.Resources.Process_Designer_Title, If(Content Is Nothing, String.Empty, Content.TitleText)})
+            Info.Add(New String() {My.Resources.Document_Viewer_String66, Item.Content.GetType.Name})
             Dim RS As RouteStep = Nothing
             If Content IsNot Nothing AndAlso Not String.IsNullOrEmpty(Content.RouteStepContent) Then RS = TryCast(m_Context.Business.TreeRestoreFromString(Content.RouteStepContent), RouteStep)
             If RS IsNot Nothing Then
-                Info.Add(New String() {"Step", RS.Name})
-                Info.Add(New String() {"Description", RS.Description})
+                Info.Add(New String() {My.Resources.Process_Designer_Step, RS.Name})
+                Info.Add(New String() {My.Resources.Document_Viewer_String60, RS.Description})
                 If RS.Reminders IsNot Nothing Then Reminders.AddRange(ReminderLines(RS))
                 If RS.Checklist IsNot Nothing Then Checklist.AddRange(ChecklistLines(RS))
             End If
@@ -229,7 +229,7 @@ Partial Public Class ProcessDesignerHost
     ''' A step's reminders (escalations) as detail lines: name, then days, hours and minutes.
     ''' </summary>
     Private Shared Function ReminderLines(ByVal RS As RouteStep) As IEnumerable(Of String())
-        Return RS.Reminders.Select(Function(r) New String() {r.DisplayName, String.Format("{0}d {1}h {2}m", r.Days, r.Hours, r.Minutes)})
+        Return RS.Reminders.Select(Function(r) New String() {r.DisplayName, String.Format(My.Resources.Process_Designer_Reminder, r.Days, r.Hours, r.Minutes)})
     End Function
 
     ''' <summary>

@@ -670,6 +670,7 @@ Public Class ProcessRouteRevision
             For Each Earlier As ProcessRouteRevision In Process.Revisions
                 If Earlier Is Me OrElse Earlier.PublishedRouteID = 0 Then Continue For
                 Dim EarlierRoute As Route = CType(Business.GetObjectItem(FBEnumerations.ObjectType.Route, Earlier.PublishedRouteID), Route)
+                Project.Routes.Add(EarlierRoute)
                 EarlierRoute.Hidden = True
                 EarlierRoute.Save()
                 Earlier.Hidden = True

@@ -25,7 +25,14 @@ Public Module SampleArchive
     ''' The archive's business object, logged in as the example host logs in.
     ''' </summary>
     Public Function Login(ByVal Dir As String) As JalneVan.Business.Standard
-        Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", Dir)
+        Return Login(JalneVan.FBFunctions.AutoData("", Dir))
+    End Function
+
+    ''' <summary>
+    ''' The business object of a connection to the archive (or of a test's archive standing in for
+    ''' a database), logged in as the example host logs in.
+    ''' </summary>
+    Public Function Login(ByVal data As JalneVan.Data.BaseData) As JalneVan.Business.Standard
         Dim biz As New JalneVan.Business.Standard(data)
         data.OpenConnection()
         biz.Login("", "")

@@ -74,18 +74,11 @@ Public Class EditSchedTaskUC
     Public Sub ShowCal(ByVal iCalendar As String)
         iCalendarText.Text = iCalendar
         If String.IsNullOrEmpty(iCalendar) Then Exit Sub
-        For Each Line As String In iCalendar.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            If Line.StartsWith("DTSTART:") Then
-                Dim Start As Date
-                If Date.TryParseExact(Line.Substring(8), "yyyyMMdd'T'HHmmss", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, Start) Then dtStart.Value = Start
-            ElseIf Line.StartsWith("RRULE:") Then
-                For Each Part As String In Line.Substring(6).Split(";"c)
-                    Dim Pair As String() = Part.Split("="c)
-                    If Pair.Length <> 2 Then Continue For
-                    If Pair(0) = "FREQ" AndAlso Frequencies.Contains(Pair(1)) Then cmbFrequency.SelectedItem = Pair(1)
-                    If Pair(0) = "INTERVAL" AndAlso IsNumeric(Pair(1)) Then nudInterval.Value = Math.Max(nudInterval.Minimum, Math.Min(nudInterval.Maximum, CDec(Pair(1))))
-                Next
-            End If
-        Next
+        ' Read as the designer's host reads the schedule (CalendarRecurrence).
+        Dim Recurrence As New Aspose.Email.Calendar.Recurrences.CalendarRecurrence(iCalendar)
+        dtStart.Value = Recurrence.StartDate
+        If Recurrence.RRules.Count = 0 Then Exit Sub
+        cmbFrequency.SelectedItem = Recurrence.RRules(0).Frequency.ToString.ToUpper
+        nudInterval.Value = Math.Max(nudInterval.Minimum, Math.Min(nudInterval.Maximum, Recurrence.RRules(0).Interval))
     End Sub
 End Class

@@ -63,7 +63,7 @@ Public Class frmRunAutomationTests
             Me.cmbServerGroup.SelectedValue = m_ServerGroupID
         Else
             ' Needs at least one group left after filtering, or index 0 does not exist.
-            If Me.cmbServerGroup.Items.Count > 0 Then Me.cmbServerGroup.SelectedIndex = 0
+            Me.cmbServerGroup.SelectedIndex = 0
         End If
 
         'update the property with what was selected

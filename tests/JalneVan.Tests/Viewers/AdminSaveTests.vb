@@ -13,10 +13,7 @@ Public Class AdminSaveTests
         Dim Dir As String = SampleArchive.WritableCopy("jvadmsave")
 
         Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", Dir)
-        Dim biz As New JalneVan.Business.Standard(data)
-        data.OpenConnection()
-        biz.Login("", "")
-        biz.Projects = biz.LoggedInUser.Projects
+        Dim biz = SampleArchive.Login(data)
         Dim frm As New JalneVan.Viewers.Forms.frmMainAdminViewer With {.AutoPosition = False, .FBBusiness = biz}
         Try
             frm.ShowData()

@@ -18,8 +18,9 @@ Public Class RoutingTests
 
         Public Sub New(ByVal Dir As String)
             MyBase.New("", Dir)
+            ' Each step has a user of its own (11, 12, 13), none the router's or originator's (1).
             For n As Integer = 1 To 3
-                Steps.Add(New RouteStep With {.RouteStepID = 70 + n, .RouteID = 7, .StepNumber = n, .Name = "Step " & n, .UserID = 1})
+                Steps.Add(New RouteStep With {.RouteStepID = 70 + n, .RouteID = 7, .StepNumber = n, .Name = "Step " & n, .UserID = 10 + n})
             Next
         End Sub
 
@@ -76,7 +77,7 @@ Public Class RoutingTests
         Biz.RouteNext(Item, FBEnumerations.RoutedItemDirection.Forward, "to step 3", 3, Message)
 
         Dim Routed As RoutedItem = Assert.Single(Data.Items.Where(Function(i) i.RouteStepID = 73))
-        Assert.Equal(1L, Routed.UserID)
+        Assert.Equal(13L, Routed.UserID)
         Assert.Equal(FBEnumerations.RoutedItemStatus.Active, Routed.Status)
         Directory.Delete(Dir, True)
     End Sub

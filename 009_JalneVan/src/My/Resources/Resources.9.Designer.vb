@@ -1007,6 +1007,48 @@ Namespace My.Resources
                 Return ResourceManager.GetString("File_Viewer_ReportNotFound", resourceCulture)
             End Get
         End Property
+        
+        Friend ReadOnly Property Process_Designer_Title() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_Title", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_Step() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_Step", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_Status() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_Status", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_StepNumber() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_StepNumber", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_StepType() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_StepType", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_Users() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_Users", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property Process_Designer_Reminder() As String
+            Get
+                Return ResourceManager.GetString("Process_Designer_Reminder", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
 

@@ -43,7 +43,7 @@ Namespace Viewers.Forms
         Private Function ProcessNodeDoubleClick(ByVal Node As TreeNode) As Boolean
             Dim Tag As Object = Node.Tag
             If TypeOf Tag Is Route Then
-                OpenDesigner(CType(Tag, Route), Nothing)
+                OpenDesigner(InProject(CType(Tag, Route)), Nothing)
             ElseIf TypeOf Tag Is RouteCollection Then
                 NewRoute(Node)
             Else
@@ -53,12 +53,25 @@ Namespace Viewers.Forms
         End Function
 
         ''' <summary>
-        ''' The route of the selected route or revision node.
+        ''' The route of the selected route or revision node, in its project's routes (InProject).
         ''' </summary>
         Private Function SelectedRoute() As Route
             Dim Node As TreeNode = Tree.SelectedNode
-            If TypeOf Node.Tag Is ProcessRouteRevision Then Return CType(Node.Parent.Parent.Tag, Route)
-            Return CType(Node.Tag, Route)
+            If TypeOf Node.Tag Is ProcessRouteRevision Then Return InProject(CType(Node.Parent.Parent.Tag, Route))
+            Return InProject(CType(Node.Tag, Route))
+        End Function
+
+        ''' <summary>
+        ''' The route in a project's routes, so that saving it finds its project: one not there yet
+        ''' (a new route, or an automation process, which the Automation branch lists under the
+        ''' business) joins Owner, else the project of its ProjectID, else the first project.
+        ''' </summary>
+        Private Function InProject(ByVal R As Route, Optional ByVal Owner As Project = Nothing) As Route
+            If R.FindParent(FBEnumerations.ObjectType.Project) IsNot Nothing Then Return R
+            If Owner Is Nothing Then Owner = If(m_FBBusiness.Projects.FindProject(R.ProjectID), m_FBBusiness.Projects(0))
+            R.ProjectID = Owner.ProjectID
+            Owner.Routes.Add(R)
+            Return R
         End Function
 
         ''' <summary>
@@ -144,17 +157,17 @@ Namespace Viewers.Forms
         ''' </summary>
         Private Sub mnuRename_Click(sender As Object, e As System.EventArgs)
             Dim Node As TreeNode = Tree.SelectedNode
-            Dim R As Route = CType(Node.Tag, Route)
+            Dim R As Route = SelectedRoute()
             Dim Dialog As New frmAutomationProcessRename With {.ProcessName = R.ToString}
             If Dialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
             R.Name = Dialog.ProcessName
             R.DisplayName = Dialog.ProcessName
             Try
                 R.Save()
+                Node.Text = R.ToString
             Catch ex As Exception
                 MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
-            Node.Text = R.ToString
         End Sub
 
         ''' <summary>
@@ -166,7 +179,7 @@ Namespace Viewers.Forms
             Dim Revision As ProcessRouteRevision = CType(Node.Tag, ProcessRouteRevision)
             Dim R As Route = SelectedRoute()
             Dim Published As Route = Nothing
-            If Revision.PublishedRouteID <> 0 Then Published = CType(m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Route, Revision.PublishedRouteID), Route)
+            If Revision.PublishedRouteID <> 0 Then Published = InProject(CType(m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Route, Revision.PublishedRouteID), Route))
             Dim Names As New List(Of String)
             For Each Other As Route In CType(Node.Parent.Parent.Parent.Tag, RouteCollection)
                 If Other IsNot R Then Names.Add(Other.ToString)
@@ -197,9 +210,9 @@ Namespace Viewers.Forms
         Private Sub mnuRunTest_Click(sender As Object, e As System.EventArgs)
             Dim R As Route = CType(Tree.SelectedNode.Tag, Route)
             Dim Tests As New WindowsUI.frmRunAutomationTests With {.FBBusiness = m_FBBusiness, .RouteType = R.RouteType}
-            Tests.LoadServerGroupControl(m_FBBusiness)
-            If Tests.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
             Try
+                Tests.LoadServerGroupControl(m_FBBusiness)
+                If Tests.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
                 StartProcess(R, Tests.ServerGroupID)
                 MessageBox.Show(My.Resources.Process_Designer_ProcessStarted, Me.Text)
             Catch ex As Exception
@@ -212,7 +225,7 @@ Namespace Viewers.Forms
         ''' automation servers: a pending automation event of the process's first step (of the route
         ''' its latest published revision made, else of its own steps) on that server group.
         ''' </summary>
-        Friend Function StartProcess(ByVal R As Route, ByVal ServerGroupID As Long) As AutomationEvent
+        Friend Sub StartProcess(ByVal R As Route, ByVal ServerGroupID As Long)
             Dim Runs As Route = R
             R.Revisions.Filter.LoadDiagram = False
             R.Revisions.Fill()
@@ -229,8 +242,7 @@ Namespace Viewers.Forms
             AE.Description = R.ToString
             If First IsNot Nothing Then AE.RouteStepID = First.RouteStepID
             m_FBBusiness.SaveObjectItem(AE)
-            Return AE
-        End Function
+        End Sub
 
         ''' <summary>
         ''' Opens a route in the process designer, on a revision or its latest.
@@ -290,10 +302,7 @@ Namespace Viewers.Forms
             Else
                 Owner = CType(Branch.Parent.Tag, Project)
             End If
-            ' In the project's routes, so that saving it finds its project.
-            R.ProjectID = Owner.ProjectID
-            Owner.Routes.Add(R)
-            OpenDesigner(R, Nothing)
+            OpenDesigner(InProject(R, Owner), Nothing)
             If R.RouteID <> 0 Then
                 AddItemNode(Branch, R)
             Else
