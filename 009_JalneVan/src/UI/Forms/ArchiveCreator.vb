@@ -30,8 +30,8 @@ Public Class ArchiveCreator
     End Property
 
     ''' <summary>
-    ''' When set, makes the archive each Create writes: a Create spends its archive (ArchiveCreation
-    ''' disposes each document once written), so a second Create needs a new one.
+    ''' When set, makes the next archive after each Create, done or failed: a Create spends its
+    ''' archive (ArchiveCreation disposes each document once written), so a second Create needs a new one.
     ''' </summary>
     Public Property NewArchive As Func(Of JalneVan.Archive)
 
@@ -190,7 +190,6 @@ Public Class ArchiveCreator
 
         'Export it
         If Directory.Exists(strPath) Then
-            If NewArchive IsNot Nothing Then m_Archive = NewArchive.Invoke()
             ' Handlers are attached only while Create runs and removed on both the success and the
             ' failure path. Repeated exports therefore never stack duplicate handlers that would
             ' raise each status or progress twice.
@@ -208,11 +207,13 @@ Public Class ArchiveCreator
 
                 RemoveHandler m_Archive.CreateStatus, AddressOf CreateStatus_Int
                 RemoveHandler m_Archive.CreateProgress, AddressOf CreateProgress_Int
+                If NewArchive IsNot Nothing Then m_Archive = NewArchive.Invoke()
                 Exit Sub
             End Try
 
             RemoveHandler m_Archive.CreateStatus, AddressOf CreateStatus_Int
             RemoveHandler m_Archive.CreateProgress, AddressOf CreateProgress_Int
+            If NewArchive IsNot Nothing Then m_Archive = NewArchive.Invoke()
         End If
 
         'Reset status/progress bars

@@ -225,7 +225,7 @@ Namespace Viewers.Forms
             If TypeOf Item Is Plugin Then Return New UI.Forms.Plugin
             If TypeOf Item Is Archive Then Return New UI.Forms.Archive
             If TypeOf Item Is ArchiveCollection Then
-                ' Create spends its archive (its documents are disposed once written): each Create makes a new one.
+                ' Create spends its archive (its documents are disposed once written): the next Create gets a new one.
                 Dim P As Project = CType(CType(Item, ArchiveCollection).FindParent(FBEnumerations.ObjectType.Project), Project)
                 Return New UI.Forms.ArchiveCreator With {.Archive = ProjectArchive(P), .NewArchive = Function() ProjectArchive(P)}
             End If
