@@ -231,7 +231,7 @@ Public Class Archive
         StorageSizeInKB = 0
         ' GetFileIDs runs before the document count is read, because it fills the collection;
         ' reading Count first could see an unfilled collection.
-        Files = GetFileIDs.Length - 1
+        Files = GetFileIDs.Length
         RaiseEvent CreateStatus("Computing Archive Size")
         Documents = Me.Documents.Count
         For Each doc As Document In Me.Documents

@@ -657,20 +657,13 @@ Public Class ProcessRouteRevision
         Dim Process As Route = CType(Me.FindParent(FBEnumerations.ObjectType.Route), Route)
         Dim PublishedRoute As New Route With {.Name = DisplayName, .DisplayName = DisplayName, .RouteType = FBEnumerations.RouteType.PublishedProcess, .ProjectID = Process.ProjectID,
             .ParentRouteID = Process.RouteID, .ParentRouteName = Process.Name, .ParentRouteType = Process.RouteType, .BusinessDays = Process.BusinessDays}
-        ' Beside the process route, in its project's routes where it has one, so saving it finds the project.
-        Dim Project As Project = CType(Process.FindParent(FBEnumerations.ObjectType.Project), Project)
-        If Project Is Nothing Then
-            Business.WireObject(PublishedRoute)
-        Else
-            Project.Routes.Add(PublishedRoute)
-        End If
+        Business.WireObject(PublishedRoute)
         PublishedRoute.Save()
         SaveSteps(PublishedRoute, Steps)
         If HidePublished Then
             For Each Earlier As ProcessRouteRevision In Process.Revisions
                 If Earlier Is Me OrElse Earlier.PublishedRouteID = 0 Then Continue For
                 Dim EarlierRoute As Route = CType(Business.GetObjectItem(FBEnumerations.ObjectType.Route, Earlier.PublishedRouteID), Route)
-                Project.Routes.Add(EarlierRoute)
                 EarlierRoute.Hidden = True
                 EarlierRoute.Save()
                 Earlier.Hidden = True

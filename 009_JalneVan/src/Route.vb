@@ -322,8 +322,8 @@ Public Class Route
 
         'Check if any parent exists
         Dim ParentProject As Project
-        ' FindParent throwing means there is no project parent, so the business object is
-        ' asked to attach one.
+        ' No project parent (FindParent answers Nothing, or throws) means the business object
+        ' is asked to attach one.
         Try
             'Try to find Project in current parent
             ParentProject = FindParent(FBEnumerations.ObjectType.Project)
@@ -332,6 +332,7 @@ Public Class Route
             'This Route does not have a project parent. Let's try to set one
             ParentProject = biz.MakeBaseObjectParent(Me)
         End Try
+        If ParentProject Is Nothing Then ParentProject = biz.MakeBaseObjectParent(Me)
         If ParentProject Is Nothing Then
             'If the code gets here, there is no project. So we'll get out
             Throw New FBException(FBEnumerations.ErrorCodes.Project_Object_Not_In_Parent_Tree, New Exception("Route is not associated with a Project object"), biz)

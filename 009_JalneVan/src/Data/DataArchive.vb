@@ -2925,6 +2925,9 @@ Namespace Data
 
         Public Overrides Function SaveObjectItem_Project(ByVal Project As Project) As Long
 
+            ' The archive holds one project (its one .fba, which a save rewrites): a new one is refused.
+            If Project.ProjectID = 0 Then Throw New Exception(My.Resources.Admin_Viewer_NewProject_OneProject)
+
             ' The file GetCollection_Projects reads: user.fba when it exists; its RW marker stays.
             Dim FileName As String = MyBase.Connection & If(System.IO.File.Exists(MyBase.Connection & "user.fba"), "user.fba", "archive.fba")
             Dim KeepRW As Boolean = False

@@ -44,6 +44,8 @@ Public Class AdminArchiveTests
         Assert.Equal("Sample Archive", Archive.Projects(0).Name)
         Archive.Projects(0).Files.Fill()
         Assert.Equal(3, Archive.Projects(0).Files.Count)
+        ' The viewer's binding redirects are beside it.
+        Assert.True(System.IO.File.Exists(Dir & "out/ArchiveViewer.exe.config"))
         Directory.Delete(Dir, True)
     End Sub
 

@@ -73,15 +73,6 @@ Public Class ProcessDesignerTests
             Return Keep(RoutedItem)
         End Function
 
-        Public Overrides Function SyncCollection_ExtendedProperties(ByVal collection As ExtendedPropertyCollection) As Boolean
-            Dim Owner As Base = CType(collection.FindParent(FBEnumerations.ObjectType.AnyBase), Base)
-            For Each XP As ExtendedProperty In collection
-                XP.OwnerID = Owner.ID
-                Keep(XP)
-            Next
-            Return True
-        End Function
-
         Public Overrides Function GetCollection_Routes(ByVal Routes As RouteCollection) As DataSet
             Dim F = Routes.Filter
             Return Found(Of Route)(Routes, Function(r) If(F.RouteID > 0, r.RouteID = F.RouteID, r.ProjectID = F.ProjectID))
@@ -105,21 +96,19 @@ Public Class ProcessDesignerTests
         Public Overrides Function GetCollection_RoutePaths(ByVal RoutePaths As RoutePathCollection) As DataSet
             Return Found(Of RoutePath)(RoutePaths, Function(p) p.RoutePathID = RoutePaths.Filter.RoutePathID)
         End Function
-
-        Public Overrides Function GetCollection_ExtendedProperties(ByVal ExtendedProperties As ExtendedPropertyCollection) As DataSet
-            Dim F = ExtendedProperties.Filter
-            Return Found(Of ExtendedProperty)(ExtendedProperties, Function(p) p.OwnerID = F.ObjectID AndAlso (String.IsNullOrEmpty(F.PropertyKey) OrElse p.PropertyKey = F.PropertyKey))
-        End Function
     End Class
 
     Private Shared Function Login() As JalneVan.Business.Standard
         Return SampleArchive.Login(New ProcessArchive(SampleArchive.WritableCopy("jvprocess")))
     End Function
 
-    Private Shared Function NewProcessRoute(ByVal biz As JalneVan.Business.Standard) As Route
+    ''' <summary>
+    ''' A new process route of the first project in Routes, as the admin tree's New adds it to its
+    ''' branch's routes: the project's, or the automation processes (held under the business).
+    ''' </summary>
+    Private Shared Function NewProcessRoute(ByVal biz As JalneVan.Business.Standard, ByVal Routes As RouteCollection) As Route
         Dim R As New Route With {.Name = "Invoices", .DisplayName = "Invoices", .RouteType = FBEnumerations.RouteType.Process, .ProjectID = biz.Projects(0).ProjectID}
-        ' A new route of the project, as the admin tree's New adds it to the project's routes.
-        biz.Projects(0).Routes.Add(R)
+        Routes.Add(R)
         R.Save()
         Return R
     End Function
@@ -127,7 +116,7 @@ Public Class ProcessDesignerTests
     <Fact>
     Public Sub SavedDiagramIsTheLatestRevisionAndOpensAgain()
         Dim biz = Login()
-        Dim R As Route = NewProcessRoute(biz)
+        Dim R As Route = NewProcessRoute(biz, biz.Projects(0).Routes)
         Const Diagram As String = "<Root><DesignerItems/><Connections/></Root>"
 
         Dim Saved As ProcessRouteRevision = R.Revisions.SaveDiagram(Diagram)
@@ -148,7 +137,8 @@ Public Class ProcessDesignerTests
     <Fact>
     Public Sub PublishingMakesTheRouteDocumentsAreRoutedOn()
         Dim biz = Login()
-        Dim R As Route = NewProcessRoute(biz)
+        ' Held as the Automation branch holds a process: Route.Save attaches its project.
+        Dim R As Route = NewProcessRoute(biz, biz.AutomationProcesses)
         Dim First As ProcessRouteRevision = R.Revisions.SaveDiagram("<Root/>")
         Dim Earlier As Route = First.Publish(New Dictionary(Of RouteStep, List(Of Rule)), "Invoices v1.0", False)
         ' Once a revision is published, a save starts the next.
@@ -161,7 +151,7 @@ Public Class ProcessDesignerTests
         Dim Approve As New RouteStep With {.Name = "Approve", .StepNumber = 1, .UserID = 1}
         Dim Move As New Rule With {.Name = "Next"}
         Move.Actions.Add(New MoveToStep With {.Order = 1, .ToStepNumber = 1})
-        Dim Published As Route = Revision.Publish(New Dictionary(Of RouteStep, List(Of Rule)) From {{Start, New List(Of Rule) From {Move}}, {Approve, New List(Of Rule)}}, "Invoices v2.0", False)
+        Dim Published As Route = Revision.Publish(New Dictionary(Of RouteStep, List(Of Rule)) From {{Start, New List(Of Rule) From {Move}}, {Approve, New List(Of Rule)}}, "Invoices v2.0", True)
 
         Assert.Equal(FBEnumerations.RouteType.PublishedProcess, Published.RouteType)
         Assert.Equal(R.RouteID, Published.ParentRouteID)
@@ -176,9 +166,10 @@ Public Class ProcessDesignerTests
         Dim Xml As String = String.Concat(RS.ExtendedProperties.OfType(Of ExtendedProperty)().Where(Function(p) p.PropertyKey = "FBARR_XML").OrderBy(Function(p) p.KeyGroup1).Select(Function(p) p.PropertyValue))
         Dim Rules = CType(FBFunctions.DeserializeFromString(Xml, GetType(List(Of Rule))), List(Of Rule))
         Assert.Equal(1, Assert.IsType(Of MoveToStep)(Rules.Single().Actions(0)).ToStepNumber)
-        ' The earlier published revision stays, with its own route.
+        ' The earlier published revision stays, with its own route, hidden.
         Assert.NotEqual(Earlier.RouteID, Published.RouteID)
         Assert.Equal(Earlier.RouteID, First.PublishedRouteID)
+        Assert.True(CType(biz.GetObjectItem(FBEnumerations.ObjectType.Route, Earlier.RouteID), Route).Hidden)
 
         ' A document put on the process route runs on the published route and stops at Approve
         ' (the folder archive finds a document once its file's documents are read).

@@ -72,14 +72,11 @@ Namespace Viewers.Forms
 
         ''' <summary>
         ''' A new project named, given its fields and saved with them in the project designer; once
-        ''' saved it joins the branch, otherwise it leaves the list. A folder archive holds one project
-        ''' (its one .fba, which a save rewrites): there the save is refused, as the archive refuses a
-        ''' save it cannot take, and the project that is there stays.
+        ''' saved it joins the branch, otherwise it leaves the list.
         ''' </summary>
         Private Sub NewProject(ByVal Branch As TreeNode)
             Dim P As Project = CType(Branch.Tag, ProjectCollection).AddNew()
             If P Is Nothing Then Exit Sub
-            If TypeOf m_FBBusiness.GetDataObject() Is Data.DataArchive Then AddHandler P.ItemBeforeSave, Sub() Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception(My.Resources.Admin_Viewer_NewProject_OneProject), m_FBBusiness)
             ' A project not yet saved has no fields (a fill by project ID 0 would list every project's).
             P.Fields.SetFilled(True)
             Dim Designer As New Designers.ProjectDesigner With {.Project = P, .Dock = DockStyle.Fill}

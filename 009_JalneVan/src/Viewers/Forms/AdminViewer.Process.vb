@@ -43,7 +43,7 @@ Namespace Viewers.Forms
         Private Function ProcessNodeDoubleClick(ByVal Node As TreeNode) As Boolean
             Dim Tag As Object = Node.Tag
             If TypeOf Tag Is Route Then
-                OpenDesigner(InProject(CType(Tag, Route)), Nothing)
+                OpenDesigner(CType(Tag, Route), Nothing)
             ElseIf TypeOf Tag Is RouteCollection Then
                 NewRoute(Node)
             Else
@@ -53,25 +53,12 @@ Namespace Viewers.Forms
         End Function
 
         ''' <summary>
-        ''' The route of the selected route or revision node, in its project's routes (InProject).
+        ''' The route of the selected route or revision node.
         ''' </summary>
         Private Function SelectedRoute() As Route
             Dim Node As TreeNode = Tree.SelectedNode
-            If TypeOf Node.Tag Is ProcessRouteRevision Then Return InProject(CType(Node.Parent.Parent.Tag, Route))
-            Return InProject(CType(Node.Tag, Route))
-        End Function
-
-        ''' <summary>
-        ''' The route in a project's routes, so that saving it finds its project: one not there yet
-        ''' (a new route, or an automation process, which the Automation branch lists under the
-        ''' business) joins Owner, else the project of its ProjectID, else the first project.
-        ''' </summary>
-        Private Function InProject(ByVal R As Route, Optional ByVal Owner As Project = Nothing) As Route
-            If R.FindParent(FBEnumerations.ObjectType.Project) IsNot Nothing Then Return R
-            If Owner Is Nothing Then Owner = If(m_FBBusiness.Projects.FindProject(R.ProjectID), m_FBBusiness.Projects(0))
-            R.ProjectID = Owner.ProjectID
-            Owner.Routes.Add(R)
-            Return R
+            If TypeOf Node.Tag Is ProcessRouteRevision Then Return CType(Node.Parent.Parent.Tag, Route)
+            Return CType(Node.Tag, Route)
         End Function
 
         ''' <summary>
@@ -153,7 +140,8 @@ Namespace Viewers.Forms
         End Sub
 
         ''' <summary>
-        ''' Renames the route or automation process (frmAutomationProcessRename).
+        ''' Renames the route or automation process (frmAutomationProcessRename); once saved, its editor
+        ''' shows it again, as selecting its node does.
         ''' </summary>
         Private Sub mnuRename_Click(sender As Object, e As System.EventArgs)
             Dim Node As TreeNode = Tree.SelectedNode
@@ -165,6 +153,7 @@ Namespace Viewers.Forms
             Try
                 R.Save()
                 Node.Text = R.ToString
+                Tree_AfterSelect(Tree, New TreeViewEventArgs(Node))
             Catch ex As Exception
                 MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
@@ -179,7 +168,7 @@ Namespace Viewers.Forms
             Dim Revision As ProcessRouteRevision = CType(Node.Tag, ProcessRouteRevision)
             Dim R As Route = SelectedRoute()
             Dim Published As Route = Nothing
-            If Revision.PublishedRouteID <> 0 Then Published = InProject(CType(m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Route, Revision.PublishedRouteID), Route))
+            If Revision.PublishedRouteID <> 0 Then Published = CType(m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Route, Revision.PublishedRouteID), Route)
             Dim Names As New List(Of String)
             For Each Other As Route In CType(Node.Parent.Parent.Parent.Tag, RouteCollection)
                 If Other IsNot R Then Names.Add(Other.ToString)
@@ -225,7 +214,7 @@ Namespace Viewers.Forms
         ''' automation servers: a pending automation event of the process's first step (of the route
         ''' its latest published revision made, else of its own steps) on that server group.
         ''' </summary>
-        Friend Sub StartProcess(ByVal R As Route, ByVal ServerGroupID As Long)
+        Private Sub StartProcess(ByVal R As Route, ByVal ServerGroupID As Long)
             Dim Runs As Route = R
             R.Revisions.Filter.LoadDiagram = False
             R.Revisions.Fill()
@@ -288,13 +277,17 @@ Namespace Viewers.Forms
         ''' <summary>
         ''' A new route of the project (a process route, whose published revisions documents run
         ''' on), or on the automation branch a new process of the type frmAutomationProcessSelector
-        ''' picks, drawn in the process designer; once saved it joins the branch.
+        ''' picks (of the first project, warned of Active Directory while System Settings has no user
+        ''' domain), drawn in the process designer; it is in the branch's routes, and once saved it
+        ''' joins the branch.
         ''' </summary>
         Private Sub NewRoute(ByVal Branch As TreeNode)
             Dim R As New Route With {.Name = "New Route", .DisplayName = "New Route", .RouteType = FBEnumerations.RouteType.Process}
             Dim Owner As Project
             If Branch.Tag Is m_FBBusiness.AutomationProcesses Then
-                Dim Selector As New UI.Forms.frmAutomationProcessSelector With {.FBBusiness = m_FBBusiness, .IndexingTemplatesFound = TemplatesFound()}
+                If Not m_FBBusiness.Settings.Filled Then m_FBBusiness.Settings.Fill()
+                Dim Selector As New UI.Forms.frmAutomationProcessSelector With {.FBBusiness = m_FBBusiness, .IndexingTemplatesFound = TemplatesFound(),
+                    .ADSyncEnabled = Not String.IsNullOrWhiteSpace(m_FBBusiness.Settings.GetPropertyValue("UserDomain"))}
                 If Selector.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
                 R.RouteType = Selector.SelectedType
                 R.Name = Selector.SelectedType.ToString
@@ -302,11 +295,14 @@ Namespace Viewers.Forms
             Else
                 Owner = CType(Branch.Parent.Tag, Project)
             End If
-            OpenDesigner(InProject(R, Owner), Nothing)
+            Dim Routes As RouteCollection = CType(Branch.Tag, RouteCollection)
+            R.ProjectID = Owner.ProjectID
+            Routes.Add(R)
+            OpenDesigner(R, Nothing)
             If R.RouteID <> 0 Then
                 AddItemNode(Branch, R)
             Else
-                Owner.Routes.Remove(R)
+                Routes.Remove(R)
             End If
         End Sub
 
