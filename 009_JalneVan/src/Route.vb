@@ -322,8 +322,8 @@ Public Class Route
 
         'Check if any parent exists
         Dim ParentProject As Project
-        ' No project parent (FindParent answers Nothing, or throws) means the business object
-        ' is asked to attach one.
+        ' FindParent throwing means there is no project parent, so the business object is
+        ' asked to attach one.
         Try
             'Try to find Project in current parent
             ParentProject = FindParent(FBEnumerations.ObjectType.Project)
