@@ -141,13 +141,14 @@ Namespace Viewers.Forms
 
         ''' <summary>
         ''' Renames the route or automation process (frmAutomationProcessRename); once saved, its editor
-        ''' shows it again, as selecting its node does.
+        ''' shows it again, as selecting its node does. A refused save puts the old names back.
         ''' </summary>
         Private Sub mnuRename_Click(sender As Object, e As System.EventArgs)
             Dim Node As TreeNode = Tree.SelectedNode
             Dim R As Route = SelectedRoute()
             Dim Dialog As New frmAutomationProcessRename With {.ProcessName = R.ToString}
             If Dialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Dim OldName As String = R.Name, OldDisplayName As String = R.DisplayName
             R.Name = Dialog.ProcessName
             R.DisplayName = Dialog.ProcessName
             Try
@@ -155,6 +156,8 @@ Namespace Viewers.Forms
                 Node.Text = R.ToString
                 Tree_AfterSelect(Tree, New TreeViewEventArgs(Node))
             Catch ex As Exception
+                R.Name = OldName
+                R.DisplayName = OldDisplayName
                 MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Sub
