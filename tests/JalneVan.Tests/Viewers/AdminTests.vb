@@ -19,11 +19,7 @@ Public Class AdminTests
         w.SaveObjectItem_Field(New JalneVan.Field With {.Name = "Claimant", .Number = 2, .ProjectID = 1})
         w.CloseConnection()
 
-        Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", dir)
-        Dim biz As New JalneVan.Business.Standard(data)
-        data.OpenConnection()
-        biz.Login("", "")
-        biz.Projects = biz.LoggedInUser.Projects
+        Dim biz = SampleArchive.Login(dir)
         Dim frm As New JalneVan.Viewers.Forms.frmMainAdminViewer With {.AutoPosition = False, .FBBusiness = biz}
         Try
             frm.ShowData()

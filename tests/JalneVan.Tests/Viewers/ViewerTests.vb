@@ -40,11 +40,7 @@ Public Class ViewerTests
 
     ''' <summary>Opens the archive the way 008 does and pumps messages until the viewer has drawn.</summary>
     Private Shared Function OpenViewer(dir As String) As JalneVan.Viewers.Forms.frmMainViewer
-        Dim data As JalneVan.Data.BaseData = JalneVan.FBFunctions.AutoData("", dir)
-        Dim biz As New JalneVan.Business.Standard(data)
-        data.OpenConnection()
-        biz.Login("", "")
-        biz.Projects = biz.LoggedInUser.Projects
+        Dim biz = SampleArchive.Login(dir)
         biz.Projects(0).Fields.Fill()
         biz.Projects(0).Files.Fill()
         Dim frm As New JalneVan.Viewers.Forms.frmMainViewer With {.AutoPosition = False}

@@ -66,9 +66,7 @@ Public Class RoutingTests
         Dim Dir As String = SampleArchive.WritableCopy("jvroute")
 
         Dim Data As New RouteArchive(Dir)
-        Dim Biz As New JalneVan.Business.Standard(Data)
-        Data.OpenConnection()
-        Biz.Login("", "")
+        Dim Biz = SampleArchive.Login(Data)
         Dim Item As New RoutedItem With {.RoutedItemID = 90, .RoutedObjectID = 3, .RoutedObjectType = FBEnumerations.ObjectType.File,
             .UserID = 1, .ByUserID = 1, .RouteStepID = 71, .RoutePathID = 5, .Status = FBEnumerations.RoutedItemStatus.Active}
         Data.Items.Add(Item)
