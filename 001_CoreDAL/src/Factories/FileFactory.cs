@@ -875,10 +875,9 @@ namespace Core.DAL.Factories
             sbSelectStatement.AppendLine("\tLEFT JOIN FileNote ON FileNote.FileID = F.FileID");
             sbSelectStatement.Append("\t" + sql_join_sortable_table);
             sbSelectStatement.AppendLine("");
-            sbSelectStatement.AppendLine("WHERE");
-            // The WHERE keyword is always written, so the text is only valid SQL when at least one
-            // criterion produces a condition; block-level text starts with AND, so it also needs a
-            // file-level criterion in front of it.
+            // Without a file-level condition the WHERE keyword takes an always-true one, so
+            // block-level text, which starts with AND, can follow it or be absent.
+            sbSelectStatement.AppendLine(sbFileLevelFilters.Length > 0 ? "WHERE" : "WHERE 1=1");
             sbSelectStatement.Append(string.Format("{0}{1}", sbFileLevelFilters.ToString(), sbBlockLevelFilters.ToString()));
             sbSelectStatement.AppendLine(") AS FileRange");
 
@@ -978,6 +977,7 @@ namespace Core.DAL.Factories
                 sbSelectStatement.AppendLine();
                 sbSelectStatement.AppendLine(string.Format("WHERE FileRange.RowNum > {0}", fileFilter.RangeBegin));
             }
+            sbSelectStatement.AppendLine("ORDER BY FileRange.RowNum");
 
             var sbSelectStatementString = sbSelectStatement.ToString();
 
@@ -1107,7 +1107,7 @@ namespace Core.DAL.Factories
 
                         // Parameters are copied from Dapper's DynamicParameters into a plain
                         // SqlCommand so a SqlDataAdapter can fill the DataSet. Arrays are passed
-                        // as the result of ToString on the array, not as their elements. A value
+                        // as their elements joined with commas. A value
                         // of any type not listed gets no Parameters entry, so the Direction
                         // assignment after it throws on the missing name.
                         if (parmValue.GetType() == typeof(int) || parmValue.GetType() == typeof(long))
@@ -1118,12 +1118,12 @@ namespace Core.DAL.Factories
                         else if (parmValue.GetType() == typeof(int[]))
                         {
                             cmd.Parameters.Add(parameterName, SqlDbType.VarChar);
-                            cmd.Parameters[parameterName].Value = parmValue.ToString();
+                            cmd.Parameters[parameterName].Value = string.Join(",", (int[])parmValue);
                         }
                         else if (parmValue.GetType() == typeof(long[]))
                         {
                             cmd.Parameters.Add(parameterName, SqlDbType.VarChar);
-                            cmd.Parameters[parameterName].Value = parmValue.ToString();
+                            cmd.Parameters[parameterName].Value = string.Join(",", (long[])parmValue);
                         }
                         else if (parmValue.GetType() == typeof(string))
                         {
