@@ -28,8 +28,8 @@ namespace Core.DAL.Factories
             {
                 FileFieldString fileFieldString = fileFieldValue as FileFieldString;
                 // Turns non-breaking spaces (char 160) into ordinary spaces before saving. A null
-                // StringValue throws here before any SQL runs.
-                fileFieldString.StringValue = fileFieldString.StringValue.Replace(Convert.ToChar(160), Convert.ToChar(32));
+                // StringValue stays null and is saved as such.
+                fileFieldString.StringValue = fileFieldString.StringValue?.Replace(Convert.ToChar(160), Convert.ToChar(32));
                 // Upsert keyed on (FileID, FieldID). The <> guard skips writes when the value is
                 // unchanged, and never matches when either side is NULL.
                 sql = @"IF NOT EXISTS (SELECT FileID, FieldID FROM [FileFieldString] WHERE FileID = @FileID AND FieldID = @FieldID)
