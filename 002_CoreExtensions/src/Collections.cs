@@ -66,21 +66,14 @@ namespace Core.Extensions
                 {
                     long ColIndex = 0;
 
-                    // The array holds one slot fewer than the columns counted, and the row loop
+                    // The array holds one slot per column counted, and the row loop
                     // walks the same property set, so the two loops must stay in step when either
                     // filter changes.
-                    object[] rowArray = new object[ColCount - 1];
+                    object[] rowArray = new object[ColCount];
 
                     foreach (PropertyInfo info in properties)
                     {
-                        // EXTENDEDPROPERTY always takes a slot as null, ahead of the
-                        // exception-list check.
-                        if (info.Name.ToUpper().Trim() == "EXTENDEDPROPERTY")
-                        {
-                            rowArray[ColIndex] = null;
-                            ColIndex++;
-                        }
-                        else if (info.PropertyType.BaseType != null && info.PropertyType.BaseType == typeof(IModelBase))
+                        if (info.PropertyType.BaseType != null && info.PropertyType.BaseType == typeof(IModelBase))
                         {
 
                         }
@@ -88,9 +81,15 @@ namespace Core.Extensions
                         {
 
                         }
+                        // EXTENDEDPROPERTY takes its slot as null when it has a column.
+                        else if (info.Name.ToUpper().Trim() == "EXTENDEDPROPERTY" && info.PropertyType.Name != "Nullable`1" && !ExceptionList.Contains(",EXTENDEDPROPERTY,"))
+                        {
+                            rowArray[ColIndex] = null;
+                            ColIndex++;
+                        }
                         else
                         {
-                            if (!ExceptionList.Contains("," + info.Name.ToString().ToUpper() + ","))
+                            if (info.PropertyType.Name != "Nullable`1" && !ExceptionList.Contains("," + info.Name.ToString().ToUpper() + ","))
                             {
                                 rowArray[ColIndex] = info.GetValue(iListItem, null);
                                 // The type name is matched as text, so both DateTime and a boxed
