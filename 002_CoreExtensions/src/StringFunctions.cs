@@ -9,12 +9,11 @@ namespace Core.Extensions
     public static class StringFunctions
     {
         /// <summary>
-        /// The bytes are decoded as ASCII, so any character outside ASCII becomes '?' in the
-        /// result.
+        /// The bytes are decoded as UTF-8, matching the encoding the serializer writes.
         /// </summary>
         public static string SerializeToString(object obj)
         {
-            var encoding = new ASCIIEncoding();
+            var encoding = new UTF8Encoding();
             var bytes = Serialize(obj);
             return encoding.GetString(bytes);
         }
