@@ -179,7 +179,7 @@ namespace Core.Models.Shared
 
             /// <summary>
             /// Throws if obj is not a StructKeyValue. Nulls order first, keys of different types
-            /// always give -1, and strings compare case-sensitively.
+            /// order by type name, and strings compare case-sensitively.
             /// </summary>
             public int CompareTo(object obj)
             {
@@ -195,7 +195,10 @@ namespace Core.Models.Shared
                 else if (!(x is int & y is int |
                            x is long & y is long |
                            x is string & y is string))
-                    return -1;
+                {
+                    int c = string.CompareOrdinal(x.GetType().FullName, y.GetType().FullName);
+                    return c != 0 ? c : -1;
+                }
                 else
                     return ((IComparable)x).CompareTo(y);
             }
