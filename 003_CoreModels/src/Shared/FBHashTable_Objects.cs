@@ -57,11 +57,11 @@ namespace Core.Models.Shared
             StructKeyValue L = new StructKeyValue();
             L.Key = Key;
             StructKeyValue[] b;
+            int ndx = IndexOf(Key);
             for (int i = 1, loopTo = KeyValues.GetUpperBound(0); i <= loopTo; i++)
             {
-                // Matching goes through CompareTo, so only a key of the same type matches, and
-                // strings compare case-sensitively.
-                if (KeyValues[i].CompareTo(L) == 0)
+                // Matching goes through IndexOf, so keys match the same way GetValue finds them.
+                if (i == ndx)
                 {
                     KeyValues[i].Value = Value;
                     return;
@@ -180,6 +180,11 @@ namespace Core.Models.Shared
                     if (Conversions.ToLong(KeyValues[i].Key) == Conversions.ToLong(Key))
                         return i;
                 }
+                else if (Key is long && KeyValues[i].Key is long)
+                {
+                    if (Conversions.ToLong(KeyValues[i].Key) == Conversions.ToLong(Key))
+                        return i;
+                }
                 else if (Key is string && KeyValues[i].Key is string)
                 {
                     if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(KeyValues[i].Key.ToString().ToUpper(),
@@ -198,11 +203,11 @@ namespace Core.Models.Shared
             int ndx = IndexOf(Key);
             if (ndx > 0)
             {
-                // The found key is nulled so that the filter below drops it. Any other entry whose
-                // key compares equal to null is dropped as well, while slot 0 is kept by position.
+                // The found entry is nulled and the filter below drops it by position, while slot 0
+                // is kept by position.
                 KeyValues[ndx].Key = null;
                 KeyValues[ndx].Value = null;
-                KeyValues = KeyValues.Where((c, idx) => idx == 0 || !Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(c.Key, null, false))).ToArray();
+                KeyValues = KeyValues.Where((c, idx) => idx == 0 || idx != ndx).ToArray();
                 return true;
             }
 
