@@ -976,7 +976,8 @@ namespace DiagramDesigner
                     adornerLayer.Add(connectionAdorner);
                 }
             }
-            connectionAdorner.Visibility = Visibility.Visible;
+            if (connectionAdorner != null)
+                connectionAdorner.Visibility = Visibility.Visible;
         }
 
         internal void HideAdorner()
