@@ -87,11 +87,12 @@ namespace DiagramDesigner.Resources
                 if (Event_GetAEData != null)
                 {
                     System.Data.DataSet thisDataSet = null;
+                    AutomationEventFilterShell thisAEF = null;
                     try
                     {
                         // Works on a clone so the per-slice step id, action and status never leak
                         // into the shared filter that Refresh reuses for the summary query.
-                        AutomationEventFilterShell thisAEF = (AutomationEventFilterShell)this.AutomationEventFilter.Clone();
+                        thisAEF = (AutomationEventFilterShell)this.AutomationEventFilter.Clone();
 
                         // TooltipData2 carries the route step id as text; a non-numeric value
                         // throws here, is swallowed below, and no event list opens.
@@ -134,9 +135,9 @@ namespace DiagramDesigner.Resources
                         thisBox.MenuVisibility_ResetPriority(Visibility.Visible);
                         thisBox.MenuVisibility_ChangeServerGroup(Visibility.Visible);
 
-                        // The dialog gets the shared filter, not the clone, and the same data
-                        // handler, so its own reloads run against this panel's summary filter.
-                        thisBox.AutomationEventFilter = this.AutomationEventFilter;
+                        // The dialog gets the per-slice clone and the same data handler, so its
+                        // own reloads run against the slice's filter.
+                        thisBox.AutomationEventFilter = thisAEF;
                         thisBox.Event_GetAEData += this.Event_GetAEData;
                         thisBox.Event_SetAEData += this.Event_SetAEData;
                         thisBox.ShowDialog();
