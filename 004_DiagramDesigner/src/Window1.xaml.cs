@@ -618,6 +618,8 @@ namespace DiagramDesigner
                     designerCanvas.UndoRedoController.ClearStacks();
                     // The No answer also cancels the close and only hides the window. The unsaved
                     // changes are dropped from the undo history but stay on the canvas.
+                    typeof( Window ).GetField( "_isClosing", BindingFlags.NonPublic | BindingFlags.Instance )
+                                    .SetValue( sender, false );
                     e.Cancel = true;
                     (sender as Window).Hide();
                 }
