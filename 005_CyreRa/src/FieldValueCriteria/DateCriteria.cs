@@ -422,7 +422,7 @@ namespace CyreRa.FieldValueCriteria
         public override void BuildParameters(DynamicParameters dynamicParameters)
         {
             dynamicParameters.Add("@FieldID_" + this.UniqueID, FieldID, new DbType?(DbType.Int64), new ParameterDirection?(), null, null, null);
-            if (StartsWithPercent && EndsWithPercent)
+            if (StartsWithPercent && EndsWithPercent && !ContainsPipe)
             {
                 dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueStartsAnsEndsWithPercent, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
             }
