@@ -141,23 +141,25 @@ namespace EvraLin
                     if (i > 0) entryPrevious.Next = entry;
                     if (newPage.FirstDirEntry == null) newPage.FirstDirEntry = entry;
 
-                    // Offset holds the raw four bytes of the value field. Short values sit in the
-                    // first two bytes, so after a 32-bit swap they land in the high half and the
-                    // shift by 16 moves them down.
+                    // Offset holds the raw four bytes of the value field. A single short sits in the
+                    // first two bytes, so after a 32-bit swap it lands in the high half and the
+                    // shift by 16 moves it down; two inline shorts have their halves exchanged.
+                    // Up to four inline bytes keep their file order.
                     if (bigEndian)
                     {
                         entry.Values.Tag = HelperFunctions.ByteSwap16(entry.Values.Tag);
                         if (entry.Values.Tag == 297) UnsignedShortShort = 0;
                         entry.Values.Type = HelperFunctions.ByteSwap16(entry.Values.Type);
                         entry.Values.Count = HelperFunctions.ByteSwap32(entry.Values.Count);
-                        if (entry.Values.Type == 1 || entry.Values.Type == 2 || entry.Values.Type == 4 || entry.Values.Type == 5)
+                        if (((entry.Values.Type == 1 || entry.Values.Type == 2) && entry.Values.Count > 4) || entry.Values.Type == 4 || entry.Values.Type == 5)
                         {
                             entry.Values.Offset = HelperFunctions.ByteSwap32(entry.Values.Offset);
                         }
                         else if (entry.Values.Type == 3)
                         {
                             entry.Values.Offset = HelperFunctions.ByteSwap32(entry.Values.Offset);
-                            entry.Values.Offset = entry.Values.Offset >> 16;
+                            if (entry.Values.Count <= 1) entry.Values.Offset = entry.Values.Offset >> 16;
+                            else if (entry.Values.Count == 2) entry.Values.Offset = (entry.Values.Offset >> 16) | (entry.Values.Offset << 16);
                         }
                     }
 
@@ -281,8 +283,9 @@ namespace EvraLin
                         else
                         {
                             // Byte, ASCII and undefined arrays are copied as raw bytes; the count
-                            // is the byte length.
-                            if (entry.Values.Type == 1)
+                            // is the byte length. Up to four such bytes sit in the value field.
+                            if ((entry.Values.Type == 1 || entry.Values.Type == 2 || entry.Values.Type == 7) && entry.Values.Count <= 4) { }
+                            else if (entry.Values.Type == 1)
                             {
                                 Strip_Pos = Entry_Offset;
 
@@ -337,15 +340,17 @@ namespace EvraLin
                                     0,
                                     entry.DataLength);
 
-                                // Only the first short of the array is swapped and Data is
-                                // replaced by those two bytes, so Data becomes shorter than
-                                // DataLength.
+                                // Each short of the array is swapped in place, so Data keeps
+                                // DataLength bytes.
                                 if (bigEndian)
                                 {
-                                    workUInt16entry = new UShort(entry.Data, 0);
-                                    UInt16 tmp = workUInt16entry.Values.UnsignedShort;
-                                    tmp = HelperFunctions.ByteSwap16(tmp);
-                                    entry.Data = BitConverter.GetBytes(tmp);
+                                    for (uint k = 0; k < entry.DataLength; k += 2)
+                                    {
+                                        workUInt16entry = new UShort(entry.Data, k);
+                                        UInt16 tmp = workUInt16entry.Values.UnsignedShort;
+                                        tmp = HelperFunctions.ByteSwap16(tmp);
+                                        Array.Copy(BitConverter.GetBytes(tmp), 0, entry.Data, k, 2);
+                                    }
                                 }
 
                                 Entry_Offset = Strip_Pos;
@@ -357,9 +362,9 @@ namespace EvraLin
 
                                 Entry_Offset = entry.Values.Offset;
 
-                                // The copy length is count * 2 for this long array as well.
-                                CheckRange(tiffBytes, (ulong)entry.Values.Offset, (ulong)entry.Values.Count * 2);
-                                entry.DataLength = 2 * entry.Values.Count;
+                                // The copy length is four bytes per element of this long array.
+                                CheckRange(tiffBytes, (ulong)entry.Values.Offset, (ulong)entry.Values.Count * uint_Struct_Size);
+                                entry.DataLength = uint_Struct_Size * entry.Values.Count;
                                 entry.Data = new Byte[entry.DataLength];
                                 Array.Copy(
                                     tiffBytes,
@@ -368,14 +373,46 @@ namespace EvraLin
                                     0,
                                     entry.DataLength);
 
-                                // Only the first long is swapped and Data is replaced by those
-                                // four bytes.
+                                // Each long is swapped in place, so Data keeps DataLength bytes.
                                 if (bigEndian)
                                 {
-                                    workUInt32 = new UInt(entry.Data, 0);
-                                    UnsignedShortShort = workUInt32.Values.UnsignedInt;
-                                    UnsignedShortShort = HelperFunctions.ByteSwap32(UnsignedShortShort);
-                                    entry.Data = BitConverter.GetBytes(UnsignedShortShort);
+                                    for (uint k = 0; k < entry.DataLength; k += uint_Struct_Size)
+                                    {
+                                        workUInt32 = new UInt(entry.Data, k);
+                                        UnsignedShortShort = workUInt32.Values.UnsignedInt;
+                                        UnsignedShortShort = HelperFunctions.ByteSwap32(UnsignedShortShort);
+                                        Array.Copy(BitConverter.GetBytes(UnsignedShortShort), 0, entry.Data, k, uint_Struct_Size);
+                                    }
+                                }
+
+                                Entry_Offset = Strip_Pos;
+                            }
+                            else if (entry.Values.Type == 5)
+                            {
+                                Strip_Pos = Entry_Offset;
+
+                                Entry_Offset = entry.Values.Offset;
+
+                                // Each rational is two 32-bit values.
+                                CheckRange(tiffBytes, (ulong)entry.Values.Offset, (ulong)entry.Values.Count * uint_Struct_Size * 2);
+                                entry.DataLength = uint_Struct_Size * 2 * entry.Values.Count;
+                                entry.Data = new Byte[entry.DataLength];
+                                Array.Copy(
+                                    tiffBytes,
+                                    Entry_Offset,
+                                    entry.Data,
+                                    0,
+                                    entry.DataLength);
+
+                                if (bigEndian)
+                                {
+                                    for (uint k = 0; k < entry.DataLength; k += uint_Struct_Size)
+                                    {
+                                        workUInt32 = new UInt(entry.Data, k);
+                                        UnsignedShortShort = workUInt32.Values.UnsignedInt;
+                                        UnsignedShortShort = HelperFunctions.ByteSwap32(UnsignedShortShort);
+                                        Array.Copy(BitConverter.GetBytes(UnsignedShortShort), 0, entry.Data, k, uint_Struct_Size);
+                                    }
                                 }
 
                                 Entry_Offset = Strip_Pos;
@@ -952,8 +989,10 @@ namespace EvraLin
                 // file itself, not from the parsed document.
                 if (TIFF.DetectJPEG6_IF_Strips_QTables_DCTables_ACTables(doc))
                 {
-                    System.Drawing.Image srcImage = System.Drawing.Image.FromFile(tiffPath);
-                    return GetBytesJPEGTypeDOTNET(srcImage);
+                    using (System.Drawing.Image srcImage = System.Drawing.Image.FromFile(tiffPath))
+                    {
+                        return GetBytesJPEGTypeDOTNET(srcImage);
+                    }
                 }
                 else return GetBytesJPEG(doc.FirstPage);
             }
@@ -964,9 +1003,8 @@ namespace EvraLin
         }
         public static byte[] GetBytesJPEG(MemoryStream memoryStream)
         {
-            // GetBuffer returns the whole internal buffer, which may be longer than the stream's
-            // content; the parse reads only what the offsets point to.
-            byte[] binData = memoryStream.GetBuffer();
+            // ToArray copies the stream's content; the parse reads only what the offsets point to.
+            byte[] binData = memoryStream.ToArray();
             Document doc = Read(binData);
             if (doc.FirstPage != null)
             {
@@ -1082,9 +1120,10 @@ namespace EvraLin
 
         public static byte[] GetBytesJPEGType7Basic(string tiffPath)
         {
-            System.Drawing.Image srcImage = System.Drawing.Image.FromFile(tiffPath);
-
-            return TIFF.GetBytesJPEGTypeDOTNET(srcImage);
+            using (System.Drawing.Image srcImage = System.Drawing.Image.FromFile(tiffPath))
+            {
+                return TIFF.GetBytesJPEGTypeDOTNET(srcImage);
+            }
         }
 
         public static byte[] GetBytesJPEGTypeDOTNET(Page page)
@@ -1098,10 +1137,12 @@ namespace EvraLin
             TIFF.Write(doc, fs);
             fs.Seek(0, SeekOrigin.Begin);
             System.Drawing.Image tmpImg = System.Drawing.Image.FromStream(fs);
+            byte[] jpegBytes = GetBytesJPEGTypeDOTNET(tmpImg);
+            tmpImg.Dispose();
             fs.Close();
             fs.Dispose();
 
-            return GetBytesJPEGTypeDOTNET(tmpImg);
+            return jpegBytes;
         }
 
         public static byte[] GetBytesJPEGContiguous(Page page)
