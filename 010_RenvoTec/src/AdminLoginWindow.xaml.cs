@@ -42,11 +42,19 @@ namespace RenvoTec
             if (isAdmin())
             {
                 System.Net.WebClient client = new System.Net.WebClient();
-                // Called only after isAdmin succeeds. An exception here is not caught, so the
-                // window stays open and the wait cursor is never reset.
-                _fbVersion = client.DownloadString(URL + "/Process/GetVersion.ashx");
-                returnValue = System.Windows.Forms.DialogResult.OK;
-                this.Close();
+                // Called only after isAdmin succeeds. An exception here is logged and reported,
+                // and the window stays open.
+                try
+                {
+                    _fbVersion = client.DownloadString(URL + "/Process/GetVersion.ashx");
+                    returnValue = System.Windows.Forms.DialogResult.OK;
+                    this.Close();
+                }
+                catch (Exception ex)
+                {
+                    LogHelper.Log(ex.Message + Environment.NewLine + ex.StackTrace);
+                    MessageBox.Show("Could not retrieve the version from the server.", Application.Current.MainWindow.Title, MessageBoxButton.OK, MessageBoxImage.Warning);
+                }
             }
             // This also runs after a failed login, so the user can try again with the window still
             // open.
