@@ -674,9 +674,9 @@ namespace RenvoTec.Controls
                 DirectoryInfo atablefolder = new DirectoryInfo(_sqlScriptsPath + "\\table");
                 FileInfo[] Files = atablefolder.GetFiles(); //Getting all the .sql file from the directory
                 string script = string.Empty;
-                foreach (FileInfo file in Files) //looping all the *.sql files
+                foreach (FileInfo file in Files.OrderBy(f => f.Name, StringComparer.OrdinalIgnoreCase)) //looping all the *.sql files
                 {
-                    script = File.ReadAllText(file.FullName);
+                    script += File.ReadAllText(file.FullName) + Environment.NewLine + "GO" + Environment.NewLine;
                 }
 
                 SqlConnection conn = new SqlConnection(_sqlConnectionString);
@@ -721,9 +721,9 @@ namespace RenvoTec.Controls
             DirectoryInfo sqlupdates = new DirectoryInfo(_sqlScriptsPath + "\\sqlupdates");
             FileInfo[] Files1 = sqlupdates.GetFiles(); //Getting all the .sql file from the directory
             string script = string.Empty;
-            foreach (FileInfo file in Files1) //looping all the *.sql files
+            foreach (FileInfo file in Files1.OrderBy(f => f.Name, StringComparer.OrdinalIgnoreCase)) //looping all the *.sql files
             {
-                script = File.ReadAllText(file.FullName);
+                script += File.ReadAllText(file.FullName) + Environment.NewLine + "GO" + Environment.NewLine;
             }
 
             try
@@ -771,14 +771,14 @@ namespace RenvoTec.Controls
                 DirectoryInfo sqlupdates1 = new DirectoryInfo(_sqlScriptsPath + "\\sqlupdates");
                 FileInfo[] Files = sqlupdates1.GetFiles(); //Getting all the .sql file from the directory
                 string script1 = string.Empty;
-                foreach (FileInfo file in Files) //looping all the *.sql files
+                foreach (FileInfo file in Files.OrderBy(f => f.Name, StringComparer.OrdinalIgnoreCase)) //looping all the *.sql files
                 {
-                    script = File.ReadAllText(file.FullName);
+                    script1 += File.ReadAllText(file.FullName) + Environment.NewLine + "GO" + Environment.NewLine;
                 }
                 try
                 {
                     SqlConnection conn = new SqlConnection(_sqlConnectionString);
-                    string[] scriptLines = Regex.Split(script, @"^\s*GO\s*$", RegexOptions.Multiline | RegexOptions.IgnoreCase);
+                    string[] scriptLines = Regex.Split(script1, @"^\s*GO\s*$", RegexOptions.Multiline | RegexOptions.IgnoreCase);
                     conn.Open();
                     foreach (string line in scriptLines)
                     {
@@ -810,9 +810,9 @@ namespace RenvoTec.Controls
                 DirectoryInfo aspfolder = new DirectoryInfo(_sqlScriptsPath + "\\sp");
                 FileInfo[] Files = aspfolder.GetFiles(); //Getting all the .sql file from the directory
                 string script = string.Empty;
-                foreach (FileInfo file in Files) //looping all the *.sql files
+                foreach (FileInfo file in Files.OrderBy(f => f.Name, StringComparer.OrdinalIgnoreCase)) //looping all the *.sql files
                 {
-                    script = File.ReadAllText(file.FullName);
+                    script += File.ReadAllText(file.FullName) + Environment.NewLine + "GO" + Environment.NewLine;
                 }
 
                 SqlConnection conn = new SqlConnection(_sqlConnectionString);
@@ -851,9 +851,9 @@ namespace RenvoTec.Controls
                     DirectoryInfo aspfolder = new DirectoryInfo(_sqlScriptsPath + "\\sp");
                     FileInfo[] Files = aspfolder.GetFiles(); //Getting all the .sql file from the directory
                     string script = string.Empty;
-                    foreach (FileInfo file in Files) //looping all the *.sql files
+                    foreach (FileInfo file in Files.OrderBy(f => f.Name, StringComparer.OrdinalIgnoreCase)) //looping all the *.sql files
                     {
-                        script = File.ReadAllText(file.FullName);
+                        script += File.ReadAllText(file.FullName) + Environment.NewLine + "GO" + Environment.NewLine;
                     }
 
                     SqlConnection conn = new SqlConnection(_sqlConnectionString);
@@ -890,9 +890,9 @@ namespace RenvoTec.Controls
                 DirectoryInfo asreportfolder = new DirectoryInfo(_sqlScriptsPath + "\\report");
                 FileInfo[] Files = asreportfolder.GetFiles(); //Getting all the .sql file from the directory
                 string script = string.Empty;
-                foreach (FileInfo file in Files) //looping all the *.sql files
+                foreach (FileInfo file in Files.OrderBy(f => f.Name, StringComparer.OrdinalIgnoreCase)) //looping all the *.sql files
                 {
-                    script = File.ReadAllText(file.FullName);
+                    script += File.ReadAllText(file.FullName) + Environment.NewLine + "GO" + Environment.NewLine;
                 }
 
                 SqlConnection conn = new SqlConnection(_sqlConnectionString);
