@@ -42,17 +42,16 @@ namespace RenvoTec.Controls
         }
 
         /// <summary>
-        /// The site name is appended every time the page loads, including when the stored location
-        /// already ends with it, so going back and forward repeats it: "C:\Docs\Site" becomes
-        /// "C:\Docs\Site\Site".
+        /// The site name is appended to the default location on the first visit. A location stored
+        /// by Next is what the user chose, so going back and forward keeps "C:\Docs\Site" as it is.
         /// </summary>
         private void MainDocStorLocControl_Loaded(object sender, RoutedEventArgs e)
         {
-            // Requires a "SiteName" entry in both branches; without it the indexer throws
-            // KeyNotFoundException.
+            // Requires a "SiteName" entry when no location is stored yet; without it the indexer
+            // throws KeyNotFoundException.
             if (dic.ContainsKey("DocumentStorageLocation"))
             {
-                this.txtLocation.Text = dic["DocumentStorageLocation"] + "\\" + dic["SiteName"];
+                this.txtLocation.Text = dic["DocumentStorageLocation"];
             }
             else
             {
