@@ -72,7 +72,15 @@ namespace RenvoTec.Controls
 
                 foreach (RegisteredSite site in settings.RegisteredSites)
                 {
-                    lstInstances.Items.Add(CreateFBInstance(site.Location, site.Name));
+                    try
+                    {
+                        lstInstances.Items.Add(CreateFBInstance(site.Location, site.Name));
+                    }
+                    catch (Exception siteEx)
+                    {
+                        LogHelper.Log(siteEx.Message + Environment.NewLine + siteEx.StackTrace.ToString());
+                        lstInstances.Items.Add(new FBInstance(site.Name, string.Empty, site.Location, string.Empty, string.Empty, string.Empty, string.Empty));
+                    }
                 }
 
                 // The list always holds at least the placeholder here, so the first entry is
@@ -85,13 +93,15 @@ namespace RenvoTec.Controls
             }
             catch (Exception ex)
             {
+                this.apppath = string.Empty;
                 LogHelper.Log(ex.Message + Environment.NewLine + ex.StackTrace.ToString());
                 System.Windows.MessageBox.Show(ex.Message, "RenvoTec", MessageBoxButton.OK, MessageBoxImage.Hand);
             }
             
         }
         /// <summary>
-        /// The list is written back whenever the control is unloaded, replacing the previous file.
+        /// The list is written back when the control is unloaded, replacing the previous file,
+        /// unless loading did not complete.
         /// </summary>
         private void MainWindow_Unloaded(object sender, RoutedEventArgs e)
         {
@@ -100,6 +110,11 @@ namespace RenvoTec.Controls
 
         private void SaveSettings()
         {
+            if (this.apppath == string.Empty)
+            {
+                return;
+            }
+
             try
             {
                 Settings settings = new Settings();
@@ -170,8 +185,8 @@ namespace RenvoTec.Controls
                     }
 
                     // Neither lookup found a connection string, so the site cannot be described;
-                    // the exception propagates to the Loaded handler, which stops filling the list
-                    // at this site.
+                    // the exception propagates to the Loaded handler, which lists the site with
+                    // only its name and location.
                     if (toppagepagepath == null)
                     {
                         throw new Exception("Could not find Connection String in web.config");
@@ -224,9 +239,9 @@ namespace RenvoTec.Controls
                     catch (Exception) { }
                     return new FBInstance(URL, servername, Location, CurrentVersion, SQLServer, Database, string.Empty);
                 }
-                // A non-empty location without a web.config yields null, and the Loaded handler
-                // adds that null to the list as it is.
-                return null;
+                // A non-empty location without a web.config yields an entry that carries only the
+                // name and location.
+                return new FBInstance(name, string.Empty, Location, string.Empty, string.Empty, string.Empty, string.Empty);
             }
 
             // An empty location yields an entry that carries only the name.
