@@ -240,10 +240,25 @@ namespace RenvoTec.Controls {
         }
 
         private void btnDownload_Click(object sender, System.Windows.RoutedEventArgs e) {
+            if (this.downloadWorker.IsBusy) {
+                return;
+            }
             txtStatus.Text = "Downloading JalneVan Version...";
             this.downloadWorker.WorkerReportsProgress = true;
+            this.downloadWorker.DoWork -= new DoWorkEventHandler(this.DownloadWorkerDoWork);
             this.downloadWorker.DoWork += new DoWorkEventHandler(this.DownloadWorkerDoWork);
+            this.downloadWorker.RunWorkerCompleted -= new RunWorkerCompletedEventHandler(this.DownloadRunWorkerCompleted);
+            this.downloadWorker.RunWorkerCompleted += new RunWorkerCompletedEventHandler(this.DownloadRunWorkerCompleted);
             this.downloadWorker.RunWorkerAsync();
+        }
+
+        private void DownloadRunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e) {
+            if (e.Error != null) {
+                LogHelper.Log(e.Error.Message + System.Environment.NewLine + e.Error.StackTrace);
+                txtStatus.Text = "JalneVan Version download failed";
+                this.Cursor = System.Windows.Input.Cursors.Arrow;
+                System.Windows.MessageBox.Show(e.Error.Message);
+            }
         }
 
         private void DownloadWorkerDoWork(object sender, DoWorkEventArgs e) {
