@@ -491,9 +491,9 @@ namespace RenvoTec.Controls
                 
                     //Update all file relationships
                     UpdateStatus("Connecting File Relationships");
-                // This walks every project on the local connection, including the ones added
-                // during this run, and resolves their references against the current preconfig.
-                foreach (JalneVan.Project localProject in LocalJalneVan.Projects)
+                // This walks the local projects created for the current preconfig and resolves
+                // their references against it.
+                foreach (JalneVan.Project localProject in LocalJalneVan.Projects.OfType<JalneVan.Project>().Where(p => preconfig.ImportObjects.Any(io => io.Type == ImportObjectType.Project && io.DestinationID == p.ID)))
                 {
                     foreach (JalneVan.FileRelation relation in localProject.FileRelations)
                     {
@@ -544,7 +544,7 @@ namespace RenvoTec.Controls
 
                 //After projects are created, proceeds to import the file copy relationships here
                 UpdateStatus("Connecting File Copy Relationships");
-                foreach (JalneVan.Project localProject in LocalJalneVan.Projects)
+                foreach (JalneVan.Project localProject in LocalJalneVan.Projects.OfType<JalneVan.Project>().Where(p => preconfig.ImportObjects.Any(io => io.Type == ImportObjectType.Project && io.DestinationID == p.ID)))
                 {
                     foreach (JalneVan.FileCopyRelationship relationship in localProject.FileCopyRelationships)
                     {
