@@ -187,6 +187,12 @@ namespace RenvoTec.Controls
             this.Dispatcher.Invoke(() =>
             {
                 lblStatus.Content = "";
+                if (e.Error != null)
+                {
+                    LogHelper.Log(e.Error.Message + Environment.NewLine + e.Error.StackTrace);
+                    MessageBox.Show(e.Error.Message);
+                    return;
+                }
                 this.btnOK.IsEnabled = true;
 
             });
