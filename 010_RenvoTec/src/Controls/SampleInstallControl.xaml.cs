@@ -232,24 +232,22 @@ namespace RenvoTec.Controls
                             File.Delete(baseFolder + "\\" + ze.Name);
                         FileStream outfile = File.Create(baseFolder + "\\" + ze.Name);
 
-                        byte[] buffer = new byte[ze.Size];
+                        byte[] buffer = new byte[FileBufferSize];
                         int x = 0;
                         while (true)
                         {
                             int read = FileBufferSize;
-                            // Each pass reads at offset min(Size, x*2048), up to min(Size -
-                            // offset, 2048) bytes. For a 5000-byte entry this reads 2048 at 0,
-                            // 2048 at 2048 and 904 at 4096. The next pass asks for 0 bytes, gets 0
-                            // and ends the loop. A zero-length entry ends at once and leaves an
-                            // empty file.
-                            read = zipInStream.Read(buffer, (int)Math.Min(ze.Size, x * FileBufferSize), (int)Math.Min((ze.Size) - Math.Min(ze.Size, (x * FileBufferSize)), FileBufferSize));
+                            // Each pass reads up to 2048 bytes into the start of the buffer. The
+                            // loop ends when the stream returns no more bytes. A zero-length entry
+                            // ends at once and leaves an empty file.
+                            read = zipInStream.Read(buffer, 0, buffer.Length);
                             if (read <= 0)
                             {
                                 break;
                             }
-                            // Writes from the same offset the read used, so the output file
-                            // matches the entry's byte order.
-                            outfile.Write(buffer, (int)Math.Min(ze.Size, Convert.ToUInt32(x * FileBufferSize)), read);
+                            // Writes exactly the bytes just read, so the output file matches the
+                            // entry's byte order.
+                            outfile.Write(buffer, 0, read);
                             x = x + 1;
                         }
                         outfile.Close();
