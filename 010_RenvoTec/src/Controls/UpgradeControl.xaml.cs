@@ -425,7 +425,7 @@ namespace RenvoTec.Controls
             else
             {
                 LogHelper.Log("Could not find site in IIS to upgrade.");
-                return;
+                throw new InvalidOperationException("Could not find site in IIS to upgrade.");
             }
 
 
@@ -446,7 +446,8 @@ namespace RenvoTec.Controls
                 {
                     XmlNode appSettings = xmldoc.SelectSingleNode("/configuration/appSettings");
                     massUploadFolder = appSettings.SelectSingleNode("add[@key='MassUploadFolder']/@value").Value;
-                    webApiUrl = appSettings.SelectSingleNode("add[@key='WebAPIURL']/@value").Value;
+                    XmlNode webApiNode = appSettings.SelectSingleNode("add[@key='WebAPIURL']/@value");
+                    webApiUrl = webApiNode != null ? webApiNode.Value : null;
                     authenticationMode = xmldoc.SelectSingleNode("//authentication").Attributes["mode"].Value;
                     cultureSetting = xmldoc.SelectSingleNode("//globalization/@culture").Value.Split(':')[1];
 
@@ -473,6 +474,7 @@ namespace RenvoTec.Controls
                 catch (Exception excConfig)
                 {
                     LogHelper.Log("An error occured when saving web.config values." + System.Environment.NewLine + "Message:" + excConfig.Message + Environment.NewLine + "StackTrace:" + excConfig.StackTrace);
+                    throw;
                 }
             }
 
@@ -534,7 +536,15 @@ namespace RenvoTec.Controls
             });
             UpgradeWorker.ReportProgress(100);
             //set Load User Profile to true
-            manager.ApplicationPools.FirstOrDefault(s => s.Name == sitename).ProcessModel.LoadUserProfile = true;
+            using (ServerManager poolManager = new ServerManager())
+            {
+                var pool = poolManager.ApplicationPools.FirstOrDefault(s => s.Name == sitename);
+                if (pool != null)
+                {
+                    pool.ProcessModel.LoadUserProfile = true;
+                    poolManager.CommitChanges();
+                }
+            }
 
             if (siteishosted)
             {
@@ -669,9 +679,9 @@ namespace RenvoTec.Controls
             var root = new DirectoryInfo(SQLScriptsPath + "\\table");
             string script = string.Empty;
             FileInfo[] fs = root.GetFiles();
-            foreach (FileInfo file in fs)
+            foreach (FileInfo file in fs.OrderBy(f => f.Name, StringComparer.OrdinalIgnoreCase))
             {
-                script = File.ReadAllText(file.FullName);
+                script += File.ReadAllText(file.FullName) + Environment.NewLine + "GO" + Environment.NewLine;
             }
             SqlConnection conn = new SqlConnection(sqlConnectionString);
             var batches = Regex.Split(script, @"^\s*GO\s*$", RegexOptions.Multiline | RegexOptions.IgnoreCase);
@@ -696,9 +706,9 @@ namespace RenvoTec.Controls
             var root = new DirectoryInfo(SQLScriptsPath + "\\sqlupdates");
             string script = string.Empty;
             FileInfo[] fs = root.GetFiles();
-            foreach (FileInfo file in fs)
+            foreach (FileInfo file in fs.OrderBy(f => f.Name, StringComparer.OrdinalIgnoreCase))
             {
-                script = File.ReadAllText(file.FullName);
+                script += File.ReadAllText(file.FullName) + Environment.NewLine + "GO" + Environment.NewLine;
             }
             SqlConnection conn = new SqlConnection(sqlConnectionString);
             var batches = Regex.Split(script, @"^\s*GO\s*$", RegexOptions.Multiline | RegexOptions.IgnoreCase);
@@ -738,9 +748,9 @@ namespace RenvoTec.Controls
             var root = new DirectoryInfo(SQLScriptsPath + "\\sp");
             string script = string.Empty;
             FileInfo[] fs = root.GetFiles();
-            foreach (FileInfo file in fs)
+            foreach (FileInfo file in fs.OrderBy(f => f.Name, StringComparer.OrdinalIgnoreCase))
             {
-                script = File.ReadAllText(file.FullName);
+                script += File.ReadAllText(file.FullName) + Environment.NewLine + "GO" + Environment.NewLine;
             }
             SqlConnection conn = new SqlConnection(sqlConnectionString);
             var batches = Regex.Split(script, @"^\s*GO\s*$", RegexOptions.Multiline | RegexOptions.IgnoreCase);
@@ -779,9 +789,9 @@ namespace RenvoTec.Controls
             var root = new DirectoryInfo(SQLScriptsPath + "\\report");
             string script = string.Empty;
             FileInfo[] fs = root.GetFiles();
-            foreach (FileInfo file in fs)
+            foreach (FileInfo file in fs.OrderBy(f => f.Name, StringComparer.OrdinalIgnoreCase))
             {
-                script = File.ReadAllText(file.FullName);
+                script += File.ReadAllText(file.FullName) + Environment.NewLine + "GO" + Environment.NewLine;
             }
             var conn = new SqlConnection(sqlConnectionString);
             var batches = Regex.Split(script, @"^\s*GO\s*$", RegexOptions.Multiline | RegexOptions.IgnoreCase);
@@ -1106,10 +1116,25 @@ namespace RenvoTec.Controls
 
         private void btnDownload_Click(object sender, RoutedEventArgs e)
         {
+            if (downloadWorker.IsBusy)
+                return;
             txtUpgradingJalneVan.Text = "Downloading JalneVan Version...";
             downloadWorker.WorkerReportsProgress = true;
+            downloadWorker.DoWork -= DownloadWorkerDoWork;
             downloadWorker.DoWork += DownloadWorkerDoWork;
+            downloadWorker.RunWorkerCompleted -= DownloadWorkerRunWorkerCompleted;
+            downloadWorker.RunWorkerCompleted += DownloadWorkerRunWorkerCompleted;
             downloadWorker.RunWorkerAsync();
+        }
+
+        private void DownloadWorkerRunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
+        {
+            if (e.Error != null)
+            {
+                LogHelper.Log(e.Error.Message + Environment.NewLine + e.Error.StackTrace);
+                txtUpgradingJalneVan.Text = "JalneVan Version download failed";
+                MessageBox.Show(e.Error.Message);
+            }
         }
 
         private void DownloadWorkerDoWork(object sender, DoWorkEventArgs e)
