@@ -22,9 +22,8 @@ namespace RenvoTec.Helpers
                 string newIpAddressElement = string.Empty;
 
                 // FieldName goes into the pattern unescaped, so regex characters in it change the
-                // match; the greedy ".*" can span from the first input tag on a line to the named
-                // one.
-                foreach (var input in GetTags(htmlCode, "<input.*name=\"" + field.FieldName + "\".*?>"))
+                // match; "[^>]*" keeps each match within a single input tag.
+                foreach (var input in GetTags(htmlCode, "<input[^>]*name=\"" + field.FieldName + "\".*?>"))
                 {
                     string oldIpAddress = GetAttribute(input, "value");
 
@@ -35,7 +34,7 @@ namespace RenvoTec.Helpers
 
                 // Matches case-insensitively in GetTags but case-sensitively here, so a tag
                 // differing only in case is listed yet not replaced.
-                htmlCode = Regex.Replace(htmlCode, "<input.*name=\"" + field.FieldName + "\".*?>", newIpAddressElement);
+                htmlCode = Regex.Replace(htmlCode, "<input[^>]*name=\"" + field.FieldName + "\".*?>", newIpAddressElement);
             }
 
             binaryData = ByteArrayHelper.ConvertStringToByteArray(htmlCode);
