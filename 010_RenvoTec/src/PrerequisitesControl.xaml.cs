@@ -550,7 +550,17 @@ namespace RenvoTec
 
         private void btnRetryPrerequisites_Click(object sender, RoutedEventArgs e)
         {
-            PrerequisiteValidation();
+            try
+            {
+                PrerequisiteValidation();
+            }
+            catch (Exception ex)
+            {
+                DisplayErrorInfoText("An error occurred while checking prerequisites.");
+                LogHelper.Log(ex.Message + Environment.NewLine + ex.StackTrace);
+                btnRetryPrerequisites.Visibility = Visibility.Visible;
+                btnRetryPrerequisites.IsEnabled = true;
+            }
         }
     }
 }
