@@ -1077,9 +1077,9 @@ namespace Core.DAL.Factories
                 finalStringBuilder.AppendLine(stringBuilderJoinClause.ToString() + "\r\n");
             }
             finalStringBuilder.AppendLine(JoinString() + "\r\n");
-            // WHERE is always written. The criteria's Where() text is expected to supply at least
-            // one condition; otherwise the statement ends at WHERE and fails to parse.
-            finalStringBuilder.AppendLine("WHERE \r\n");
+            // WHERE is always written. Without any criteria text it takes an always-true
+            // condition, so the statement still parses.
+            finalStringBuilder.AppendLine(string.IsNullOrWhiteSpace(stringBuilderWhereClause.ToString()) ? "WHERE 1=1 \r\n" : "WHERE \r\n");
             if (!string.IsNullOrWhiteSpace(stringBuilderWhereClause.ToString()))
             {
                 finalStringBuilder.AppendLine(stringBuilderWhereClause.ToString() + "\r\n");
@@ -1110,6 +1110,7 @@ namespace Core.DAL.Factories
                 finalStringBuilder.AppendLine(string.Format("WHERE DocumentRange.RowID > {0}",
                     documentFilter.RangeBegin));
             }
+            finalStringBuilder.AppendLine("ORDER BY DocumentRange.RowID");
             return finalStringBuilder.ToString();
         }
 
