@@ -51,6 +51,19 @@ namespace Core.Tests
         }
 
         [Fact]
+        public void SearchWithoutFileLevelCriteriaParsesAndKeepsItsOrder()
+        {
+            var plain = new StringCriteria(5, "abc", false);
+            string sql = FileQuery(new List<Field>(), plain);
+            Assert.Contains("WHERE 1=1" + Environment.NewLine + "AND F.FileID IN (", sql);
+            Assert.EndsWith("ORDER BY FileRange.RowNum" + Environment.NewLine, sql);
+            Assert.Contains("WHERE 1=1" + Environment.NewLine + ") AS FileRange", FileQuery(new List<Field>()));
+            string docs = new DocumentFactory().GetDocumentsSQL(new DocumentFilter { DocumentSearchCriterias = new List<IDocumentSearchCriteria>() });
+            Assert.Contains("WHERE 1=1", docs);
+            Assert.EndsWith("ORDER BY DocumentRange.RowID" + Environment.NewLine, docs);
+        }
+
+        [Fact]
         public void SortCriterionOrdersByFieldAndAddsNoFilter()
         {
             var sort = new FieldSortCriteria(9, SearchDirections.Descending);
