@@ -64,6 +64,17 @@ namespace Core.Tests
         }
 
         [Fact]
+        public void PipedValueInPercentsBindsEachPiece()
+        {
+            var piped = new StringCriteria(5, "%a|b%", false);
+            var p = new DynamicParameters();
+            piped.BuildParameters(p);
+            string id = piped.UniqueID;
+            Assert.Contains($"@PipedValues_{id}_1", piped.Where());
+            Assert.Equal(new[] { "FieldID_" + id, $"PipedValues_{id}_0", $"PipedValues_{id}_1" }, p.ParameterNames);
+        }
+
+        [Fact]
         public void SortCriterionOrdersByFieldAndAddsNoFilter()
         {
             var sort = new FieldSortCriteria(9, SearchDirections.Descending);
