@@ -248,7 +248,7 @@ namespace Core.Models.Shared
 
             /// <summary>
             /// Throws if obj is not a StructKeyValue. Null keys order first. Keys of different
-            /// types, including int against long, always give -1 and so never match. Same-type keys
+            /// types, including int against long, sort by type name and never match. Same-type keys
             /// use their own CompareTo, which for strings is culture-sensitive and case-sensitive.
             /// </summary>
             public int CompareTo(object obj)
@@ -265,7 +265,10 @@ namespace Core.Models.Shared
                 else if (!(x is int & y is int |
                            x is long & y is long |
                            x is string & y is string))
-                    return -1;
+                {
+                    int c = string.CompareOrdinal(x.GetType().FullName, y.GetType().FullName);
+                    return c != 0 ? c : -1;
+                }
                 else
                     return ((IComparable)x).CompareTo(y);
             }
