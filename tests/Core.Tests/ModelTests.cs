@@ -52,6 +52,21 @@ namespace Core.Tests
         }
 
         [Fact]
+        public void ObjectTableSetAndRemoveFindKeysAsGetValueDoes()
+        {
+            var table = new FBHashTable_Objects();
+            table["Name"] = "a";
+            table["NAME"] = "b";
+            Assert.Equal("b", table["Name"]);
+            table[0] = "zero";
+            table.SetValue(5L, "long");
+            Assert.True(table.Remove(5L));
+            Assert.True(table.Remove("Name"));
+            Assert.Equal(2, table.Count());
+            Assert.Equal("zero", table[0]);
+        }
+
+        [Fact]
         public void NumberFormattingRoundsOrTruncates()
         {
             CultureInfo.CurrentCulture = CultureInfo.InvariantCulture;
