@@ -483,8 +483,8 @@ namespace EvraLin
                                 denominator.Values.UnsignedInt = HelperFunctions.ByteSwap32(denominator.Values.UnsignedInt);
                             }
 
-                            // Data keeps the raw file bytes, not the swapped numerator and
-                            // denominator, so for a big-endian file Data holds big-endian values.
+                            // Data takes the raw file bytes; for a big-endian file they are
+                            // replaced by the swapped numerator and denominator.
                             entry.DataLength = uint_Struct_Size * 2;
                             entry.Data = new Byte[entry.DataLength];
                             Array.Copy(
@@ -493,6 +493,11 @@ namespace EvraLin
                                 entry.Data,
                                 0,
                                 entry.DataLength);
+                            if (bigEndian)
+                            {
+                                Array.Copy(BitConverter.GetBytes(numerator.Values.UnsignedInt), 0, entry.Data, 0, uint_Struct_Size);
+                                Array.Copy(BitConverter.GetBytes(denominator.Values.UnsignedInt), 0, entry.Data, uint_Struct_Size, uint_Struct_Size);
+                            }
 
                             Entry_Offset = Strip_Pos;
                         }
