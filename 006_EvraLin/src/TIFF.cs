@@ -151,7 +151,7 @@ namespace EvraLin
                         if (entry.Values.Tag == 297) UnsignedShortShort = 0;
                         entry.Values.Type = HelperFunctions.ByteSwap16(entry.Values.Type);
                         entry.Values.Count = HelperFunctions.ByteSwap32(entry.Values.Count);
-                        if (((entry.Values.Type == 1 || entry.Values.Type == 2) && entry.Values.Count > 4) || entry.Values.Type == 4 || entry.Values.Type == 5)
+                        if (((entry.Values.Type == 1 || entry.Values.Type == 2 || entry.Values.Type == 7) && entry.Values.Count > 4) || entry.Values.Type == 4 || entry.Values.Type == 5)
                         {
                             entry.Values.Offset = HelperFunctions.ByteSwap32(entry.Values.Offset);
                         }
