@@ -66,11 +66,12 @@ namespace DiagramDesigner.Resources
                 if (this.Event_GetAEData != null)
                 {
                     DataSet getdata = null;
+                    AutomationEventFilterShell aefs = null;
                     try
                     {
                         // Works on a clone so the Status, RouteStepID and Action set here do not
                         // leak into the filter that Refresh reuses.
-                        AutomationEventFilterShell aefs = (AutomationEventFilterShell)this.AutomationEventFilter.Clone();
+                        aefs = (AutomationEventFilterShell)this.AutomationEventFilter.Clone();
                         aefs.Status = -2;
                         // Tooltip data must hold the step ID as an integer; a parse failure lands
                         // in the empty catch and no dialog opens.
@@ -92,9 +93,9 @@ namespace DiagramDesigner.Resources
                         evu.MenuVisibility_Cancel(Visibility.Collapsed);
                         evu.MenuVisibility_ResetPriority(Visibility.Collapsed);
                         evu.MenuVisibility_ChangeServerGroup(Visibility.Collapsed);
-                        // The dialog gets the shared filter, not the clone, and the same host
-                        // handler, so its own queries go to the host directly.
-                        evu.AutomationEventFilter = this.AutomationEventFilter;
+                        // The dialog gets the per-slice clone and the same host handler, so its
+                        // own queries go to the host directly with the slice's filter.
+                        evu.AutomationEventFilter = aefs;
                         evu.Event_GetAEData += this.Event_GetAEData;
                         evu.Event_SetAEData += this.Event_SetAEData;
                         evu.ShowDialog();
