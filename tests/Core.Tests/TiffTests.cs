@@ -31,6 +31,60 @@ namespace Core.Tests
             return entry.Data[0];
         }
 
+        static int Size(uint type) => type == 3 ? 2 : type == 4 || type == 5 ? 4 : 1;
+
+        // A one-page, one-pixel RGB TIFF in either byte order with extra entries, each given as
+        // tag, type and values (a rational as numerator and denominator). Values of up to four
+        // bytes sit in the entry; longer ones are placed before the directory.
+        static byte[] Tiff(bool bigEndian, params uint[][] extra)
+        {
+            var file = new MemoryStream();
+            var dir = new MemoryStream();
+            Action<Stream, uint, int> put = (s, v, n) => { for (int i = 0; i < n; i++) s.WriteByte((byte)(v >> 8 * (bigEndian ? n - 1 - i : i))); };
+            put(file, bigEndian ? 0x4D4Du : 0x4949u, 2); put(file, 42, 2); put(file, 0, 4);
+            file.Write(new byte[] { 10, 20, 30, 0 }, 0, 4);   // the pixel at 8, padded to an even offset
+            var entries = new[] { new uint[] { 256, 3, 1 }, new uint[] { 257, 3, 1 }, new uint[] { 258, 3, 8, 8, 8 }, new uint[] { 259, 3, 1 }, new uint[] { 262, 3, 2 },
+                                  new uint[] { 273, 4, 8 }, new uint[] { 277, 3, 3 }, new uint[] { 279, 4, 3 } }.Concat(extra).OrderBy(e => e[0]).ToArray();
+            put(dir, (uint)entries.Length, 2);
+            foreach (var e in entries)
+            {
+                int n = e.Length - 2, size = Size(e[1]);
+                put(dir, e[0], 2); put(dir, e[1], 2); put(dir, (uint)(e[1] == 5 ? n / 2 : n), 4);
+                Stream values = n * size <= 4 ? dir : file;
+                if (values == file) put(dir, (uint)file.Length, 4);
+                for (int i = 2; i < e.Length; i++) put(values, e[i], size);
+                if (values == dir) put(dir, 0, 4 - n * size);
+            }
+            put(dir, 0, 4);
+            uint ifd = (uint)file.Length;
+            dir.WriteTo(file);
+            file.Position = 4; put(file, ifd, 4);
+            return file.ToArray();
+        }
+
+        // Inline values (two shorts, four ASCII bytes) stay in their entry, arrays of shorts,
+        // longs and rationals are read whole, and a big-endian file's values are swapped, so after
+        // a write, always little-endian, every entry holds the values it was given. Tags 65000 and
+        // 65001 stand for an application's own long and undefined arrays.
+        [Theory]
+        [InlineData(false)]
+        [InlineData(true)]
+        public void EntryValuesSurviveAWrite(bool bigEndian)
+        {
+            uint[][] extra = { new uint[] { 282, 5, 300, 1 }, new uint[] { 297, 3, 0, 1 }, new uint[] { 305, 2, '1', '.', '0', 0 },
+                               new uint[] { 318, 5, 3127, 10000, 3290, 10000 }, new uint[] { 65000, 4, 1, 2, 3 }, new uint[] { 65001, 7, 1, 2, 3, 4, 5, 6 } };
+            var ms = new MemoryStream();
+            TIFF.Write(TIFF.Read(Tiff(bigEndian, extra)), ms);
+            var page = TIFF.Read(ms.ToArray()).FirstPage;
+            foreach (var e in extra.Concat(new[] { new uint[] { 258, 3, 8, 8, 8 } }))
+            {
+                var entry = page.FirstDirEntry;
+                while (entry.Values.Tag != e[0]) entry = entry.Next;
+                byte[] expected = e.Skip(2).SelectMany(v => BitConverter.GetBytes(v).Take(Size(e[1]))).ToArray();
+                Assert.Equal(expected, entry.Data ?? BitConverter.GetBytes(entry.Values.Offset).Take(expected.Length).ToArray());
+            }
+        }
+
         [Fact]
         public void WrittenPagesReadBackAndSplit()
         {
