@@ -68,5 +68,15 @@ namespace RenvoTec.Tests
 
             Assert.Equal(html.Replace("\"12\"", "\"345\""), Encoding.ASCII.GetString(result));
         }
+
+        [Fact]
+        public void AnInputBeforeTheNamedOneOnItsLineKeepsItsValue()
+        {
+            string html = "<form><input name=\"Other\" value=\"keep\"><input type=\"hidden\" name=\"FBPROJECTID\" value=\"12\"></form>";
+            byte[] result = HTMLHelper.GetHTMLAttribute(Encoding.ASCII.GetBytes(html),
+                new List<ReplaceField> { new ReplaceField { FieldName = "FBPROJECTID", NewValue = "345" } });
+
+            Assert.Equal(html.Replace("\"12\"", "\"345\""), Encoding.ASCII.GetString(result));
+        }
     }
 }
