@@ -154,8 +154,8 @@ Partial Public Class FBFunctions
   ''' <param name="Obj"></param>
   ''' <returns></returns>
   Public Shared Function SerializeToString(Obj As Object) As String
-    ' Bytes above 127 decode to '?', so only ASCII content round-trips through this string.
-    Dim Enc As New ASCIIEncoding()
+    ' The bytes are decoded as UTF-8, matching the encoding the serializer writes.
+    Dim Enc As New UTF8Encoding()
     Dim arData As Byte() = Serialize(Obj)
 
     Return Enc.GetString(arData)
