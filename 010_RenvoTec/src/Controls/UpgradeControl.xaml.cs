@@ -640,14 +640,14 @@ namespace RenvoTec.Controls
 
                             FileStream file = File.Create(entryPath);
 
-                            byte[] data = new byte[entry.Size];
+                            byte[] data = new byte[2048];
                             int count = 0;
                             while (true)
                             {
                                 int size = 2048;
-                                size = instream.Read(data, (int)Math.Min(entry.Size, count * 2048), (int)Math.Min(entry.Size - (int)(Math.Min(entry.Size, count * 2048)), 2048));
+                                size = instream.Read(data, 0, data.Length);
                                 if (size <= 0) break;
-                                file.Write(data, (int)Math.Min(entry.Size, count * 2048), size);
+                                file.Write(data, 0, size);
                                 count++;
                             }
                             file.Close();
