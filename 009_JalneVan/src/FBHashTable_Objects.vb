@@ -54,10 +54,10 @@ Public Class FBHashTable_Objects
 
         StructKey.Key = Key
 
-        ' Matching here uses StructKeyValue.CompareTo, which needs the same type and exact case,
-        ' so "abc" after "ABC" adds a second entry.
+        ' Matching goes through IndexOf, so keys match the same way GetValue finds them.
+        Dim ndx As Integer = IndexOf(Key)
         For i = 1 To UBound(KeyValues)
-            If KeyValues(i).CompareTo(StructKey) = 0 Then
+            If i = ndx Then
                 KeyValues(i).Value = Value
                 Exit Sub
             End If
@@ -158,14 +158,17 @@ Public Class FBHashTable_Objects
     Public Function IndexOf(Key As Object) As Integer
         Dim i As Integer
 
-        ' Only Integer and String keys are matched here, and 0 means not found because slot 0
-        ' never holds an entry.
+        ' Keys match as in GetValue, and 0 means not found because slot 0 never holds an entry.
         For i = 1 To UBound(KeyValues)
             If TypeOf Key Is Integer And TypeOf KeyValues(i).Key Is Integer Then
                 If CType(KeyValues(i).Key, Integer) = CType(Key, Integer) Then
                     Return i
                 End If
             ElseIf TypeOf Key Is Integer And TypeOf KeyValues(i).Key Is Long Then
+                If CType(KeyValues(i).Key, Long) = CType(Key, Long) Then
+                    Return i
+                End If
+            ElseIf TypeOf Key Is Long And TypeOf KeyValues(i).Key Is Long Then
                 If CType(KeyValues(i).Key, Long) = CType(Key, Long) Then
                     Return i
                 End If
@@ -187,8 +190,8 @@ Public Class FBHashTable_Objects
         If (i > -1) Then
             KeyValues(i).Key = Nothing
             KeyValues(i).Value = Nothing
-            ' n = 0 keeps the reserved slot even though its key is now Nothing.
-            KeyValues = KeyValues.Where(Function(c As StructKeyValue, n As Integer) n = 0 OrElse c.Key <> Nothing).ToArray
+            ' The found entry is dropped by position; n = 0 keeps the reserved slot.
+            KeyValues = KeyValues.Where(Function(c As StructKeyValue, n As Integer) n = 0 OrElse n <> i).ToArray
         End If
 
     End Function
@@ -262,11 +265,14 @@ Public Class FBHashTable_Objects
             If pKey Is Nothing And pKey2 IsNot Nothing Then Return -1
             If pKey Is Nothing And pKey2 Is Nothing Then Return 0
 
-            ' Keys of different types, Integer against Long included, are never equal and always
-            ' return -1.
+            ' Keys of different types, Integer against Long included, are never equal and sort
+            ' by type name.
             If ((TypeOf pKey Is Integer) And (TypeOf pKey2 Is Integer)) = False And
                 ((TypeOf pKey Is Long) And (TypeOf pKey2 Is Long)) = False And
-                ((TypeOf pKey Is String) And (TypeOf pKey2 Is String)) = False Then Return -1
+                ((TypeOf pKey Is String) And (TypeOf pKey2 Is String)) = False Then
+                Dim c As Integer = String.CompareOrdinal(pKey.GetType().FullName, pKey2.GetType().FullName)
+                Return If(c <> 0, c, -1)
+            End If
 
             ' Same-type keys use their own CompareTo, so strings compare case-sensitively.
             Return pKey.CompareTo(pKey2)
