@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Central administration (issue 30): a field renamed in its editor and saved with the admin
+''' Central administration: a field renamed in its editor and saved with the admin
 ''' viewer's Save is in the folder archive's Fields.xml once the window has closed and the
 ''' connection opened at login is closed after it, as the example host joins them. Run under Mono
 ''' with Xvfb and MONO_IOMAP=all.

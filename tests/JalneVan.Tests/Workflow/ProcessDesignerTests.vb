@@ -2,7 +2,7 @@ Imports JalneVan
 Imports JalneVan.Actions
 
 ''' <summary>
-''' The process designer's revisions and publishing (issue 31), through the business code the
+''' The process designer's revisions and publishing, through the business code the
 ''' designer's host calls, on a copy of the sample archive: a saved diagram is the route's latest
 ''' revision, which the designer opens; publishing a revision makes the route that the readers of
 ''' the latest published revision (BaseBusiness routing, FindAction, ChildRoute) route documents on.
