@@ -84,11 +84,11 @@ namespace CyreRa.FieldValueCriteria
         /// </summary>
         public override void BuildParameters(DynamicParameters dynamicParameters)
         {
-            dynamicParameters.Add("FieldID_" + this.UniqueID, FieldID, new DbType?(DbType.Int64), new ParameterDirection?(), null, null, null);
+            dynamicParameters.Add("FieldID_" + this.UniqueID, FieldID, DbType.Int64);
             if (PropertyValueFrom.HasValue)
-                dynamicParameters.Add("@" + PropertyNameFrom, PropertyValueFrom, new DbType?(DbType.DateTime), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@" + PropertyNameFrom, PropertyValueFrom, DbType.DateTime);
             if (PropertyValueTo.HasValue)
-                dynamicParameters.Add("@" + this.PropertyNameTo, PropertyValueTo, new DbType?(DbType.DateTime), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@" + this.PropertyNameTo, PropertyValueTo, DbType.DateTime);
         }
     }
     /// <summary>
@@ -155,11 +155,11 @@ namespace CyreRa.FieldValueCriteria
         }
         public override void BuildParameters(DynamicParameters dynamicParameters)
         {
-            dynamicParameters.Add("FieldID_" + this.UniqueID, FieldID, new DbType?(DbType.Int64), new ParameterDirection?(), null, null, null);
+            dynamicParameters.Add("FieldID_" + this.UniqueID, FieldID, DbType.Int64);
             if (PropertyValueFrom.HasValue)
-                dynamicParameters.Add("@" + PropertyNameFrom, PropertyValueFrom, new DbType?(DbType.Decimal), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@" + PropertyNameFrom, PropertyValueFrom, DbType.Decimal);
             if (PropertyValueTo.HasValue)
-                dynamicParameters.Add("@" + PropertyNameTo, PropertyValueTo, new DbType?(DbType.Decimal), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@" + PropertyNameTo, PropertyValueTo, DbType.Decimal);
         }
     }
     /// <summary>
@@ -227,11 +227,11 @@ namespace CyreRa.FieldValueCriteria
 
         public override void BuildParameters(DynamicParameters dynamicParameters)
         {
-            dynamicParameters.Add("FieldID_" + this.UniqueID, FieldID, new DbType?(DbType.Int64), new ParameterDirection?(), null, null, null);
+            dynamicParameters.Add("FieldID_" + this.UniqueID, FieldID, DbType.Int64);
             if (PropertyValueFrom.HasValue)
-                dynamicParameters.Add("@" + PropertyNameFrom, PropertyValueFrom, new DbType?(DbType.Int32), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@" + PropertyNameFrom, PropertyValueFrom, DbType.Int32);
             if (PropertyValueTo.HasValue)
-                dynamicParameters.Add("@" + PropertyNameTo, PropertyValueTo, new DbType?(DbType.Int32), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@" + PropertyNameTo, PropertyValueTo, DbType.Int32);
         }
     }
     /// <summary>
@@ -421,40 +421,40 @@ namespace CyreRa.FieldValueCriteria
 
         public override void BuildParameters(DynamicParameters dynamicParameters)
         {
-            dynamicParameters.Add("@FieldID_" + this.UniqueID, FieldID, new DbType?(DbType.Int64), new ParameterDirection?(), null, null, null);
+            dynamicParameters.Add("@FieldID_" + this.UniqueID, FieldID, DbType.Int64);
             if (StartsWithPercent && EndsWithPercent && !ContainsPipe)
             {
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueStartsAnsEndsWithPercent, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueStartsAnsEndsWithPercent, DbType.String);
             }
             else
             if (ContainsPipe)
             {
                 for (int i = 0; i < PipedValues.Length; i++)
                 {
-                    dynamicParameters.Add(String.Format("@PipedValues_{0}_{1}", UniqueID, i), PipedValues[i], new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
+                    dynamicParameters.Add(String.Format("@PipedValues_{0}_{1}", UniqueID, i), PipedValues[i], DbType.String);
                 }
             }
             else if (EndsWithTilde && !StartsWithExclamationPoint)
             {
-                dynamicParameters.Add("@PropertyValue_" + this.UniqueID, this.PropertyValue, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@PropertyValue_" + this.UniqueID, this.PropertyValue, DbType.String);
             }
             else
             if (EndsWithTilde && StartsWithExclamationPoint)
             {
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValue, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValue, DbType.String);
             }
             else
             if (StartsWithPercent == true)
             {
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueStartsAnsEndsWithPercent, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueStartsAnsEndsWithPercent, DbType.String);
             }
             else if (!EndsWithTilde && !StartsWithExclamationPoint)
             {
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueEndsWithPercent, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValueEndsWithPercent, DbType.String);
             }
             else if (!EndsWithTilde && StartsWithExclamationPoint)
             {
-                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValue, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("@PropertyValue_" + UniqueID, PropertyValue, DbType.String);
             }
         }
     }

@@ -30,8 +30,8 @@ namespace CyreRa.FileSearchCriteria
             // constructor.
             if (string.IsNullOrEmpty(this.Terms))
                 throw new Exception("Terms property cannot be blank");
-            dynamicParameters.Add("TermsVar_" + base.UniqueID, Terms, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
-            dynamicParameters.Add("ProjectIDVar_" + base.UniqueID, ProjectID, new DbType?(DbType.Int32), new ParameterDirection?(), null, null, null);
+            dynamicParameters.Add("TermsVar_" + base.UniqueID, Terms, DbType.String);
+            dynamicParameters.Add("ProjectIDVar_" + base.UniqueID, ProjectID, DbType.Int32);
         }
         public override string Where()
         {

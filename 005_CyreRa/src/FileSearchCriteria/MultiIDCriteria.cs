@@ -63,7 +63,7 @@ namespace CyreRa.FileSearchCriteria
             if (this.FileID == 0)
                 throw new Exception("FileID property cannot be 0");
             if (this.FileID != 0)
-                dynamicParameters.Add("FileID_" + base.UniqueID, FileID, new DbType?(DbType.Int32), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("FileID_" + base.UniqueID, FileID, DbType.Int32);
         }
         public override string Where()
         {
@@ -89,7 +89,7 @@ namespace CyreRa.FileSearchCriteria
             if (string.IsNullOrEmpty(Value))
                 throw new ArgumentException("Value property cannot be blank");
             if (Value != null)
-                dynamicParameters.Add("Value_" + base.UniqueID, Value, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("Value_" + base.UniqueID, Value, DbType.String);
         }
         public override string Where()
         {
@@ -119,7 +119,7 @@ namespace CyreRa.FileSearchCriteria
             if (string.IsNullOrEmpty(Value))
                 throw new ArgumentException("Value property cannot be blank");
             if (Value != null)
-                dynamicParameters.Add("Value_" + base.UniqueID, Value, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("Value_" + base.UniqueID, Value, DbType.String);
         }
         public override string Where()
         {
@@ -156,7 +156,7 @@ namespace CyreRa.FileSearchCriteria
             if (this.FieldID == 0)
                 throw new Exception("FieldID property cannot be 0");
             if (this.FieldID != 0)
-                dynamicParameters.Add("FieldID_" + base.UniqueID, FieldID, new DbType?(DbType.Int32), new ParameterDirection?(), null, null, null);
+                dynamicParameters.Add("FieldID_" + base.UniqueID, FieldID, DbType.Int32);
         }
         public override string Where()
         {
@@ -190,8 +190,8 @@ namespace CyreRa.FileSearchCriteria
             }
             if (string.IsNullOrEmpty(Keys))
                 throw new Exception("Keys property cannot be blank");
-            dynamicParameters.Add("KeysVar_" + base.UniqueID, Keys, new DbType?(DbType.String), new ParameterDirection?(), null, null, null);
-            dynamicParameters.Add("ProjectIDVar_" + base.UniqueID, ProjectID, new DbType?(DbType.Int32), new ParameterDirection?(), null, null, null);
+            dynamicParameters.Add("KeysVar_" + base.UniqueID, Keys, DbType.String);
+            dynamicParameters.Add("ProjectIDVar_" + base.UniqueID, ProjectID, DbType.Int32);
         }
         public override string PreStatement()
         {
