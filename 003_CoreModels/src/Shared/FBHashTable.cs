@@ -3,7 +3,6 @@ using System.Collections;
 using System.Data;
 using System.Xml.Schema;
 using System.Xml.Serialization;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace Core.Models.Shared
 {
@@ -138,19 +137,17 @@ namespace Core.Models.Shared
             {
                 if (Key is int && KeyValues[i].Key is int)
                 {
-                    if (Conversions.ToInteger(KeyValues[i].Key) == Conversions.ToInteger(Key))
+                    if ((int)KeyValues[i].Key == (int)Key)
                         return i;
                 }
                 else if (Key is int && KeyValues[i].Key is long)
                 {
-                    if (Conversions.ToLong(KeyValues[i].Key) == Conversions.ToLong(Key))
+                    if ((long)KeyValues[i].Key == (int)Key)
                         return i;
                 }
                 else if (Key is string && KeyValues[i].Key is string)
                 {
-                    if (Operators.ConditionalCompareObjectEqual(KeyValues[i].Key.ToString().ToUpper(),
-                                                                Key.ToString().ToUpper(),
-                                                                false))
+                    if (KeyValues[i].Key.ToString().ToUpper() == Key.ToString().ToUpper())
                         return i;
                 }
             }

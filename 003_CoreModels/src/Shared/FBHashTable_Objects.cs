@@ -4,7 +4,6 @@ using System.Linq;
 using System.Data;
 using System.Xml.Schema;
 using System.Xml.Serialization;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace Core.Models.Shared
 {
@@ -27,24 +26,22 @@ namespace Core.Models.Shared
             {
                 if (Key is int && KeyValues[i].Key is int)
                 {
-                    if (Conversions.ToInteger(KeyValues[i].Key) == Conversions.ToInteger(Key))
+                    if ((int)KeyValues[i].Key == (int)Key)
                         return KeyValues[i].Value;
                 }
                 else if (Key is int && KeyValues[i].Key is long)
                 {
-                    if (Conversions.ToLong(KeyValues[i].Key) == Conversions.ToLong(Key))
+                    if ((long)KeyValues[i].Key == (int)Key)
                         return KeyValues[i].Value;
                 }
                 else if (Key is long && KeyValues[i].Key is long)
                 {
-                    if (Conversions.ToLong(KeyValues[i].Key) == Conversions.ToLong(Key))
+                    if ((long)KeyValues[i].Key == (long)Key)
                         return KeyValues[i].Value;
                 }
                 else if (Key is string && KeyValues[i].Key is string)
                 {
-                    if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(KeyValues[i].Key.ToString().ToUpper(),
-                                                                                      Key.ToString().ToUpper(),
-                                                                                      false)))
+                    if (KeyValues[i].Key.ToString().ToUpper() == Key.ToString().ToUpper())
                         return KeyValues[i].Value;
                 }
             }
@@ -172,24 +169,22 @@ namespace Core.Models.Shared
             {
                 if (Key is int && KeyValues[i].Key is int)
                 {
-                    if (Conversions.ToInteger(KeyValues[i].Key) == Conversions.ToInteger(Key))
+                    if ((int)KeyValues[i].Key == (int)Key)
                         return i;
                 }
                 else if (Key is int && KeyValues[i].Key is long)
                 {
-                    if (Conversions.ToLong(KeyValues[i].Key) == Conversions.ToLong(Key))
+                    if ((long)KeyValues[i].Key == (int)Key)
                         return i;
                 }
                 else if (Key is long && KeyValues[i].Key is long)
                 {
-                    if (Conversions.ToLong(KeyValues[i].Key) == Conversions.ToLong(Key))
+                    if ((long)KeyValues[i].Key == (long)Key)
                         return i;
                 }
                 else if (Key is string && KeyValues[i].Key is string)
                 {
-                    if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(KeyValues[i].Key.ToString().ToUpper(),
-                                                                                      Key.ToString().ToUpper(),
-                                                                                      false)))
+                    if (KeyValues[i].Key.ToString().ToUpper() == Key.ToString().ToUpper())
                         return i;
                 }
             }
