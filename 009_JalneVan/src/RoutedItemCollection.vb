@@ -140,7 +140,7 @@ Partial Public Class RoutedItemCollection
                         If FBFunctions.IsValidColumn(dr, "RouteName") Then .RouteName = CType(dr("RouteName"), String)
                         If FBFunctions.IsValidColumn(dr, "UserName") Then .UserName = CType(dr("UserName"), String)
                         If FBFunctions.IsValidColumn(dr, "ByUserName") Then .ByUserName = CType(dr("ByUserName"), String)
-                        If FBFunctions.IsValidColumn(dr, "StreamGUID") Then .StreamGUID = CType(CType(IIf(dr("StreamGUID") Is Nothing, "", dr("StreamGUID")), String), String)
+                        If FBFunctions.IsValidColumn(dr, "StreamGUID") Then .StreamGUID = CType(IIf(dr("StreamGUID") Is Nothing, "", dr("StreamGUID")), String)
                         If FBFunctions.IsValidColumn(dr, "StepDescription") Then .StepDescription = CType(dr("StepDescription"), String)
                         If FBFunctions.IsValidColumn(dr, "CompletedStepTaskID") Then .CompletedStepTaskID = CType(dr("CompletedStepTaskID"), Long)
                         Dim lp As Integer
