@@ -77,7 +77,7 @@ namespace EvraLin
                 // always written back as little-endian.
                 header.Values.MagicNumber = 0x4949;
                 header.Values.Version = HelperFunctions.ByteSwap16(header.Values.Version);
-                header.Values.DirectoryOffset = (uint)HelperFunctions.ByteSwap32(header.Values.DirectoryOffset);
+                header.Values.DirectoryOffset = HelperFunctions.ByteSwap32(header.Values.DirectoryOffset);
             }
 
             // Checked only after any swap, so a big-endian file holding 42 passes; a file of fewer
@@ -195,7 +195,7 @@ namespace EvraLin
                                 strip.DataDestinationOffset = workUInt32.Values.UnsignedInt;
                                 if (bigEndian)
                                 {
-                                    strip.DataDestinationOffset = (uint)HelperFunctions.ByteSwap32(strip.DataDestinationOffset);
+                                    strip.DataDestinationOffset = HelperFunctions.ByteSwap32(strip.DataDestinationOffset);
                                 }
 
                                 if (i2 > 0) strip_Previous.Next = strip;
@@ -232,8 +232,8 @@ namespace EvraLin
                                     UnsignedIntInt = workUInt32.Values.UnsignedInt;
                                     Entry_Offset += uint_Struct_Size;
 
-                                    if (bigEndian) UnsignedIntInt = (uint)HelperFunctions.ByteSwap32(UnsignedIntInt);
-                                    strip.DataLength = (uint)UnsignedIntInt;
+                                    if (bigEndian) UnsignedIntInt = HelperFunctions.ByteSwap32(UnsignedIntInt);
+                                    strip.DataLength = UnsignedIntInt;
                                 }
                                 else if (entry.Values.Type == 3)
                                 {
@@ -508,7 +508,7 @@ namespace EvraLin
                         if (JpegIFOffset > 0 && JpegIFByteCount != 0)
                         {
                             CheckRange(tiffBytes, (ulong)JpegIFOffset, (ulong)JpegIFByteCount);
-                            entryStrip.DataLength = (uint)JpegIFByteCount;
+                            entryStrip.DataLength = JpegIFByteCount;
                             entryStrip.Data = new byte[entryStrip.DataLength];
                             Array.Copy(tiffBytes, JpegIFOffset, entryStrip.Data, 0, entryStrip.DataLength);
                             JpegIFByteCount = 0;
@@ -524,7 +524,7 @@ namespace EvraLin
                 Entry_Offset = workUInt32.Values.UnsignedInt;
                 if (bigEndian)
                 {
-                    Entry_Offset = (uint)HelperFunctions.ByteSwap32(Entry_Offset);
+                    Entry_Offset = HelperFunctions.ByteSwap32(Entry_Offset);
                 }
             }
 
