@@ -60,7 +60,6 @@ namespace EvraLin
             uint header_Struct_Size = (uint)Marshal.SizeOf(typeof(Header_Struct));
             uint uint_Struct_Size = (uint)Marshal.SizeOf(typeof(UInt_Struct));
             uint ushort_Struct_Size = (uint)Marshal.SizeOf(typeof(UShort_Struct));
-            uint AByte_Size = (uint)Marshal.SizeOf(typeof(Byte));
 
             // The header is read with the host's little-endian layout; a big-endian file is
             // detected by its byte-order mark and each field is swapped by hand after reading.
@@ -617,7 +616,6 @@ namespace EvraLin
                         entry.Values.Offset = entryStrip.Values.Offset;
                         Directory_TIFF qt = null;
                         Directory_TIFF dct = null;
-                        Directory_TIFF ac = entryStrip;
                         Directory_TIFF strip_byte = null;
                         Directory_TIFF jpeg_if = null;
                         Directory_TIFF ssssss = null;
@@ -788,7 +786,6 @@ namespace EvraLin
                                     {
                                         // Two bytes of the uint length are written; on a
                                         // little-endian host these are its low half.
-                                        ushort tmp = (ushort)strip.DataLength;
                                         output.Write(BitConverter.GetBytes(strip.DataLength), 0, (int)ushort_Struct_Size);
                                         strip = strip.Next;
                                     }
