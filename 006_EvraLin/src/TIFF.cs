@@ -618,9 +618,9 @@ namespace EvraLin
                         Directory_TIFF dct = null;
                         Directory_TIFF strip_byte = null;
                         Directory_TIFF jpeg_if = null;
-                        Directory_TIFF ssssss = null;
+                        Directory_TIFF entryBefore = null;
                         // jpeg_if ends up as the entry just before the 513 entry, taken from the
-                        // value ssssss held in the step before.
+                        // value entryBefore held in the step before.
                         for (Directory_TIFF entryC = page.FirstDirEntry; entryC != null; entryC = entryC.Next)
                         {
                             if (entryC.Values.Tag == 512)
@@ -630,8 +630,8 @@ namespace EvraLin
                             if (entryC.Values.Tag == 279)
                                 strip_byte = entryC;
                             if (entryC.Values.Tag == 513)
-                                jpeg_if = ssssss;
-                            ssssss = entryC;
+                                jpeg_if = entryBefore;
+                            entryBefore = entryC;
                         }
                         if (qt == null)
                         {
