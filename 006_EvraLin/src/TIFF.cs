@@ -830,14 +830,14 @@ namespace EvraLin
         public static List<Document> Split(Document document)
         {
             Page page = document.FirstPage;
-            Page pagecount = null;
+            Page nextPage = null;
             List<Document> splitDocs = new List<Document>();
             while (page != null)
             {
-                pagecount = page.Next;
+                nextPage = page.Next;
                 page.Next = null;
                 splitDocs.Add(new Document(page));
-                page = pagecount;
+                page = nextPage;
             }
             return splitDocs;
         }
