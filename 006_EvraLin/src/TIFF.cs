@@ -1053,7 +1053,7 @@ namespace EvraLin
                 Directory_TIFF dirEntry = page.FirstDirEntry;
                 Directory_TIFF STRIP_OFFSETS = null;
                 Directory_TIFF JPEG_TABLES = null;
-                Directory_TIFF BITS_PER_SAMPLE = null;
+                Directory_TIFF ROWS_PER_STRIP = null;
                 Directory_TIFF IMAGE_LENGTH = null;
                 Directory_TIFF STRIP_BYTE_COUNTS = null;
                 Directory_TIFF JPEG_INTERCHANGE_FORMAT_OFFSET = null;
@@ -1075,7 +1075,7 @@ namespace EvraLin
                     }
                     if (dirEntry.Values.Tag == 278)
                     {
-                        BITS_PER_SAMPLE = dirEntry;
+                        ROWS_PER_STRIP = dirEntry;
                     }
                     if (dirEntry.Values.Tag == 279)
                     {
