@@ -1200,8 +1200,8 @@ namespace EvraLin
         public static bool DetectJPEG6_IF_Strips_QTables_DCTables_ACTables(Document document)
         {
             Directory_TIFF dirEntry = document.FirstPage.FirstDirEntry;
+            Directory_TIFF JPEG_PROC = null;
             Directory_TIFF JPEG_INTERCHANGE_FORMAT_OFFSET = null;
-            Directory_TIFF JPEG_INTERCHANGE_FORMAT_BYTE_COUNT = null;
             Directory_TIFF JPEG_Q_TABLES = null;
             Directory_TIFF JPEG_DC_TABLES = null;
             Directory_TIFF JPEG_AC_TABLES = null;
@@ -1209,8 +1209,8 @@ namespace EvraLin
 
             while (dirEntry != null)
             {
-                if (dirEntry.Values.Tag == 512) JPEG_INTERCHANGE_FORMAT_OFFSET = dirEntry;
-                if (dirEntry.Values.Tag == 513) JPEG_INTERCHANGE_FORMAT_BYTE_COUNT = dirEntry;
+                if (dirEntry.Values.Tag == 512) JPEG_PROC = dirEntry;
+                if (dirEntry.Values.Tag == 513) JPEG_INTERCHANGE_FORMAT_OFFSET = dirEntry;
                 if (dirEntry.Values.Tag == 519) JPEG_Q_TABLES = dirEntry;
                 if (dirEntry.Values.Tag == 520) JPEG_DC_TABLES = dirEntry;
                 if (dirEntry.Values.Tag == 521) JPEG_AC_TABLES = dirEntry;
@@ -1220,8 +1220,8 @@ namespace EvraLin
             }
             // All six tags must be present; the non-short-circuit operators make no difference
             // here since every operand is a plain null test.
-            if (JPEG_INTERCHANGE_FORMAT_OFFSET != null &
-                JPEG_INTERCHANGE_FORMAT_BYTE_COUNT != null &
+            if (JPEG_PROC != null &
+                JPEG_INTERCHANGE_FORMAT_OFFSET != null &
                 JPEG_Q_TABLES != null &
                 JPEG_DC_TABLES != null &
                 JPEG_AC_TABLES != null &
