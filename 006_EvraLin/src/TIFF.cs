@@ -35,7 +35,7 @@ namespace EvraLin
             UInt32 Strip_Pos;
             UInt32 JpegIFOffset;
             UInt32 JpegIFByteCount;
-            UInt32 UnsignedShortShort;
+            UInt32 UnsignedIntElement;
             UInt32 UnsignedIntInt;
 
             long PageCounter = 0;
@@ -147,7 +147,7 @@ namespace EvraLin
                     if (bigEndian)
                     {
                         entry.Values.Tag = HelperFunctions.ByteSwap16(entry.Values.Tag);
-                        if (entry.Values.Tag == 297) UnsignedShortShort = 0;
+                        if (entry.Values.Tag == 297) UnsignedIntElement = 0;
                         entry.Values.Type = HelperFunctions.ByteSwap16(entry.Values.Type);
                         entry.Values.Count = HelperFunctions.ByteSwap32(entry.Values.Count);
                         if (((entry.Values.Type == 1 || entry.Values.Type == 2 || entry.Values.Type == 7) && entry.Values.Count > 4) || entry.Values.Type == 4 || entry.Values.Type == 5)
@@ -378,9 +378,9 @@ namespace EvraLin
                                     for (uint k = 0; k < entry.DataLength; k += uint_Struct_Size)
                                     {
                                         workUInt32 = new UInt(entry.Data, k);
-                                        UnsignedShortShort = workUInt32.Values.UnsignedInt;
-                                        UnsignedShortShort = HelperFunctions.ByteSwap32(UnsignedShortShort);
-                                        Array.Copy(BitConverter.GetBytes(UnsignedShortShort), 0, entry.Data, k, uint_Struct_Size);
+                                        UnsignedIntElement = workUInt32.Values.UnsignedInt;
+                                        UnsignedIntElement = HelperFunctions.ByteSwap32(UnsignedIntElement);
+                                        Array.Copy(BitConverter.GetBytes(UnsignedIntElement), 0, entry.Data, k, uint_Struct_Size);
                                     }
                                 }
 
@@ -408,9 +408,9 @@ namespace EvraLin
                                     for (uint k = 0; k < entry.DataLength; k += uint_Struct_Size)
                                     {
                                         workUInt32 = new UInt(entry.Data, k);
-                                        UnsignedShortShort = workUInt32.Values.UnsignedInt;
-                                        UnsignedShortShort = HelperFunctions.ByteSwap32(UnsignedShortShort);
-                                        Array.Copy(BitConverter.GetBytes(UnsignedShortShort), 0, entry.Data, k, uint_Struct_Size);
+                                        UnsignedIntElement = workUInt32.Values.UnsignedInt;
+                                        UnsignedIntElement = HelperFunctions.ByteSwap32(UnsignedIntElement);
+                                        Array.Copy(BitConverter.GetBytes(UnsignedIntElement), 0, entry.Data, k, uint_Struct_Size);
                                     }
                                 }
 
