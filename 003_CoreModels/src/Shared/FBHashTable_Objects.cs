@@ -105,8 +105,7 @@ namespace Core.Models.Shared
         {
             get
             {
-                object aa = GetValue(FieldNumber);
-                return aa.ToString();
+                return GetValue(FieldNumber).ToString();
             }
 
             set
