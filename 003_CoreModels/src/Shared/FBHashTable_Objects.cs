@@ -51,8 +51,6 @@ namespace Core.Models.Shared
 
         public void SetValue(object Key, object Value)
         {
-            StructKeyValue L = new StructKeyValue();
-            L.Key = Key;
             StructKeyValue[] b;
             int ndx = IndexOf(Key);
             for (int i = 1, loopTo = KeyValues.GetUpperBound(0); i <= loopTo; i++)
