@@ -50,10 +50,10 @@ namespace Core.Extensions
                     }
                     else
                     {
-                        if (!ExceptionList.Contains("," + info.Name.ToString().ToUpper() + ","))
+                        if (!ExceptionList.Contains("," + info.Name.ToUpper() + ","))
                         {
                             ColCount++;
-                            string columnName = info.Name.ToString();
+                            string columnName = info.Name;
                             Type t = info.PropertyType;
                             dt.Columns.Add(new DataColumn(columnName, t));
                         }
@@ -89,7 +89,7 @@ namespace Core.Extensions
                         }
                         else
                         {
-                            if (info.PropertyType.Name != "Nullable`1" && !ExceptionList.Contains("," + info.Name.ToString().ToUpper() + ","))
+                            if (info.PropertyType.Name != "Nullable`1" && !ExceptionList.Contains("," + info.Name.ToUpper() + ","))
                             {
                                 rowArray[ColIndex] = info.GetValue(iListItem, null);
                                 // The type name is matched as text, so both DateTime and a boxed
