@@ -1451,7 +1451,7 @@ namespace RenvoTec.Controls
             try
             {
                 DirectoryEntry parent = new DirectoryEntry(metabasePath);
-                string c = parent.SchemaClassName.ToString();
+                string c = parent.SchemaClassName;
 
                 // The parent must be a site or virtual directory node, judged by the suffix of its
                 // schema class name.
@@ -1484,7 +1484,7 @@ namespace RenvoTec.Controls
             try
             {
                 DirectoryEntry entry = new DirectoryEntry(metabasePath);
-                if (entry.SchemaClassName.ToString().EndsWith("VirtualDir"))
+                if (entry.SchemaClassName.EndsWith("VirtualDir"))
                 {
                     // AppCreate3 takes the application mode, the pool name, and whether to create
                     // the pool when it is missing.

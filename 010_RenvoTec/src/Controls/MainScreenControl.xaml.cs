@@ -51,7 +51,7 @@ namespace RenvoTec.Controls
 
                 // The settings file lives in the roaming application data folder and is named
                 // after the executing assembly, with ".settings" appended when read or written.
-                FileInfo fileinfo = new FileInfo(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\\" + Assembly.GetExecutingAssembly().GetName().Name.ToString());
+                FileInfo fileinfo = new FileInfo(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\\" + Assembly.GetExecutingAssembly().GetName().Name);
 
                 this.apppath = fileinfo.FullName;
 
