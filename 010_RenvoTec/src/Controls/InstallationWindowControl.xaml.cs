@@ -1451,13 +1451,13 @@ namespace RenvoTec.Controls
             try
             {
                 DirectoryEntry parent = new DirectoryEntry(metabasePath);
-                string c = parent.SchemaClassName;
+                string schemaClassName = parent.SchemaClassName;
 
                 // The parent must be a site or virtual directory node, judged by the suffix of its
                 // schema class name.
-                if (c.EndsWith("Server") || c.EndsWith("VirtualDir"))
+                if (schemaClassName.EndsWith("Server") || schemaClassName.EndsWith("VirtualDir"))
                 {
-                    DirectoryEntry newVDir = parent.Children.Add(vDirName, c.Replace("Service", "VirtualDir"));
+                    DirectoryEntry newVDir = parent.Children.Add(vDirName, schemaClassName.Replace("Service", "VirtualDir"));
 
                     newVDir.Properties["Path"][0] = physicalPath;
                     newVDir.Properties["AccessScript"][0] = true;
