@@ -537,7 +537,7 @@ namespace RenvoTec.Controls
                 ZipInputStream zis = new ZipInputStream(fs);
                 ze = zis.GetNextEntry();
 
-                MemoryStream streamWriter = new MemoryStream();
+                MemoryStream entryBuffer = new MemoryStream();
                 while (ze != null)
                 {
                     // Invoke is synchronous, so the lambda reads ze before the loop moves on to
@@ -573,15 +573,15 @@ namespace RenvoTec.Controls
                             File.Delete(entryPath);
                         }
 
-                        FileStream streamWriter1 = File.Create(entryPath);
+                        FileStream entryFile = File.Create(entryPath);
                         // The buffer is reused across entries, so SetLength(0) drops the previous
                         // entry. CopyTo on the zip stream reads only to the end of the current
                         // entry.
-                        streamWriter.SetLength(0);
-                        zis.CopyTo(streamWriter);
-                        string _file = Encoding.ASCII.GetString(streamWriter.GetBuffer(), 0, (int)streamWriter.Length);
-                        streamWriter.WriteTo(streamWriter1);
-                        streamWriter1.Close();
+                        entryBuffer.SetLength(0);
+                        zis.CopyTo(entryBuffer);
+                        string _file = Encoding.ASCII.GetString(entryBuffer.GetBuffer(), 0, (int)entryBuffer.Length);
+                        entryBuffer.WriteTo(entryFile);
+                        entryFile.Close();
                     }
                     ze = zis.GetNextEntry();
                 }
