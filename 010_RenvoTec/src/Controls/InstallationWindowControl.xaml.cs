@@ -579,7 +579,6 @@ namespace RenvoTec.Controls
                         // entry.
                         entryBuffer.SetLength(0);
                         zis.CopyTo(entryBuffer);
-                        string _file = Encoding.ASCII.GetString(entryBuffer.GetBuffer(), 0, (int)entryBuffer.Length);
                         entryBuffer.WriteTo(entryFile);
                         entryFile.Close();
                     }
