@@ -218,8 +218,8 @@ namespace RenvoTec.Controls {
             ProdProject.Files.Fill();
             // TotalCount drives the loop. Documents are filled for every file here, so a later
             // release-notes or ZIP lookup can re-filter them.
-            long appLogins1 = ProdProject.Files.TotalCount;
-            for (int i = 0; i < appLogins1; i++) {
+            long fileCount = ProdProject.Files.TotalCount;
+            for (int i = 0; i < fileCount; i++) {
                 JalneVan.File prodFile = ProdProject.Files[i];
                 prodFile.Documents.Fill();
                 ExtendedFBFile FBFile = new ExtendedFBFile();
