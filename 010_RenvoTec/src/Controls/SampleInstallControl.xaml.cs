@@ -418,12 +418,12 @@ namespace RenvoTec.Controls
                 var connectionString = "Persist Security Info=True;Initial Catalog=" + database + ";Data Source=" + server + ";User ID=" + userid + ";Password=" + password + ";MultipleActiveResultSets=True;";
 
 
-                var psh = new DirectoryInfo(path)?.ToString() + "/Web.config";
+                var webConfigPath = new DirectoryInfo(path)?.ToString() + "/Web.config";
                 XmlDocument xmldoc = new XmlDocument();
                 // With no resolver, the load does not fetch external DTDs or entities referenced
                 // by the file.
                 xmldoc.XmlResolver = null;
-                xmldoc.Load(psh);
+                xmldoc.Load(webConfigPath);
 
                 // Throws if no connection string named FBAll exists. The catch below then leaves
                 // the file unsaved.
@@ -439,7 +439,7 @@ namespace RenvoTec.Controls
                 // A new SiteName entry is appended on every run, so repeated runs add more than
                 // one.
                 node.AppendChild(anode);
-                xmldoc.Save(psh);
+                xmldoc.Save(webConfigPath);
             }
             catch (Exception ex)
             {
