@@ -177,22 +177,22 @@ namespace RenvoTec.Controls
 
                     // The site's own "FBAll" connection string is preferred; when absent, the
                     // first connection string in web.config is used instead.
-                    XmlNode toppagepagepath = doc.SelectSingleNode("/configuration/connectionStrings/add[@name='FBAll']/@connectionString");
+                    XmlNode connectionStringNode = doc.SelectSingleNode("/configuration/connectionStrings/add[@name='FBAll']/@connectionString");
 
-                    if (toppagepagepath == null)
+                    if (connectionStringNode == null)
                     {
-                        toppagepagepath = doc.SelectSingleNode("/configuration/connectionStrings/add[1]/@connectionString");
+                        connectionStringNode = doc.SelectSingleNode("/configuration/connectionStrings/add[1]/@connectionString");
                     }
 
                     // Neither lookup found a connection string, so the site cannot be described;
                     // the exception propagates to the Loaded handler, which lists the site with
                     // only its name and location.
-                    if (toppagepagepath == null)
+                    if (connectionStringNode == null)
                     {
                         throw new Exception("Could not find Connection String in web.config");
                     }
 
-                    string connectionstring = toppagepagepath.Value;
+                    string connectionstring = connectionStringNode.Value;
 
                     string servername = null;
 
