@@ -39,9 +39,9 @@ namespace DiagramDesigner
             {
                 InitializeComponent();
             }
-            catch (Exception EXan)
+            catch (Exception ex)
             {
-                MessageBox.Show(EXan.Message);
+                MessageBox.Show(ex.Message);
             }
 
             // The handlers are attached after InitializeComponent because MyDesigner exists only
