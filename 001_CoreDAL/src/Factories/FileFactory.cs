@@ -503,7 +503,7 @@ namespace Core.DAL.Factories
                             }
                         }
 
-                        var sql2 = new
+                        var param2 = new
                         {
                             file.FileID,
                             file.ProjectId,
@@ -543,7 +543,7 @@ namespace Core.DAL.Factories
 
 
 
-                        sqlConnection.Query("FB_Files_Save", sql2, transaction, commandType: CommandType.StoredProcedure);
+                        sqlConnection.Query("FB_Files_Save", param2, transaction, commandType: CommandType.StoredProcedure);
 
                         transaction.Commit();
                     }
