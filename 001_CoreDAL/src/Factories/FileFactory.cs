@@ -181,7 +181,7 @@ namespace Core.DAL.Factories
                                     Status = FileStatus.Deleted
                                 };
                                 var fileFactoryChild = new FileFactory();
-                                var c = fileFactoryChild.DeleteFile(childFileFilter,sqlconn);
+                                fileFactoryChild.DeleteFile(childFileFilter,sqlconn);
                             }
                         }
 
