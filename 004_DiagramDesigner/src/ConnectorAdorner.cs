@@ -91,9 +91,9 @@ namespace DiagramDesigner
                     // A non-empty title on a ProcessStep sink replaces the numbered label.
                     if (this.HitConnector.ParentDesignerItem.Content is ProcessStep)
                     {
-                        string tt = ((ProcessStep)this.HitConnector.ParentDesignerItem.Content).TitleText;
-                        if (!string.IsNullOrEmpty(tt))
-                            labelText = tt;
+                        string titleText = ((ProcessStep)this.HitConnector.ParentDesignerItem.Content).TitleText;
+                        if (!string.IsNullOrEmpty(titleText))
+                            labelText = titleText;
                     }
 
                     Connection connection = new Connection(sourceConnector, sinkConnector, labelText, IsConnectionYN(sourceConnector));
