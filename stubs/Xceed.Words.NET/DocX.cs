@@ -48,7 +48,7 @@ namespace Xceed.Words.NET
         public void SaveAs(Stream output)
         {
             _doc.Save();
-            var copy = (WordprocessingDocument)_doc.Clone(output);
+            var copy = _doc.Clone(output);
             copy.Dispose();
         }
 
