@@ -17,8 +17,8 @@ Public NotInheritable Class frmSplash
     ''' </summary>
     Private Sub LoadSplashImage()
         Try
-            Dim MyFI As IO.DirectoryInfo = New IO.DirectoryInfo(Application.StartupPath)
-            Dim FIs() As IO.FileInfo = MyFI.GetFiles("splash.*")
+            Dim StartupFolder As IO.DirectoryInfo = New IO.DirectoryInfo(Application.StartupPath)
+            Dim FIs() As IO.FileInfo = StartupFolder.GetFiles("splash.*")
             If FIs.Length > 0 Then
                 Me.MainLayoutPanel.BackgroundImage = Image.FromFile(Application.StartupPath & "\" & FIs(0).Name)
             End If
