@@ -1,4 +1,4 @@
-// Namespaces that files of the first commit import and that hold nothing the designer uses: each keeps one internal
+// Namespaces that the designer's files import and that hold nothing the designer uses: each keeps one internal
 // marker type so the imports stand.
 namespace FBDiagramDesigner
 {

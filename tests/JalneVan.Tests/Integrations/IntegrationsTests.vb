@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports JalneVan
 
 ''' <summary>
-''' Barcode sheets read back (J27) and TIFF to PDF conversion (J50), through the first commit's
+''' Barcode sheets read back (J27) and TIFF to PDF conversion (J50), through
 ''' Document.ReadBarcodes and FBFunctions.ConvertToPDF.
 ''' </summary>
 Public Class IntegrationsTests
