@@ -1872,126 +1872,126 @@ Namespace Data
         ''' </summary>
         Public Overrides Function SaveObjectItem_Annotation(annotation As Annotation) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(annotation, Annotation))
+            byteData = FBFunctions.Serialize(annotation)
             Dim ret As Long = FbWebService.SaveObjectItem(39, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_AnonVisit(AnonVisit As JalneVan.AnonVisit) As String
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(AnonVisit, AnonVisit))
+            byteData = FBFunctions.Serialize(AnonVisit)
             Dim ret As String = CStr(FbWebService.SaveObjectItem(204, byteData))
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_AnonVisitStatus(AnonVisitStatus As JalneVan.AnonVisitStatus) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(AnonVisitStatus, AnonVisitStatus))
+            byteData = FBFunctions.Serialize(AnonVisitStatus)
             Dim ret As Long = FbWebService.SaveObjectItem(206, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_AnonFormHist(AnonFormHist As JalneVan.AnonFormHist) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(AnonFormHist, AnonFormHist))
+            byteData = FBFunctions.Serialize(AnonFormHist)
             Dim ret As Long = FbWebService.SaveObjectItem(208, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_AnonFormHistStatus(AnonFormHistStatus As JalneVan.AnonFormHistStatus) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(AnonFormHistStatus, AnonFormHistStatus))
+            byteData = FBFunctions.Serialize(AnonFormHistStatus)
             Dim ret As Long = FbWebService.SaveObjectItem(210, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_AnonFormData(AnonFormData As JalneVan.AnonFormData) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(AnonFormData, AnonFormData))
+            byteData = FBFunctions.Serialize(AnonFormData)
             Dim ret As Long = FbWebService.SaveObjectItem(226, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_AnonResetPasswordToken(AnonResetPasswordToken As JalneVan.AnonResetPasswordToken) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(AnonResetPasswordToken, AnonResetPasswordToken))
+            byteData = FBFunctions.Serialize(AnonResetPasswordToken)
             Dim ret As Long = FbWebService.SaveObjectItem(212, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Archive(archive As Archive) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(archive, Archive))
+            byteData = FBFunctions.Serialize(archive)
             Dim ret As Long = FbWebService.SaveObjectItem(7, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Audit(audit As Audit) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(audit, Audit))
+            byteData = FBFunctions.Serialize(audit)
             Dim ret As Long = FbWebService.SaveObjectItem(8, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_AutomationEvent(automationEvent As AutomationEvent) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(automationEvent, AutomationEvent))
+            byteData = FBFunctions.Serialize(automationEvent)
             Dim ret As Long = FbWebService.SaveObjectItem(133, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Batch(batch As Batch) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(batch, Batch))
+            byteData = FBFunctions.Serialize(batch)
             Dim ret As Long = FbWebService.SaveObjectItem(9, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Box(box As Box) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(box, Box))
+            byteData = FBFunctions.Serialize(box)
             Dim ret As Long = FbWebService.SaveObjectItem(10, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_CAR(car As CAR) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(car, CAR))
+            byteData = FBFunctions.Serialize(car)
             Dim ret As Long = FbWebService.SaveObjectItem(11, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ChecklistDef(checklistDef As ChecklistDef) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(checklistDef, ChecklistDef))
+            byteData = FBFunctions.Serialize(checklistDef)
             Dim ret As Long = FbWebService.SaveObjectItem(25, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ChecklistItem(checklistItem As ChecklistItem) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(checklistItem, ChecklistItem))
+            byteData = FBFunctions.Serialize(checklistItem)
             Dim ret As Long = FbWebService.SaveObjectItem(12, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Checkout(checkout As Checkout) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(checkout, Checkout))
+            byteData = FBFunctions.Serialize(checkout)
             Dim ret As Long = FbWebService.SaveObjectItem(13, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Dashboard(dashboard As Dashboard) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(dashboard, Dashboard))
+            byteData = FBFunctions.Serialize(dashboard)
             Dim ret As Long = FbWebService.SaveObjectItem(145, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_DataType(datatype As DataType) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(datatype, DataType))
+            byteData = FBFunctions.Serialize(datatype)
             Dim ret As Long = FbWebService.SaveObjectItem(256, byteData)
             Return ret
         End Function
@@ -2005,7 +2005,7 @@ Namespace Data
 
         Public Overrides Function SaveObjectItem_Divider(divider As Divider) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(divider, Divider))
+            byteData = FBFunctions.Serialize(divider)
             Dim ret As Long = FbWebService.SaveObjectItem(14, byteData)
             Return ret
         End Function
@@ -2025,7 +2025,7 @@ Namespace Data
 
 
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(document, Document))
+            byteData = FBFunctions.Serialize(document)
             ' The record must be saved first, because the upload URL below needs the ID the server
             ' returns.
             Dim documentId As Long = FbWebService.SaveObjectItem(6, byteData)
@@ -2113,21 +2113,21 @@ Namespace Data
 
         Public Overrides Function SaveObjectItem_DocLocation(docLocation As DocLocation) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(docLocation, DocLocation))
+            byteData = FBFunctions.Serialize(docLocation)
             Dim ret As Long = FbWebService.SaveObjectItem(15, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_DocumentComment(documentComment As DocumentComment) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(documentComment, DocumentComment))
+            byteData = FBFunctions.Serialize(documentComment)
             Dim ret As Long = FbWebService.SaveObjectItem(200, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_DocumentRel(documentRel As DocumentRel) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(documentRel, DocumentRel))
+            byteData = FBFunctions.Serialize(documentRel)
             Dim ret As Long = FbWebService.SaveObjectItem(16, byteData)
             Return ret
         End Function
@@ -2135,105 +2135,105 @@ Namespace Data
 
         Public Overrides Function SaveObjectItem_DocumentSec(documentSec As DocumentSec) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(documentSec, DocumentSec))
+            byteData = FBFunctions.Serialize(documentSec)
             Dim ret As Long = FbWebService.SaveObjectItem(17, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_SubDivider(subDivider As SubDivider) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(subDivider, SubDivider))
+            byteData = FBFunctions.Serialize(subDivider)
             Dim ret As Long = FbWebService.SaveObjectItem(188, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_DocumentSig(documentSig As DocumentSig) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(documentSig, DocumentSig))
+            byteData = FBFunctions.Serialize(documentSig)
             Dim ret As Long = FbWebService.SaveObjectItem(18, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Eform(eform As Eform) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(eform, Eform))
+            byteData = FBFunctions.Serialize(eform)
             Dim ret As Long = FbWebService.SaveObjectItem(20, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_EformProcess(eformProcess As EformProcess) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(eformProcess, EformProcess))
+            byteData = FBFunctions.Serialize(eformProcess)
             Dim ret As Long = FbWebService.SaveObjectItem(92, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_EformProcessStep(eformProcessStep As EformProcessStep) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(eformProcessStep, EformProcessStep))
+            byteData = FBFunctions.Serialize(eformProcessStep)
             Dim ret As Long = FbWebService.SaveObjectItem(94, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_FormCategory(formCategory As FormCategory) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(formCategory, FormCategory))
+            byteData = FBFunctions.Serialize(formCategory)
             Dim ret As Long = FbWebService.SaveObjectItem(268, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ErrorLogEntry(entry As ErrorLogEntry) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(entry, ErrorLogEntry))
+            byteData = FBFunctions.Serialize(entry)
             Dim ret As Long = FbWebService.SaveObjectItem(194, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ExtendedProperty(extendedProperty As ExtendedProperty) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(extendedProperty, ExtendedProperty))
+            byteData = FBFunctions.Serialize(extendedProperty)
             Dim ret As Long = FbWebService.SaveObjectItem(40, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_FBSamlConfiguration(FBSamlConfig As FBSamlConfiguration) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(DirectCast(FBSamlConfig, FBSamlConfiguration))
+            byteData = FBFunctions.Serialize(FBSamlConfig)
             Dim ret As Long = FbWebService.SaveObjectItem(195, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ExtraData(extraData As ExtraData) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(extraData, ExtraData))
+            byteData = FBFunctions.Serialize(extraData)
             Dim ret As Long = FbWebService.SaveObjectItem(23, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Field(field As Field) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(field, Field))
+            byteData = FBFunctions.Serialize(field)
             Dim ret As Long = FbWebService.SaveObjectItem(24, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_File(file As File) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(file, File))
+            byteData = FBFunctions.Serialize(file)
             Dim ret As Long = FbWebService.SaveObjectItem(5, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_FileComment(fileComment As FileComment) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(fileComment, FileComment))
+            byteData = FBFunctions.Serialize(fileComment)
             Dim ret As Long = FbWebService.SaveObjectItem(202, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_FileLabel(fileLabel As FileLabel) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(fileLabel, FileLabel))
+            byteData = FBFunctions.Serialize(fileLabel)
             Dim ret As Long = FbWebService.SaveObjectItem(26, byteData)
             Return ret
         End Function
@@ -2247,28 +2247,28 @@ Namespace Data
 
         Public Overrides Function SaveObjectItem_FileSecurity(fileSecurity As FileSecurity) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(fileSecurity, FileSecurity))
+            byteData = FBFunctions.Serialize(fileSecurity)
             Dim ret As Long = FbWebService.SaveObjectItem(98, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_FieldSecurity(fieldSecurity As FieldSecurity) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(fieldSecurity, FieldSecurity))
+            byteData = FBFunctions.Serialize(fieldSecurity)
             Dim ret As Long = FbWebService.SaveObjectItem(100, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_FormToken(formToken As FormToken) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(formToken, FormToken))
+            byteData = FBFunctions.Serialize(formToken)
             Dim ret As Long = FbWebService.SaveObjectItem(143, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_SecurityHeader(securityHeader As SecurityHeader) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(securityHeader, SecurityHeader))
+            byteData = FBFunctions.Serialize(securityHeader)
             Dim ret As Long = FbWebService.SaveObjectItem(197, byteData)
             Return ret
         End Function
@@ -2296,7 +2296,7 @@ Namespace Data
 
         Public Overrides Function SaveObjectItem_Group(group As Group) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(group, Group))
+            byteData = FBFunctions.Serialize(group)
             Dim ret As Long = FbWebService.SaveObjectItem(3, byteData)
             Return ret
         End Function
@@ -2324,300 +2324,300 @@ Namespace Data
 
         Public Overrides Function SaveObjectItem_Label(label As ProjectLabel) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(label, ProjectLabel))
+            byteData = FBFunctions.Serialize(label)
             Dim ret As Long = FbWebService.SaveObjectItem(27, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Monitor(monitor As Monitor) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(monitor, Monitor))
+            byteData = FBFunctions.Serialize(monitor)
             Dim ret As Long = FbWebService.SaveObjectItem(28, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Overlay(overlay As Overlay) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(overlay, Overlay))
+            byteData = FBFunctions.Serialize(overlay)
             Dim ret As Long = FbWebService.SaveObjectItem(29, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Page(page As Page) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(page, Page))
+            byteData = FBFunctions.Serialize(page)
             Dim ret As Long = FbWebService.SaveObjectItem(116, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Plugin(plugin As Plugin) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(plugin, Plugin))
+            byteData = FBFunctions.Serialize(plugin)
             Dim ret As Long = FbWebService.SaveObjectItem(84, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ProcessRouteRevision(processRouteRevision As ProcessRouteRevision) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(processRouteRevision, ProcessRouteRevision))
+            byteData = FBFunctions.Serialize(processRouteRevision)
             Dim ret As Long = FbWebService.SaveObjectItem(124, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Project(project As Project) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(project, Project))
+            byteData = FBFunctions.Serialize(project)
             Dim ret As Long = FbWebService.SaveObjectItem(2, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Policy(policy As Policy) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(policy, Policy))
+            byteData = FBFunctions.Serialize(policy)
             Dim ret As Long = FbWebService.SaveObjectItem(165, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_PolicyRule(policyRule As PolicyRule) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(policyRule, PolicyRule))
+            byteData = FBFunctions.Serialize(policyRule)
             Dim ret As Long = FbWebService.SaveObjectItem(167, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Record(record As Record) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(record, Record))
+            byteData = FBFunctions.Serialize(record)
             Dim ret As Long = FbWebService.SaveObjectItem(169, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_RecordNotification(recordNotification As RecordNotification) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(recordNotification, RecordNotification))
+            byteData = FBFunctions.Serialize(recordNotification)
             Dim ret As Long = FbWebService.SaveObjectItem(171, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Reason(reason As Reason) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(reason, Reason))
+            byteData = FBFunctions.Serialize(reason)
             Dim ret As Long = FbWebService.SaveObjectItem(31, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Report(report As Report) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(report, Report))
+            byteData = FBFunctions.Serialize(report)
             Dim ret As Long = FbWebService.SaveObjectItem(86, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ReportParm(reportParm As ReportParm) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(reportParm, ReportParm))
+            byteData = FBFunctions.Serialize(reportParm)
             Dim ret As Long = FbWebService.SaveObjectItem(88, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ReportSort(reportSort As ReportSort) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(reportSort, ReportSort))
+            byteData = FBFunctions.Serialize(reportSort)
             Dim ret As Long = FbWebService.SaveObjectItem(102, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Request(Request As Request) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(Request, Request))
+            byteData = FBFunctions.Serialize(Request)
             Dim ret As Long = FbWebService.SaveObjectItem(32, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Route(route As Route) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(route, Route))
+            byteData = FBFunctions.Serialize(route)
             Dim ret As Long = FbWebService.SaveObjectItem(33, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_RoutedItem(routedItem As RoutedItem) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(routedItem, RoutedItem))
+            byteData = FBFunctions.Serialize(routedItem)
             Dim ret As Long = FbWebService.SaveObjectItem(38, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStep(routeStep As RouteStep) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(routeStep, RouteStep))
+            byteData = FBFunctions.Serialize(routeStep)
             Dim ret As Long = FbWebService.SaveObjectItem(34, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStepChecklist(routeStepChecklist As RouteStepChecklist) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(routeStepChecklist, RouteStepChecklist))
+            byteData = FBFunctions.Serialize(routeStepChecklist)
             Dim ret As Long = FbWebService.SaveObjectItem(118, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStepTask(routeStepTask As RouteStepTask) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(routeStepTask, RouteStepTask))
+            byteData = FBFunctions.Serialize(routeStepTask)
             Dim ret As Long = FbWebService.SaveObjectItem(35, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Scope(scope As Scope) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(scope, Scope))
+            byteData = FBFunctions.Serialize(scope)
             Dim ret As Long = FbWebService.SaveObjectItem(120, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_SearchPortalAccessCode(searchPortalAccessCode As SearchPortalAccessCode) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(searchPortalAccessCode, SearchPortalAccessCode))
+            byteData = FBFunctions.Serialize(searchPortalAccessCode)
             Dim ret As Long = FbWebService.SaveObjectItem(149, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_SearchPortalField(searchPortalField As SearchPortalField) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(searchPortalField, SearchPortalField))
+            byteData = FBFunctions.Serialize(searchPortalField)
             Dim ret As Long = FbWebService.SaveObjectItem(147, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Separator(separator As Separator) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(separator, Separator))
+            byteData = FBFunctions.Serialize(separator)
             Dim ret As Long = FbWebService.SaveObjectItem(36, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Server(server As Server) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(server, Server))
+            byteData = FBFunctions.Serialize(server)
             Dim ret As Long = FbWebService.SaveObjectItem(41, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ServerGroup(serverGroup As ServerGroup) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(serverGroup, ServerGroup))
+            byteData = FBFunctions.Serialize(serverGroup)
             Dim ret As Long = FbWebService.SaveObjectItem(131, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Setting(setting As Setting) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(setting, Setting))
+            byteData = FBFunctions.Serialize(setting)
             Dim ret As Long = FbWebService.SaveObjectItem(42, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Stamp(stamp As Stamp) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(stamp, Stamp))
+            byteData = FBFunctions.Serialize(stamp)
             Dim ret As Long = FbWebService.SaveObjectItem(37, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_User(user As User) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(user, User))
+            byteData = FBFunctions.Serialize(user)
             Dim ret As Long = FbWebService.SaveObjectItem(4, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Vendor(vendor As Vendor) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(vendor, Vendor))
+            byteData = FBFunctions.Serialize(vendor)
             Dim ret As Long = FbWebService.SaveObjectItem(90, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_VisualReport(visualReport As VisualReport) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(visualReport, VisualReport))
+            byteData = FBFunctions.Serialize(visualReport)
             Dim ret As Long = FbWebService.SaveObjectItem(177, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Widget(widget As Widget) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(widget, Widget))
+            byteData = FBFunctions.Serialize(widget)
             Dim ret As Long = FbWebService.SaveObjectItem(122, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Word(word As Word) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(word, Word))
+            byteData = FBFunctions.Serialize(word)
             Dim ret As Long = FbWebService.SaveObjectItem(110, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStepFieldUpdate(routeStepFieldUpdate As RouteStepFieldUpdate) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(routeStepFieldUpdate, RouteStepFieldUpdate))
+            byteData = FBFunctions.Serialize(routeStepFieldUpdate)
             Dim ret As Long = FbWebService.SaveObjectItem(108, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ScheduledJob(scheduledJob As ScheduledJob) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(scheduledJob, ScheduledJob))
+            byteData = FBFunctions.Serialize(scheduledJob)
             Dim ret As Long = FbWebService.SaveObjectItem(126, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ScheduledJobExec(scheduledJobExec As ScheduledJobExec) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(scheduledJobExec, ScheduledJobExec))
+            byteData = FBFunctions.Serialize(scheduledJobExec)
             Dim ret As Long = FbWebService.SaveObjectItem(128, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_Template(template As Template) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(template, Template))
+            byteData = FBFunctions.Serialize(template)
             Dim ret As Long = FbWebService.SaveObjectItem(137, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_FBRegexPattern(regexPattern As FBRegexPattern) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(regexPattern, FBRegexPattern))
+            byteData = FBFunctions.Serialize(regexPattern)
             Dim ret As Long = FbWebService.SaveObjectItem(139, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_UserGridSetting(oUserGridSetting As UserGridSetting) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(oUserGridSetting, UserGridSetting))
+            byteData = FBFunctions.Serialize(oUserGridSetting)
             Dim ret As Long = FbWebService.SaveObjectItem(141, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_UserSetting(oUserSetting As UserSetting) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(oUserSetting, UserSetting))
+            byteData = FBFunctions.Serialize(oUserSetting)
             Dim ret As Long = FbWebService.SaveObjectItem(151, byteData)
             Return ret
         End Function
 
         Public Overrides Function SaveObjectItem_ExternalDocument(externalDocument As ExternalDocument) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(externalDocument, ExternalDocument))
+            byteData = FBFunctions.Serialize(externalDocument)
             Dim ret As Long = FbWebService.SaveObjectItem(216, byteData)
             Return ret
         End Function
         Public Overrides Function SaveObjectItem_IPAddressRange(oIPAddressRange As IPAddressRange) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(oIPAddressRange, IPAddressRange))
+            byteData = FBFunctions.Serialize(oIPAddressRange)
             Dim ret As Long = FbWebService.SaveObjectItem(214, byteData)
             Return ret
         End Function
@@ -3182,7 +3182,7 @@ Namespace Data
 
         Public Overrides Function RunReport(report As Report) As DataSet
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(report, Report))
+            byteData = FBFunctions.Serialize(report)
             ' The whole Report object is serialized and sent, and the rows come back as a DataSet.
             Dim ret As DataSet = FbWebService.RunReport(byteData)
             Return ret
@@ -4384,7 +4384,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function SaveObjectItem_FileCopyRelationship(fileCopyRelationship As JalneVan.FileCopyRelationship) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(fileCopyRelationship, FileCopyRelationship))
+            byteData = FBFunctions.Serialize(fileCopyRelationship)
             Dim ret As Long = FbWebService.SaveObjectItem(220, byteData)
             Return ret
         End Function
@@ -4421,7 +4421,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function SaveObjectItem_FileCopyRelationshipMatch(fileCopyRelationshipMatch As JalneVan.FileCopyRelationshipMatch) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(fileCopyRelationshipMatch, FileCopyRelationshipMatch))
+            byteData = FBFunctions.Serialize(fileCopyRelationshipMatch)
             Dim ret As Long = FbWebService.SaveObjectItem(222, byteData)
             Return ret
         End Function
@@ -4458,7 +4458,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function SaveObjectItem_FileCopyRelationshipMapping(fileCopyRelationshipMapping As JalneVan.FileCopyRelationshipMapping) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(fileCopyRelationshipMapping, FileCopyRelationshipMapping))
+            byteData = FBFunctions.Serialize(fileCopyRelationshipMapping)
             Dim ret As Long = FbWebService.SaveObjectItem(224, byteData)
             Return ret
         End Function
