@@ -53,7 +53,7 @@ Public Class SyncUserGroupCollection
         ' The SyncType value tells FB_Sync which kind of link to handle for this parent. It is the
         ' only thing that sets this class apart from the other group collections, so it must match
         ' the parent type checked above.
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.UserGroups)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.UserGroups)
         ' Cleaning does not change UpToDate. The caller gets the result of Invoke whether or not
         ' the collection was cleaned.
         If CleanCollection Then Clean()
@@ -117,7 +117,7 @@ Public Class SyncGroupProjectCollection
                 New Exception("Parent GroupID must not be zero.  Save Group first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.GroupProjects)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.GroupProjects)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -177,7 +177,7 @@ Public Class SyncGroupReportCollection
                 New Exception("Parent GroupID must not be zero.  Save Group first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.GroupReports)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.GroupReports)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -234,7 +234,7 @@ Public Class SyncServerGroupCollection
                 New Exception("Parent Server must not be zero.  Save Server first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.ServerGroups)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.ServerGroups)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -290,7 +290,7 @@ Public Class SyncGroupServerCollection
                 New Exception("Parent ServerGroup must not be zero.  Save ServerGroup first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.GroupServers)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.GroupServers)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -348,7 +348,7 @@ Public Class SyncGroupUserCollection
                 New Exception("Parent GroupID must not be zero.  Save Group first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.GroupUsers)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.GroupUsers)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -401,7 +401,7 @@ Public Class SyncGroupDividerCollection
                 New Exception("Parent GroupID must not be zero.  Save Group first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, CType(m_Parent, Object), FBEnumerations.SyncType.GroupDividers)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.GroupDividers)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -454,7 +454,7 @@ Public Class SyncGroupSeparatorCollection
                 New Exception("Parent GroupID must not be zero.  Save Group first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, CType(m_Parent, Object), FBEnumerations.SyncType.GroupSeparators)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.GroupSeparators)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -511,7 +511,7 @@ Public Class SyncPluginGroupCollection
                 New Exception("Parent PluginID must not be zero.  Save plug-in first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.PluginGroups)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.PluginGroups)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -564,7 +564,7 @@ Public Class SyncWidgetGroupCollection
                 New Exception("Parent WidgetID must not be zero.  Save widget first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.WidgetGroups)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.WidgetGroups)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -618,7 +618,7 @@ Public Class SyncProjectGroupCollection
                 New Exception("Parent ProjectID must not be zero.  Save Project first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.ProjectGroups)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.ProjectGroups)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -672,7 +672,7 @@ Public Class SyncReportGroupCollection
                 New Exception("Parent ReportID must not be zero.  Save Report first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.ReportGroups)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.ReportGroups)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -727,7 +727,7 @@ Public Class RouteStepChecklistCompletes
                 New Exception("Parent RoutedItemID must not be zero.  Save RoutedItem first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, CType(m_Parent, Object), FBEnumerations.SyncType.ChecklistCompletes)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.ChecklistCompletes)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -807,7 +807,7 @@ Public Class SyncFileRelationGroupCollection
                 New Exception("Parent FileRelationID must not be zero.  Save plug-in first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.FileRelationGroups)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.FileRelationGroups)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -864,7 +864,7 @@ Public Class SyncFileCopyRelationGroupCollection
                 New Exception("Parent FileCopyRelationshipID must not be zero.  Save plug-in first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.FileCopyRelationshipGroups)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.FileCopyRelationshipGroups)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -921,7 +921,7 @@ Public Class SyncFormCategoryEformCollection
                 New Exception("Parent FormCategoryID must not be zero.  Save FormCategory first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.FormCategoryEforms)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.FormCategoryEforms)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
@@ -975,7 +975,7 @@ Public Class SyncEformFormCategoryCollection
                 New Exception("Parent EformID must not be zero.  Save Eform first."))
         End If
 
-        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, DirectCast(m_Parent, Object), FBEnumerations.SyncType.EformFormCategories)
+        Dim UpToDate As Boolean = FB_Sync.Invoke(Me, m_Parent, FBEnumerations.SyncType.EformFormCategories)
         If CleanCollection Then Clean()
         Return (UpToDate)
     End Function
