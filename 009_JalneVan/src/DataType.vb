@@ -90,7 +90,7 @@ Public Class DataTypeCollection
         For Each row In ds.Tables(0).Rows
             rowCounter = rowCounter + 1
             Me.Add(New DataType)
-            With DirectCast(Me(Me.Count - 1), DataType)
+            With Me(Me.Count - 1)
                 If FBFunctions.IsValidColumn(row, "DataTypeID") Then .DataTypeID = CLng(row("DataTypeID"))
                 ' ToString turns DBNull into an empty string, while CStr on DBNull throws
                 ' InvalidCastException. Columns that fail IsValidColumn keep their default.

@@ -361,7 +361,7 @@ Public Class PolicyRuleCollection
             Count = Count + 1
             Add(New PolicyRule)
             ' The row's values go onto the last item in the list, the one just added.
-            With CType(Item(Me.Count - 1), PolicyRule)
+            With Item(Me.Count - 1)
                 If FBFunctions.IsValidColumn(oDataRow, "RuleID") Then .RuleID = CType(oDataRow("RuleID"), Long)
                 If FBFunctions.IsValidColumn(oDataRow, "PolicyID") Then .PolicyID = CType(oDataRow("PolicyID"), Long)
                 If FBFunctions.IsValidColumn(oDataRow, "RuleName") Then .Name = CType(oDataRow("RuleName"), String)

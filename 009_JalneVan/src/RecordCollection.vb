@@ -67,7 +67,7 @@ Public Class RecordCollection
         For Each oDataRow In ds.Tables(0).Rows
             Count = Count + 1
             Add(New Record)
-            With CType(Item(Me.Count - 1), Record)
+            With Item(Me.Count - 1)
                 If FBFunctions.IsValidColumn(oDataRow, "RecordID") Then .RecordID = CType(oDataRow("RecordID"), Long)
                 If FBFunctions.IsValidColumn(oDataRow, "PolicyID") Then .PolicyID = CType(oDataRow("PolicyID"), Long)
                 If FBFunctions.IsValidColumn(oDataRow, "DocumentID") Then .DocumentID = CType(oDataRow("DocumentID"), Long)

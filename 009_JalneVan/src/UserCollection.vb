@@ -76,7 +76,7 @@ Partial Public Class UserCollection
             ' Counts rows read, whether or not an ItemAdded handler cancelled the add.
             lTotal += 1
             Add(New User())
-            With CType(Me.Item(Me.Count - 1), User)
+            With Me.Item(Me.Count - 1)
                 ' Columns missing from the row are skipped, so a partial select fills only the
                 ' fields it has.
                 If FBFunctions.IsValidColumn(dr, "UserID") Then .UserID = dr("UserID")

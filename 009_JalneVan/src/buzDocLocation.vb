@@ -80,7 +80,7 @@
 		For Each dr In ds.Tables(0).Rows
 			RowCount += 1
 			Add(New DocLocation)
-			With CType(Item(Count - 1), DocLocation)
+			With Item(Count - 1)
 				If JalneVan.FBFunctions.IsValidColumn(dr, "DocLocationID") Then .DocLocationID = CType(dr("DocLocationID"), Long)
 				If JalneVan.FBFunctions.IsValidColumn(dr, "FirstDocID") Then .FirstDocID = CType(dr("FirstDocID"), Long)
 				If JalneVan.FBFunctions.IsValidColumn(dr, "DocLoc") Then .DocLoc = CType(dr("DocLoc"), String)
