@@ -61,7 +61,7 @@ Imports JalneVan.Filter
         Dim NewObject As New FBSamlConfiguration
         Dim bCancel As Boolean = False
 
-        RaiseEvent ItemAdded(DirectCast(NewObject, FBSamlConfiguration), bCancel)
+        RaiseEvent ItemAdded(NewObject, bCancel)
 
         If bCancel = False Then
             WireChild(NewObject)

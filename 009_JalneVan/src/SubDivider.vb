@@ -70,7 +70,7 @@ Imports JalneVan.Filter
         Dim NewObject As New SubDivider
         Dim bCancel As Boolean = False
 
-        RaiseEvent ItemAdded(DirectCast(NewObject, SubDivider), bCancel)
+        RaiseEvent ItemAdded(NewObject, bCancel)
 
         If bCancel = False Then
             WireChild(NewObject)
@@ -263,7 +263,7 @@ Imports JalneVan.Filter
         ' matches.
         For Each oSubDivider In Me
             If oSubDivider.SubDividerId = subDividerId Then
-                Return DirectCast(oSubDivider, SubDivider)
+                Return oSubDivider
             End If
         Next oSubDivider
 
@@ -281,7 +281,7 @@ Imports JalneVan.Filter
         ' Returns the first item with this DocumentId, or Nothing when none matches.
         For Each lookForSubDivider In Me
             If lookForSubDivider.DocumentId = documentId Then
-                Return DirectCast(lookForSubDivider, SubDivider)
+                Return lookForSubDivider
             End If
         Next lookForSubDivider
 
