@@ -576,7 +576,7 @@ Partial Public Class FBFunctions
         Using stream = New IO.MemoryStream(body)
             Using zipped = New IO.MemoryStream()
                 Using gzip As IO.Compression.GZipStream = New IO.Compression.GZipStream(zipped, IO.Compression.CompressionMode.Compress)
-                    Dim buffer = CType(New Byte(CInt(stream.Length) - 1) {}, Byte())
+                    Dim buffer = New Byte(CInt(stream.Length) - 1) {}
                     stream.Read(buffer, 0, buffer.Length)
                     gzip.Write(buffer, 0, buffer.Length)
                 End Using

@@ -10,7 +10,7 @@ Imports System.Xml.Serialization
     ''' <summary>
     ''' Default rights value until the Rights column is loaded.
     ''' </summary>
-    Private m_Rights As Integer = CType(2, Integer)
+    Private m_Rights As Integer = 2
     ''' <summary>
     ''' Each new widget gets its own GUID. Populate overwrites it when the WidgetGUID column is
     ''' present.
@@ -22,11 +22,11 @@ Imports System.Xml.Serialization
     Private m_EditURL As String = String.Empty
     Private m_LastCreated As Date = CType("1/1/1990", Date)
     Private m_LastModified As Date = CType("1/1/1990", Date)
-    Private m_Default As Boolean = CType(False, Boolean)
+    Private m_Default As Boolean = False
     Private m_Active As Boolean = True
     Private m_ColumnNumber As Integer = 1
     Private m_RowNumber As Integer = 1
-    Private m_Editable As Boolean = CType(False, Boolean)
+    Private m_Editable As Boolean = False
 
     ''' <summary>
     ''' Groups is left out of binary and XML serialization. After binary deserialization this

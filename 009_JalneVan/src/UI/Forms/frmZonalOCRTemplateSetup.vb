@@ -257,7 +257,7 @@ Public Class frmZonalOCRTemplateSetup
             TemplateClone.ProjectID = CurrentProject.ID
             TemplateClone.TemplateMap.ProjectID = CurrentProject.ID
             ' New templates start on the page-removal entry whose value is 0.
-            ddlPageRemoval.SelectedValue = Convert.ToInt32(0)
+            ddlPageRemoval.SelectedValue = 0
             TemplateClone.TemplateMap.PageRemoval = CType(ddlPageRemoval.SelectedValue, FBEnumerations.PageRemoval)
             m_FBBusiness.WireObject(TemplateClone)
             BindMatchingValueZones()
