@@ -67,7 +67,7 @@ Namespace Business
                         .DisplayName = _Name
                         .Email = _Email
                         .Admin = True
-                        CType(AddUser, User).m_PrivateTag = "BypassEmailChecks"
+                        AddUser.m_PrivateTag = "BypassEmailChecks"
                         Try
                             If Not String.IsNullOrEmpty(Settings.GetPropertyValue("ThisTimeZone")) Then .TimeZone = Convert.ToInt32(Settings.GetPropertyValue("ThisTimeZone"))
                         Catch ex As Exception
@@ -96,7 +96,7 @@ Namespace Business
                             .Name = _UserName
                             .DisplayName = _Name
                             .Email = _Email
-                            CType(AddUser, User).m_PrivateTag = "BypassEmailChecks"
+                            AddUser.m_PrivateTag = "BypassEmailChecks"
                         End With
                     End If
 
@@ -194,7 +194,7 @@ Namespace Business
             If ADPath.Trim = String.Empty Then
                 If m_ADPath.Trim = String.Empty Then
                     Try
-                        m_ADPath = CType(Settings.GetPropertyValue("ADPath"), String).Trim.ToUpper
+                        m_ADPath = Settings.GetPropertyValue("ADPath").Trim.ToUpper
                     Catch ex As Exception
                         'If the global setting doesn't exist, just ignore and the sync will fail.
                     End Try

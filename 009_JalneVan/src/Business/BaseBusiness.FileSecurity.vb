@@ -76,11 +76,11 @@ Namespace Business
         Dim i As Integer
         ' Only fields 1 to FieldCount are checked. Filters on other field numbers have no effect.
         For i = 1 To FBFunctions.FieldCount
-          If myFilter.Field(CInt(i)) <> String.Empty Then
+          If myFilter.Field(i) <> String.Empty Then
             Dim tmpStr As String
             Dim strArr As New List(Of String) 'This will hold array of index filters
-            strArr.AddRange(Split(myFilter.Field(CInt(i)), "|")) 'Extract filters from collection for field "i"
-            tmpStr = Obj.Field(CInt(i)) 'get the keywords
+            strArr.AddRange(Split(myFilter.Field(i), "|")) 'Extract filters from collection for field "i"
+            tmpStr = Obj.Field(i) 'get the keywords
             If tmpStr <> String.Empty Then    'If keywords not blank
               tmpStr = tmpStr.ToLower
               blnFilter = False

@@ -285,7 +285,7 @@ Partial Public MustInherit Class BaseBusiness
             ' This runs for every sender, including those that found no owner, so m_Parent is
             ' overwritten with Nothing when no branch set oBase. The cast cannot fail because
             ' Sender is declared as Base.
-            CType(Sender, Base).m_Parent = oBase
+            Sender.m_Parent = oBase
 
             Return oBase
         Catch lex As Exception

@@ -192,7 +192,7 @@ Partial Public MustInherit Class BaseBusiness
             ' hold. Otherwise the object falls through to the project group rights below. And does
             ' not short-circuit, so CheckIndexingRights always runs.
             If WorkingDocument.RelProjectID >= 0 And _
-                Me.CheckIndexingRights(CType(WorkingDocument, Document)) = True And _
+                Me.CheckIndexingRights(WorkingDocument) = True And _
                 WorkingDocument.DocPtr = 0 And _
                 WorkingDocument.FileID >= 0 Then
 

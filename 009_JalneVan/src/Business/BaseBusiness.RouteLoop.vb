@@ -132,7 +132,7 @@ Partial Public MustInherit Class BaseBusiness
             ' Populate Variables From Routed Item
             ' ****************************************************************
             Dim RoutedObjectID As Long = MyContext.RoutedItem.RoutedObjectID
-            Dim RoutedObjectType As FBEnumerations.ObjectType = CType(MyContext.RoutedItem.RoutedObjectType, FBEnumerations.ObjectType)
+            Dim RoutedObjectType As FBEnumerations.ObjectType = MyContext.RoutedItem.RoutedObjectType
             Dim RouteStepID As Long = MyContext.RoutedItem.RouteStepID
             Dim CallingRoutedItemID As Long = MyContext.RoutedItem.CallingRoutedItemID
             Dim SiblingRoutedItemID As Long = MyContext.RoutedItem.SiblingRoutedItemID
@@ -238,7 +238,7 @@ Partial Public MustInherit Class BaseBusiness
                             ' *******************************************************
                             For i = Counter To rte.RouteSteps.Count - 1
 
-                                Dim temprs As RouteStep = CType(rte.RouteSteps.Item(i), RouteStep)
+                                Dim temprs As RouteStep = rte.RouteSteps.Item(i)
 
                                 ' An explicit ToStep needs an exact StepNumber match. With no
                                 ' match, nothing is routed.
@@ -265,7 +265,7 @@ Partial Public MustInherit Class BaseBusiness
                             End If
 
 
-                            rs = CType(rte.RouteSteps(Counter), RouteStep)
+                            rs = rte.RouteSteps(Counter)
                             RouteID = rs.RouteID
                             StepNumber = rs.StepNumber
                             StepType = rs.StepType
@@ -442,7 +442,7 @@ Partial Public MustInherit Class BaseBusiness
                                         ' ****************************************************************
                                         ' Execute Rule Loop
                                         ' ****************************************************************
-                                        routingRuleCollection.Sort(Function(x, y) CType(x, Rule).Order.CompareTo(CType(y, Rule).Order))
+                                        routingRuleCollection.Sort(Function(x, y) x.Order.CompareTo(y.Order))
                                         For Each myRule As Rule In routingRuleCollection
 
 
@@ -716,7 +716,7 @@ Partial Public MustInherit Class BaseBusiness
                                         ' ****************************************************************
                                         ' Execute Rule Loop
                                         ' ****************************************************************
-                                        routingRuleCollection.Sort(Function(x, y) CType(x, Rule).Order.CompareTo(CType(y, Rule).Order))
+                                        routingRuleCollection.Sort(Function(x, y) x.Order.CompareTo(y.Order))
                                         For Each myRule As Rule In routingRuleCollection
 
                                             ' ****************************************************************
@@ -831,7 +831,7 @@ Partial Public MustInherit Class BaseBusiness
                         ' ****************************************************************
                         ' This is the final step
                         ' ****************************************************************
-                        If MyContext.RoutedItem.StepNumber = CType(MyContext.Route.RouteSteps(MyContext.Route.RouteSteps.Count - 1), RouteStep).StepNumber Then
+                        If MyContext.RoutedItem.StepNumber = MyContext.Route.RouteSteps(MyContext.Route.RouteSteps.Count - 1).StepNumber Then
                             ' ****************************************************************
                             ' If There Is A Calling Item Then
                             '	Route to Calling Item
@@ -878,7 +878,7 @@ Partial Public MustInherit Class BaseBusiness
                 If mytempcontext.RoutedItem.RouteStepID > 0 Then
                     ' For a skipped step within the route, the calling item is resumed, or the
                     ' original item is marked final when there is no calling item.
-                    If Not mytempcontext.RoutedItem.StepNumber > CType(MyContext.Route.RouteSteps(MyContext.Route.RouteSteps.Count - 1), RouteStep).StepNumber _
+                    If Not mytempcontext.RoutedItem.StepNumber > MyContext.Route.RouteSteps(MyContext.Route.RouteSteps.Count - 1).StepNumber _
                         AndAlso SkipStep Then
                         If CallingRoutedItemID <> 0 Then
                             RouteMainLoop = RouteNext(CallingRoutedItemID, Direction, TempComment, 0, Message)
