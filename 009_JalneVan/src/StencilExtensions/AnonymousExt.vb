@@ -773,7 +773,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
                                     updateEmailSubjectTerm = updateEmailSubjectAction.ValueTerm
                                 End If
                             End If
-                            routeStepType = CType(updateEmailSubjectAction, ExtendedUpdate).UpdateProperty
+                            routeStepType = updateEmailSubjectAction.UpdateProperty
                         Case 0
                             If TypeOf a Is ExtendedUpdate Then
                                 updateEmailBodyAction = CType(a, ExtendedUpdate)
@@ -781,7 +781,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
                                     updateEmailBodyTerm = updateEmailBodyAction.ValueTerm
                                 End If
                             End If
-                            routeStepType = CType(updateEmailBodyAction, ExtendedUpdate).UpdateProperty
+                            routeStepType = updateEmailBodyAction.UpdateProperty
                         Case -101
                             If TypeOf a Is AnonymousForm Then
                                 updateAnonymousAction = CType(a, AnonymousForm)

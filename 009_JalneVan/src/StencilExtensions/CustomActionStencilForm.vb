@@ -66,7 +66,7 @@ Public Class CustomActionStencilForm
                 Next
             Else
                 For Each act As Type In m_Context.Business.OEM_ARRActions
-                    lst.Add(CType(act, Type))
+                    lst.Add(act)
                 Next
             End If
 

@@ -243,8 +243,8 @@ Namespace StencilExtensions
             Dim designerItems As IEnumerable(Of DesignerItem) = designerCanvas.Children.OfType(Of DesignerItem)()
             ' First throws when no StartStencil is on the canvas; the Catch below keeps the
             ' default group.
-            Dim designerItem = (From x In designerItems Where (TypeOf CType(x, DesignerItem).Content Is DiagramDesigner.StartStencil)).First()
-            startDesignerItem = DirectCast(designerItem, DesignerItem)
+            Dim designerItem = (From x In designerItems Where (TypeOf x.Content Is DiagramDesigner.StartStencil)).First()
+            startDesignerItem = designerItem
             If (startDesignerItem IsNot Nothing) Then
 
                 'Get Server GroupId 

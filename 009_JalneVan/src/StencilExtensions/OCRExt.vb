@@ -33,7 +33,7 @@ Namespace StencilExtensions
     ''' stored there is replaced.
     ''' </summary>
     Public Overrides Sub DesignerItemPropertiesRequest(dItem As DesignerItem)
-        Dim OCR = DirectCast(DirectCast(dItem, DesignerItem).Content, DiagramDesigner.OCR)
+        Dim OCR = DirectCast(dItem.Content, DiagramDesigner.OCR)
         Dim ITPS = New OCRForm
         Dim R = DirectCast(FBFunctions.DeserializeFromString(CType(OCR, ProcessStep).RuleData, GetType(Rule)), Rule)
         ' RouteType must be set before ShowDialog, because the form's Load handler uses it to
@@ -181,8 +181,8 @@ Namespace StencilExtensions
     Public Overrides Sub ConnectionAddBeforeRequest(conn As Connection, e As ComponentModel.CancelEventArgs)
         If conn.Source.ParentDesignerItem IsNot Nothing Then
             Dim count As Int32 = 0
-            Dim children As DesignerCanvas = CType(CType(conn.Source.ParentDesignerItem, DesignerItem).Parent, DesignerCanvas)
-            count = (From x As Connection In children.Children.OfType(Of Connection)() Where x.Source.ParentDesignerItem Is DirectCast(conn.Source.ParentDesignerItem, DesignerItem)).Count
+            Dim children As DesignerCanvas = CType(conn.Source.ParentDesignerItem.Parent, DesignerCanvas)
+            count = (From x As Connection In children.Children.OfType(Of Connection)() Where x.Source.ParentDesignerItem Is conn.Source.ParentDesignerItem).Count
             If count > 2 Then
                 MessageBox.Show("OCR Stencil can have one or two out-going connections.")
                 e.Cancel = True

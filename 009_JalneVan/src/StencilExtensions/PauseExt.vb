@@ -41,7 +41,7 @@ Public Class PauseExt
     ''' </summary>
     Public Overrides Sub ConnectionAddBeforeRequest(conn As Connection, e As System.ComponentModel.CancelEventArgs)
         Dim di As DesignerItem = Nothing
-        di = CType(conn.Source.ParentDesignerItem, DesignerItem)
+        di = conn.Source.ParentDesignerItem
         conn.StrokeDashStyle = StrokeDashStyleEnum.Dashed
         If Not (di Is Nothing) Then
             Dim count As Integer = 0
