@@ -152,8 +152,8 @@ Public Class RoutingRules
                     If TypeOf TheSubRuleCondition.ARR Is Rule Then
                         ' The sub-rule takes the context of its condition before loading, so its
                         ' own children inherit it.
-                        CType(TheSubRuleCondition.ARR, Rule).Context = TheSubRuleCondition.Context
-                        LoadRule(cur_conditionnode, CType(TheSubRuleCondition.ARR, Rule), False)
+                        TheSubRuleCondition.ARR.Context = TheSubRuleCondition.Context
+                        LoadRule(cur_conditionnode, TheSubRuleCondition.ARR, False)
                     End If
                 End If
             End If
@@ -775,7 +775,7 @@ Public Class RoutingRules
         If (TypeOf m_RuleTree.SelectedNode.Tag Is Rule) Then
             AddCondition(CType(m_RuleTree.SelectedNode.Tag, Rule), m_RuleTree.SelectedNode)
         ElseIf (TypeOf m_RuleTree.SelectedNode.Tag Is Conditions.SubRule) Then
-            Dim myRule As Rule = CType(CType(m_RuleTree.SelectedNode.Tag, Conditions.SubRule).ARR, Rule)
+            Dim myRule As Rule = CType(m_RuleTree.SelectedNode.Tag, Conditions.SubRule).ARR
             AddCondition(myRule, m_RuleTree.SelectedNode)
         End If
     End Sub
@@ -785,7 +785,7 @@ Public Class RoutingRules
         If (TypeOf m_RuleTree.SelectedNode.Tag Is Rule) Then
             AddAction(CType(m_RuleTree.SelectedNode.Tag, Rule), m_RuleTree.SelectedNode)
         ElseIf (TypeOf m_RuleTree.SelectedNode.Tag Is Conditions.SubRule) Then
-            Dim myRule As Rule = CType(CType(m_RuleTree.SelectedNode.Tag, Conditions.SubRule).ARR, Rule)
+            Dim myRule As Rule = CType(m_RuleTree.SelectedNode.Tag, Conditions.SubRule).ARR
             AddAction(myRule, m_RuleTree.SelectedNode)
         End If
 

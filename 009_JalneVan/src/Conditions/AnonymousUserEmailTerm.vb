@@ -11,7 +11,7 @@ Public Class AnonymousUserEmailTerm
         Dim visits As New AnonVisitCollection()
         visits.Filter.RoutePathID = Context.RoutedItem.RoutePathID
         Context.Business.GetCollection(visits)
-        If visits.Count > 0 Then Return CType(visits(0), AnonVisit).Email
+        If visits.Count > 0 Then Return visits(0).Email
         Return FBFunctions.GetAnonVisitFromDocumentID(Context.Business, Context.Document.DocumentID).Email
     End Function
 

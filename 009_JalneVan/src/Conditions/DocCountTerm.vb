@@ -92,7 +92,7 @@ Public Class DocCountTerm
         ' only while combo row order equals enum value order.
         For i = 0 To reval.cbOperString.Items.Count - 1
             reval.cbOperString.SelectedIndex = i
-            If (reval.cbOperString.SelectedIndex = CType(m_s_evaluator, ARRDocCountStringEvaluator)) Then
+            If (reval.cbOperString.SelectedIndex = m_s_evaluator) Then
                 Exit For
             End If
         Next i
@@ -103,7 +103,7 @@ Public Class DocCountTerm
         reval.cbOperandItem.DataSource = val.Tables(0)
         For i = 0 To reval.cbOperandItem.Items.Count - 1
             reval.cbOperandItem.SelectedIndex = i
-            If (reval.cbOperandItem.SelectedIndex = CType(m_operToCheck, ARRDocCountCheck)) Then
+            If (reval.cbOperandItem.SelectedIndex = m_operToCheck) Then
                 Exit For
             End If
         Next i

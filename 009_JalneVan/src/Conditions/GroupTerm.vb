@@ -166,7 +166,7 @@ Public Class GroupTerm
                 gc.Filter.Name = Me.Group.Name
                 Context.Business.GetCollection(gc)
                 If gc.Count > 0 Then
-                    Dim group As Group = DirectCast(gc(0), Group)
+                    Dim group As Group = gc(0)
                     If group IsNot Nothing Then
                         Me.Group.GroupID = group.GroupID
                     End If

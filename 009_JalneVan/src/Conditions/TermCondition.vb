@@ -198,7 +198,7 @@ Namespace Conditions
 
             End If
 
-            If (CType(_operator, TermConditionOperator) >= TermConditionOperator.EqualsNumeric And CType(_operator, TermConditionOperator) <= TermConditionOperator.LessThanOrEqual) Then
+            If (_operator >= TermConditionOperator.EqualsNumeric And _operator <= TermConditionOperator.LessThanOrEqual) Then
                 lt = _leftTerm.Evaluate()
                 rt = _rightTerm.Evaluate()
 
@@ -287,7 +287,7 @@ Namespace Conditions
                     End If
                     Compare(ltDec, rtDec, evalResult)
                 End If
-            ElseIf (CType(_operator, TermConditionOperator) >= TermConditionOperator.EqualsString And CType(_operator, TermConditionOperator) <= TermConditionOperator.EndsWith) Then
+            ElseIf (_operator >= TermConditionOperator.EqualsString And _operator <= TermConditionOperator.EndsWith) Then
 
                 lt = _leftTerm.Evaluate()
                 rt = _rightTerm.Evaluate()
