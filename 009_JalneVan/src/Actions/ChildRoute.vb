@@ -379,7 +379,7 @@ Public Class ChildRoute
         ' loads.
         If lineItem.ErrType = ImportErrorLineItem.ErrorType.Lookup Then
             Dim RT As Route
-            RT = Context.Business.GetObjectItem(FBEnumerations.ObjectType.Route, CLng(lineItem.ResolvedID))
+            RT = Context.Business.GetObjectItem(FBEnumerations.ObjectType.Route, lineItem.ResolvedID)
             If RT IsNot Nothing Then
                 RouteID = (lineItem.ResolvedID)
                 m_RouteName = RT.Name

@@ -2149,7 +2149,7 @@ Namespace Actions
                         End Try
                     End If
                     For Each att As Aspose.Email.Attachment In Email.Attachments
-                        Dim mailAttachment As Aspose.Email.Attachment = CType(att, Aspose.Email.Attachment)
+                        Dim mailAttachment As Aspose.Email.Attachment = att
                         'EPM-713.  NOTE: see comment at bottom of this file
                         Dim attExtension As String = LookupExtension(mailAttachment)
                         'GC.Collect is a workaround to the OutOfMemory Exception when running mass imports.
@@ -2174,7 +2174,7 @@ Namespace Actions
                                 Dim IsBreakPage2 As Boolean = False
                                 ' Same byte-size blank test as the Exchange path: at the default
                                 ' 6000, a page of 6,000 bytes or fewer is a break page.
-                                If (m_BreakType = FBEnumerations.BreakTypeEnum.BreakOnBlankPage) And (page2.BinaryData.Length <= Convert.ToInt32(m_BreakThreshold)) Then
+                                If (m_BreakType = FBEnumerations.BreakTypeEnum.BreakOnBlankPage) And (page2.BinaryData.Length <= m_BreakThreshold) Then
                                     IsBreakPage2 = True
                                 ElseIf (m_BreakType = FBEnumerations.BreakTypeEnum.BreakOnJalneVanBarcode) Then
                                     Dim barcodeList As List(Of BarcodeInfo) = page2.ReadBarcodes("{AE46C2BA-775E-4e64-BD81-6E07A853E776}")

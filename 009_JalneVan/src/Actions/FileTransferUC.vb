@@ -145,7 +145,7 @@ Public Class FileTransferUC
             For Each routeRev As ProcessRouteRevision In targetRoute.Revisions
 
                 If routeRev.PublishedRouteID <> 0 Then
-                    Dim publishedRoute As Route = DirectCast(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Route, CLng(routeRev.PublishedRouteID)), Route)
+                    Dim publishedRoute As Route = DirectCast(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Route, routeRev.PublishedRouteID), Route)
                     If publishedRoute.Hidden = False Then
                         ' Published revisions are listed under their route with a "---" prefix.
                         ' Hidden ones are left out.

@@ -353,7 +353,7 @@ Namespace Actions
         ' users come back, the first one is used. Any other index stores the field value itself.
         If m_UserContain = 0 Then
           Dim ClassName As String
-          ClassName = CStr(sourceLookup.Files(0).Field(m_varInput))
+          ClassName = sourceLookup.Files(0).Field(m_varInput)
 
           Me.Context.Business.Users.Filter.Name = ClassName
           Me.Context.Business.Users.Fill()

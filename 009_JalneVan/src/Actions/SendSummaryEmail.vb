@@ -187,7 +187,7 @@ Public Class SendSummaryEmail
                     End If
                     Context.Document.ExtendedProperties.Fill()
                     If (Context.Document.ExtendedProperties.Count > 0) Then
-                        report.ReportParms.Add(New ReportParm("@DocumentIDs", "", FBEnumerations.ReportParmType.Text, 8000, CStr(Context.Document.ExtendedProperties(0).PropertyValue)))
+                        report.ReportParms.Add(New ReportParm("@DocumentIDs", "", FBEnumerations.ReportParmType.Text, 8000, Context.Document.ExtendedProperties(0).PropertyValue))
                     End If
 
                     Context.Business.WireObject(report)

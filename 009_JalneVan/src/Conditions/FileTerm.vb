@@ -380,7 +380,7 @@ Public Class FileTerm
             If lineItem.ResolvedID <> 0 Then
 
                 'find resovled field
-                Dim field As Field = Context.Project.Fields.FindField(CLng(lineItem.ResolvedID))
+                Dim field As Field = Context.Project.Fields.FindField(lineItem.ResolvedID)
                 If field IsNot Nothing Then
                     ' The resolved field's name becomes the new key, which is matched by name when
                     ' the field number is 0.
