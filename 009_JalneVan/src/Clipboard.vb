@@ -64,7 +64,7 @@
             Dim curProject As Object = Me.FindParent(FBEnumerations.ObjectType.Project)
             If Not curProject Is Nothing AndAlso TypeOf curProject Is Project Then
 
-                Me.Filter.ProjectID = CType(curProject, Object).ProjectID
+                Me.Filter.ProjectID = curProject.ProjectID
             End If
         End If
 

@@ -138,7 +138,7 @@
     Public Function GetPropertyValue(ByVal PropertyKey As String) As String
         Dim e As ExtendedProperty
         For Each e In Me
-            If CType(e, ExtendedProperty).PropertyKey.ToUpper.Trim = PropertyKey.ToUpper.Trim Then Return CType(e, ExtendedProperty).PropertyValue
+            If e.PropertyKey.ToUpper.Trim = PropertyKey.ToUpper.Trim Then Return e.PropertyValue
         Next
         Return String.Empty
     End Function
@@ -147,8 +147,8 @@
         'loook for the exteded property name and if it exists, set the propertyvalue. else create one add add to collection
         Dim e As ExtendedProperty
         For Each e In Me
-            If CType(e, ExtendedProperty).PropertyKey.ToUpper.Trim = PropertyKey.ToUpper.Trim Then
-                CType(e, ExtendedProperty).PropertyValue = PropertyValue
+            If e.PropertyKey.ToUpper.Trim = PropertyKey.ToUpper.Trim Then
+                e.PropertyValue = PropertyValue
                 Return PropertyValue
             End If
         Next

@@ -109,7 +109,7 @@ Public Class ReportParm
 
     Public Property SortOrder() As Integer
         Get
-            Return CInt(m_SortOrder)
+            Return m_SortOrder
         End Get
         Set(ByVal Value As Integer)
             m_SortOrder = Value

@@ -120,7 +120,7 @@ Public Class ServerGroupCollection
     ''' ClearOnFill the filter is reset afterwards.
     ''' </summary>
     Public Overrides Function Fill() As Long
-        Dim oParent = CType(FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business), Object)
+        Dim oParent = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
         If TypeOf oParent Is Server Then
             Dim oServer = CType(oParent, Server)
             m_Filter.ServerID = oServer.m_ObjectID

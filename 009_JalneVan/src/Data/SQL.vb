@@ -299,7 +299,7 @@ Namespace Data
                 End If
             End If
             If filter.MultiIDs.Count > 0 Then
-                fields = New Core.DAL.Factories.FieldFactory().GetProjectFieldListFromFileID(CType(filter.MultiIDs(0), Int32), MConnection)
+                fields = New Core.DAL.Factories.FieldFactory().GetProjectFieldListFromFileID(filter.MultiIDs(0), MConnection)
                 If fields.Count = 0 Then
                     Throw New FBException(String.Format("Did not find any Fields for First MultiID[{0}]", filter.MultiIDs(0)))
                 End If

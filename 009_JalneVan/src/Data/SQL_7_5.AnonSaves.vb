@@ -54,7 +54,7 @@ Namespace Data
                 ' never executes.
                 Dim i As Integer
                 Dim MultiID As String = String.Empty
-                For i = 0 To CType(policies.Filter.MultiStatusID.Count - 1, Integer)
+                For i = 0 To policies.Filter.MultiStatusID.Count - 1
                     MultiID &= policies.Filter.MultiStatusID.Item(i) & ","
                 Next i
                 ' The parameter Size is 4000, so SqlClient cuts any longer list, possibly mid-ID.
