@@ -467,7 +467,7 @@ Partial Public Class ExchangeMailboxImportUC
             If Not String.IsNullOrEmpty(m_IMAPRestoreIMailBoxFolder) Then
                 ' Setting SelectedItem to a name the list does not contain leaves the selection
                 ' unchanged.
-                cmbIMAPYMailboxFolder.SelectedItem = CStr(m_IMAPRestoreIMailBoxFolder)
+                cmbIMAPYMailboxFolder.SelectedItem = m_IMAPRestoreIMailBoxFolder
             End If
         End If
     End Sub
@@ -487,7 +487,7 @@ Partial Public Class ExchangeMailboxImportUC
         If rdIMAPYMoveToMailBoxFolder.Checked Then
             cmbIMAPYMoveToMailBoxFolder.Visible = True
             If Not String.IsNullOrEmpty(m_IMAPRestoreMMailBoxFolder) Then
-                cmbIMAPYMoveToMailBoxFolder.SelectedItem = CStr(m_IMAPRestoreMMailBoxFolder)
+                cmbIMAPYMoveToMailBoxFolder.SelectedItem = m_IMAPRestoreMMailBoxFolder
             End If
         End If
     End Sub
@@ -504,7 +504,7 @@ Partial Public Class ExchangeMailboxImportUC
         If rdIMAPOImportMailboxFolder.Checked Then
             cmbIMAPOMailboxFolder.Visible = True
             If Not String.IsNullOrEmpty(m_IMAPRestoreIMailBoxFolder) Then
-                cmbIMAPOMailboxFolder.SelectedItem = CStr(m_IMAPRestoreIMailBoxFolder)
+                cmbIMAPOMailboxFolder.SelectedItem = m_IMAPRestoreIMailBoxFolder
             End If
         End If
     End Sub
@@ -521,7 +521,7 @@ Partial Public Class ExchangeMailboxImportUC
         If rdIMAPOMoveToMailBoxFolder.Checked Then
             cmbIMAPOMoveToMailBoxFolder.Visible = True
             If Not String.IsNullOrEmpty(m_IMAPRestoreMMailBoxFolder) Then
-                cmbIMAPOMoveToMailBoxFolder.SelectedItem = CStr(m_IMAPRestoreMMailBoxFolder)
+                cmbIMAPOMoveToMailBoxFolder.SelectedItem = m_IMAPRestoreMMailBoxFolder
             End If
         End If
     End Sub

@@ -61,7 +61,7 @@ Public Class frmNewAccessCode
         If dtpExpirationDate.Value Is Nothing Then
             m_ExpirationDate = CDate(Convert.ToDateTime("1/1/1990").ToShortDateString())
         Else
-            m_ExpirationDate = CType(dtpExpirationDate.Value, Date?)
+            m_ExpirationDate = dtpExpirationDate.Value
         End If
         m_Notes = txtNotes.Text
     End Sub

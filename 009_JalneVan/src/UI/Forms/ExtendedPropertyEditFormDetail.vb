@@ -33,7 +33,7 @@ Partial Public Class ExtendedPropertyEditFormDetail
 
     Private Sub ExtendedPropertyEditForm_Validating(sender As Object, e As CancelEventArgs) Handles Me.Validating
 
-        Dim CE As CancelEventArgs = DirectCast(e, CancelEventArgs)
+        Dim CE As CancelEventArgs = e
 
         ' Only the first failing rule is reported, and the ID goes unchecked while the key is
         ' blank.

@@ -209,7 +209,7 @@ Namespace UI.Forms
 
             'Audit Level
             Try
-                MyControl.Settings.SetPropertyValue("ActivityAuditLevel", CStr(Convert.ToInt32(Me.tcbAuditLevel.Value)))
+                MyControl.Settings.SetPropertyValue("ActivityAuditLevel", CStr(Me.tcbAuditLevel.Value))
             Catch
             End Try
 
@@ -331,7 +331,7 @@ Namespace UI.Forms
             End Try
 
             Try
-                MyControl.Settings.SetPropertyValue("NetLabelsCodeBase", CStr(Me.txtNetLabels.Text))
+                MyControl.Settings.SetPropertyValue("NetLabelsCodeBase", Me.txtNetLabels.Text)
             Catch
             End Try
 

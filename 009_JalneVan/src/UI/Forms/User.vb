@@ -274,7 +274,7 @@ Public Class User
         Long.TryParse(ID.Text, UserID)
 
         If (UserID > 0) Then
-            Dim fbUser As JalneVan.User = FBBusiness.GetObjectItem(FBEnumerations.ObjectType.User, CType(UserID, Long))
+            Dim fbUser As JalneVan.User = FBBusiness.GetObjectItem(FBEnumerations.ObjectType.User, UserID)
 
             If Not fbUser Is Nothing Then
                 Dim propertyName As String = "FBWeb_ShowInlineViewer"

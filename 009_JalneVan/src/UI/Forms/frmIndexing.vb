@@ -656,7 +656,7 @@ Partial Public Class frmIndexing
                     If newvals.ContainsKey(fld.Name) Then
                         'If we have a key but nothing is in the comboboxitem, we use the lvCheck
                         Dim colval As String = newvals.Item(fld.Name)
-                        Dim lvCheck As String = CStr(LVi.SubItems(i).Text)
+                        Dim lvCheck As String = LVi.SubItems(i).Text
                         If String.IsNullOrEmpty(colval) Then
                             If Not String.IsNullOrEmpty(lvCheck) Then
                                 LVi.SubItems(i).Text = lvCheck
