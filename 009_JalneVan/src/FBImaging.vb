@@ -376,7 +376,7 @@ Public Class FBImaging
               Dim currentFontSize = CType(tmpAnno.Font.Size * Factor, Single)
               Dim annoFont = New Font(tmpAnno.Font.Name, currentFontSize, tmpAnno.Font.Style, GraphicsUnit.Point)
 
-              richTextBox.Font = CType(annoFont, System.Drawing.Font)
+              richTextBox.Font = annoFont
               If String.IsNullOrEmpty(tmpAnno.Text) AndAlso tmpAnno.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(Convert.ToString(tmpAnno.Tag.Text)) Then
                 ' for backwards compatibility
                 richTextBox.Text = Convert.ToString(tmpAnno.Tag.Text)

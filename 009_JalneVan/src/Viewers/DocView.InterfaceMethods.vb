@@ -28,7 +28,7 @@ Namespace Viewers
                         AddHandler FBBusiness.MergeProgress, AddressOf MergeStatus
 
                         Dim file = m_Document.FindParent(FBEnumerations.ObjectType.File)
-                        Dim eformItem = CType(FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Eform, CLng(m_Document.EformID)), Eform)
+                        Dim eformItem = CType(FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Eform, m_Document.EformID), Eform)
                         Dim docEform = FBBusiness.MergeEform(file, m_Document, eformItem)
                         m_Document.BinaryData = docEform.BinaryData
                         m_Document.Status = FBEnumerations.DocumentStatus.Active

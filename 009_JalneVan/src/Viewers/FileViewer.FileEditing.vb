@@ -394,11 +394,11 @@ Namespace Viewers
             For i = 1 To collLength
                 Dim fld As Field = Nothing
 
-                If TypeOf (CType(Me.FileDetailEditableFields(i), Object).tag) Is Field Then
-                    fld = CType(Me.FileDetailEditableFields(i), Object).tag
-                ElseIf TypeOf (CType(Me.FileDetailEditableFields(i), Object).tag) Is ProjectLinkUtilClass Then
+                If TypeOf (Me.FileDetailEditableFields(i).tag) Is Field Then
+                    fld = Me.FileDetailEditableFields(i).tag
+                ElseIf TypeOf (Me.FileDetailEditableFields(i).tag) Is ProjectLinkUtilClass Then
                     Dim utilClass As ProjectLinkUtilClass =
-                            (CType(Me.FileDetailEditableFields(i), Object).tag)
+                            (Me.FileDetailEditableFields(i).tag)
                     fld = utilClass.Fld
                 End If
 

@@ -138,7 +138,7 @@ Partial Public Class FileViewer
                 Dim strFld As String
                 Dim cmbValue As ComboBox
 
-                cmbValue = CType(cmb, ComboBox)
+                cmbValue = cmb
 
                 If fld.Type = FBEnumerations.FieldType.OptionList Then
                     cmbValue.Items.Clear()
