@@ -828,7 +828,7 @@ Public Class GenericReport
     Private Sub LoadReasons(ProjectID As Long)
         If ProjectID > 0 Then
             ' Only the first ReasonList parameter is served.
-            Dim FBRP As ReportParm = (From parms As ReportParm In CType(m_Report.ReportParms, ReportParmCollection) Where parms.Type = ReportParmType.ReasonList).FirstOrDefault
+            Dim FBRP As ReportParm = (From parms As ReportParm In m_Report.ReportParms Where parms.Type = ReportParmType.ReasonList).FirstOrDefault
             If FBRP IsNot Nothing Then
                 Dim projobj As Project = m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Project, ProjectID)
                 If projobj IsNot Nothing Then
@@ -855,7 +855,7 @@ Public Class GenericReport
 
     Private Sub LoadRoutes(ProjectID As Long)
         If ProjectID > 0 Then
-            Dim FBRP As ReportParm = (From parms As ReportParm In CType(m_Report.ReportParms, ReportParmCollection) Where parms.Type = ReportParmType.RouteList).FirstOrDefault
+            Dim FBRP As ReportParm = (From parms As ReportParm In m_Report.ReportParms Where parms.Type = ReportParmType.RouteList).FirstOrDefault
             If FBRP IsNot Nothing Then
 
                 m_GeneralParameters.RouteList = New RouteCollection
@@ -901,7 +901,7 @@ Public Class GenericReport
     ''' load routesteps for routeID selected
     ''' </summary>
     Private Sub LoadRouteSteps(ByVal RouteID As Long)
-        Dim FBRP As ReportParm = (From parms As ReportParm In CType(m_Report.ReportParms, ReportParmCollection) Where parms.Type = ReportParmType.RouteStepList).FirstOrDefault
+        Dim FBRP As ReportParm = (From parms As ReportParm In m_Report.ReportParms Where parms.Type = ReportParmType.RouteStepList).FirstOrDefault
         If FBRP IsNot Nothing Then
             m_GeneralParameters.RouteStepList = New RouteStepCollection
             m_GeneralParameters.RouteStepList.Filter.RouteID = RouteID
@@ -932,7 +932,7 @@ Public Class GenericReport
     End Sub
 
     Private Sub LoadUsers(ByVal sender As Object, ByVal e As EventArgs)
-        Dim FBRP As ReportParm = (From parms As ReportParm In CType(m_Report.ReportParms, ReportParmCollection) Where parms.Type = ReportParmType.UserList).FirstOrDefault
+        Dim FBRP As ReportParm = (From parms As ReportParm In m_Report.ReportParms Where parms.Type = ReportParmType.UserList).FirstOrDefault
         If FBRP IsNot Nothing Then
             Dim selectedCB As ComboBox = CType(sender, ComboBox)
 
@@ -963,11 +963,11 @@ Public Class GenericReport
     ''' Returns 0 when no project is selected; the callers treat 0 or less as no project.
     ''' </summary>
     Private Function GetSelectedProjectID() As Long
-        Dim FBRP As ReportParm = (From parms As ReportParm In CType(m_Report.ReportParms, ReportParmCollection) Where parms.Type = ReportParmType.ProjectList).FirstOrDefault
+        Dim FBRP As ReportParm = (From parms As ReportParm In m_Report.ReportParms Where parms.Type = ReportParmType.ProjectList).FirstOrDefault
         If FBRP IsNot Nothing Then
             Dim ctrl As ComboBox = CType(FindControl(FBRP.Name, m_FlowLayoutPanel), Windows.Forms.ComboBox)
             If ctrl IsNot Nothing AndAlso ctrl.SelectedItem IsNot Nothing Then
-                Return CType(Convert.ToInt64(ctrl.SelectedValue), Long)
+                Return Convert.ToInt64(ctrl.SelectedValue)
             Else
                 Return 0
             End If
@@ -981,11 +981,11 @@ Public Class GenericReport
     ''' Returns -1 when no route is selected.
     ''' </summary>
     Private Function GetSelectedRouteID() As Long
-        Dim FBRP As ReportParm = (From parms As ReportParm In CType(m_Report.ReportParms, ReportParmCollection) Where parms.Type = ReportParmType.RouteList).FirstOrDefault
+        Dim FBRP As ReportParm = (From parms As ReportParm In m_Report.ReportParms Where parms.Type = ReportParmType.RouteList).FirstOrDefault
         If FBRP IsNot Nothing Then
             Dim ctrl As ComboBox = CType(FindControl(FBRP.Name, m_FlowLayoutPanel), Windows.Forms.ComboBox)
             If ctrl IsNot Nothing AndAlso ctrl.SelectedItem IsNot Nothing Then
-                Return CType(Convert.ToInt64(ctrl.SelectedValue), Long)
+                Return Convert.ToInt64(ctrl.SelectedValue)
             Else
                 Return -1
             End If
