@@ -21,19 +21,19 @@ Public Class ConvertToPDFUC
         ' Scanned images show both option panels; word and web-form sources hide the Tiff options.
         pnlTiffOptions.Visible = True
         pnlWordOptions.Visible = True
-        Me.lblDescription.Text = My.Resources.Resources.Routing_Action_TiffToPDF_LongDescription.ToString()
+        Me.lblDescription.Text = My.Resources.Resources.Routing_Action_TiffToPDF_LongDescription
     End Sub
 
     Private Sub rdbWord_CheckedChanged(sender As Object, e As EventArgs) Handles rdbWord.CheckedChanged
         pnlWordOptions.Visible = True
         pnlTiffOptions.Visible = False
-        Me.lblDescription.Text = My.Resources.Resources.Routing_Action_WordToPDF_LongDescription.ToString()
+        Me.lblDescription.Text = My.Resources.Resources.Routing_Action_WordToPDF_LongDescription
     End Sub
 
     Private Sub rdbHtml_CheckedChanged(sender As Object, e As EventArgs) Handles rdbHtml.CheckedChanged
         pnlWordOptions.Visible = True
         pnlTiffOptions.Visible = False
-        Me.lblDescription.Text = My.Resources.Resources.Routing_Action_EformToPDF_LongDescription.ToString()
+        Me.lblDescription.Text = My.Resources.Resources.Routing_Action_EformToPDF_LongDescription
 
         If rdbHtml.Checked Then
 

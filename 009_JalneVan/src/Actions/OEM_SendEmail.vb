@@ -953,7 +953,7 @@ Namespace Actions
                                 For i As Integer = startingCol To endingCol
 
                                     'Creating the column headers
-                                    colString = dtbl.Columns(i - 1).ColumnName.ToString()
+                                    colString = dtbl.Columns(i - 1).ColumnName
                                     row.Cells.Add(colString, New Aspose.Pdf.Text.TextState() With {.ForegroundColor = textColor})
 
                                 Next
@@ -968,7 +968,7 @@ Namespace Actions
                             ' Run through each column in current page 
                             For i As Integer = startingCol To endingCol
 
-                                colVal = CStr(orow(i - 1).ToString())
+                                colVal = orow(i - 1).ToString()
                                 ' Cell text is cut to its first 37 characters.
                                 colVal = If(colVal.Length > 37, colVal.Substring(0, 37), colVal)
 
@@ -1040,7 +1040,7 @@ Namespace Actions
                 Next
 
                 'Add new line 
-                StringScribe = StringScribe & System.Environment.NewLine.ToString()
+                StringScribe = StringScribe & System.Environment.NewLine
 
                 'Formatting the DataSet's Data into StringScribe
                 For i = 0 To dtbl.Rows.Count - 1
@@ -1052,7 +1052,7 @@ Namespace Actions
 
                     Next
                     'Add New Line
-                    StringScribe = StringScribe & System.Environment.NewLine.ToString()
+                    StringScribe = StringScribe & System.Environment.NewLine
                 Next
 
                 'Write file output

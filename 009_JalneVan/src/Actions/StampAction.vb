@@ -418,7 +418,7 @@ Public Class StampAction
                             If Not stampPDFText = String.Empty Then
                                 ' Only CRLF pairs are flattened to spaces. A lone LF stays in the
                                 ' text.
-                                asTxtStamp = New Aspose.Pdf.TextStamp(stampPDFText.ToString().Replace(vbCrLf, " ")) 'Add PDF Text Stamp
+                                asTxtStamp = New Aspose.Pdf.TextStamp(stampPDFText.Replace(vbCrLf, " ")) 'Add PDF Text Stamp
                                 asTxtStamp.XIndent = m_XCoordinate 'Set Stamp Text Coordinates
                                 ' Text sits 10 units off the image's vertical offset. For example,
                                 ' YCoordinate 100 puts the text at 90.
@@ -468,9 +468,9 @@ Public Class StampAction
                                 If oStamp.DateStamp = True Then
                                     ' The date uses the server's local time and current culture
                                     ' format.
-                                    asTxtStamp = New Aspose.Pdf.TextStamp(stampPDFText.ToString().Replace(vbCrLf, " ") + " " + DateTime.Now.ToString) 'Add PDF Text Stamp with Date
+                                    asTxtStamp = New Aspose.Pdf.TextStamp(stampPDFText.Replace(vbCrLf, " ") + " " + DateTime.Now.ToString) 'Add PDF Text Stamp with Date
                                 Else
-                                    asTxtStamp = New Aspose.Pdf.TextStamp(stampPDFText.ToString().Replace(vbCrLf, " ")) 'Add PDF Text Stamp
+                                    asTxtStamp = New Aspose.Pdf.TextStamp(stampPDFText.Replace(vbCrLf, " ")) 'Add PDF Text Stamp
                                 End If
 
                             ElseIf oStamp.DateStamp = True Then
@@ -537,7 +537,7 @@ Public Class StampAction
                             If stampPDFText <> "" Then
                                 Dim newAnnotation As New Annotation
                                 newAnnotation.Type = FBEnumerations.AnnoType.Text
-                                newAnnotation.Text = stampPDFText.ToString().Replace(vbCrLf, " ")
+                                newAnnotation.Text = stampPDFText.Replace(vbCrLf, " ")
                                 newAnnotation.Font = New Annotation.FBFontType("Arial", 20, FBEnumerations.AnnoFontStyle.Bold)
                                 ' The text box goes 10 units below the stamp's bottom edge. For
                                 ' example, Y 50 with length 40 gives Y 100. The box is a fixed 100

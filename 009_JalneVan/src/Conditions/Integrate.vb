@@ -285,7 +285,7 @@ Public Class Integrate
                         responseData = FBFunctions.ParseWebException(we)
                         statusCode = System.Net.HttpStatusCode.InternalServerError
                     Catch ex As Exception
-                        responseData = ex.Message.ToString()
+                        responseData = ex.Message
                         statusCode = System.Net.HttpStatusCode.InternalServerError
                     End Try
 
