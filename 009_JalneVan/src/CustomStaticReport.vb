@@ -339,7 +339,7 @@ Public Class CustomStaticReport
                                 End If
                                 ' Only one of Divider and Separator holds a name. The other is
                                 ' blanked so a later restore sees a single active filter.
-                                m_Report.ReportParms("Divider").Value = ucCustom.cmbDividers.Text.ToString()
+                                m_Report.ReportParms("Divider").Value = ucCustom.cmbDividers.Text
                                 m_Report.ReportParms("Separator").Value = String.Empty
 
                             Case "SEPARATOR"
@@ -351,7 +351,7 @@ Public Class CustomStaticReport
                                     m_Report.ReportParms("IsWithoutDivSep").Value = 0
                                 End If
                                 m_Report.ReportParms("Divider").Value = String.Empty
-                                m_Report.ReportParms("Separator").Value = ucCustom.cmbSeparators.Text.ToString()
+                                m_Report.ReportParms("Separator").Value = ucCustom.cmbSeparators.Text
 
                             ' Document mode always resets IsWithoutDivSep to 0 and blanks both
                             ' names. IsChecked is 0 for "without documents" and 1 otherwise.

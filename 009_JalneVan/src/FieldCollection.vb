@@ -196,8 +196,8 @@ Private m_Filter As New FieldFilter
                                     ' so "Red,Green" gives "Red" and "Green".
                                     Dim strL() As String = Split(CStr(ir("FieldOptions") & ","), ",")
                                     For i As Long = 0 To UBound(strL)
-                                        If strL(i).ToString() <> String.Empty Then
-                                            .FieldOptions.Add(strL(i).ToString().Trim())
+                                        If strL(i) <> String.Empty Then
+                                            .FieldOptions.Add(strL(i).Trim())
                                         End If
                                     Next
                                 End If

@@ -534,7 +534,7 @@ Namespace Business
          ElseIf TypeOf m_DataObject Is Data.Web Then
 
             ' Only the message and stack trace text are passed on, not the exception object.
-            DirectCast(m_DataObject, Data.Web).LogException(CInt(ErrorNumber), ex.Message, Convert.ToString(ex.StackTrace), ContextID)
+            DirectCast(m_DataObject, Data.Web).LogException(CInt(ErrorNumber), ex.Message, ex.StackTrace, ContextID)
 
          End If
 

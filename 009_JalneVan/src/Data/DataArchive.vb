@@ -2062,7 +2062,7 @@ Namespace Data
                 ' the first therefore keeps a leading line feed, which the Trim calls below strip
                 ' off. Appending vbNewLine first makes sure at least two elements come back, even
                 ' for a one-line file.
-                Dim Lines() As String = (My.Computer.FileSystem.ReadAllText(FileName) & vbNewLine).ToString().Split(vbNewLine)
+                Dim Lines() As String = (My.Computer.FileSystem.ReadAllText(FileName) & vbNewLine).Split(vbNewLine)
 
                 ProjectName = Lines(0)
 

@@ -237,7 +237,7 @@ Partial Public Class FileViewer
                             ' the file field in short-date ("d") form, so this display step
                             ' changes the file's stored value. A parse failure is swallowed and
                             ' leaves the textbox text unchanged.
-                            fldValue = Date.Parse(fldValue.ToString(), threadCulture).ToString("d")
+                            fldValue = Date.Parse(fldValue, threadCulture).ToString("d")
                             File.Field(fld.Number) = fldValue
                             If fld.Mask.Trim().Length > 0 Then
                                 fldValue = FBFunctions.MaskValue(fldValue, fld.Mask.Trim())

@@ -187,7 +187,7 @@ Partial Public Class Project
                     'Iterate the routes and compare the width of each name 
                     'to that of the widest item (dropWidth) seen thus far... 
                     For Each key In lRoutes.Keys
-                        newWidth = Convert.ToInt32(g.MeasureString(Convert.ToString(lRoutes(key)), font).Width) + widthAdjust
+                        newWidth = Convert.ToInt32(g.MeasureString(lRoutes(key), font).Width) + widthAdjust
                         ' The width only grows from the current DropDownWidth and never shrinks.
                         ' Any failure while measuring leaves it unchanged.
                         If dropWidth < newWidth Then

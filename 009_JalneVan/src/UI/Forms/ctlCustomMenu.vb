@@ -8,21 +8,21 @@ Public Class ctlCustomMenu
 
         ' Handlers get only this control's Name as the row key, because sender is the clicked menu
         ' item, not this control.
-        args.SetMenuArguments(Me.Name.ToString())
+        args.SetMenuArguments(Me.Name)
         RaiseEvent OnDeleteRow(sender, args)
 
     End Sub
     Private Sub mnuResetRow_Click(sender As Object, e As EventArgs) Handles mnuResetRow.Click
         Dim args As New CustomMenuEventArgs
 
-        args.SetMenuArguments(Me.Name.ToString())
+        args.SetMenuArguments(Me.Name)
         RaiseEvent OnResetRow(sender, args)
 
     End Sub
     Private Sub mnuScriptingRow_Click(sender As Object, e As EventArgs) Handles mnuScripting.Click
         Dim args As New CustomMenuEventArgs
 
-        args.SetMenuArguments(Me.Name.ToString())
+        args.SetMenuArguments(Me.Name)
         RaiseEvent OnScriptingRow(sender, args)
 
     End Sub
