@@ -82,8 +82,8 @@ Partial Public MustInherit Class BaseBusiness
         If TypeOf Obj Is ExtendedProperty Then
             ' An ExtendedProperty is judged as its owner with the same Op. AssociateCollection is
             ' not passed on.
-            Dim obj1 As Object = Me.GetObjectItem(CType(CType(Obj, ExtendedProperty).OwnerType, FBEnumerations.ObjectType), CType(Obj, ExtendedProperty).OwnerID)
-            Return BusinessLevel(CType(obj1, Base), Op)
+            Dim owner As Object = Me.GetObjectItem(CType(CType(Obj, ExtendedProperty).OwnerType, FBEnumerations.ObjectType), CType(Obj, ExtendedProperty).OwnerID)
+            Return BusinessLevel(CType(owner, Base), Op)
         End If
 
         Dim Proj As Project
