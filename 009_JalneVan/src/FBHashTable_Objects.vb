@@ -255,10 +255,10 @@ Public Class FBHashTable_Objects
         Dim Value As Object
 
         Public Function CompareTo(ByVal obj As Object) As Integer Implements IComparable.CompareTo
-            Dim obj2 As StructKeyValue = CType(obj, StructKeyValue)
+            Dim other As StructKeyValue = CType(obj, StructKeyValue)
 
             Dim pKey = Me.Key
-            Dim pKey2 = obj2.Key
+            Dim pKey2 = other.Key
 
             ' A Nothing key ranks below any other key, and two Nothing keys are equal.
             If pKey IsNot Nothing And pKey2 Is Nothing Then Return 1
