@@ -144,8 +144,7 @@ Partial Public Class frmIndexing
                                 Dim column As Field = CType(lvLineItems.Columns(i).Tag, Field)
                                 If column IsNot Nothing AndAlso column.Type = FBEnumerations.FieldType.Cascade Then
                                     If fld.Name = column.Name Then
-                                        Dim value2 As String = LVI.SubItems(i).Text
-                                        newval = value2
+                                        newval = LVI.SubItems(i).Text
                                         'set combobox value to current line item
                                         Exit For
                                     End If
