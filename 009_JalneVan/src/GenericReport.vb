@@ -34,7 +34,7 @@ Public Class GenericReport
     ''' 100 + 38 + 100 = 238 pixels: a single control spans the width of two ranged controls plus
     ''' 38.
     ''' </summary>
-    Private Const UNRANGED_CONTROL_WIDTH As Integer = 100 + 38 + 100
+    Private Const UNRANGED_CONTROL_WIDTH As Integer = RANGED_CONTROL_WIDTH + 38 + RANGED_CONTROL_WIDTH
 
 #End Region
 
