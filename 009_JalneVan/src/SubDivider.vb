@@ -137,13 +137,13 @@ Imports JalneVan.Filter
 
                 ' Columns are numbered from 1 while the array is 0-based. With FieldCount 3,
                 ' Field1..Field3 fill Fields(0)..Fields(2).
-                For FieldCount As Integer = 0 To FBFunctions.FieldCount - 1
-                    If FBFunctions.IsValidColumn(row, "Field" & (FieldCount + 1).ToString) Then
+                For fieldIndex As Integer = 0 To FBFunctions.FieldCount - 1
+                    If FBFunctions.IsValidColumn(row, "Field" & (fieldIndex + 1).ToString) Then
                         ' Writing one element through the Fields getter does not touch SyncFlag.
                         ' Only replacing the whole array does.
-                        .Fields(FieldCount) = CType(row("Field" & (FieldCount + 1).ToString), String)
+                        .Fields(fieldIndex) = CType(row("Field" & (fieldIndex + 1).ToString), String)
                     End If
-                Next FieldCount
+                Next fieldIndex
 
                 If FBFunctions.IsValidColumn(row, "SubDividerDateCreated") Then
                     .SubDividerDateCreated = CType(row("SubDividerDateCreated"), Date?)
