@@ -122,7 +122,7 @@ Partial Public Class ExchangeMailboxImportUC
                 Next
                 For Each Box As String In BoxList
                     '-- Build the "MOVE EMAIL TO" Drop down
-                    If String.Compare(Box, "Inbox".ToString, True) = 0 Then
+                    If String.Compare(Box, "Inbox", True) = 0 Then
                         cmbIMAPOMoveToMailBoxFolder.Items.Add(Box)
                     Else
                         cmbIMAPOMailboxFolder.Items.Add(Box)

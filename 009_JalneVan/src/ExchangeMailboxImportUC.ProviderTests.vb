@@ -388,7 +388,7 @@ Partial Public Class ExchangeMailboxImportUC
             ' Inbox has its own import radio button, so it is only offered as a move-to target,
             ' never as an import folder. The comparison ignores case.
             For Each foldername As String In MailBoxFolders
-                If String.Compare(foldername, "Inbox".ToString, True) = 0 Then
+                If String.Compare(foldername, "Inbox", True) = 0 Then
                     cmbIMAPYMoveToMailBoxFolder.Items.Add(foldername)
                 Else
                     cmbIMAPYMailboxFolder.Items.Add(foldername)
