@@ -327,9 +327,9 @@ Public Class OEM_ScriptAction
     Public Overrides Function ToString() As String
         ' A 20-character script shows its first 15 characters. One of 16 or fewer is shown whole.
         If m_ScriptText.Length > 16 Then
-            Return String.Format("{0}: '{1}'", ShortDescription, m_ScriptText.Substring(0, 15).ToString)
+            Return String.Format("{0}: '{1}'", ShortDescription, m_ScriptText.Substring(0, 15))
         Else
-            Return String.Format("{0}: '{1}'", ShortDescription, m_ScriptText.ToString)
+            Return String.Format("{0}: '{1}'", ShortDescription, m_ScriptText)
         End If
     End Function
 

@@ -122,9 +122,9 @@ Namespace Conditions
             ' Scripts longer than 16 characters show only their first 15, so a 20-character script
             ' shows 15.
             If Me.m_ScriptText.Length > 16 Then
-                Return String.Format("{0}: '{1}'", Me.ShortDescription, Me.m_ScriptText.Substring(0, 15).ToString)
+                Return String.Format("{0}: '{1}'", Me.ShortDescription, Me.m_ScriptText.Substring(0, 15))
             Else
-                Return String.Format("{0}: '{1}'", Me.ShortDescription, Me.m_ScriptText.ToString)
+                Return String.Format("{0}: '{1}'", Me.ShortDescription, Me.m_ScriptText)
             End If
         End Function
 

@@ -147,9 +147,9 @@ Public Class Output_ScriptTerm
 
     Public Overrides Function ToString() As String
 
-        If m_ScriptText.Length > 16 Then Return String.Format("{0}: '{1}'", ShortDescription, m_ScriptText.Substring(0, 15).ToString)
+        If m_ScriptText.Length > 16 Then Return String.Format("{0}: '{1}'", ShortDescription, m_ScriptText.Substring(0, 15))
 
-        Return String.Format("{0}: '{1}'", ShortDescription, m_ScriptText.ToString)
+        Return String.Format("{0}: '{1}'", ShortDescription, m_ScriptText)
 
     End Function
 

@@ -151,9 +151,9 @@ Public Class ScriptTerm
         ' A script longer than 16 characters shows only its first 15. For example, a 20-character
         ' script shows 15, and a 16-character script shows whole.
         If m_ScriptText.Length > 16 Then
-            Return String.Format("{0}: '{1}'", Me.ShortDescription, m_ScriptText.Substring(0, 15).ToString)
+            Return String.Format("{0}: '{1}'", Me.ShortDescription, m_ScriptText.Substring(0, 15))
         Else
-            Return String.Format("{0}: '{1}'", Me.ShortDescription, m_ScriptText.ToString)
+            Return String.Format("{0}: '{1}'", Me.ShortDescription, m_ScriptText)
         End If
 
     End Function

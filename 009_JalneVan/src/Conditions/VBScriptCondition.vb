@@ -84,9 +84,9 @@ Public Class VBScriptCondition
     Public Overrides Function ToString() As String
         ' A 20-character script shows its first 15 characters; one of 16 or fewer shows in full.
         If m_Script.Length > 16 Then
-            Return String.Format("{0}: '{1}'", ShortDescription, m_Script.Substring(0, 15).ToString)
+            Return String.Format("{0}: '{1}'", ShortDescription, m_Script.Substring(0, 15))
         Else
-            Return String.Format("{0}: '{1}'", ShortDescription, m_Script.ToString)
+            Return String.Format("{0}: '{1}'", ShortDescription, m_Script)
         End If
     End Function
 
