@@ -558,7 +558,7 @@ Public Class DocumentRelCollection
                 Continue For
             Else
                 numprops += 1
-                colname = prop.Name.ToString
+                colname = prop.Name
                 coltype = prop.PropertyType
                 ' The column type is the property type, so each value from GetValue goes into
                 ' a column of its own type.

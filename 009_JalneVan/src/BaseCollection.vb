@@ -465,9 +465,9 @@ Imports JalneVan.Filter
                 q.PropertyType.BaseType.BaseType Is Nothing OrElse _
                 Not q.PropertyType.BaseType.BaseType Is GetType(BaseCollection) Then
                     If q.PropertyType.Name <> "Nullable`1" Then
-                        If Not ExceptionList.Contains("," & q.Name.ToString.ToUpper & ",") Then
+                        If Not ExceptionList.Contains("," & q.Name.ToUpper & ",") Then
                             i += 1
-                            Dim sName As String = q.Name.ToString
+                            Dim sName As String = q.Name
                             Dim sType As Type = q.PropertyType
 
                             mDataTable.Columns.Add(New DataColumn(sName, sType))
@@ -503,7 +503,7 @@ Imports JalneVan.Filter
                             prop.PropertyType.BaseType.BaseType Is Nothing OrElse _
                             Not prop.PropertyType.BaseType.BaseType Is GetType(BaseCollection) Then
 
-                                If Not ExceptionList.Contains("," & prop.Name.ToString.ToUpper & ",") Then
+                                If Not ExceptionList.Contains("," & prop.Name.ToUpper & ",") Then
                                     objval(icol) = prop.GetValue(obj, Nothing)
                                     If objval(icol) IsNot Nothing Then
                                         If objval(icol).GetType.ToString.ToLower.Contains("datetime") Then

@@ -291,7 +291,7 @@ Public Class CheckoutCollection
                         ' read without an index.
                         If indexParameters.GetLength(0) = 0 Then
                             iCounter = iCounter + 1
-                            pName = p.Name.ToString
+                            pName = p.Name
                             ' The column takes the property's own type, so date properties produce
                             ' DateTime columns.
                             pType = p.PropertyType 'if have problems in future, previous version was: ?p.GetType? , which killed date columns due to .net deafults

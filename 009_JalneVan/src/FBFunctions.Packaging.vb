@@ -257,8 +257,8 @@ Partial Public Class FBFunctions
                 ' For the PluginReplace enumeration only the Unknown and Dashboard members are
                 ' kept. Names are compared case-insensitively, and every other member is dropped
                 ' even if it has a description.
-                If Enumeration.GetType.Name.ToString.ToLower = "PluginReplace".ToLower Then
-                    If themember.Name.ToString.ToLower = "Unknown".ToLower OrElse themember.Name.ToString.ToLower = "Dashboard".ToLower Then
+                If Enumeration.GetType.Name.ToLower = "PluginReplace".ToLower Then
+                    If themember.Name.ToLower = "Unknown".ToLower OrElse themember.Name.ToLower = "Dashboard".ToLower Then
                         BindTable.Rows.Add(BindRow)
                     End If
                 Else
@@ -276,8 +276,8 @@ Partial Public Class FBFunctions
                         BindRow("Name") = themember.Name
                         BindRow("Display") = themember.Name
 
-                        If Enumeration.GetType.Name.ToString.ToLower = "PluginReplace".ToLower Then
-                            If themember.Name.ToString.ToLower = "Unknown".ToLower OrElse themember.Name.ToString.ToLower = "Dashboard".ToLower Then
+                        If Enumeration.GetType.Name.ToLower = "PluginReplace".ToLower Then
+                            If themember.Name.ToLower = "Unknown".ToLower OrElse themember.Name.ToLower = "Dashboard".ToLower Then
                                 BindTable.Rows.Add(BindRow)
                             End If
                         Else

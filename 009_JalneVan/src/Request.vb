@@ -173,7 +173,7 @@ Public Class RequestCollection
                 Dim pi As ParameterInfo() = _PropertyInfo.GetIndexParameters()
                 If pi.GetLength(0) = 0 Then
                     ColumnCount += 1
-                    ColumnName = _PropertyInfo.Name.ToString
+                    ColumnName = _PropertyInfo.Name
                     ColumnType = _PropertyInfo.PropertyType
                     Table.Columns.Add(New System.Data.DataColumn(ColumnName, ColumnType))
                 End If

@@ -205,7 +205,7 @@ Partial Public Class RoutedItemCollection
                     ' Indexed properties cannot be read without an index, so they get no column.
                     If p_parms.GetLength(0) = 0 Then
                         cols += 1I
-                        col_name = pi.Name.ToString
+                        col_name = pi.Name
                         col_type = pi.PropertyType
                         tbl.Columns.Add(New DataColumn(col_name, col_type))
                     End If
