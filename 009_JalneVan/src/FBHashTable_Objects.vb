@@ -49,19 +49,12 @@ Public Class FBHashTable_Objects
 
     Public Sub SetValue(Key As Object, Value As Object)
 
-        Dim StructKey As New StructKeyValue
-        Dim i As Integer
-
-        StructKey.Key = Key
-
         ' Matching goes through IndexOf, so keys match the same way GetValue finds them.
         Dim ndx As Integer = IndexOf(Key)
-        For i = 1 To UBound(KeyValues)
-            If i = ndx Then
-                KeyValues(i).Value = Value
-                Exit Sub
-            End If
-        Next
+        If ndx > 0 Then
+            KeyValues(ndx).Value = Value
+            Exit Sub
+        End If
 
         ' The array grows by one slot per new key.
         ReDim Preserve KeyValues(UBound(KeyValues) + 1)
@@ -188,8 +181,6 @@ Public Class FBHashTable_Objects
         Dim i As Integer
         i = IndexOf(Key)
         If (i > -1) Then
-            KeyValues(i).Key = Nothing
-            KeyValues(i).Value = Nothing
             ' The found entry is dropped by position; n = 0 keeps the reserved slot.
             KeyValues = KeyValues.Where(Function(c As StructKeyValue, n As Integer) n = 0 OrElse n <> i).ToArray
         End If

@@ -52,15 +52,12 @@ namespace Core.Models.Shared
         public void SetValue(object Key, object Value)
         {
             StructKeyValue[] b;
+            // Matching goes through IndexOf, so keys match the same way GetValue finds them.
             int ndx = IndexOf(Key);
-            for (int i = 1, loopTo = KeyValues.GetUpperBound(0); i <= loopTo; i++)
+            if (ndx > 0)
             {
-                // Matching goes through IndexOf, so keys match the same way GetValue finds them.
-                if (i == ndx)
-                {
-                    KeyValues[i].Value = Value;
-                    return;
-                }
+                KeyValues[ndx].Value = Value;
+                return;
             }
 
             b = KeyValues;
@@ -195,11 +192,8 @@ namespace Core.Models.Shared
             int ndx = IndexOf(Key);
             if (ndx > 0)
             {
-                // The found entry is nulled and the filter below drops it by position, while slot 0
-                // is kept by position.
-                KeyValues[ndx].Key = null;
-                KeyValues[ndx].Value = null;
-                KeyValues = KeyValues.Where((c, idx) => idx == 0 || idx != ndx).ToArray();
+                // The found entry is dropped by position; slot 0 is never found, so it stays.
+                KeyValues = KeyValues.Where((c, idx) => idx != ndx).ToArray();
                 return true;
             }
 
