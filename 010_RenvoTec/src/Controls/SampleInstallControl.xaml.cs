@@ -233,7 +233,6 @@ namespace RenvoTec.Controls
                         FileStream outfile = File.Create(baseFolder + "\\" + ze.Name);
 
                         byte[] buffer = new byte[FileBufferSize];
-                        int x = 0;
                         while (true)
                         {
                             int read = FileBufferSize;
@@ -248,7 +247,6 @@ namespace RenvoTec.Controls
                             // Writes exactly the bytes just read, so the output file matches the
                             // entry's byte order.
                             outfile.Write(buffer, 0, read);
-                            x = x + 1;
                         }
                         outfile.Close();
                     }

@@ -641,14 +641,12 @@ namespace RenvoTec.Controls
                             FileStream file = File.Create(entryPath);
 
                             byte[] data = new byte[2048];
-                            int count = 0;
                             while (true)
                             {
                                 int size = 2048;
                                 size = instream.Read(data, 0, data.Length);
                                 if (size <= 0) break;
                                 file.Write(data, 0, size);
-                                count++;
                             }
                             file.Close();
                         }
