@@ -492,8 +492,9 @@ namespace RenvoTec.Controls
                     //Update all file relationships
                     UpdateStatus("Connecting File Relationships");
                 // This walks the local projects created for the current preconfig and resolves
-                // their references against it.
-                foreach (JalneVan.Project localProject in LocalJalneVan.Projects.OfType<JalneVan.Project>().Where(p => preconfig.ImportObjects.Any(io => io.Type == ImportObjectType.Project && io.DestinationID == p.ID)))
+                // their references against it; the file copy relationships below walk them too.
+                List<JalneVan.Project> createdProjects = LocalJalneVan.Projects.OfType<JalneVan.Project>().Where(p => preconfig.ImportObjects.Any(io => io.Type == ImportObjectType.Project && io.DestinationID == p.ID)).ToList();
+                foreach (JalneVan.Project localProject in createdProjects)
                 {
                     foreach (JalneVan.FileRelation relation in localProject.FileRelations)
                     {
@@ -544,7 +545,7 @@ namespace RenvoTec.Controls
 
                 //After projects are created, proceeds to import the file copy relationships here
                 UpdateStatus("Connecting File Copy Relationships");
-                foreach (JalneVan.Project localProject in LocalJalneVan.Projects.OfType<JalneVan.Project>().Where(p => preconfig.ImportObjects.Any(io => io.Type == ImportObjectType.Project && io.DestinationID == p.ID)))
+                foreach (JalneVan.Project localProject in createdProjects)
                 {
                     foreach (JalneVan.FileCopyRelationship relationship in localProject.FileCopyRelationships)
                     {
