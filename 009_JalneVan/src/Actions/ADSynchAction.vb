@@ -52,6 +52,7 @@ Public Class ADSynchAction
         Else
             Me.SynchOption = 1
         End If
+        Return True
     End Function
 
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
