@@ -206,6 +206,7 @@ Namespace Actions
                 ' Saved straight away so the entry exists before values are upserted into it.
                 anonHist = anonVisit.AnonFormHist.AddNew
                 anonHist.EformID = _eFormId
+                anonHist.DocumentID = Context.Document.DocumentID
                 anonHist.Save()
             Else
                 anonHist.AnonFormData.Fill()
