@@ -103,7 +103,7 @@ Public Class AutoReportAction
             If m_SvrGroupID = 0 Then Return 1 Else Return m_SvrGroupID
         End Get
         Set(value As Long)
-            If value = 1 Then m_SvrGroupID = CInt(value) Else m_SvrGroupID = 1
+            m_SvrGroupID = CInt(value)
         End Set
     End Property
 
@@ -159,9 +159,9 @@ Public Class AutoReportAction
         ValidateContext(Me.ShortDescription)
 
         config.txtEmailAddress.Text = m_EmailAddress
-        ' A saved non-empty address turns notification on when the screen is reopened, whatever
-        ' flag was stored.
-        If Not String.IsNullOrEmpty(m_EmailAddress) Then m_SendErrorNotification = True
+        ' Without a saved address, notification is shown switched off when the screen is
+        ' reopened; otherwise the stored flag is kept.
+        If String.IsNullOrEmpty(m_EmailAddress) Then m_SendErrorNotification = False
         config.txtEmailAddress.Enabled = m_SendErrorNotification
         config.ckbSendNotification.Checked = m_SendErrorNotification
 
@@ -232,15 +232,17 @@ Public Class AutoReportAction
             FBFunctions.SetContextVariable("FB_ItemsProcessed", m_NumReportsSent.ToString(), FBEnumerations.ObjectType.RoutePath, Context)
             FBFunctions.SetContextVariable("FB_ItemsCount", "0", FBEnumerations.ObjectType.RoutePath, Context)
         Catch ex As Exception
+            If m_SendErrorNotification AndAlso Not String.IsNullOrEmpty(EmailAddress) Then
             Dim ToEmail As LiteralTerm = New LiteralTerm() With {.LiteralValue = EmailAddress, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.String}
             Dim Subject As LiteralTerm = New LiteralTerm() With {.LiteralValue = "Scheduled Reports Step Error Notification", .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.String}
             ' {Route.DisplayName} is left as a placeholder for the script term to resolve against
             ' Context. The exception text is inserted inside the script's string literal.
             Dim Body As VBScriptTerm = New VBScriptTerm With {.EvalType = FBEnumerations.RoutingRuleTermEvaluationType.String, _
-                                                                 .VBScriptText = """{Route.DisplayName} Error:  " & ex.Message & """", .Context = Context}
+                                                                 .VBScriptText = """{Route.DisplayName} Error:  " & ex.Message.Replace("""", """""") & """", .Context = Context}
 
             Dim mail As SendEmail = New SendEmail With {.Order = 2, .ToEmail = ToEmail, .Subject = Subject, .Body = Body, .Context = Me.Context}
             mail.Execute()
+            End If
         End Try
 
         ' The step reports Normal even when the error branch ran, so failures surface only through
