@@ -106,7 +106,7 @@ Public Class AutoReportUC
             ' selected ReportID differs. Picking the same report keeps the current instance and
             ' its criteria.
             If m_Report.StandardReportType <> FBEnumerations.ReportStandard.Static_CustomReport Then
-                If Not iReport Is Nothing AndAlso iReport.FBReport Is Nothing Then
+                If iReport Is Nothing OrElse iReport.FBReport Is Nothing Then
                     Me.iReport = New GenericReport
                     Me.iReport.FBReport = m_Report
                     Me.iReport.FBBusiness = m_Context.Business
@@ -125,7 +125,7 @@ Public Class AutoReportUC
                 ' Custom static reports build their own controls through Init on the panel, so
                 ' this branch exits before LoadControls. A tagged report is kept and only
                 ' re-initialised.
-                If String.IsNullOrEmpty(iReport.FBReport.Tag) Then
+                If iReport Is Nothing OrElse iReport.FBReport Is Nothing OrElse String.IsNullOrEmpty(iReport.FBReport.Tag) Then
                     Me.iReport = New CustomStaticReport()
                     Me.iReport.FBReport = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Report, ReportID), Report)
                     If iReport.FBReport.ReportParms.Count <= 0 Then Me.iReport.FBReport.ReportParms.Fill()
@@ -151,11 +151,12 @@ Public Class AutoReportUC
             Dim c_report As New Report("ReportCategories", "FBReport_ReportCategoryList", System.Data.CommandType.StoredProcedure, FBEnumerations.ReportLevel.LevelCustom)
             Me.Context.Business.WireObject(c_report)
             c_report.Run()
-            cmbReportType.Items.Clear()
+            If cmbReportType.DataSource Is Nothing Then cmbReportType.Items.Clear()
             cmbReportType.DisplayMember = "Name"
             cmbReportType.ValueMember = "ReportCategoryID"
             cmbReportType.DataSource = c_report.DataSet.Tables(0)
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Public Sub LoadReportList()
@@ -225,7 +226,7 @@ Public Class AutoReportUC
 
             End If
         Catch ex As Exception
-
+            If Me.ParentForm IsNot Nothing Then MessageBox.Show(ex.Message)
         End Try
     End Sub
     ''' <summary>
