@@ -257,12 +257,14 @@ Public Class ChildRoute
 
                 End If
             Catch ex As Exception
+                Throw
             End Try
             Try
-                ' Runs even if the save block above threw, because that exception is caught and
-                ' dropped.
+                ' Runs only once the save block above has completed, because its exception is
+                ' passed on.
                 Context.Business.RouteNext(NextRI, FBEnumerations.RoutedItemDirection.Forward, NextRI.Comment, 0, "")
             Catch ex As Exception
+                Throw
             End Try
 
         ElseIf Context.ExecutingRule.CurrentRunWhen = FBEnumerations.RoutingRuleRunWhen.OnLeaveStepOnly Then
@@ -370,6 +372,8 @@ Public Class ChildRoute
             Dim foundProcess As Route = lookupCollection.FindRoute(m_RouteName)
             If foundProcess Is Nothing Then
                 lineItems.Add(New ImportErrorLineItem(String.Format("Could not find Process ""{0}""", m_RouteName), ImportErrorLineItem.ErrorType.Lookup, di_Guid, m_RouteName, Context.Business.LoggedInUser.Admin))
+            Else
+                m_RouteID = foundProcess.RouteID
             End If
         End If
     End Sub
