@@ -168,9 +168,9 @@ Namespace Actions
                     ' FirstPage takes only the first page in the divider, LastPage only the last,
                     ' and any other choice takes all of them.
                     If m_docSelectType = FBEnumerations.DocsInDivider.FirstPage Then
-                        fbDocs.Add(Context.File.Documents(0))
+                        If Context.File.Documents.Count > 0 Then fbDocs.Add(Context.File.Documents(0))
                     ElseIf m_docSelectType = FBEnumerations.DocsInDivider.LastPage Then
-                        fbDocs.Add(Context.File.Documents(Context.File.Documents.Count - 1))
+                        If Context.File.Documents.Count > 0 Then fbDocs.Add(Context.File.Documents(Context.File.Documents.Count - 1))
                     Else
                         For Each d As Document In Context.File.Documents
                             fbDocs.Add(d)
