@@ -665,7 +665,7 @@ Public Class ESign
         Dim serverURL As String = dataObject.SourceUrl
         ' A source URL that is not http or https falls back to the ServerURL setting.
         If Not (serverURL.ToUpper.Contains("HTTP://") Or serverURL.ToUpper.Contains("HTTPS://")) Then
-            serverURL = " - " & Context.Business.Settings.GetPropertyValue("ServerURL")
+            serverURL = Context.Business.Settings.GetPropertyValue("ServerURL")
         End If
 
         Dim maskedFileLink As String = ""
