@@ -78,6 +78,9 @@ Public Class EformProcess
         End If
 
         Dim lEformProc As JalneVan.EformProcess = Context.Business.GetObjectItem(FBEnumerations.ObjectType.EformProcess, m_eFormProcID)
+        If lEformProc Is Nothing Then
+            Return FBEnumerations.RoutingRuleResult.Normal
+        End If
         ' The filter is set before Fill so that only this process's steps are loaded. Sorting
         ' makes documents get added and routed in step order.
         lEformProc.Steps.Filter.EformProcessID = lEformProc.ID
