@@ -1159,6 +1159,7 @@ Namespace Actions
                                                         System.GC.Collect()
                                                         System.GC.WaitForPendingFinalizers()
                                                         Dim newDoc As New Document
+                                                        Dim SavedDocs As New List(Of Document)
                                                         'create new document setroles to get each cell of a doxcollection
                                                         If (m_BreakType <> 0) And ("PDF,TIF,TIFF".Contains(attExtension.ToUpper)) Then
                                                             Dim DocColl As DocumentCollection
@@ -1200,6 +1201,9 @@ Namespace Actions
                                                                 ' collection, which
                                                                 ' SaveCollectionToIndexingQueueOrProject ignores.
                                                                 If IsBreakPage2 = True Then
+                                                                    For Each savedPage As Document In PageColl2
+                                                                        SavedDocs.Add(savedPage)
+                                                                    Next
                                                                     SaveCollectionToIndexingQueueOrProject(PageColl2, IQConvFormat, attExtension, fileAtt.Content, ProjectFileNumber)
                                                                     PageColl2 = New DocumentCollection
                                                                     If m_DiscardBreakPage = False Then
@@ -1214,6 +1218,9 @@ Namespace Actions
                                                             ' this the tail of every split attachment would be
                                                             ' lost, and an attachment with no break pages would
                                                             ' save nothing at all.
+                                                            For Each savedPage As Document In PageColl2
+                                                                SavedDocs.Add(savedPage)
+                                                            Next
                                                             SaveCollectionToIndexingQueueOrProject(PageColl2, IQConvFormat, attExtension, fileAtt.Content, ProjectFileNumber)
                                                             PageColl2 = New DocumentCollection
                                                         Else
@@ -1236,6 +1243,7 @@ Namespace Actions
                                                                     End If
                                                                 End If
                                                                 Context.Business.SaveObjectItem(newDoc)
+                                                                SavedDocs.Add(newDoc)
                                                             Else
                                                                 ' AddDocumentFromBytes may produce more than one
                                                                 ' document from one attachment. Every one of them is
@@ -1257,21 +1265,24 @@ Namespace Actions
                                                                     End If
                                                                     Context.Business.WireObject(currentDoc)
                                                                     currentDoc.Save()
+                                                                    SavedDocs.Add(currentDoc)
                                                                 Next
                                                             End If
                                                         End If
 
                                                         If (m_DiagnosticLevel >= 0) Then SetDiagnostics(String.Format("Mailbox Import: Putting the email specific info in EformData so it can be used later."), "PASS")
-                                                        Dim Eform1 As EformData = newDoc.EformData.AddNew
-                                                        Eform1.FieldName = "EXCHANGE_IMPORT_FROM_ADDR"
-                                                        Eform1.FieldValue = email.From.ToString
-                                                        Dim Eform2 As EformData = newDoc.EformData.AddNew
-                                                        Eform2.FieldName = "EXCHANGE_IMPORT_TO_ADDR"
-                                                        Eform2.FieldValue = String.Join("; ", email.ToRecipients.Select(Function(r) r.Address))
-                                                        Dim Eform3 As EformData = newDoc.EformData.AddNew
-                                                        Eform3.FieldName = "EXCHANGE_IMPORT_SUBJECT"
-                                                        Eform3.FieldValue = email.Subject
-                                                        Context.Business.SyncCollection(newDoc.EformData, newDoc, FBEnumerations.SyncType.EFormData)
+                                                        For Each savedDoc As Document In SavedDocs
+                                                            Dim Eform1 As EformData = savedDoc.EformData.AddNew
+                                                            Eform1.FieldName = "EXCHANGE_IMPORT_FROM_ADDR"
+                                                            Eform1.FieldValue = email.From.ToString
+                                                            Dim Eform2 As EformData = savedDoc.EformData.AddNew
+                                                            Eform2.FieldName = "EXCHANGE_IMPORT_TO_ADDR"
+                                                            Eform2.FieldValue = String.Join("; ", email.ToRecipients.Select(Function(r) r.Address))
+                                                            Dim Eform3 As EformData = savedDoc.EformData.AddNew
+                                                            Eform3.FieldName = "EXCHANGE_IMPORT_SUBJECT"
+                                                            Eform3.FieldValue = email.Subject
+                                                            Context.Business.SyncCollection(savedDoc.EformData, savedDoc, FBEnumerations.SyncType.EFormData)
+                                                        Next
                                                         ' Counts one per imported file attachment, however
                                                         ' many pages or split sets it produced.
                                                         ImportSuccessfulCount += 1
@@ -1427,6 +1438,7 @@ Namespace Actions
                     If MsgFoundFlag = False Then
                         If (m_DiagnosticLevel >= 0) Then SetDiagnostics(String.Format(" Mailbox Import Error[3]: Could not find MailBox Folder '{0}' to  import Mails from.", m_IMAPRestoreIMailBoxFolder), "FAIL")
                         SetReturnMessage(String.Format(" Mailbox Import Error[3]: Could not find MailBox Folder '{0}' to  import Mails from.", m_IMAPRestoreIMailBoxFolder))
+                        oImapClient.Dispose()
                         Return FBEnumerations.RoutingRuleResult.Normal
                     End If
 
@@ -1455,13 +1467,15 @@ Namespace Actions
                     Next
                     'Need to check the existence of ERROR_FOLDER depending on the specified option
                     If (m_IMAPRestoreMoveToFolder = IMAPMoveToType.MoveToMailboxFolder And Not MsgMovedFlag) Then
-                        If (m_DiagnosticLevel >= 0) Then SetDiagnostics(String.Format(" Could not find specified MailBox Folder '{0}' to  move  Mails to.", m_IMAPRestoreMoveToFolder), "FAIL")
-                        SetReturnMessage(String.Format(" Could not find specified MailBox Folder '{0}' to  move  Mails to.", m_IMAPRestoreMoveToFolder))
+                        If (m_DiagnosticLevel >= 0) Then SetDiagnostics(String.Format(" Could not find specified MailBox Folder '{0}' to  move  Mails to.", m_IMAPRestoreMMailBoxFolder), "FAIL")
+                        SetReturnMessage(String.Format(" Could not find specified MailBox Folder '{0}' to  move  Mails to.", m_IMAPRestoreMMailBoxFolder))
+                        oImapClient.Dispose()
                         Return FBEnumerations.RoutingRuleResult.Normal
                     End If
                 Catch ex As Exception
                     If (m_DiagnosticLevel >= 0) Then SetDiagnostics(String.Format("Mailbox Import: Error[3]: Could not find MailBox Folder"), "FAIL")
                     SetReturnMessage((String.Format("Mailbox Import: Error[3]: Could not find MailBox Folder")))
+                    oImapClient.Dispose()
                     Return FBEnumerations.RoutingRuleResult.Normal
                 End Try
 
@@ -1470,6 +1484,7 @@ Namespace Actions
                 oImapClient.SelectFolder(ImportFolder.Name)
                 ' An empty folder ends the run here without setting FB_ItemsProcessed.
                 If (oImapClient.CurrentFolder.TotalMessageCount = 0) Then
+                    oImapClient.Dispose()
                     Return FBEnumerations.RoutingRuleResult.Normal
                 End If
                 Try
@@ -1834,7 +1849,7 @@ Namespace Actions
         ''' document set of pages; anything else, such as TIFF, is split by AddDocumentFromBytes.
         ''' </summary>
         Public Function SplitPagesByType(ByVal Bytes() As Byte, ByVal Ext As String, ByVal DSR As FBEnumerations.DocSetRole) As DocumentCollection
-            If ("PDF,DOC,DOCX,XLS,XSLX").Contains(Ext.ToUpper) Then
+            If ("PDF,DOC,DOCX,XLS,XLSX").Contains(Ext.ToUpper) Then
                 Dim TempDoc = New Document()
                 TempDoc.BinaryData = Bytes
                 TempDoc.Extension = Ext.ToUpper
@@ -2158,6 +2173,7 @@ Namespace Actions
                         System.GC.Collect()
                         System.GC.WaitForPendingFinalizers()
                         Dim newDoc As New Document
+                        Dim SavedDocs As New List(Of Document)
                         Dim attStream As New MemoryStream
                         ' The attachment is written to its own stream, and every ToArray below
                         ' takes a fresh copy of those bytes.
@@ -2196,6 +2212,9 @@ Namespace Actions
                                 ' {A,B},{X,C,D}. A leading break page produces an empty set, which
                                 ' is skipped.
                                 If IsBreakPage2 = True Then
+                                    For Each savedPage As Document In PageColl2
+                                        SavedDocs.Add(savedPage)
+                                    Next
                                     SaveCollectionToIndexingQueueOrProject(PageColl2, conversionFormat, attExtension, attStream.ToArray, ProjectFileNumber)
                                     PageColl2 = New DocumentCollection
                                     If m_DiscardBreakPage = False Then
@@ -2208,6 +2227,9 @@ Namespace Actions
                             Next
                             ' Final flush for the pages after the last break, and the only save
                             ' when no break page was found.
+                            For Each savedPage As Document In PageColl2
+                                SavedDocs.Add(savedPage)
+                            Next
                             SaveCollectionToIndexingQueueOrProject(PageColl2, conversionFormat, attExtension, attStream.ToArray, ProjectFileNumber)
                             PageColl2 = New DocumentCollection
                         Else
@@ -2229,6 +2251,7 @@ Namespace Actions
                                     End If
                                 End If
                                 Context.Business.SaveObjectItem(newDoc)
+                                SavedDocs.Add(newDoc)
                             Else
                                 Dim saveCollection As New DocumentCollection()
                                 Context.Business.WireCollection(saveCollection)
@@ -2246,20 +2269,23 @@ Namespace Actions
                                     End If
                                     Context.Business.WireObject(currentDoc)
                                     currentDoc.Save()
+                                    SavedDocs.Add(currentDoc)
                                 Next
                             End If
                         End If
 
-                        Dim Eform1 As EformData = newDoc.EformData.AddNew
-                        Eform1.FieldName = "MAILBOX_IMPORT_FROM_ADDR"
-                        Eform1.FieldValue = Email.From.ToString
-                        Dim Eform2 As EformData = newDoc.EformData.AddNew
-                        Eform2.FieldName = "MAILBOX_IMPORT_TO_ADDR"
-                        Eform2.FieldValue = Email.To.ToString
-                        Dim Eform3 As EformData = newDoc.EformData.AddNew
-                        Eform3.FieldName = "MAILBOX_IMPORT_SUBJECT"
-                        Eform3.FieldValue = Email.Subject.ToString
-                        Context.Business.SyncCollection(newDoc.EformData, newDoc, FBEnumerations.SyncType.EFormData)
+                        For Each savedDoc As Document In SavedDocs
+                            Dim Eform1 As EformData = savedDoc.EformData.AddNew
+                            Eform1.FieldName = "MAILBOX_IMPORT_FROM_ADDR"
+                            Eform1.FieldValue = Email.From.ToString
+                            Dim Eform2 As EformData = savedDoc.EformData.AddNew
+                            Eform2.FieldName = "MAILBOX_IMPORT_TO_ADDR"
+                            Eform2.FieldValue = Email.To.ToString
+                            Dim Eform3 As EformData = savedDoc.EformData.AddNew
+                            Eform3.FieldName = "MAILBOX_IMPORT_SUBJECT"
+                            Eform3.FieldValue = Email.Subject.ToString
+                            Context.Business.SyncCollection(savedDoc.EformData, savedDoc, FBEnumerations.SyncType.EFormData)
+                        Next
                         attStream.Flush()
                         attStream = Nothing
                         ImportSuccessfulCount += 1
