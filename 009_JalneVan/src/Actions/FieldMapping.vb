@@ -58,7 +58,7 @@ Public Class FieldMapping
                 End If
             End If
 
-            If f1 Is Nothing Then
+            If f1 Is Nothing AndAlso Not f2 Is Nothing Then
                 If f2.Number = -1 Then  'None, any field is valid...
                 Else
                     _errorMessage = String.Format("No field is mapped for destination field {0} ({1})", f2.Name, f2.Type)
