@@ -216,12 +216,12 @@ Public Class FileExportAction
                 Dim files As FileCollection = field_l.GetProjectLinkFiles(Context.Business, Context.Project.Fields(index).ProjectLinkID, String.Empty, False, 1, 1, Context.File.Field(Context.Project.Fields(index).Number), False)
                 If (Not files Is Nothing AndAlso files.Count > 0) Then
                     Dim keyMask As String = files(0).GetKeyVisualMaskValue
-                    contents &= String.Format("""{0}""{1}", keyMask, _columnDelimiter)
+                    contents &= String.Format("""{0}""{1}", String.Concat(keyMask).Replace("""", """"""), _columnDelimiter)
                 Else
                     contents &= String.Format("""{0}""{1}", String.Empty, _columnDelimiter)
                 End If
             Else
-                contents &= String.Format("""{0}""{1}", Context.File.Field(Context.Project.Fields(index).Number), _columnDelimiter)
+                contents &= String.Format("""{0}""{1}", String.Concat(Context.File.Field(Context.Project.Fields(index).Number)).Replace("""", """"""), _columnDelimiter)
             End If
         Next
         If _selectedExportType = ExportType.CsvWithImages Then
@@ -229,14 +229,13 @@ Public Class FileExportAction
             Context.Business.GetCollection(Context.File.Documents)
             If Context.File.Documents.Count > 0 Then
                 For Each doc As JalneVan.Document In Context.File.Documents
-                    ' A document with no separator adds a bare delimiter only when the header row
-                    ' is on, and nothing otherwise, so the column count of data lines depends on
-                    ' that setting.
+                    ' A document with no separator adds a bare delimiter, so the column count of
+                    ' data lines stays the same.
                     Dim s As String = IIf(String.IsNullOrEmpty(doc.Separator),
-                                                IIf(_includeColumnHeaderRow, _columnDelimiter, ""),
+                                                _columnDelimiter,
                                                 ("""" + doc.Separator + """" + _columnDelimiter))
                     Dim d As String = IIf(String.IsNullOrEmpty(doc.Divider),
-                                                IIf(_includeColumnHeaderRow, _columnDelimiter, ""),
+                                                _columnDelimiter,
                                                 ("""" + doc.Divider + """" + _columnDelimiter))
                     ' Each document gets its own line, repeating every field value and then the
                     ' separator, the divider and "DocumentID.Extension". For example, 3 documents
