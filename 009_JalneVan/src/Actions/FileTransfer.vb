@@ -83,7 +83,7 @@ Public Class FileTransfer
     End Function
 
     ''' <summary>
-    ''' Any error during setup is swallowed, and the control is returned as far as it was filled.
+    ''' Any error during setup is passed on to the caller, so a partly filled control is not returned.
     ''' </summary>
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
 
@@ -209,6 +209,7 @@ Public Class FileTransfer
                 uc.RepopulateFieldMappings()
             End If
         Catch ex As Exception
+            Throw
         End Try
 
         Return uc
@@ -271,9 +272,8 @@ Public Class FileTransfer
                     destFile.Field(I) = ""
                 Next
 
-                ' Needs at least one pair, because an empty mapping string splits into one empty
-                ' token, which Convert.ToInt32 rejects with a FormatException.
-                Dim tokens() As String = _fieldMappingsString.Split(New Char() {","})
+                ' Empty tokens are dropped, so an empty mapping string maps no fields.
+                Dim tokens() As String = _fieldMappingsString.Split(New Char() {","}, StringSplitOptions.RemoveEmptyEntries)
 
                 For Each pair As String In tokens
                     Dim fromto() As String = pair.Split(New Char() {":"})
@@ -312,7 +312,7 @@ Public Class FileTransfer
         End If
 
         If Not destFile Is Nothing Then
-            Dim tokens() As String = _fieldMappingsString.Split(New Char() {","})
+            Dim tokens() As String = _fieldMappingsString.Split(New Char() {","}, StringSplitOptions.RemoveEmptyEntries)
 
             For Each pair As String In tokens
                 Dim fromto() As String = pair.Split(New Char() {":"})
