@@ -122,7 +122,12 @@ Public Class FileTransferUC
         End If
         ' Existing rows point at the previous destination's fields, so they are removed before
         ' rebinding.
+        Dim oldRows(pnlMapFields.Controls.Count - 1) As Control
+        pnlMapFields.Controls.CopyTo(oldRows, 0)
         pnlMapFields.Controls.Clear()
+        For Each oldRow As Control In oldRows
+            oldRow.Dispose()
+        Next
         Dim targetProject As Project = DirectCast(m_Context.Business.GetObjectItem(FBEnumerations.ObjectType.Project, CLng(cmbDestinationProject.SelectedValue)), Project)
         targetProject.Routes.Filter.Type = FBEnumerations.RouteType.Process 'set filter to only show Process type
         targetProject.Routes.Fill()
