@@ -693,10 +693,10 @@ Public Class FindAction
                                     For Each f As JalneVan.File In SWRoutedItemFiles
                                         If Not m_Eform Is Nothing Then
                                             ' The cap is checked before each item. Once the count
-                                            ' reaches 1001, the next item stops the loop, so up to
-                                            ' 1001 items are routed. hasStopped is set only when
+                                            ' reaches 1000, the next item stops the loop, so up to
+                                            ' 1000 items are routed. hasStopped is set only when
                                             ' at least one more item was still waiting.
-                                            If m_FindDocCount > 1000 Then
+                                            If m_FindDocCount >= 1000 Then
                                                 hasStopped = True
                                                 Exit For
                                             End If
@@ -755,7 +755,7 @@ Public Class FindAction
                                     'Set only the First Doc of the File to be routed
                                     Me.Context.Business.WireCollection(scheduledWorkflowFiles)
                                     For Each file As JalneVan.File In scheduledWorkflowFiles
-                                        If m_FindDocCount > 1000 Then
+                                        If m_FindDocCount >= 1000 Then
                                             hasStopped = True
                                             Exit For
                                         End If
@@ -799,7 +799,7 @@ Public Class FindAction
                                         Me.Context.Business.WireObject(file)
                                         file.Documents.Fill()
                                         For Each doc As Document In file.Documents
-                                            If m_FindDocCount > 1000 Then
+                                            If m_FindDocCount >= 1000 Then
                                                 hasStopped = True
                                                 Exit For
                                             End If
@@ -815,7 +815,7 @@ Public Class FindAction
                                     'with Separator and Divider type as specified in Action Form
                                     Me.Context.Business.WireCollection(scheduledWorkflowFiles)
                                     For Each file As JalneVan.File In scheduledWorkflowFiles
-                                        If m_FindDocCount > 1000 Then
+                                        If m_FindDocCount >= 1000 Then
                                             hasStopped = True
                                             Exit For
                                         End If
@@ -879,7 +879,7 @@ Public Class FindAction
                                 Me.Context.Business.WireObject(file)
                                 file.Documents.Fill()
                                 For Each doc As Document In file.Documents
-                                    If m_FindDocCount > 1000 Then
+                                    If m_FindDocCount >= 1000 Then
                                         hasStopped = True
                                         Exit For
                                     End If
@@ -1190,7 +1190,8 @@ Public Class FindAction
                         destructionEP.PropertyValue = recordsToDestroy
                         destructionEP.KeyGroup1 = DateTime.Now
                         destructionEP.Save()
-                    Catch
+                    Catch ex As Exception
+                        System.Diagnostics.EventLog.WriteEntry("Records Notification Find Action Error", ex.Message, EventLogEntryType.[Error])
                     End Try
                     'task ends
                     System.Diagnostics.EventLog.WriteEntry("Records Notification action", Me.m_FindDocCount.ToString, EventLogEntryType.Information)
@@ -1219,12 +1220,14 @@ Public Class FindAction
         ' FB_ItemsCount is always reset to 0 here.
         FBFunctions.SetContextVariable("FB_ItemsCount", "0", FBEnumerations.ObjectType.RoutePath, Me.Context)
         'Find Count Email Notification
-        If Me.m_FindDocCount > 0 AndAlso SendProcessedNotification Then SendEmailFindCount()
+        If Me.m_FindDocCount > 0 AndAlso (SendProcessedNotification OrElse SendFindCountEmail) Then SendEmailFindCount()
         'Should update the status of the Find RoutedItem to INACTIVE. However, 'UserID' and 'DueDate' should be the same as the originating RIDEF.UserID and RIDEF.DueDate.
-        Me.Context.RoutedItem.Status = FBEnumerations.RoutedItemStatus.Inactive
-        ' Every path that reaches this line marks the Find routed item Inactive, including paths
-        ' whose errors were handled above.
-        Me.Context.Business.SaveObjectItem(Me.Context.RoutedItem)
+        If Me.Context.RoutedItem IsNot Nothing Then
+            Me.Context.RoutedItem.Status = FBEnumerations.RoutedItemStatus.Inactive
+            ' Every path that reaches this line with a routed item marks it Inactive, including
+            ' paths whose errors were handled above.
+            Me.Context.Business.SaveObjectItem(Me.Context.RoutedItem)
+        End If
         Return FBEnumerations.RoutingRuleResult.Normal
     End Function
 
@@ -1257,7 +1260,7 @@ Public Class FindAction
     End Function
 
     ''' <summary>
-    ''' Execute calls this only when SendProcessedNotification is set, so the Or test always passes
+    ''' Execute calls this only when SendProcessedNotification or SendFindCountEmail is set, so the Or test always passes
     ''' on that path. The text reports FindDocCount, which by then is the processed count, together
     ''' with the time the e-mail is built.
     ''' </summary>
