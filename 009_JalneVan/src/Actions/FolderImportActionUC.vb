@@ -193,12 +193,14 @@ Public Class FolderImportActionUC
                             imgWidth = CInt(defaultImgDimension * (imgWidth / imgHeight))
                         Else
                             imgWidth = defaultImgDimension
-                            ' imgWidth is already 200 here, so the ratio is 200 / 200 and a page
-                            ' that is not portrait gets a 200 by 200 thumbnail.
-                            imgHeight = CInt(defaultImgDimension * (imgHeight / imgWidth))
+                            ' The ratio comes from the image itself, so a page that is not
+                            ' portrait gets 200 wide and keeps its own proportions.
+                            imgHeight = CInt(defaultImgDimension * (imageIn.Height / imageIn.Width))
 
                         End If
                         Dim newImg As System.Drawing.Image = imageIn.GetThumbnailImage(imgWidth, imgHeight, Nothing, IntPtr.Zero)
+                        imageIn.Dispose()
+                        mStream.Dispose()
                         page.PictureBox1.Image = newImg
                         page.PictureBox1.Width = imgWidth
                         page.PictureBox1.Height = imgHeight
