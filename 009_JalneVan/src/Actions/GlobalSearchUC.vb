@@ -77,11 +77,13 @@ Public Class GlobalSearchUC
                 If SelectionFonts IsNot Nothing AndAlso SelectionFonts.Count > liCount Then
                     Dim newFont As New Font(lfrmText.txtDescription.Font, SelectionFonts(liCount))
                     lfrmText.txtDescription.SelectionFont = newFont
+                    AddHandler lfrmText.Disposed, Sub(s, ev) newFont.Dispose()
                 End If
             Next
         End If
 
         lfrmText.ShowDialog()
+        lfrmText.Dispose()
     End Sub
 
 End Class
