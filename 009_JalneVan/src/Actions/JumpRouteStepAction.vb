@@ -62,7 +62,7 @@ Public Class JumpRouteStepAction
             m_IdCode = 0
         Else
             m_IdCode = CType(cfg.cboRouteSteps.SelectedValue, String)
-            m_TitleText = cfg.cboRouteSteps.SelectedItem.ToString()
+            m_TitleText = cfg.cboRouteSteps.GetItemText(cfg.cboRouteSteps.SelectedItem)
         End If
         m_RouteStepName = ShortDescription
         Return True
@@ -132,7 +132,7 @@ Public Class JumpRouteStepAction
     End Function
     Public Overrides Function Validate(ByRef message As String) As Boolean
 
-        Return m_RouteStepID <> 0
+        Return m_RouteStepID <> 0 OrElse (Not String.IsNullOrEmpty(m_IdCode) AndAlso m_IdCode <> "0")
     End Function
 
     Public Overrides ReadOnly Property Image16x16() As System.Drawing.Bitmap
