@@ -291,8 +291,8 @@ Namespace Actions
                     Catch ex As Exception
                         'since we failed remove from the collection so that we preserve the original paradigm
                         MarkDocumentAsError(90010, ex, theDoc)
-                        ' MarkDocumentAsError also replaces Context.Document with theDoc, so later
-                        ' steps that read Context.Document see the failed parent.
+                        ' MarkDocumentAsError restores Context.Document before returning, so later
+                        ' steps that read Context.Document still see the original document.
                         Originaldocs.Remove(theDoc)
                     Finally
                         ' This always runs, so each parent's docset, binary data and words are
@@ -513,13 +513,21 @@ Namespace Actions
                 ' as failed. The Finally still cleans up the engine.
                 Throw
             Finally
+                RemoveHandler Context.Business.OCREngine.FB_SaveWords, AddressOf SaveWords
+                RemoveHandler Context.Business.OCREngine.FB_SetReloadPath, AddressOf SetReloadPath
+                RemoveHandler Context.Business.OCREngine.FB_DocumentDone, AddressOf DocumentDone
+                RemoveHandler Context.Business.OCREngine.FB_DocumentFailed, AddressOf DocumentFailed
+                RemoveHandler Context.Business.OCREngine.FB_ResetDocument, AddressOf ResetDocument
                 Context.Business.OCREngine.CleanUpEngine()
             End Try
 
             Dim TempFolder = UI.Viewers.UIFunctions.GetTempFolder
-            If System.IO.Directory.Exists(TempFolder) Then
-                System.IO.Directory.Delete(TempFolder)
-            End If
+            Try
+                If System.IO.Directory.Exists(TempFolder) Then
+                    System.IO.Directory.Delete(TempFolder)
+                End If
+            Catch
+            End Try
 
             ' Context.Document and Context.File are reloaded from the store because the engine
             ' callbacks and MarkDocumentAsError saved or replaced the objects during the run. The
@@ -598,11 +606,12 @@ Namespace Actions
                         httpRequest.AllowWriteStreamBuffering = True
 
                         ' Write the bytes to the end of your WebRequest Stream
-                        Dim stream As IO.Stream = httpRequest.GetRequestStream()
-                        stream.Write(binaryData, 0, binaryData.Length)
-                        ' The body must be fully written and the stream closed before GetResponse
-                        ' sends the buffered request.
-                        stream.Close()
+                        Using stream As IO.Stream = httpRequest.GetRequestStream()
+                            stream.Write(binaryData, 0, binaryData.Length)
+                            ' The body must be fully written and the stream closed before GetResponse
+                            ' sends the buffered request.
+                            stream.Close()
+                        End Using
 
                         'Get Response
                         Using httpResponse As HttpWebResponse = DirectCast(httpRequest.GetResponse(), HttpWebResponse)
@@ -723,8 +732,8 @@ Namespace Actions
         End Function
         ''' <summary>
         ''' Writes the error message and error status to the document and each loaded docset child,
-        ''' then saves them with OverrideLock. It also makes theDoc the context document and sets
-        ''' the automation failure message.
+        ''' then saves them with OverrideLock. It sets the automation failure message with theDoc as
+        ''' the context document, then restores the previous context document.
         ''' </summary>
         Private Sub MarkDocumentAsError(ByVal ErrorNumber As Integer, ByVal ex As Exception, ByVal theDoc As Document)
             'Write Error to log, not EVENT VIEWER
@@ -742,10 +751,12 @@ Namespace Actions
             Next
 
             theDoc.Save(False, DocumentSaveStyle.OverrideLock)
+            Dim previousDocument As Document = Context.Document
             Context.Document = theDoc
 
             'set the context variable output of failure message
             FBFunctions.SetContextVariable("FBAUTOMATION_FAILUREMESSAGE", String.Format("There was an error during the OCR Process. For more information view the {0} log file for {1} and search for ErrorID {2}", Now.Date.ToShortDateString, EnterPriseServerName, ERRDESC), FBEnumerations.ObjectType.Document, Context)
+            Context.Document = previousDocument
 
         End Sub
 
