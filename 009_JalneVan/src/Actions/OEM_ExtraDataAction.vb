@@ -114,6 +114,8 @@ Public Class OEM_ExtraDataAction
 
     Public Overrides Function Validate(ByRef message As String) As Boolean
 
+        GetTerms()
+
         If m_VariableTerm Is Nothing Then
             message = "Create Extra Data Validate Error: Variable Name not configured"
             Return False
