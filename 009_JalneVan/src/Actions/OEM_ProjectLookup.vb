@@ -357,6 +357,7 @@ Namespace Actions
 
           Me.Context.Business.Users.Filter.Name = ClassName
           Me.Context.Business.Users.Fill()
+          If Me.Context.Business.Users.TotalCount < 1 Then Return Nothing
 
           inputVariable = CStr(Context.Business.Users.Item(0).ID)
           eP.PropertyKey = m_SVariable
@@ -437,13 +438,14 @@ Namespace Actions
         Catch caught As Exception
           Return String.Format("{0}: Needs to be reset", ShortDescription)
         End Try
-        ' Sorting by Number lets VarInput - 1 serve as the list index, so field number 3 is read
-        ' from Item(2). This holds only while field numbers run 1, 2, 3 without gaps.
+        ' The field is found by its Number, so gaps in the numbering do not matter.
         toPrj.Fields.Filter.Sort = "Number"
         If Not (toPrj.Fields.Filled) Then
           toPrj.Fields.Fill()
         End If
-        Return String.Format("{0}: Lookup Field '{1}' from Project '{2}'", ShortDescription, toPrj.Fields.Item(Me.VarInput - 1), toPrj.Name)
+        Dim fld As Field = toPrj.Fields.FindField(CLng(Me.VarInput))
+        If fld Is Nothing Then Return String.Format("{0}: Needs to be reset", ShortDescription)
+        Return String.Format("{0}: Lookup Field '{1}' from Project '{2}'", ShortDescription, fld, toPrj.Name)
       Else
         Return ShortDescription
       End If
