@@ -464,7 +464,7 @@ Namespace Actions
 
                         End If
 
-                        If m_Report.DataSet IsNot Nothing Then
+                        If m_Report IsNot Nothing AndAlso m_Report.DataSet IsNot Nothing Then
                             Dim Formatted_DS As New DataSet
                             Dim temp_DataTable As New DataTable("JalneVanReport")
                             Dim recCount As Integer = 0
@@ -499,7 +499,7 @@ Namespace Actions
                                 ElseIf temp_DataTable IsNot Nothing AndAlso temp_DataTable.Rows.Count > 1250 Then
                                     If m_SendErrorNotification Then
                                         If JalneVan.Extensions.Text.IsValidEmail(m_ErrorNotificationAddress) Then
-                                            Context.Business.SendMail(ToEmailAddress, FromEmailAddress, My.Resources.AutomationProcess_AutoReport_Title + " Error Notification", "The " + m_Report.Name + " - " + My.Resources.AutomationProcess_AutoReport_Title + " failed to generate because it exceeded the 1250 record limit", "127.0.0.1", 25, "")
+                                            Context.Business.SendMail(m_ErrorNotificationAddress, FromEmailAddress, My.Resources.AutomationProcess_AutoReport_Title + " Error Notification", "The " + m_Report.Name + " - " + My.Resources.AutomationProcess_AutoReport_Title + " failed to generate because it exceeded the 1250 record limit", "127.0.0.1", 25, "")
                                         End If
                                     End If
                                 End If
@@ -982,7 +982,7 @@ Namespace Actions
                         Next
                         Dim pageNumberStamp As New Aspose.Pdf.PageNumberStamp()
                         pageNumberStamp.Background = False
-                        pageNumberStamp.Format = "Page # of " & pdfDocument.Pages.Count
+                        pageNumberStamp.Format = "Page # of " & (pagesPerTable * pageCount)
                         pageNumberStamp.BottomMargin = 10
                         pageNumberStamp.RightMargin = 10
                         pageNumberStamp.HorizontalAlignment = Aspose.Pdf.HorizontalAlignment.Right
@@ -1048,7 +1048,7 @@ Namespace Actions
 
                         ' Each value passes through ReplaceSpecialCharacter, so characters outside
                         ' its allowed set never reach the file.
-                        StringScribe &= """" & ReplaceSpecialCharacter(dtbl.Rows(i)(j).ToString) & ""","
+                        StringScribe &= """" & ReplaceSpecialCharacter(dtbl.Rows(i)(j).ToString).Replace("""", """""") & ""","
 
                     Next
                     'Add New Line
