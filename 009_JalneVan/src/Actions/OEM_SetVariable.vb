@@ -138,7 +138,7 @@ Public Class OEM_SetVariable
 
         ' The dictionary is required for every target, not only for index 0.
         If Me.Context.Dictionary Is Nothing Then Throw New System.Exception($"{My.Resources.Routing_Rules_String9}-{My.Resources.Routing_Rules_String40}: {My.Resources.Routing_Rules_String16}")
-        If m_ContextIndex = 3 AndAlso Me.Context.File Is Nothing Then Throw New System.Exception($"{My.Resources.Routing_Rules_String9}-{My.Resources.Routing_Rules_String40}: {My.Resources.Routing_Rules_String15}")
+        If m_ContextIndex = 1 AndAlso Me.Context.File Is Nothing Then Throw New System.Exception($"{My.Resources.Routing_Rules_String9}-{My.Resources.Routing_Rules_String40}: {My.Resources.Routing_Rules_String15}")
 
         ' An empty name is rejected before the term is evaluated, so no value is computed without
         ' a key.
