@@ -257,6 +257,7 @@ Public Class OEM_UpdateValue
         Dim MyUC As OEM_UpdateValueUC = CType(UC, OEM_UpdateValueUC)
         'save settings here
         m_LoopGUID = Guid.Empty
+        m_ContextChangeType = CType(0, FBEnumerations.RoutingRule_LoopOptionEnum)
 
         Dim updatefield As String
 
@@ -445,10 +446,10 @@ Public Class OEM_UpdateValue
             End If
             Dim myExtendedProperty As ExtendedProperty = Nothing
             ' The current loop item's ID is stored under the key FBLOOP_CURITEM. A match among the
-            ' project's loaded properties is used first. Otherwise the route path's properties are
+            ' route path's loaded properties is used first. Otherwise the route path's properties are
             ' filtered by that key and refilled, and the first one is taken.
             If Context.RoutePath.ExtendedProperties.Count > 0 Then
-                myExtendedProperty = Context.Project.ExtendedProperties.OfType(Of ExtendedProperty)().Where(Function(xp) xp.PropertyKey = "FBLOOP_CURITEM").FirstOrDefault()
+                myExtendedProperty = Context.RoutePath.ExtendedProperties.OfType(Of ExtendedProperty)().Where(Function(xp) xp.PropertyKey = "FBLOOP_CURITEM").FirstOrDefault()
             End If
             If myExtendedProperty Is Nothing Then
                 Context.RoutePath.ExtendedProperties.Filter.PropertyKey = "FBLOOP_CURITEM"
