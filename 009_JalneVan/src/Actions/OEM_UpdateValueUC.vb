@@ -38,6 +38,7 @@ Public Class OEM_UpdateValueUC
                 Debug.Print(String.Format("{0} : {1}  => {2}", txt.ToString(), width, max))
             End If
         Next
+        g.Dispose()
         If (max > cboUpdateObject.DropDownWidth) Then
             cboUpdateObject.DropDownWidth = max
         End If
@@ -56,6 +57,10 @@ Public Class OEM_UpdateValueUC
 
         regions = graphics.MeasureCharacterRanges(text, font, rect, format)
         rect = regions(0).GetBounds(graphics)
+        format.Dispose()
+        For Each r As Region In regions
+            r.Dispose()
+        Next
         ' Right edge of the measured range plus one pixel, rounded; e.g. a right edge of 87.4
         ' gives CInt(88.4) = 88.
         Return CInt(rect.Right + 1.0F)
