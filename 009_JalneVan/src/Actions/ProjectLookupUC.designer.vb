@@ -175,6 +175,7 @@ Partial Class ProjectLookupUC
         'TabControl1
         '
         Me.TabControl1.Controls.Add(Me.tab_Mapping)
+        Me.TabControl1.Controls.Add(Me.tab_Variable)
         resources.ApplyResources(Me.TabControl1, "TabControl1")
         Me.TabControl1.Name = "TabControl1"
         Me.TabControl1.SelectedIndex = 0
@@ -239,6 +240,16 @@ Partial Class ProjectLookupUC
         Me.rbValue.TabStop = True
         Me.rbValue.UseVisualStyleBackColor = True
         '
+        'tab_Variable
+        '
+        Me.tab_Variable.Controls.Add(Me.cbScope)
+        Me.tab_Variable.Controls.Add(Me.Label2)
+        Me.tab_Variable.Controls.Add(Me.tb_Variable)
+        Me.tab_Variable.Controls.Add(Me.Label7)
+        resources.ApplyResources(Me.tab_Variable, "tab_Variable")
+        Me.tab_Variable.Name = "tab_Variable"
+        Me.tab_Variable.UseVisualStyleBackColor = True
+        '
         'cbScope
         '
         Me.cbScope.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
@@ -262,6 +273,8 @@ Partial Class ProjectLookupUC
         Me.TabControl1.ResumeLayout(False)
         Me.tab_Mapping.ResumeLayout(False)
         Me.tab_Mapping.PerformLayout()
+        Me.tab_Variable.ResumeLayout(False)
+        Me.tab_Variable.PerformLayout()
         Me.ResumeLayout(False)
 
     End Sub
