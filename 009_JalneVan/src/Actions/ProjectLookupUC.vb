@@ -86,7 +86,7 @@ Public Class ProjectLookupUC
         If (cbSelectProject.SelectedIndex = -1) Then
             ErrorMessage = My.Resources.Routing_Rules_String62
             Return (False)
-        ElseIf (Me.cbVarInput.SelectedIndex = -1) Then
+        ElseIf (Me.cbVarInput.SelectedIndex <= 0) Then
             ErrorMessage = My.Resources.Routing_Rules_String63
             Return (False)
         ElseIf (cbmpField1.SelectedIndex = -1 And cbotherField1.SelectedIndex = -1 And cbmpField2.SelectedIndex = -1 And cbotherField2.SelectedIndex = -1 And _
