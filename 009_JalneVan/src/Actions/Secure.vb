@@ -88,6 +88,7 @@ Namespace Actions
 
             Me.SelectedUserTerm = uc_Secure.TermSelectedUser.Term
 
+            Return True
         End Function
 
         Public Overrides Function ConfigScreen() As UserControl
