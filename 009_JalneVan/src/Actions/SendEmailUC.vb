@@ -4,7 +4,7 @@ Imports System.Text.RegularExpressions
 Namespace Actions
 Public Class SendEmailUC
     Implements IDataValidatingUserConrol
-    Const EmailValidationExpress As String = "^[A-Za-z0-9 ][a-zA-Z0-9.'_-]*[A-Za-z0-9]+@[a-zA-Z0-9.-]+\.[a-zA-Z ]{2,}$"
+    Const EmailValidationExpress As String = "^[A-Za-z0-9 ]([a-zA-Z0-9.'_-]*[A-Za-z0-9])?@[a-zA-Z0-9.-]+\.[a-zA-Z ]{2,}$"
 
     Public Function DataValidate(ByRef ErrorMessage As String) As Boolean Implements IDataValidatingUserConrol.DataValidate
         Dim isValid As Boolean = ValidateTerms(ErrorMessage)
@@ -12,7 +12,7 @@ Public Class SendEmailUC
         For Each item As ListViewItem In Me.lv_IncludedItems.Items
             ' Every listed item is checked, whether or not its box is ticked.
             If item.Text.Contains(",") = True Then
-                ErrorMessage = "Selected item(s) contain invalid character (,)"
+                ErrorMessage &= "Selected item(s) contain invalid character (,)" & vbNewLine
                 isValid = False
             End If
 
