@@ -202,7 +202,7 @@ Public Class SendSummaryEmail
                     End If
 
                     'Delete extended property
-                    If Not Context.Document.ExtendedProperties Is Nothing AndAlso Not Context.Document.ExtendedProperties(0) Is Nothing Then
+                    If Not Context.Document.ExtendedProperties Is Nothing AndAlso Context.Document.ExtendedProperties.Count > 0 AndAlso Not Context.Document.ExtendedProperties(0) Is Nothing Then
                         Context.Document.ExtendedProperties(0).Delete()
                     End If
                     'Get Template from report and string format with replacement fields 
