@@ -128,9 +128,9 @@ Namespace Actions
 		Private Function FindTodayTweets(Tweet As Twitter.Tweet) As Boolean
 			Dim DateCreated As Date
 			'Convert Twitter Date format into DateTime
-			If Date.TryParseExact(Tweet.DateCreated, "ddd MMM d HH:mm:ss +0000 yyyy", Nothing, DateTimeStyles.None, DateCreated) Then
-				' The parsed value is the UTC clock time, unconverted, so its calendar date is
-				' compared directly with the local machine's date.
+			If Date.TryParseExact(Tweet.DateCreated, "ddd MMM d HH:mm:ss +0000 yyyy", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal, DateCreated) Then
+				' The UTC clock time is converted to local time, so its calendar date is
+				' compared with the local machine's date.
 				If Date.Compare(DateCreated.Date(), DateAndTime.Today.Date) = 0 Then
 					Return True
 				Else
@@ -262,6 +262,7 @@ Namespace Actions
 								filters = $"{ResponseDataObject.Search_Metadata.Next_Results.ToString}&include_entities=false"
 							Else
 								'If no more pages, exit loop
+								response.Close()
 								Exit Do
 							End If
 
@@ -523,9 +524,9 @@ Namespace Actions
 
 					Dim footer = String.Format(TweetFooter, Date.Today.ToString("d"))
 					total = total & footer
-					' ASCII.GetBytes writes '?' for every character above 127 that HtmlEncode left
-					' unencoded.
-					ReportStream = New IO.MemoryStream(System.Text.ASCIIEncoding.ASCII.GetBytes(total))
+					' Written as UTF-8 with a byte order mark, so characters that HtmlEncode left
+					' unencoded are kept.
+					ReportStream = New IO.MemoryStream(Encoding.UTF8.GetBytes(ChrW(&HFEFF) & total))
 				End If
 				ReportStream.Seek(0, IO.SeekOrigin.Begin)
 
