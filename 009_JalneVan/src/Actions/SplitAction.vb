@@ -221,7 +221,7 @@ Namespace Actions
                             ' be sent out, and it is removed just before the last one goes. A
                             ' branch that reaches the Join earlier sees the flag and waits, even
                             ' if no sibling item is active yet.
-                            If randor = _childStepNumbers.Count - 1 Then
+                            If randor = _childStepNumbers.Count - 1 OrElse restartAtException Then
                                 If pendingStreams Is Nothing Then
                                 ElseIf pendingStreams IsNot Nothing Then
                                     pendingStreams.Delete()
@@ -248,6 +248,7 @@ Namespace Actions
                         Dim multiStreamList As List(Of String) = EvaluateUserList()
 
                         For i As Integer = 0 To multiStreamList.Count - 1
+                            If restartAtException AndAlso i > 0 Then Exit For
                             Dim majorStreamValue As String = multiStreamList(i)
                             ' Each list entry gets its own guid, so every stream's branches form a
                             ' separate set under the same code.
@@ -299,8 +300,9 @@ Namespace Actions
 
                                 Dim pendingStreams As ExtendedProperty = Context.RoutePath.ExtendedProperties.FindExtendedProperty(_code & "PendingBranchesOrStreams")
                                 ' In multi-stream mode the flag is cleared only on the last branch
-                                ' of the last stream, so the Join waits for all streams.
-                                If randor = _childStepNumbers.Count - 1 AndAlso i = multiStreamList.Count - 1 Then
+                                ' of the last stream, or on a restarted branch, so the Join waits
+                                ' for all streams.
+                                If (randor = _childStepNumbers.Count - 1 AndAlso i = multiStreamList.Count - 1) OrElse restartAtException Then
                                     If pendingStreams Is Nothing Then
                                     ElseIf pendingStreams IsNot Nothing Then
                                         pendingStreams.Delete()
