@@ -338,9 +338,8 @@ Public Class StampAction
         End If
 
         Try
-            ' This is a substring test against the whole list, so any extension that occurs inside
-            ' "HTM,HTML" skips stamping.
-            If Not "HTM,HTML".Contains(Context.Document.Extension.ToUpper()) Then 'Stamps do not work on HTML files
+            ' Only an extension that is exactly HTM or HTML, in any case, skips stamping.
+            If Array.IndexOf(New String() {"HTM", "HTML"}, Context.Document.Extension.ToUpper()) < 0 Then 'Stamps do not work on HTML files
                 Dim oStamp As Stamp = Nothing
                 Dim stampPDFText As String = String.Empty
 
@@ -360,8 +359,10 @@ Public Class StampAction
                     Context.Business.Users.Fill()
                     ' When a user stamp is set, m_User is required here.
                     Dim su As User = Context.Business.Users.FindUser(m_User.UserID)
-                    su.Stamps.Fill()
-                    oStamp = su.Stamps.FindStamp(m_UserStampName.StampID)
+                    If su IsNot Nothing Then
+                        su.Stamps.Fill()
+                        oStamp = su.Stamps.FindStamp(m_UserStampName.StampID)
+                    End If
                 Else
                     ' In Visual Basic a Nothing string compares equal to String.Empty, so the
                     ' Nothing stored by the User branch of ConfigSave also ends up at the early
