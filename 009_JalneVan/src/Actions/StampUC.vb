@@ -19,6 +19,8 @@ Public Class StampUC
     ''' </summary>
     Private stampEditor As StampActionDesigner = Nothing
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
 #Region "User Controls"
     ''' <summary>
     ''' Checks run in order (stamp choice, then coordinates, then size) and stop at the first
@@ -160,7 +162,8 @@ Public Class StampUC
         End If
 
         Dim myform As New Form
-        myform.Icon = Icon.FromHandle(My.Resources.Resources.FB_Admin_16.GetHicon)
+        Dim hIcon As IntPtr = My.Resources.Resources.FB_Admin_16.GetHicon
+        myform.Icon = Icon.FromHandle(hIcon)
         myform.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
         myform.StartPosition = FormStartPosition.CenterParent
         myform.MinimizeBox = False
@@ -171,6 +174,9 @@ Public Class StampUC
         stampEditor.Dock = DockStyle.Fill
         myform.WindowState = FormWindowState.Normal
         myform.ShowDialog()
+        myform.Controls.Remove(stampEditor)
+        myform.Dispose()
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcon)
         ' Values are copied back only on OK. Cancelling or closing the form leaves this panel
         ' unchanged.
         If stampEditor.DialogResult = Windows.Forms.DialogResult.OK Then
