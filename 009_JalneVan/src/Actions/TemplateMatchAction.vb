@@ -127,7 +127,7 @@ Public Class TemplateMatchAction
             ' Context errors are recorded as template-match errors.
             If Context.Document Is Nothing Then Throw New Exception(My.Resources.Routing_Rules_String9 & "-Template Match Error: Document is Null")
         Catch ex As Exception
-            SaveDocWithErrorStatus(ex.Message, FBEnumerations.DocumentStatus.Indexing_TemplateMatchError)
+            If Context.Document IsNot Nothing Then SaveDocWithErrorStatus(ex.Message, FBEnumerations.DocumentStatus.Indexing_TemplateMatchError)
             Return FBEnumerations.RoutingRuleResult.Normal
         End Try
 
