@@ -31,6 +31,7 @@ Public Class UpdateValueUC
                 Debug.Print(String.Format("{0} : {1}  => {2}", item.ToString, fltTemp, fltWidth))
             End If
         Next
+        g.Dispose()
         ' Only ever widens the list, starting from the designer's 100, so the width stays at the
         ' widest seen so far.
         If fltWidth > cboUpdateObject.DropDownWidth Then cboUpdateObject.DropDownWidth = CInt(fltWidth)
