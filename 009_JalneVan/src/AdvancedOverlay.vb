@@ -275,11 +275,13 @@ Public Class AdvancedOverlay
                 If UseScript Then
                     _BarcodeV1.BarcodeValue = RunScript()
                 Else
-                    _BarcodeV1.BarcodeValue = Lines(inBox.Y).Substring(inBox.X, inBox.Width)
+                    _BarcodeV1.BarcodeValue = If(inBox.Y < Lines.Length, Lines(inBox.Y), "").PadRight(inBox.X + inBox.Width).Substring(inBox.X, inBox.Width)
                 End If
                 If Trim(_BarcodeV1.BarcodeValue) = String.Empty Then Return
 
-                oGraphics.DrawImage(_BarcodeV1.GetBarcodeAsposeBitmap(), outBox.Location)
+                Using bcBmp As Drawing.Bitmap = _BarcodeV1.GetBarcodeAsposeBitmap()
+                    oGraphics.DrawImage(bcBmp, outBox.Location)
+                End Using
 
             End Sub
 
@@ -311,7 +313,7 @@ Public Class AdvancedOverlay
                             End Try
                         End Try
 
-                        If HighlightText.Length > 0 And s.Contains(HighlightText) Then
+                        If HighlightText.Length > 0 And s.IndexOf(HighlightText, StringComparison.OrdinalIgnoreCase) >= 0 Then
                             Dim NextIndex As Integer = -1
                             Dim InBetweenSize As Drawing.SizeF = oGraphics.MeasureString(Inbetween.ToString, outFont).ToSize
                             Dim SingleCharSize As Drawing.SizeF = oGraphics.MeasureString("X", outFont).ToSize
@@ -345,7 +347,9 @@ Public Class AdvancedOverlay
                 outBox.Width = ts.Width + 1
                 outBox.Height = ts.Height
 
-                oGraphics.DrawString(fullString, outFont, New Drawing.SolidBrush(outColor), outBox, outStringFormat)
+                Using br As New Drawing.SolidBrush(outColor)
+                    oGraphics.DrawString(fullString, outFont, br, outBox, outStringFormat)
+                End Using
 
             End Sub
 
@@ -404,7 +408,7 @@ Public Class AdvancedOverlay
                 Dim i As Integer = Location.Y
                 Do While i <= Math.Min(Lines.Length - 1, Location.Y + Location.Height - 1)
                     Try
-                        textFrom &= Lines(i).Substring(Location.X, Location.Width)
+                        textFrom &= Lines(i).PadRight(Location.X + Location.Width).Substring(Location.X, Location.Width)
                     Catch ex As Exception
                     End Try
                     i += 1
@@ -779,14 +783,15 @@ Public Class AdvancedOverlay
                 Else
                     If IO.File.Exists(value) Then
                         Try
-                            Dim fs As New IO.FileStream(value, IO.FileMode.Open)
-                            Dim buffer(CInt(fs.Length)) As Byte
-                            fs.Read(buffer, 0, CInt(fs.Length))
-                            fs.Close()
-                            fs.Dispose()
-                            Dim ms As New IO.MemoryStream(buffer)
-                            cFormImage = New Drawing.Bitmap(ms)
-                            cFormImage.SetResolution(cFormHDPI, cFormVDPI)
+                            Using fs As New IO.FileStream(value, IO.FileMode.Open, IO.FileAccess.Read)
+                                Dim buffer(CInt(fs.Length)) As Byte
+                                fs.Read(buffer, 0, CInt(fs.Length))
+                                fs.Close()
+                                fs.Dispose()
+                                Dim ms As New IO.MemoryStream(buffer)
+                                cFormImage = New Drawing.Bitmap(ms)
+                                cFormImage.SetResolution(cFormHDPI, cFormVDPI)
+                            End Using
                         Catch ex As Exception
                             Throw New Exception("Error Loading Image File " & value & ", " & ex.Message, ex)
                         End Try
@@ -1058,16 +1063,17 @@ Public Class AdvancedOverlay
 
             Dim rv As Drawing.Bitmap = cFormImage.Clone
             rv.SetResolution(cFormHDPI, cFormVDPI)
-            Dim oGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(rv)
-            HighlightCount = 0
+            Using oGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(rv)
+                HighlightCount = 0
 
-            For Each Map In Maps
-                Map.HighlightText = HighlightText
-                If Eval(Map.Condition) Then
-                    Map.Render(oGraphics, Lines)
-                End If
-                HighlightCount += Map.HighlightCount
-            Next
+                For Each Map In Maps
+                    Map.HighlightText = HighlightText
+                    If Eval(Map.Condition) Then
+                        Map.Render(oGraphics, Lines)
+                    End If
+                    HighlightCount += Map.HighlightCount
+                Next
+            End Using
             Return rv
         End Function
 
@@ -1123,6 +1129,7 @@ Public Class AdvancedOverlay
             If NewPage.Height < PageBounds.Height Then NewPage.Y = (PageBounds.Height - NewPage.Height) / 2
 
             ev.Graphics.DrawImage(bmp, NewPage, New Drawing.Rectangle(0, 0, bmp.Size.Width, bmp.Size.Height), System.Drawing.GraphicsUnit.Pixel)
+            bmp.Dispose()
         End Sub
 
 #End Region
@@ -1172,7 +1179,7 @@ Public Class AdvancedOverlay
 
         Dim bm As Drawing.Bitmap = oo.OverlayedImage
         bm.SetResolution(CInt(bm.HorizontalResolution + 0.5), CInt(bm.VerticalResolution + 0.5))
-        Return oo.OverlayedImage.Clone
+        Return bm
 
     End Function
 
