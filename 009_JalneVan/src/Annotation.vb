@@ -308,6 +308,7 @@ Public Class Annotation
         ' The stream is left open. A GDI+ Bitmap built from a stream needs that stream for its
         ' whole lifetime.
         TempStream.Write(BinaryData, 0, BinaryData.Length)
+        TempStream.Position = 0
 
         ' Create a Bitmap object from the MemoryStream
         Dim returnValue = New Bitmap(TempStream)
@@ -368,6 +369,7 @@ Public Class Annotation
         ' for white space to the left and 8 as an arbitrary number) to the size of the annotation text image 
         Me.m_BitMap = New Bitmap(CInt(sizeText.Width) + 10, CInt(sizeText.Height))
 
+        objTempGraphics.Dispose()
         ' Set up the image and graphics again.
         objTempGraphics = Graphics.FromImage(Me.m_BitMap)
         ' The bitmap is a transparent background.  We will draw the text on this image and overlay
@@ -687,7 +689,7 @@ Public Class Annotation
             graphicsPath.Flatten()
             For Each point As PointF In graphicsPath.PathPoints
                 ' Every point ends with "|", which matches the format GetGraphicsPath splits on.
-                sPoints = sPoints & point.X & "," & point.Y & "|"
+                sPoints = sPoints & CInt(point.X).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CInt(point.Y).ToString(System.Globalization.CultureInfo.InvariantCulture) & "|"
             Next
             Me.BinaryData = System.Text.Encoding.UTF8.GetBytes(sPoints)
         Else
@@ -764,6 +766,7 @@ Public Class Annotation
             newPosition.X = CInt((documentImage.Width - sizeText.Width) / 2)
             tempGraphic.Dispose()
             tempBitMap.Dispose()
+            stampFont.Dispose()
         Else
             ' Only X changes; Y, width and height are kept.
             newPosition.X = CInt((documentImage.Width - Me.Position.Width) / 2)
@@ -790,6 +793,7 @@ Public Class Annotation
             newPosition.Y = CInt((documentImage.Height - sizeText.Height) / 2)
             tempGraphic.Dispose()
             tempBitMap.Dispose()
+            stampFont.Dispose()
         Else
             ' Only Y changes; X, width and height are kept.
             newPosition.Y = CInt((documentImage.Height - Me.Position.Height) / 2)
@@ -817,6 +821,7 @@ Public Class Annotation
             newPosition.Y = CInt((documentImage.Height - sizeText.Height) / 2)
             tempGraphic.Dispose()
             tempBitMap.Dispose()
+            stampFont.Dispose()
         Else
             newPosition.X = CInt((documentImage.Width - Me.Position.Width) / 2)
             newPosition.Y = CInt((documentImage.Height - Me.Position.Height) / 2)
@@ -843,6 +848,7 @@ Public Class Annotation
             newPosition.X = CInt(documentImage.Width - sizeText.Width)
             tempGraphic.Dispose()
             tempBitMap.Dispose()
+            stampFont.Dispose()
         Else
             ' Aligns the right edge with the page edge, with no margin.
             newPosition.X = documentImage.Width - Me.Position.Width
@@ -869,6 +875,7 @@ Public Class Annotation
             newPosition.Y = CInt(documentImage.Height - sizeText.Height)
             tempGraphic.Dispose()
             tempBitMap.Dispose()
+            stampFont.Dispose()
         Else
             ' Aligns the bottom edge with the page edge, with no margin.
             newPosition.Y = documentImage.Height - Me.Position.Height
@@ -896,6 +903,7 @@ Public Class Annotation
             newPosition.Y = CInt(documentImage.Height - sizeText.Height)
             tempGraphic.Dispose()
             tempBitMap.Dispose()
+            stampFont.Dispose()
         Else
             newPosition.X = documentImage.Width - Me.Position.Width
             newPosition.Y = documentImage.Height - Me.Position.Height
