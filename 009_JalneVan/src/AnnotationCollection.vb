@@ -155,9 +155,10 @@ Imports JalneVan.Filter
             totalRecords += 1
             ' The Number assigned by Add is replaced below when the row has a Number column.
             ' The counter is not moved to match the loaded value.
-            Add(New Annotation())
-
-            Dim anno As Annotation = Item(Count - 1)
+            Dim countBefore As Integer = List.Count
+            Dim anno As Annotation = New Annotation()
+            Add(anno)
+            If List.Count = countBefore Then Continue For
 
             With anno
                 Dim x As Integer = 0
