@@ -87,8 +87,9 @@ Public Class AnonFormDataCollection
 
         For Each oRow In ds.Tables(0).Rows
             i = i + 1
-            Me.Add(New AnonFormData)
-            With Me.Item(Me.Count - 1)
+            Dim oNewItem As AnonFormData = New AnonFormData
+            Me.Add(oNewItem)
+            With oNewItem
                 If FBFunctions.IsValidColumn(oRow, "AnonFormDataID") Then .AnonFormDataID = oRow("AnonFormDataID")
                 If FBFunctions.IsValidColumn(oRow, "AnonFormHistID") Then .AnonFormHistID = oRow("AnonFormHistID")
                 If FBFunctions.IsValidColumn(oRow, "Key") Then .Key = oRow("Key")
