@@ -84,8 +84,9 @@ Public Class AnonResetPasswordTokenCollection
 
         For Each oRow In ds.Tables(0).Rows
             i = i + 1
-            Me.Add(New AnonResetPasswordToken)
-            With Me.Item(Me.Count - 1)
+            Dim oAnonResetPasswordToken As New AnonResetPasswordToken
+            Me.Add(oAnonResetPasswordToken)
+            With oAnonResetPasswordToken
                 If FBFunctions.IsValidColumn(oRow, "AnonResetPasswordTokenID") Then .AnonResetPasswordTokenID = oRow("AnonResetPasswordTokenID")
                 If FBFunctions.IsValidColumn(oRow, "Token") Then .Token = oRow("Token")
                 If FBFunctions.IsValidColumn(oRow, "TokenExpires") Then .TokenExpires = oRow("TokenExpires")
