@@ -66,8 +66,9 @@ Public Class ArchiveCollection
 
         For Each dr As DataRow In ds.Tables(0).Rows
             lNumItems += 1
-            Me.Add(New Archive)
-            With Me.Item(Me.Count - 1)
+            Dim oNewArchive As Archive = Me.AddNew()
+            If oNewArchive Is Nothing Then Continue For
+            With oNewArchive
                 If FBFunctions.IsValidColumn(dr, "ProjectID") Then .ProjectID = dr.Item("ProjectID")
                 If FBFunctions.IsValidColumn(dr, "ArchiveID") Then .ArchiveID = dr.Item("ArchiveID")
                 ' When both the "Archive" and "Name" columns are present, the later "Name"
