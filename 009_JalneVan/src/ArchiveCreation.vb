@@ -62,6 +62,7 @@ Friend Class ArchiveCreation
         RaiseEvent BusinessCreated(bb)
 
         bd.OpenConnection()
+        Try
         bb.Login("", "")
         RaiseEvent CreateStatus("Finding Project in Archive")
         bb.Projects.Filter.ProjectID = ArchiveProject.ID
@@ -125,11 +126,12 @@ Friend Class ArchiveCreation
             If Not ArchiveProject.Eforms.Filled Then ArchiveProject.Eforms.Fill()
             RaiseEvent AddEforms_After(ArchiveProject.Eforms)
             For Each efrm As Eform In ArchiveProject.Eforms
-                ' A failed PopulateEform is only printed, and the form clone is still saved.
+                ' A failed PopulateEform is printed and rethrown, so no empty form clone is saved.
                 Try
                     efrm.PopulateEform()
                 Catch ex As Exception
                     Debug.Print(ex.Message)
+                    Throw
                 End Try
                 Dim efrmx As Eform = efrm.Clone
                 pr.Eforms.Add(efrmx)
@@ -281,6 +283,7 @@ Friend Class ArchiveCreation
                 ' Without merge, saving the document skips creating a revision.
                 If Not EnableMerge Then d.SaveStyle = FBEnumerations.DocumentSaveStyle.SkipRevision
                 RaiseEvent AddDocument_Before(flg, dd)
+                Dim dSaved As Boolean = d.BinaryData IsNot Nothing
                 Try
                     ' A document is saved only when it has binary data. Form documents are not
                     ' populated when IncludeEformData is False, yet they are still added to
@@ -295,7 +298,7 @@ Friend Class ArchiveCreation
                 d.BinaryData = Nothing
                 dd.BinaryData = Nothing
 
-                If IncludeAnnotationData Then
+                If IncludeAnnotationData AndAlso dSaved Then
                     If dd.Annotations IsNot Nothing Then
                         RaiseEvent CreateStatus("Filling Annotations " & dd.ID.ToString)
                         RaiseEvent AddAnnotations_Before(flg, d, dd.Annotations)
@@ -324,12 +327,11 @@ Friend Class ArchiveCreation
                             d.EformData.Add(ed)
                         Next
                         RaiseEvent CreateStatus("Saving EformData to Archive - " & dd.ID)
-                        ' A failed sync of form data is ignored, so one document does not stop the
-                        ' archive.
+                        ' A failed sync of form data is rethrown, so it is not lost without notice.
                         Try
                             d.EformData.Sync()
                         Catch ex As Exception
-
+                            Throw
                         End Try
 
                         RaiseEvent CreateStatus("Filling EformDetails " & dd.ID.ToString)
@@ -342,10 +344,10 @@ Friend Class ArchiveCreation
                         Next
                         RaiseEvent CreateStatus("Saving EformDetails to Archive - " & dd.ID)
                         Try
-                            ' Detail sync failures are ignored in the same way.
+                            ' Detail sync failures are rethrown in the same way.
                             d.EformDetails.Sync()
                         Catch ex As Exception
-
+                            Throw
                         End Try
                     End If
                 End If
@@ -368,8 +370,10 @@ Friend Class ArchiveCreation
         Next
         RaiseEvent CreateStatus("Closing Archive Data Connector")
         ' The connection is closed before the libraries and viewer are copied into the folder.
-        bd.CloseConnection()
-        bd.IsReadOnly = True
+        Finally
+            bd.CloseConnection()
+            bd.IsReadOnly = True
+        End Try
         ' Every DLL beside the running application is copied and overwrites any existing copy, so
         ' the archive folder carries what the viewer needs.
         Dim vals() As String = IO.Directory.GetFiles(My.Application.Info.DirectoryPath, "*.dll")
