@@ -113,10 +113,13 @@ Public Class AuditCollection
         For Each NewRow In ds.Tables(0).Rows
 
             Count = Count + 1
-            Add(New Audit)
+            Dim NewAudit As New Audit
+            Add(NewAudit)
 
-            ' Relies on Add appending, so the last index is the row just added.
-            With Me(Me.Count - 1)
+            ' A cancelled item is not listed, so the row is skipped rather than applied to another audit.
+            If Me.Count = 0 OrElse Me(Me.Count - 1) IsNot NewAudit Then Continue For
+
+            With NewAudit
 
                 ' Columns rejected by IsValidColumn leave the property at its default.
                 If IsValidColumn(NewRow, "ProjectID") Then .ProjectID = NewRow("ProjectID")
