@@ -143,9 +143,10 @@ Public Class AutomationEventCollection
         For Each aRow In ds.Tables(0).Rows
             iRecord += 1
             ' Rows go in through the single-argument Add, which wires each event and raises
-            ' ItemAdded; the new event is then filled in place at the last index.
-            Add(New AutomationEvent)
-            With Item(Count - 1)
+            ' ItemAdded; the new event is then filled through its own reference.
+            Dim aEvent As AutomationEvent = New AutomationEvent()
+            Add(aEvent)
+            With aEvent
                 ' A field is set only when IsValidColumn accepts its column; otherwise the event
                 ' keeps its constructor default.
                 If IsValidColumn(aRow, "AutomationEventID") = True Then .AutomationEventID = CLng(aRow.Item("AutomationEventID"))
