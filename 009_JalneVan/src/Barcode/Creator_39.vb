@@ -62,6 +62,7 @@ Namespace Barcode
                         oGraphics.DrawLine(tPen, tX, m_BarPadding, tX, m_BarPadding + m_BarHeight)
                         tX += 1
                     Next
+                    tPen.Dispose()
                 Next
 
                 tPen = New Pen(Color.White, 1)
@@ -71,8 +72,10 @@ Namespace Barcode
                     oGraphics.DrawLine(tPen, tX, m_BarPadding, tX, m_BarPadding + m_BarHeight)
                     tX += 1
                 Next
+                tPen.Dispose()
             Next
 
+            oGraphics.Dispose()
             Return tImage
         End Function
 
