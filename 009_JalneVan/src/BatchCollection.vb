@@ -138,8 +138,9 @@ Public Class BatchCollection
     For Each aRow In ds.Tables(0).Rows
       ' The count rises before Add, so it counts rows read, not batches kept.
       iRecord += 1
-      Add(New Batch)
-      With Item(Count - 1)
+      Dim aBatch As Batch = New Batch()
+      Add(aBatch)
+      With aBatch
         If IsValidColumn(aRow, "ProjectID") = True Then .ProjectID = CLng(aRow.Item("ProjectID"))
         If IsValidColumn(aRow, "BatchID") = True Then .BatchID = CLng(aRow.Item("BatchID"))
         If IsValidColumn(aRow, "BatchDate") = True Then .BatchDate = CDate(aRow.Item("BatchDate"))
