@@ -274,6 +274,9 @@ Public Class Box
     <NonSerialized()> <Xml.Serialization.XmlIgnore()> Private m_Files As New FileCollection
     <Xml.Serialization.XmlIgnore()> Public Property Files() As FileCollection
         Get
+            If m_Files Is Nothing Then
+                m_Files = New FileCollection
+            End If
             Return m_Files
         End Get
         Set(ByVal Value As FileCollection)
