@@ -113,10 +113,11 @@ Public Class BoxCollection
         For Each NewRow In ds.Tables(0).Rows
 
             Count = Count + 1
-            Add(New Box)
+            Dim NewBox As New Box
+            Add(NewBox)
 
-            ' Relies on Add appending, so the last index is the row just added.
-            With Me(Me.Count - 1)
+            ' Fills the box created for this row, whether or not a handler cancelled its listing.
+            With NewBox
 
                 If IsValidColumn(NewRow, "ProjectID") Then .ProjectID = NewRow("ProjectID")
 
