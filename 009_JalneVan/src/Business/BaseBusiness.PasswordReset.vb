@@ -69,7 +69,7 @@ Namespace Business
                         IsValidRequest = True
                         RequestingURL = ReqURL
                     End If
-                ElseIf (HttpContext.Current.Request.UrlReferrer.ToString().ToLower().Contains("logon.aspx") Or HttpContext.Current.Request.UrlReferrer.ToString().ToLower().Contains("logontab.aspx") Or HttpContext.Current.Request.UrlReferrer.ToString().ToLower().Contains("logonm.aspx")) Then
+                ElseIf HttpContext.Current.Request.UrlReferrer IsNot Nothing AndAlso (HttpContext.Current.Request.UrlReferrer.ToString().ToLower().Contains("logon.aspx") Or HttpContext.Current.Request.UrlReferrer.ToString().ToLower().Contains("logontab.aspx") Or HttpContext.Current.Request.UrlReferrer.ToString().ToLower().Contains("logonm.aspx")) Then
                     'This is Standalone request for reset password-- Only checking for logon pages and nothing else
                     IsValidRequest = True
                     RequestingURL = HttpContext.Current.Request.UrlReferrer.ToString()
@@ -84,6 +84,7 @@ Namespace Business
                     If FBBusiness.Settings.Filled = False Then
                         FBBusiness.Settings.Fill()
                     End If
+                    Try
                     Using FBUsers As New UserCollection
                         FBBusiness.WireCollection(FBUsers)
                         FBUsers.Filter.Name = UserName
@@ -156,6 +157,10 @@ Namespace Business
                             Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception("User Name is not valid. Please enter a correct User Name."), Me)
                         End If
                     End Using
+                    Finally
+                        m_LoggedInUser = req_OrigUser
+                        m_LoggedIn = req_OrigloggedIn
+                    End Try
                 Else
                     Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception("Unauthorized Request"), Me)
                 End If
@@ -178,8 +183,8 @@ Namespace Business
 
         Public Function ValidateFPUser(ByVal FBBusiness As Standard, ByVal Id As String, ByRef User As User) As Boolean
             If String.IsNullOrEmpty(Id) Then Throw New ArgumentNullException("Id")
+            Dim req_OrigloggedIn As Boolean = m_LoggedIn
             Try
-                Dim req_OrigloggedIn As Boolean = m_LoggedIn
                 If m_LoggedIn = False Then m_LoggedIn = True
                 If FBBusiness.Settings.Filled = False Then
                     FBBusiness.Settings.Fill()
@@ -221,6 +226,7 @@ Namespace Business
                 m_LoggedIn = req_OrigloggedIn
                 Return False
             Catch ex As Exception
+                m_LoggedIn = req_OrigloggedIn
                 Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Me)
             End Try
         End Function
@@ -230,9 +236,9 @@ Namespace Business
             If String.IsNullOrEmpty(UserName) Then Throw New ArgumentNullException("UserName")
             If String.IsNullOrEmpty(NewPassword) Then Throw New ArgumentNullException("NewPassword")
             If String.IsNullOrEmpty(Id) Then Throw New ArgumentNullException("Id")
+            Dim req_OrigUser As User = m_LoggedInUser
+            Dim req_OrigloggedIn As Boolean = m_LoggedIn
             Try
-                Dim req_OrigUser As User = m_LoggedInUser
-                Dim req_OrigloggedIn As Boolean = m_LoggedIn
                 m_LoggedIn = True
                 If FBBusiness.Settings.Filled = False Then
                     FBBusiness.Settings.Fill()
@@ -280,6 +286,8 @@ Namespace Business
                                 Else
                                     Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception("Your password reset link has expired. Please initiate a new request."), Me)
                                 End If
+                            Else
+                                Throw New Exception("Could not reset your password. Please initiate a new request.")
                             End If
                         Else
                             Throw New Exception("Could not reset your password. Please initiate a new request.")
@@ -293,24 +301,27 @@ Namespace Business
                     End If
                 End Using
             Catch ex As Exception
+                m_LoggedIn = req_OrigloggedIn
+                m_LoggedInUser = req_OrigUser
                 Throw New Exception(ex.Message)
             End Try
         End Function
 
         Public Sub DeleteFPExtendedProperty(ByVal FBBusiness As Standard, Id As Long)
+            Dim req_OrigUser As User = m_LoggedInUser
+            Dim req_OrigloggedIn As Boolean = m_LoggedIn
             Try
                 FBBusiness.ExtendedProperties.Filter.PropertyKey = "Forgot_Password"
                 FBBusiness.ExtendedProperties.Filter.KeyGroup1 = Id
                 FBBusiness.ExtendedProperties.Fill()
                 If FBBusiness.ExtendedProperties.Count > 0 Then
-                    Dim req_OrigUser As User = m_LoggedInUser
-                    Dim req_OrigloggedIn As Boolean = m_LoggedIn
                     If m_LoggedIn = False Then m_LoggedIn = True
                     If FBBusiness.Settings.Filled = False Then
                         FBBusiness.Settings.Fill()
                     End If
-                    Dim FBUsers As New UserCollection
-                    FBBusiness.WireCollection(FBUsers)
+                    Using FBUsers As New UserCollection
+                        FBBusiness.WireCollection(FBUsers)
+                    End Using
                     FBBusiness.Users.Filter.UserID = Id
                     FBBusiness.Users.Fill()
 
@@ -322,7 +333,9 @@ Namespace Business
                     m_LoggedInUser = req_OrigUser
                 End If
             Catch ex As Exception
-                'Do Nothing
+                m_LoggedIn = req_OrigloggedIn
+                m_LoggedInUser = req_OrigUser
+                Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Me)
             End Try
         End Sub
 
