@@ -22,7 +22,7 @@ Partial Public MustInherit Class BaseBusiness
     ''' <item>ErrorCodes.Error_None</item>
     ''' </list>
     ''' </remarks>
-    Public Function ParseBarcodes(InDocument As Document, InProject As Project, OutFile As File, OutDocument As Document) As FBEnumerations.Barcodes.BarcodeType
+    Public Function ParseBarcodes(InDocument As Document, InProject As Project, ByRef OutFile As File, ByRef OutDocument As Document) As FBEnumerations.Barcodes.BarcodeType
         ' A handler that sets Cancel makes the method return No_Barcode_Found without reading the
         ' image. Handled returns the handler's BarcodeType and skips both the built-in parsing and
         ' the after event.
