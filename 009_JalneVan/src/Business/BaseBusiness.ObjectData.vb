@@ -240,9 +240,12 @@ Namespace Business
                 If Not m_DataObject.IsOpen Then
                     bOpenedConnection = m_DataObject.OpenConnection
                 End If
-                sFile = m_DataObject.GetDocumentFileName(Document, AltDocLoc)
-                ' The connection is closed only if this call opened it.
-                If bOpenedConnection Then m_DataObject.CloseConnection()
+                Try
+                    sFile = m_DataObject.GetDocumentFileName(Document, AltDocLoc)
+                Finally
+                    ' The connection is closed only if this call opened it.
+                    If bOpenedConnection Then m_DataObject.CloseConnection()
+                End Try
             End If
             Return sFile
         End Function
@@ -259,8 +262,11 @@ Namespace Business
                 If Not m_DataObject.IsOpen Then
                     bOpenedConnection = m_DataObject.OpenConnection
                 End If
-                sFile = m_DataObject.GetOverlayFileName(Overlay, AltDocLoc)
-                If bOpenedConnection Then m_DataObject.CloseConnection()
+                Try
+                    sFile = m_DataObject.GetOverlayFileName(Overlay, AltDocLoc)
+                Finally
+                    If bOpenedConnection Then m_DataObject.CloseConnection()
+                End Try
             End If
             Return sFile
         End Function
