@@ -92,7 +92,7 @@ Partial Public MustInherit Class BaseBusiness
             ElseIf TypeOf Sender Is Audit Then
                 oBase = GetObjectItem(FBEnumerations.ObjectType.Project, CType(Sender, Audit).ProjectID)
             ElseIf TypeOf Sender Is AutomationEvent Then
-                oBase = GetObjectItem(FBEnumerations.ObjectType.RoutedItem, CType(Sender, RoutedItem).RoutedItemID)
+                oBase = GetObjectItem(FBEnumerations.ObjectType.RoutedItem, CType(Sender, AutomationEvent).RoutedItemID)
             ElseIf TypeOf Sender Is Batch Then
                 oBase = GetObjectItem(FBEnumerations.ObjectType.Project, CType(Sender, Batch).ProjectID)
             ElseIf TypeOf Sender Is Box Then
