@@ -394,7 +394,7 @@ Partial Public MustInherit Class BaseBusiness
                 ds = CacheTable_Get(tmpCollection.Filter)
                 If ds Is Nothing Then
                     ds = m_DataObject.GetCollection_DocumentComments(tmpCollection)
-                    CacheTable_Set(tmpCollection.Filter, ds, FBEnumerations.ObjectType.DocumentSecCollection)
+                    CacheTable_Set(tmpCollection.Filter, ds, FBEnumerations.ObjectType.DocumentCommentCollection)
                 End If
                 tmpFilter = tmpCollection.Filter
                 ocol = tmpCollection
