@@ -19,11 +19,12 @@ Namespace Business
                 If TypeOf Fil Is DocumentFilter Then
                     Dim DF As DocumentFilter = DirectCast(Fil, DocumentFilter)
                     If DF.ReportFieldType <> 0 Then
-                        Dim ClosedConnection As Boolean = True
+                        Dim ClosedConnection As Boolean = False
                         If Not m_DataObject.IsOpen Then
                             ClosedConnection = m_DataObject.OpenConnection() 'Open Connection
                         End If
 
+                        Try
                         For Each DR As DataRow In ReturnDS.Tables(0).Rows
                             Dim boAddToCollection As Boolean = False
                             Dim Doc As New Document
@@ -115,9 +116,11 @@ Namespace Business
                         ' holds only matches.
                         ReturnDS.AcceptChanges()
 
+                        Finally
                         If ClosedConnection Then
                             m_DataObject.CloseConnection()
                         End If
+                        End Try
                     End If
                 End If
             End If
@@ -411,9 +414,11 @@ Namespace Business
 
                                 Dim strControlCustomSort As String = String.Empty
 
-                                ' ND and both sort directions live outside the loop. A document
-                                ' with no file, or whose file is not found, reuses the project and
-                                ' sort directions of the previous document.
+                                ' ND and both sort directions are reset for each document. A
+                                ' document with no file, or whose file is not found, gets no project.
+                                ND = Nothing
+                                SortBySeparator = FBEnumerations.SortOrder.Ascending
+                                SortByDivider = FBEnumerations.SortOrder.Ascending
                                 If D.FileID > 0 Then
                                     Dim TmpFile As File = DocFiles.FindFile(D.FileID)
                                     If TmpFile IsNot Nothing Then
