@@ -443,8 +443,10 @@ Namespace Business
                             Dim tmpFile As File = CType(Me.GetObjectItem(FBEnumerations.ObjectType.File, recToDelete.FileID), File)
                             ' In the File branch above, this status sends a file straight to
                             ' Deleted rather than Recycled when the recycle bin is on.
-                            tmpFile.Status = FBEnumerations.FileStatus.RecordsDestruction_Processing
-                            tmpFile.Delete()
+                            If Not tmpFile Is Nothing Then
+                                tmpFile.Status = FBEnumerations.FileStatus.RecordsDestruction_Processing
+                                tmpFile.Delete()
+                            End If
                         End If
 
                     End If
