@@ -331,7 +331,7 @@ Namespace Business
                             If m_LoggedInUser.Admin = False AndAlso m_LoggedInUser.GroupAdmin = False Then
                                 If objDoc.LockedBy > 0 Then
                                     If objDoc.LockedBy <> m_LoggedInUser.UserID AndAlso objDoc.SaveStyle <> FBEnumerations.DocumentSaveStyle.OverrideLock Then
-                                        If m.LockingRights <> FBEnumerations.LockingRights.PartialDocumentLock Then
+                                        If m Is Nothing OrElse m.LockingRights <> FBEnumerations.LockingRights.PartialDocumentLock Then
                                             Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception(My.Resources.Resources.Document_Viewer_DocumentLockException), Me)
                                         End If
                                     End If
@@ -629,7 +629,7 @@ Namespace Business
                         ' types are saved with the docset role delayed.
                         If (intDocID = 0) And (objDoc.DocSetGUID = Nothing) And (objDoc.IsIndexing = True) Then
                             'Document document zones. convert to docset, save, and convert back to document. done!
-                            If "TIF,TIFF".Contains(objDoc.Extension) Then
+                            If objDoc.Extension = "TIF" OrElse objDoc.Extension = "TIFF" Then
                                 objDoc.ConvertToDocSet(kindofQueue, 300, False, FBEnumerations.RouteType.Unknown)
 
                                 For Each objDoc2 As Document In objDoc.DocSet
@@ -746,6 +746,8 @@ Namespace Business
 
                                         Catch ex As Exception
                                             Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Me)
+                                        Finally
+                                            m_EveryDocumentRouteOccurances = 0
                                         End Try
                                     End If
                                     m_EveryDocumentRouteOccurances = 0
@@ -1577,7 +1579,7 @@ Namespace Business
                                         If theSender.DueDate <> CDate("1/1/1990") Then
                                             strBody &= vbNewLine
                                             strBody &= "Wanted by : "
-                                            strBody &= theSender.DueDate.Month & "/" & theSender.DueDate.Day & "/" & theSender.DueDate.Year & " " & theSender.RequestDate.ToLongTimeString
+                                            strBody &= theSender.DueDate.Month & "/" & theSender.DueDate.Day & "/" & theSender.DueDate.Year & " " & theSender.DueDate.ToLongTimeString
                                         End If
                                         strBody &= vbNewLine
                                         strBody &= vbNewLine
