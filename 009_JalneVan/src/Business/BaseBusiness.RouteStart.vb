@@ -92,19 +92,27 @@ Namespace Business
                 RaiseEvent FBEvent_Password_Change(Me, args)
 
                 If args.Cancel Then
+                    If reConnect = True Then Me.m_DataObject.CloseConnection()
                     Return False
                 Else
                     ' Make sure that we DON'T call the virtual SecurePassword function on User classes derived from BaseBusiness!!!
-                    Dim changingUser As User = CType(Me.GetObjectItem(FBEnumerations.ObjectType.User, UserID), User)
-                    changingUser.CheckSecurePassword(Me, Password)
+                    Dim changingUser As User
+                    Try
+                        changingUser = CType(Me.GetObjectItem(FBEnumerations.ObjectType.User, UserID), User)
+                        changingUser.CheckSecurePassword(Me, Password)
+                    Catch
+                        If reConnect = True Then Me.m_DataObject.CloseConnection()
+                        Throw
+                    End Try
 
-                    Me.m_Password = JalneVan.Encryption.Standard.HashString_ByAlogrithm(FBEnumerations.HashAlgorithm.SHA1, Password)
+                    Dim hashedPassword = JalneVan.Encryption.Standard.HashString_ByAlogrithm(FBEnumerations.HashAlgorithm.SHA1, Password)
 
                     Try
-                        Dim changeSuccess As Boolean = Me.m_DataObject.SetPassword(UserID, Me.m_Password)
+                        Dim changeSuccess As Boolean = Me.m_DataObject.SetPassword(UserID, hashedPassword)
 
-                        If (changeSuccess) Then
-                            Me.LoggedInUser.m_Password = Me.m_Password
+                        If (changeSuccess) AndAlso Me.m_LoggedInUser.UserID = UserID Then
+                            Me.m_Password = hashedPassword
+                            Me.LoggedInUser.m_Password = hashedPassword
                         End If
 
                         If (changeSuccess) AndAlso Me.m_DataObject.Local AndAlso ResetPasswordExpires Then
@@ -459,8 +467,11 @@ Namespace Business
 
                         Me.SaveObjectItem(newRI)
                         'following object could have been removed from the system
-                        Dim obj = CType(Me.GetObjectItem(FBEnumerations.ObjectType.Document, ObjectID), Document)
-                        If obj IsNot Nothing Then
+                        Dim obj As Document = Nothing
+                        If ObjectType = FBEnumerations.ObjectType.Document Then obj = CType(Me.GetObjectItem(FBEnumerations.ObjectType.Document, ObjectID), Document)
+                        If ObjectType <> FBEnumerations.ObjectType.Document Then
+                            Me.SendRouteEmail(newRI)
+                        ElseIf obj IsNot Nothing Then
                             'if there is a valid file get the project and check if its set not to send Adhoc notification
                             Dim docFile = CType(Me.GetObjectItem(FBEnumerations.ObjectType.File, obj.FileID), File)
                             If docFile IsNot Nothing Then
