@@ -560,7 +560,7 @@ Partial Public MustInherit Class BaseBusiness
 				lngTempUserID = objRoutedItem.ByUserID
 
 				' Items whose comment contains " BYPASSED", in any case, skip the after-step
-				' event. Cancel returns -1 with the caller's Message in Tag.
+				' event. Cancel returns -1 with the handler's Message returned and placed in Tag.
 				If InStr(UCase(objRoutedItem.Comment & String.Empty), " BYPASSED") = 0 Then
 					objWorkflowEventArgs = New FBEventArgs.WorkflowEventArgs
 					objWorkflowEventArgs.IsLocal = Me.m_DataObject.Local
@@ -575,6 +575,7 @@ Partial Public MustInherit Class BaseBusiness
 					objWorkflowEventArgs.RouteStep = objRouteStep
 					RaiseEvent FBEvent_Workflow_After_Step(Me, objWorkflowEventArgs)
 					If objWorkflowEventArgs.Cancel Then
+						Message = objWorkflowEventArgs.Message
 						objRoutedItem.Tag = Message
 						Return -1
 					End If
@@ -899,7 +900,9 @@ Partial Public MustInherit Class BaseBusiness
 
 										Dim StrDate As String = objFile.Field(objNextRouteStep.DueField)
 										StrDate = ConvertToDBDate(StrDate)
-										dtRouteDueDate = Date.Parse(StrDate, ci)
+										If Not Date.TryParse(StrDate, ci, System.Globalization.DateTimeStyles.None, dtRouteDueDate) Then
+											dtRouteDueDate = CDate("1990/01/01")
+										End If
 
 									End If
 									If Not JalneVan.Extensions.Text.IsDate(CStr(dtRouteDueDate), Nothing) Or (Trim(dtRouteDueDate) = String.Empty) Then
@@ -956,7 +959,7 @@ Partial Public MustInherit Class BaseBusiness
 									' the step only when the field matches an entry. A value
 									' starting with "~" skips the step when it matches. A value
 									' starting with "*" is a case-insensitive regular expression
-									' tested against the file's field, and the step is skipped
+									' tested against the field value, and the step is skipped
 									' when it does not match.
 									If (Not objFile Is Nothing AndAlso IsNumeric(objNextRouteStep.FieldNumber) AndAlso objNextRouteStep.FieldNumber <> 0) And lngTempRoutedItemID <> 0 And blnDontRoute = False Then
 										'we need to be careful at this point because we could have changed the 'objField'
@@ -993,7 +996,7 @@ Partial Public MustInherit Class BaseBusiness
 
 											If Microsoft.VisualBasic.Left((objNextRouteStep.FieldValue & String.Empty), 1) = "*" Then
 												strTemp = Microsoft.VisualBasic.Mid(Microsoft.VisualBasic.Trim(objNextRouteStep.FieldValue & String.Empty), 2)
-												blnMatch = Not System.Text.RegularExpressions.Regex.IsMatch(objFile.Field(objNextRouteStep.FieldNumber), strTemp, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+												blnMatch = Not System.Text.RegularExpressions.Regex.IsMatch(strFieldValue2, strTemp, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 											Else
 												If InStr((objNextRouteStep.FieldValue & String.Empty), "|") Then
 													' token--- field criteria value is a token
@@ -1011,20 +1014,20 @@ Partial Public MustInherit Class BaseBusiness
 															' test. "INV%" matches "INV-204". A pattern longer
 															' than the field value never matches.
 															If InStr(Trim(arrTemp(intX)), "%") > 0 Then
-																If Len(Trim((Replace(arrTemp(intX), "%", "")))) > Len(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty) Then
+																If Len(Trim((Replace(arrTemp(intX), "%", "")))) > Len(strFieldValue2 & String.Empty) Then
 																	'nothing
 																Else
 																	If Microsoft.VisualBasic.Left(Trim(arrTemp(intX)), 1) = "%" Then
-																		If Right(UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty), Len(Trim((Replace(arrTemp(intX), "%", ""))))) = UCase(Trim(Replace(arrTemp(intX), "%", ""))) Then
+																		If Right(UCase(strFieldValue2 & String.Empty), Len(Trim((Replace(arrTemp(intX), "%", ""))))) = UCase(Trim(Replace(arrTemp(intX), "%", ""))) Then
 																			blnMatch = True
 																		End If
 																	ElseIf Right(Trim(arrTemp(intX)), 1) = "%" Then
-																		If Left(UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty), Len(Trim((Replace(arrTemp(intX), "%", ""))))) = UCase(Trim(Replace(arrTemp(intX), "%", ""))) Then
+																		If Left(UCase(strFieldValue2 & String.Empty), Len(Trim((Replace(arrTemp(intX), "%", ""))))) = UCase(Trim(Replace(arrTemp(intX), "%", ""))) Then
 																			blnMatch = True
 																		End If
 																	End If
 																End If
-															ElseIf UCase(Trim(arrTemp(intX))) = UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty) Then
+															ElseIf UCase(Trim(arrTemp(intX))) = UCase(strFieldValue2 & String.Empty) Then
 																blnMatch = True
 																Exit For
 															End If
@@ -1037,20 +1040,20 @@ Partial Public MustInherit Class BaseBusiness
 																arrTemp(intX) = strRouteComment
 															End If
 															If InStr(arrTemp(intX), "%") > 0 Then
-																If Len(Replace(arrTemp(intX), "%", "")) > Len(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty) Then
+																If Len(Replace(arrTemp(intX), "%", "")) > Len(strFieldValue2 & String.Empty) Then
 																	'do nothing.
 																Else
 																	If Left(arrTemp(intX), 1) = "%" Then
-																		If Right(UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty), Len(Replace(arrTemp(intX), "%", ""))) = UCase(Replace(arrTemp(intX), "%", "")) Then
+																		If Right(UCase(strFieldValue2 & String.Empty), Len(Replace(arrTemp(intX), "%", ""))) = UCase(Replace(arrTemp(intX), "%", "")) Then
 																			blnMatch = False
 																		End If
 																	ElseIf Right(arrTemp(intX), 1) = "%" Then
-																		If Left(UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty), Len(Replace(arrTemp(intX), "%", ""))) = UCase(Replace(arrTemp(intX), "%", "")) Then
+																		If Left(UCase(strFieldValue2 & String.Empty), Len(Replace(arrTemp(intX), "%", ""))) = UCase(Replace(arrTemp(intX), "%", "")) Then
 																			blnMatch = False
 																		End If
 																	End If
 																End If
-															ElseIf UCase((arrTemp(intX))) = UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty) Then
+															ElseIf UCase((arrTemp(intX))) = UCase(strFieldValue2 & String.Empty) Then
 																blnMatch = False
 																Exit For
 															End If
@@ -1066,20 +1069,20 @@ Partial Public MustInherit Class BaseBusiness
 															strTemp = strRouteComment
 														End If
 														If InStr(strTemp, "%") > 0 Then
-															If Len(Replace(strTemp, "%", "")) > Len(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty) Then
+															If Len(Replace(strTemp, "%", "")) > Len(strFieldValue2 & String.Empty) Then
 																'do nothing
 															Else
 																If Microsoft.VisualBasic.Left(strTemp, 1) = "%" Then
-																	If Right(UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty), Len(Replace(strTemp, "%", ""))) = UCase(Replace(strTemp, "%", "")) Then
+																	If Right(UCase(strFieldValue2 & String.Empty), Len(Replace(strTemp, "%", ""))) = UCase(Replace(strTemp, "%", "")) Then
 																		blnMatch = True
 																	End If
 																ElseIf Right(strTemp, 1) = "%" Then
-																	If Left(UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty), Len(Replace(strTemp, "%", ""))) = UCase(Replace(strTemp, "%", "")) Then
+																	If Left(UCase(strFieldValue2 & String.Empty), Len(Replace(strTemp, "%", ""))) = UCase(Replace(strTemp, "%", "")) Then
 																		blnMatch = True
 																	End If
 																End If
 															End If
-														ElseIf UCase(strTemp) = UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty) Then
+														ElseIf UCase(strTemp) = UCase(strFieldValue2 & String.Empty) Then
 															blnMatch = True
 														End If
 													Else
@@ -1087,20 +1090,20 @@ Partial Public MustInherit Class BaseBusiness
 															strTemp = strRouteComment
 														End If
 														If InStr(strTemp, "%") > 0 Then
-															If Len(Replace(strTemp, "%", "")) > Len(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty) Then
+															If Len(Replace(strTemp, "%", "")) > Len(strFieldValue2 & String.Empty) Then
 																'do nothing
 															Else
 																If Microsoft.VisualBasic.Left(strTemp, 1) = "%" Then
-																	If Right(UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty), Len(Replace(strTemp, "%", ""))) = UCase(Replace(strTemp, "%", "")) Then
+																	If Right(UCase(strFieldValue2 & String.Empty), Len(Replace(strTemp, "%", ""))) = UCase(Replace(strTemp, "%", "")) Then
 																		blnMatch = False
 																	End If
 																ElseIf Right(strTemp, 1) = "%" Then
-																	If Left(UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty), Len(Replace(strTemp, "%", ""))) = UCase(Replace(strTemp, "%", "")) Then
+																	If Left(UCase(strFieldValue2 & String.Empty), Len(Replace(strTemp, "%", ""))) = UCase(Replace(strTemp, "%", "")) Then
 																		blnMatch = False
 																	End If
 																End If
 															End If
-														ElseIf UCase(strTemp) = UCase(objFile.Field(objNextRouteStep.FieldNumber) & String.Empty) Then
+														ElseIf UCase(strTemp) = UCase(strFieldValue2 & String.Empty) Then
 															blnMatch = False
 														End If
 													End If
