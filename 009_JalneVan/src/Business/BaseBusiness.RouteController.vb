@@ -33,6 +33,8 @@ Partial Public MustInherit Class BaseBusiness
                 ' ID.
                 MyContext.RouteStep = GetObjectItem(FBEnumerations.ObjectType.RouteStep, MyContext.RoutedItem.RouteStepID)
                 MyContext.Route = GetObjectItem(FBEnumerations.ObjectType.Route, MyContext.RouteStep.RouteID)
+                MyContext.Route.RouteSteps.Fill()
+                MyContext.RoutePath = GetObjectItem(FBEnumerations.ObjectType.RoutePath, MyContext.RoutedItem.RoutePathID)
                 MyContext.Project = GetObjectItem(FBEnumerations.ObjectType.Project, MyContext.Route.ProjectID)
 
                 MyContext.Project.Fields.Fill()
@@ -74,10 +76,6 @@ Partial Public MustInherit Class BaseBusiness
                             End If
                         End If
                 End Select
-
-                MyContext.Route.RouteSteps.Fill()
-
-                MyContext.RoutePath = GetObjectItem(FBEnumerations.ObjectType.RoutePath, MyContext.RoutedItem.RoutePathID)
 
                 ' add objects to the workflow dictionary so that
                 ' when Run Rules is processed - they are available. 
