@@ -396,6 +396,7 @@ Partial Public MustInherit Class BaseBusiness
                                     ' item. The Finally block still closes the connection.
                                     If oWFArgs.Cancel Then
                                         RouteMainLoop = -1
+                                        Message = oWFArgs.Message
                                         MyContext.RoutedItem.Tag = Message
                                         Exit Function
                                     End If
@@ -600,10 +601,10 @@ Partial Public MustInherit Class BaseBusiness
                             If Direction = FBEnumerations.RoutedItemDirection.Backward Then
                                 ' Backward routing passes a fixed wait value instead of the step's
                                 ' RouteWait setting. TempTaskComment goes through CLng, so it must
-                                ' hold numeric text at this point.
-                                strThisItem = RouteObject(RoutedObjectID, RoutedObjectType, m_LoggedInUser.UserID, DueDate, TempComment, CallingRoutedItemID, userList, MyContext.RoutedItem.ID, OriginatorID, 1, -1, OriginalRecipientID, MyContext.Document, MyContext.File, rs, MyContext.RoutedItem.RoutePathID, Direction, MyContext.RoutedItem.StreamGUID, CLng(TempTaskComment), MyContext)
+                                ' hold numeric text or be empty at this point.
+                                strThisItem = RouteObject(RoutedObjectID, RoutedObjectType, m_LoggedInUser.UserID, DueDate, TempComment, CallingRoutedItemID, userList, MyContext.RoutedItem.ID, OriginatorID, 1, -1, OriginalRecipientID, MyContext.Document, MyContext.File, rs, MyContext.RoutedItem.RoutePathID, Direction, MyContext.RoutedItem.StreamGUID, If(TempTaskComment = String.Empty, 0L, CLng(TempTaskComment)), MyContext)
                             Else
-                                strThisItem = RouteObject(RoutedObjectID, RoutedObjectType, m_LoggedInUser.UserID, DueDate, TempComment, CallingRoutedItemID, userList, MyContext.RoutedItem.ID, OriginatorID, CType(IIf(rs.RouteWait, FBEnumerations.RouteWaitState.Wait, FBEnumerations.RouteWaitState.DontWait), Long), -1, OriginalRecipientID, MyContext.Document, MyContext.File, rs, MyContext.RoutedItem.RoutePathID, Direction, MyContext.RoutedItem.StreamGUID, CLng(TempTaskComment), MyContext)
+                                strThisItem = RouteObject(RoutedObjectID, RoutedObjectType, m_LoggedInUser.UserID, DueDate, TempComment, CallingRoutedItemID, userList, MyContext.RoutedItem.ID, OriginatorID, CType(IIf(rs.RouteWait, FBEnumerations.RouteWaitState.Wait, FBEnumerations.RouteWaitState.DontWait), Long), -1, OriginalRecipientID, MyContext.Document, MyContext.File, rs, MyContext.RoutedItem.RoutePathID, Direction, MyContext.RoutedItem.StreamGUID, If(TempTaskComment = String.Empty, 0L, CLng(TempTaskComment)), MyContext)
                             End If
                             ' The leading comma makes the first split element empty, and the loops
                             ' below skip empty entries. Example: a result of "12, 13" becomes {"",
