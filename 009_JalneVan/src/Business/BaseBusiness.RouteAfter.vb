@@ -259,6 +259,7 @@ Partial Public MustInherit Class BaseBusiness
             If TempWorkFLowargs.Cancel = True Then
                 ' A listener cancelled the move. Message is left in the item's tag and -1 is
                 ' returned. Otherwise the function returns 0.
+                Message = TempWorkFLowargs.Message
                 MyContext.RoutedItem.Tag = Message
                 Return -1
             End If
