@@ -360,6 +360,7 @@ Partial Public MustInherit Class BaseBusiness
             ' replaced in the loop, so this changes nothing for them.
             PlainText = PlainText.Replace("$$FileInformationLink$$", String.Empty)
             PlainText = PlainText.Replace("$$DocumentInformationLink$$", String.Empty)
+            PlainText = PlainText.Replace("$$AnonymousFormLink$$", String.Empty)
             PlainText = PlainText.Replace("$$EmailSubject$$", Subject)
         Else
             'Legacy Routing Info replacements
@@ -386,15 +387,15 @@ Partial Public MustInherit Class BaseBusiness
             tStringToReplace = "<!--$$RoutedItemComment$$-->"
             Dim sWorkflowComment As String = RoutedItem.GetRoutePathComment(Me)
             If Not String.IsNullOrEmpty(sWorkflowComment) Then
-                tReplacementValue = String.Format(tRowTemplate, CheckAlternateRow(bIsRowDisplayed), "Workflow Comment: ", HtmlEncodeValue(RoutedItem.Comment))
+                tReplacementValue = String.Format(tRowTemplate, CheckAlternateRow(bIsRowDisplayed), "Workflow Comment: ", HtmlEncodeValue(sWorkflowComment))
                 StringToReplace = StringToReplace.Replace(tStringToReplace, tReplacementValue)
-                PlainText = PlainText.Replace(tStringToReplace, String.Format(tPlainTextTemplate, "Workflow Comment: ", IIf(String.IsNullOrEmpty(RoutedItem.Comment), String.Empty, RoutedItem.Comment), vbNewLine))
+                PlainText = PlainText.Replace(tStringToReplace, String.Format(tPlainTextTemplate, "Workflow Comment", sWorkflowComment, vbNewLine))
             End If
             tStringToReplace = "<!--$$RoutedItemDueDate$$-->"
             If RoutedItem.DueDate <> #1/1/1990# Then
                 tReplacementValue = String.Format(tRowTemplate, CheckAlternateRow(bIsRowDisplayed), "Routed Item Due Date", RoutedItem.DueDate)
                 StringToReplace = StringToReplace.Replace(tStringToReplace, tReplacementValue)
-                PlainText = PlainText.Replace(tStringToReplace, String.Format(tPlainTextTemplate, "Routed Item Due Date: ", IIf(RoutedItem.DueDate = #1/1/1990#, String.Empty, RoutedItem.DueDate), vbNewLine))
+                PlainText = PlainText.Replace(tStringToReplace, String.Format(tPlainTextTemplate, "Routed Item Due Date", IIf(RoutedItem.DueDate = #1/1/1990#, String.Empty, RoutedItem.DueDate), vbNewLine))
             End If
 
             sbWorkflowInfoIncludes.Clear()
