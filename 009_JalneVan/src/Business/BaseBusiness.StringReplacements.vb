@@ -346,11 +346,11 @@ Namespace Business
 
         Friend Function SendMail(ByVal [To] As String, ByVal [From] As String, ByVal Subject As String, ByVal Message As String) As Boolean
             ' The short overloads send through a relay on the local machine, port 25.
-            SendMail([To], [From], Subject, Message, "127.0.0.1", 25, "")
+            Return SendMail([To], [From], Subject, Message, "127.0.0.1", 25, "")
         End Function
 
-        Friend Function SendMail(ByVal [To] As String, ByVal [From] As String, ByVal Subject As String, ByVal Message As String, Optional ByVal PlainText As String = "") As Boolean
-            SendMail([To], [From], Subject, Message, "127.0.0.1", 25, PlainText)
+        Friend Function SendMail(ByVal [To] As String, ByVal [From] As String, ByVal Subject As String, ByVal Message As String, ByVal PlainText As String) As Boolean
+            Return SendMail([To], [From], Subject, Message, "127.0.0.1", 25, PlainText)
         End Function
 
         ''' <summary>
@@ -427,6 +427,7 @@ Namespace Business
                 Catch ex As Exception
                     Try
                         .Send()
+                        Return True
                     Catch ex2 As Exception
                         Debug.Print(ex2.Message)
                     End Try
