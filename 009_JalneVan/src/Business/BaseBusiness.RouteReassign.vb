@@ -133,7 +133,7 @@ Partial Public MustInherit Class BaseBusiness
         If Document.BinaryData Is Nothing Then
             'Populate document will fail for eforms and if the bytes fail populate it will throw an error
             'sending mail without attachment is better than offering a resend because of a failed send
-            If Document.EformID > 0 AndAlso "HTM,HTML".Contains(Document.Extension) Then
+            If Document.EformID > 0 AndAlso (String.Equals(Document.Extension, "HTM", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(Document.Extension, "HTML", StringComparison.OrdinalIgnoreCase)) Then
                 'get view and send the bytes for the document
                 Using collection As New EformCollection
                     collection.Filter.EformID = Document.EformID
