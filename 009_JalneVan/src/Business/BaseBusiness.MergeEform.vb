@@ -149,7 +149,7 @@ Namespace Business
             Dim TempFolder As String = String.Empty
             Try
                 TempFolder = JalneVan.UI.Viewers.UIFunctions.GetTempFolder()
-                If TempFolder.Substring(TempFolder.Length) <> "\" Then TempFolder = TempFolder & "\"
+                If Not TempFolder.EndsWith("\") Then TempFolder = TempFolder & "\"
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception("Could not determine temporary folder"), Me)
             End Try
@@ -186,7 +186,7 @@ Namespace Business
             EformMerge.Extension = Eform.Extension.ToUpper
 
             'Add URL column
-            If PostURL <> String.Empty Then
+            If PostURL <> String.Empty AndAlso Not Document Is Nothing Then
                 EformMerge.Data_Add("URL", PostURL & "?FBDocID=" & Document.OriginID.ToString())
                 EformMerge.Data_Add("URLDETAIL", PostURL & "?FBDocID=" & Document.OriginID.ToString() & "&FBRow=" & RowNumber.ToString())
                 EformMerge.Data_Add("URLDELETE", PostURL & "?FBDocID=" & Document.OriginID.ToString() & "&FBRow=" & RowNumber.ToString() & "&Del=1")
@@ -297,6 +297,7 @@ Namespace Business
                 P = GetObjectItem(FBEnumerations.ObjectType.Project, File.ProjectID)
                 P.Fields.Fill()
             Catch ex As Exception
+                Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Me)
             End Try
 
             For i As Integer = 1 To FBFunctions.FieldCount
