@@ -56,12 +56,16 @@ Partial Public MustInherit Class BaseBusiness
                     Return True
                 End If
 
+                ' A frame with the same name as this method is a nested check. The outer call has
+                ' already walked the stack, so the walk ends there and the type rules decide.
+                If MName = SelfName Then
+                    Exit Do
+                End If
+
                 ' Any walked frame with one of these names, or a name in
-                ' m_BusinessLevelBypassList, grants access. This includes a frame with the same
-                ' name as this method. If the list is Nothing, Contains throws, the Catch ends the
-                ' walk, and the type rules decide.
-                If MName = SelfName Or
-                    MName = "RouteNext" Or
+                ' m_BusinessLevelBypassList, grants access. If the list is Nothing, Contains
+                ' throws, the Catch ends the walk, and the type rules decide.
+                If MName = "RouteNext" Or
                     MName = "RouteCancel" Or
                     MName = "GetObjectData" Or
                     MName = "GetBinaryData" Or
@@ -585,7 +589,7 @@ Partial Public MustInherit Class BaseBusiness
                         End If
                     Else
                         'If the user has doc delete an docedit these are the same as the page security.
-                        If TypeOf (Obj) Is Page Then
+                        If TypeOf (Obj) Is Page AndAlso Grp.DocDelete AndAlso Grp.DocEdit Then
                             Return True
                         End If
 
@@ -603,7 +607,7 @@ Partial Public MustInherit Class BaseBusiness
 
                     'User has notes/comments only permission
                     If Op = FBEnumerations.ObjectAccessOperation.SaveOp Then
-                        If CType(Obj, Document).SaveNotesOnly Then
+                        If TypeOf Obj Is Document AndAlso CType(Obj, Document).SaveNotesOnly Then
                             Return True
                         End If
                     End If
@@ -612,11 +616,11 @@ Partial Public MustInherit Class BaseBusiness
                     'NOTE - Obj IS A DOCUMENT - Page and batch security falls through to user admin
                     'and project admin for now...I think they are the same security...or at least
                     'a superset including batch and page.
-                    If CheckIndexingRights(CType(Obj, Document)) AndAlso Grp.DocManageUnindexed Then
+                    If TypeOf Obj Is Document AndAlso CheckIndexingRights(CType(Obj, Document)) AndAlso Grp.DocManageUnindexed Then
                         Return True
                     End If
 
-                    If CheckIndexingRights(CType(Obj, Document)) AndAlso Grp.QCFiles Then
+                    If TypeOf Obj Is Document AndAlso CheckIndexingRights(CType(Obj, Document)) AndAlso Grp.QCFiles Then
                         Return True
                     End If
                 End If
