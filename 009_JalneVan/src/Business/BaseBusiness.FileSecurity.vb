@@ -88,7 +88,7 @@ Namespace Business
               ' and also any value other than "x".
               For Each strKeyword In strArr
                 strKeyword = strKeyword.ToLower
-                If strKeyword.Substring(0, 1) = "~" Or strKeyword.Substring(0, 1) = "!" Then
+                If strKeyword.StartsWith("~", StringComparison.Ordinal) Or strKeyword.StartsWith("!", StringComparison.Ordinal) Then
                   ' Every "%" is removed and the rest is used as a prefix. So "!ab%" passes values
                   ' that do not start with "ab".
                   If strKeyword.IndexOf("%") >= 0 Then
