@@ -77,9 +77,9 @@ Partial Public MustInherit Class BaseBusiness
             If LoggedInUser.AccessAdmin Then Exit Sub
             For Each deleteStamp As Stamp In sc
                 ' Remove stamps that belong to other users.
-                If dr(0).Item("UserID") <> LoggedInUser.UserID And dr(0).Item("UserID") > 0 Then
-                    index = FindDataRowbyID(DS.Tables(0), "StampID", deleteStamp.StampID)
-                    If index >= 0 Then
+                index = FindDataRowbyID(DS.Tables(0), "StampID", deleteStamp.StampID)
+                If index >= 0 Then
+                    If dr(index).Item("UserID") <> LoggedInUser.UserID And dr(index).Item("UserID") > 0 Then
                         dr(index).Delete()
                     End If
                 End If
@@ -492,7 +492,7 @@ Partial Public MustInherit Class BaseBusiness
                                             Dim inList As Boolean = False
                                             For Each secIndex As String In fflist
                                                 secIndex = secIndex.ToLower()
-                                                If secIndex.Substring(0, 1) = "~" Or secIndex.Substring(0, 1) = "!" Then
+                                                If secIndex.StartsWith("~") Or secIndex.StartsWith("!") Then
                                                     'Not operator - use the search char to split out the not argument
                                                     If (secIndex.IndexOf("%") >= 0) Then
                                                         'wildcard has been found
