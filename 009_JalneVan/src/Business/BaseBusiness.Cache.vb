@@ -274,7 +274,7 @@ Partial Public MustInherit Class BaseBusiness
 			Return
 		End If
 
-		' Only clears the cache for the specified ObjectType.
+		' Clears the cache for the specified ObjectType, or every entry when it is Any.
 		lRemove = New List(Of DictionaryEntry)
 
 		' Matching entries are gathered first and removed after the loop, because removing from a
@@ -285,9 +285,9 @@ Partial Public MustInherit Class BaseBusiness
 			If TypeOf (obj) Is DictionaryEntry AndAlso TypeOf (CType(obj, DictionaryEntry).Value) Is CacheTable_Entry Then
 				de = CType(obj, DictionaryEntry)
 				cte = CType(de.Value, CacheTable_Entry)
-				' Only entries whose ObjectType equals ObjType are removed; values that are not
-				' CacheTable_Entry are left alone.
-				If cte.ObjectType = ObjType Then
+				' Only entries whose ObjectType equals ObjType (or all entries for Any) are removed;
+				' values that are not CacheTable_Entry are left alone.
+				If ObjType = FBEnumerations.ObjectType.Any OrElse cte.ObjectType = ObjType Then
 					lRemove.Add(CType(obj, DictionaryEntry))
 				End If
 			End If
