@@ -551,6 +551,7 @@ Partial Public MustInherit Class BaseBusiness
             adminGroup.WorkFlowManage = True
             adminGroup.WorkflowAssignmentManagement = True
             adminGroup.WorkFlowReporting = True
+            adminGroup.AddNewFilesToClipboard = True
             adminGroup.AccessServerTemplates = True
             adminGroup.LockingRights = True
             adminGroup.DocumentShareExternally = True
