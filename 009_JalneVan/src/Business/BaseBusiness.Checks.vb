@@ -380,6 +380,7 @@ Namespace Business
                                         BEObj.Init(Me)
                                         Exit Select
                                     Catch ex As Exception
+                                        Throw New FBException(ErrorCodes.Error_None, ex, Me)
                                     End Try
                                 Case Else
                             End Select
@@ -435,7 +436,7 @@ Namespace Business
             Dim document As Document = Nothing
 
             'Admins can modify everything
-            If ((m_LoggedInUser IsNot Nothing AndAlso m_LoggedInUser.Admin = True) OrElse m_LoggedInUser.GroupAdmin) Then
+            If (m_LoggedInUser IsNot Nothing AndAlso (m_LoggedInUser.Admin = True OrElse m_LoggedInUser.GroupAdmin)) Then
                 Exit Sub
             End If
 
@@ -447,6 +448,8 @@ Namespace Business
                     If document Is Nothing Then Throw New FBException(ErrorCodes.Error_None, New Exception("Parent document for annotation not found."), Me)
                 ElseIf TypeOf entity Is Document Then
                     document = CType(entity, Document)
+                Else
+                    Throw New FBException(ErrorCodes.Error_None, New Exception("Parent document for annotation not found."), Me)
                 End If
 
                 'Skip the lock check if the document is being indexed or has been marked for recycling.
@@ -582,13 +585,18 @@ Namespace Business
         ''' <remarks></remarks>
         Private Function GetWMIName(ByVal QueryString As String) As String
             Try
-                Dim search As New ManagementObjectSearcher(QueryString)
-                For Each queryObj As ManagementObject In search.Get()
-                    Dim Name As String = queryObj.GetPropertyValue("Name").ToString()
-                    If Not String.IsNullOrEmpty(Name) Then
-                        Return Name
-                    End If
-                Next
+                Using search As New ManagementObjectSearcher(QueryString)
+                    Using results As ManagementObjectCollection = search.Get()
+                        For Each queryObj As ManagementObject In results
+                            Using queryObj
+                                Dim Name As String = queryObj.GetPropertyValue("Name").ToString()
+                                If Not String.IsNullOrEmpty(Name) Then
+                                    Return Name
+                                End If
+                            End Using
+                        Next
+                    End Using
+                End Using
             Catch ex As Exception
 
                 ''JalneVan does not have to return a Name.
