@@ -66,7 +66,7 @@ Partial Public MustInherit Class BaseBusiness
             'Determine if the property exists
             For Each pInfo As PropertyInfo In Obj.GetType.GetProperties()
                 If pInfo.Name.ToUpper = PropertyName.ToUpper Then
-                    Return pInfo.GetValue(Obj, Nothing).ToString
+                    Return Convert.ToString(pInfo.GetValue(Obj, Nothing))
                 End If
             Next
 
@@ -180,6 +180,7 @@ Partial Public MustInherit Class BaseBusiness
                     sFound = ReplString.Substring(ordStart + 1, ordEnd - (ordStart + 1))
 
                     Try
+                        If Not Dictionary.ContainsKey(sFound) Then Throw New KeyNotFoundException(sFound)
                         sResult = Dictionary(sFound)
                     Catch ex As Exception
                         Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception(String.Format("Scripting: Could not find '{0}' on the Dictionary", sFound)), Me)
@@ -273,6 +274,7 @@ Partial Public MustInherit Class BaseBusiness
                     sFound = ReplString.Substring(ordStart + 1, ordEnd - (ordStart + 1))
 
                     Try
+                        If Not Dictionary.ContainsKey(sFound) Then Throw New KeyNotFoundException(sFound)
                         sResult = Dictionary(sFound)
                     Catch ex As Exception
                         Throw New FBException(FBEnumerations.ErrorCodes.Error_None, New Exception(String.Format("Scripting: Could not find '{0}' on the Dictionary", sFound)), Me)
@@ -421,20 +423,21 @@ Partial Public MustInherit Class BaseBusiness
             Dim psGlobalScript As String = CStr(Dictionary.Item("PSGlobalFunctions"))
 
             If IsCloud() Then
+                Dim psCheckScript As String = psGlobalScript & Environment.NewLine & ReplString
 
                 'Check for New-Object call
-                If psGlobalScript.ToUpper().Contains("NEW-OBJECT") Then
-                    Dim idx As Integer = psGlobalScript.ToUpper().IndexOf("NEW-OBJECT")
+                If psCheckScript.ToUpper().Contains("NEW-OBJECT") Then
+                    Dim idx As Integer = psCheckScript.ToUpper().IndexOf("NEW-OBJECT")
                     Dim maybeGood As Boolean = True
 
                     While idx >= 0 And maybeGood
-                        Dim subExpr As String = psGlobalScript.Substring(idx)
+                        Dim subExpr As String = psCheckScript.Substring(idx)
 
                         If (subExpr.ToUpper().StartsWith("NEW-OBJECT SYSTEM.NET") And Not subExpr.ToUpper().StartsWith("NEW-OBJECT SYSTEM.NET.WEBCLIENT")) Or subExpr.ToUpper().StartsWith("NEW-OBJECT SYSTEM.IO") Then
                             maybeGood = False
                         End If
 
-                        idx = psGlobalScript.ToUpper().IndexOf("NEW-OBJECT", idx + 1)
+                        idx = psCheckScript.ToUpper().IndexOf("NEW-OBJECT", idx + 1)
                     End While
 
                     If Not maybeGood Then
@@ -442,8 +445,8 @@ Partial Public MustInherit Class BaseBusiness
                     End If
                 End If
 
-                'Add in here the disallowed commands to loop through the psGlobalScript and throw an exception when these commands are used.
-                Dim sGlobal As String = psGlobalScript
+                'Add in here the disallowed commands to loop through the full script and throw an exception when these commands are used.
+                Dim sGlobal As String = psCheckScript
 
                 ' Mask quoted strings
                 sGlobal = ReplaceCharsWithDummyChar(sGlobal, """", """")
@@ -529,6 +532,8 @@ Partial Public MustInherit Class BaseBusiness
             Throw New Exception(err)
         Catch ex As Exception
             Throw ex
+        Finally
+            If invokePS IsNot Nothing Then invokePS.Dispose()
         End Try
 
         ' Leave the Runspace open here because the Telerik refernces are set for the object model
