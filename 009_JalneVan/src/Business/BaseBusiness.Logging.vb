@@ -77,24 +77,21 @@ Namespace Business
             Return False
          End If
 
-         Dim currentIp As Long = System.BitConverter.ToUInt32(
-               System.Net.IPAddress.Parse(currentIpAddress).GetAddressBytes().Reverse().ToArray(), 0)
+         Dim currentIp As Byte() = GetComparableAddressBytes(currentIpAddress)
 
          For Each item As IPAddressRange In Me.IPAddressRanges
             Dim startIpString As String = item.StartIP
             Dim endIpString As String = item.EndIP
 
-            Dim startIp As Long =
-                  System.BitConverter.ToUInt32(
-                        System.Net.IPAddress.Parse(startIpString).GetAddressBytes().Reverse().ToArray(), 0)
+            Dim startIp As Byte() = GetComparableAddressBytes(startIpString)
 
-            Dim endIp As Long =
-                  System.BitConverter.ToUInt32(
-                        System.Net.IPAddress.Parse(endIpString).GetAddressBytes().Reverse().ToArray(), 0)
+            Dim endIp As Byte() = GetComparableAddressBytes(endIpString)
 
             ' Both ends are inclusive: an address equal to StartIP or EndIP is accepted. The first
-            ' range that contains the address ends the loop with True.
-            If currentIp < startIp OrElse currentIp > endIp Then
+            ' range that contains the address ends the loop with True. Only ranges of the same
+            ' address family as the caller are compared.
+            If startIp.Length <> currentIp.Length OrElse endIp.Length <> currentIp.Length OrElse
+                  CompareAddressBytes(currentIp, startIp) < 0 OrElse CompareAddressBytes(currentIp, endIp) > 0 Then
                Continue For
             End If
 
@@ -102,6 +99,24 @@ Namespace Business
          Next
 
          Return False
+      End Function
+
+      Private Shared Function GetComparableAddressBytes(ByVal ipText As String) As Byte()
+         Dim bytes As Byte() = System.Net.IPAddress.Parse(ipText).GetAddressBytes()
+         ' An IPv4-mapped IPv6 address is compared as its IPv4 address.
+         If bytes.Length = 16 AndAlso bytes.Take(10).All(Function(b) b = 0) AndAlso bytes(10) = &HFF AndAlso bytes(11) = &HFF Then
+            Return bytes.Skip(12).ToArray()
+         End If
+         Return bytes
+      End Function
+
+      Private Shared Function CompareAddressBytes(ByVal a As Byte(), ByVal b As Byte()) As Integer
+         For i As Integer = 0 To a.Length - 1
+            If a(i) <> b(i) Then
+               Return a(i).CompareTo(b(i))
+            End If
+         Next
+         Return 0
       End Function
 
 #End Region
@@ -343,13 +358,15 @@ Namespace Business
          Dim cancel As Boolean = False
          ' Despite its name, "cancel" holds the data layer's result. It stays False when a handler
          ' cancelled, so the caller cannot tell a cancelled entry from one that failed to write.
-         If Not evArgs.Cancel Then
-            cancel = Me.m_DataObject.LogObjectActivity(ObjectID, ObjectType, UserID, ActivityDate, ActivityType, Comments)
-         End If
-
-         If CloseFlag = True Then
-            Me.m_DataObject.CloseConnection()
-         End If
+         Try
+            If Not evArgs.Cancel Then
+               cancel = Me.m_DataObject.LogObjectActivity(ObjectID, ObjectType, UserID, ActivityDate, ActivityType, Comments)
+            End If
+         Finally
+            If CloseFlag = True Then
+               Me.m_DataObject.CloseConnection()
+            End If
+         End Try
 
          Return cancel
 
@@ -378,7 +395,13 @@ Namespace Business
 
          ' Unlike the activity methods, no event is raised here, so handlers cannot cancel or
          ' alter a change record.
-         Return Me.m_DataObject.LogObjectChange(ObjectID, ObjectType, UserID, ActivityType, ObjectProperty, ValueOld, ValueNew)
+         Try
+            Return Me.m_DataObject.LogObjectChange(ObjectID, ObjectType, UserID, ActivityType, ObjectProperty, ValueOld, ValueNew)
+         Finally
+            If CloseFlag = True Then
+               Me.m_DataObject.CloseConnection()
+            End If
+         End Try
 
       End Function
 
@@ -458,13 +481,15 @@ Namespace Business
 
          ' check for cancel
          Dim cancel As Boolean = False
-         If Not evArgs.Cancel Then
-            cancel = Me.m_DataObject.LogActivityAudit(ObjectID, ObjectType, UserID, ActivityDate, ActionType, ActivitySource)
-         End If
-
-         If CloseFlag = True Then
-            Me.m_DataObject.CloseConnection()
-         End If
+         Try
+            If Not evArgs.Cancel Then
+               cancel = Me.m_DataObject.LogActivityAudit(ObjectID, ObjectType, UserID, ActivityDate, ActionType, ActivitySource)
+            End If
+         Finally
+            If CloseFlag = True Then
+               Me.m_DataObject.CloseConnection()
+            End If
+         End Try
 
          Return cancel
 
@@ -552,10 +577,10 @@ Namespace Business
          With entry
             .StackTrace = If(String.IsNullOrEmpty(ex.StackTrace), "no stacktrace available", ex.StackTrace)
             .ErrorNumber = CInt(errorNumber)
-            .UserID = LoggedInUser.UserID
-            .UserName = LoggedInUser.DisplayName
+            .UserID = If(LoggedInUser IsNot Nothing, LoggedInUser.UserID, 0)
+            .UserName = If(LoggedInUser IsNot Nothing, LoggedInUser.DisplayName, String.Empty)
             .MachineName = Environment.MachineName
-            .SessionGuid = LoggedInUser.FBGUID
+            .SessionGuid = If(LoggedInUser IsNot Nothing, LoggedInUser.FBGUID, String.Empty)
             .Exception = ex.Message
             .ErrorID = contextId
             ' The message is the enum member name with underscores turned into spaces. For
@@ -767,6 +792,8 @@ Namespace Business
 
             End If
 
+         Catch ex As FBException
+            Throw ex
          Catch ex As Exception
             Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Me)
          Finally
