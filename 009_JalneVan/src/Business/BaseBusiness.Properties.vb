@@ -448,7 +448,7 @@ Namespace Business
         End Function
 
         Public Function CloseConnection() As Boolean
-            If Not m_DataObject.IsOpen And m_DataObject.Local Then
+            If m_DataObject.IsOpen And m_DataObject.Local Then
                 Return m_DataObject.CloseConnection()
             Else
                 Return False
@@ -631,7 +631,9 @@ Namespace Business
 
             Try
                 m_ADPath = Settings.GetPropertyValue("ADPath").Trim.ToUpper
-                If m_ADPath.Contains("|") Then
+                If Not String.IsNullOrEmpty(ADPath) Then
+                    ADPaths.AddRange(ADPath.Split("|"c))
+                ElseIf m_ADPath.Contains("|") Then
                     ADPaths.AddRange(m_ADPath.Split("|"c))
                 Else
                     ADPaths.Add(m_ADPath)
@@ -645,6 +647,7 @@ Namespace Business
                     Dim ADGroup As System.DirectoryServices.DirectoryEntry = Nothing
                     RaiseEvent Status("Finding Admin groups in AD Path - " & ADPathItem)
                     For Each GroupName As String In ADAdminGroups
+                        ADGroup = Nothing
                         Try
                             ADGroup = FBAD.FindADGroup(GroupName)
                         Catch ex As Exception
@@ -656,6 +659,7 @@ Namespace Business
                     Next
                 Next
             Catch ex As Exception
+                Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Me)
             End Try
             Return SyncCount
         End Function
