@@ -35,7 +35,7 @@ Namespace Business
 
             For Each objADUser As Object In ADUsers
 
-                Dim _ADUser As New DirectoryEntry(objADUser)
+                Using _ADUser As New DirectoryEntry(objADUser)
                 Dim _Name As String = _ADUser.Name.Replace("CN=", String.Empty)
                 Dim _UserName As String = ActiveDirectory.GetUserNameFromADObject(_ADUser)
                 Dim _Email As String = ActiveDirectory.GetEmailFromADObject(_ADUser)
@@ -144,6 +144,7 @@ Namespace Business
                         End Try
                     End If
                 End If
+                End Using
             Next
 
             Me.Users.Fill()
@@ -153,13 +154,14 @@ Namespace Business
                     Dim foundADUser As Boolean = False
                     For Each objADUser As Object In ADUsers
 
-                        Dim _ADUser = New DirectoryEntry(objADUser)
+                        Using _ADUser = New DirectoryEntry(objADUser)
                         Dim _DisabledUser As Boolean = Not ActiveDirectory.AccountEnabled(_ADUser)
 
                         If FBUser.Name.ToUpper.Trim = ActiveDirectory.GetUserNameFromADObject(_ADUser).ToUpper.Trim Then
                             foundADUser = True
                             Exit For
                         End If
+                        End Using
 
                     Next
 
@@ -279,7 +281,7 @@ Namespace Business
             Dim existing As New List(Of String)
             For Each objADUser As Object In ADUsers
 
-                Dim _ADUser As New DirectoryEntry(objADUser)
+                Using _ADUser As New DirectoryEntry(objADUser)
                 If _ADUser.SchemaClassName.ToUpper = "GROUP" Then
                     ADSyncGroup(FBGroup, _ADUser)
                 Else
@@ -369,7 +371,7 @@ Namespace Business
                         Else
                             ' Existing enabled members are saved only when this comparison finds a
                             ' difference.
-                            If fbUser.DisplayName.ToUpper <> _Name Then
+                            If fbUser.DisplayName <> _Name Then
                                 RaiseEvent Status("Updating " & fbUser.Name & "'s Display Name to " & _Name)
                                 With fbUser
                                     .Name = _UserName
@@ -395,13 +397,13 @@ Namespace Business
                     End If
 
                 End If
+                End Using
             Next
 
             ' Any group member not seen in the directory group is flagged for deletion and removed
-            ' by Sync. Contains is case-sensitive, so a name differing only in case counts as
-            ' missing.
+            ' by Sync. Names are compared without regard to case.
             For Each groupUser As User In FBGroup.Users
-                If Not existing.Contains(groupUser.Name) Then
+                If Not existing.Exists(Function(n) String.Equals(n, groupUser.Name, StringComparison.OrdinalIgnoreCase)) Then
                     groupUser.SyncFlag = Enums.ObjectSyncFlag.Delete
                 End If
             Next
@@ -477,7 +479,7 @@ Namespace Business
                 ' Every current membership was flagged Delete above. Groups still found in the
                 ' directory are reset to no flag, new ones are added, and Sync removes the rest.
                 For Each ADGroup As Object In ADGroups
-                    Dim _ADGroup As New DirectoryEntry(ADGroup)
+                    Using _ADGroup As New DirectoryEntry(ADGroup)
 
                     ' special case if one of the group is FBADMIN, we'll set the admin status
                     If _ADGroup.Name.ToUpper = "CN=FBADMIN" Then
@@ -498,6 +500,7 @@ Namespace Business
                     Else
                         ' shouldn't happen, but if user is part of a group not yet sync'd, it will be skipped.
                     End If
+                    End Using
 
                 Next
 
