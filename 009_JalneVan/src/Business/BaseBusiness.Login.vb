@@ -245,7 +245,7 @@ Partial Public MustInherit Class BaseBusiness
 				End If
 			End If
 			If Not ds Is Nothing Then
-				If ds.Tables.Count >= 4 Then
+				If ds.Tables.Count >= 5 Then
 					dsCurrent = New DataSet
 					dsCurrent.Tables.Add(ds.Tables(4).Copy)
 					CountDataSet(dsCurrent)
