@@ -351,6 +351,7 @@ Partial Public MustInherit Class BaseBusiness
                 LocalOpen = m_DataObject.OpenConnection
             End If
 
+            Try
             'If running locally use the ip of this machine
             Dim hostName As String = System.Net.Dns.GetHostName()
             Dim temp As String = ""
@@ -375,9 +376,10 @@ Partial Public MustInherit Class BaseBusiness
             End If
 
             Dim LE As Boolean = m_DataObject.LoginError(UserName, temp)
-
-            If LocalOpen Then m_DataObject.CloseConnection()
             Return LE
+            Finally
+                If LocalOpen Then m_DataObject.CloseConnection()
+            End Try
         Else
             Return True
         End If
