@@ -270,7 +270,9 @@ Partial Public MustInherit Class BaseBusiness
             Try
                 m_LoggedIn = True
                 m_LoggedInUser = GetObjectItem(ObjectType.User, formUserId)
+                m_LoggedIn = m_LoggedInUser IsNot Nothing
             Catch ex As Exception
+                m_LoggedIn = False
                 Throw New FBException(ErrorCodes.Security_Login_Error, ex, Me)
             End Try
         Catch ex As Exception
@@ -290,7 +292,7 @@ Partial Public MustInherit Class BaseBusiness
         If tmpDoc IsNot Nothing Then
             If tmpDoc.SecurityUser > 0 And Not tmpDoc.SecurityUser = m_LoggedInUser.UserID Then
                 m_LoggedInUser = GetObjectItem(ObjectType.User, tmpDoc.SecurityUser)
-            ElseIf Not tmpDoc.UserID = m_LoggedInUser.UserID Then
+            ElseIf tmpDoc.SecurityUser <= 0 AndAlso Not tmpDoc.UserID = m_LoggedInUser.UserID Then
                 m_LoggedInUser = GetObjectItem(ObjectType.User, tmpDoc.UserID)
             End If
         End If
