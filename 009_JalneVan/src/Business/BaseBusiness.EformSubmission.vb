@@ -92,7 +92,6 @@ Partial Public MustInherit Class BaseBusiness
                     currentVisit = anonVisitColl.Item(0)
                     currentVisit.AnonFormHist.Filter = New JalneVan.Filter.AnonFormHistFilter With {.AnonVisitID = Visit}
                     GetCollection(currentVisit.AnonFormHist)
-                End If
                 'look for a save draft for this eform previously which has not been submitted.
                 anonFormDraftHist = currentVisit.AnonFormHist.OfType(Of AnonFormHist)().Where(Function(afh) afh.FileID = 0 AndAlso _
                                                                                afh.Status >= 1 AndAlso afh.Status < 3).FirstOrDefault()
@@ -121,6 +120,7 @@ Partial Public MustInherit Class BaseBusiness
                 End If
                 If currentVisit.FileID > 0 Then
                     htmlForm.MatchOption = "ANONYMOUSFILEID"
+                End If
                 End If
             End If
             'Anonymous form visit.
@@ -164,7 +164,8 @@ Partial Public MustInherit Class BaseBusiness
                     Dim fieldKey As String = "FBFIELD" & fieldNumber
                     Dim fieldValue As String = htmlForm.File.Field(fieldNumber)
                     If Not IsNothing(fieldValue) AndAlso Not String.IsNullOrEmpty(fieldValue) Then
-                        Dim afDat As New AnonFormData
+                        Dim afDat As AnonFormData = anonFormDraftHist.AnonFormData.FindAnonFormData(fieldKey)
+                        If afDat Is Nothing Then afDat = New AnonFormData
                         afDat.AnonFormHistID = AnonFormHistID
                         afDat.Key = fieldKey
                         afDat.Value = fieldValue
@@ -216,6 +217,7 @@ Partial Public MustInherit Class BaseBusiness
                 For Each checkEform As Eform In ProjectTemp.Eforms
                     If checkEform.Name = htmlForm.EformName Then
                         htmlForm.EformID = checkEform.EformID
+                        aEform = DirectCast(Me.GetObjectItem(FBEnumerations.ObjectType.Eform, htmlForm.EformID), Eform)
                         Exit For
                     End If
                 Next
@@ -353,6 +355,7 @@ Partial Public MustInherit Class BaseBusiness
                 End If
             ElseIf htmlForm.MatchOption = "ANONYMOUSFILEID" Then
                 nFile = DirectCast(GetObjectItem(FBEnumerations.ObjectType.File, currentVisit.FileID), File)
+                ReturnValue.FileID = nFile.FileID
             Else
                 If htmlForm.File.FileID > 0 Then
                     nFile = DirectCast(GetObjectItem(FBEnumerations.ObjectType.File, htmlForm.File.FileID), File)
