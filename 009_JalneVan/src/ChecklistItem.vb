@@ -116,7 +116,9 @@ Public Class ChecklistItemCollection
         For Each dr In ds.Tables(0).Rows
             lCount += 1
 
+            Dim iBefore As Integer = Me.Count
             Add(New ChecklistItem)
+            If Me.Count = iBefore Then Continue For
 
             With Me.Item(Me.Count - 1)
                 ' A column missing from the result leaves that property at its default, such as
