@@ -106,9 +106,10 @@ Public Class CheckoutCollection
 
         lCount = 0
         For Each dr In ds.Tables(0).Rows
-            lCount += 1
-
+            Dim iBefore As Integer = Me.Count
             Add(New Checkout)
+            If Me.Count = iBefore Then Continue For
+            lCount += 1
 
             With Me.Item(Me.Count - 1)
                 ' A column missing from the result leaves that property at its default.
