@@ -121,14 +121,14 @@ Public Class ObjectPropertyComparer
                 Return 0
             End Try
 
-            ' Nothing sorts before any value even when Desc is set. Two Nothing values return
-            ' 0 without checking later criteria.
+            ' Nothing sorts before any value even when Desc is set. Two Nothing values defer
+            ' to the next criterion.
             If xfoo IsNot Nothing And yfoo Is Nothing Then
                 Return 1
             ElseIf xfoo Is Nothing And yfoo IsNot Nothing Then
                 Return -1
             ElseIf xfoo Is Nothing And yfoo Is Nothing Then
-                Return 0
+                Continue For
             End If
 
             ' Equal values defer to the next criterion.
@@ -148,6 +148,9 @@ Public Class ObjectPropertyComparer
 
         ' This is reached only when every criterion was equal, so it compares the last
         ' criterion's values.
+        If xfoo Is Nothing Then
+            Return 0
+        End If
         Return CInt(CType(xfoo.CompareTo(yfoo), IComparable))
 
 
