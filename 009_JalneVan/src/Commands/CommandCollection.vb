@@ -79,8 +79,11 @@ Public Class CommandCollection
         obj = Me.GetType
         Dim x As XmlSerializer = New XmlSerializer(Me.GetType)
         Dim reader As StreamReader = New StreamReader(FileName)
-        obj = x.Deserialize(reader)
-        reader.Close()
+        Try
+            obj = x.Deserialize(reader)
+        Finally
+            reader.Close()
+        End Try
 
 
         For Each item As Command In obj
