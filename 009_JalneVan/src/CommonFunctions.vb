@@ -180,6 +180,13 @@ Public Class CommonFunctions
                 ' number of linker matches.
                 For Each tempFile As File In tempProjRel.Files
                     Dim fieldValue As String = ""
+                    fillTemp = False
+                    For Each relField As Integer In New Integer() {dc.RelMainField1, dc.RelMainField2, dc.RelMainField3}
+                        If relField > 0 Then
+                            tempProj.Files.Filter.Field(relField) = String.Empty
+                            tempProj.Files.Filter.FieldTo(relField) = String.Empty
+                        End If
+                    Next
 
                     If dc.RelMainField1 > 0 AndAlso dc.ThisMainField1 > 0 AndAlso Not String.IsNullOrEmpty(tempFile.Field(Mapping)) Then
                         'As the SQLServer version is very slow, we will do exact condition when the value is a number and like condition when is a string
@@ -230,7 +237,7 @@ Public Class CommonFunctions
                         tempProj.Files.Fill()
                     End If
 
-                    If tempProj.Files.Count > 0 Then
+                    If fillTemp AndAlso tempProj.Files.Count > 0 Then
                         For Each obj As File In tempProj.Files
                             ' Each result carries the link value in Tag, so callers can see which
                             ' linker value matched it.
@@ -389,8 +396,6 @@ Public Class CommonFunctions
     ''' then the text is split again as in createRelationEP.
     ''' </summary>
     Public Shared Sub editRelationEP(ByRef dc As DocumentConnection, ByRef ep As ExtendedProperty, ByRef proj As Project, ByVal desc As String)
-        ' KeyGroup1 is set before the filter, so the search for old chunks uses the new desc.
-        ep.KeyGroup1 = desc
         Dim epText As String = FBFunctions.SerializeToString(dc)
 
         proj.ExtendedProperties.Filter.PropertyKey = ep.PropertyKey
@@ -405,6 +410,9 @@ Public Class CommonFunctions
                 proj.ExtendedProperties(i).Delete()
             End If
         Next
+
+        ' KeyGroup1 is set after the old chunks are removed, so the search above uses the stored desc.
+        ep.KeyGroup1 = desc
 
         If epText.Length > MAX_EP_LENGTH Then
             ep.PropertyValue = epText.Substring(0, MAX_EP_LENGTH)
