@@ -143,31 +143,31 @@ Public Class DocCountTerm
         Select Case m_s_evaluator
             Case ARRDocCountStringEvaluator.Contains
                 For Each d As Document In Context.File.Documents
-                    If d.Name.ToUpper().Contains(m_ValueString) Then
+                    If d.Name.ToUpper().Contains(m_ValueString.ToUpper()) Then
                         i += 1
                     End If
                 Next
             Case ARRDocCountStringEvaluator.EndsWith
                 For Each d As Document In Context.File.Documents
-                    If d.Name.ToUpper().EndsWith(m_ValueString) Then
+                    If d.Name.ToUpper().EndsWith(m_ValueString.ToUpper()) Then
                         i += 1
                     End If
                 Next
             Case ARRDocCountStringEvaluator.StartsWith
                 For Each d As Document In Context.File.Documents
-                    If d.Name.ToUpper().StartsWith(m_ValueString) Then
+                    If d.Name.ToUpper().StartsWith(m_ValueString.ToUpper()) Then
                         i += 1
                     End If
                 Next
             Case ARRDocCountStringEvaluator.NotEqual
                 For Each d As Document In Context.File.Documents
-                    If Not d.Name.ToUpper().Equals(m_ValueString) Then
+                    If Not d.Name.ToUpper().Equals(m_ValueString.ToUpper()) Then
                         i += 1
                     End If
                 Next
             Case ARRDocCountStringEvaluator.Equal
                 For Each d As Document In Context.File.Documents
-                    If d.Name.ToUpper().Equals(m_ValueString) Then
+                    If d.Name.ToUpper().Equals(m_ValueString.ToUpper()) Then
                         i += 1
                     End If
                 Next
