@@ -65,7 +65,7 @@ Public Class DocCountUC
         Return False
       End If
       If cbOperCount.SelectedIndex = -1 Then
-        ErrorMessage = My.Resources.Routing_Rules_String2
+        ErrorMessage = My.Resources.Routing_Rules_String5
         Return False
       End If
       If tbcount.Text = "" Then
