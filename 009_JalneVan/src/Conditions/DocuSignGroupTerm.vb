@@ -40,7 +40,7 @@ Public Class DocuSignGroupTerm
         Dim ConfigScreenUC1 As New DocuSignGroupTermUC
         ValidateContext(ShortDescription)
 
-        If _fbHelperDocuSign.IntegrationEnabled(Context.Business, Context.Project.ProjectID) Then
+        If Not _fbHelperDocuSign.IntegrationEnabled(Context.Business, Context.Project.ProjectID) Then
             MessageBox.Show("DocuSign Integration is not enabled.", "DocuSign Signing Groups", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return ConfigScreenUC1
         End If
@@ -153,7 +153,7 @@ Public Class DocuSignGroupTerm
     End Function
 
     Public Overrides Function Validate(ByRef message As String) As Boolean
-        Return CBool(MyBase.ToString + String.Format(": {0}", m_ItemName))
+        Return True
     End Function
 
 End Class
