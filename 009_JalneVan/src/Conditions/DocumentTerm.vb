@@ -285,7 +285,7 @@ Public Class DocumentTerm
     End Function
 
     Public Overrides Function Validate(ByRef message As String) As Boolean
-        Return CBool(MyBase.ToString() & String.Format(": {0}", Me.m_ItemName))
+        Return True
 
     End Function
 
