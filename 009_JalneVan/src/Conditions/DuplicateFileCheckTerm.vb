@@ -57,6 +57,7 @@ Public Class DuplicateFileCheckTerm
 
         For Each number As Integer In m_SelectedFieldNums
             f = Context.Project.Fields.FindField(number)
+            If f Is Nothing Then Continue For
             ' Number, date and auto-counter fields filter on a from-to range with both ends equal
             ' to the current value, which gives an exact match.
             If f.Type = FBEnumerations.FieldType.AutoCounter OrElse _
@@ -201,8 +202,8 @@ Public Class DuplicateFileCheckTerm
     Public Sub ExportRequest() Implements IARR_ExportImport.ExportRequest
         m_SelectedFieldNames.Clear()
         For Each num As Integer In m_SelectedFieldNums
-            ' Looks up by position, so field N must sit at index N-1 in the collection.
-            Dim fld As Field = Context.Project.Fields(num - 1)
+            ' Looks up by field number, whatever its position in the collection.
+            Dim fld As Field = Context.Project.Fields.FindField(num)
             m_SelectedFieldNames.Add(fld.Name)
         Next
         Return
