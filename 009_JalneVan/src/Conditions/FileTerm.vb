@@ -219,17 +219,21 @@ Public Class FileTerm
 
                         Dim tempString As String = Context.File.Field(field.Number)
 
+                        Dim numberCulture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
                         'Fix Invariantculture
                         Select Case Threading.Thread.CurrentThread.CurrentUICulture.Name
                             Case "fr",
                                  "fr-FR",
                                  "fr-CA"
                                 tempString = tempString.Replace(".", ",")
+                                numberCulture = Globalization.CultureInfo.CreateSpecificCulture(Threading.Thread.CurrentThread.CurrentUICulture.Name)
                         End Select
 
-                        Return Convert.ToDouble(tempString)
+                        Return Convert.ToDouble(tempString, numberCulture)
 
                     ElseIf field.Type = FBEnumerations.FieldType.AutoCounter Then
+
+                        If String.IsNullOrEmpty(Context.File.Field(field.Number)) Then Return Nothing
 
                         Return Convert.ToInt64(Context.File.Field(field.Number))
 
@@ -314,7 +318,7 @@ Public Class FileTerm
 
                     If Context.Project.Fields.Count > 0 Then
                         Dim Field As Field = Context.Project.Fields.FindField(m_ItemName)
-                        Me.FieldType = Field.Type
+                        If Field IsNot Nothing Then Me.FieldType = Field.Type
                     End If
                 End If
 
@@ -382,9 +386,10 @@ Public Class FileTerm
                 'find resovled field
                 Dim field As Field = Context.Project.Fields.FindField(lineItem.ResolvedID)
                 If field IsNot Nothing Then
-                    ' The resolved field's name becomes the new key, which is matched by name when
-                    ' the field number is 0.
+                    ' The resolved field's name becomes the new key, and its number is what
+                    ' Evaluate matches on.
                     Me.m_ItemName = field.Name
+                    Me.m_FieldNumber = field.Number
                     Me.m_FieldType = field.Type
                 End If
             End If
