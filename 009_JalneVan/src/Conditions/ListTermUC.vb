@@ -88,7 +88,12 @@ Public Class ListTermUC
         If lstCycleDefinitionsSelected.Count > 0 Then
             If MessageBox.Show(My.Resources.Routing_Rules_String82, "", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                 For i = 0 To lstCycleDefinitionsSelected.Count - 1
-                    pnlTerms.Controls.Remove(lstCycleDefinitionsSelected(i))
+                    Dim RemovedPair As ValueCheckTermPairUC = lstCycleDefinitionsSelected(i)
+                    RemoveHandler RemovedPair.FBEvent_SelectionChanged, AddressOf Pair_SelectionChanged
+                    RemoveHandler RemovedPair.FBEvent_Before_TermsLoaded, AddressOf Bubble_FBEvent_Before_TermsLoaded
+                    RemoveHandler RemovedPair.FBEvent_After_TermsLoaded, AddressOf Bubble_FBEvent_After_TermsLoaded
+                    pnlTerms.Controls.Remove(RemovedPair)
+                    RemovedPair.Dispose()
                 Next
             End If
         End If
