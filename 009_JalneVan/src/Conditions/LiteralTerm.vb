@@ -55,7 +55,9 @@ Public Class LiteralTerm
             ElseIf ltUC.radBool.Checked Then
                 m_EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Boolean
             End If
+            Return True
         End If
+        Return False
     End Function
 
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
@@ -123,7 +125,7 @@ Public Class LiteralTerm
             ' Placeholder replacement runs only when the text contains "$$", and it uses the
             ' current context.
             If m_LiteralValue.Contains("$$") Then
-                m_LiteralValue = Context.Business.StandardStringReplacements(m_LiteralValue,
+                Return Context.Business.StandardStringReplacements(m_LiteralValue,
                                                                         Context.Project,
                                                                         Context.File,
                                                                         Context.Document,
