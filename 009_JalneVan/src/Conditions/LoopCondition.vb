@@ -63,6 +63,7 @@ Public Class LoopCondition
 
         'Show the form
         frm.ShowDialog()
+        frm.Dispose()
 
         Return Nothing
     End Function
