@@ -3,15 +3,15 @@ Public Class OEM_GetVariableUC
     Implements IDataValidatingUserConrol
 
     Public Function DataValidate(ByRef ErrorMessage As String) As Boolean Implements IDataValidatingUserConrol.DataValidate
-        ' Every path returns True. An empty name or an unselected context only sets ErrorMessage.
+        ' An empty name or an unselected context sets ErrorMessage and returns False.
         If String.IsNullOrEmpty(txtVarName.Text) Then
             ErrorMessage = My.Resources.Routing_Rules_String55
-            Return True
+            Return False
         End If
 
         If cboVarObj.SelectedIndex < 0 Then
             ErrorMessage = My.Resources.Routing_Rules_String56
-            Return True
+            Return False
         End If
 
         Return True
