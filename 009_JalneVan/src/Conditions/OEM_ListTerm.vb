@@ -36,7 +36,7 @@ Namespace Conditions
                     End If
                 Next
             End If
-
+            Return True
         End Function
 
         Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
