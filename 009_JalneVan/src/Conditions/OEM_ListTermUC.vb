@@ -145,6 +145,10 @@ Public Class OEM_ListTermUC
             If response = Windows.Forms.DialogResult.Yes Then
                 For Index As Integer = 0 To RemoveList.Count - 1
                     pnlTerms.Controls.Remove(RemoveList(Index))
+                    RemoveHandler RemoveList(Index).FBEvent_SelectionChanged, AddressOf Pair_SelectionChanged
+                    RemoveHandler RemoveList(Index).FBEvent_Before_TermsLoaded, AddressOf Bubble_FBEvent_Before_TermsLoaded
+                    RemoveHandler RemoveList(Index).FBEvent_After_TermsLoaded, AddressOf Bubble_FBEvent_After_TermsLoaded
+                    RemoveList(Index).Dispose()
                 Next
             End If
 
