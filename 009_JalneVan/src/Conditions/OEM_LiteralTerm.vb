@@ -66,6 +66,7 @@ Public Class OEM_LiteralTerm
             ' ************************************************************************************
 
             Me.m_LiteralValue = ConfigScreen.txtValue.Text
+            Return True
 
         End If
 
