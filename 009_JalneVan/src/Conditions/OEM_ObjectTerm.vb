@@ -260,7 +260,8 @@ Public Class OEM_ObjectTerm
     End Sub
 
     ''' <summary>
-    ''' A key is valid if it is a fixed key or matches a project field name ignoring case. Otherwise
+    ''' A key is valid if it is a fixed key, "Not Set", an extended property value, or matches a
+    ''' project field name ignoring case. Otherwise
     ''' one error line is added, carrying the key that ImportResolveRequest later matches on. An
     ''' empty key is not checked.
     ''' </summary>
@@ -268,7 +269,7 @@ Public Class OEM_ObjectTerm
         If m_ItemName <> "" Then
             Dim exists As Boolean = False
             Select Case m_ItemName
-                Case "DATESTARTED", "DATECHANGED", "CHANGEDBYID", "CHANGEDBYNAME", "NOTES"
+                Case "DATESTARTED", "DATECHANGED", "CHANGEDBYID", "CHANGEDBYNAME", "NOTES", "Not Set"
                     exists = True
                 Case Else
                     If Not Context.Project.Fields.Filled Then Context.Project.Fields.Fill()
@@ -278,6 +279,16 @@ Public Class OEM_ObjectTerm
                             Exit For
                         End If
                     Next
+                    If Not exists Then
+                        Context.Project.ExtendedProperties.Filter.PropertyKey = "FBOEM_OtherProp"
+                        Context.Project.ExtendedProperties.Fill()
+                        For Each exProp As ExtendedProperty In Context.Project.ExtendedProperties
+                            If CStr(exProp.PropertyValue) = m_ItemName Then
+                                exists = True
+                                Exit For
+                            End If
+                        Next
+                    End If
             End Select
             If exists = False Then lineItems.Add(New ImportErrorLineItem(String.Format("Could not find Field ""{0}""", m_ItemName), ImportErrorLineItem.ErrorType.Object, di_Guid, m_ItemName, Context.Business.LoggedInUser.Admin))
         End If
@@ -289,9 +300,9 @@ Public Class OEM_ObjectTerm
             If lineItem.ResolvedID <> 0 Then
                 Dim tmpObj As Field
                 tmpObj = Context.Project.Fields.FindField(lineItem.ResolvedID)
-                ' The key becomes the field's name as stored. Evaluate and EvaluatedType match it
-                ' ignoring case.
-                If tmpObj IsNot Nothing Then m_ItemName = tmpObj.Name
+                ' The key becomes the field's name upper-cased, like the list keys. Evaluate and
+                ' EvaluatedType match it ignoring case.
+                If tmpObj IsNot Nothing Then m_ItemName = tmpObj.Name.ToUpper
             End If
         End If
     End Sub
