@@ -37,6 +37,7 @@ Public Class OEM_ReplaceableTextTerm
             ' ************************************************************************************
 
             Me.m_PreReplacedText = ConfigScreen.txtText.Text
+            Return True
 
         End If
 
@@ -50,7 +51,7 @@ Public Class OEM_ReplaceableTextTerm
         If m_PreReplacedText IsNot Nothing Then
             ' Stored line breaks may be bare LF. They are widened to CRLF so lines break in the
             ' text box. Nothing leaves the box empty.
-            returnvalue.txtText.Text = Me.m_PreReplacedText.Replace(vbLf, vbCrLf)
+            returnvalue.txtText.Text = Me.m_PreReplacedText.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
         End If
 
         Return returnvalue
