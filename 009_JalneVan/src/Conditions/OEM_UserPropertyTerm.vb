@@ -277,6 +277,7 @@ Public Class OEM_UserPropertyTerm
             Dim result As Object
             ' The inner term needs this term's context so it evaluates against the same document
             ' and routed item.
+            If m_FromUserIDTerm Is Nothing Then Return "NOTFOUND"
             m_FromUserIDTerm.Context = Me.Context
             result = m_FromUserIDTerm.Evaluate(Nothing)
             ' The inner term's result must parse as a 32-bit integer. Otherwise the string
@@ -349,6 +350,7 @@ Public Class OEM_UserPropertyTerm
                         If g Is Nothing Then
                             g = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Group, groupID), Group)
                         End If
+                        If g Is Nothing Then Return False
 
                         ' Members are refilled on every evaluation, so membership reflects the
                         ' current server state rather than an earlier fill.
@@ -489,7 +491,7 @@ Public Class OEM_UserPropertyTerm
     Public Sub ImportRequest(lineItems As DiagramDesigner.Resources.ImportErrorLineItemCollection, di_Guid As Guid) Implements IARR_ExportImport.ImportRequest
         Dim dict As Dictionary(Of Long, String)
         ' With a blank name there is nothing to match, and no error line is added.
-        If MyUser.Name = "" Then Exit Sub
+        If MyUser Is Nothing OrElse MyUser.Name = "" Then Exit Sub
         dict = StencilFunctions.UsersInProject(Me.Context)
         ' A user who exists on the server but is outside this project gets a different error type
         ' from one missing entirely. Both error lines carry the name for ImportResolveRequest.
@@ -510,6 +512,7 @@ Public Class OEM_UserPropertyTerm
                 Dim foundUser = users(0)
                 If foundUser IsNot Nothing Then
                     MyUser.UserID = foundUser.UserID
+                    m_UserID = foundUser.UserID
                     Exit Sub
                 End If
             End If
@@ -522,6 +525,7 @@ Public Class OEM_UserPropertyTerm
         If lineItem.ErrType = DiagramDesigner.Resources.ImportErrorLineItem.ErrorType.DoesNotExist_onServer Or lineItem.ErrType = DiagramDesigner.Resources.ImportErrorLineItem.ErrorType.NotInProject_onServer Then
             If lineItem.IsMeCheck(lineItem.ErrType, MyUser.Name) Then
                 MyUser = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.User, lineItem.ResolvedID), User)
+                If MyUser IsNot Nothing Then m_UserID = MyUser.UserID
             End If
         End If
     End Sub
