@@ -98,7 +98,7 @@ Public Class OEM_ValueCheckTerm
 			Select Case v.CheckTerm.EvaluatedType
 				Case FBEnumerations.RoutingRuleTermEvaluationType.String
 					' Text matches ignore case, since both sides are upper-cased before comparing.
-					If vEvaluatedValue.ToString.ToUpper = CheckEvaluated.ToString.ToUpper Then
+					If vEvaluatedValue IsNot Nothing AndAlso CheckEvaluated IsNot Nothing AndAlso vEvaluatedValue.ToString.ToUpper = CheckEvaluated.ToString.ToUpper Then
 						v.OutputTerm.Context = Me.Context
 						' The output term is given the check's result, not the original value.
 						Return v.OutputTerm.Evaluate(CheckEvaluated)
