@@ -95,6 +95,7 @@ Public Class OEM_ValueCheckTermUC
                 ' Order values of the remaining pairs are not renumbered here.
                 For i As Integer = 0 To SelectedUCs.Count - 1
                     pnlChecks.Controls.Remove(SelectedUCs(i))
+                    SelectedUCs(i).Dispose()
                 Next
             End If
         End If
