@@ -189,13 +189,12 @@ Public Class Output_DocumentTerm
                         Throw New FBException(FBEnumerations.ErrorCodes.Workflow_Error_Could_Not_Route, New Exception($"Output_DocumentTerm: DOCUMENTDATE: Argument did not evaluate as a Date"), Me.Context.Business)
                     End If
                 Case "DESCRIPTION"
-                    Me.Context.Document.Notes = Argument.ToString
                     If Me.m_Operation = 0 Then
-                        Me.Context.Document.Notes = Argument.ToString
+                        Me.Context.Document.Description = Argument.ToString
                     ElseIf Me.m_Operation = 1 Then
-                        Me.Context.Document.Notes = Me.Context.Document.Notes + Argument.ToString
+                        Me.Context.Document.Description = Me.Context.Document.Description + Argument.ToString
                     ElseIf Me.m_Operation = 2 Then
-                        Me.Context.Document.Notes = Argument.ToString + Me.Context.Document.Notes
+                        Me.Context.Document.Description = Argument.ToString + Me.Context.Document.Description
                     End If
                     Me.Context.Document.Save()
                     Return Me.Context.Document.Description
@@ -283,7 +282,7 @@ Public Class Output_DocumentTerm
     End Function
 
     Public Overrides Function Validate(ByRef message As String) As Boolean
-        Return CBool(MyBase.ToString & String.Format(": {0}", Me.m_ItemName))
+        Return True
     End Function
 
 End Class
