@@ -294,7 +294,7 @@ Public Class Output_FileTerm
             If lineItem.ResolvedID <> 0 Then
                 Dim fld As Field = Context.Project.Fields.FindField(lineItem.ResolvedID)
                 ' Keeps the old name when the ID matches no field.
-                If fld IsNot Nothing Then m_ItemName = fld.Name
+                If fld IsNot Nothing Then m_ItemName = fld.Name.ToUpper
             End If
         End If
     End Sub
