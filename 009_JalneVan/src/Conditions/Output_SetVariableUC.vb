@@ -8,10 +8,10 @@ Public Class Output_SetVariableUC
     Public Function DataValidate(ByRef ErrorMessage As String) As Boolean Implements IDataValidatingUserConrol.DataValidate
         If String.IsNullOrEmpty(Me.txtVarName.Text) Then
             ErrorMessage = My.Resources.Resources.Routing_Rules_String55
-            Return True
+            Return False
         ElseIf Me.cboVarObj.SelectedIndex < 0 Then
             ErrorMessage = My.Resources.Resources.Routing_Rules_String56
-            Return True
+            Return False
         Else
             Return True
         End If
