@@ -76,8 +76,9 @@ Public Class ParallelUserTerm
                 Exit For
             End If
         Next
-        ' Assumes some entry matched and its property exists; otherwise exProperty is still
-        ' Nothing here.
+        ' When no entry matched or its property does not exist, exProperty is still Nothing
+        ' here and Nothing is returned.
+        If exProperty Is Nothing Then Return Nothing
         Return exProperty.PropertyValue.ToString
     End Function
 
