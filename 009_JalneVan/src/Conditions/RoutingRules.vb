@@ -119,8 +119,8 @@ Namespace Conditions
         End Function
 
         ''' <summary>
-        ''' A slot counts as used only when its from-field combo has a selection. Clearing that
-        ''' combo clears the paired to-field too, even if a to-field is still chosen.
+        ''' A slot counts as used only when its from-field combo has a selection and its to-field
+        ''' combo a field other than the blank entry (0). Clearing either clears both.
         ''' </summary>
         Public Overrides Function ConfigSave(uc As UserControl) As Boolean
             'Perform base validation
@@ -134,7 +134,7 @@ Namespace Conditions
             _toProjId = CLng(ucControl.cbSelectProject.SelectedValue)
 
             'field 1
-            If ucControl.cbmpField1.SelectedIndex = -1 Then
+            If ucControl.cbmpField1.SelectedIndex = -1 OrElse CInt(ucControl.cbotherField1.SelectedValue) = 0 Then
                 _fromField1 = -1
                 _toField1 = -1
             Else
@@ -143,7 +143,7 @@ Namespace Conditions
             End If
 
             'field 2
-            If ucControl.cbmpField2.SelectedIndex = -1 Then
+            If ucControl.cbmpField2.SelectedIndex = -1 OrElse CInt(ucControl.cbotherField2.SelectedValue) = 0 Then
                 _fromField2 = -1
                 _toField2 = -1
             Else
@@ -152,7 +152,7 @@ Namespace Conditions
             End If
 
             'field 3
-            If ucControl.cbmpField3.SelectedIndex = -1 Then
+            If ucControl.cbmpField3.SelectedIndex = -1 OrElse CInt(ucControl.cbotherField3.SelectedValue) = 0 Then
                 _fromField3 = -1
                 _toField3 = -1
             Else
@@ -522,13 +522,13 @@ Namespace Conditions
 
         ''' <summary>
         ''' From-field names come from the current project. To-field names and the returned field's
-        ''' name come from the lookup project. Only slots not equal to -1 get a name.
+        ''' name come from the lookup project. Only slots not equal to -1 or 0 get a name.
         ''' </summary>
         Public Sub ExportRequest() Implements IARR_ExportImport.ExportRequest
 
-            If Not _fromField1 = -1 Then _fromField1Name = Context.Project.Fields.FindField(_fromField1).Name.ToUpper
-            If Not _fromField2 = -1 Then _fromField2Name = Context.Project.Fields.FindField(_fromField2).Name.ToUpper
-            If Not _fromField3 = -1 Then _fromField3Name = Context.Project.Fields.FindField(_fromField3).Name.ToUpper
+            If Not _fromField1 = -1 And _fromField1 <> 0 Then _fromField1Name = Context.Project.Fields.FindField(_fromField1).Name.ToUpper
+            If Not _fromField2 = -1 And _fromField2 <> 0 Then _fromField2Name = Context.Project.Fields.FindField(_fromField2).Name.ToUpper
+            If Not _fromField3 = -1 And _fromField3 <> 0 Then _fromField3Name = Context.Project.Fields.FindField(_fromField3).Name.ToUpper
 
             ' Without a lookup project, neither the project name nor any to-field or
             ' returned-field name is written.
@@ -536,10 +536,10 @@ Namespace Conditions
                 Dim proj As Project = DirectCast(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Project, _toProjId), Project)
                 proj.Fields.Fill()
                 _toProjName = proj.Name
-                If Not _toField1 = -1 Then _toField1Name = proj.Fields.FindField(_toField1).Name.ToUpper
-                If Not _toField2 = -1 Then _toField2Name = proj.Fields.FindField(_toField2).Name.ToUpper
-                If Not _toField3 = -1 Then _toField3Name = proj.Fields.FindField(_toField3).Name.ToUpper
-                If Not _varInput = -1 Then _varInputName = proj.Fields.FindField(_varInput).Name.ToUpper
+                If Not _toField1 = -1 And _toField1 <> 0 Then _toField1Name = proj.Fields.FindField(_toField1).Name.ToUpper
+                If Not _toField2 = -1 And _toField2 <> 0 Then _toField2Name = proj.Fields.FindField(_toField2).Name.ToUpper
+                If Not _toField3 = -1 And _toField3 <> 0 Then _toField3Name = proj.Fields.FindField(_toField3).Name.ToUpper
+                If Not _varInput = -1 And _varInput <> 0 Then _varInputName = proj.Fields.FindField(_varInput).Name.ToUpper
             End If
 
         End Sub
