@@ -905,7 +905,7 @@ Namespace Conditions
             If Not PreReplacedText Is Nothing Then
                 ' Stored text may use bare line feeds, which a multi-line TextBox does not show as
                 ' line breaks, so they are widened to CR+LF for display.
-                UC.txtText.Text = PreReplacedText.Replace(vbLf, vbCrLf)
+                UC.txtText.Text = PreReplacedText.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
             End If
             Return UC
         End Function
