@@ -96,7 +96,7 @@ Public Class SubRule
 
     ' Return True to go Forward on the document
     ' Return False to go Aside on the document
-    If m_SubRule.Process() = FBEnumerations.RoutingRuleResult.Normal Then
+    If m_SubRule IsNot Nothing AndAlso m_SubRule.Process() = FBEnumerations.RoutingRuleResult.Normal Then
       ' Any other result leaves the function without a Return, so it yields False, the Boolean
       ' default.
       Return True
