@@ -66,14 +66,15 @@ Public Class SummaryTerm
 
     Public Overrides Function Evaluate(ByVal Argument As Object) As Object
         ValidateContext(ShortDescription)
-        ' The context's route path is used only while no ID is set. Once set, later evaluations
-        ' reuse that ID.
-        If m_RoutePathID Is Nothing Then m_RoutePathID = CStr(Me.Context.RoutePath.ID)
+        ' The context's route path is used only while no ID is set. The context's ID is read on
+        ' each evaluation and is not stored.
+        Dim routePathID As String = m_RoutePathID
+        If routePathID Is Nothing Then routePathID = CStr(Me.Context.RoutePath.ID)
         Dim r As New Report
         r.Name = "FBReport_ProcessSummary"
         r.Source = "FBReport_ProcessSummary"
         ' The ID is passed as text under a Number parameter type with size 250.
-        r.ReportParms.Add(New ReportParm("@RoutePathID", "", FBEnumerations.ReportParmType.Number, 250, m_RoutePathID))
+        r.ReportParms.Add(New ReportParm("@RoutePathID", "", FBEnumerations.ReportParmType.Number, 250, routePathID))
         Me.Context.Business.WireObject(r)
         r.Run()
         Dim sb As New StringBuilder
