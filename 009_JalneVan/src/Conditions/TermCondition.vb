@@ -216,8 +216,8 @@ Namespace Conditions
                     ' Booleans only support = and !=, compared as 0/1. For example, True against
                     ' "1" gives 1 = 1, so the result is True.
                     If _operator = TermConditionOperator.EqualsNumeric Or _operator = TermConditionOperator.NotEqual Then
-                        ltNum = Convert.ToSingle(Convert.ToBoolean(_leftTerm.Evaluate()))      ' Convert Left to Boolean and get as T/F, then convert to 0/1.
-                        rtNum = Convert.ToSingle(Convert.ToBoolean(_rightTerm.Evaluate(ltNum)))      ' Convert Right to Boolean and get as T/F, then convert to 0/1.
+                        ltNum = Convert.ToSingle(ToBooleanValue(_leftTerm.Evaluate()))      ' Convert Left to Boolean and get as T/F, then convert to 0/1.
+                        rtNum = Convert.ToSingle(ToBooleanValue(_rightTerm.Evaluate(ltNum)))      ' Convert Right to Boolean and get as T/F, then convert to 0/1.
                     Else
                         Return False           ' Not supported for strings
                     End If
@@ -364,6 +364,18 @@ Namespace Conditions
 
             Next
             Return retVal
+        End Function
+
+        ''' <summary>
+        ''' Converts a term value to Boolean, reading the text "1" as True and "0" as False.
+        ''' </summary>
+        Friend Shared Function ToBooleanValue(ByVal value As Object) As Boolean
+            If TypeOf value Is String Then
+                Dim s As String = CStr(value).Trim()
+                If s = "1" Then Return True
+                If s = "0" Then Return False
+            End If
+            Return Convert.ToBoolean(value)
         End Function
 
         ''' <summary>
