@@ -179,7 +179,9 @@ Public Class TermConditionTerm
                 If _rightterm.EvaluatedType = FBEnumerations.RoutingRuleTermEvaluationType.Date Then
                     rti2 = CDate(_rightterm.Evaluate(lti2))
                 Else
-                    DateTime.TryParse(_rightterm.Evaluate(lti2), rti2)
+                    If Not DateTime.TryParse(_rightterm.Evaluate(lti2), rti2) Then
+                        Return False
+                    End If
                 End If
                 Compare(lti2, rti2, retval)
             Else
