@@ -181,6 +181,7 @@ Public Class TermUC
             Me.m_Term = Nothing
             UpdateText()
         End If
+        fARRTermSelect.Dispose()
         RaiseEvent FBEvent_After_Edit(Me)
     End Sub
 
