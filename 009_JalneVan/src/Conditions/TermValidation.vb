@@ -163,6 +163,16 @@ Public Class TermValidation
 
             Dim ValidationUC As TermValidationUC = DirectCast(UC, TermValidationUC)
 
+            'Turn the text entry into the number of Pages
+            Try
+                ' Convert.ToUInt32 throws on empty, non-numeric or negative text such as "-1", and
+                ' values above Integer.MaxValue overflow on assignment. Name, type and operator
+                ' are not yet updated when this fails.
+                Me.m_NumberofPages = Convert.ToUInt32(ValidationUC.txtBoxNumberofPages.Text)
+            Catch ex As Exception
+                MessageBox.Show("Invalid Value in Page Amount", "Validation Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return False
+            End Try
 
             Me.m_Name = ValidationUC.txtBoxName.Text
 
@@ -184,17 +194,6 @@ Public Class TermValidation
                 Case "LESSTHAN"
                     Me.m_Operator = ValidationOperatorEnum.LESSTHAN
             End Select
-
-            'Turn the text entry into the number of Pages
-            Try
-                ' Convert.ToUInt32 throws on empty, non-numeric or negative text such as "-1", and
-                ' values above Integer.MaxValue overflow on assignment. Name, type and operator
-                ' are already updated when this fails.
-                Me.m_NumberofPages = Convert.ToUInt32(ValidationUC.txtBoxNumberofPages.Text)
-            Catch ex As Exception
-                MessageBox.Show("Invalid Value in Page Amount", "Validation Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return False
-            End Try
 
             'Grab the list of selected objects and assign their names to our list
             If (Me.m_Type = ValidationTypeEnum.Divider Or Me.m_Type = ValidationTypeEnum.Separator) Then
@@ -383,6 +382,8 @@ Public Class TermValidation
                 Me.Context.File.Documents.Filter.Separator = divSepName
                 Me.Context.File.Documents.Fill()
                 DivSepCount = Me.Context.File.Documents.TotalCount
+            Else
+                Exit For
             End If
 
 
