@@ -404,6 +404,8 @@ Public Class UserPropertyTerm
                     End If
                 ElseIf m_UserID = -4 Then
                     theUser = Context.Business.GetObjectItem(FBEnumerations.ObjectType.User, Context.Business.LoggedInUser.UserID)
+                ElseIf m_UserID <= -5 AndAlso m_UserID >= -8 AndAlso m_FromUserIDTerm Is Nothing Then
+                    Return "NOTFOUND"
                 ElseIf m_UserID = -5 Then
                     Dim parsedUserID As Integer
                     m_FromUserIDTerm.Context = Context
@@ -696,6 +698,7 @@ Public Class UserPropertyTerm
                     Dim m As User = c(0)
                     If Not m Is Nothing Then
                         MyUser.UserID = m.UserID
+                        m_UserID = m.UserID
                     End If
                 End If
             End If
@@ -708,6 +711,7 @@ Public Class UserPropertyTerm
             ' replaced by the user chosen to resolve the error.
             If lineItem.IsMeCheck(lineItem.ErrType, MyUser.Name) Then
                 MyUser = Context.Business.GetObjectItem(FBEnumerations.ObjectType.User, lineItem.ResolvedID)
+                m_UserID = lineItem.ResolvedID
             End If
         End If
     End Sub
