@@ -310,8 +310,8 @@ Public Class ValueCheck
                     m_s_evaluator = CInt(uc2.cboEvaluator.SelectedValue)
                 End If
             Else
-                ' Needs a selected item; a SelectedItem of Nothing throws here.
-                Dim item As String = uc2.cboItem.SelectedItem.ToString
+                ' With no selected item the text is empty, so no member matches and m_Item is kept.
+                Dim item As String = Convert.ToString(uc2.cboItem.SelectedItem)
                 attribute = item.Replace(" ", "")
                 m_s_evaluator = CInt(uc2.cboEvaluator.SelectedValue)
             End If
