@@ -101,7 +101,7 @@ Public Class ValueCheckTerm
                 Case FBEnumerations.RoutingRuleTermEvaluationType.String
                     ' Text comparison ignores case because both sides are upper-cased first, so
                     ' "abc" matches "ABC".
-                    If _ValueTermResult.ToString.ToUpper = _CheckTermResult.ToString.ToUpper Then
+                    If _ValueTermResult IsNot Nothing AndAlso _ValueTermResult.ToString.ToUpper = _CheckTermResult.ToString.ToUpper Then
                         _pair.OutputTerm.Context = Me.Context
                         ' The output term is given the check's result, not the evaluated value.
                         Return _pair.OutputTerm.Evaluate(_CheckTermResult)
@@ -137,7 +137,7 @@ Public Class ValueCheckTerm
                     Dim _datResult As DateTime
                     ' Both sides must parse as dates and be exactly equal, time of day included.
                     If Date.TryParse(_CheckTermResult.ToString, _datVal) Then
-                        If Date.TryParse(_ValueTermResult.ToString, _datResult) Then
+                        If _ValueTermResult IsNot Nothing AndAlso Date.TryParse(_ValueTermResult.ToString, _datResult) Then
                             If _datVal = _datResult Then
                                 _pair.OutputTerm.Context = Me.Context
                                 Return _pair.OutputTerm.Evaluate(_CheckTermResult)
