@@ -79,6 +79,7 @@ Public Class ValueCheckTermUC
                 ' renumbers them.
                 For i As Integer = 0 To thingsToGo.Count - 1
                     pnlChecks.Controls.Remove(thingsToGo(i))
+                    thingsToGo(i).Dispose()
                 Next
             End If
         End If
