@@ -103,8 +103,8 @@ Public Class ValueCheckUC
             cboItem.Visible = False
             txtCompareString.TabStop = True
 
-            ' A scripted left side always uses the string evaluators; unchecking does not reload
-            ' the list, so it stays until cboItem's selection changes.
+            ' A scripted left side always uses the string evaluators; unchecking reloads the list
+            ' for the field selected in cboItem.
             Dim ds = FBFunctions.DatasetFromEnumeration("ARRValueCheckStringEvaluator")
             cboEvaluator.ValueMember = "Value"
             cboEvaluator.DisplayMember = "Display"
@@ -114,6 +114,7 @@ Public Class ValueCheckUC
         Else
             cboItem.Visible = True
             txtCompareString.TabStop = False
+            cboItem_SelectedIndexChanged(cboItem, EventArgs.Empty)
         End If
     End Sub
 End Class
