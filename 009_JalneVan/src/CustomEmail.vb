@@ -74,8 +74,8 @@ Public Class CustomEmail
         If TypeOf (TempObject) Is JalneVan.RouteStep Then
             Dim rs As RouteStep = TempObject
             If rs.StepType = FBEnumerations.RouteStepType.Anonymous Then
-                ' Loading below only ever ticks items and never unticks them, so this one starts
-                ' ticked whatever the saved list says.
+                ' This one starts ticked; loading below unticks it when a saved list leaves it
+                ' out.
                 lstIncludedItems.Items.Add(New ListViewItem With {.Checked = True, .Text = "URL Link to Anonymous Form", .Name = "URL Link to Anonymous Form"})
             End If
         End If
@@ -123,6 +123,8 @@ Public Class CustomEmail
                         ' By," splits into "Name", "Routed By" and an empty entry, which is
                         ' skipped.
                         Dim strValues() As String = Split(ESE.PropertyValue, ",")
+                        Dim anonItem As ListViewItem = findListItem("URL Link to Anonymous Form")
+                        If anonItem IsNot Nothing Then anonItem.Checked = False
                         For Each s As String In strValues
                             If String.IsNullOrEmpty(s) Then Continue For
                             ' Matching is by exact item text, so renaming a field or a fixed label
