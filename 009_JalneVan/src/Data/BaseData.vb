@@ -706,10 +706,9 @@ Namespace Data
                     ' at its end.
                     Dim fs As New FileStream(_mLogFile, FileMode.Append, FileAccess.Write)
                     Dim bw As New BinaryWriter(fs)
-                    ' BinaryWriter.Write(String) writes the string as UTF-8 preceded by its length
-                    ' as a 7-bit encoded integer. Each entry in the file therefore starts with
-                    ' those length bytes.
-                    bw.Write(logLine)
+                    ' The entry is written as raw UTF-8 bytes, with no length prefix, so the file
+                    ' stays plain text.
+                    bw.Write(System.Text.Encoding.UTF8.GetBytes(logLine))
                     bw.Close()
                     fs.Close()
                     WriteLog = True
@@ -929,6 +928,7 @@ Namespace Data
                         ' black.
                         g.Clear(Color.White)
                         g.DrawImage(b, 0, 0)
+                        b.Dispose()
                         b = b2
                         g.Dispose()
                     End If
@@ -955,6 +955,7 @@ Namespace Data
                     ' After SetBITMAP, the bytes handed back are the ones the Document helper
                     ' produces from the drawn bitmap, not the bytes read from storage.
                     outBytes = d.BinaryData
+                    b.Dispose()
                 End If
 
                 ' When neither location yields data, the stamp keeps whatever BinaryData it
@@ -1038,13 +1039,16 @@ Namespace Data
                     End If
                 End If
 
-                ' At offset 0, an S3 object is replaced whole by bytes.
-                If byteOffset = 0 AndAlso fileName.ToUpper.StartsWith("S3:") Then
+                ' At offset 0, an S3 object is replaced whole by bytes. At a later offset the
+                ' bytes are placed into the stored object, which is then saved whole.
+                If fileName.ToUpper.StartsWith("S3:") Then
                     ' The eform HTML skip applies only to S3 targets; the same document on disk is
                     ' still written. HTM and HTML are tested separately because neither suffix
                     ' ends with the other.
                     If (fileName.ToUpper.EndsWith("HTML") Or fileName.ToUpper.EndsWith("HTM")) And document.EformID > 0 Then
                         'skip save for Eform HTML so other changes to the file are not overwritten
+                    ElseIf byteOffset > 0 Then
+                        SaveBinaryData = JalneVan.AWS_S3.Functions.S3SaveBinaryData(S3MergeChunk(fileName, bytes, byteOffset), fileName)
                     Else
                         SaveBinaryData = JalneVan.AWS_S3.Functions.S3SaveBinaryData(bytes, fileName)
                     End If
@@ -1070,6 +1074,16 @@ Namespace Data
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Document_Save_Error, ex, Nothing)
             End Try
+        End Function
+
+        Private Function S3MergeChunk(ByVal path As String, ByVal bytes() As Byte, ByVal byteOffset As Long) As Byte()
+            Dim existing() As Byte = Nothing
+            If JalneVan.AWS_S3.Functions.S3Exists(path) Then existing = JalneVan.AWS_S3.Functions.S3GetBinaryData(path)
+            If existing Is Nothing Then existing = New Byte() {}
+            Dim merged(CInt(Math.Max(existing.Length, byteOffset + bytes.Length)) - 1) As Byte
+            Array.Copy(existing, merged, existing.Length)
+            Array.Copy(bytes, 0, merged, CInt(byteOffset), bytes.Length)
+            Return merged
         End Function
 
 #End Region
