@@ -1711,7 +1711,7 @@ Namespace Data
         Public Overrides Function SyncCollection_EformData(ByVal collection As EformDataCollection, ByVal Document As Document) As Boolean
 
             For Each ed As EformData In Document.EformData
-                Update(ed, Document.EformData)
+                Update(ed, m_EformDataCache)
             Next
 
             Return True
@@ -1719,8 +1719,8 @@ Namespace Data
         End Function
         Public Overrides Function SyncCollection_EformDetail(ByVal collection As EformDetailCollection, ByVal Document As Document) As Boolean
 
-            For Each efd As EformData In Document.EformDetails
-                Update(efd, Document.EformDetails)
+            For Each efd As Base In Document.EformDetails
+                Update(efd, m_EformDetailCache)
             Next
 
             Return True
@@ -1740,6 +1740,7 @@ Namespace Data
 
                 End If
             Next
+            Return True
         End Function
         Public Overrides Function SyncCollection_Groups(ByVal collection As GroupCollection, ByVal Report As Report) As Boolean
             Throw New NotImplementedException
@@ -2046,7 +2047,7 @@ Namespace Data
                             End If
                         Next
                     Next
-                    DS.AcceptChanges()
+                    CType(DSList(1), DataSet).AcceptChanges()
 
                     '
                     '   Return the remaining original dataset w/ changes to the caller.
