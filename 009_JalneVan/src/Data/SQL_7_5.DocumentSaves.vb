@@ -192,6 +192,7 @@ Partial Public Class SQL_7_5
                     Throw New FBException(FBEnumerations.ErrorCodes.Document_Commit_Error, ex, Nothing)
                 End Try
             End Using
+            If bChangeStatus Then document.Status = FBEnumerations.DocumentStatus.Active
             Return document.DocumentID
         End If
 
@@ -430,9 +431,9 @@ Partial Public Class SQL_7_5
                     Else
 
                         ' IsADEnabled is read from the Business parent on this plain-data path
-                        ' too, so a Business parent is required whenever binary data is saved. The
-                        ' Nothing check above covers only the encrypted path.
-                        If mBusiness.IsADEnabled = True Then
+                        ' too, when one is found; without it the data is saved without
+                        ' impersonation. The Nothing check above covers only the encrypted path.
+                        If mBusiness IsNot Nothing AndAlso mBusiness.IsADEnabled = True Then
                             Using AD As WindowsImpersonationContext = WindowsIdentity.Impersonate(IntPtr.Zero)
                                 SaveBinaryData(document, document.BinaryData, 0)
                             End Using
