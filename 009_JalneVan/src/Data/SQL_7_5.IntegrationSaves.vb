@@ -399,8 +399,9 @@ Inherits BaseData
                     Dim mirrorFileName As String = String.Empty
                     Dim fileName As String = GetOverlayFileName(overlay, mirrorFileName)
                     ' Only the exact spellings ".OOVL" and ".oovl" are swapped, so "A.oovl"
-                    ' becomes "A.jpg". The mirror name is not changed here.
+                    ' becomes "A.jpg". The mirror name is changed the same way.
                     fileName = fileName.Replace(".OOVL", ".jpg").Replace(".oovl", ".jpg")
+                    mirrorFileName = mirrorFileName.Replace(".OOVL", ".jpg").Replace(".oovl", ".jpg")
                     If fileName.ToUpper().StartsWith("S3:") Then
                         JalneVan.AWS_S3.Functions.S3SaveBinaryData(overlay.ImageData, fileName)
                     Else
