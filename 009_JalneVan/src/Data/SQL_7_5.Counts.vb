@@ -345,9 +345,9 @@ Partial Public Class SQL_7_5
             oCmmd.Parameters("@FBGUID").Direction = ParameterDirection.Input
             oCmmd.Parameters("@FBGUID").Value = If(fbguid, String.Empty)
 
-            ' BeginExecuteNonQuery starts the update without waiting for it to finish. No result
-            ' or error is read back here.
-            oCmmd.BeginExecuteNonQuery()
+            ' ExecuteNonQuery runs the update and waits for it to finish. No row count is read
+            ' back here.
+            oCmmd.ExecuteNonQuery()
 
         End Using
 
