@@ -567,11 +567,13 @@ Namespace Data
                     End Using
                 Catch ex As Exception
                     Throw New FBException(FBEnumerations.ErrorCodes.Template_Commit_Error, ex)
+                Finally
+                    ' Puts the bytes back on the caller's object, also when the save throws. When
+                    ' there were none, or the array was empty, tmpImgByteArry is still Nothing, so
+                    ' an empty array comes back as Nothing.
+                    If Not template.TemplateMap Is Nothing Then template.TemplateMap.Document.BinaryData = tmpImgByteArry
                 End Try
             End Using
-            ' Puts the bytes back on the caller's object. When there were none, or the array was
-            ' empty, tmpImgByteArry is still Nothing, so an empty array comes back as Nothing.
-            If Not template.TemplateMap Is Nothing Then template.TemplateMap.Document.BinaryData = tmpImgByteArry
             If Not template.TemplateMap Is Nothing Then
                 If Not template.TemplateMap.Document.BinaryData Is Nothing Then
                     If template.TemplateMap.Document.BinaryData.Length > 0 Then
