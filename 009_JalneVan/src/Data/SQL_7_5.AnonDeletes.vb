@@ -377,7 +377,7 @@ Partial Class SQL_7_5
                 oCommand.ExecuteNonQuery()
             Catch ex As Exception
 
-                Throw New FBException(FBEnumerations.ErrorCodes.FileComment_Validate_Custom_Error, ex)
+                Throw New FBException(FBEnumerations.ErrorCodes.IPAddressRange_Delete_Custom_Error, ex)
 
             End Try
 
@@ -473,7 +473,7 @@ Partial Class SQL_7_5
                 oCommand.ExecuteNonQuery()
             Catch ex As Exception
 
-                Throw New FBException(FBEnumerations.ErrorCodes.AnonVisit_Delete_Custom_Error, ex)
+                Throw New FBException(FBEnumerations.ErrorCodes.AnonVisitStatus_Delete_Custom_Error, ex)
 
             End Try
 
