@@ -1174,11 +1174,12 @@ Partial Public MustInherit Class BaseBusiness
 										objWorkflowEventArgs.SkipStep = blnDontRoute
 
 										' Handlers may change UserList and Comment and set
-										' SkipStep. Cancel returns -1 with the caller's Message
+										' SkipStep. Cancel returns -1 with the handler's Message
 										' placed in Tag.
 										RaiseEvent FBEvent_Workflow_Before_Step(Me, objWorkflowEventArgs)
 
 										If objWorkflowEventArgs.Cancel Then
+											Message = objWorkflowEventArgs.Message
 											objRoutedItem.Tag = Message
 											Return -1
 										End If
