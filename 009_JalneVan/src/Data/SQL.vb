@@ -734,6 +734,7 @@ Namespace Data
             ' unchanged. Status, content and child records are not touched.
             If document.SaveStyle = FBEnumerations.DocumentSaveStyle.FullTextOnly Then
                 factory.UpdateContents(models_Document, MConnection)
+                If UserSetAsDeleted Then document.Status = FBEnumerations.DocumentStatus.Active
                 Return document.DocumentID
             End If
             '
