@@ -828,7 +828,7 @@ Namespace Data
                         Me.SaveBinaryData(document, BinaryStream, -1)
                     End If
                 Else
-                    If parent_Business.IsADEnabled Then
+                    If parent_Business IsNot Nothing AndAlso parent_Business.IsADEnabled Then
                         Using context As WindowsImpersonationContext = WindowsIdentity.Impersonate(IntPtr.Zero)
                             Me.SaveBinaryData(document, document.BinaryData, 0)
                         End Using
