@@ -516,7 +516,7 @@ Partial Public Class SQL_7_5
                                     Next
                                 End Using
                             Next
-                            dataSet.AcceptChanges()
+                            DirectCast(ds0(1), DataSet).AcceptChanges()
                             Return ds0(1)
                         End If
                     End If
