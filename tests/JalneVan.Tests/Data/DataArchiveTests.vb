@@ -78,4 +78,16 @@ Public Class DataArchiveTests
         Assert.Throws(Of JalneVan.FBException)(Function() New JalneVan.Data.DataArchive("", dir).OpenConnection())
     End Sub
 
+    <Fact>
+    Public Sub FailedOpenIsLoggedAsPlainText()
+        Dim dir As String = NewArchive("Claims")
+        System.IO.File.WriteAllText(dir & "DocLinks.xml", "not xml")
+        Dim a As New JalneVan.Data.DataArchive("", dir)
+        a.LogFile = dir & "data.log"
+        Assert.Throws(Of JalneVan.FBException)(Function() a.OpenConnection())
+        Dim entry As String = System.IO.File.ReadAllText(dir & "data.log")
+        Assert.True(Date.TryParse(entry.Split(ControlChars.Tab)(0), Nothing), entry)
+        Assert.EndsWith(ControlChars.Tab & ControlChars.CrLf, entry)
+    End Sub
+
 End Class
