@@ -593,7 +593,7 @@ Namespace Actions
             Dim oBaseData As Data.BaseData = Context.Business.GetDataObject
             Dim strBaseDataSourceURL As String = oBaseData.SourceUrl
             If Not (strBaseDataSourceURL.ToUpper.Contains("HTTP://") Or strBaseDataSourceURL.ToUpper.Contains("HTTPS://")) Then
-                strBaseDataSourceURL = " - " + Context.Business.Settings.GetPropertyValue("ServerURL")
+                strBaseDataSourceURL = Context.Business.Settings.GetPropertyValue("ServerURL")
             End If
             Dim SourceURL As String = ""
             Dim DocmentURL As String = ""
