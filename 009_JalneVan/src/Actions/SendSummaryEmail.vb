@@ -334,10 +334,9 @@ Public Class SendSummaryEmail
         'Get Server URL
         Dim ba As Data.BaseData = Context.Business.GetDataObject()
         Dim ServerUrl As String = ba.SourceUrl
-        ' Without an http or https scheme, the ServerURL setting is used instead, with " - "
-        ' placed in front of it.
+        ' Without an http or https scheme, the ServerURL setting is used instead.
         If Not (ServerUrl.ToUpper.Contains("HTTP://") Or ServerUrl.ToUpper.Contains("HTTPS://")) Then
-            ServerUrl = " - " & Context.Business.Settings.GetPropertyValue("ServerURL")
+            ServerUrl = Context.Business.Settings.GetPropertyValue("ServerURL")
         End If
 
         'Get File and Doc Url
