@@ -39,9 +39,8 @@ Partial Public Class FBFunctions
          End Try
 
          Dim serverUrl = GetSiteUrl(business)
-         ' When the site address has no scheme, links are built from " - " followed by the raw
-         ' ServerURL setting.
-         If Not (serverUrl.ToUpper().Contains("HTTP://") Or serverUrl.ToUpper().Contains("HTTPS://")) Then serverUrl = " - " & business.Settings.GetPropertyValue("ServerURL")
+         ' When the site address has no scheme, links are built from the raw ServerURL setting.
+         If Not (serverUrl.ToUpper().Contains("HTTP://") Or serverUrl.ToUpper().Contains("HTTPS://")) Then serverUrl = business.Settings.GetPropertyValue("ServerURL")
          Dim recipientsList As New List(Of String)
          Dim fileDetailLinkList As New List(Of String)
          Dim heldByList As New Dictionary(Of Long, String)
