@@ -1619,7 +1619,7 @@ Namespace Business
                                         strBody &= vbNewLine
                                         Dim strUrl As String = m_DataObject.SourceUrl
                                         If Not (strUrl.ToUpper.Contains("HTTP://") Or strUrl.ToUpper.Contains("HTTPS://")) Then
-                                            strUrl = " - " & Settings.GetPropertyValue("ServerURL")
+                                            strUrl = Settings.GetPropertyValue("ServerURL")
                                         End If
                                         strBody &= vbNewLine
                                         strBody &= strUrl
