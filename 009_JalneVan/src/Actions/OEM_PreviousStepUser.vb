@@ -27,7 +27,7 @@ Public Class OEM_PreviousStepUser
 
         ' The name is stored exactly as typed, with no trimming.
         Me.m_VariableName = tempUC.tb_VariableName.Text
-
+        Return True
     End Function
 
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
