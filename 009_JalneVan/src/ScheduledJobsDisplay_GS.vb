@@ -297,11 +297,13 @@ Public Class ScheduledJobsDisplay_GS
 					' the style.
 					Dim fnt As System.Drawing.Font = New System.Drawing.Font(frmDisplay.txtDescription.Font, SelectionFonts(I))
 					frmDisplay.txtDescription.SelectionFont = fnt
+					AddHandler frmDisplay.Disposed, Sub(s, ev) fnt.Dispose()
 				End If
 			Next
 		End If
 
 		frmDisplay.ShowDialog()
+		frmDisplay.Dispose()
 	End Sub
 	''' <summary>
 	''' The date is only editable for Incremental, since Full does not use it.
