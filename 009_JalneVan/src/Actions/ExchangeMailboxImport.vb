@@ -1566,6 +1566,7 @@ Namespace Actions
                     MsgMovedFlag = True
                 Else
                     SetReturnMessage(String.Format("Mailbox Import: Error[3]: Could not find MailBox Folder '{0}' to  import  Mails from.", "Inbox"))
+                    oPop3Client.Dispose()
                     Return FBEnumerations.RoutingRuleResult.Normal
                 End If
 
