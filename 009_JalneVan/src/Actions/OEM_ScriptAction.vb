@@ -160,7 +160,7 @@ Public Class OEM_ScriptAction
 
                 'This checks if the ExtendedProperties are already filled or not
                 If Context.RoutePath.ExtendedProperties.Count > 0 Then
-                    ep = (From xp As ExtendedProperty In Context.Project.ExtendedProperties.OfType(Of ExtendedProperty)() Where xp.PropertyKey = "FBLOOP_CURITEM").FirstOrDefault
+                    ep = (From xp As ExtendedProperty In Context.RoutePath.ExtendedProperties.OfType(Of ExtendedProperty)() Where xp.PropertyKey = "FBLOOP_CURITEM").FirstOrDefault
                 End If
                 If ep Is Nothing Then
                     Context.RoutePath.ExtendedProperties.Filter.PropertyKey = "FBLOOP_CURITEM"
