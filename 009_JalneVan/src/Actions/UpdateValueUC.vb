@@ -58,6 +58,10 @@ Public Class UpdateValueUC
              rectF, stringFormat)
         rectF = _
             regions(0).GetBounds(graphics)
+        stringFormat.Dispose()
+        For Each r As Region In regions
+            r.Dispose()
+        Next
 
         ' Right edge plus one pixel, rounded by CInt, e.g. 57.4 gives 58.
         Return CInt(rectF.Right + 1.0F)
