@@ -40,7 +40,7 @@ Public Class OEM_ProjectLookupTermUC
                 Dim fc As New FieldCollection
 
                 ' A field with an empty name and Number 0 heads each list. Picking it gives index
-                ' 0, which DataValidate counts as a choice.
+                ' 0, which DataValidate counts as a choice in every list but the input field's.
                 Dim f As New Field
                 f.Name = ""
                 f.Number = 0
@@ -100,7 +100,7 @@ Public Class OEM_ProjectLookupTermUC
             Return False
         End If
 
-        If Me.cbVarInput.SelectedIndex = -1 Then
+        If Me.cbVarInput.SelectedIndex <= 0 Then
             ErrorMessage = My.Resources.Routing_Rules_String63
             Return False
         End If

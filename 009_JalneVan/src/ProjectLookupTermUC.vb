@@ -36,7 +36,7 @@ Public Class ProjectLookupTermUC
                 project.Fields.Fill()
                 Dim fields As New FieldCollection()
                 ' Row 0 is a blank entry with Number 0; picking it gives SelectedIndex 0, which
-                ' DataValidate counts as a choice.
+                ' DataValidate counts as a choice in every list but the input field's.
                 Dim Nonefield As New Field
                 Nonefield.Name = ""
                 Nonefield.Number = 0
@@ -102,7 +102,7 @@ Public Class ProjectLookupTermUC
             ErrorMessage = My.Resources.Routing_Rules_String62
             Return False
 
-        ElseIf cbVarInput.SelectedIndex = -1 Then
+        ElseIf cbVarInput.SelectedIndex <= 0 Then
             ErrorMessage = My.Resources.Routing_Rules_String63
             Return False
 
