@@ -1090,10 +1090,10 @@ Public Class FBOCRA
         Try
 
             Console.WriteLine("Adding Documents to be Processed")
-            ' This is a substring test on "HTM,HTML", so an empty extension or a fragment such
-            ' as "HT" or "M" is also left out. Documents left out here are never marked
-            ' successful and get FB_ResetDocument in the Finally block.
-            For Each d As Document In Docs.Cast(Of Document)().Where(Function(x) Not "HTM,HTML".Contains(x.Extension.ToUpper()))
+            ' Only an extension that is exactly HTM or HTML, in any case, is left out. Documents
+            ' left out here are never marked successful and get FB_ResetDocument in the Finally
+            ' block.
+            For Each d As Document In Docs.Cast(Of Document)().Where(Function(x) Array.IndexOf(New String() {"HTM", "HTML"}, x.Extension.ToUpper()) < 0)
 
                 Try
 
