@@ -80,4 +80,30 @@ Public Class RoutingTests
         Directory.Delete(Dir, True)
     End Sub
 
+    <Fact>
+    Public Sub RestartingTheFirstBranchOfASplitLeavesNoPendingFlagForTheJoin()
+        Dim Dir As String = SampleArchive.WritableCopy("jvsplit")
+
+        Dim Data As New RouteArchive(Dir)
+        Dim Biz = SampleArchive.Login(Data)
+        ' The first of the split's two branches (steps 2 and 3) failed and is started again.
+        Dim Item As New RoutedItem With {.RoutedItemID = 90, .RoutedObjectID = 3, .RoutedObjectType = FBEnumerations.ObjectType.File,
+            .UserID = 1, .ByUserID = 1, .RouteStepID = 71, .RoutePathID = 5, .Status = FBEnumerations.RoutedItemStatus.Active, .StreamGUID = "S:g1:0#Exception"}
+        Data.Items.Add(Item)
+        Biz.WireObject(Item)
+        Dim FilePath As RoutePath = CType(Biz.GetObjectItem(FBEnumerations.ObjectType.RoutePath, 5), RoutePath)
+        Dim RoutedFile As File = CType(Biz.GetObjectItem(FBEnumerations.ObjectType.File, 3), File)
+        RoutedFile.Documents.Fill()
+        Dim Split As New Actions.SplitAction With {.Code = "S", .SelectedRole = FBEnumerations.SplitStencilRole.Split, .ChildStepNumbers = New List(Of Integer) From {2, 3},
+            .Context = New RoutingRuleContext With {.Business = Biz, .Project = New Project, .Route = Data.Route, .RoutePath = FilePath, .RoutedItem = Item,
+            .Document = CType(RoutedFile.Documents(0), Document)}}
+
+        Assert.Equal(FBEnumerations.RoutingRuleResult.Normal, Split.Execute())
+
+        Assert.Single(Data.Items.Where(Function(i) i.RouteStepID = 72))
+        ' A Join waits for as long as the split's pending flag stays on the route path.
+        Assert.Null(FilePath.ExtendedProperties.FindExtendedProperty("SPendingBranchesOrStreams"))
+        Directory.Delete(Dir, True)
+    End Sub
+
 End Class
