@@ -100,4 +100,21 @@ Public Class PdfTests
             Assert.Equal("unchanged", merged.AcroForm.Fields("Adjuster").Elements.GetString("/V"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AReportPdfOfTwoPagesNumbersEachPageOfTwo()
+        Dim report As New System.Data.DataTable("JalneVanReport")
+        report.Columns.Add("Claim")
+        For r As Integer = 1 To 30
+            report.Rows.Add("C-" & r)
+        Next
+        Dim pdf As Byte() = New Actions.OEM_SendEmail().ExportToPDF(report, "Claims")
+        Using read As PdfDocument = PdfReader.Open(New MemoryStream(pdf), PdfDocumentOpenMode.Import)
+            Assert.Equal(2, read.PageCount)
+            For p As Integer = 0 To 1
+                Dim content As String = Encoding.ASCII.GetString(read.Pages(p).Contents.CreateSingleContent().Stream.UnfilteredValue)
+                Assert.Contains($"(Page {p + 1} of 2) Tj", content)
+            Next
+        End Using
+    End Sub
 End Class
