@@ -1047,6 +1047,8 @@ Public Class AdvancedOverlay
                     Else
                         Throw New Exception(ex.Message & vbCrLf & vbCrLf & "Are your Fonts configured appropriately?")
                     End If
+                Finally
+                    oGraphics.Dispose()
                 End Try
 
             Catch ex2 As Exception
