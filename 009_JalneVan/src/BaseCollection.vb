@@ -420,8 +420,11 @@ Imports JalneVan.Filter
         o = Me.GetType
         Dim xs As New XmlSerializer(Me.GetType())
         Dim r As New StreamReader(FileName)
-        o = xs.Deserialize(r)
-        r.Close()
+        Try
+            o = xs.Deserialize(r)
+        Finally
+            r.Close()
+        End Try
         ' Deserialized items are appended through Add, so they join whatever the collection
         ' already holds instead of replacing it.
         For Each obj In CType(o, IEnumerable)
