@@ -204,7 +204,7 @@ Public Class DuplicateFileCheckTerm
         For Each num As Integer In m_SelectedFieldNums
             ' Looks up by field number, whatever its position in the collection.
             Dim fld As Field = Context.Project.Fields.FindField(num)
-            m_SelectedFieldNames.Add(fld.Name)
+            If fld IsNot Nothing Then m_SelectedFieldNames.Add(fld.Name)
         Next
         Return
     End Sub
