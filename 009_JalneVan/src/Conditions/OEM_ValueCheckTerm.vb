@@ -108,7 +108,7 @@ Public Class OEM_ValueCheckTerm
 					' A yes/no check does not compare against the value. It matches when the check
 					' itself evaluates to True. Text that does not parse as a yes/no value just
 					' skips this check.
-					If Boolean.TryParse(CheckEvaluated.ToString, CheckBool) Then
+					If CheckEvaluated IsNot Nothing AndAlso Boolean.TryParse(CheckEvaluated.ToString, CheckBool) Then
 						If CheckBool Then
 							v.OutputTerm.Context = Me.Context
 							Return v.OutputTerm.Evaluate(CheckEvaluated)
@@ -119,7 +119,7 @@ Public Class OEM_ValueCheckTerm
 					Dim EvaluatedNumberValue As Decimal
 					' Both sides must parse as Decimal under the current culture, or the check is
 					' skipped. Decimal equality ignores scale, so "5" and "5.00" match.
-					If Decimal.TryParse(CheckEvaluated.ToString, CheckNumberValue) AndAlso Decimal.TryParse(vEvaluatedValue.ToString, EvaluatedNumberValue) Then
+					If CheckEvaluated IsNot Nothing AndAlso vEvaluatedValue IsNot Nothing AndAlso Decimal.TryParse(CheckEvaluated.ToString, CheckNumberValue) AndAlso Decimal.TryParse(vEvaluatedValue.ToString, EvaluatedNumberValue) Then
 						If CheckNumberValue = EvaluatedNumberValue Then
 							v.OutputTerm.Context = Me.Context
 							Return v.OutputTerm.Evaluate(CheckEvaluated)
@@ -128,7 +128,7 @@ Public Class OEM_ValueCheckTerm
 				Case FBEnumerations.RoutingRuleTermEvaluationType.Date
 					Dim CheckDateValue As Date
 					Dim DateValue As Date
-					If Date.TryParse(CheckEvaluated.ToString, CheckDateValue) AndAlso Date.TryParse(vEvaluatedValue.ToString, DateValue) Then
+					If CheckEvaluated IsNot Nothing AndAlso vEvaluatedValue IsNot Nothing AndAlso Date.TryParse(CheckEvaluated.ToString, CheckDateValue) AndAlso Date.TryParse(vEvaluatedValue.ToString, DateValue) Then
 						If CheckDateValue = DateValue Then
 							v.OutputTerm.Context = Me.Context
 							Return v.OutputTerm.Evaluate(CheckEvaluated)
