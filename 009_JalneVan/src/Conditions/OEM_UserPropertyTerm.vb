@@ -523,7 +523,7 @@ Public Class OEM_UserPropertyTerm
         ' Only the two user-missing error types are handled here. IsMeCheck ties the line item to
         ' this term's user name before MyUser is replaced.
         If lineItem.ErrType = DiagramDesigner.Resources.ImportErrorLineItem.ErrorType.DoesNotExist_onServer Or lineItem.ErrType = DiagramDesigner.Resources.ImportErrorLineItem.ErrorType.NotInProject_onServer Then
-            If lineItem.IsMeCheck(lineItem.ErrType, MyUser.Name) Then
+            If MyUser IsNot Nothing AndAlso lineItem.IsMeCheck(lineItem.ErrType, MyUser.Name) Then
                 MyUser = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.User, lineItem.ResolvedID), User)
                 If MyUser IsNot Nothing Then m_UserID = MyUser.UserID
             End If
