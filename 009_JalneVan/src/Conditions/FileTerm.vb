@@ -388,7 +388,7 @@ Public Class FileTerm
                 If field IsNot Nothing Then
                     ' The resolved field's name becomes the new key, and its number is what
                     ' Evaluate matches on.
-                    Me.m_ItemName = field.Name
+                    Me.m_ItemName = field.Name.ToUpper
                     Me.m_FieldNumber = field.Number
                     Me.m_FieldType = field.Type
                 End If
