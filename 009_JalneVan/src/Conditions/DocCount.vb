@@ -285,22 +285,21 @@ Public Class DocCount
                 Select Case Me.m_s_evaluator
                     Case ARRDocCountStringEvaluator.Contains
                         For Each doc As Document In Me.Context.File.Documents
-                            ' Only the document text is upper-cased; ValueString is compared as
-                            ' typed, so matching ignores case only when ValueString is itself
-                            ' upper case. The same holds in the Divider and Name branches.
-                            If doc.Separator.ToUpper.Contains(Me.m_ValueString) Then
+                            ' Both the document text and ValueString are upper-cased, so
+                            ' matching ignores case. The same holds in the Divider and Name branches.
+                            If doc.Separator.ToUpper.Contains(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.EndsWith
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Separator.ToUpper.EndsWith(Me.m_ValueString) Then
+                            If doc.Separator.ToUpper.EndsWith(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.StartsWith
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Separator.ToUpper.StartsWith(Me.m_ValueString) Then
+                            If doc.Separator.ToUpper.StartsWith(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
@@ -308,13 +307,13 @@ Public Class DocCount
                     ' documents of which 2 have "INV", NotEqual "INV" gives c = 3.
                     Case ARRDocCountStringEvaluator.NotEqual
                         For Each doc As Document In Me.Context.File.Documents
-                            If Not doc.Separator.ToUpper.Equals(Me.m_ValueString) Then
+                            If Not doc.Separator.ToUpper.Equals(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.Equal
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Separator.ToUpper.Equals(Me.m_ValueString) Then
+                            If doc.Separator.ToUpper.Equals(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
@@ -372,31 +371,31 @@ Public Class DocCount
                 Select Case Me.m_s_evaluator
                     Case ARRDocCountStringEvaluator.Contains
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Divider.ToUpper.Contains(Me.m_ValueString) Then
+                            If doc.Divider.ToUpper.Contains(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.EndsWith
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Divider.ToUpper.EndsWith(Me.m_ValueString) Then
+                            If doc.Divider.ToUpper.EndsWith(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.StartsWith
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Divider.ToUpper.StartsWith(Me.m_ValueString) Then
+                            If doc.Divider.ToUpper.StartsWith(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.NotEqual
                         For Each doc As Document In Me.Context.File.Documents
-                            If Not doc.Divider.ToUpper.Equals(Me.m_ValueString) Then
+                            If Not doc.Divider.ToUpper.Equals(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.Equal
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Divider.ToUpper.Equals(Me.m_ValueString) Then
+                            If doc.Divider.ToUpper.Equals(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
@@ -452,31 +451,31 @@ Public Class DocCount
                 Select Case Me.m_s_evaluator
                     Case ARRDocCountStringEvaluator.Contains
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Name.ToUpper.Contains(Me.m_ValueString) Then
+                            If doc.Name.ToUpper.Contains(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.EndsWith
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Name.ToUpper.EndsWith(Me.m_ValueString) Then
+                            If doc.Name.ToUpper.EndsWith(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.StartsWith
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Name.ToUpper.StartsWith(Me.m_ValueString) Then
+                            If doc.Name.ToUpper.StartsWith(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.NotEqual
                         For Each doc As Document In Me.Context.File.Documents
-                            If Not doc.Name.ToUpper.Equals(Me.m_ValueString) Then
+                            If Not doc.Name.ToUpper.Equals(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
                     Case ARRDocCountStringEvaluator.Equal
                         For Each doc As Document In Me.Context.File.Documents
-                            If doc.Name.ToUpper.Equals(Me.m_ValueString) Then
+                            If doc.Name.ToUpper.Equals(Me.m_ValueString.ToUpper) Then
                                 c += 1
                             End If
                         Next
