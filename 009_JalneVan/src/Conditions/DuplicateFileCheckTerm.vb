@@ -99,7 +99,7 @@ Public Class DuplicateFileCheckTerm
                 m_SelectedFieldNums.Add(CType(lvi.Tag, Field).Number)
             End If
         Next
-
+        Return True
     End Function
 
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
