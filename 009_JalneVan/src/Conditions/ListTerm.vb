@@ -28,6 +28,7 @@ Namespace Conditions
                     End If
                 Next
             End If
+            Return True
         End Function
 
         Public Overrides Function ConfigScreen() As UserControl
