@@ -44,6 +44,7 @@ Public Class OEM_ValueCheckTerm
 				End If
 			Next
 		End If
+		Return True
 	End Function
 
 	Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl
