@@ -88,4 +88,25 @@ Public Class RuleTests
         ' A term element naming a type that is not a Term makes the whole rule unreadable.
         Assert.Null(FBFunctions.DeserializeFromString(xml, GetType(Rule)))
     End Sub
+
+    <Fact>
+    Public Sub DocumentCountByNameIgnoresCaseOfTheValue()
+        Dim Dir As String = SampleArchive.WritableCopy("jvrule")
+        Dim ctx As RoutingRuleContext = NewContext()
+        ctx.Business = SampleArchive.Login(Dir)
+        ctx.Project = ctx.Business.Projects(0)
+        ctx.Project.Fields.Fill()
+        ctx.Project.Files.Fill()
+        ctx.File = ctx.Project.Files(0)
+        ' Each file of the sample holds one document named "Invoice INV-100n".
+        Dim r As New Rule With {.Name = "Has invoice"}
+        r.Conditions.Add(New TermCondition With {
+            .LeftTerm = New DocCountTerm With {.OperToCheck = DocCountTerm.ARRDocCountCheck.Name, .SEvaluator = DocCountTerm.ARRDocCountStringEvaluator.Contains, .ValueString = "Invoice"},
+            .RightTerm = New LiteralTerm("0", FBEnumerations.RoutingRuleTermEvaluationType.Numeric),
+            .C_Operator = TermCondition.TermConditionOperator.GreaterThan})
+        r.Actions.Add(New MoveToStep With {.Order = 1, .ToStepNumber = 2})
+        RunRules(ctx, r, Otherwise(3))
+        Assert.Equal(2, ctx.GoToStepNumber)
+        Directory.Delete(Dir, True)
+    End Sub
 End Class
