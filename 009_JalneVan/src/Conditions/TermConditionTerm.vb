@@ -157,8 +157,8 @@ Public Class TermConditionTerm
             ' and the values are compared as Single, so True is 1 and False is 0.
             If _leftterm.EvaluatedType = FBEnumerations.RoutingRuleTermEvaluationType.Boolean Or _rightterm.EvaluatedType = FBEnumerations.RoutingRuleTermEvaluationType.Boolean Then
                 If _operator = TermConditionOperator.EqualsNumeric Or _operator = TermConditionOperator.NotEqual Then
-                    lti = Convert.ToSingle(Convert.ToBoolean(_leftterm.Evaluate(Nothing)))
-                    rti = Convert.ToSingle(Convert.ToBoolean(_rightterm.Evaluate(lti)))
+                    lti = Convert.ToSingle(TermCondition.ToBooleanValue(_leftterm.Evaluate(Nothing)))
+                    rti = Convert.ToSingle(TermCondition.ToBooleanValue(_rightterm.Evaluate(lti)))
                 Else
                     Return False
                 End If
