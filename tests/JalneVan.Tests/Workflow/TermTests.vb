@@ -1,0 +1,36 @@
+Imports JalneVan
+Imports JalneVan.Conditions
+
+''' <summary>
+''' Terms as the routing rules run them (J33): a condition comparing two terms, and an output term
+''' writing the routed document.
+''' </summary>
+Public Class TermTests
+
+    <Fact>
+    Public Sub BooleanTermEqualsTextOne()
+        Dim ctx As New RoutingRuleContext With {.Business = New JalneVan.Business.Standard(), .Project = New Project, .Route = New Route, .Dictionary = New System.Collections.Hashtable}
+        Dim tc As New TermCondition With {
+            .LeftTerm = New LiteralTerm("true", FBEnumerations.RoutingRuleTermEvaluationType.Boolean),
+            .RightTerm = New LiteralTerm("1", FBEnumerations.RoutingRuleTermEvaluationType.String),
+            .C_Operator = TermCondition.TermConditionOperator.EqualsNumeric,
+            .Context = ctx}
+        Assert.True(tc.Evaluate())
+    End Sub
+
+    <Fact>
+    Public Sub DescriptionOutputAppendsToTheDescription()
+        Dim Dir As String = SampleArchive.WritableCopy("jvterm")
+        Dim Biz = SampleArchive.Login(Dir)
+        Dim Invoice As File = CType(Biz.GetObjectItem(FBEnumerations.ObjectType.File, 1), File)
+        Invoice.Documents.Fill()
+        Dim Doc As Document = Invoice.Documents(0)
+        Doc.Notes = "checked"
+        Dim t As New Output_DocumentTerm With {.ItemName = "DESCRIPTION", .Operation = 1,
+            .Context = New RoutingRuleContext With {.Business = Biz, .Project = Biz.Projects(0), .Route = New Route, .File = Invoice, .Document = Doc}}
+
+        Assert.Equal("Invoice paid", t.Evaluate(" paid"))
+        Assert.Equal("checked", Doc.Notes)
+        Directory.Delete(Dir, True)
+    End Sub
+End Class
