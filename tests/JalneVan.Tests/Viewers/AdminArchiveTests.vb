@@ -49,4 +49,19 @@ Public Class AdminArchiveTests
         Directory.Delete(Dir, True)
     End Sub
 
+    ''' <summary>The business object's CloseConnection closes the folder archive opened at login, which writes it back.</summary>
+    <Fact>
+    Public Sub BusinessCloseConnectionWritesTheArchiveBack()
+        Dim Dir As String = SampleArchive.WritableCopy("jvbizclose")
+        Dim biz = Login(Dir)
+        biz.Projects(0).Fields.Fill()
+        Dim Customer = biz.Projects(0).Fields.Cast(Of JalneVan.Field).Single(Function(f) f.Name = "Customer")
+        Customer.Name = "Client"
+        Customer.Save()
+
+        Assert.True(biz.CloseConnection())
+        Assert.Contains("<Name>Client</Name>", System.IO.File.ReadAllText(Dir & "Fields.xml"))
+        Directory.Delete(Dir, True)
+    End Sub
+
 End Class
