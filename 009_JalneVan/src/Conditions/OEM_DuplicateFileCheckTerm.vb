@@ -95,6 +95,7 @@ Namespace Conditions
                     End If
                 End If
             Next
+            Return True
         End Function
 
         Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl

@@ -51,6 +51,7 @@ Namespace Conditions
                 ' RoutingRule_ScriptType values; ConfigScreen uses the same mapping.
                 Me.m_ScriptType = x.cmbScriptType.SelectedIndex
             End If
+            Return True
         End Function
 
         Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl

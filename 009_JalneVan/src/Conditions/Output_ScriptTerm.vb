@@ -46,6 +46,7 @@ Public Class Output_ScriptTerm
             Dim m_UC As Output_ScriptTermUC = CType(UC, Output_ScriptTermUC)
             m_ScriptText = m_UC.txtScript.Text
         End If
+        Return True
     End Function
 
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl

@@ -899,6 +899,7 @@ Namespace Conditions
                 Dim readItem As ReplaceableTextTermUC = UC
                 PreReplacedText = readItem.txtText.Text
             End If
+            Return True
         End Function
         Public Overrides Function ConfigScreen() As UserControl
             Dim UC As New ReplaceableTextTermUC

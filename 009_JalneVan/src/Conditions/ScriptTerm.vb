@@ -52,7 +52,7 @@ Public Class ScriptTerm
                 Me.m_EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Date
             End If
         End If
-
+        Return True
     End Function
 
 

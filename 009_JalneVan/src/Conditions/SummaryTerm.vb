@@ -55,7 +55,7 @@ Public Class SummaryTerm
             Dim s As SummaryTermUC = DirectCast(UC, SummaryTermUC)
             Me.m_SummaryText = s.txtSummary.Text
         End If
-
+        Return True
     End Function
 
     Public Overrides Function ConfigScreen() As System.Windows.Forms.UserControl

@@ -62,6 +62,7 @@ Public Class VBScriptTerm
                 m_EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Date
             End If
         End If
+        Return True
     End Function
 
     ''' <summary>

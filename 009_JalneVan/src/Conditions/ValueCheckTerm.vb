@@ -48,6 +48,7 @@ Public Class ValueCheckTerm
                 End If
             Next
         End If
+        Return True
     End Function
     Public Overrides Function ConfigScreen() As UserControl
         ValidateContext(Me.ShortDescription)
