@@ -102,7 +102,7 @@ Public Class ValueCheckTerm
                 Case FBEnumerations.RoutingRuleTermEvaluationType.String
                     ' Text comparison ignores case because both sides are upper-cased first, so
                     ' "abc" matches "ABC".
-                    If _ValueTermResult IsNot Nothing AndAlso _ValueTermResult.ToString.ToUpper = _CheckTermResult.ToString.ToUpper Then
+                    If _ValueTermResult IsNot Nothing AndAlso _CheckTermResult IsNot Nothing AndAlso _ValueTermResult.ToString.ToUpper = _CheckTermResult.ToString.ToUpper Then
                         _pair.OutputTerm.Context = Me.Context
                         ' The output term is given the check's result, not the evaluated value.
                         Return _pair.OutputTerm.Evaluate(_CheckTermResult)
@@ -112,7 +112,7 @@ Public Class ValueCheckTerm
                     ' Here the value is not compared directly: the check term receives it as its
                     ' argument, and the pair matches only when the check's result reads as True.
                     ' Text that does not parse as a Boolean counts as no match.
-                    If [Boolean].TryParse(_CheckTermResult.ToString, _blnVal) Then
+                    If _CheckTermResult IsNot Nothing AndAlso [Boolean].TryParse(_CheckTermResult.ToString, _blnVal) Then
                         If _blnVal = True Then
                             _pair.OutputTerm.Context = Me.Context
                             Return _pair.OutputTerm.Evaluate(_CheckTermResult)
@@ -124,7 +124,7 @@ Public Class ValueCheckTerm
                         Dim _Result As Decimal
                         ' Both sides are compared as Decimal, so "5" and "5.00" match. If either
                         ' side does not parse, this check is skipped rather than failing.
-                        If Decimal.TryParse(_CheckTermResult.ToString, _DecVal) Then
+                        If _CheckTermResult IsNot Nothing AndAlso Decimal.TryParse(_CheckTermResult.ToString, _DecVal) Then
                             If Decimal.TryParse(_ValueTermResult.ToString, _Result) Then
                                 If _DecVal = _Result Then
                                     _pair.OutputTerm.Context = Me.Context
@@ -137,7 +137,7 @@ Public Class ValueCheckTerm
                     Dim _datVal As DateTime
                     Dim _datResult As DateTime
                     ' Both sides must parse as dates and be exactly equal, time of day included.
-                    If Date.TryParse(_CheckTermResult.ToString, _datVal) Then
+                    If _CheckTermResult IsNot Nothing AndAlso Date.TryParse(_CheckTermResult.ToString, _datVal) Then
                         If _ValueTermResult IsNot Nothing AndAlso Date.TryParse(_ValueTermResult.ToString, _datResult) Then
                             If _datVal = _datResult Then
                                 _pair.OutputTerm.Context = Me.Context
