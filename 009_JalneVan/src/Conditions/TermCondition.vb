@@ -307,8 +307,8 @@ Namespace Conditions
                 Else
                     ' The comparison is case-insensitive: both sides are uppercased here and again
                     ' in Compare.
-                    ltStr = lt.ToString.ToUpper
-                    rtStr = rt.ToString.ToUpper
+                    ltStr = Convert.ToString(lt).ToUpper
+                    rtStr = Convert.ToString(rt).ToUpper
                 End If
 
                 Compare(ltStr, rtStr, evalResult)
