@@ -786,8 +786,6 @@ Public Class AdvancedOverlay
                             Using fs As New IO.FileStream(value, IO.FileMode.Open, IO.FileAccess.Read)
                                 Dim buffer(CInt(fs.Length)) As Byte
                                 fs.Read(buffer, 0, CInt(fs.Length))
-                                fs.Close()
-                                fs.Dispose()
                                 Dim ms As New IO.MemoryStream(buffer)
                                 cFormImage = New Drawing.Bitmap(ms)
                                 cFormImage.SetResolution(cFormHDPI, cFormVDPI)

@@ -608,9 +608,8 @@ Namespace Actions
                         ' Write the bytes to the end of your WebRequest Stream
                         Using stream As IO.Stream = httpRequest.GetRequestStream()
                             stream.Write(binaryData, 0, binaryData.Length)
-                            ' The body must be fully written and the stream closed before GetResponse
-                            ' sends the buffered request.
-                            stream.Close()
+                            ' The body must be fully written and the stream closed, at End Using, before
+                            ' GetResponse sends the buffered request.
                         End Using
 
                         'Get Response
