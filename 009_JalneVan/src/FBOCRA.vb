@@ -1093,7 +1093,7 @@ Public Class FBOCRA
             ' Only an extension that is exactly HTM or HTML, in any case, is left out. Documents
             ' left out here are never marked successful and get FB_ResetDocument in the Finally
             ' block.
-            For Each d As Document In Docs.Cast(Of Document)().Where(Function(x) Array.IndexOf(New String() {"HTM", "HTML"}, x.Extension.ToUpper()) < 0)
+            For Each d As Document In Docs.Cast(Of Document)().Where(Function(x) Not New String() {"HTM", "HTML"}.Contains(x.Extension.ToUpper()))
 
                 Try
 

@@ -339,7 +339,7 @@ Public Class StampAction
 
         Try
             ' Only an extension that is exactly HTM or HTML, in any case, skips stamping.
-            If Array.IndexOf(New String() {"HTM", "HTML"}, Context.Document.Extension.ToUpper()) < 0 Then 'Stamps do not work on HTML files
+            If Not New String() {"HTM", "HTML"}.Contains(Context.Document.Extension.ToUpper()) Then 'Stamps do not work on HTML files
                 Dim oStamp As Stamp = Nothing
                 Dim stampPDFText As String = String.Empty
 
