@@ -165,7 +165,7 @@ Partial Public Class SQL_7_5
                         Dim revContentPath As String = String.Empty
                         Dim revPhysicalFile As String = GetDocumentFileName(rev, revContentPath)
                         Try
-                            If physicalFile.ToUpper.StartsWith("S3:") = False Then
+                            If revPhysicalFile.ToUpper.StartsWith("S3:") = False Then
                                 If System.IO.File.Exists(revPhysicalFile) Then System.IO.File.Delete(revPhysicalFile)
                                 If System.IO.File.Exists(revContentPath) Then System.IO.File.Delete(revContentPath)
                             Else
@@ -438,6 +438,7 @@ Partial Public Class SQL_7_5
 
                 Try
                     _MDataCommand.ExecuteNonQuery()
+                    _MReturnValue = True
                 Catch ex As System.Exception
                     Throw New FBException(FBEnumerations.ErrorCodes.ExternalDocument_Delete_Error, ex)
                 End Try
@@ -461,6 +462,7 @@ Partial Public Class SQL_7_5
 
                 Try
                     _MDataCommand.ExecuteNonQuery()
+                    _MReturnValue = True
                 Catch ex As System.Exception
                     Throw New FBException(FBEnumerations.ErrorCodes.ExternalDocument_Delete_Error, ex)
                 End Try
@@ -484,6 +486,7 @@ Partial Public Class SQL_7_5
 
                 Try
                     _MDataCommand.ExecuteNonQuery()
+                    _MReturnValue = True
                 Catch ex As System.Exception
                     Throw New FBException(FBEnumerations.ErrorCodes.ExtraData_Delete_Custom_Error, ex)
                 End Try
