@@ -305,7 +305,7 @@ Partial Public Class SQL_7_5
     End Function
 
     ''' <summary>
-    ''' First one delete call for every word flagged Delete, then one save call per remaining word.
+    ''' First delete calls for the words flagged Delete, then one save call per remaining word.
     ''' The document argument is not used; each word supplies its own DocumentID.
     ''' </summary>
     Public Overrides Function SyncCollection_Words(ByVal collection As WordCollection, ByVal document As Document) As Boolean
@@ -328,12 +328,22 @@ Partial Public Class SQL_7_5
             For Each myWord As Word In collection
                 If myWord.SyncFlag = Enums.ObjectSyncFlag.Delete Then
                     ' Builds a comma list with a trailing comma, e.g. IDs 12 and 7 give "12,7,".
-                    mymulti += myWord.ID.ToString + ","
+                    Dim myID As String = myWord.ID.ToString + ","
+                    If mymulti.Length + myID.Length > 4000 Then
+                        cmd.Parameters("MultiID").Value = mymulti
+                        Try
+                            cmd.ExecuteNonQuery()
+                        Catch ex As Exception
+                            Throw New FBException(ErrorCodes.EformData_Edit_Custom_Error, ex)
+                        End Try
+                        mymulti = String.Empty
+                    End If
+                    mymulti += myID
                 End If
             Next
 
-            ' The delete call runs even when no word is flagged. The list is capped at 4000
-            ' characters by the parameter size.
+            ' The delete call runs even when no word is flagged. Longer lists are sent in several
+            ' calls of at most 4000 characters each.
             cmd.Parameters("MultiID").Value = mymulti
             Try
                 cmd.ExecuteNonQuery()
