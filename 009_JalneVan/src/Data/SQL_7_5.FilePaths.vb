@@ -701,7 +701,7 @@ Namespace Data
         Next
 
       End Using
-
+      Return True
     End Function
 
     Public Overrides Function LogActivityAudit(objectId As Long, objectType As JalneVan.FBEnumerations.ObjectType, userId As Long, activityDate As Date, actionType As FBEnumerations.ChangeLogType, activitySource As String) As Boolean
@@ -709,7 +709,7 @@ Namespace Data
       ' loop skips, so one row is logged.
       Dim ids(1) As Long
       ids(0) = objectId
-      LogActivityAudit(ids, objectType, userId, activityDate, actionType, activitySource)
+      Return LogActivityAudit(ids, objectType, userId, activityDate, actionType, activitySource)
     End Function
 
 #End Region
