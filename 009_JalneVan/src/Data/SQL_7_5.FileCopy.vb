@@ -104,8 +104,8 @@ Namespace Data
                 cmd.Parameters("SessionGUID").Direction = ParameterDirection.Input
                 cmd.Parameters("SessionGUID").Value = entry.SessionGuid
 
-                ' The reader is never read; only the procedure's side effect is used.
-                cmd.ExecuteReader()
+                ' No result is read; only the procedure's side effect is used.
+                cmd.ExecuteNonQuery()
             End Using
 
             Return 0
@@ -199,7 +199,7 @@ Namespace Data
                 cmd.Connection = MDataConn
                 cmd.CommandTimeout = MCommandTimeout
                 cmd.CommandType = CommandType.Text
-                cmd.CommandText = "SELECT U.UserID FROM [Sessions] S INNER JOIN Users U ON S.UserID=U.UserID AND U.Admin=1 AND S.FBGUID=@FBGUID AND LoginTime>=DATEADD(HOUR,-1,GETDATE()) AND Activity<>'OM'"
+                cmd.CommandText = "SELECT U.UserID FROM [Sessions] S INNER JOIN Users U ON S.UserID=U.UserID AND U.Admin=1 AND S.FBGUID=@FBGUID AND Logout=0 AND LoginTime>=DATEADD(HOUR,-1,GETDATE()) AND Activity<>'OM'"
                 ' Nothing is sent as an empty string. A parameter whose value is Nothing counts as
                 ' not supplied and the query would fail.
                 cmd.Parameters.AddWithValue("@FBGUID", If(fbguid, String.Empty))
