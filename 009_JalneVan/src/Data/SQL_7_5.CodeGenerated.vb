@@ -539,7 +539,7 @@ Namespace Data
                 command.Parameters("Name").Direction = ParameterDirection.Input
                 command.Parameters("Name").Value = dataType.Name
 
-                command.Parameters.Add("Description", SqlDbType.Int)
+                command.Parameters.Add("Description", SqlDbType.Text)
                 command.Parameters("Description").Direction = ParameterDirection.Input
                 command.Parameters("Description").Value = dataType.Description
 
