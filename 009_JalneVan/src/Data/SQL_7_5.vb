@@ -116,7 +116,7 @@ Partial Public Class SQL_7_5
         If Not String.IsNullOrEmpty(activity) Then
             Dim activityList As List(Of String) = activity.Split(":").ToList
             For Each a As String In activityList
-                Dim regexMatch As New Regex("^[\d].[\d].[\d].[\d]$")
+                Dim regexMatch As New Regex("^\d+\.\d+\.\d+\.\d+$")
                 If regexMatch.IsMatch(a) Then version = a
             Next
         End If
@@ -427,6 +427,7 @@ Partial Public Class SQL_7_5
     End Function
     Public Overrides Function LogObjectChange(ByVal objectID As Long, ByVal objectType As FBEnumerations.ObjectType, ByVal userID As Long, ByVal changeType As FBEnumerations.ChangeLogType, ByVal changeField As String, ByVal valueOld As String, ByVal valueNew As String) As Boolean
         LogDataChange(objectType, objectID, userID, changeType, changeField, valueOld, valueNew)
+        Return True
     End Function
 
     Private Sub LogDataChange(ByVal entityType As FBEnumerations.ObjectType, ByVal entityId As Long, ByVal userID As Long, ByVal changeType As FBEnumerations.ChangeLogType, Optional ByVal changeField As String = "", Optional ByVal valueOld As String = "", Optional ByVal valueNew As String = "")
