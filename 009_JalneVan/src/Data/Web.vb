@@ -29,7 +29,8 @@ Namespace Data
 
         ''' <summary>
         ''' Every web-service call in this class goes through this client. InitVariables replaces
-        ''' it, so a changed Connection only takes effect after InitVariables runs again.
+        ''' it when given a connection, so a changed Connection only takes effect after
+        ''' InitVariables runs again.
         ''' </summary>
         Protected FbWebService As Global.JalneVan.JalneVanWCFClient
         Protected MRelativeUrl As String = "Process/JalneVan.svc"
@@ -124,11 +125,10 @@ Namespace Data
         ''' key names must stay identical on both sides.
         ''' </summary>
         Private Sub New(info As System.Runtime.Serialization.SerializationInfo, context As System.Runtime.Serialization.StreamingContext)
-            If String.IsNullOrEmpty(Connection) Then Throw New FBException("Connection cannot be blank")
-
             With info
                 Name = .GetString("Name")
                 Connection = .GetString("Connection")
+                If String.IsNullOrEmpty(Connection) Then Throw New FBException("Connection cannot be blank")
                 ' GetObjectData stores Local as a Boolean. Read back as a string it is "True" or
                 ' "False", which CBool turns back into the flag.
                 MLocal = CBool(.GetString("Local"))
@@ -190,6 +190,7 @@ Namespace Data
                 .AddValue("Connection", Connection)
                 .AddValue("Local", MLocal)
                 .AddValue("SessionID", SessionId)
+                .AddValue("GUID", [GUID])
                 .AddValue("LogFile", LogFile)
                 .AddValue("RelativeDocRoot", RelativeDocRoot)
                 .AddValue("Encryption_Type", CInt(MEncType))
@@ -210,12 +211,17 @@ Namespace Data
             ' the relay header value.
             If Connection.Contains("?") Then
                 Dim intIndex As Integer = Connection.IndexOf("?")
-                url = Connection.Substring(0, intIndex) + MRelativeUrl
+                url = Connection.Substring(0, intIndex)
+                If Right(url, 1) <> "/" Then url &= "/"
+                url &= MRelativeUrl
             Else
                 url = Connection + MRelativeUrl
             End If
 
-            Dim endpoint As New EndpointAddress(url)
+            ' EndpointAddress rejects a relative address, so no endpoint is built without a
+            ' connection.
+            Dim endpoint As EndpointAddress = Nothing
+            If Not String.IsNullOrEmpty(Connection) Then endpoint = New EndpointAddress(url)
 
             Dim webservice As New System.ServiceModel.BasicHttpBinding
             ' Lets the binding keep cookies the server sets, such as the ASP.NET session cookie,
@@ -262,7 +268,7 @@ Namespace Data
                 ServicePointManager.ServerCertificateValidationCallback = certificateValidate
             End If
 
-            FbWebService = New JalneVanWCFClient(webservice, endpoint)
+            If endpoint IsNot Nothing Then FbWebService = New JalneVanWCFClient(webservice, endpoint)
             ' A fresh header bag for each InitVariables call. Headers queued before this point are
             ' dropped.
             _request = New HttpRequestMessageProperty
@@ -2070,9 +2076,9 @@ Namespace Data
                     If _mDocumentTransferLastAspSessionId <> "" And _mDocumentTransferLastGuid = business2.LoggedInUser.FBGUID Then
                         wr.Headers.Add("Cookie", "ASP.NET_SessionId=" & _mDocumentTransferLastAspSessionId)
                     End If
-                    Dim requestStream As IO.Stream = wr.GetRequestStream()
-                    requestStream.Write(currentDocumentBinaryData, 0, currentDocumentBinaryData.Length)
-                    requestStream.Close()
+                    Using requestStream As IO.Stream = wr.GetRequestStream()
+                        requestStream.Write(currentDocumentBinaryData, 0, currentDocumentBinaryData.Length)
+                    End Using
 
                     ' GetResponse throws on an error status, and the Catch below rewraps that.
                     ' Reaching this line means the server answered with a non-error status.
@@ -3136,7 +3142,7 @@ Namespace Data
 
         Public Overrides Function DeleteObjectItem_ScheduledJobExec(scheduledJobExec As ScheduledJobExec) As Boolean
             Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(128, scheduledJobExec.ScheduledJobID)
+            retCode = FbWebService.DeleteObjectItem(128, scheduledJobExec.ScheduledJobExecID)
             Return retCode
         End Function
 
