@@ -47,8 +47,10 @@ Public Class DataTransferDownload
         'Move the stream position back to the 0
         Dim File As IO.MemoryStream = New IO.MemoryStream
         File.Seek(0, System.IO.SeekOrigin.Begin)
+        Dim fetchFailed As Boolean
         Do
             Dim WorkerString As String
+            fetchFailed = False
             Try
                 bytesOut = Document.GetByteData(Document, OffSet, ChunkSize)
                 ' A Nothing chunk signals the end, so final progress is reported before leaving
@@ -64,6 +66,7 @@ Public Class DataTransferDownload
                 End If
 
             Catch ex As Exception
+                fetchFailed = True
                 NumberRetries += 1
                 ' After MaxRetries failures, the stream is closed and the original message is
                 ' appended to the new exception.
@@ -75,8 +78,8 @@ Public Class DataTransferDownload
             End Try
             WorkerString = $"Transfered {CalcFileSize(OffSet)} / {displayDocSize}"
             ReportProgress(Convert.ToInt32(((Decimal.Parse(OffSet) / Decimal.Parse(FileSize)) * 100)), WorkerString)
-            NumberRetries += 1
-        Loop While bytesOut.Length > 0
+            If Not fetchFailed Then NumberRetries = 0
+        Loop While fetchFailed OrElse bytesOut.Length > 0
 
         ' An empty download leaves BinaryData as Nothing rather than an empty array.
         If (File.Length > 0) Then
