@@ -87,8 +87,9 @@ Public Class DevKeyCollection
         rowCounter = 0
         For Each row In ds.Tables(0).Rows
             rowCounter = rowCounter + 1
-            Me.Add(New DevKey)
-            With DirectCast(Me(Me.Count - 1), DevKey)
+            Dim newKey As New DevKey
+            Me.Add(newKey)
+            With newKey
                 If FBFunctions.IsValidColumn(row, "DevKeyID") Then .DevKeyId = CType(row("DevKeyID"), Long)
                 ' New Guid throws FormatException when the text is not in a GUID format.
                 If FBFunctions.IsValidColumn(row, "Key") Then .Key = New Guid(row("Key").ToString())
