@@ -101,8 +101,9 @@ Public Class DevKeyMonitoringCollection
         For Each row In ds.Tables(0).Rows
             rowCounter = rowCounter + 1
 
-            Me.Add(New DevKeyMonitoring)
-            With DirectCast(Me(Me.Count - 1), DevKeyMonitoring)
+            Dim newDevKeyMonitoring As New DevKeyMonitoring
+            Me.Add(newDevKeyMonitoring)
+            With newDevKeyMonitoring
                 If FBFunctions.IsValidColumn(row, "DevKeyMonitoringID") Then .DevKeyMonitoringID = CType(row("DevKeyMonitoringID"), Long)
                 If FBFunctions.IsValidColumn(row, "EntityTypeID") Then .EntityTypeID = CType(row("EntityTypeID"), Long)
                 If FBFunctions.IsValidColumn(row, "EntityID") Then .EntityID = CType(row("EntityID"), Long)
