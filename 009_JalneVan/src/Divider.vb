@@ -186,6 +186,9 @@ Public Class Divider
             Return (m_Required)
         End Get
         Set(ByVal Value As Boolean)
+            If m_SyncFlag = ObjectSyncFlag.NoChange Then
+                m_SyncFlag = ObjectSyncFlag.Edit
+            End If
             m_Required = Value
         End Set
     End Property
@@ -194,6 +197,9 @@ Public Class Divider
             Return (m_Default)
         End Get
         Set(ByVal Value As Boolean)
+            If m_SyncFlag = ObjectSyncFlag.NoChange Then
+                m_SyncFlag = ObjectSyncFlag.Edit
+            End If
             m_Default = Value
         End Set
     End Property
