@@ -25,7 +25,7 @@ Public Class DocuSignHelper
     ''' </summary>
     ''' <returns></returns>
     Public Function CreateEnvelopeFromDocument(documentId As Long, subject As String, body As String, signers As List(Of Envelope_Signer), status As String, document As HttpPostedFileBase) As String
-        Dim documentName As String = IIf(Not IsNothing(document), document.FileName, "")
+        Dim documentName As String = If(Not IsNothing(document), document.FileName, "")
         Dim envelope As Envelope = DocuSignHelper.BuildEnvelope(documentId, documentName, subject, body, signers, status)
         Dim postData As String = JsonConvert.SerializeObject(envelope)
 
@@ -43,7 +43,7 @@ Public Class DocuSignHelper
         builder.Append(postData & vbNewLine & vbNewLine)
 
         builder.Append("--BOUNDARY" & vbNewLine)
-        builder.Append("Content-Type: " & document.ContentType & vbNewLine)
+        builder.Append("Content-Type: " & If(Not IsNothing(document), document.ContentType, "") & vbNewLine)
         builder.Append("Content-Disposition: file; ")
         builder.Append("filename=""" & documentName & """; ")
 
@@ -58,7 +58,7 @@ Public Class DocuSignHelper
         ' after the file bytes.
         postTail.Append(vbNewLine & "--BOUNDARY--" & vbNewLine & vbNewLine)
 
-        Dim inputStream As Stream = IIf(Not IsNothing(document), document.InputStream, Nothing)
+        Dim inputStream As Stream = If(Not IsNothing(document), document.InputStream, Nothing)
         Dim request As HttpWebRequest = _requestHelper.InitializeRequest(PathConstants.PATH_ENVELOPES, PathConstants.METHOD_POST, builder.ToString(), postTail.ToString(), inputStream, PathConstants.CONTENT_TYPE_MULTIPART_FORM_DATA_BOUNDARY, PathConstants.CONTENT_TYPE_APPLICATION_XML, "")
 
         ' GetResponse throws a WebException for an error status, so a rejected envelope never
@@ -151,12 +151,14 @@ Public Class DocuSignHelper
         Dim path As String = "/envelopes/" & envelopeId & "/views/sender"
         Dim postData As String = "{ ""returnUrl"": """ & returnUrl & """ }"
         Dim request As HttpWebRequest = _requestHelper.InitializeRequest(path, PathConstants.METHOD_POST, postData, "", Nothing, PathConstants.CONTENT_TYPE_APPLICATION_JSON, PathConstants.CONTENT_TYPE_APPLICATION_JSON, designatedSender)
-        Dim response As HttpWebResponse = request.GetResponse()
+        Using response As HttpWebResponse = request.GetResponse()
 
-        Dim responseReader As New StreamReader(response.GetResponseStream)
-        ' Only the url field of the JSON response is returned.
-        Dim url As EmbeddedSending_Result = JsonConvert.DeserializeObject(Of EmbeddedSending_Result)(responseReader.ReadToEnd())
-        Return url.url
+            Using responseReader As New StreamReader(response.GetResponseStream)
+                ' Only the url field of the JSON response is returned.
+                Dim url As EmbeddedSending_Result = JsonConvert.DeserializeObject(Of EmbeddedSending_Result)(responseReader.ReadToEnd())
+                Return url.url
+            End Using
+        End Using
 
     End Function
 
