@@ -76,6 +76,7 @@ Imports JalneVan.Filter
 					If objDoc.BinaryData.Length > 0 Then
 						If objDoc.IsTIFF Then
 							Dim bm As Bitmap = objDoc.GetBITMAP
+							Try
 							Dim oDimension As New FrameDimension(bm.FrameDimensionsList(0))
 							Dim intPageCount As Integer = bm.GetFrameCount(oDimension)
 							If intPageCount > 1 Then
@@ -151,7 +152,9 @@ Imports JalneVan.Filter
 							End If
 
 
-							bm.Dispose()
+							Finally
+								bm.Dispose()
+							End Try
 
 						Else
 							' Documents that are not TIFFs, or have no bytes, are added unchanged.
@@ -273,6 +276,7 @@ Imports JalneVan.Filter
 					Return intPageCount
 				Else
 					' A single-page file gets no DocSetGUID.
+					Try
 					objBmp.SelectActiveFrame(oDimension, 0)
 					Dim ms As New MemoryStream
 					Dim myImageCodecInfo As ImageCodecInfo = FBImaging.GetEncoderInfo("image/tiff")
@@ -293,8 +297,10 @@ Imports JalneVan.Filter
 					newDoc.Archive = Archive
 					newDoc.Extension = strExtension.ToUpper.Trim
 					Add(newDoc)
-					objBmp.Dispose()
 					Return 1
+					Finally
+						objBmp.Dispose()
+					End Try
 				End If
 			Case Else
 				Dim newDoc As New Document
@@ -530,9 +536,15 @@ Imports JalneVan.Filter
 
 		Next
 
-		If aBitmaps.Length > 1 Then
-			FBFunctions.SaveToMultiPageTIFF(aBitmaps, FileName)
-		End If
+		Try
+			If aBitmaps.Length > 1 Then
+				FBFunctions.SaveToMultiPageTIFF(aBitmaps, FileName)
+			End If
+		Finally
+			For Each bmp As Bitmap In aBitmaps
+				If bmp IsNot Nothing Then bmp.Dispose()
+			Next
+		End Try
 		Return aBitmaps.Length - 1
 	End Function
 
@@ -579,6 +591,9 @@ Imports JalneVan.Filter
 			Else
 				WaitHandle.WaitAll(objResetThread)
 			End If
+			For Each objWait As WaitHandle In objResetThread
+				objWait.Close()
+			Next
 			RaiseEvent SaveAllComplete(Me, New EventArgs)
 		End If
 	End Sub
@@ -616,6 +631,9 @@ Imports JalneVan.Filter
 			Else
 				WaitHandle.WaitAll(objResetThread)
 			End If
+			For Each objWait As WaitHandle In objResetThread
+				objWait.Close()
+			Next
 			RaiseEvent PopulateAllComplete(Me, New EventArgs)
 		End If
 	End Sub
