@@ -83,8 +83,9 @@ Option Explicit On
         For Each row In ds.Tables(0).Rows
             iCount = iCount + 1
 
-            Add(New DocumentComment)
-            With Item(Count - 1)
+            Dim newComment As New DocumentComment
+            Add(newComment)
+            With newComment
 
                 If FBFunctions.IsValidColumn(row, "DocumentID") Then .DocumentID = CType(row("DocumentID"), Int64)
                 If FBFunctions.IsValidColumn(row, "DocumentCommentID") Then .DocumentCommentID = CType(row("DocumentCommentID"), Int64)
