@@ -157,7 +157,7 @@ Public Class DocumentConverter
 		fbFilter.LastViewFrom = fbomFilter.LastViewFrom
 		fbFilter.LastViewTo = fbomFilter.LastViewTo
 		fbFilter.LockedBy = fbomFilter.LockedByUserID
-		fbFilter.LoggedInUser = fbomFilter.LockedByUserID
+		fbFilter.LoggedInUser = fbomFilter.LoggedInUserID
 		' Only entries that parse are kept, in their original order, and duplicates are kept as
 		' well. The parse result passed to TryParse is discarded, so each kept entry is parsed a
 		' second time. A null source list throws, and an empty one gives an empty list.
