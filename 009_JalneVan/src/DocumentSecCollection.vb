@@ -137,9 +137,9 @@
         For Each myItem In ds.Tables(0).Rows
 
             x = x + 1
-            Me.Add(New DocumentSec)
+            obj = New DocumentSec
+            Me.Add(obj)
 
-            obj = Me.Item(Me.Count - 1)
 
             With obj
 
