@@ -204,6 +204,7 @@ Public Class DocumentSig
             Return m_HelloSignRequestID
         End Get
         Set(value As String)
+            If m_SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange Then m_SyncFlag = FBEnumerations.ObjectSyncFlag.Edit
             m_HelloSignRequestID = value
         End Set
     End Property
@@ -280,6 +281,7 @@ Public Class DocumentSig
 
             ' --- Read data ---
             m_BinaryData = GetByteData(Me, 0, Nothing)
+            Return True
 
         Catch ex As Exception
 
