@@ -137,9 +137,11 @@ Public Class DocumentSigCollection
         For Each myItem In ds.Tables(0).Rows
 
             x = x + 1
-            Me.Add(New DocumentSig)
+            obj = New DocumentSig
+            Me.Add(obj)
 
-            obj = Me.Item(Me.Count - 1)
+            ' A row whose add was cancelled by an ItemAdded handler is skipped.
+            If Me.Count = 0 OrElse Me.List.Item(Me.Count - 1) IsNot obj Then Continue For
 
             With obj
 
