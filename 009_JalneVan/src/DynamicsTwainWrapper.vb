@@ -154,6 +154,7 @@ Public Class DynamicsTwainWrapper
     ''' </summary>
     Public Function OnPostTransfer(ByVal bit As Drawing.Bitmap, ByVal info As String) As Boolean Implements IAcquireCallback.OnPostTransfer
         'Dynamic gives the bitmap object
+        Dim raisedImage As Drawing.Bitmap = Nothing
         Try
             m_ImageCore.IO.LoadImage(bit)
 
@@ -162,10 +163,15 @@ Public Class DynamicsTwainWrapper
             args.ScannedImage = m_ImageCore.ImageBuffer.GetBitmap(m_ImageCore.ImageBuffer.CurrentImageIndexInBuffer)
             ' The bitmap is disposed once the handlers return, so a handler that keeps the image
             ' must copy it first.
+            raisedImage = args.ScannedImage
             RaiseEvent PageScanned(Me, args)
             'FB-2339 Dispose bitmap to unlock the files on image. 
             args.ScannedImage.Dispose()
         Catch ex As Exception
+            If raisedImage IsNot Nothing Then
+                raisedImage.Dispose()
+                RaiseEvent ScanError(appTitle & ":  Error in Transfer Image -  " & ex.Message)
+            Else
             ' Retries from the buffer, so a page that was loaded before the failure can still be
             ' reported.
             Try
@@ -176,8 +182,9 @@ Public Class DynamicsTwainWrapper
             Catch exp As Exception
                 RaiseEvent ScanError(appTitle & ":  Error in Transfer Image -  " & exp.Message)
             End Try
+            End If
         End Try
-
+        Return True
     End Function
 
     Public Sub OnPreAllTransfers() Implements IAcquireCallback.OnPreAllTransfers
