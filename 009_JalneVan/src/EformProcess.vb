@@ -19,10 +19,14 @@ Imports System.Xml.Serialization
             Return m_Steps
         End Get
         Set(value As EformProcessStepCollection)
-            ' Assigning a new collection does not wire it. Items_ItemAdded stays attached to
-            ' the previous collection until WireCollections runs again.
+            ' Assigning a new collection wires it and moves Items_ItemAdded off the previous one.
+            If m_Steps IsNot Nothing Then
+                RemoveHandler m_Steps.ItemAdded, AddressOf Items_ItemAdded
+            End If
             m_Steps = value
-
+            If m_Steps IsNot Nothing Then
+                WireCollections()
+            End If
         End Set
     End Property
     Public Property ProjectID() As Long
