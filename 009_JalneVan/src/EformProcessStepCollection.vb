@@ -94,10 +94,11 @@ Public Class EformProcessStepCollection
          iCount += 1
 
          'populate our base info
-         Add(New EformProcessStep)
+         Dim NewStep As EformProcessStep = New EformProcessStep
+         Add(NewStep)
 
-         ' Relies on Add having appended the new step as the last item.
-         With Me(Count - 1)
+         ' Works on the step just created, whether or not a handler kept it out of the list.
+         With NewStep
 
             If FBFunctions.IsValidColumn(dr, "EformProcessStepID") Then
                .EformProcessStepID = CType(dr("EformProcessStepID"), Long)
