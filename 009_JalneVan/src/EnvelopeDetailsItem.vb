@@ -1,6 +1,6 @@
 Public Class EnvelopeDetailsItem
 
-    Protected Overrides Sub OnLoad(e As EventArgs)
+    Protected Overrides Sub OnLoad(e As System.EventArgs)
         ' Requires Parent to be set before loading.
         Me.Width = Parent.Width - 25
         ' Height 0 means no height limit; only width is capped.
