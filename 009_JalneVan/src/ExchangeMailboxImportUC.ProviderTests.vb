@@ -42,7 +42,7 @@ Partial Public Class ExchangeMailboxImportUC
         frm.Show()
         Dim itm As ListViewItem = frm.ListView1.Items.Add("Connect to mail", "Question")
 
-        Dim imapClient As New Aspose.Email.Clients.Imap.ImapClient(txtIMAPMailServer.Text, txtIMAPUserName.Text, txtIMAPPassword.Text)
+        Using imapClient As New Aspose.Email.Clients.Imap.ImapClient(txtIMAPMailServer.Text, txtIMAPUserName.Text, txtIMAPPassword.Text)
         Try
             imapClient.Port = 993
             imapClient.SecurityOptions = Aspose.Email.Clients.SecurityOptions.SSLImplicit
@@ -52,18 +52,24 @@ Partial Public Class ExchangeMailboxImportUC
             Exit Sub
         End Try
 
-        itm.SubItems.Add("Passed")
-        itm.ImageKey = "Pass"
-
         Dim MailBoxFolders As New List(Of String)
         Dim blnFolderFound As Boolean = False
         Dim importFolder As Aspose.Email.Clients.Imap.ImapFolderInfo = Nothing
 
         ' Each top-level folder name is handed to GetAllFolders, which adds names into
         ' MailBoxFolders. The combo selection is matched against this list below.
-        For Each folder As Aspose.Email.Clients.Imap.ImapFolderInfo In imapClient.ListFolders()
-            GetAllFolders(folder.Name, imapClient, MailBoxFolders)
-        Next
+        Try
+            For Each folder As Aspose.Email.Clients.Imap.ImapFolderInfo In imapClient.ListFolders()
+                GetAllFolders(folder.Name, imapClient, MailBoxFolders)
+            Next
+        Catch ex As Exception
+            itm.SubItems.Add(ex.Message)
+            itm.ImageKey = "Fail"
+            Exit Sub
+        End Try
+
+        itm.SubItems.Add("Passed")
+        itm.ImageKey = "Pass"
 
         itm = frm.ListView1.Items.Add("Finding Folder to import emails from", "Question")
         Try
@@ -147,7 +153,7 @@ Partial Public Class ExchangeMailboxImportUC
                 Dim messagesList As Aspose.Email.Clients.Imap.ImapMessageInfoCollection = imapClient.ListMessages()
                 Dim cnt As Integer = 1
                 For Each messageInfo As Aspose.Email.Clients.Imap.ImapMessageInfo In messagesList
-                    If cnt = 10 Then
+                    If cnt > 10 Then
                         Exit For
                     End If
                     Dim mailMessage As Aspose.Email.MailMessage = imapClient.FetchMessage(messageInfo.SequenceNumber)
@@ -171,6 +177,7 @@ Partial Public Class ExchangeMailboxImportUC
         End Try
         itm.SubItems.Add("Passed")
         itm.ImageKey = "Pass"
+        End Using
     End Sub
 
     Private Sub rdIMAPImportInbox_CheckedChanged(sender As Object, e As EventArgs) Handles rdIMAPImportInbox.CheckedChanged
@@ -288,6 +295,7 @@ Partial Public Class ExchangeMailboxImportUC
         Dim popClient As New Aspose.Email.Clients.Pop3.Pop3Client
         Dim itm As ListViewItem = frm.ListView1.Items.Add("Connect to mail", "Question")
         Try
+            popClient.Dispose()
             popClient = New Aspose.Email.Clients.Pop3.Pop3Client(txtPOPMailServer.Text, txtPOPUserName.Text, txtPOPPassword.Text)
             popClient.Port = 995
             If chkPOPSSL.Checked = True Then
@@ -296,6 +304,7 @@ Partial Public Class ExchangeMailboxImportUC
         Catch ex As Exception
             itm.SubItems.Add(ex.Message)
             itm.ImageKey = "Fail"
+            popClient.Dispose()
             Exit Sub
         End Try
 
@@ -327,8 +336,10 @@ Partial Public Class ExchangeMailboxImportUC
         Catch ex As Exception
             itm.SubItems.Add(ex.Message)
             itm.ImageKey = "Fail"
+            popClient.Dispose()
             Exit Sub
         End Try
+        popClient.Dispose()
         itm.SubItems.Add("Passed")
         itm.ImageKey = "Pass"
     End Sub
@@ -411,12 +422,12 @@ Partial Public Class ExchangeMailboxImportUC
                 End If
 
                 ' The loop checks, ignoring case, that the saved folder is still among the listed
-                ' folders before the saved name is put into the combo box.
+                ' folders before the matching listed name is put into the combo box.
                 If m_IMAPRestoreImportFolder = IMAPImportType.ImportMailBoxFolder And Not String.IsNullOrEmpty(m_IMAPRestoreIMailBoxFolder) Then
                     For ctr As Integer = 0 To MailBoxFolders.Count - 1
                         Dim val As String = MailBoxFolders.Item(ctr)
                         If String.Compare(val, m_IMAPRestoreIMailBoxFolder, True) = 0 Then
-                            cmbIMAPYMailboxFolder.SelectedItem = m_IMAPRestoreIMailBoxFolder
+                            cmbIMAPYMailboxFolder.SelectedItem = val
                             Exit For
                         End If
                     Next
@@ -428,7 +439,7 @@ Partial Public Class ExchangeMailboxImportUC
                     For ctr As Integer = 0 To MailBoxFolders.Count - 1
                         Dim val As String = MailBoxFolders.Item(ctr)
                         If String.Compare(val, m_IMAPRestoreMMailBoxFolder, True) = 0 Then
-                            cmbIMAPYMoveToMailBoxFolder.SelectedItem = m_IMAPRestoreMMailBoxFolder
+                            cmbIMAPYMoveToMailBoxFolder.SelectedItem = val
                             Exit For
                         End If
                     Next
@@ -488,18 +499,24 @@ Partial Public Class ExchangeMailboxImportUC
             Exit Sub
         End Try
 
-        itm.SubItems.Add("Passed")
-        itm.ImageKey = "Pass"
-
         Dim MailBoxFolders As New List(Of String)
         Dim blnFolderFound As Boolean = False
         Dim importFolder As Aspose.Email.Clients.Imap.ImapFolderInfo = Nothing
 
         ' Each top-level folder name is handed to GetAllFolders, which adds names into
         ' MailBoxFolders. The combo selection is matched against this list below.
-        For Each folder As Aspose.Email.Clients.Imap.ImapFolderInfo In imapClient.ListFolders()
-            GetAllFolders(folder.Name, imapClient, MailBoxFolders)
-        Next
+        Try
+            For Each folder As Aspose.Email.Clients.Imap.ImapFolderInfo In imapClient.ListFolders()
+                GetAllFolders(folder.Name, imapClient, MailBoxFolders)
+            Next
+        Catch ex As Exception
+            itm.SubItems.Add(ex.Message)
+            itm.ImageKey = "Fail"
+            Exit Sub
+        End Try
+
+        itm.SubItems.Add("Passed")
+        itm.ImageKey = "Pass"
 
         itm = frm.ListView1.Items.Add("Finding Folder to import emails from", "Question")
         Try
@@ -581,7 +598,7 @@ Partial Public Class ExchangeMailboxImportUC
                 Dim messagesList As Aspose.Email.Clients.Imap.ImapMessageInfoCollection = imapClient.ListMessages()
                 Dim cnt As Integer = 1
                 For Each messageInfo As Aspose.Email.Clients.Imap.ImapMessageInfo In messagesList
-                    If cnt = 10 Then
+                    If cnt > 10 Then
                         Exit For
                     End If
                     Dim mailMessage As Aspose.Email.MailMessage = imapClient.FetchMessage(messageInfo.SequenceNumber)
