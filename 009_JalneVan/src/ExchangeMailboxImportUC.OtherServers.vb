@@ -151,7 +151,7 @@ Partial Public Class ExchangeMailboxImportUC
                         ' the list unselected.
                         For k = 0 To BoxList.Count - 1
                             If String.Compare(BoxList(k), m_IMAPRestoreIMailBoxFolder, True) = 0 Then
-                                cmbIMAPOMailboxFolder.SelectedItem = m_IMAPRestoreIMailBoxFolder
+                                cmbIMAPOMailboxFolder.SelectedItem = BoxList(k)
                                 Exit For
                             End If
                         Next
@@ -160,7 +160,7 @@ Partial Public Class ExchangeMailboxImportUC
                     If m_IMAPRestoreMoveToFolder = IMAPMoveToType.MoveToMailboxFolder And Not String.IsNullOrEmpty(m_IMAPRestoreMMailBoxFolder) Then
                         For k = 0 To BoxList.Count - 1
                             If String.Compare(BoxList(k), m_IMAPRestoreMMailBoxFolder, True) = 0 Then
-                                cmbIMAPOMoveToMailBoxFolder.SelectedItem = m_IMAPRestoreMMailBoxFolder
+                                cmbIMAPOMoveToMailBoxFolder.SelectedItem = BoxList(k)
                                 Exit For
                             End If
                         Next
@@ -170,6 +170,8 @@ Partial Public Class ExchangeMailboxImportUC
             Catch ex As Exception
                 MessageBox.Show(String.Format("Error Testing Settings: '{0}'", ex.Message), My.Resources.Email_Import_Process_Name)
                 Exit Sub
+            Finally
+                IMAPClient.Dispose()
             End Try
             ' The option groups are enabled only after a successful listing. The Catch exits
             ' first, so a failed test leaves them disabled.
@@ -206,7 +208,7 @@ Partial Public Class ExchangeMailboxImportUC
             frmTests.Show()
             Dim lvItem As ListViewItem
             lvItem = frmTests.ListView1.Items.Add("Connect to mail", "Question")
-            Dim IMAPClient As New ImapClient(txtIMAPOMailServer.Text, txtIMAPOUserName.Text, txtIMAPOPassword.Text)
+            Using IMAPClient As New ImapClient(txtIMAPOMailServer.Text, txtIMAPOUserName.Text, txtIMAPOPassword.Text)
             Try
                 IMAPClient.Port = Convert.ToInt32(txtIMAPOPort.Text)
                 If chkIMAPOSSL.Checked Then
@@ -227,9 +229,15 @@ Partial Public Class ExchangeMailboxImportUC
             Dim foundMailbox As Boolean = False
             ' Folder names are collected into BoxList here, and both folder-lookup steps below
             ' match against this list.
-            For Each objFolder As ImapFolderInfo In IMAPClient.ListFolders
-                GetAllFolders(objFolder.Name, IMAPClient, BoxList)
-            Next
+            Try
+                For Each objFolder As ImapFolderInfo In IMAPClient.ListFolders
+                    GetAllFolders(objFolder.Name, IMAPClient, BoxList)
+                Next
+            Catch ex As Exception
+                lvItem.SubItems(1).Text = ex.Message
+                lvItem.ImageKey = "Fail"
+                Exit Sub
+            End Try
 
             lvItem = frmTests.ListView1.Items.Add("Finding Folder to import emails from", "Question")
             Try
@@ -330,6 +338,7 @@ Partial Public Class ExchangeMailboxImportUC
                 lvItem.SubItems.Add("Passed")
                 lvItem.ImageKey = "Pass"
             End If
+            End Using
         End If
     End Sub
     ''' <summary>
@@ -371,6 +380,8 @@ Partial Public Class ExchangeMailboxImportUC
             Catch ex As Exception
                 MessageBox.Show(String.Format("Error Testing Settings: '{0}'", ex.Message), My.Resources.Email_Import_Process_Name)
                 Exit Sub
+            Finally
+                POPClient.Dispose()
             End Try
             ' As with IMAP, the option groups stay disabled until a test succeeds.
             gbPOPO1.Enabled = True
@@ -404,6 +415,7 @@ Partial Public Class ExchangeMailboxImportUC
             Dim POPClient As New Aspose.Email.Clients.Pop3.Pop3Client
             lvItem = frmTests.ListView1.Items.Add("Connect to mail", "Question")
             Try
+                POPClient.Dispose()
                 POPClient = New Aspose.Email.Clients.Pop3.Pop3Client(txtPOPOMailServer.Text, txtPOPOUserName.Text, txtPOPOPassword.Text)
                 POPClient.Port = Convert.ToInt32(txtPOPOPort.Text)
                 If chkPOPOSSL.Checked Then
@@ -412,6 +424,7 @@ Partial Public Class ExchangeMailboxImportUC
             Catch ex As Exception
                 lvItem.SubItems.Add(ex.Message)
                 lvItem.ImageKey = "Fail"
+                POPClient.Dispose()
                 Exit Sub
             End Try
             lvItem.SubItems.Add("Passed")
@@ -440,6 +453,8 @@ Partial Public Class ExchangeMailboxImportUC
                 lvItem.SubItems.Add(ex.Message)
                 lvItem.ImageKey = "Fail"
                 Exit Sub
+            Finally
+                POPClient.Dispose()
             End Try
             lvItem.SubItems.Add("Passed")
             lvItem.ImageKey = "Pass"
