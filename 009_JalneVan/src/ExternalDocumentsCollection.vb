@@ -113,12 +113,11 @@ Option Explicit On
         For Each row As DataRow In ds.Tables(0).Rows
             iCount = iCount + 1
             'Create a new external document and add it to the collection
-            Add(New ExternalDocument)
+            Dim NewDoc As New ExternalDocument
+            Add(NewDoc)
 
-            ' Item(Count - 1) is the object just added, but only while no ItemAdded handler
-            ' cancels the add.
-            With Item(Count - 1)
-                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
+            ' NewDoc is the object just added, unless an ItemAdded handler cancelled the add.
+            With NewDoc
                 If FBFunctions.IsValidColumn(row, "ExternalDocID") Then .ExternalDocID = CType(row("ExternalDocID"), Int64)
                 If FBFunctions.IsValidColumn(row, "UserID") Then .UserID = CType(row("UserID"), Int64)
                 If FBFunctions.IsValidColumn(row, "DocumentID") Then .DocumentID = CType(row("DocumentID"), Int64)
@@ -130,6 +129,7 @@ Option Explicit On
                 If FBFunctions.IsValidColumn(row, "Status") Then .Status = CInt(row("Status"))
                 If FBFunctions.IsValidColumn(row, "FileID") Then .FileID = CType(row("FileID"), Int64)
                 If FBFunctions.IsValidColumn(row, "SecurityUser") Then .SecurityUser = CType(row("SecurityUser"), Int64)
+                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
             End With
 
         Next row
