@@ -165,16 +165,17 @@ Partial Public Class FBFunctions
             Next x
 
             'send the e-mail
-            .Send()
-
-            'remove the temporary files
-            For x = 1 To UBound(paths)
-                ' Deletion happens only after Send returns; if Send throws, the packaged files
-                ' stay on disk.
-                If (System.IO.File.Exists(paths(x))) Then
-                    My.Computer.FileSystem.DeleteFile(paths(x))
-                End If
-            Next x
+            Try
+                .Send()
+            Finally
+                'remove the temporary files
+                For x = 1 To UBound(paths)
+                    ' Deletion runs after Send, whether Send returns or throws.
+                    If (System.IO.File.Exists(paths(x))) Then
+                        My.Computer.FileSystem.DeleteFile(paths(x))
+                    End If
+                Next x
+            End Try
 
             'cleanup
             InitMAPI = Nothing
@@ -202,10 +203,10 @@ Partial Public Class FBFunctions
             If entry.Length >= 3 Then
                 Dim strRecord As String = Divider.MasterSheetEntry
                 ' Placeholders match case-insensitively and every occurrence is replaced.
-                strRecord = Replace(strRecord, "<!--DATE-->", entry(0), 1, -1, CompareMethod.Text)
-                strRecord = Replace(strRecord, "<!--USER-->", entry(1), 1, -1, CompareMethod.Text)
+                strRecord = Replace(strRecord, "<!--DATE-->", System.Net.WebUtility.HtmlEncode(entry(0)), 1, -1, CompareMethod.Text)
+                strRecord = Replace(strRecord, "<!--USER-->", System.Net.WebUtility.HtmlEncode(entry(1)), 1, -1, CompareMethod.Text)
                 ' Only CRLF pairs become <BR>; a lone CR or LF is left as is.
-                strRecord = Replace(strRecord, "<!--TEXT-->", entry(2).Replace(vbCrLf, "<BR>"), 1, -1, CompareMethod.Text)
+                strRecord = Replace(strRecord, "<!--TEXT-->", System.Net.WebUtility.HtmlEncode(entry(2)).Replace(vbCrLf, "<BR>"), 1, -1, CompareMethod.Text)
                 strFullText += strRecord
             End If
         Next
@@ -287,13 +288,14 @@ Partial Public Class FBFunctions
         End If
 
         Try
-            Dim OLEKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\JalneVan\OLETypes")
-            If OLEKey IsNot Nothing Then
-                Dim Keys() As String = OLEKey.GetValueNames()
-                For Counter As Long = 0 To Keys.Length - 1
-                    Types.Add(Keys(CInt(Counter)))
-                Next
-            End If
+            Using OLEKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\JalneVan\OLETypes")
+                If OLEKey IsNot Nothing Then
+                    Dim Keys() As String = OLEKey.GetValueNames()
+                    For Counter As Long = 0 To Keys.Length - 1
+                        Types.Add(Keys(CInt(Counter)))
+                    Next
+                End If
+            End Using
         Catch ex As Exception
             'eat exception
         End Try
@@ -385,8 +387,9 @@ Partial Public Class FBFunctions
         Try
             ' When the extension has no OpenWithList key, OpenSubKey returns Nothing, the call
             ' throws, and an empty table is returned.
-            OpenWithEntries = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("." & Extension & "\OpenWithList").GetSubKeyNames()
-            Microsoft.Win32.Registry.ClassesRoot.Close()
+            Using OpenWithKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("." & Extension & "\OpenWithList")
+                OpenWithEntries = OpenWithKey.GetSubKeyNames()
+            End Using
         Catch ex As Exception
             Return retVal
         End Try
