@@ -148,6 +148,7 @@ Partial Public Class FBFunctions
             Dim WC As New WebClient
             WC.UploadFile(requestURL, TemplateFullPath)
         Catch ex As WebException
+            Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Nothing)
         Catch ex As Exception
             Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Nothing)
         End Try
@@ -173,8 +174,11 @@ Partial Public Class FBFunctions
             Engine.ApplyDeskew = Deskew
             Engine.ApplyDespeckle = Despeckle
             Engine.ApplyRotation = AutoRotate
-            Engine.OCRDocument(D)
-            Engine.CleanUpEngine()
+            Try
+                Engine.OCRDocument(D)
+            Finally
+                Engine.CleanUpEngine()
+            End Try
             RaiseEvent AutoOCRMessage("OCR Successfull.", -1)
             ' Blocks the calling thread for half a second between the success message and
             ' AUTOCLOSE, so listeners get the success text before the close request.
@@ -349,7 +353,7 @@ Partial Public Class FBFunctions
                                 If ParentProj.NewDocRouteAction <> FBEnumerations.DocumentRouteAction.First_Document_In_File Then
                                     Dim DocCreateTolerance As DateTime = DateTime.Now.AddSeconds(-30)
                                     'Only If this document is most recent do we allow a route..
-                                    If DateTime.Compare(MostRecentDocCreateDate, DocCreateTolerance) > 30 Then blnTemp = False
+                                    If DateTime.Compare(MostRecentDocCreateDate, DocCreateTolerance) > 0 Then blnTemp = False
                                 End If
 
                             Next
@@ -663,10 +667,11 @@ Partial Public Class FBFunctions
         ' The process ID is embedded in double quotes in the WQL filter. Example: 1234 gives
         ' ProcessID = "1234".
         Dim Query As String = "Select * from Win32_Process Where ProcessID = " & Chr(34) & processID & Chr(34)
-        Dim searcher As New ManagementObjectSearcher(Query)
+        Using searcher As New ManagementObjectSearcher(Query)
         Dim Retval As String
-        Dim ManObjCol As ManagementObjectCollection = searcher.Get()
+        Using ManObjCol As ManagementObjectCollection = searcher.Get()
         For Each P As ManagementObject In ManObjCol
+            Using P
             Dim Info() As String = New String() {String.Empty, String.Empty}
             ' GetOwner fills the array as {user, domain}, and a return value of 0 means
             ' success. Any other code skips this process object.
@@ -675,7 +680,10 @@ Partial Public Class FBFunctions
                 Retval = Info(1) + "\" + Info(0)
                 Return Retval
             End If
+            End Using
         Next
+        End Using
+        End Using
 
         ' Returned when no process matches the ID or GetOwner fails for every match.
         Return "NO OWNER"
