@@ -61,6 +61,7 @@ Partial Public Class FBFunctions
 					NewColumns.Add("ProjectName", "Project Name")
 					NewColumns.Add("FileID", "File ID")
 					If thisBusiness IsNot Nothing Then
+						Try
 						Dim thisProject As Project
 
 						thisProject = CType(thisBusiness.GetObjectItem(FBEnumerations.ObjectType.Project, lngProjectID), Project)
@@ -70,6 +71,8 @@ Partial Public Class FBFunctions
 							' makes "Field3" display under that field's name.
 							NewColumns.Add(String.Format("Field{0}", thisProject.Fields.KeyField.Number), thisProject.Fields.KeyField.Name)
 						End If
+						Catch
+						End Try
 					End If
 
 					NewColumns.Add("Action", "Action")
@@ -142,6 +145,7 @@ Partial Public Class FBFunctions
 				Catch ex As FBException
 					thisBusiness.LogException(FBEnumerations.ErrorCodes.AutomationEvent_Commit_Error,
 															ex, ex.StackTrace, DateTime.Now.ToString("MMddyyyyHHmmssfff"))
+					Throw
 				End Try
 
 			Case "FBREPORT_DOCACTIVITYMONITOR"
@@ -182,7 +186,7 @@ Partial Public Class FBFunctions
 				NewColumns.Add("DocEdit", "DocEdit")
 				NewColumns.Add("DocDelete", "DocDelete")
 				NewColumns.Add("DocSendRights", "DocSendRights")
-				NewColumns.Add("DocPrintRights ", "DocPrintRights")
+				NewColumns.Add("DocPrintRights", "DocPrintRights")
 				NewColumns.Add("DocExportRights", "DocExportRights")
 				NewColumns.Add("AllowTemporaryAnnotations", "Allow Temporary Annotations")
 				NewColumns.Add("AddAndSaveAnnotations", "Add/Save Annotations")
