@@ -277,7 +277,7 @@ Partial Public Class FBFunctions
          ' A due date of 1/1/1990 means none was set, and the wanted-by line is skipped.
          If Not req.DueDate = CDate("1/1/1990") Then
             sb.Append(vbCrLf)
-            sb.Append(String.Format(My.Resources.FBFunctions_BatchRequestMail_WantedBy, req.DueDate.ToShortDateString & " " & req.RequestDate.ToLongTimeString))
+            sb.Append(String.Format(My.Resources.FBFunctions_BatchRequestMail_WantedBy, req.DueDate.ToShortDateString & " " & req.DueDate.ToLongTimeString))
          End If
          sb.Append(vbCrLf)
          sb.Append(vbCrLf)
@@ -570,7 +570,7 @@ Partial Public Class FBFunctions
       'solve the problem about the string in lower case present in mm
       If dateFormatOverride.ToLower().Contains("mm") Then
          Dim st As String = dateFormatOverride.Substring(dateFormatOverride.ToLower().IndexOf("mm"), 2)
-         If st = "mm" Then
+         If st = "mm" AndAlso (dateFormatOverride.ToLower().IndexOf("h"c) < 0 OrElse dateFormatOverride.ToLower().IndexOf("mm") < dateFormatOverride.ToLower().IndexOf("h"c)) Then
             Dim r As New Regex(Regex.Escape("mm"))
             dateFormatOverride = r.Replace(dateFormatOverride, "MM", 1)
          End If
