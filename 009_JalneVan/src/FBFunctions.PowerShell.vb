@@ -158,13 +158,14 @@ Partial Public Class FBFunctions
 
     Dim AppendKey As New StringBuilder
 
-    AppendKey.Append(DateTime.Now.Year.ToString.PadLeft(4, "0"))
-    AppendKey.Append(DateTime.Now.Month.ToString.PadLeft(2, "0"))
-    AppendKey.Append(DateTime.Now.Day.ToString.PadLeft(2, "0"))
-    AppendKey.Append(DateTime.Now.Hour.ToString.PadLeft(2, "0"))
-    AppendKey.Append(DateTime.Now.Minute.ToString.PadLeft(2, "0"))
-    AppendKey.Append(DateTime.Now.Second.ToString.PadLeft(2, "0"))
-    AppendKey.Append(DateTime.Now.Millisecond.ToString.PadLeft(3, "0"))
+    Dim keyTime As DateTime = DateTime.Now
+    AppendKey.Append(keyTime.Year.ToString.PadLeft(4, "0"))
+    AppendKey.Append(keyTime.Month.ToString.PadLeft(2, "0"))
+    AppendKey.Append(keyTime.Day.ToString.PadLeft(2, "0"))
+    AppendKey.Append(keyTime.Hour.ToString.PadLeft(2, "0"))
+    AppendKey.Append(keyTime.Minute.ToString.PadLeft(2, "0"))
+    AppendKey.Append(keyTime.Second.ToString.PadLeft(2, "0"))
+    AppendKey.Append(keyTime.Millisecond.ToString.PadLeft(3, "0"))
 
     Return AppendKey.ToString
 
@@ -493,6 +494,8 @@ Partial Public Class FBFunctions
         Else
           pageCount = 1
         End If
+      Finally
+        If tiffBitmap IsNot Nothing Then tiffBitmap.Dispose()
       End Try
     End If
 
