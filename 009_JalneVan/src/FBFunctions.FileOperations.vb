@@ -84,6 +84,7 @@ Partial Public Class FBFunctions
             If Not processed Then
                 nFile.Delete()
                 destPath = String.Empty
+                Return String.Empty
             End If
 
             Return nFile.FileID.ToString
@@ -221,7 +222,7 @@ Partial Public Class FBFunctions
 
             For Each doc As Document In docs
                 ' A head document brings its set members with it. With isFirstDocMove the
-                ' whole set is moved. Otherwise only members whose ID text occurs in
+                ' whole set is moved. Otherwise only members whose ID is listed in
                 ' DocumentIDs are moved.
                 If doc.DocSetRole = FBEnumerations.DocSetRole.FirstDoc_Included Then
                     doc.DocSet.Fill()
@@ -230,7 +231,7 @@ Partial Public Class FBFunctions
                     For Each rDoc As Document In doc.DocSet
                         If Not isFirstDocMove Then
 
-                            If DocumentIDs.Contains(rDoc.DocumentID.ToString) Then
+                            If DocumentIDs.Split(","c).Select(Function(x) x.Trim).Contains(rDoc.DocumentID.ToString) Then
                                 reqSortOrder += 1
                                 rDoc.Status = targetDoc.Status
                                 rDoc.SortOrder = reqSortOrder
@@ -685,6 +686,7 @@ Partial Public Class FBFunctions
         Dim id As Long
         Dim ids As New List(Of Long)
         Dim docs As New DocumentCollection
+        Dim seenSubDividers As New HashSet(Of Long)
 
         Dim documentIdsArr As String() = documentIds.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
         For Each documentId As String In documentIdsArr
@@ -696,9 +698,10 @@ Partial Public Class FBFunctions
         dc.Filter.MultiIDs.AddRange(ids)
         business.GetCollection(dc)
         For Each d As Document In dc
-            ' A document in a subdivider is replaced by every document of that subdivider. Two
-            ' inputs from the same subdivider add its documents twice.
+            ' A document in a subdivider is replaced by every document of that subdivider. Each
+            ' subdivider's documents are added once, however many inputs come from it.
             If d.SubDividerID > 0 Then
+                If Not seenSubDividers.Add(d.SubDividerID) Then Continue For
                 Dim dc1 As New DocumentCollection
                 dc1.Filter.SubDividerID = d.SubDividerID
                 business.WireCollection(dc1)
