@@ -128,7 +128,11 @@ Partial Public Class FBFunctions
 
         Dim saveFiles = memoryFolder.GetFiles(True)
         For Each saveFile In saveFiles
-            files.Add(saveFile.Name, AddDocument(business, fileId, separator, divider, subDividerId, sort, New MFile(saveFile.OpenRead, "", saveFile.Name), documentDate))
+            Dim fileKey = saveFile.Name
+            If files.ContainsKey(fileKey) Then fileKey = saveFile.FullName
+            Using readStream = saveFile.OpenRead
+                files.Add(fileKey, AddDocument(business, fileId, separator, divider, subDividerId, sort, New MFile(readStream, "", saveFile.Name), documentDate))
+            End Using
         Next
 
         Return files
@@ -242,7 +246,8 @@ Partial Public Class FBFunctions
         Dim origDocName As String = String.Empty
 
         If useClientDocName Then
-            origDocName = fullName.Substring(0, fullName.LastIndexOf(".", StringComparison.Ordinal))
+            Dim dotIndex = fullName.LastIndexOf(".", StringComparison.Ordinal)
+            origDocName = If(dotIndex >= 0, fullName.Substring(0, dotIndex), fullName)
         End If
 
         origDocName = TruncateSpecialChar(origDocName)
@@ -377,7 +382,7 @@ Partial Public Class FBFunctions
         For Each sheet In workbook.Worksheets
             Dim regex As New Regex("\$\$.+\$\$")
             Dim allCells = sheet.Cells.Cast(Of Cell)()
-            Dim tagCell = allCells.FirstOrDefault(Function(c) regex.IsMatch(c.Value.ToString()))
+            Dim tagCell = allCells.FirstOrDefault(Function(c) regex.IsMatch(Convert.ToString(c.Value)))
             Dim field_value As String = String.Empty
 
             Do While (tagCell IsNot Nothing)
@@ -403,7 +408,7 @@ Partial Public Class FBFunctions
 
                 tagCell.PutValue(workValue)
 
-                tagCell = allCells.FirstOrDefault(Function(c) regex.IsMatch(c.Value.ToString()))
+                tagCell = allCells.FirstOrDefault(Function(c) regex.IsMatch(Convert.ToString(c.Value)))
             Loop
         Next
 
@@ -456,7 +461,7 @@ Partial Public Class FBFunctions
                     Dim field_value As String = formField.Result
 
                     If formField.Type <> Aspose.Words.Fields.FieldType.FieldFormCheckBox Then
-                        For Each fbefData In eformData
+                        For Each fbefData In If(eformData, New List(Of Document.FBEFData))
                             Dim identified As Boolean = False
 
                             If field_value.ToUpper = "$$" + fbefData.FieldName.ToUpper + "$$" OrElse FormFieldName = fbefData.FieldName.ToUpper Then
@@ -471,7 +476,7 @@ Partial Public Class FBFunctions
                             Exit For
                         Next
                     Else
-                        For Each fbefData In eformData
+                        For Each fbefData In If(eformData, New List(Of Document.FBEFData))
                             If FormFieldName = fbefData.FieldName.ToUpper Then
                                 If fbefData.FieldValue = "1" OrElse fbefData.FieldValue.ToUpper = "TRUE" Then
                                     formField.Checked = True

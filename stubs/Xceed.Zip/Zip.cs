@@ -115,6 +115,7 @@ namespace Xceed.FileSystem
     public abstract class AbstractFile
     {
         public abstract string Name { get; }
+        public abstract string FullName { get; }
         public abstract Stream OpenRead();
         /// <summary>Hands the file's content to an action as a read/write stream and keeps what it writes.</summary>
         internal abstract void Update(Action<Stream> change);
@@ -133,7 +134,7 @@ namespace Xceed.FileSystem
     public class DiskFile : AbstractFile
     {
         public DiskFile(string fullName) { FullName = fullName; }
-        private string FullName { get; }
+        public override string FullName { get; }
         public override string Name => Path.GetFileName(FullName);
         public bool Exists => File.Exists(FullName);
         public override Stream OpenRead() => File.OpenRead(FullName);
@@ -150,6 +151,7 @@ namespace Xceed.FileSystem
         private readonly Stream _stream;
         public StreamFile(Stream stream) { _stream = stream; }
         public override string Name => "";
+        public override string FullName => "";
         public override Stream OpenRead()
         {
             if (_stream.CanSeek) _stream.Position = 0;
@@ -165,7 +167,7 @@ namespace Xceed.FileSystem
     {
         private byte[] _data;
         internal MemoryFile(string name, byte[] data) { FullName = name; _data = data; }
-        private string FullName { get; }
+        public override string FullName { get; }
         public override string Name => Path.GetFileName(FullName);
         public override Stream OpenRead() => new MemoryStream(_data, false);
         internal override void Update(Action<Stream> change)
