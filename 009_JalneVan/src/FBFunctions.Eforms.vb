@@ -70,6 +70,7 @@ Partial Public Class FBFunctions
             UserCollection.Filter = New JalneVan.Filter.UserFilter
             UserCollection.Filter.DisplayName = username
             business.GetCollection(UserCollection)
+            If UserCollection.Count = 0 Then Return username
             Return UserCollection(0).GetDisplayName
         End Using
     End Function
@@ -651,7 +652,11 @@ Partial Public Class FBFunctions
     ''' has Anonymous or AnonymousWithPassword security.
     ''' </summary>
     Public Shared Function GetParentPublishedChildWebFormList(ByVal business As BaseBusiness, ByVal projectID As Int64) As List(Of Eform)
-        Dim AllForms As EformCollection = GetVisibleEformList(business, projectID)
+        Dim AllForms As New EformCollection
+        AllForms.Filter.ProjectID = projectID
+        AllForms.Filter.Cache = False
+        AllForms.Filter.UsageType = FBEnumerations.EformUsageType.Submission
+        business.GetCollection(AllForms)
 
         Dim badEForms As New List(Of Eform)
 
