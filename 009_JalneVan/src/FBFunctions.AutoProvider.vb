@@ -534,6 +534,7 @@ Partial Public Class FBFunctions
                         ' GetValue returns Nothing when the value is absent, which leaves DSNDir
                         ' Nothing for String.IsNullOrEmpty below to catch.
                         DSNDir = objRegKey.GetValue("DefaultDSNDir")
+                        objRegKey.Close()
                     End If
                     ' HKLM is read only when the HKCU key is missing. If the HKCU key exists but
                     ' DefaultDSNDir is absent or blank, the check below throws without trying
@@ -543,6 +544,7 @@ Partial Public Class FBFunctions
                         objRegKey = HKLM.OpenSubKey("Software\ODBC\ODBC.INI\ODBC File DSN")
                         If Not objRegKey Is Nothing Then
                             DSNDir = objRegKey.GetValue("DefaultDSNDir")
+                            objRegKey.Close()
                         End If
                     End If
                 Catch laE As Exception
