@@ -137,7 +137,7 @@ Partial Public Class FBFunctions
 
     Public Shared Function GetDocumentRangeByFileID(ByVal Business As Business.Standard, ByVal FileID As Long, ByVal rangeBegin As Long,
                                                     ByVal rangeLength As Long, sort As String) As DocumentCollection
-        Using documents As New DocumentCollection
+        Dim documents As New DocumentCollection
             ' All filter fields must be set before GetCollection, which reads them to load only
             ' this page of the folder.
             documents.Filter.FileID = FileID
@@ -169,7 +169,6 @@ Partial Public Class FBFunctions
             End Using
 
             Return documents
-        End Using
     End Function
 
     Public Shared Function SortDocumentsBySeparatorAndDivider(documents As DocumentCollection, dividers As DividerCollection,
