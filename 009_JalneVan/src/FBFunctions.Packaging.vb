@@ -336,9 +336,9 @@ Partial Public Class FBFunctions
         ' last dot onward is appended. For example, a 150-character name ending in ".pdf" becomes
         ' 100 + 4 = 104 characters.
         If InName.Length > 105 Then
-            ' A name whose first dot is at position 0, or that has no dot, is cut to 100
-            ' characters with no extension kept.
-            If InName.IndexOf(".") > 0 Then
+            ' A name whose first dot is at position 0, that has no dot, or whose last dot lies
+            ' within the first 100 characters, is cut to 100 characters with no extension kept.
+            If InName.IndexOf(".") > 0 AndAlso InName.LastIndexOf(".") >= 100 Then
                 InName = InName.Substring(0, 100) & InName.Substring(InName.LastIndexOf("."))
             Else
                 InName = InName.Substring(0, 100)
