@@ -189,7 +189,14 @@ Partial Public Class FBFunctions
 
                             Try
                                 SkipLogEntry(doc)
+                                Dim attachments As New List(Of Annotation)
+                                For Each annot As Annotation In doc.Annotations
+                                    If annot.AnnotationID = 0 Then attachments.Add(annot)
+                                Next
                                 doc.PopulateDocument(includeAnnotations)
+                                For Each annot As Annotation In attachments
+                                    doc.Annotations.Add(annot)
+                                Next
                             Catch ex As Exception
                                 Dim fbException As New FBException(FBEnumerations.ErrorCodes.Document_Load_Error, ex, Nothing)
                             End Try
@@ -206,12 +213,12 @@ Partial Public Class FBFunctions
                                 ' pages.
                                 images = listTIFFs.Where(Function(d) d.FileID = currentFile.FileID).ToList()
                                 If Not images.Any() Then Continue For
-                                key = currentFile.KeyVisualValue
-                                If key = "" Then key = currentFile.KeyValue
-                                key += String.Format("({0})", currentFile.FileID)
+                                Dim fileKey As String = currentFile.KeyVisualValue
+                                If fileKey = "" Then fileKey = currentFile.KeyValue
+                                fileKey += String.Format("({0})", currentFile.FileID)
                                 ' The previous separator and divider names are used raw here, not
                                 ' normalized like the names built below.
-                                tempPDFFName = MakeDirCompatible(key & IIf(prevSeparatorName <> "", " - ", "") & prevSeparatorName & _
+                                tempPDFFName = MakeDirCompatible(fileKey & IIf(prevSeparatorName <> "", " - ", "") & prevSeparatorName & _
                                 IIf(prevDividerName <> "", " - ", "") & prevDividerName & ".PDF")
                                 SavetoPDF(images, System.IO.Path.Combine(System.IO.Path.GetTempPath, tempPDFFName), includeAnnotations)
 
@@ -239,6 +246,8 @@ Partial Public Class FBFunctions
 
                     End If
                     merge = False
+                    prevSeparatorName = separatorName
+                    prevDividerName = dividerName
 
                     '' Make names for files to save documents.
                     PDFFName = MakeDirCompatible(key & IIf(sepDirPart <> "", " - ", "") & sepDirPart & _
@@ -279,6 +288,11 @@ Partial Public Class FBFunctions
                             fbDocument = d
                         End If
                     End If
+
+                    ' This row is built before this page's outputs are recorded, after any earlier
+                    ' group was written. A merged group written at the next boundary pairs with
+                    ' the row of its last page.
+                    CSVLine = MakeCSVLine(project, docFile, fbDocument)
 
                     ''  if document is Tiff add it in list to make single PDF later.
                     If fbDocument.IsImage AndAlso fbDocument.IsTIFF Then
@@ -334,7 +348,7 @@ Partial Public Class FBFunctions
                         Dim tl As New List(Of Document)()
                         tl.Add(fbDocument)
                         '' Create multipage tiff with annotation
-                        Dim FileName = [String].Format("{0}-{1}.TIFF", fbDocument.Divider, fbDocument.DocumentID)
+                        Dim FileName = MakeDirCompatible([String].Format("{0}-{1}.TIFF", fbDocument.Divider, fbDocument.DocumentID))
                         Dim fullFileName = SaveToMultiPageTIFFwithAnnotation(tl, Path.Combine(Path.GetTempPath, FileName))
                         ' Create image document from the tiff.
                         Dim d As Document = CType(fbDocument.Clone(), Document)
@@ -353,10 +367,6 @@ Partial Public Class FBFunctions
                         End If
                     End If
 
-                    ' This row is built after this page's outputs have been recorded. The next
-                    ' append, including a merged group written at the next boundary, pairs with
-                    ' this page's row.
-                    CSVLine = MakeCSVLine(project, docFile, fbDocument)
                 End If
             End If
 
