@@ -561,6 +561,7 @@ Partial Public Class FBFunctions
                         ' The TIFF is rewritten into a stream, and that stream feeds both the
                         ' Bitmap and the PDF image.
                         EvraLin.TIFF.Write(imgTiff, stream)
+                        stream.Position = 0
 
                         BITMAP = New Bitmap(stream)
 
@@ -593,6 +594,7 @@ Partial Public Class FBFunctions
 
                         BITMAP.Dispose()
 
+                        stream.Position = 0
                         imgTiff = Nothing
                     ElseIf "JPG, JPEG".Contains(document.Extension) Then
 
