@@ -333,8 +333,10 @@ Partial Public Class FBFunctions
                         bitdepth1bit = True
                         Exit For
                     End If
+                    abit.Dispose() : abit = Nothing
                 End If
             Next
+            If abit IsNot Nothing Then abit.Dispose() : abit = Nothing
 
             Dim myEncoderInfo = FBImaging.GetEncoderInfo("image/tiff")
             EncoderParams = New System.Drawing.Imaging.EncoderParameters(2)
@@ -447,9 +449,10 @@ Partial Public Class FBFunctions
                             End Using
 
                         Catch ex As Exception
-                            ' A rendering failure is reported through HandleError and not
-                            ' rethrown. The loop then reads whatever abit already holds.
+                            ' A rendering failure is reported through HandleError and then
+                            ' rethrown.
                             HandleError(ex, "Error exporting with annotation")
+                            Throw
                         End Try
                     Else
                         abit = doc.GetBITMAP(False)
@@ -465,7 +468,9 @@ Partial Public Class FBFunctions
                     bitdepth1bit = True
                     Exit For
                 End If
+                abit.Dispose() : abit = Nothing
             Next
+            If abit IsNot Nothing Then abit.Dispose() : abit = Nothing
 
             Dim myEncoderInfo = FBImaging.GetEncoderInfo("image/tiff")
             EncoderParams = New System.Drawing.Imaging.EncoderParameters(2)
@@ -536,6 +541,8 @@ Partial Public Class FBFunctions
 
         Catch ex As Exception
             Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Nothing)
+        Finally
+            If x IsNot Nothing Then x.Dispose()
         End Try
 
         bFile = ms.ToArray
@@ -561,8 +568,9 @@ Partial Public Class FBFunctions
             ' once more. A second failure propagates.
             cyviFen = EvraLin.TIFF.Read(Docs(0).BinaryData)
         Catch ex As Exception
+            Dim recoded As Byte() = Compression(Docs(0)).ToArray
             Docs(0).BinaryData = Nothing
-            Docs(0).BinaryData = Compression(Docs(0)).ToArray
+            Docs(0).BinaryData = recoded
             cyviFen = EvraLin.TIFF.Read(Docs(0).BinaryData)
         End Try
 
@@ -619,6 +627,7 @@ Partial Public Class FBFunctions
         End If
 
         Dim [dim] As New FrameDimension(bitPage.FrameDimensionsList(0))
+        Dim frameCount As Integer = bitPage.GetFrameCount([dim])
 
         Dim m1 As New IO.MemoryStream
         Dim myEncoderInfo = FBImaging.GetEncoderInfo("image/tiff")
@@ -633,6 +642,21 @@ Partial Public Class FBFunctions
             EncoderParams.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Compression, EncoderValue.CompressionLZW)
         End If
         bitPage.Save(m1, myEncoderInfo, EncoderParams)
+        If frameCount > 1 Then
+            ' Each later frame is encoded on its own and joined through the TIFF library.
+            Dim allPages As EvraLin.Models.Document = EvraLin.TIFF.Read(m1.ToArray)
+            For i As Integer = 1 To frameCount - 1
+                bitPage.SelectActiveFrame([dim], i)
+                EncoderParams.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Compression, If(bitPage.PixelFormat = Imaging.PixelFormat.Format1bppIndexed, EncoderValue.CompressionCCITT4, EncoderValue.CompressionLZW))
+                Using mPage As New IO.MemoryStream
+                    bitPage.Save(mPage, myEncoderInfo, EncoderParams)
+                    EvraLin.TIFF.Append(allPages, EvraLin.TIFF.Read(mPage.ToArray))
+                End Using
+            Next i
+            m1 = New IO.MemoryStream
+            EvraLin.TIFF.Write(allPages, m1)
+        End If
+        bitPage.Dispose()
         ' The stream is returned positioned at its end; callers here use ToArray, which ignores
         ' position.
         Return m1
@@ -646,9 +670,10 @@ Partial Public Class FBFunctions
         Dim bFile As Byte()
         Dim tifDocs As List(Of Document) = Nothing
         Try
-            ' A failure while filtering is swallowed and leaves tifDocs as Nothing.
+            ' A failure while filtering is passed on to the caller.
             tifDocs = Docs.OfType(Of Document)().Where(Function(d) d.IsTIFF).ToList()
         Catch ex As Exception
+            Throw
         End Try
 
         Using ms As New MemoryStream()
