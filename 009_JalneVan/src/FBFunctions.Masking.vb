@@ -150,6 +150,10 @@ Partial Public Class FBFunctions
                     ' IsNumeric accepts grouped input such as 1,234, so commas are removed before
                     ' digits are regrouped. Non-numeric input is returned unchanged.
                     InVal = InVal.Replace(",", "")
+                    If InVal.StartsWith("-") Then
+                        NegSign = "-"
+                        InVal = InVal.Trim("-"c)
+                    End If
                     If InStr(InVal, ".") > 0 Then
                         ' Everything after the decimal point is dropped with no rounding, so
                         ' 1234567.89 shows as $1,234,567.
@@ -163,7 +167,7 @@ Partial Public Class FBFunctions
                         If a = 1 Then Exit For
                         If NoOfCharsRemoved Mod 3 = 0 Then MaskedVal = "," & MaskedVal
                     Next
-                    MaskedVal = "$" & MaskedVal
+                    MaskedVal = NegSign & "$" & MaskedVal
                 Else
                     MaskedVal = InVal
                 End If
@@ -385,9 +389,9 @@ Partial Public Class FBFunctions
             Case "DD-MM-YYYY"
                 Return "dd-MM-yyyy"
             Case "$"
-                Return "$,0"
+                Return "$#,0"
             Case "$."
-                Return "$,0.00"
+                Return "$#,0.00"
             Case Else
                 If Left(InMask & " ", 1) = "^" Then
                 Else
