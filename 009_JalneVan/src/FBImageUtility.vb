@@ -28,9 +28,8 @@ Public Class FBImageUtility
         If checkJPEG AndAlso IsJpegEncoded(m_BinaryData) Then
             Try
                 Dim bytes() As Byte = TIFFLib.TIFF.GetBytesJPEG(m_BinaryData)
-                Using ms As New System.IO.MemoryStream(bytes)
-                    Return CType(System.Drawing.Image.FromStream(ms), System.Drawing.Bitmap)
-                End Using
+                Dim ms As New System.IO.MemoryStream(bytes)
+                Return CType(System.Drawing.Image.FromStream(ms), System.Drawing.Bitmap)
             Catch ex As Exception
                 Throw New NonLoggableException(FBEnumerations.ErrorCodes.Error_Generating_Bitmap_Using_MagickImage, ex.Message, ex)
             End Try
@@ -55,20 +54,18 @@ Public Class FBImageUtility
         ' that GetBitmap uses.
         If IsJpegEncoded(m_BinaryData) Then
             Try
-                Using ms As New System.IO.MemoryStream(m_BinaryData)
-                    Return System.Drawing.Image.FromStream(ms)
-                End Using
+                Dim ms As New System.IO.MemoryStream(m_BinaryData)
+                Return System.Drawing.Image.FromStream(ms)
             Catch ex As Exception
                 Throw New NonLoggableException(FBEnumerations.ErrorCodes.Error_Generating_Bitmap_Using_MagickImage, ex.Message, ex)
             End Try
         Else
             Try
                 If m_BinaryData Is Nothing Then Return Nothing
-                Using ms As New System.IO.MemoryStream(m_BinaryData)
-                    ' With validateImageData set to False, GDI+ does not check the data at load,
-                    ' so bad data can fail later, on first use.
-                    Return System.Drawing.Image.FromStream(ms, True, False)
-                End Using
+                Dim ms As New System.IO.MemoryStream(m_BinaryData)
+                ' With validateImageData set to False, GDI+ does not check the data at load,
+                ' so bad data can fail later, on first use.
+                Return System.Drawing.Image.FromStream(ms, True, False)
             Catch ex As Exception
                 Throw New NonLoggableException(ex.Message)
             End Try
@@ -88,9 +85,8 @@ Public Class FBImageUtility
             If IsJpegEncodedTIFF(FilePath) Then
                 Try
                     Dim bytes() As Byte = TIFFLib.TIFF.GetBytesJPEG(FilePath)
-                    Using ms As New System.IO.MemoryStream(bytes)
-                        Return CType(System.Drawing.Image.FromStream(ms), System.Drawing.Bitmap)
-                    End Using
+                    Dim ms As New System.IO.MemoryStream(bytes)
+                    Return CType(System.Drawing.Image.FromStream(ms), System.Drawing.Bitmap)
                 Catch x As Exception
                     Throw New NonLoggableException(FBEnumerations.ErrorCodes.Error_Generating_Bitmap_Using_MagickImage, x.Message, x)
                 End Try
@@ -152,7 +148,7 @@ Public Class FBImageUtility
             ' is reported as False.
             ext = System.IO.Path.GetExtension(FilePath).ToUpper.Trim.Replace(".", String.Empty)
             If ext.Length = 0 Then Return False
-            If ("TIF,TIFF").Contains(ext) Then
+            If ext = "TIF" OrElse ext = "TIFF" Then
                 Return True
             Else
                 Return False
@@ -212,17 +208,17 @@ Public Class FBImageUtility
     Public Shared Function IsJpegEncoded(MS As System.IO.Stream) As Boolean
 
         Try
-            ' Reading starts at the stream's current position, and disposing the reader closes the
-            ' stream.
-            Using BR As New System.IO.BinaryReader(MS)
-                Dim arBinaryData As Byte() = BR.ReadBytes(MS.Length)
-                Dim CT As TIFFLib.Models.CompressionType = TIFFLib.TIFF.GetCompression(arBinaryData)
-                Return CT = 7 _
-                    OrElse CT = 6 _
-                    OrElse CT = 34712 _
-                    OrElse CT = 34661
-
-            End Using
+            ' Reading starts at the stream's current position, which is restored afterwards. The
+            ' reader is not disposed, so the stream stays open.
+            Dim startPosition As Long = MS.Position
+            Dim BR As New System.IO.BinaryReader(MS)
+            Dim arBinaryData As Byte() = BR.ReadBytes(MS.Length)
+            MS.Position = startPosition
+            Dim CT As TIFFLib.Models.CompressionType = TIFFLib.TIFF.GetCompression(arBinaryData)
+            Return CT = 7 _
+                OrElse CT = 6 _
+                OrElse CT = 34712 _
+                OrElse CT = 34661
 
         Catch ex As Exception
             Return False
@@ -305,7 +301,7 @@ Public Class FBImageUtility
             ' This is raised inside the Try, so callers receive it wrapped in
             ' NonLoggableException.
             If m_BitmapList Is Nothing Then
-                Throw New System.ArgumentNullException("paramater shouldn't be null")
+                Throw New System.ArgumentNullException("m_BitmapList", "paramater shouldn't be null")
             End If
 
             Dim arBinaryData As Byte() = Nothing
@@ -317,13 +313,10 @@ Public Class FBImageUtility
             Dim eParams As System.Drawing.Imaging.EncoderParameters = New System.Drawing.Imaging.EncoderParameters(2)
             Dim bIsWhiteBlack As Boolean = False
 
-            ' One bitmap outside the four indexed formats sets bIsWhiteBlack. Only when every
-            ' bitmap is indexed does the second compression value apply.
+            ' One bitmap that is not 1bpp indexed sets bIsWhiteBlack. Only when every
+            ' bitmap is 1bpp indexed does the second compression value apply.
             For Each bit As System.Drawing.Bitmap In m_BitmapList
-                If Not (bit.PixelFormat = System.Drawing.Imaging.PixelFormat.Format1bppIndexed _
-                    Or bit.PixelFormat = System.Drawing.Imaging.PixelFormat.Format4bppIndexed _
-                    Or bit.PixelFormat = System.Drawing.Imaging.PixelFormat.Format8bppIndexed _
-                    Or bit.PixelFormat = System.Drawing.Imaging.PixelFormat.Indexed) Then
+                If Not (bit.PixelFormat = System.Drawing.Imaging.PixelFormat.Format1bppIndexed) Then
                     bIsWhiteBlack = True
                     Exit For
                 End If
@@ -375,12 +368,15 @@ Public Class FBImageUtility
         Dim dt As TIFFLib.Models.Directory_TIFF = Nothing
         Dim p As TIFFLib.Models.Page = Nothing
 
-        Dim m_image As System.Drawing.Image = System.Drawing.Image.FromStream(New System.IO.MemoryStream(jpegBytes))
+        Dim jpegStream As New System.IO.MemoryStream(jpegBytes)
+        Dim m_image As System.Drawing.Image = System.Drawing.Image.FromStream(jpegStream)
         Dim width As Integer = m_image.Width
         Dim height As Integer = m_image.Height
         ' CInt rounds the resolution, so 299.7 dpi is stored as 300.
         Dim bitsX As Integer = CInt(m_image.HorizontalResolution)
         Dim bitsY As Integer = CInt(m_image.VerticalResolution)
+        m_image.Dispose()
+        jpegStream.Dispose()
 
         'build header
         d.Header = New TIFFLib.Models.Header()
@@ -419,7 +415,7 @@ Public Class FBImageUtility
         dt = MakeDir(dt, 1, 282, 5, 0)
 
         'Horizontal resolution, value is straight from header
-        Dim dataX As Byte() = New Byte(8) {}
+        Dim dataX As Byte() = New Byte(7) {}
         dt.Data = dataX
         dt.DataLength = dt.Data.Length
 
@@ -430,7 +426,7 @@ Public Class FBImageUtility
         dt = MakeDir(dt, 1, 283, 5, 0)
 
         'Vertical resolution, value is straight from header
-        Dim dataY As Byte() = New Byte(8) {}
+        Dim dataY As Byte() = New Byte(7) {}
         dt.Data = dataY
         dt.DataLength = dt.Data.Length
 
