@@ -87,6 +87,10 @@ Public Class FBImaging
 	Private Shared Function GlobalLock(ByVal handle As IntPtr) As IntPtr
 	End Function
 
+	<DllImport("kernel32.dll", EntryPoint:="GlobalUnlock", ExactSpelling:=True)>
+	Private Shared Function GlobalUnlock(ByVal handle As IntPtr) As Boolean
+	End Function
+
 
 	''' <summary>
 	''' Re-renders the bitmap through a GDI DIB section, then re-encodes it as a CCITT Group 4 TIFF
@@ -123,6 +127,7 @@ Public Class FBImaging
 			gdiBitmapIinfo = Marshal.PtrToStructure(hBmpPtr, GetType(GDI32BITMAP))
 
 			If hBmpPtr <> IntPtr.Zero Then Marshal.FreeCoTaskMem(hBmpPtr)
+			hBmpPtr = IntPtr.Zero
 
 			' GDI rejects the header unless biSize holds the structure size.
 			dibHeaderInfo.biSize = Marshal.SizeOf(dibHeaderInfo)
@@ -165,7 +170,9 @@ Public Class FBImaging
 				bmpReturn.Save(strmBitmap, TiffCodec, encPara)
 				' A Bitmap built on a stream needs that stream for its whole lifetime, so the
 				' MemoryStream is kept open.
+				Dim bmpOld As Bitmap = bmpReturn
 				bmpReturn = New Bitmap(strmBitmap)
+				bmpOld.Dispose()
 			Else
 				Dim strmBitmap As Stream = New MemoryStream
 
@@ -173,19 +180,22 @@ Public Class FBImaging
 				bmpReturn = New Bitmap(strmBitmap)
 			End If
 
-			' Clean up
-			If hBmp <> IntPtr.Zero Then DeleteObject(hBmp.ToInt32)
-			' A bitmap cannot be deleted while selected; selecting the old object back returns the
-			' DIB handle, which is then deleted.
-			If hBmpDIB <> IntPtr.Zero Then DeleteObject(SelectObject(((hDCBits)).ToInt32, hBmpDIBPtr.ToInt32))
-			If hDCBits <> IntPtr.Zero Then DeleteDC(hDCBits.ToInt32)
-
 			Return bmpReturn
 
 		Catch exp As Exception
 
 			ErrorString = exp.ToString()
 			Return Nothing
+
+		Finally
+
+			' Clean up
+			If hBmpPtr <> IntPtr.Zero Then Marshal.FreeCoTaskMem(hBmpPtr)
+			If hBmp <> IntPtr.Zero Then DeleteObject(hBmp.ToInt32)
+			' A bitmap cannot be deleted while selected; selecting the old object back returns the
+			' DIB handle, which is then deleted.
+			If hBmpDIB <> IntPtr.Zero Then DeleteObject(SelectObject(((hDCBits)).ToInt32, hBmpDIBPtr.ToInt32))
+			If hDCBits <> IntPtr.Zero Then DeleteDC(hDCBits.ToInt32)
 
 		End Try
 
@@ -248,6 +258,8 @@ Public Class FBImaging
 
 		' GDI+ calls on this Graphics fail while its HDC is held.
 		g.ReleaseHdc(nPtr)
+		g.Dispose()
+		GlobalUnlock(hDIB)
 
 		' 39.37 inches per meter; 11811 pixels per meter gives 300 DPI.
 		pntDPI.X = CType(bmInfoHeader.biXPelsPerMeter / 39.37, Int32)
@@ -394,13 +406,14 @@ Public Class FBImaging
               Dim annoFont = New Font(tmpAnno.Font.Name, currentFontSize, tmpAnno.Font.Style, GraphicsUnit.Point)
 
               Dim FPosition As New Rectangle(rctPosition.Location.X + 5, rctPosition.Location.Y + 5, rctPosition.Size.Width - 10, rctPosition.Size.Height - 10)
-              tmpAnno.Position = FPosition
 
               ' Opacity is a percentage; 50 gives 127.5, which Convert rounds to 128. Values above
               ' 100 exceed 255, and FromArgb then throws.
               Dim alpha As Integer = Convert.ToInt32((255 * tmpAnno.Opacity) / 100)
               Dim compositesBrush As SolidBrush = New SolidBrush(Color.FromArgb(alpha, tmpAnno.Font.Color))
               GraphicsObject.DrawString(tmpAnno.Text, annoFont, compositesBrush, FPosition)
+              compositesBrush.Dispose()
+              annoFont.Dispose()
             End If
           Case FBEnumerations.AnnoType.Redaction
             GraphicsObject.FillRectangle(tmpAnno.GetBrush(), rctPosition)
@@ -430,6 +443,7 @@ Public Class FBImaging
               tmpAnno.Position = rctFontSize
 
               GraphicsObject.DrawString(tmpAnno.Text, annoFont, tmpAnno.GetBrush, New System.Drawing.Point(tmpAnno.Position.Left, tmpAnno.Position.Top))
+              annoFont.Dispose()
 
             Else
 
@@ -446,6 +460,7 @@ Public Class FBImaging
               tmpAnno.Position = rctFontSize
 
               GraphicsObject.DrawString(tmpAnno.Text, annoFont, tmpAnno.GetBrush, New System.Drawing.Point(CInt(tmpAnno.Position.Left * Factor), CInt(tmpAnno.Position.Top * Factor)))
+              annoFont.Dispose()
 
             End If
 
@@ -480,6 +495,7 @@ Public Class FBImaging
       ' Set it back to the overlay
       Overlay.BinaryData = s.ToArray
       grfx.Dispose()
+      tmpMap.Dispose()
     End If
 
     ' The overlay image only supplies the size; text goes onto a separate white bitmap.
@@ -505,6 +521,7 @@ Public Class FBImaging
 
     Dim brush As New SolidBrush(Color.Black)
     Dim bmpOverlaysTmp As New Bitmap(tmpOverlayBMP.Width, tmpOverlayBMP.Height)
+    tmpOverlayBMP.Dispose()
     Dim g As Graphics = Graphics.FromImage(bmpOverlaysTmp)
     g.Clear(Color.White)
 
