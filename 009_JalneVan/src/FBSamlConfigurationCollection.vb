@@ -97,7 +97,9 @@ Imports JalneVan.Filter
             RowCount += 1
 
             ' Add a new object to the object collection
+            Dim PrevCount As Integer = Count
             Add(New FBSamlConfiguration)
+            If Count = PrevCount Then Continue For
             ' Relies on Add having appended the new item at the end. Columns that are missing or
             ' rejected by IsValidColumn leave the property at its default.
             With Me(Count - 1)
