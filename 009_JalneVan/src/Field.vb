@@ -946,13 +946,13 @@ Public Class Field
 		Collection.Filter.ProjectID = ProjectLinkID
 		Collection.Filter.ProjectLinkSearch = True
 
-		' A non-empty key visual mask on the linked project selects this cached path; the range,
-		' search term and key value arguments only take effect in the Else branch.
+		' A non-empty key visual mask on the linked project selects this masked path; there the
+		' range, search term and key value arguments apply only when the cache is not allowed.
 		If KeyMask <> String.Empty Then
-			' The cache is keyed by the linked project ID and is read before any query; an entry
-			' that is not a DataSet is ignored and rebuilt.
+			' The cache is keyed by the linked project ID and, when allowed, is read before any
+			' query; an entry that is not a DataSet is ignored and rebuilt.
 			Dim cachedDatasetObj As Object = FBBusiness.CacheProjectLinkDatasets.GetValue(ProjectLinkID)
-			If cachedDatasetObj IsNot Nothing AndAlso TypeOf (cachedDatasetObj) Is DataSet Then
+			If allowCachedObject AndAlso cachedDatasetObj IsNot Nothing AndAlso TypeOf (cachedDatasetObj) Is DataSet Then
 				'use the cached project link dataset
 				Dim cacheDataset As DataSet = cachedDatasetObj
 				'return here to prevent executing 
@@ -963,6 +963,21 @@ Public Class Field
 				' Masked results are sorted by the linked project's sort field; unmasked ones are
 				' sorted by the key visual field.
 				Collection.Filter.Sort = "Field" & FileProject.Fields.SortField.Number
+
+				If Not allowCachedObject Then
+					Collection.Filter.RangeBegin = RangeBegin
+					Collection.Filter.RangeLength = RangeLength
+					If Not String.IsNullOrEmpty(searchTerm) AndAlso IsValidFieldValue(searchTerm, FileProject.Fields.KeyVisualField.Type) Then
+						Collection.Filter.Field(FileProject.Fields.KeyVisualField.Number) = "%" & searchTerm & "%"
+					ElseIf Not String.IsNullOrEmpty(KeyValue) AndAlso IsValidFieldValue(KeyValue, FileProject.Fields.KeyField.Type) Then
+						If useWildCard Then
+							Collection.Filter.Field(FileProject.Fields.KeyField.Number) = "%" & KeyValue & "%"
+						Else
+							Collection.Filter.Field(FileProject.Fields.KeyField.Number) = KeyValue
+							Collection.Filter.FieldTo(FileProject.Fields.KeyField.Number) = KeyValue
+						End If
+					End If
+				End If
 
 				Dim ds As DataSet = FBBusiness.GetDataset(Collection)
 				If Not ds.Tables(0).Columns.Contains("KeyValue") Then ds.Tables(0).Columns.Add(New DataColumn("KeyValue"))
@@ -980,7 +995,7 @@ Public Class Field
 						' example, the mask "$$F2$$ - $$F5$$" with FIELD2 = "Smith" and FIELD5 =
 						' "42" gives "Smith - 42".
 						If KeyMask.ToUpper.Contains("$$F" & Fld.Number.ToString & "$$") Then
-							KeyMask = Replace(KeyMask, "$$F" & Fld.Number.ToString & "$$", dr.Item("FIELD" & Fld.Number.ToString), 1, , CompareMethod.Text)
+							KeyMask = Replace(KeyMask, "$$F" & Fld.Number.ToString & "$$", dr.Item("FIELD" & Fld.Number.ToString).ToString(), 1, , CompareMethod.Text)
 							dr.Item("KeyVisualValue") = KeyMask
 						End If
 
@@ -990,8 +1005,8 @@ Public Class Field
 				'Cache dataset
 				ds.AcceptChanges()
 				' AcceptChanges first so the copy holds unchanged rows. The copy keeps only
-				' KeyValue and KeyVisualValue, and that reduced set is both cached and returned,
-				' so a cache hit and a fresh build give the same columns.
+				' KeyValue and KeyVisualValue, and that reduced set is cached when allowed and
+				' returned, so a cache hit and a fresh build give the same columns.
 				Dim cloneDataset As DataSet = ds.Copy()
 				' Columns are walked on ds while being removed from the copy, so the loop never
 				' changes the collection it enumerates.
@@ -1003,7 +1018,7 @@ Public Class Field
 					End If
 				Next
 				cloneDataset.AcceptChanges()
-				FBBusiness.CacheProjectLinkDatasets.SetValue(ProjectLinkID, cloneDataset)
+				If allowCachedObject Then FBBusiness.CacheProjectLinkDatasets.SetValue(ProjectLinkID, cloneDataset)
 				Return cloneDataset
 			End If
 		Else
