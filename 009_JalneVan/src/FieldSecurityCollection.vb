@@ -89,10 +89,11 @@ Imports JalneVan.Filter
         Dim lc As Long = 0
         For Each dr In ds.Tables(0).Rows
             lc += 1
-            Me.Add(New FieldSecurity)
-            ' The new item is read back from the end of the list, which relies on Add
-            ' appending it.
-            With Me(Me.Count - 1)
+            Dim obj As New FieldSecurity
+            Me.Add(obj)
+            ' The row's data is written to the item created for it, whether or not Add
+            ' stored it.
+            With obj
                 If FBFunctions.IsValidColumn(dr, "FieldSecurityID") Then
                     .FieldSecurityID = CLng(dr("FieldSecurityID"))
                 End If
