@@ -668,7 +668,7 @@ Public Class File
 											' becomes
 											' ".../app/FileDetail.aspx?ProjectID=5&FileID=12".
 											If Not strURL.EndsWith("/") Then strURL += "/"
-											strBody += "View Information Here: " & ControlChars.NewLine & strURL & "FileDetail.aspx?ProjectID=" & objProject.ProjectID.ToString & "&FileID=" & Me.FileID.ToString & ControlChars.NewLine & ControlChars.NewLine
+											strBody += "View Information Here: " & ControlChars.NewLine & strURL & "FileDetail.aspx?ProjectID=" & Me.m_ProjectID.ToString & "&FileID=" & Me.FileID.ToString & ControlChars.NewLine & ControlChars.NewLine
 										End If
 										objBusiness.SendMail(objUser.Email, objBusiness.DoNotReplyEmailAddress, strSubject, strBody)
 									End If
@@ -1114,6 +1114,9 @@ Public Class File
                 RemoveHandler FileLabels.ItemAdded, AddressOf Items_ItemAdded
                 RemoveHandler Requests.ItemAdded, AddressOf Items_ItemAdded
                 RemoveHandler Documents.BatchCommand, AddressOf BatchCommand
+                RemoveHandler SubDividers.ItemAdded, AddressOf Items_ItemAdded
+                RemoveHandler Comments.ItemAdded, AddressOf Items_ItemAdded
+                RemoveHandler ExternalDocuments.ItemAdded, AddressOf Items_ItemAdded
                 m_ExtraData.Dispose()
                 m_Requests.Dispose()
                 m_LineItems.Dispose()
@@ -1122,6 +1125,9 @@ Public Class File
                 m_Checklist.Dispose()
                 m_CARs.Dispose()
                 m_FileLabels.Dispose()
+                m_SubDividers.Dispose()
+                m_FileComments.Dispose()
+                m_ExternalDocuments.Dispose()
 
                 m_CARs = Nothing
                 m_Checklist = Nothing
