@@ -88,10 +88,11 @@ Public Class FileCopyRelationshipMatchCollection
         For Each row As DataRow In ds.Tables(0).Rows
             iRecordCount += 1
 
-            ' The new object is appended, so Item(Count - 1) refers to it.
-            Add(New FileCopyRelationshipMatch)
+            ' The new object is held locally, so a cancelled add leaves other items untouched.
+            Dim NewItem As New FileCopyRelationshipMatch
+            Add(NewItem)
 
-            With Item(Count - 1)
+            With NewItem
                 If IsValidColumn(row, "FileCopyRelationshipMatchID") Then .FileCopyRelationshipMatchID = CType(row("FileCopyRelationshipMatchID"), Long)
                 If IsValidColumn(row, "FileCopyRelationshipID") Then .FileCopyRelationshipID = CType(row("FileCopyRelationshipID"), Long)
                 If IsValidColumn(row, "ParentProjectFieldID") Then .ParentProjectFieldID = CType(row("ParentProjectFieldID"), Long)
