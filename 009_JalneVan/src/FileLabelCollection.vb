@@ -85,8 +85,9 @@ Public Class FileLabelCollection
         Result = 0
         For Each Row In ds.Tables(0).Rows
             Result += 1
-            Add(New FileLabel)
-            tmpFileLabel = Item(Count - 1)
+            tmpFileLabel = New FileLabel
+            Add(tmpFileLabel)
+            If Count = 0 OrElse Item(Count - 1) IsNot tmpFileLabel Then Continue For
             With tmpFileLabel
                 ' A missing or invalid column leaves that property at its default.
                 If FBFunctions.IsValidColumn(Row, "FileID") Then .FileID = CType(Row.Item("FileID"), Long)
