@@ -74,7 +74,7 @@ Public Class FileSecurityCollection
    End Property
 
    ''' <summary>
-   ''' Returns -1 for a Nothing dataset, otherwise the row count of the first table. Missing columns
+   ''' Returns -1 for a Nothing dataset, otherwise the number of rows loaded from the first table. Missing columns
    ''' keep the -999 or empty defaults.
    ''' </summary>
    Public Overloads Overrides Function Populate(ByVal ds As System.Data.DataSet) As Long
@@ -90,7 +90,12 @@ Public Class FileSecurityCollection
          iCount += 1
 
          'populate our base info
+         Dim iBefore As Integer = Count
          Add(New FileSecurity)
+         If Count = iBefore Then
+            iCount -= 1
+            Continue For
+         End If
 
          ' Relies on Add having appended the new entry last.
          With Me(Count - 1)
