@@ -708,6 +708,9 @@ Namespace Filter
 			newFileFilter.DocDateFrom = Me.DocDateFrom
 			newFileFilter.DocDateTo = Me.DocDateTo
 			newFileFilter.SubDividerID = Me.SubDividerID
+			newFileFilter.MultiUserID = Me.MultiUserID
+			newFileFilter.IncludeEmptyFiles = Me.IncludeEmptyFiles
+			If Me.AnnotationText IsNot Nothing Then newFileFilter.AnnotationText = Me.AnnotationText
 			Return newFileFilter
 		End Function
 
