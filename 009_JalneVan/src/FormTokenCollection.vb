@@ -74,8 +74,9 @@ Public Class FormTokenCollection
 
         For Each dr As DataRow In ds.Tables(0).Rows
             NumItems += 1
-            Me.Add(New FormToken)
-            With Me.Item(Me.Count - 1)
+            Dim oToken As New FormToken
+            Me.Add(oToken)
+            With oToken
                 If FBFunctions.IsValidColumn(dr, "FormTokenID") Then .FormTokenID = dr.Item("FormTokenID")
                 If FBFunctions.IsValidColumn(dr, "EformID") Then .EformID = dr.Item("EformID")
                 If FBFunctions.IsValidColumn(dr, "CreatedDate") Then .CreatedDate = dr.Item("CreatedDate")
