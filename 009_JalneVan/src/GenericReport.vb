@@ -657,6 +657,7 @@ Public Class GenericReport
                         End If
                     Next
                     .DropDownWidth = dropDownWidth
+                    g.Dispose()
 
 
                 Catch
@@ -688,7 +689,7 @@ Public Class GenericReport
 
         With comboBox
             If Not thisCollection Is Nothing Then
-                Dim thisBind As Binding = New Binding("SelectedValue", thisCollection, "ID", True)
+                Dim thisBind As Binding = New Binding("SelectedValue", thisCollection, "ID", True, DataSourceUpdateMode.Never)
                 .DataBindings.Add(thisBind)
                 ' Shows DisplayName where the table has that column and Name otherwise; the value
                 ' is always ID.
@@ -721,6 +722,7 @@ Public Class GenericReport
                     End If
                 Next
                 .DropDownWidth = dropDownWidth
+                g.Dispose()
 
                 ' Starts with nothing selected.
                 .SelectedIndex = -1
@@ -762,13 +764,14 @@ Public Class GenericReport
                     scrollBarWidth = 0
                 End If
                 For index = 0 To thisDataSet.Tables(0).Rows.Count - 1
-                    itemWidth = Convert.ToInt32(g.MeasureString(Convert.ToString(thisDataSet.Tables(0).Rows(index)), f).Width) + scrollBarWidth
+                    itemWidth = Convert.ToInt32(g.MeasureString(Convert.ToString(thisDataSet.Tables(0).Rows(index)(1)), f).Width) + scrollBarWidth
 
                     If dropDownWidth < itemWidth Then
                         dropDownWidth = itemWidth
                     End If
                 Next
                 .DropDownWidth = dropDownWidth
+                g.Dispose()
 
                 .SelectedIndex = -1
             Catch
@@ -1111,6 +1114,8 @@ Public Class GenericReport
                                     FBRP.Value = String.Empty
                                     FBRP.TOParmValue = String.Empty
                                     FBRP.Tag = Nothing
+                                    Dim dtPTo As DateTimePicker = TryCast(FindControl(controlNames(1), dtP.Parent), DateTimePicker)
+                                    If dtPTo IsNot Nothing Then dtPTo.Checked = False
                                 End If
                             Else
                                 If dtP.Checked Then
@@ -1256,6 +1261,8 @@ Public Class GenericReport
                             Else
                                 If IsDate(FBRP.Value) Then
                                     dtP.Value = CDate(FBRP.Value)
+                                Else
+                                    dtP.Checked = False
                                 End If
                             End If
                         Case "CHECKEDLISTBOX"
@@ -1379,6 +1386,7 @@ Public Class GenericReport
                         End If
                     Next
                     .DropDownWidth = dropDownWidth
+                    g.Dispose()
                 Catch
 
                 End Try
@@ -1533,6 +1541,7 @@ Public Class GenericReport
 
                 End With
             Catch ex As Exception
+                Throw
             End Try
         End If
     End Sub
@@ -1574,6 +1583,7 @@ Public Class GenericReport
             Next
             ' Example: if the widest text measures 130 pixels, the column is 150.
             .ColumnWidth = columnWidth + 20 'padding
+            g.Dispose()
 
         End With
         AddHandler checkList.KeyDown, AddressOf clb_KeyDown
@@ -1612,6 +1622,7 @@ Public Class GenericReport
                 End If
             Next
             .ColumnWidth = columnWidth + 20 'padding
+            g.Dispose()
 
         End With
         AddHandler checkList.KeyDown, AddressOf clb_KeyDown
