@@ -76,8 +76,10 @@
         Dim dr As DataRow
         ' Only the first table of the dataset is read.
         For Each dr In ds.Tables(0).Rows
-            count = count + 1
+            Dim intPrevCount As Integer = Me.Count
             Me.Add(New Group())
+            If Me.Count = intPrevCount Then Continue For
+            count = count + 1
             With Me(Me.Count - 1)
                 ' Flag columns count as set when the value equals 1 or True. A column missing from
                 ' the row leaves the group's default value.
@@ -224,7 +226,7 @@
                         ' value that is not a whole number makes Convert.ToInt64 throw.
                         strID = strItem.Replace("G", String.Empty)
                         lngID = Convert.ToInt64(strID)
-                        objGroup = New Group()
+                        objGroup = Nothing
                         ' A failed lookup is swallowed, so one bad ID does not stop the rest of
                         ' the list from loading.
                         Try
