@@ -76,8 +76,9 @@ Imports JalneVan.Business
         Dim row As DataRow
         For Each row In ds.Tables(0).Rows
             i += 1
-            Add(New Overlay)
-            With Item(Count - 1)
+            Dim newOverlay As New Overlay
+            Add(newOverlay)
+            With newOverlay
                 ' A failing column ends the copy for that row only. The overlay stays in the
                 ' collection with its remaining fields at their defaults, and the row still counts
                 ' toward the returned total.
@@ -454,7 +455,7 @@ End Class
     End Function
 
     Public Function PopulateOverlay() As Boolean
-        If BinaryData IsNot Nothing Then Array.Clear(BinaryData, 0, BinaryData.GetUpperBound(0))
+        If BinaryData IsNot Nothing Then Array.Clear(BinaryData, 0, BinaryData.Length)
         Try
             m_BinaryData = GetByteData(CObj(Me), 0, 0)
         Catch ex As Exception
@@ -468,11 +469,13 @@ End Class
                 ' the image fetch.
                 GetImageData = True
                 m_ImageData = GetByteData(Clone(), 0, 0)
-                GetImageData = False
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Document_Load_Error, ex, Nothing)
+            Finally
+                GetImageData = False
             End Try
         End If
+        Return True
     End Function
 
     Public Overrides Function Clone() As Object
@@ -582,7 +585,7 @@ End Class
             Me.BinaryData = w.GetData(inURL, 0, 0)
             Return True
         Catch ex As Exception
-            Throw New FBException(FBEnumerations.ErrorCodes.Stamp_Load_Error, ex, Nothing)
+            Throw New FBException(FBEnumerations.ErrorCodes.Overlay_Load_Error, ex, Nothing)
         End Try
     End Function
     Function GetBITMAP(Optional OverlayText As String = "") As Bitmap
@@ -625,8 +628,10 @@ End Class
                 ' Every supported image format is re-encoded as JPEG before the Bitmap is built,
                 ' so the result is the same whatever the stored format is.
                 org.Save(outStream, System.Drawing.Imaging.ImageFormat.Jpeg)
+                org.Dispose()
+                inStream.Dispose()
                 ' The Bitmap is built from outStream, and GDI+ needs that stream kept open for the
-                ' Bitmap's lifetime, so neither stream is disposed here.
+                ' Bitmap's lifetime, so outStream is not disposed here.
                 Dim newBmp As New System.Drawing.Bitmap(outStream)
                 Return newBmp
             Case "OOVL"
@@ -645,6 +650,14 @@ End Class
                     ' ".oovl", so "x.oovl" becomes "x.jpg", the image file the overlay is rendered
                     ' with.
                     Dim ImageFileName As String = overlayFileName.Substring(0, overlayFileName.Length - 4) & "jpg"
+                    If Me.ImageData Is Nothing Then
+                        Try
+                            GetImageData = True
+                            m_ImageData = GetByteData(Clone(), 0, 0)
+                        Finally
+                            GetImageData = False
+                        End Try
+                    End If
                     System.IO.File.WriteAllBytes(ImageFileName, Me.ImageData)
                 End If
                 Return advO.GetOverlayImage(OverlayText, overlayFileName)
