@@ -59,6 +59,7 @@ Namespace FBIO
                 Return Nothing
             End Try
 
+            Try
             If m_Extension = "" Then
                 'if there is no file extension info yet then this is either an image or a normal URL
                 If WebResponseObject.ContentType.ToUpper.IndexOf("IMAGE/") > -1 Then
@@ -67,8 +68,9 @@ Namespace FBIO
                     m_Extension = arrTypes(1)
                 Else
                     'this is a normal web file, so try to determine extension
-                    If URL.IndexOf(".") > 0 Then
-                        m_Extension = URL.Substring((URL.LastIndexOf(".") + 1))
+                    Dim UrlPath As String = WebRequestObject.RequestUri.AbsolutePath
+                    If UrlPath.LastIndexOf(".") > UrlPath.LastIndexOf("/") Then
+                        m_Extension = UrlPath.Substring((UrlPath.LastIndexOf(".") + 1))
                     End If
                 End If
             End If
@@ -80,9 +82,21 @@ Namespace FBIO
             End Try
             If ByteCount = 0 Then ByteCount = WebResponseObject.ContentLength
 
-            ResultingData = ResponseStream.ReadBytes(CInt(ByteCount))
+            If ByteCount < 0 Then
+                Dim BodyBuffer As New MemoryStream
+                Dim Chunk() As Byte = ResponseStream.ReadBytes(4096)
+                Do While Chunk.Length > 0
+                    BodyBuffer.Write(Chunk, 0, Chunk.Length)
+                    Chunk = ResponseStream.ReadBytes(4096)
+                Loop
+                ResultingData = BodyBuffer.ToArray()
+            Else
+                ResultingData = ResponseStream.ReadBytes(CInt(ByteCount))
+            End If
 
-            WebResponseObject.Close()
+            Finally
+                WebResponseObject.Close()
+            End Try
             Return ResultingData
         End Function
         Private Function SendToURL(ByVal URL As String, ByVal FileData() As Byte) As Long
@@ -101,8 +115,9 @@ Namespace FBIO
             ReqWrite.Close()
             ReqStream.Close()
 
-            objRequest.GetResponse()
+            objRequest.GetResponse().Close()
 
+            If FileData Is Nothing Then Return 0
             Return FileData.Length
         End Function
     End Class
