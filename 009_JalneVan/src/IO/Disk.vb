@@ -82,7 +82,7 @@ Namespace FBIO
                 ' character leaves m_Extension unchanged.
                 If inPath.IndexOf(".", StringComparison.Ordinal) > 0 Then m_Extension = System.IO.Path.GetExtension(inPath).Trim.Replace(".", "")
 
-                Dim fsInFile As New FileStream(inPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                Using fsInFile As New FileStream(inPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim binInFile As New BinaryReader(fsInFile)
                 binInFile.BaseStream.Position = offset
 
@@ -100,6 +100,7 @@ Namespace FBIO
                 binInFile.Close()
 
                 Return inFileData
+                End Using
 
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.IO_Document_Load_Error, ex, Nothing)
@@ -127,19 +128,20 @@ Namespace FBIO
                 ' longer file remain. File.Delete does not throw when the file is absent.
                 If offset <= 0 Then System.IO.File.Delete(outPath)
 
-                Dim outFile As New FileStream(outPath, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite)
+                Using outFile As New FileStream(outPath, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite)
                 Dim binaryOut As New BinaryWriter(outFile)
                 Try
                     ' The stream opens at position 0, so seeking from Current lands at the offset.
                     ' Bytes beyond the written data are kept. Example: 200 bytes at offset 500
                     ' into a 1000-byte file overwrite bytes 500–699, and the call returns 1000.
-                    binaryOut.Seek(CInt(offset), SeekOrigin.Current)
+                    binaryOut.BaseStream.Seek(offset, SeekOrigin.Current)
                 Catch
                 End Try
                 binaryOut.Write(data)
                 binaryOut.Close()
                 outFile.Close()
                 Return My.Computer.FileSystem.GetFileInfo(outPath).Length
+                End Using
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.IO_Document_Save_Error, ex, Nothing)
             End Try
