@@ -607,13 +607,27 @@ Namespace Integration
                     End If
                 End If
 
+                Dim plain1 As String = Me.m_MiscSetting1
+                Dim plain2 As String = Me.m_MiscSetting2
+                Dim plain3 As String = Me.m_MiscSetting3
+                Dim plain4 As String = Me.m_MiscSetting4
+                Dim plain5 As String = Me.m_MiscSetting5
+
                 Me.MiscSetting1 = EncryptValue(Me.MiscSetting1)
                 Me.MiscSetting2 = EncryptValue(Me.MiscSetting2)
                 Me.MiscSetting3 = EncryptValue(Me.MiscSetting3)
                 Me.MiscSetting4 = EncryptValue(Me.MiscSetting4)
                 Me.MiscSetting5 = EncryptValue(Me.MiscSetting5)
 
-                Return MyBase.Save()
+                Try
+                    Return MyBase.Save()
+                Finally
+                    Me.m_MiscSetting1 = plain1
+                    Me.m_MiscSetting2 = plain2
+                    Me.m_MiscSetting3 = plain3
+                    Me.m_MiscSetting4 = plain4
+                    Me.m_MiscSetting5 = plain5
+                End Try
             Else
                 Throw New FBException(FBEnumerations.ErrorCodes.Integration_Name_Already_Exists, New Exception("Integration " + Me.Name + " already exists."), fb)
             End If
