@@ -96,8 +96,13 @@ Public Class IntegrationParam
     Public Overrides Sub UpdateChildIDs()
     End Sub
     Public Overrides Function Save() As Long
-        Me.Value = Me.EncryptValue(Me.Value)
-        Return MyBase.Save()
+        Dim plainValue As String = m_Value
+        Me.Value = Me.EncryptValue(plainValue)
+        Try
+            Return MyBase.Save()
+        Finally
+            m_Value = plainValue
+        End Try
     End Function
     Private Function EncryptValue(ByVal input As String) As String
         Dim encryptionMachine As JalneVan.Encryption.TripleDES = New JalneVan.Encryption.TripleDES()
