@@ -169,13 +169,26 @@ Public Class IntegrationResource
         Next
     End Sub
     Public Overrides Function Save() As Long
+        Dim plain1 As String = m_MiscSetting1
+        Dim plain2 As String = m_MiscSetting2
+        Dim plain3 As String = m_MiscSetting3
+        Dim plain4 As String = m_MiscSetting4
+        Dim plain5 As String = m_MiscSetting5
         Me.MiscSetting1 = Me.EncryptValue(Me.MiscSetting1)
         Me.MiscSetting2 = Me.EncryptValue(Me.MiscSetting2)
         Me.MiscSetting3 = Me.EncryptValue(Me.MiscSetting3)
         Me.MiscSetting4 = Me.EncryptValue(Me.MiscSetting4)
         Me.MiscSetting5 = Me.EncryptValue(Me.MiscSetting5)
 
-        Return MyBase.Save()
+        Try
+            Return MyBase.Save()
+        Finally
+            m_MiscSetting1 = plain1
+            m_MiscSetting2 = plain2
+            m_MiscSetting3 = plain3
+            m_MiscSetting4 = plain4
+            m_MiscSetting5 = plain5
+        End Try
     End Function
     Private Function EncryptValue(ByVal input As String) As String
         Dim encryptionMachine As JalneVan.Encryption.TripleDES = New JalneVan.Encryption.TripleDES()
