@@ -24,12 +24,12 @@ Imports ProjectLink.Utility
 Namespace Integration
 Public Class IntegrationKit
     ''' <summary>
-    ''' Walks the integer values 1 up to 8 cast to IntegrationKitComponent and stops at the first
+    ''' Walks the integer values 1 up to 9 cast to IntegrationKitComponent and stops at the first
     ''' one with a registered path.
     ''' </summary>
     Public Shared Function IsInstalled() As Boolean
         Dim Component As Integer = 1
-        While Component <= 8
+        While Component <= 9
             If GetComponentPath(CType(Component, IntegrationKitComponent)) <> String.Empty Then Return True
             Component += 1
         End While
@@ -330,7 +330,8 @@ Public Class Web
     Private Shared Sub ProcessSearchURL(BaseServerURL As String, Filter As Global.JalneVan.Filter.FileFilter, SearchGlobal As Boolean, Scan As Boolean, ShowViewer As Boolean)
         Dim NewURL As String = BaseServerURL.Trim.Replace("\", "/")
         If Not NewURL.EndsWith("/") Then NewURL += "/"
-        NewURL += "Search.aspx?Direct=1&ShowViewer=1"
+        NewURL += "Search.aspx?Direct=1"
+        If ShowViewer Then NewURL += "&ShowViewer=1"
         If SearchGlobal Then NewURL += "&SearchGlobal=1"
         If Scan Then NewURL += "&Scan=1"
         ' A ProjectID of 0 means no project restriction and is omitted.
