@@ -20,6 +20,7 @@ Public Class LineCollection
         For Each line As Line In lines
             List.Add(line)
         Next
+        Return List.Count
     End Function
     Public Function Contains(ByVal line As Line) As Boolean
         ' if the line is not valid, there is no way it can 
@@ -69,15 +70,14 @@ Public Class LineCollection
         Dim lines As New LineCollection
 
         For Each line As Line In Me
-            If line.IsValid = True And line.Top >= range.Top AndAlso range.Top <= line.Top + line.Height AndAlso
+            If line.IsValid = True And line.Top >= range.Top AndAlso range.Top <= CInt(line.Top) + CInt(line.Height) AndAlso
                                  line.Left >= range.Left AndAlso
-                                 range.Left + line.Width <= range.Right Then
+                                 line.Left + line.Width <= range.Right Then
 
                 lines.Add(line)
-                Return lines
             End If
         Next
-        Return Me
+        Return lines
     End Function
     Public Function FindLines(ByVal word As Word) As LineCollection
         Dim Lines As New LineCollection
@@ -280,7 +280,7 @@ Public Class Line
 
 
 
-                For i As Integer = 0 To m_WordCollection.Count - 1
+                For i As Integer = 1 To m_WordCollection.Count - 1
                     If (m_WordCollection(i).Top >= word1.Top - Business.LineFinder.FudgeFactor) AndAlso
                                 (m_WordCollection(i).Top + m_WordCollection(i).Height <= (word1.Top + word1.Height + Business.LineFinder.FudgeFactor)) Then
 
@@ -292,11 +292,15 @@ Public Class Line
                         If m_Bottom < m_WordCollection(i).Top + m_WordCollection(i).Height Then
                             m_Bottom = m_WordCollection(i).Top + m_WordCollection(i).Height
                         End If
-                        If m_Top < m_WordCollection(i).Top Then
+                        If m_Top > m_WordCollection(i).Top Then
                             m_Top = m_WordCollection(i).Top
+                        End If
+                        If m_Right < m_WordCollection(i).Left + m_WordCollection(i).Width Then
+                            m_Right = m_WordCollection(i).Left + m_WordCollection(i).Width
                         End If
                     Else
                         m_IsValid = False
+                        Exit For
                     End If
                 Next
                 m_IsValidated = True
