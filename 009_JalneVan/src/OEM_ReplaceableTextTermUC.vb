@@ -1,6 +1,7 @@
 Public Class OEM_ReplaceableTextTermUC
     Private Sub lstReplacementValues_DblClick(sender As Object, e As EventArgs) Handles lstReplacementValues.DoubleClick
         Dim curPos As Integer = txtText.SelectionStart
+        If lstReplacementValues.SelectedItem Is Nothing Then Return
         Dim selectedItem As String = lstReplacementValues.SelectedItem.ToString
 
         ' Inserts at the caret without replacing any selection: "ab" with caret 1 and "X" gives
