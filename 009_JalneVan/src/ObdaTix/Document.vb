@@ -495,7 +495,7 @@ Namespace Global.ObdaTix
             End Get
             Set(value As Byte())
                 ReportPropertyChanging("FTTimestamp")
-                _FTTimestamp = StructuralObject.SetValidValue(value, True, "FTTimestamp")
+                _FTTimestamp = StructuralObject.SetValidValue(value, False, "FTTimestamp")
                 ReportPropertyChanged("FTTimestamp")
             End Set
         End Property
