@@ -303,6 +303,7 @@ Public Class Page
         ' so 333 x 0.1 = 33.3 gives 33 and 25 x 0.1 = 2.5 gives 2.
         m_Width = decPercentage * ogif.Width
         m_Height = decPercentage * ogif.Height
+        ogif.Dispose()
 
         m_ObjectType = FBEnumerations.ObjectType.Page
 
@@ -378,6 +379,7 @@ Public Class Page
         m_Status = PageStatus.Inactive
 
         Save()
+        Return (True)
     End Function
 #End Region
 
@@ -395,7 +397,7 @@ Public Class Page
     End Function
     Public Function PopulatePage(LogDocumentView As Boolean) As Boolean
         'Check if need to delete binary from object
-        If Not (Me.BinaryData Is Nothing) Then Array.Clear(Me.BinaryData, 0, Me.BinaryData.GetUpperBound(0))
+        If Not (Me.BinaryData Is Nothing) Then Array.Clear(Me.BinaryData, 0, Me.BinaryData.Length)
 
         Dim oRB As BaseBusiness = Nothing
 
