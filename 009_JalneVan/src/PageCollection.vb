@@ -121,11 +121,12 @@ Imports JalneVan.Filter
         Populate = 0
 
         For Each myRow As DataRow In ds.Tables(0).Rows
+            ' Each row adds a blank Page through AddNew, which wires it, and then fills it. A row
+            ' whose page a handler keeps out is skipped and not counted.
+            Dim oPage As JalneVan.Page = AddNew()
+            If oPage Is Nothing Then Continue For
             Populate = Populate + 1         'keep track of number of records
-            ' Each row adds a blank Page through Add, which rewires it, and then fills it as the
-            ' last item in the list.
-            Add(New JalneVan.Page)
-            With Me.Item(Me.Count - 1)
+            With oPage
                 ' A column is copied only when IsValidColumn accepts it. Otherwise the page keeps
                 ' its default value.
                 If IsValidColumn(myRow, "DocumentID") Then .DocumentID = CType(myRow("DocumentID"), Long)
