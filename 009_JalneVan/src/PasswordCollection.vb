@@ -93,10 +93,11 @@ Public Class PasswordCollection
          iCount += 1
 
          'populate our base info
-         Add(New Password)
+         Dim NewPassword As New Password
+         Add(NewPassword)
 
-         ' Relies on Add having appended the new entry last.
-         With Me(Count - 1)
+         ' Fills the entry that was passed to Add.
+         With NewPassword
             If FBFunctions.IsValidColumn(dr, "UserID") Then
                .UserID = CType(dr("UserID"), Long)
             End If
