@@ -268,11 +268,13 @@ Public Class Policy
             Throw New FBException(FBEnumerations.ErrorCodes.Project_Object_Not_In_Parent_Tree, New Exception("Policy is not associated with a Project object"), oBusiness)
         End If
 
-        ' Created and modified stamps are both set on every Save, not only the first, from the
-        ' time and user of this call.
-        m_DateCreated = Date.Now
+        ' Created stamps are set only while the created date is still the not-yet-set value.
+        ' Modified stamps are set on every Save, from the time and user of this call.
+        If m_DateCreated = CType("1990/01/01", DateTime) Then
+            m_DateCreated = Date.Now
+            m_UserCreated = oBusiness.LoggedInUser.UserID
+        End If
         m_DateModified = Date.Now
-        m_UserCreated = oBusiness.LoggedInUser.UserID
         m_UserModified = oBusiness.LoggedInUser.UserID
         Return MyBase.Save()
 
@@ -632,11 +634,13 @@ Public Class PolicyRule
             Throw New FBException(FBEnumerations.ErrorCodes.Policy_Object_Not_In_Parent_Tree, New Exception("Rule is not associated with a Policy object"), oBusiness)
         End If
 
-        ' Created and modified stamps are both set on every Save, from the time and user of this
-        ' call.
-        m_DateCreated = Date.Now
+        ' Created stamps are set only while the created date is still the not-yet-set value.
+        ' Modified stamps are set on every Save, from the time and user of this call.
+        If m_DateCreated = CType("1990/01/01", DateTime) Then
+            m_DateCreated = Date.Now
+            m_UserCreated = oBusiness.LoggedInUser.UserID
+        End If
         m_DateModified = Date.Now
-        m_UserCreated = oBusiness.LoggedInUser.UserID
         m_UserModified = oBusiness.LoggedInUser.UserID
         Return MyBase.Save()
 
