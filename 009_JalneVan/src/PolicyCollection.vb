@@ -110,8 +110,8 @@ Public Class PolicyCollection
         Dim op As Policy
         For Each row In ds.Tables(0).Rows
             EvalReturnCode += 1
-            Me.Add(New Policy)
-            op = Me.Item(Me.Count - 1)
+            op = New Policy
+            Me.Add(op)
             With op
                 ' Each property is set only when IsValidColumn accepts the column; otherwise the
                 ' new Policy keeps its default value.
