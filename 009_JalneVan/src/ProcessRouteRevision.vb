@@ -85,11 +85,11 @@ Public Class ProcessRouteRevisionCollection
 
         For Each dRow In ds.Tables(0).Rows
             Index += 1
-            Me.Add(New ProcessRouteRevision)
+            temp = New ProcessRouteRevision
+            Me.Add(temp)
 
-            ' Each row is added through Add, so ItemAdded fires per row, and the new revision
-            ' is then read back as the last item in the list.
-            temp = Me(Me.Count - 1)
+            ' Each row is added through Add, so ItemAdded fires per row, and the row's values
+            ' are then written to that same revision.
             With temp
                 ' A failed conversion stops filling this row at that field. Later fields keep
                 ' their defaults, SyncFlag is not reset, and the row stays in the collection.
