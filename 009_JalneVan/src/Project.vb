@@ -1365,6 +1365,7 @@ Public Class Project
         RemoveHandler VisualReports.ItemAdded, AddressOf Items_ItemAdded
         RemoveHandler SearchPortalFields.ItemAdded, AddressOf Items_ItemAdded
         RemoveHandler SearchPortalAccessCodes.ItemAdded, AddressOf Items_ItemAdded
+        RemoveHandler Policies.ItemAdded, AddressOf Items_ItemAdded
         RemoveHandler FormCategories.ItemAdded, AddressOf Items_ItemAdded
 
         ' Each handler was removed just above, so calling WireCollections more than once still
@@ -1397,6 +1398,7 @@ Public Class Project
         AddHandler VisualReports.ItemAdded, AddressOf Items_ItemAdded
         AddHandler SearchPortalFields.ItemAdded, AddressOf Items_ItemAdded
         AddHandler SearchPortalAccessCodes.ItemAdded, AddressOf Items_ItemAdded
+        AddHandler Policies.ItemAdded, AddressOf Items_ItemAdded
         AddHandler FormCategories.ItemAdded, AddressOf Items_ItemAdded
 
         MyBase.WireCollections()
