@@ -141,7 +141,7 @@ Public Class ReasonCollection
 
     ' Sort collection
     Public Overloads Sub Sort()
-        Sort("Divider,PageNumber")
+        Sort("ReasonCode")
     End Sub
 
     Public Overloads Overrides Function Fill() As Long
