@@ -269,14 +269,19 @@ Public Class Record
             Throw New FBException(FBEnumerations.ErrorCodes.Business_Object_Not_In_Parent_Tree, New System.Exception("Business Object not found in parent tree"), vBusiness)
         End If
 
-        ' Both created and modified stamps are overwritten on every save, so after a save
-        ' DateCreated holds the time of the latest save. Date.Now is read twice, so the two values
+        ' The created stamps are written only while DateCreated is still unset; the modified
+        ' stamps are overwritten on every save. Date.Now is read twice, so the two values
         ' can differ by a tick.
-        Me.m_DateCreated = Date.Now
+        Dim vIsNew As Boolean = (Me.m_DateCreated = CDate("1990/01/01"))
+        If vIsNew Then
+            Me.m_DateCreated = Date.Now
+        End If
         Me.m_DateModified = Date.Now
         ' The user comes from the Business ancestor's logged-in user, so a record must be attached
         ' under a Business before Save is called.
-        Me.m_UserCreated = vBusiness.LoggedInUser.UserID
+        If vIsNew Then
+            Me.m_UserCreated = vBusiness.LoggedInUser.UserID
+        End If
         Me.m_UserModified = vBusiness.LoggedInUser.UserID
 
         ' The stamps are set before the base save runs so that they are part of what is saved.
