@@ -130,7 +130,8 @@ Public Class Rendition
     End Function
 
     Public Shared Function CreateImage(ByVal sourceBinaryData As Byte(), ByVal sourceFormat As RenditionFormatType, ByRef targetFormat As RenditionFormatType, pages As List(Of Integer), ByVal maximumDimension As Integer) As List(Of Byte())
-        Return AbsoluteCreateFunction(sourceBinaryData, sourceFormat, targetFormat, pages)
+        If maximumDimension <= 0 Then Return AbsoluteCreateFunction(sourceBinaryData, sourceFormat, targetFormat, pages)
+        Return AbsoluteCreateFunction(sourceBinaryData, sourceFormat, targetFormat, pages, maximumDimension, -1)
     End Function
 
     ''' <summary>
@@ -173,9 +174,10 @@ Public Class Rendition
 
                     Dim finalImageFormat As Rendition.RenditionFormatType = targetFormat
                     Dim finalImage() As Byte
-                    ' Resizing happens only when both dimensions are positive. Otherwise the
-                    ' image is re-encoded at its own size.
-                    If dimension1 > 0 AndAlso dimension2 > 0 Then
+                    ' Resizing happens when both dimensions are positive, or when dimension2
+                    ' is -1 for a maximum-side request. Otherwise the image is re-encoded at
+                    ' its own size.
+                    If dimension1 > 0 AndAlso (dimension2 > 0 OrElse dimension2 = -1) Then
                         finalImage = GetOptimizedImage(streamSource, finalImageFormat, dimension1, dimension2)
                     Else
                         finalImage = GetOptimizedImage(streamSource, finalImageFormat)
@@ -209,9 +211,10 @@ Public Class Rendition
 
 
                             End If
-                            ' StartPage and EndPage are taken from the first and last entries
-                            ' before the sort on the next lines, so the span converted follows
-                            ' the order the caller supplied.
+                            ' Sorts the caller's list in place, so the caller sees its pages
+                            ' reordered after this call. StartPage and EndPage are then taken
+                            ' from the lowest and highest entries.
+                            pages.Sort()
                             If pages.Count > 0 Then
                                 pdfConverter.StartPage = pages.Item(0)
                                 pdfConverter.EndPage = pages.Item(pages.Count - 1)
@@ -222,22 +225,19 @@ Public Class Rendition
                             Catch ex As Exception
                                 Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Nothing)
                             End Try
-                            ' Sorts the caller's list in place, so the caller sees its pages
-                            ' reordered after this call.
-                            pages.Sort()
                             ' An empty pages list throws ArgumentOutOfRangeException here. The
                             ' loop below stops at the highest requested page or when the
                             ' converter has no more images, so requested pages past the end of
                             ' the document only make the result shorter.
                             Dim maxPage As Integer = pages.Item(pages.Count - 1)
-                            Dim pageNumber As Integer = 1
+                            Dim pageNumber As Integer = pages.Item(0)
                             While pageNumber <= maxPage AndAlso pdfConverter.HasNextImage
                                 If pages.Contains(pageNumber) Then
                                     Using streamTarget As New System.IO.MemoryStream()
                                         Dim finalImageFormat As Rendition.RenditionFormatType = targetFormat
                                         pdfConverter.GetNextImage(streamTarget)
                                         Dim finalImage() As Byte
-                                        If dimension1 > 0 AndAlso dimension2 > 0 Then
+                                        If dimension1 > 0 AndAlso (dimension2 > 0 OrElse dimension2 = -1) Then
                                             finalImage = GetOptimizedImage(streamTarget, finalImageFormat, dimension1, dimension2)
                                         Else
                                             finalImage = GetOptimizedImage(streamTarget, finalImageFormat)
@@ -245,6 +245,10 @@ Public Class Rendition
                                         targetFormat = finalImageFormat
                                         binaryData.Add(finalImage)
 
+                                    End Using
+                                Else
+                                    Using skippedTarget As New System.IO.MemoryStream()
+                                        pdfConverter.GetNextImage(skippedTarget)
                                     End Using
                                 End If
                                 pageNumber += 1
@@ -291,7 +295,7 @@ Public Class Rendition
                             wordDoc.Save(targetMS, pageSave)
                             Dim finalImageFormat As Rendition.RenditionFormatType = targetFormat
                             Dim finalImage() As Byte
-                            If dimension1 > 0 AndAlso dimension2 > 0 Then
+                            If dimension1 > 0 AndAlso (dimension2 > 0 OrElse dimension2 = -1) Then
                                 finalImage = GetOptimizedImage(targetMS, finalImageFormat, dimension1, dimension2)
                             Else
                                 finalImage = GetOptimizedImage(targetMS, finalImageFormat)
@@ -342,7 +346,7 @@ Public Class Rendition
 
                                         Dim finalImageFormat As Rendition.RenditionFormatType = targetFormat
                                         Dim finalImage() As Byte
-                                        If dimension1 > 0 AndAlso dimension2 > 0 Then
+                                        If dimension1 > 0 AndAlso (dimension2 > 0 OrElse dimension2 = -1) Then
                                             finalImage = GetOptimizedImage(MemS, finalImageFormat, dimension1, dimension2)
                                         Else
                                             finalImage = GetOptimizedImage(MemS, finalImageFormat)
@@ -350,7 +354,7 @@ Public Class Rendition
                                         targetFormat = finalImageFormat
 
                                         binaryData.Add(finalImage)
-                                        If pageNumber >= pages.Count Then
+                                        If binaryData.Count >= pages.Count Then
                                             foundPage = True
                                             Exit For
                                         End If
@@ -404,9 +408,11 @@ Public Class Rendition
 
                         Dim pngInfo As System.Drawing.Imaging.ImageCodecInfo = GetEncoderInfo("image/png")
                         Using finalMS As New System.IO.MemoryStream
-                            Using newBmp As System.Drawing.Bitmap = System.Drawing.Bitmap.FromHbitmap(originalBitmap.GetHbitmap())
+                            Dim newBmpHandle As IntPtr = originalBitmap.GetHbitmap()
+                            Using newBmp As System.Drawing.Bitmap = System.Drawing.Bitmap.FromHbitmap(newBmpHandle)
                                 newBmp.Save(finalMS, pngInfo, Nothing)
                             End Using
+                            If Environment.OSVersion.Platform = PlatformID.Win32NT Then DeleteObject(newBmpHandle)
 
                             Dim finalImageFormat As Rendition.RenditionFormatType = targetFormat
                             renditions.Add(GetOptimizedImage(finalMS, finalImageFormat, dimension1, dimension2))
@@ -426,13 +432,15 @@ Public Class Rendition
                                 originalBitmap.SelectActiveFrame(FrameDimension.Page, page - 1)
 
                                 Dim pngInfo As System.Drawing.Imaging.ImageCodecInfo = GetEncoderInfo("image/png")
-                                Using bmp As System.Drawing.Bitmap = System.Drawing.Bitmap.FromHbitmap(originalBitmap.GetHbitmap())
+                                Dim bmpHandle As IntPtr = originalBitmap.GetHbitmap()
+                                Using bmp As System.Drawing.Bitmap = System.Drawing.Bitmap.FromHbitmap(bmpHandle)
                                     bmp.Save(tiffMS, pngInfo, Nothing)
                                 End Using
+                                If Environment.OSVersion.Platform = PlatformID.Win32NT Then DeleteObject(bmpHandle)
 
 
                                 Dim finalImageFormat As Rendition.RenditionFormatType = targetFormat
-                                If dimension1 > 0 AndAlso dimension2 > 0 Then
+                                If dimension1 > 0 AndAlso (dimension2 > 0 OrElse dimension2 = -1) Then
                                     renditions.Add(GetOptimizedImage(tiffMS, finalImageFormat, dimension1, dimension2))
                                 Else
                                     renditions.Add(GetOptimizedImage(tiffMS, finalImageFormat))
@@ -487,8 +495,9 @@ Public Class Rendition
             Using localImage As Image = CType(originalImage.Clone, Image)
                 Using newBitmap As New Bitmap(localImage, newSize)
                     Using ms As New System.IO.MemoryStream()
-                        Dim bitonal As Bitmap = ConvertToBitonal(newBitmap)
-                        bitonal.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+                        Using bitonal As Bitmap = ConvertToBitonal(newBitmap)
+                            bitonal.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+                        End Using
                         Dim newImage As Byte() = ms.ToArray
 
                         Return newImage
@@ -507,8 +516,9 @@ Public Class Rendition
 
                     g.DrawImage(originalImage, New Rectangle(New Point(0, 0), actualOriginalSize))
                     Using ms As New System.IO.MemoryStream()
-                        Dim bitonal As Bitmap = ConvertToBitonal(newBitmap)
-                        bitonal.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+                        Using bitonal As Bitmap = ConvertToBitonal(newBitmap)
+                            bitonal.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+                        End Using
                         Dim newImage As Byte() = ms.ToArray
 
                         Return newImage
@@ -548,8 +558,9 @@ Public Class Rendition
                 Using localImage As Image = CType(originalImage.Clone, Image)
                     Using newBitmap As New Bitmap(localImage, newSize)
 
-                        Dim bitonal As Bitmap = ConvertToBitonal(newBitmap)
-                        bitonal.Save(newImagePath)
+                        Using bitonal As Bitmap = ConvertToBitonal(newBitmap)
+                            bitonal.Save(newImagePath)
+                        End Using
                     End Using
 
                 End Using
@@ -562,8 +573,9 @@ Public Class Rendition
                         g.PixelOffsetMode = PixelOffsetMode.HighQuality
                         g.DrawImage(originalImage, New Rectangle(New Point(0, 0), actualOriginalSize))
 
-                        Dim bitonal As Bitmap = ConvertToBitonal(newBitmap)
-                        bitonal.Save(newImagePath, originalImage.RawFormat)
+                        Using bitonal As Bitmap = ConvertToBitonal(newBitmap)
+                            bitonal.Save(newImagePath, originalImage.RawFormat)
+                        End Using
                     End Using
 
                 End Using
@@ -581,8 +593,8 @@ Public Class Rendition
         Using originalImage As Image = Image.FromFile(originalImagePath)
             Dim calcPercent1 As Single = CType(TargetDPI / originalImage.HorizontalResolution, Single)
             Dim calcPercent2 As Single = CType(TargetDPI / originalImage.VerticalResolution, Single)
-            Dim nextWidth As Integer = Convert.ToInt32(originalImage.Width * calcPercent2)
-            Dim nextHeight As Integer = Convert.ToInt32(originalImage.Height * calcPercent1)
+            Dim nextWidth As Integer = Convert.ToInt32(originalImage.Width * calcPercent1)
+            Dim nextHeight As Integer = Convert.ToInt32(originalImage.Height * calcPercent2)
             Dim nextSize As New Drawing.Size(nextWidth, nextHeight)
 
             ' Passed without parentheses, so CheckMustResize can shrink nextSize in place
@@ -735,7 +747,9 @@ Public Class Rendition
 
 
                         Else
-                            ConvertToBitonal(resizedBitmap).Save(outputMs, originalImage.RawFormat)
+                            Using bitonal As Bitmap = ConvertToBitonal(resizedBitmap)
+                                bitonal.Save(outputMs, originalImage.RawFormat)
+                            End Using
                         End If
                     End Using
                 End Using
@@ -756,7 +770,9 @@ Public Class Rendition
 
 
                         Else
-                            ConvertToBitonal(resizedBitmap).Save(outputMs, originalImage.RawFormat)
+                            Using bitonal As Bitmap = ConvertToBitonal(resizedBitmap)
+                                bitonal.Save(outputMs, originalImage.RawFormat)
+                            End Using
                         End If
                     End Using
                 End Using
@@ -824,7 +840,9 @@ Public Class Rendition
 
 
                     Else
-                        ConvertToBitonal(resizedBitmap).Save(outputMs, originalImage.RawFormat)
+                        Using bitonal As Bitmap = ConvertToBitonal(resizedBitmap)
+                            bitonal.Save(outputMs, originalImage.RawFormat)
+                        End Using
                     End If
                 End Using
             End Using
@@ -845,7 +863,9 @@ Public Class Rendition
 
 
                     Else
-                        ConvertToBitonal(resizedBitmap).Save(outputMs, originalImage.RawFormat)
+                        Using bitonal As Bitmap = ConvertToBitonal(resizedBitmap)
+                            bitonal.Save(outputMs, originalImage.RawFormat)
+                        End Using
                     End If
                 End Using
             End Using
@@ -899,7 +919,9 @@ Public Class Rendition
 
 
                     Else
-                        ConvertToBitonal(resizedBitmap).Save(outputMs, originalImage.RawFormat)
+                        Using bitonal As Bitmap = ConvertToBitonal(resizedBitmap)
+                            bitonal.Save(outputMs, originalImage.RawFormat)
+                        End Using
                     End If
                 End Using
             End Using
@@ -985,10 +1007,10 @@ Public Class Rendition
             ' out.
             bitMask = 128
             For x As Integer = 0 To bitonal.Width - 1
-                ' The three bytes at offsets 1 to 3 of each 4-byte pixel are summed. A sum
+                ' The three bytes at offsets 0 to 2 of each 4-byte pixel are summed. A sum
                 ' above 500 (out of 765) sets the bit, and a set bit selects palette entry 1,
                 ' which is white in a new Format1bppIndexed bitmap.
-                sum = (CInt(inputBytes(inputOffset + 1)) + CInt(inputBytes(inputOffset + 2)) + CInt(inputBytes(inputOffset + 3)))
+                sum = (CInt(inputBytes(inputOffset)) + CInt(inputBytes(inputOffset + 1)) + CInt(inputBytes(inputOffset + 2)))
 
                 If (sum > 500) Then
                     ' Assuming that a bigger sum means lighter, this value should divide dark from light
@@ -1370,6 +1392,7 @@ Public Class Rendition
         'This code overcomes the bug where Windows assumes an 86dpi resolution (while the actual image's resolution might be 96dpi).
         Dim actualWidthInDpi As Integer = sourceImage.Width / sourceImage.HorizontalResolution
         Dim actualHeightInDpi As Integer = sourceImage.Height / sourceImage.VerticalResolution
+        If actualWidthInDpi = 0 OrElse actualHeightInDpi = 0 Then Return sourceImage.Size
 
         Dim ratio As Double = actualWidthInDpi / actualHeightInDpi
 
