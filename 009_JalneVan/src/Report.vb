@@ -253,7 +253,7 @@ Public Class Report
 
     Public Sub New(ByVal Name As String, ByVal Source As String, ByVal InType As CommandType, ByVal Level As FBEnumerations.ReportLevel)
         MyBase.New()
-        New_Int(Name, Source, InType, FBEnumerations.ReportLevel.LevelAll, m_ItemLink)
+        New_Int(Name, Source, InType, Level, m_ItemLink)
     End Sub
 
     ''' <summary>
