@@ -150,6 +150,7 @@ Partial Public Class ReportParmCollection
 
                 ' Unlike the columns above, FieldOptions is read without IsValidColumn, so the
                 ' first table must contain that column.
+                blnFieldOptions = False
                 If Not IsDBNull(dr.Item("FieldOptions")) Then
                     blnFieldOptions = True
                 End If
