@@ -91,9 +91,10 @@ Public Class RequestCollection
         Dim Count As Long = 0
         For Each Row As DataRow In ds.Tables(0).Rows
             Count += 1
-            Add(New Request)
-            ' Add appends, so the last item is the Request just created for this row.
-            With Item(Me.Count - 1)
+            Dim NewRequest As New Request
+            Add(NewRequest)
+            ' Values are set on the Request created for this row, whether or not it was added.
+            With NewRequest
                 If FBFunctions.IsValidColumn(Row, "FileID") Then .FileID = CType(Row.Item("FileID"), Long)
                 If FBFunctions.IsValidColumn(Row, "RequestID") Then .RequestID = CType(Row.Item("RequestID"), Long)
                 If FBFunctions.IsValidColumn(Row, "UserID") Then .UserID = CType(Row.Item("UserID"), Long)
