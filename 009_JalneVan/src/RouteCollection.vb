@@ -98,9 +98,10 @@ Public Class RouteCollection
 
         For Each r As DataRow In ds.Tables(0).Rows
             RecordCount += 1
-            Add(New Route())
-            ' Add appends, so the route just created is the last item.
-            With Item(Count - 1)
+            Dim NewRoute As New Route()
+            Add(NewRoute)
+            ' Fill the route just created, whether or not a handler kept it.
+            With NewRoute
                 Try
 
                     ' A column that is absent or fails IsValidColumn leaves that property at
@@ -129,6 +130,7 @@ Public Class RouteCollection
                     ' every loaded route would look modified.
                     .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
                 Catch ex As Exception
+                    .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
 
                 End Try
 
