@@ -108,7 +108,7 @@ Public Class RoutePathCollection
     End Function
 
     Public Overloads Sub Sort()
-        Sort("CreateDate")
+        Sort("CreatedDate")
     End Sub
 
     Public Overrides Function Fill() As Long
