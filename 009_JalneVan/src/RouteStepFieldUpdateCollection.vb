@@ -90,9 +90,10 @@ Public Class RouteStepFieldUpdateCollection
 
     For Each Row As DataRow In ds.Tables(0).Rows
       RecordCount += 1
-      Add(New RouteStepFieldUpdate)
+      NewObject = New RouteStepFieldUpdate
+      Add(NewObject)
 
-      NewObject = Me.Item(Count - 1)
+      If Count = 0 OrElse Me.Item(Count - 1) IsNot NewObject Then Continue For
 
       With NewObject
         For Each Col In ds.Tables(0).Columns
