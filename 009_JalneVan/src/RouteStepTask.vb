@@ -100,10 +100,11 @@ Public Class RouteStepTaskCollection
             lngCount += 1
 
             'Create a new Item
-            Add(New RouteStepTask)
+            Dim NewTask As New RouteStepTask
+            Add(NewTask)
 
-            ' Add appends to the end, so the last index is the task just added.
-            With Item(Count - 1)
+            ' The local reference is used, so a handler that cancels the add does not redirect these values.
+            With NewTask
                 If IsValidColumn(row, "RouteStepID") Then .RouteStepID = CType(row("RouteStepID"), Long)
                 If IsValidColumn(row, "RouteStepTaskID") Then .RouteStepTaskID = CType(row("RouteStepTaskID"), Long)
                 If IsValidColumn(row, "ChildRouteID") Then .ChildRouteID = CType(row("ChildRouteID"), Long)
@@ -623,6 +624,7 @@ Public Class RouteStepTask
             End If
             Return True
         Catch ex As Exception
+            Message = My.Resources.Viewer_WorkflowTaskButton_GenericError & ex.Message
             Return False
         End Try
 
