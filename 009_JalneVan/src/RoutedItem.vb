@@ -907,7 +907,7 @@ Public Class RoutedItem
             ' Cancel always writes -4. Complete uses -1, Reject -2 and Reassign -3, so these
             ' markers must stay distinct.
             CompletedStepTaskID = -4
-            RelatedBusiness.RouteCancel(Me)
+            Cancel = RelatedBusiness.RouteCancel(Me)
             m_ObjectValid = True
         Else
             Throw New FBException(FBEnumerations.ErrorCodes.Workflow_Error_No_Business_Obj,
