@@ -89,10 +89,10 @@ Partial Public Class RoutedItemCollection
             If ds.Tables(0).Rows.Count > 0 Then
                 For Each dr In ds.Tables(0).Rows
                     tempLng += 1
-                    ' Each row appends a new item, and the With block fills the last item in the
-                    ' list.
-                    Add(New RoutedItem)
-                    With Me.Item(Me.Count - 1)
+                    ' Each row appends a new item, and the With block fills that item.
+                    Dim newItem As New RoutedItem
+                    Add(newItem)
+                    With newItem
 
                         ' Only columns that pass IsValidColumn are copied. Any other property
                         ' keeps the value a new RoutedItem starts with.
