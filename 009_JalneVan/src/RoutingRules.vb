@@ -74,6 +74,7 @@ Public Class RoutingRules
             If m_Context.RouteStep IsNot Nothing Then
 
                 Me.Text = m_Context.RouteStep.Name
+                m_RuleTree.Nodes.Clear()
                 'Add the root node for all rules.
                 treeRoot = New TreeNode()
                 treeRoot.Text = "Rules"
@@ -336,12 +337,12 @@ Public Class RoutingRules
                 TheCondition = CType(Activator.CreateInstance(CondType), ICondition)
             End If
 
-            ' Order is one past the current count. For example, a rule with 3 conditions gives the
-            ' new one Order 4.
+            ' Order is one past the highest current Order. For example, a rule whose conditions have
+            ' Orders 1 to 3 gives the new one Order 4.
             TheCondition.Context = Me.Context
 
             'set the order value to the next available posistion or 1 if this is the first condition.
-            TheCondition.Order = rule.Conditions.Count + 1
+            TheCondition.Order = If(rule.Conditions.Count = 0, 1, rule.Conditions.Max(Function(c) c.Order) + 1)
 
 
             Dim thecondtionform As UserControl = TheCondition.ConfigScreen()
@@ -830,7 +831,6 @@ Public Class RoutingRules
 
                     _FilePath = .FileName
 
-                    _StreamWriter = New IO.StreamWriter(_FilePath)
 
                     ' Sorting in place means the file lists rules, and each rule's conditions and
                     ' actions, in Order sequence.
@@ -845,8 +845,12 @@ Public Class RoutingRules
                     ' The file holds a serialized List(Of Rule), the same shape that Import reads
                     ' back.
                     _Serialized = JalneVan.FBFunctions.SerializeToString(m_Rules)
-                    _StreamWriter.Write(_Serialized)
-                    _StreamWriter.Close()
+                    _StreamWriter = New IO.StreamWriter(_FilePath)
+                    Try
+                        _StreamWriter.Write(_Serialized)
+                    Finally
+                        _StreamWriter.Close()
+                    End Try
 
                 End If
             End With
@@ -871,7 +875,11 @@ Public Class RoutingRules
                 If .ShowDialog() = DialogResult.OK Then
 
                     _StreamReader = New IO.StreamReader(.OpenFile())
-                    _Serialized = _StreamReader.ReadToEnd()
+                    Try
+                        _Serialized = _StreamReader.ReadToEnd()
+                    Finally
+                        _StreamReader.Close()
+                    End Try
                     If _Serialized.Length > 0 Then
                         ' No resolver means DTDs and external entities are not fetched while the
                         ' file is parsed.
@@ -897,7 +905,6 @@ Public Class RoutingRules
                             Next
                         End If
                     End If
-                    _StreamReader.Close()
                 End If
             End With
         Catch ex As Exception
@@ -918,7 +925,6 @@ Public Class RoutingRules
                     If .ShowDialog() = DialogResult.OK Then
 
                         _FilePath = .FileName
-                        _StreamWriter = New IO.StreamWriter(_FilePath)
                         ' Wrapped in a list so a single-rule file has the same shape as a full
                         ' export and can be imported the same way.
                         Dim CurrentRule As New List(Of Rule)
@@ -932,8 +938,12 @@ Public Class RoutingRules
                         Next
 
                         _Serialized = JalneVan.FBFunctions.SerializeToString(CurrentRule)
-                        _StreamWriter.Write(_Serialized)
-                        _StreamWriter.Close()
+                        _StreamWriter = New IO.StreamWriter(_FilePath)
+                        Try
+                            _StreamWriter.Write(_Serialized)
+                        Finally
+                            _StreamWriter.Close()
+                        End Try
 
                     End If
                 End With
