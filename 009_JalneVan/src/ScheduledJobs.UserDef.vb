@@ -94,10 +94,10 @@ Public Class ScheduledJobCollection
         For Each dr As DataRow In ds.Tables(0).Rows
             nCt += 1
 
-            ' Add goes through ItemAdded. If a handler cancels, Me.Item(Me.Count - 1) is the
-            ' previous last item, and this row's values overwrite it.
-            Me.Add(New ScheduledJob)
-            Dim oScheduledJob As ScheduledJob = Me.Item(Me.Count - 1)
+            ' Add goes through ItemAdded. If a handler cancels, this row's values go only to the
+            ' rejected job, which is not in the list.
+            Dim oScheduledJob As New ScheduledJob
+            Me.Add(oScheduledJob)
 
             With oScheduledJob
                 ' A column that is missing or fails IsValidColumn leaves the job's default in
@@ -395,8 +395,8 @@ Public Class ScheduledJobExecCollection
         For Each dr As DataRow In ds.Tables(0).Rows
             nCt += 1
 
-            Me.Add(New ScheduledJobExec)
-            Dim oScheduledJobExec As ScheduledJobExec = Me.Item(Me.Count - 1)
+            Dim oScheduledJobExec As New ScheduledJobExec
+            Me.Add(oScheduledJobExec)
 
             With oScheduledJobExec
                 If FBFunctions.IsValidColumn(dr, "ScheduledJobExecID") Then .ScheduledJobExecID = CType(dr.Item("ScheduledJobExecID"), Long)
