@@ -98,7 +98,7 @@ Public Class ScriptEval
                 keyField = kParts(1)
                 ReturnValue = Scripting_GetProperty(keyObj, keyField)
             Catch ex As Exception
-                Throw New Exception(ex.Message)
+                Throw
             End Try
 
             RepString = Replace(RepString, "{" & Key & "}", ReturnValue)
@@ -139,7 +139,7 @@ Public Class ScriptEval
     Private Function Scripting_GetProperty(ByVal Obj As Object, ByVal PropertyName As String) As String
         If (PropertyName.ToUpper().IndexOf("FIELD") >= 0) AndAlso (IsNumeric(PropertyName.ToUpper().Replace("FIELD", ""))) Then
 
-            Dim sTemp As String = PropertyName.ToUpper().Replace("FIELD(", "")
+            Dim sTemp As String = PropertyName.ToUpper().Replace("FIELD(", "").Replace("FIELD", "")
             sTemp = CLng(sTemp.ToUpper().Replace(")", ""))
             Dim index As Integer = CLng(sTemp)
 
@@ -159,7 +159,7 @@ Public Class ScriptEval
             Dim props As PropertyInfo() = Obj.GetType().GetProperties()
             For Each prop As PropertyInfo In props
                 If (prop.Name.ToUpper = PropertyName.ToUpper) Then
-                    Return prop.GetValue(Obj, Nothing).ToString()
+                    Return Convert.ToString(prop.GetValue(Obj, Nothing))
                 End If
             Next
             Return ""
