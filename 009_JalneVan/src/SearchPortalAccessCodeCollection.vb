@@ -93,9 +93,8 @@ Public Class SearchPortalAccessCodeCollection
 
     For Each Row In ds.Tables(0).Rows
       RecordCount = RecordCount + 1
-      Add(New SearchPortalAccessCode)
-
-      NewObject = Me.Item(Count - 1)
+      NewObject = New SearchPortalAccessCode
+      Add(NewObject)
       With NewObject
          ' Each column is set only when IsValidColumn accepts it, so a missing column leaves that
          ' property at its default.
