@@ -74,8 +74,9 @@ Imports System.Globalization
         ' DataSet.
         For Each dr As DataRow In ds.Tables(0).Rows
             Count += 1
-            Add(New Separator)
-            With Item(Me.Count - 1)
+            Dim NewSep As New Separator
+            Add(NewSep)
+            With NewSep
                 If FBFunctions.IsValidColumn(dr, "SeparatorID") Then .SeparatorID = CLng(dr("SeparatorID"))
                 If FBFunctions.IsValidColumn(dr, "ProjectID") Then .ProjectID = CLng(dr("ProjectID"))
                 ' Only Name is trimmed on load, and it also passes through CleanupString in
