@@ -186,6 +186,7 @@ Public Class ServerCollection
         If Me.Filter.ClearOnFill = True Then
             Me.Filter = New ServerFilter()
         End If
+        Return Count
     End Function
 
 
