@@ -80,9 +80,10 @@ Public Class StampCollection
         Dim Count As Long = 0
         For Each Row As DataRow In ds.Tables(0).Rows
             Count += 1
-            Add(New Stamp)
-            ' Add appends, so the last item is the Stamp just created for this row.
-            With Item(Me.Count - 1)
+            Dim NewStamp As New Stamp
+            Add(NewStamp)
+            ' Row data goes to the Stamp just created for this row, even if a handler kept it out of the list.
+            With NewStamp
                 If FBFunctions.IsValidColumn(Row, "StampID") Then .StampID = CType(Row.Item("StampID"), Long)
                 If FBFunctions.IsValidColumn(Row, "Name") Then .Name = CType(Row.Item("Name"), String)
                 If FBFunctions.IsValidColumn(Row, "UserID") Then .UserID = CType(Row.Item("UserID"), Long)
@@ -240,6 +241,7 @@ Public Class Stamp
             Throw New FBException(FBEnumerations.ErrorCodes.Document_Load_Error, ex)
         End Try
 
+        Return True
     End Function
     Public Function SaveToDisk(ByVal outPath As String) As Boolean
 
