@@ -88,13 +88,13 @@ Friend Class IntegrationsExt
 
       Dim m As New Actions.MoveToStep
       m.ToStepNumber = ChildRS.StepNumber
-      m.Order = 2
+      m.Order = 3
       r0.Actions.Add(m)
 
       ' Without StopRules, the always-true error rule at order 2 would also fire after a
       ' successful call.
       Dim s = New Actions.StopRules
-      s.Order = 3
+      s.Order = 4
       r0.Actions.Add(s)
 
       ' Order 1 makes the Integrate condition run before the error rule at order 2.
@@ -306,7 +306,8 @@ Public Class RecordsDestructionStencilExt
       ' The exception rule's condition compares the document STATUS term with the Recycled status
       ' value.
       rc.LeftTerm = New Conditions.DocumentTerm With {.ItemName = "STATUS"}
-      rc.RightTerm = New Conditions.LiteralTerm With {.LiteralValue = FBEnumerations.DocumentStatus.Recycled.ToString, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
+      rc.RightTerm = New Conditions.LiteralTerm With {.LiteralValue = CInt(FBEnumerations.DocumentStatus.Recycled).ToString(), .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
+      rc.C_Operator = Conditions.TermCondition.TermConditionOperator.EqualsNumeric
       sv.ContextIndex = 7
       sv.VariableName = "FBAUTOMATION_FAILUREMESSAGE"
       ' This is a VBScript string literal, hence the doubled quotes. The braces are placeholders
@@ -317,6 +318,7 @@ Public Class RecordsDestructionStencilExt
       ma.Order = 3
       ma.ToStepNumber = _ChildRS.StepNumber
       r.Conditions.Add(rc)
+      r.Actions.Add(sv)
       ' An email is built only when SendErrorEmail is set. The recipient is read from the stencil
       ' at compile time.
       If m_RecordsDestructionStencil.SendErrorEmail = True Then
@@ -393,7 +395,7 @@ Public Class RecordsDestructionStencilExt
         Dim count As Integer = 0
         Dim canvas As DiagramDesigner.DesignerCanvas = DirectCast(asm.Parent, DiagramDesigner.DesignerCanvas)
         count = (From x As DiagramDesigner.Connection In canvas.Children.[OfType](Of DiagramDesigner.Connection)().Where(Function(x) ReferenceEquals(x.Source.ParentDesignerItem, asm))).Count
-        If count > 2 Then
+        If count > 1 Then
           System.Windows.Forms.MessageBox.Show("Records Destruction Stencil can have only one or two out-going connections.")
           e.Cancel = True
         End If
