@@ -173,6 +173,8 @@ Namespace StencilExtensions
                                 For Each a As Action In acRule.Actions
                                     If TypeOf (a) Is JalneVan.Actions.ADSynchAction Then
                                         act = CType(a, JalneVan.Actions.ADSynchAction)
+                                        r = New Rule
+                                        r.Actions.Add(act)
                                         ' Exit For leaves only the action loop. A later matching
                                         ' rule or step can still overwrite act.
                                         Exit For
