@@ -93,10 +93,11 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
             Else
                 Throw New Exception("RouteStep on Anonymous can not be found.")
             End If
-            ' If there are several move-to reminders, the last one found is the one edited.
+            ' The move-to reminder whose connection ID matches the clicked line is the one edited.
             For Each rm As Reminder In RS.Reminders
-                If rm.ActionType = Reminder.ReminderType.MoveToStep Then
+                If rm.ActionType = Reminder.ReminderType.MoveToStep AndAlso CType(rm.Rule.Actions.Item(0), MoveToStep).ID = conn.ID Then
                     rx = rm
+                    Exit For
                 End If
             Next
             ' Nothing opens when the step has no move-to reminder.
@@ -508,16 +509,18 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
             'UPDATE ANONYMOUS FORM ACTION
             updateAnonymousAction = New AnonymousForm
             updateAnonymousAction.Order = -101
-            Dim frPform As Eform = CType(a_Form.cboForms.Items(a_Form.cboForms.SelectedIndex), Eform)
-            updateAnonymousAction.EformID = frPform.EformID
-            updateAnonymousAction.eFormName = frPform.Name
+            If a_Form.cboForms.SelectedIndex >= 0 Then
+                Dim frPform As Eform = CType(a_Form.cboForms.Items(a_Form.cboForms.SelectedIndex), Eform)
+                updateAnonymousAction.EformID = frPform.EformID
+                updateAnonymousAction.eFormName = frPform.Name
+            End If
             updateAnonymousAction.Notify = a_Form.NotifyAnonymous.Checked
             updateAnonymousAction.DontWait = a_Form.chkAnonymousDontWait.Checked
             updateAnonymousAction.SetVisitEmail = a_Form.chkSetVisitEmail.Checked
             updateAnonymousAction.AnonEmailTerm = a_Form.termNewVisitEmail.Term
             cuRule.Actions.Add(CType(updateEmailSubjectAction, Action))
             cuRule.Actions.Add(CType(updateEmailBodyAction, Action))
-            cuRule.Actions.Add(CType(updateAnonymousAction, Action))
+            If a_Form.cboForms.SelectedIndex >= 0 Then cuRule.Actions.Add(CType(updateAnonymousAction, Action))
             Me.m_Anonymous.RuleData = FBFunctions.SerializeToString(cuRule)
 
             Me.m_Anonymous.TitleText = RS.Name
@@ -848,6 +851,9 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
             Dim afd As New AlwaysTrue
             ' With DontWait the step moves on right away to the last child step built. The form
             ' action keeps Order -101 and the move gets Order 2.
+            If _ChildRS Is Nothing Then
+                Throw New FBException(String.Format("Anonymous Stencil '{0}' has checked Don't Wait but has no connected next step.", m_Anonymous.TitleText))
+            End If
             moveAnonymous.ToStepNumber = _ChildRS.StepNumber
             moveAnonymous.Order = 2
             AnonymousRule.Actions.Add(CType(moveAnonymous, Action))
@@ -1016,7 +1022,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
                         se.Context = Me.Context
                         se.ImportRequest(lineItems, dItem.ID)
                     Catch ex As Exception
-
+                        FBFunctions.HandleError(ex, "Could not check custom email attachments on Anonymous")
                     End Try
                 End If
             Next
