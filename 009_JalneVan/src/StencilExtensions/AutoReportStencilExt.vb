@@ -152,6 +152,7 @@ Namespace StencilExtensions
             ' Adding the new action to r keeps it in the rule that is serialized on OK.
             If act Is Nothing Then
                 act = New AutoReportAction
+                If r Is Nothing Then r = New Rule
                 r.Actions.Add(act)
             End If
 
@@ -175,6 +176,7 @@ Namespace StencilExtensions
                 CType(Me.m_AutoReportStencil, ProcessStep).TitleText = act.Title
                 dItem.IsDirty = True
             End If
+            dlg.Dispose()
         End Sub
     End Class
 End Namespace
