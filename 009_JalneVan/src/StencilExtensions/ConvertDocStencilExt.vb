@@ -66,6 +66,7 @@ Friend Class ConvertDocStencilExt
             End If
         End If
         If a Is Nothing Then
+            If r Is Nothing Then r = New Rule
             a = New JalneVan.Actions.ConvertToPDFAction
             r.Actions.Add(a)
         End If
@@ -174,6 +175,7 @@ Friend Class ConvertDocStencilExt
             End If
         End If
         If a Is Nothing Then
+            If r Is Nothing Then r = New Rule
             a = New JalneVan.Actions.ConvertToPDFAction
             r.Actions.Add(a)
         End If
@@ -193,6 +195,7 @@ Friend Class ConvertDocStencilExt
             End If
         End If
         If a Is Nothing Then
+            If r Is Nothing Then r = New Rule
             a = New JalneVan.Actions.ConvertToPDFAction
             r.Actions.Add(a)
         End If
@@ -212,6 +215,7 @@ Friend Class ConvertDocStencilExt
             End If
         End If
         If a Is Nothing Then
+            If r Is Nothing Then r = New Rule
             a = New JalneVan.Actions.ConvertToPDFAction
             r.Actions.Add(a)
         End If
