@@ -70,9 +70,10 @@ Public Class CustomActionStencilForm
                 Next
             End If
 
-            Dim frm As New frmARRActionSelect(lst)
-            frm.StartPosition = FormStartPosition.CenterScreen
-            If frm.ShowDialog() = DialogResult.OK Then Atype = frm.SelectedType
+            Using frm As New frmARRActionSelect(lst)
+                frm.StartPosition = FormStartPosition.CenterScreen
+                If frm.ShowDialog() = DialogResult.OK Then Atype = frm.SelectedType
+            End Using
             ' Atype stays Nothing unless the picker returned OK, so a cancelled pick adds nothing.
             If Atype Is Nothing Then Exit Sub
 
@@ -86,22 +87,23 @@ Public Class CustomActionStencilForm
             'return to us a UserControl
             Dim Config As UserControl = sAction.ConfigScreen()
             'Get the form for our UI
-            Dim dlg As Form = FBFunctions.GetEditForm(Config, sAction.ShortDescription)
+            Using dlg As Form = FBFunctions.GetEditForm(Config, sAction.ShortDescription)
 
-            'Set it's icon to be our UI
-            dlg.Icon = FBFunctions.CreateIcon(sAction.Image16x16)
+                'Set it's icon to be our UI
+                dlg.Icon = FBFunctions.CreateIcon(sAction.Image16x16)
 
-            'Show the Form with our UserControl inside it.
-            Dim dlgResult As DialogResult = dlg.ShowDialog
+                'Show the Form with our UserControl inside it.
+                Dim dlgResult As DialogResult = dlg.ShowDialog
 
-            'If they click OK, save config
-            If dlgResult = DialogResult.OK Then
-                sAction.ConfigSave(Config)
-            ElseIf dlgResult = DialogResult.Cancel Then
-                ' Only Cancel discards the new step. Any other non-OK result still adds it without
-                ' calling ConfigSave.
-                Exit Sub
-            End If
+                'If they click OK, save config
+                If dlgResult = DialogResult.OK Then
+                    sAction.ConfigSave(Config)
+                ElseIf dlgResult = DialogResult.Cancel Then
+                    ' Only Cancel discards the new step. Any other non-OK result still adds it without
+                    ' calling ConfigSave.
+                    Exit Sub
+                End If
+            End Using
 
             lstActions.Items.Add(sAction)
             lstActions.SelectedIndex = lstActions.Items.Count - 1
@@ -113,8 +115,12 @@ Public Class CustomActionStencilForm
     Private Sub btnRemoveTask_Click(sender As Object, e As EventArgs) Handles btnRemoveTask.Click
         Try
             If lstActions.SelectedIndex >= 0 Then
-                If (MessageBox.Show("Are you sure you wish to remove this Action", "Custom Action Properties", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes) Then _
-                lstActions.Items.RemoveAt(lstActions.SelectedIndex)
+                If (MessageBox.Show("Are you sure you wish to remove this Action", "Custom Action Properties", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes) Then
+                    lstActions.Items.RemoveAt(lstActions.SelectedIndex)
+                    For i As Integer = 0 To lstActions.Items.Count - 1
+                        DirectCast(lstActions.Items(i), IAction).Order = i + 1
+                    Next
+                End If
             End If
         Catch ex As Exception
             MessageBox.Show("Error Adding Action: " & vbCrLf & ex.Message)
@@ -163,7 +169,7 @@ Public Class CustomActionStencilForm
         Try
             If lstActions.SelectedIndex > 0 AndAlso lstActions.Items.Count > 1 Then
                 Dim Ind As Integer = lstActions.SelectedIndex
-                Dim sAction As Action = DirectCast(lstActions.SelectedItem, Action)
+                Dim sAction As IAction = DirectCast(lstActions.SelectedItem, IAction)
                 ' The selected step moves from index Ind to Ind - 1, so its 1-based Order becomes
                 ' Ind. For example, moving index 2 up gives it Order 2.
                 sAction.Order = lstActions.SelectedIndex
@@ -174,21 +180,21 @@ Public Class CustomActionStencilForm
 
                 ' After the swap, the step pushed down sits at index Ind and its Order is raised
                 ' by one to match. For example, 2 becomes 3.
-                sAction = DirectCast(lstActions.SelectedItem, Action)
+                sAction = DirectCast(lstActions.SelectedItem, IAction)
                 sAction.Order += 1
                 lstActions.SelectedIndex -= 1
                 lstActions.Refresh()
             End If
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show("Error Moving Action: " & vbCrLf & ex.Message)
         End Try
     End Sub
 
     Private Sub btnDownTask_Click(sender As Object, e As EventArgs) Handles btnDownTask.Click
         Try
-            If lstActions.SelectedIndex < lstActions.Items.Count - 1 AndAlso lstActions.Items.Count > 1 Then
+            If lstActions.SelectedIndex >= 0 AndAlso lstActions.SelectedIndex < lstActions.Items.Count - 1 AndAlso lstActions.Items.Count > 1 Then
                 Dim Ind As Integer = lstActions.SelectedIndex
-                Dim sAction As Action = DirectCast(lstActions.SelectedItem, Action)
+                Dim sAction As IAction = DirectCast(lstActions.SelectedItem, IAction)
                 ' The selected step moves from index Ind to Ind + 1, so its 1-based Order is Ind +
                 ' 2. For example, index 1 moving down gets Order 3.
                 sAction.Order = lstActions.SelectedIndex + 2
@@ -199,13 +205,13 @@ Public Class CustomActionStencilForm
 
                 ' The step pushed up now sits at index Ind, and its Order is lowered by one to
                 ' match its new position.
-                sAction = DirectCast(lstActions.SelectedItem, Action)
+                sAction = DirectCast(lstActions.SelectedItem, IAction)
                 sAction.Order -= 1
                 lstActions.SelectedIndex += 1
                 lstActions.Refresh()
             End If
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show("Error Moving Action: " & vbCrLf & ex.Message)
         End Try
     End Sub
 
