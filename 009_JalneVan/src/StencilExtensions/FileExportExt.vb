@@ -181,6 +181,7 @@ Public Class FileExportExt
         If a IsNot Nothing Then
             a.Context = Context
             a.ImportRequest(lineItems, dItem.ID)
+            _fileExportStencil.RuleData = FBFunctions.SerializeToString(r)
         End If
 
     End Sub
