@@ -180,7 +180,8 @@ Namespace StencilExtensions
             condition1.LeftTerm = New JalneVan.Conditions.DocumentTerm With {.ItemName = "STATUS"}
             ' The exception rule fires only for documents whose STATUS equals
             ' Indexing_QueuedError.
-            condition1.RightTerm = New JalneVan.Conditions.LiteralTerm With {.LiteralValue = FBEnumerations.DocumentStatus.Indexing_QueuedError.ToString, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
+            condition1.RightTerm = New JalneVan.Conditions.LiteralTerm With {.LiteralValue = CInt(FBEnumerations.DocumentStatus.Indexing_QueuedError).ToString, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
+            condition1.C_Operator = JalneVan.Conditions.TermCondition.TermConditionOperator.EqualsNumeric
 
             ' Action orders run SetVariable (1), SendEmail (2), then MoveToStep (3), so the
             ' failure message is set before the email and the move happens last.
@@ -188,7 +189,7 @@ Namespace StencilExtensions
             setDictAction.VariableName = "FBAUTOMATION_FAILUREMESSAGE"
             ' Prefixes the existing failure message with the route display name and writes it back
             ' to the same variable.
-            setDictAction.Term = New JalneVan.Conditions.VBScriptTerm With {.EvalType = FBEnumerations.RoutingRuleTermEvaluationType.String, .VBScriptText = "{Route.DisplayName} Error: {Dictionary.FBAUTOMATION_FAILUREMESSAGE}"}
+            setDictAction.Term = New JalneVan.Conditions.VBScriptTerm With {.EvalType = FBEnumerations.RoutingRuleTermEvaluationType.String, .VBScriptText = """{Route.DisplayName} Error: {Dictionary.FBAUTOMATION_FAILUREMESSAGE}"""}
             setDictAction.Order = 1
             NextStep.Order = 3
             NextStep.ToStepNumber = _ChildRS.StepNumber
