@@ -1181,7 +1181,7 @@ Public Class FindForm
                                 ' A value starting with "$$" is an expression resolved by
                                 ' clsFunctions.EvalDate. Any other non-empty value is read with
                                 ' CDate. An empty value leaves the picker as it is.
-                                If FileFilter.Field(dtpControl.Name.ToUpper().Replace("FIELDTO", "")).StartsWith("$$") Then
+                                If FileFilter.FieldTo(dtpControl.Name.ToUpper().Replace("FIELDTO", "")).StartsWith("$$") Then
                                     dtpControl.Value = Convert.ToDateTime(clsFunctions.EvalDate(FileFilter.FieldTo(dtpControl.Name.ToUpper().Replace("FIELDTO", ""))))
                                 Else
                                     If Not String.IsNullOrEmpty(FileFilter.FieldTo(dtpControl.Name.ToUpper().Replace("FIELDTO", ""))) Then
