@@ -130,9 +130,9 @@ Namespace StencilExtensions
                 m_JumpRouteStep.RuleData = FBFunctions.SerializeToString(JumpRouteStepRule)
                 m_JumpRouteStep.TitleText = JumpRouteStepAction.TitleText
                 If Context IsNot Nothing AndAlso Context.Business IsNot Nothing Then
-                    m_JumpRouteStep.IDCode = JumpRouteStep.IDCode
-                    m_JumpRouteStep.RouteStepID = JumpRouteStep.RouteStepID
-                    m_JumpRouteStep.TitleText = JumpRouteStep.Name
+                    m_JumpRouteStep.IDCode = JumpRouteStepAction.IDCode
+                    m_JumpRouteStep.RouteStepID = JumpRouteStepAction.RouteStepID
+                    m_JumpRouteStep.TitleText = JumpRouteStepAction.TitleText
                 End If
             End If
         End Sub
@@ -240,13 +240,15 @@ Namespace StencilExtensions
                     Rules.Add(r)
                     ' The task's caption, icon and order come from the last connection recorded in
                     ' Compiler_Build_RouteStep_ChildConnection.
-                    Dim rsTask As New RouteStepTask
-                    rsTask.Name = _ChildConnection.LabelText
-                    rsTask.Caption = _ChildConnection.LabelText
-                    rsTask.IconNumber = _ChildConnection.TaskIconNumber
-                    rsTask.TaskOrder = _ChildConnection.Order
-                    rsTask.Tag = _ChildConnection
-                    RS.RouteStepTasks.Add(rsTask)
+                    If _ChildConnection IsNot Nothing Then
+                        Dim rsTask As New RouteStepTask
+                        rsTask.Name = _ChildConnection.LabelText
+                        rsTask.Caption = _ChildConnection.LabelText
+                        rsTask.IconNumber = _ChildConnection.TaskIconNumber
+                        rsTask.TaskOrder = _ChildConnection.Order
+                        rsTask.Tag = _ChildConnection
+                        RS.RouteStepTasks.Add(rsTask)
+                    End If
                 End If
             End If
         End Sub
