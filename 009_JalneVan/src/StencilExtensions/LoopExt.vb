@@ -233,9 +233,9 @@ Namespace StencilExtensions
         End Sub
 
         Public Overrides Sub Compiler_Finalize_RouteStep(ByVal RS As RouteStep, ByVal Rules As List(Of Rule))
-            ' This catches a loop where only one branch is marked. The count check below catches a
+            ' This catches a loop where either branch is not marked. The count check below catches a
             ' third connection or a missing one.
-            If _ForEach <> _Done Then
+            If Not (_ForEach AndAlso _Done) Then
                 Throw New Exception("Loop must have one connection set to For Each and one set to Done.")
             End If
             If _Children <> 2 Then
