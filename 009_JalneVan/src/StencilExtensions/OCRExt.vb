@@ -73,6 +73,7 @@ Namespace StencilExtensions
         _Children += 1
         ' Only the last child step is kept, and it is what the finalize check tests for Nothing.
         _ChildRS = ChildRS
+        If _ChildRS Is Nothing Then Throw New Exception("OCR Stencil could not find RouteStep for child connection.")
         If ChildConnection.YesNoComboSelector = 0 Then '= Success
             _Success = True
             Dim R = New Rule
@@ -93,7 +94,8 @@ Namespace StencilExtensions
             Dim AMTS = New JalneVan.Actions.MoveToStep
             Dim ASV = New JalneVan.Actions.SetVariable
             C1.LeftTerm = New JalneVan.Conditions.DocumentTerm With {.ItemName = "STATUS"}
-            C1.RightTerm = New JalneVan.Conditions.LiteralTerm With {.LiteralValue = FBEnumerations.DocumentStatus.Indexing_OCRError.ToString, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
+            C1.RightTerm = New JalneVan.Conditions.LiteralTerm With {.LiteralValue = FBEnumerations.DocumentStatus.Indexing_OCRError.ToString("D"), .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
+            C1.C_Operator = JalneVan.Conditions.TermCondition.TermConditionOperator.EqualsNumeric
             ASV.ContextIndex = 7
             ASV.VariableName = "FBAUTOMATION_FAILUREMESSAGE"
             ' Chr(34) wraps the text in double quotes so the VBScript term yields a string. The
@@ -154,10 +156,10 @@ Namespace StencilExtensions
         Dim OCRAction As Actions.OCRAction = Nothing
         If R IsNot Nothing Then
             OCRAction = R.Actions.FirstOrDefault(Function(a) TypeOf (a) Is JalneVan.Actions.OCRAction)
-            OCRAction.Order = 1
         End If
-        R.Conditions.Add(New JalneVan.Conditions.AlwaysTrue)
         If OCRAction Is Nothing Then Throw New Exception("OCR Stencil has not been configured.")
+        OCRAction.Order = 1
+        R.Conditions.Add(New JalneVan.Conditions.AlwaysTrue)
         R.EvaluationType = FBEnumerations.RoutingRuleEvaluationType.And
         R.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
         R.Order = 1
@@ -183,7 +185,7 @@ Namespace StencilExtensions
             Dim count As Int32 = 0
             Dim children As DesignerCanvas = CType(conn.Source.ParentDesignerItem.Parent, DesignerCanvas)
             count = (From x As Connection In children.Children.OfType(Of Connection)() Where x.Source.ParentDesignerItem Is conn.Source.ParentDesignerItem).Count
-            If count > 2 Then
+            If count >= 2 Then
                 MessageBox.Show("OCR Stencil can have one or two out-going connections.")
                 e.Cancel = True
             End If
