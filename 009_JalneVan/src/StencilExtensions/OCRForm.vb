@@ -127,15 +127,13 @@ Public Class OCRForm
     ' The one checkbox is written back to whichever property Load filled it from.
     If m_RouteType = FBEnumerations.RouteType.SiteOCR Then StoreWords = ckbStoreOCR.Checked Else StoreOCRSearch = ckbStoreOCR.Checked
     If m_RouteType = FBEnumerations.RouteType.SiteOCR Or m_RouteType = FBEnumerations.RouteType.AutoOCR Then OverwriteDocument = ckbOverwrite.Checked
+    If rbLow.Checked Then PerformanceOCR = 1 _
+    Else If rbMedium.Checked Then PerformanceOCR = 2 _
+    Else If rbHigh.Checked Then PerformanceOCR = 3 _
+    Else PerformanceOCR = 3
     If ckbSendErrorNotification.Checked Then
       If Extensions.Text.IsValidEmail(tbEmail.Text) Then
         ToEmail = tbEmail.Text
-        ' PerformanceOCR is only written when notification is on and the address is valid;
-        ' otherwise it keeps the value it came in with.
-        If rbLow.Checked Then PerformanceOCR = 1 _
-        Else If rbMedium.Checked Then PerformanceOCR = 2 _
-        Else If rbHigh.Checked Then PerformanceOCR = 3 _
-        Else PerformanceOCR = 3
       Else
         MessageBox.Show("Please provide a valid email address.",
                         "Invalid Email Address",
