@@ -90,4 +90,27 @@ Public Class DataArchiveTests
         Assert.EndsWith(ControlChars.Tab & ControlChars.CrLf, entry)
     End Sub
 
+    <Fact>
+    Public Sub DownloadRetriesAFailedFirstChunk()
+        Dim dir As String = NewArchive("Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
+        Dim w As New JalneVan.Data.DataArchive("", dir)
+        w.OpenConnection()
+        w.GetCollection_Projects(New JalneVan.ProjectCollection())
+        Dim fileID As Long = w.SaveObjectItem_File(New JalneVan.File With {.ProjectID = 1})
+        Dim bytes As Byte() = System.Text.Encoding.ASCII.GetBytes("page one")
+        w.SaveObjectItem_Document(New JalneVan.Document With {.DocumentID = 7, .FileID = fileID, .Name = "Page 1", .Extension = "TXT", .BinaryData = bytes})
+        w.CloseConnection()
+
+        Dim b = SampleArchive.Login(dir)
+        Dim fil = CType(b.GetObjectItem(JalneVan.FBEnumerations.ObjectType.File, fileID), JalneVan.File)
+        fil.Documents.Fill()
+        Dim doc As JalneVan.Document = fil.Documents(0)
+        Dim failures As Integer = 1
+        AddHandler doc.ItemBeforeGetBinaryData, Sub()
+                                                     If failures > 0 Then failures -= 1 : Throw New IOException("transient")
+                                                 End Sub
+        doc.PopulateDocumentAsync()
+        Assert.Equal(bytes, doc.BinaryData)
+    End Sub
+
 End Class
