@@ -258,6 +258,8 @@ Partial Public Class ExchangeMailboxImportUC
         Catch ex As Exception
             MessageBox.Show($"Error Testing Settings: '{ex.Message}'")
             Exit Sub
+        Finally
+            popClient.Dispose()
         End Try
         ' This point is reached only on success, since every failure path above exits first. The
         ' option groups stay disabled until a test connects.
@@ -452,6 +454,8 @@ Partial Public Class ExchangeMailboxImportUC
         Catch ex As Exception
             MessageBox.Show(String.Format("Error Testing Settings: '{0}'", ex.Message), My.Resources.Email_Import_Process_Name)
             Exit Sub
+        Finally
+            imapClient.Dispose()
         End Try
         ' This point is reached only on success, since the Catch exits first. The option groups
         ' stay disabled until a test connects.
@@ -489,7 +493,7 @@ Partial Public Class ExchangeMailboxImportUC
         frm.Show()
         Dim itm As ListViewItem = frm.ListView1.Items.Add("Connect to mail", "Question")
 
-        Dim imapClient As New Aspose.Email.Clients.Imap.ImapClient(txtIMAPYMailServer.Text, txtIMAPYUserName.Text, txtIMAPYPassword.Text)
+        Using imapClient As New Aspose.Email.Clients.Imap.ImapClient(txtIMAPYMailServer.Text, txtIMAPYUserName.Text, txtIMAPYPassword.Text)
         Try
             imapClient.Port = 993
             imapClient.SecurityOptions = Aspose.Email.Clients.SecurityOptions.SSLImplicit
@@ -621,5 +625,6 @@ Partial Public Class ExchangeMailboxImportUC
 
         itm.SubItems.Add("Passed")
         itm.ImageKey = "Pass"
+        End Using
     End Sub
 End Class
