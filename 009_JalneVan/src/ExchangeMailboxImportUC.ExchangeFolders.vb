@@ -73,10 +73,10 @@ Partial Public Class ExchangeMailboxImportUC
                     rdIMAPMoveToMailboxFolder.Checked = True
                 End If
                 If m_IMAPRestoreImportFolder = IMAPImportType.ImportMailBoxFolder AndAlso MailBoxFolders.Exists(Function(f) String.Compare(f, m_IMAPRestoreIMailBoxFolder, True) = 0) Then
-                    cmbIMAPMailBoxFolder.SelectedItem = m_IMAPRestoreIMailBoxFolder
+                    cmbIMAPMailBoxFolder.SelectedItem = MailBoxFolders.Find(Function(f) String.Compare(f, m_IMAPRestoreIMailBoxFolder, True) = 0)
                 End If
                 If m_IMAPRestoreMoveToFolder = IMAPMoveToType.MoveToMailboxFolder AndAlso MailBoxFolders.Exists(Function(f) String.Compare(f, m_IMAPRestoreMMailBoxFolder, True) = 0) Then
-                    cmbIMAPMoveToMailBoxFolder.SelectedItem = m_IMAPRestoreMMailBoxFolder
+                    cmbIMAPMoveToMailBoxFolder.SelectedItem = MailBoxFolders.Find(Function(f) String.Compare(f, m_IMAPRestoreMMailBoxFolder, True) = 0)
                 End If
             End If
 
