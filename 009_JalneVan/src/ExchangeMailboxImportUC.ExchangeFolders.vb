@@ -84,6 +84,8 @@ Partial Public Class ExchangeMailboxImportUC
         Catch ex As Exception
             MessageBox.Show(String.Format("Error Testing Settings: '{0}'", ex.Message), My.Resources.Email_Import_Process_Name)
             Exit Sub
+        Finally
+            imapClient.Dispose()
         End Try
         gbIMAP1.Enabled = True
         gbIMAP2.Enabled = True
