@@ -66,6 +66,19 @@ Public Class IntegrationsTests
         Return ms.ToArray
     End Function
 
+    ''' <summary>Each page the scanner hands over is raised once, and the transfer goes on to the next page.</summary>
+    <Fact>
+    Public Sub EveryScannedPageIsRaisedAndTheTransferGoesOn()
+        Dim scanner As New DynamicsTwainWrapper
+        Dim raised As Integer = 0
+        AddHandler scanner.PageScanned, Sub(sender, e) raised += 1
+        Using page As New Bitmap(40, 40)
+            Assert.True(scanner.OnPostTransfer(page, ""))
+            Assert.True(scanner.OnPostTransfer(page, ""))
+        End Using
+        Assert.Equal(2, raised)
+    End Sub
+
     <Fact>
     Public Sub AMultiPageTiffBecomesAPdfWithTheSamePageCount()
         Dim doc As New Document With {.Extension = "TIF", .BinaryData = Tiff(3)}
