@@ -52,6 +52,36 @@ Public Class MailAndUpdateTests
         End Try
     End Sub
 
+    ''' <summary>Gmail's Run Test against a server that does not answer fails its connect row instead of throwing.</summary>
+    <Fact>
+    Public Sub AnImapRunTestThatCannotConnectFailsItsConnectRow()
+        Dim uc As New JalneVan.ExchangeMailboxImportUC With {.Dock = DockStyle.Fill}
+        Dim frm As New Form
+        frm.Controls.Add(uc)
+        frm.Show()
+        Try
+            CType(Friendly(uc, "TabControl1"), TabControl).SelectedTab = CType(Friendly(uc, "TabPageExchange"), TabPage)
+            CType(Friendly(uc, "cmbTypeMailServer"), ComboBox).SelectedItem = "Gmail"
+            CType(Friendly(uc, "txtIMAPMailServer"), TextBox).Text = "127.0.0.1"
+            CType(Friendly(uc, "txtIMAPUserName"), TextBox).Text = "user"
+            CType(Friendly(uc, "txtIMAPPassword"), TextBox).Text = "pw"
+            ' As after a passed connection test, which enables the group that holds Run Test.
+            uc.gbIMAP2.Enabled = True
+            Application.DoEvents()
+            CType(Friendly(uc, "btnIMAPRunTest"), Button).PerformClick()
+            Dim results As Form = Application.OpenForms.OfType(Of JalneVan.frmRunTests).Single
+            Try
+                Dim row As ListViewItem = CType(Friendly(results, "ListView1"), ListView).Items(0)
+                Assert.Equal("Connect to mail", row.Text)
+                Assert.Equal("Fail", row.ImageKey)
+            Finally
+                results.Close()
+            End Try
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
     ''' <summary>J1: the command list 009 serializes is read back by 007's own Functions.Deserialize.</summary>
     <Fact>
     Public Sub AutoUpdateCommandsWrittenBy009AreReadBy007()
