@@ -211,10 +211,13 @@ Namespace Viewers
             For x As Integer = 1 To UBound(Pages)
                 If System.IO.File.Exists(Pages(x)) Then MailItem.Attach(Pages(x))
             Next
-            MailItem.Send()
-            For x As Integer = 1 To UBound(Pages)
-                If System.IO.File.Exists(Pages(x)) Then System.IO.File.Delete(Pages(x))
-            Next
+            Try
+                MailItem.Send()
+            Finally
+                For x As Integer = 1 To UBound(Pages)
+                    If System.IO.File.Exists(Pages(x)) Then System.IO.File.Delete(Pages(x))
+                Next
+            End Try
         End Sub
 
         ''' <summary>
