@@ -50,4 +50,24 @@ Public Class CoreTests
         Assert.Equal(0D, JalneVan.FieldCalculator.CalculateField(f, file, Nothing, 2))
     End Sub
 
+    <Fact>
+    Public Sub DollarMaskPutsTheSignBeforeTheDollar()
+        Assert.Equal("-$123", JalneVan.FBFunctions.MaskValue("-123", "$"))
+        Assert.Equal("-$1,234", JalneVan.FBFunctions.MaskValue("-1234.5", "$"))
+    End Sub
+
+    <Fact>
+    Public Sub MasterSheetShowsNoteTextAsWritten()
+        Dim Div As New JalneVan.Divider With {.MasterSheetEntry = "<p><!--TEXT--></p>"}
+        Dim Html As String = JalneVan.FBFunctions.MergeMasterSheet(JalneVan.FBFunctions.StringToByte("1/2/2024||clerk||Total < 5 & rising||||"), Div)
+        Assert.Equal("<p>Total &lt; 5 &amp; rising</p>", Html)
+    End Sub
+
+    <Fact>
+    Public Sub ServerTimeKeepsItsMinutes()
+        Dim At As New DateTime(2024, 1, 15, 14, 7, 0, DateTimeKind.Utc)
+        Assert.Equal("2024-1-15 14:07", JalneVan.FBFunctions.GetDateForServerTimeZone(Nothing, At, Nothing, True, "yyyy-M-d H:mm", "0"))
+        Assert.Equal("15-01-2024", JalneVan.FBFunctions.GetDateForServerTimeZone(Nothing, At, Nothing, False, "dd-mm-yyyy", "0"))
+    End Sub
+
 End Class
