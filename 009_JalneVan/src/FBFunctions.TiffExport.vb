@@ -590,8 +590,9 @@ Partial Public Class FBFunctions
                     Try
                         cyviFen2 = EvraLin.TIFF.Read(Docs(n).BinaryData)
                     Catch ex As Exception
+                        Dim recoded As Byte() = Compression(Docs(n)).ToArray
                         Docs(n).BinaryData = Nothing
-                        Docs(n).BinaryData = Compression(Docs(n)).ToArray
+                        Docs(n).BinaryData = recoded
                         cyviFen2 = EvraLin.TIFF.Read(Docs(n).BinaryData)
                     End Try
                     EvraLin.TIFF.Append(cyviFen, cyviFen2)
