@@ -92,13 +92,10 @@ Partial Public Class FBFunctions
         Dim bitdepth1bit As Boolean = False
 
         Dim iTemp As Integer
-        ' If any image from index 1 up is not indexed, every page is written with LZW. Only when
-        ' all are indexed is CCITT4 used.
+        ' If any image from index 1 up is not 1bpp indexed, every page is written with LZW. Only
+        ' when all are 1bpp indexed is CCITT4 used.
         For iTemp = 1 To UBound(bmp)
-            If Not (bmp(iTemp).PixelFormat = Imaging.PixelFormat.Format1bppIndexed Or
-                bmp(iTemp).PixelFormat = Imaging.PixelFormat.Format4bppIndexed Or
-                bmp(iTemp).PixelFormat = Imaging.PixelFormat.Format8bppIndexed Or
-                bmp(iTemp).PixelFormat = Imaging.PixelFormat.Indexed) Then
+            If Not (bmp(iTemp).PixelFormat = Imaging.PixelFormat.Format1bppIndexed) Then
                 bitdepth1bit = True
                 Exit For
             End If
@@ -193,10 +190,7 @@ Partial Public Class FBFunctions
 
         Dim iTemp As Integer
         For iTemp = 1 To UBound(bmp)
-            If Not (bmp(iTemp).PixelFormat = Imaging.PixelFormat.Format1bppIndexed Or
-                bmp(iTemp).PixelFormat = Imaging.PixelFormat.Format4bppIndexed Or
-                bmp(iTemp).PixelFormat = Imaging.PixelFormat.Format8bppIndexed Or
-                bmp(iTemp).PixelFormat = Imaging.PixelFormat.Indexed) Then
+            If Not (bmp(iTemp).PixelFormat = Imaging.PixelFormat.Format1bppIndexed) Then
                 bitdepth1bit = True
                 Exit For
             End If
@@ -321,15 +315,12 @@ Partial Public Class FBFunctions
         Dim abit As Bitmap = Nothing
         Try
             bitdepth1bit = False
-            ' Only image or text documents decide the compression: one non-indexed bitmap switches
+            ' Only image or text documents decide the compression: one non-1bpp bitmap switches
             ' every page to LZW.
             For Each doc As Document In Docs
                 If doc.IsImage OrElse doc.IsText Then
                     abit = doc.GetBITMAP(True)
-                    If Not (abit.PixelFormat = Imaging.PixelFormat.Format1bppIndexed Or
-                    abit.PixelFormat = Imaging.PixelFormat.Format4bppIndexed Or
-                    abit.PixelFormat = Imaging.PixelFormat.Format8bppIndexed Or
-                    abit.PixelFormat = Imaging.PixelFormat.Indexed) Then
+                    If Not (abit.PixelFormat = Imaging.PixelFormat.Format1bppIndexed) Then
                         bitdepth1bit = True
                         Exit For
                     End If
@@ -416,7 +407,7 @@ Partial Public Class FBFunctions
         Dim abit As Bitmap = Nothing
         Try
             bitdepth1bit = False
-            ' This pass only picks the compression and stops at the first non-indexed bitmap.
+            ' This pass only picks the compression and stops at the first non-1bpp bitmap.
             ' Pages are rendered again below for the actual output.
             For Each doc As Document In Docs
                 If doc.IsImage Then
@@ -461,10 +452,7 @@ Partial Public Class FBFunctions
                     abit = doc.GetBITMAP(False)
                 End If
 
-                If Not (abit.PixelFormat = Imaging.PixelFormat.Format1bppIndexed Or
-                    abit.PixelFormat = Imaging.PixelFormat.Format4bppIndexed Or
-                    abit.PixelFormat = Imaging.PixelFormat.Format8bppIndexed Or
-                    abit.PixelFormat = Imaging.PixelFormat.Indexed) Then
+                If Not (abit.PixelFormat = Imaging.PixelFormat.Format1bppIndexed) Then
                     bitdepth1bit = True
                     Exit For
                 End If
