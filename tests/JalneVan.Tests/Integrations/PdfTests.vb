@@ -63,6 +63,14 @@ Public Class PdfTests
         Assert.All(flate, Sub(s) Assert.True(IsWholeZlib(s)))
     End Sub
 
+    <Fact>
+    Public Sub ReEncodingATwoPageTiffKeepsBothPages()
+        Dim doc As New Document With {.Extension = "TIF", .BinaryData = TwoPageTiff()}
+        Using result As Bitmap = New Bitmap(FBFunctions.Compression(doc))
+            Assert.Equal(2, result.GetFrameCount(Imaging.FrameDimension.Page))
+        End Using
+    End Sub
+
     ''' <summary>A one-page PDF form of two text fields, written object by object with its cross-reference table.</summary>
     Private Shared Function PdfForm() As Byte()
         Dim objects As String() = {
