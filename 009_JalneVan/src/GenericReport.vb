@@ -1250,10 +1250,14 @@ Public Class GenericReport
                                     If dtP.Name = FBRP.TOParmName Then
                                         If IsDate(FBRP.TOParmValue) Then
                                             dtP.Value = CDate(FBRP.TOParmValue)
+                                        Else
+                                            dtP.Checked = False
                                         End If
                                     Else
                                         If IsDate(FBRP.Value) Then
                                             dtP.Value = CDate(FBRP.Value)
+                                        Else
+                                            dtP.Checked = False
                                         End If
                                     End If
 
