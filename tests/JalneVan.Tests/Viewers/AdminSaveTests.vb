@@ -38,4 +38,21 @@ Public Class AdminSaveTests
         Directory.Delete(Dir, True)
     End Sub
 
+    ''' <summary>Report criteria: date criteria saved empty, single and ranged, stay empty when loaded and saved again.</summary>
+    <Fact>
+    Public Sub EmptyDateCriteriaStayEmptyWhenLoadedAndSavedAgain()
+        Dim Rpt As New JalneVan.Report()
+        Dim OnDate As New JalneVan.ReportParm("On", "On", JalneVan.FBEnumerations.ReportParmType.DateField, 0, "")
+        Dim Range As New JalneVan.ReportParm("From", "From", JalneVan.FBEnumerations.ReportParmType.DateField, 0, "") With {.TOParmName = "To", .TOParmValue = ""}
+        Rpt.ReportParms.Add(OnDate)
+        Rpt.ReportParms.Add(Range)
+        Dim Criteria As New JalneVan.GenericReport With {.FBReport = Rpt}
+        Dim Panel As New FlowLayoutPanel
+        Criteria.LoadControls(Panel)
+        Criteria.SetFilters(Panel)
+        Assert.Equal("", OnDate.Value)
+        Assert.Equal("", Range.Value)
+        Assert.Equal("", Range.TOParmValue)
+    End Sub
+
 End Class
