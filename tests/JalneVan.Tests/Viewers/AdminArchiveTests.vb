@@ -64,4 +64,28 @@ Public Class AdminArchiveTests
         Directory.Delete(Dir, True)
     End Sub
 
+    ''' <summary>An overlay or document fetched by address whose server sends no Content-Length (a chunked reply) is read whole.</summary>
+    <Fact>
+    Public Sub WebGetDataReadsAReplyWithoutContentLength()
+        Dim Free As New System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0)
+        Free.Start()
+        Dim Url As String = "http://127.0.0.1:" & CType(Free.LocalEndpoint, System.Net.IPEndPoint).Port & "/"
+        Free.Stop()
+        Using Server As New System.Net.HttpListener
+            Server.Prefixes.Add(Url)
+            Server.Start()
+            Dim Reply = Threading.Tasks.Task.Run(Sub()
+                                                     Dim Ctx = Server.GetContext()
+                                                     Ctx.Response.SendChunked = True
+                                                     Dim Body As Byte() = Text.Encoding.ASCII.GetBytes("overlay")
+                                                     Ctx.Response.OutputStream.Write(Body, 0, Body.Length)
+                                                     Ctx.Response.Close()
+                                                 End Sub)
+            Dim Data As Byte() = New JalneVan.FBIO.Web().GetData(Url & "form.jpg")
+            Reply.Wait(10000)
+            Assert.NotNull(Data)
+            Assert.Equal("overlay", Text.Encoding.ASCII.GetString(Data))
+        End Using
+    End Sub
+
 End Class
