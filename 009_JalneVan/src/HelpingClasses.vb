@@ -463,7 +463,7 @@ End Class
         End Try
         ' Only "oovl" overlays also fetch a separate image into ImageData.
         If Extension.ToLower = "oovl" Then
-            If ImageData IsNot Nothing Then Array.Clear(ImageData, 0, ImageData.GetUpperBound(0))
+            If ImageData IsNot Nothing Then Array.Clear(ImageData, 0, ImageData.Length)
             Try
                 ' The flag is set on this overlay before Clone() is called and cleared again after
                 ' the image fetch.
