@@ -1305,7 +1305,7 @@ Public Class Document
 
     'First check if BinaryData is Nothing, I we might already have data 
     'clear it from memory if it is not needed.  
-    If Not BinaryData Is Nothing AndAlso BinaryData.Length > 0 Then Array.Clear(BinaryData, 0, BinaryData.GetUpperBound(0))
+    If Not BinaryData Is Nothing AndAlso BinaryData.Length > 0 Then Array.Clear(BinaryData, 0, BinaryData.Length)
 
     ' With no parent business object, or one without a web URL, nothing is loaded, and BinaryData
     ' keeps the array it had on entry.
@@ -1524,7 +1524,7 @@ Public Class Document
     Dim dtd As New DataTransferDownload
 
     'if we are calling repopulate, make sure to clear the annotations collection
-    If Not Me.BinaryData Is Nothing Then Array.Clear(Me.BinaryData, 0, Me.BinaryData.GetUpperBound(0))
+    If Not Me.BinaryData Is Nothing Then Array.Clear(Me.BinaryData, 0, Me.BinaryData.Length)
     ' Annotations are cleared so that a repopulate does not keep the previous set.
     ' DTD_RunworkerCompleted fills them again once the download completes.
     Me.Annotations.Clear()
