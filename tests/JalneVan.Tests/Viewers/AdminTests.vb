@@ -36,4 +36,12 @@ Public Class AdminTests
         End Try
     End Sub
 
+    ''' <summary>A policy added to a project's Policies takes the project's ID.</summary>
+    <Fact>
+    Public Sub PolicyAddedToAProjectTakesItsID()
+        Dim project = SampleArchive.Login(SampleArchive.WritableCopy("jvpolicy")).Projects(0)
+        Assert.NotEqual(0L, project.ProjectID)
+        Assert.Equal(project.ProjectID, project.Policies.AddNew().ProjectID)
+    End Sub
+
 End Class
