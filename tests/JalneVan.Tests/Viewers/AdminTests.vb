@@ -44,4 +44,17 @@ Public Class AdminTests
         Assert.Equal(project.ProjectID, project.Policies.AddNew().ProjectID)
     End Sub
 
+    ''' <summary>Saving a loaded policy again keeps when and by whom it was created.</summary>
+    <Fact>
+    Public Sub SavingALoadedPolicyKeepsItsCreationStamp()
+        Dim project = SampleArchive.Login(SampleArchive.WritableCopy("jvpolicy")).Projects(0)
+        Dim policy As JalneVan.Policy = project.Policies.AddNew()
+        policy.PolicyID = 5
+        policy.DateCreated = New Date(2001, 2, 3)
+        policy.UserCreated = 42
+        policy.Save()
+        Assert.Equal(New Date(2001, 2, 3), policy.DateCreated)
+        Assert.Equal(42L, policy.UserCreated)
+    End Sub
+
 End Class
