@@ -434,7 +434,7 @@ Public Class RoutingRules
             theAction = CType(Activator.CreateInstance(ActType), IAction)
             theAction.Context = Me.Context
             'set the order value to the next available posistion or 1 if this is the first Action.
-            theAction.Order = rule.Actions.Count + 1
+            theAction.Order = If(rule.Actions.Count = 0, 1, rule.Actions.Max(Function(a) a.Order) + 1)
 
             Dim thecondtionform As UserControl = theAction.ConfigScreen()
             Dim EF As Form = FBFunctions.GetEditForm(thecondtionform, theAction.ShortDescription)
