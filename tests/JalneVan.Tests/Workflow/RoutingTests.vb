@@ -106,4 +106,51 @@ Public Class RoutingTests
         Directory.Delete(Dir, True)
     End Sub
 
+    <Fact>
+    Public Sub CancellingARoutedItemReportsSuccess()
+        Dim Dir As String = SampleArchive.WritableCopy("jvcancel")
+
+        Dim Data As New RouteArchive(Dir)
+        Dim Biz = SampleArchive.Login(Data)
+        Dim Item As New RoutedItem With {.RoutedItemID = 90, .RoutedObjectID = 3, .RoutedObjectType = FBEnumerations.ObjectType.File,
+            .UserID = 1, .ByUserID = 1, .RouteID = 7, .RouteStepID = 72, .RoutePathID = 5, .Status = FBEnumerations.RoutedItemStatus.Active}
+        Data.Items.Add(Item)
+        Biz.WireObject(Item)
+
+        Assert.True(Item.Cancel())
+        Assert.Equal(FBEnumerations.RoutedItemStatus.Inactive, Item.Status)
+        Directory.Delete(Dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub ReportParmWithoutOptionsAfterOneWithOptionsLoads()
+        Dim t As New DataTable()
+        t.Columns.Add("Name", GetType(String))
+        t.Columns.Add("FieldOptions", GetType(String))
+        t.Rows.Add("Status", "Open,Closed")
+        t.Rows.Add("Amount", DBNull.Value)
+        Dim ds As New DataSet()
+        ds.Tables.Add(t)
+
+        Dim Parms As New ReportParmCollection
+        Assert.Equal(2L, Parms.Populate(ds))
+        Assert.Equal(2, Parms(0).FieldOptions.Count)
+        Assert.Empty(Parms(1).FieldOptions)
+    End Sub
+
+    <Fact>
+    Public Sub RedTextStaysBlackWhenMadeBitonal()
+        Using Source As New System.Drawing.Bitmap(8, 2, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+            Source.SetResolution(200, 200)
+            Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Source)
+                g.Clear(System.Drawing.Color.White)
+                g.FillRectangle(System.Drawing.Brushes.Red, 0, 0, 4, 2)
+            End Using
+            Using Bitonal As System.Drawing.Bitmap = Rendition.ConvertToBitonal(Source)
+                Assert.Equal(System.Drawing.Color.Black.ToArgb(), Bitonal.GetPixel(1, 1).ToArgb())
+                Assert.Equal(System.Drawing.Color.White.ToArgb(), Bitonal.GetPixel(6, 1).ToArgb())
+            End Using
+        End Using
+    End Sub
+
 End Class
