@@ -77,7 +77,8 @@ Namespace StencilExtensions
                 ' Fires only when the document's STATUS item equals the template-match error
                 ' status.
                 t.LeftTerm = New Conditions.DocumentTerm With {.ItemName = "STATUS"}
-                t.RightTerm = New Conditions.LiteralTerm With {.LiteralValue = FBEnumerations.DocumentStatus.Indexing_TemplateMatchError.ToString, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
+                t.RightTerm = New Conditions.LiteralTerm With {.LiteralValue = CInt(FBEnumerations.DocumentStatus.Indexing_TemplateMatchError).ToString, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
+                t.C_Operator = Conditions.TermCondition.TermConditionOperator.EqualsNumeric
                 setM.ContextIndex = 7
                 setM.VariableName = "FBAUTOMATION_FAILUREMESSAGE"
                 ' Doubled quotes make the text a VBScript string literal. {Route.DisplayName} and
