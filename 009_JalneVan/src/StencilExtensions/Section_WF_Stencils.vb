@@ -231,7 +231,8 @@ Namespace StencilExtensions
                 ' The exception path is taken when the document's STATUS item still equals
                 ' Recycled after the cleaner has run, which matches the failure message below.
                 tc.LeftTerm = New DocumentTerm() With {.ItemName = "STATUS"}
-                tc.RightTerm = New LiteralTerm() With {.LiteralValue = FBEnumerations.DocumentStatus.Recycled.ToString, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
+                tc.RightTerm = New LiteralTerm() With {.LiteralValue = CInt(FBEnumerations.DocumentStatus.Recycled).ToString, .EvalType = FBEnumerations.RoutingRuleTermEvaluationType.Numeric}
+                tc.C_Operator = TermCondition.TermConditionOperator.EqualsNumeric
                 sv.ContextIndex = 6
                 sv.VariableName = "FBAUTOMATION_FAILUREMESSAGE"
                 ' The tripled quotes make the script text a quoted string literal, so
