@@ -79,7 +79,7 @@ Namespace StencilExtensions
                     Throw New Exception("RouteStep on Standard Step can not be found.")
                 End If
                 For Each rM As Reminder In reminderRecord.Reminders
-                    If rM.ActionType = Reminder.ReminderType.MoveToStep Then foundReminder = rM
+                    If rM.ActionType = Reminder.ReminderType.MoveToStep AndAlso CType(rM.Rule.Actions.Item(0), MoveToStep).ID = conn.ID Then foundReminder = rM
                 Next
                 ' With no MoveToStep reminder there is nothing to edit, and no dialog is shown.
                 If foundReminder Is Nothing Then Exit Sub
