@@ -50,12 +50,12 @@ Partial Public MustInherit Class BaseBusiness
 
         'Check for Document Fields Fields(1 - based)
         If PropertyName.ToUpper.IndexOf("FIELD") >= 0 AndAlso IsNumeric(PropertyName.ToUpper.Replace("FIELD", String.Empty)) Then
-            Dim sField As String = PropertyName.ToUpper.Replace("FIELD(", String.Empty)
+            Dim sField As String = PropertyName.ToUpper.Replace("FIELD(", String.Empty).Replace("FIELD", String.Empty)
             sField = CStr(CLng(sField.ToUpper.Replace(")", String.Empty)))
             Dim iField As Integer = CLng(sField)
             Return Obj.Field(iField).ToString
         ElseIf PropertyName.ToUpper.IndexOf("FIELDS") >= 0 AndAlso IsNumeric(PropertyName.ToUpper.Replace("FIELDS", String.Empty)) Then
-            Dim sField As String = PropertyName.ToUpper.Replace("FIELDS(", String.Empty)
+            Dim sField As String = PropertyName.ToUpper.Replace("FIELDS(", String.Empty).Replace("FIELDS", String.Empty)
             sField = CStr(CLng(sField.ToUpper.Replace(")", String.Empty)))
             Dim iField As Integer = CLng(sField)
 
