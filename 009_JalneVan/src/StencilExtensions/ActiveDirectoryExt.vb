@@ -193,6 +193,7 @@ Namespace StencilExtensions
             ' Adding the new action to r keeps it inside the rule that is serialized on OK.
             If act Is Nothing Then
                 act = New JalneVan.Actions.ADSynchAction
+                If r Is Nothing Then r = New Rule
                 r.Actions.Add(act)
             End If
 
