@@ -310,7 +310,7 @@ Namespace StencilExtensions
             ' Counts the connections on the canvas whose source is this item.
             count = (From x In designerCanvas.Children.OfType(Of Connection)() Where x.Source.ParentDesignerItem Is sourceFind).Count
 
-            If count > 2 Then
+            If count > 1 Then
                 System.Windows.Forms.MessageBox.Show("Find Stencil can have one or two out-going connection.")
                 e.Cancel = True
             End If
