@@ -160,8 +160,8 @@ Namespace StencilExtensions
                 cnt = 0
                 Dim canvas As DesignerCanvas = CType(di.Parent, DesignerCanvas)
                 cnt = canvas.Children.OfType(Of Connection)().Where(Function(x) x.Source.ParentDesignerItem Is di).Count
-                ' Cancels only when more than two connections already leave this item.
-                If cnt > 2 Then
+                ' Cancels when two connections already leave this item, so a third is refused.
+                If cnt > 1 Then
                     System.Windows.Forms.MessageBox.Show("TemplateMatch Stencil can have one or two out-going connections.")
                     e.Cancel = True
                 End If
