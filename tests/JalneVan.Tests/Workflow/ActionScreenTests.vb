@@ -87,4 +87,14 @@ Public Class ActionScreenTests
         ev.Context = ctx
         Assert.Equal(Reminder.TenseTrigger.Before, Ctl(Of ComboBox)(ev.ConfigScreen(), "cboTense").SelectedItem)
     End Sub
+
+    <Fact>
+    Public Sub OcrStepKeepsThePerformanceChosenWithoutNotification()
+        Using frm As New JalneVan.StencilExtensions.OCRForm With {.RouteType = FBEnumerations.RouteType.AutoOCR}
+            frm.Show()
+            Ctl(Of RadioButton)(frm, "rbLow").Checked = True
+            Ctl(Of Button)(frm, "btnOK").PerformClick()
+            Assert.Equal(1, frm.PerformanceOCR)
+        End Using
+    End Sub
 End Class
