@@ -53,7 +53,7 @@ Namespace StencilExtensions
                 ' Counts every connection on the canvas whose source belongs to this item. Setting
                 ' e.Cancel stops the add.
                 conCount = (From c In canvas.Children.OfType(Of Connection)() Where (c.Source.ParentDesignerItem Is dItem)).Count()
-                If conCount > 1 Then
+                If conCount > 0 Then
                     MessageBox.Show("Child Process Stencil can only have one out-going connections.")
                     e.Cancel = True
                 Else
