@@ -272,7 +272,7 @@ Public Class DocumentSig
             Return False
         End If
 
-        If Not BinaryData Is Nothing Then Array.Clear(BinaryData, 0, (BinaryData.GetUpperBound(0)))
+        If Not BinaryData Is Nothing Then Array.Clear(BinaryData, 0, BinaryData.Length)
 
         ' The read result goes to the field, not the property, so it does not mark the object
         ' Edit. Any failure is rethrown as DocumentSig_Load_Error, with the original as the inner
