@@ -230,7 +230,7 @@ Public Class Stamp
     ''' </summary>
     Public Function PopulateStamp() As Boolean
         If BinaryData IsNot Nothing Then
-            Array.Clear(BinaryData, 0, BinaryData.GetUpperBound(0))
+            Array.Clear(BinaryData, 0, BinaryData.Length)
         End If
 
         Try
