@@ -315,7 +315,7 @@ Public Class Template
 
             ' Free memory for Image/Template
             If Not Me.TemplateMap.Document.BinaryData Is Nothing Then
-                Array.Clear(Me.TemplateMap.Document.BinaryData, 0, Me.TemplateMap.Document.BinaryData.GetUpperBound(0))
+                Array.Clear(Me.TemplateMap.Document.BinaryData, 0, Me.TemplateMap.Document.BinaryData.Length)
             End If
 
             Try
