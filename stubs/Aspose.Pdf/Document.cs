@@ -71,7 +71,8 @@ namespace Aspose.Pdf
             return pdf;
         }
 
-        public void Dispose() { _source?.Dispose(); _source = null; }
+        /// <summary>Pages copied into another document still read the source when that one is built, so the source is left to the collector.</summary>
+        public void Dispose() { _source = null; }
     }
 
     public class PageCollection : IEnumerable<Page>

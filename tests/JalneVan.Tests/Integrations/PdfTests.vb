@@ -64,6 +64,12 @@ Public Class PdfTests
     End Sub
 
     <Fact>
+    Public Sub TwoDocumentsSaveAsOnePdfOfAllTheirPages()
+        Dim docs As New List(Of Document) From {New Document With {.Extension = "TIF", .BinaryData = TwoPageTiff()}, New Document With {.Extension = "TIF", .BinaryData = TwoPageTiff()}}
+        Assert.Equal(4, Rendition.CountPagesPDF(FBFunctions.SavetoPDF(docs)))
+    End Sub
+
+    <Fact>
     Public Sub ReEncodingATwoPageTiffKeepsBothPages()
         Dim doc As New Document With {.Extension = "TIF", .BinaryData = TwoPageTiff()}
         Using result As Bitmap = New Bitmap(FBFunctions.Compression(doc))
