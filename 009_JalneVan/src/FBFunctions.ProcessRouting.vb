@@ -147,8 +147,6 @@ Partial Public Class FBFunctions
             requestURL = String.Format(requestURL, WebURL, ProjectID.ToString, FBGuid)
             Dim WC As New WebClient
             WC.UploadFile(requestURL, TemplateFullPath)
-        Catch ex As WebException
-            Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Nothing)
         Catch ex As Exception
             Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Nothing)
         End Try
