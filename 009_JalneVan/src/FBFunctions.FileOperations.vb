@@ -219,6 +219,7 @@ Partial Public Class FBFunctions
             End If
 
             Dim docDate As Date = Date.Now
+            Dim listedIDs As String() = DocumentIDs.Split(","c).Select(Function(x) x.Trim).ToArray
 
             For Each doc As Document In docs
                 ' A head document brings its set members with it. With isFirstDocMove the
@@ -231,7 +232,7 @@ Partial Public Class FBFunctions
                     For Each rDoc As Document In doc.DocSet
                         If Not isFirstDocMove Then
 
-                            If DocumentIDs.Split(","c).Select(Function(x) x.Trim).Contains(rDoc.DocumentID.ToString) Then
+                            If listedIDs.Contains(rDoc.DocumentID.ToString) Then
                                 reqSortOrder += 1
                                 rDoc.Status = targetDoc.Status
                                 rDoc.SortOrder = reqSortOrder
