@@ -465,17 +465,25 @@ End Class
         If Extension.ToLower = "oovl" Then
             If ImageData IsNot Nothing Then Array.Clear(ImageData, 0, ImageData.Length)
             Try
-                ' The flag is set on this overlay before Clone() is called and cleared again after
-                ' the image fetch.
-                GetImageData = True
-                m_ImageData = GetByteData(Clone(), 0, 0)
+                m_ImageData = FetchImageData()
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Document_Load_Error, ex, Nothing)
-            Finally
-                GetImageData = False
             End Try
         End If
         Return True
+    End Function
+
+    ''' <summary>
+    ''' Fetches the separate image of an "oovl" overlay. The flag is set on this overlay before
+    ''' Clone() is called and cleared again after the image fetch.
+    ''' </summary>
+    Private Function FetchImageData() As Byte()
+        Try
+            GetImageData = True
+            Return GetByteData(Clone(), 0, 0)
+        Finally
+            GetImageData = False
+        End Try
     End Function
 
     Public Overrides Function Clone() As Object
@@ -650,14 +658,7 @@ End Class
                     ' ".oovl", so "x.oovl" becomes "x.jpg", the image file the overlay is rendered
                     ' with.
                     Dim ImageFileName As String = overlayFileName.Substring(0, overlayFileName.Length - 4) & "jpg"
-                    If Me.ImageData Is Nothing Then
-                        Try
-                            GetImageData = True
-                            m_ImageData = GetByteData(Clone(), 0, 0)
-                        Finally
-                            GetImageData = False
-                        End Try
-                    End If
+                    If Me.ImageData Is Nothing Then m_ImageData = FetchImageData()
                     System.IO.File.WriteAllBytes(ImageFileName, Me.ImageData)
                 End If
                 Return advO.GetOverlayImage(OverlayText, overlayFileName)
