@@ -964,20 +964,7 @@ Public Class Field
 				' sorted by the key visual field.
 				Collection.Filter.Sort = "Field" & FileProject.Fields.SortField.Number
 
-				If Not allowCachedObject Then
-					Collection.Filter.RangeBegin = RangeBegin
-					Collection.Filter.RangeLength = RangeLength
-					If Not String.IsNullOrEmpty(searchTerm) AndAlso IsValidFieldValue(searchTerm, FileProject.Fields.KeyVisualField.Type) Then
-						Collection.Filter.Field(FileProject.Fields.KeyVisualField.Number) = "%" & searchTerm & "%"
-					ElseIf Not String.IsNullOrEmpty(KeyValue) AndAlso IsValidFieldValue(KeyValue, FileProject.Fields.KeyField.Type) Then
-						If useWildCard Then
-							Collection.Filter.Field(FileProject.Fields.KeyField.Number) = "%" & KeyValue & "%"
-						Else
-							Collection.Filter.Field(FileProject.Fields.KeyField.Number) = KeyValue
-							Collection.Filter.FieldTo(FileProject.Fields.KeyField.Number) = KeyValue
-						End If
-					End If
-				End If
+				If Not allowCachedObject Then SetLinkSearchFilter(Collection, FileProject, RangeBegin, RangeLength, searchTerm, KeyValue, useWildCard)
 
 				Dim ds As DataSet = FBBusiness.GetDataset(Collection)
 				If Not ds.Tables(0).Columns.Contains("KeyValue") Then ds.Tables(0).Columns.Add(New DataColumn("KeyValue"))
@@ -1023,26 +1010,12 @@ Public Class Field
 			End If
 		Else
 
-			Collection.Filter.RangeBegin = RangeBegin
-			Collection.Filter.RangeLength = RangeLength
+			SetLinkSearchFilter(Collection, FileProject, RangeBegin, RangeLength, searchTerm, KeyValue, useWildCard)
 
 			' Only the key and key visual columns are requested.
 			Collection.Filter.PropertyList.Add("Field" & FileProject.Fields.KeyField.Number)
 			Collection.Filter.PropertyList.Add("Field" & FileProject.Fields.KeyVisualField.Number)
 			Collection.Filter.Sort = "Field" & FileProject.Fields.KeyVisualField.Number
-			' A search term is used only if it parses for the key visual field's type, and it
-			' takes priority over KeyValue. A value that fails its check adds no filter.
-			If Not String.IsNullOrEmpty(searchTerm) AndAlso IsValidFieldValue(searchTerm, FileProject.Fields.KeyVisualField.Type) Then
-				Collection.Filter.Field(FileProject.Fields.KeyVisualField.Number) = "%" & searchTerm & "%"
-			ElseIf Not String.IsNullOrEmpty(KeyValue) AndAlso IsValidFieldValue(KeyValue, FileProject.Fields.KeyField.Type) Then
-				If useWildCard Then
-					Collection.Filter.Field(FileProject.Fields.KeyField.Number) = "%" & KeyValue & "%"
-				Else
-					' Setting Field and FieldTo to the same value gives an exact match.
-					Collection.Filter.Field(FileProject.Fields.KeyField.Number) = KeyValue
-					Collection.Filter.FieldTo(FileProject.Fields.KeyField.Number) = KeyValue
-				End If
-			End If
 
 
 			Dim dataset As DataSet = FBBusiness.GetDataset(Collection)
@@ -1301,6 +1274,27 @@ Public Class Field
 		Return Collection
 
 	End Function
+
+	''' <summary>
+	''' Sets the range and the search filter of a linked-project query. A search term is used only
+	''' if it parses for the key visual field's type, and it takes priority over KeyValue. A value
+	''' that fails its check adds no filter.
+	''' </summary>
+	Private Sub SetLinkSearchFilter(Collection As FileCollection, FileProject As Project, RangeBegin As Long, RangeLength As Long, searchTerm As String, KeyValue As String, useWildCard As Boolean)
+		Collection.Filter.RangeBegin = RangeBegin
+		Collection.Filter.RangeLength = RangeLength
+		If Not String.IsNullOrEmpty(searchTerm) AndAlso IsValidFieldValue(searchTerm, FileProject.Fields.KeyVisualField.Type) Then
+			Collection.Filter.Field(FileProject.Fields.KeyVisualField.Number) = "%" & searchTerm & "%"
+		ElseIf Not String.IsNullOrEmpty(KeyValue) AndAlso IsValidFieldValue(KeyValue, FileProject.Fields.KeyField.Type) Then
+			If useWildCard Then
+				Collection.Filter.Field(FileProject.Fields.KeyField.Number) = "%" & KeyValue & "%"
+			Else
+				' Setting Field and FieldTo to the same value gives an exact match.
+				Collection.Filter.Field(FileProject.Fields.KeyField.Number) = KeyValue
+				Collection.Filter.FieldTo(FileProject.Fields.KeyField.Number) = KeyValue
+			End If
+		End If
+	End Sub
 
 	''' <summary>
 	''' Number and AutoCounter values must parse as Double and dates as DateTime, both in the
