@@ -186,6 +186,7 @@ Public Class PauseExt
     ''' </summary>
     Public Overrides Sub Compiler_Intialize_RouteStep(RS As RouteStep, ByVal Rules As List(Of Rule))
         m_reminderCount = 0
+        aeRule = Nothing
         Dim EPs As New List(Of ExtendedProperty)
         RS.ExtendedProperties.Sort("KeyGroup1")
         RS.ShowButtonComplete = False
@@ -215,7 +216,7 @@ Public Class PauseExt
                             If Not parsedXMLText Is Nothing Then
                                 Dim routingRuleColl As List(Of Rule) = New List(Of Rule)
                                 routingRuleColl = CType(FBFunctions.DeserializeFromString(sb.ToString(), routingRuleColl.GetType()), List(Of Rule))
-                                Rules = routingRuleColl
+                                Rules.AddRange(routingRuleColl)
                             End If
                         End If
                     Catch ex As Exception
@@ -434,8 +435,8 @@ Public Class PauseExt
                                 If Not eu1.ValueTerm Is Nothing Then
                                     tv1 = eu1.ValueTerm
                                 End If
+                                PropertyToUpdate = eu1.UpdateProperty
                             End If
-                            PropertyToUpdate = eu1.UpdateProperty
                         Case 0
                             If TypeOf a Is ExtendedUpdate Then
                                 eu2 = CType(a, ExtendedUpdate)
@@ -443,8 +444,8 @@ Public Class PauseExt
                                 If Not eu2.ValueTerm Is Nothing Then
                                     tv2 = eu2.ValueTerm
                                 End If
+                                PropertyToUpdate = eu2.UpdateProperty
                             End If
-                            PropertyToUpdate = eu2.UpdateProperty
                     End Select
 
                 Next
