@@ -109,6 +109,8 @@ Public Class RenditionsExt
     End Sub
 
     Public Overrides Sub Compiler_Intialize_RouteStep(RS As RouteStep, Rules As System.Collections.Generic.List(Of Rule))
+        _Children = 0
+        _ChildRS = Nothing
         RS.UserID = -999
     End Sub
 
