@@ -155,6 +155,7 @@ Friend Class SendEmailStencilExt
 
                         End If
                     Catch ex As Exception
+                        Throw New Exception("Send E-mail Stencil could not read the AutoReport stencil settings: " & ex.Message, ex)
                     End Try
 
                     ' Non-automation routes always get the action. Automation routes get it only
