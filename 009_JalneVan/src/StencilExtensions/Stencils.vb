@@ -171,6 +171,7 @@ Class SocialMediaExt
             'Set Dirty
             dItem.IsDirty = True
         End If
+        frm.Dispose()
     End Sub
 End Class
 
@@ -307,6 +308,7 @@ Class ExchangeMailboxImportExt
             'Set Dirty
             dItem.IsDirty = True
         End If
+        frm.Dispose()
     End Sub
 End Class
 
@@ -420,6 +422,7 @@ Class SendSummaryStencilExt
             stencil.ToEmail = f.ToEmail
             dItem.IsDirty = True
         End If
+        f.Dispose()
     End Sub
 End Class
 End Namespace
