@@ -68,6 +68,7 @@ Friend Class UpdateValueExt
                     End If
                 End If
             End If
+            If oRule Is Nothing Then oRule = New Rule
             If oAction Is Nothing Then
                 oAction = New Actions.OEM_UpdateValue
                 oRule.Actions.Add(oAction)
@@ -91,6 +92,7 @@ Friend Class UpdateValueExt
             Else
                 ' nop
             End If
+            oForm.Dispose()
         Else
             'FB-1803
 
@@ -241,7 +243,7 @@ Friend Class UpdateValueExt
             If m_UpdateValueStencil.RuleData IsNot Nothing AndAlso m_UpdateValueStencil.RuleData.Length > 0 Then
                 oRule = CType(FBFunctions.DeserializeFromString(m_UpdateValueStencil.RuleData, oRule.GetType), Rule)
                 If oRule IsNot Nothing Then
-                    If oRule.Actions.Count > 0 AndAlso TypeOf oRule.Actions(0) Is Actions.UpdateValue Then
+                    If oRule.Actions.Count > 0 AndAlso TypeOf oRule.Actions(0) Is Actions.OEM_UpdateValue Then
                         oAction = CType(oRule.Actions(0), Actions.OEM_UpdateValue)
                     End If
                 End If
@@ -284,7 +286,7 @@ Friend Class UpdateValueExt
             If m_UpdateValueStencil.RuleData IsNot Nothing AndAlso m_UpdateValueStencil.RuleData.Length > 0 Then
                 oRule = CType(FBFunctions.DeserializeFromString(m_UpdateValueStencil.RuleData, oRule.GetType), Rule)
                 If oRule IsNot Nothing Then
-                    If oRule.Actions.Count > 0 AndAlso TypeOf oRule.Actions(0) Is Actions.UpdateValue Then
+                    If oRule.Actions.Count > 0 AndAlso TypeOf oRule.Actions(0) Is Actions.OEM_UpdateValue Then
                         oAction = CType(oRule.Actions(0), Actions.OEM_UpdateValue)
                     End If
                 End If
@@ -323,7 +325,7 @@ Friend Class UpdateValueExt
             If m_UpdateValueStencil.RuleData IsNot Nothing AndAlso m_UpdateValueStencil.RuleData.Length > 0 Then
                 oRule = CType(FBFunctions.DeserializeFromString(m_UpdateValueStencil.RuleData, oRule.GetType), Rule)
                 If oRule IsNot Nothing Then
-                    If oRule.Actions.Count > 0 AndAlso TypeOf oRule.Actions(0) Is Actions.UpdateValue Then
+                    If oRule.Actions.Count > 0 AndAlso TypeOf oRule.Actions(0) Is Actions.OEM_UpdateValue Then
                         oAction = CType(oRule.Actions(0), Actions.OEM_UpdateValue)
                     End If
                 End If
