@@ -90,14 +90,22 @@ Public Class StencilFunctions
     ''' </summary>
     Public Shared Sub ConnectionFixUser(conns As List(Of DiagramDesigner.Connection), missingUserName As String, fixUser As User)
         For Each c As DiagramDesigner.Connection In conns
-            If c.UserNamePickListFilter.Contains(missingUserName) Then
-                c.UserNamePickListFilter = c.UserNamePickListFilter.Replace(missingUserName, fixUser.Name)
+            If Array.IndexOf(c.UserNamePickListFilter.Split(","c), missingUserName) >= 0 Then
+                c.UserNamePickListFilter = ReplaceNameToken(c.UserNamePickListFilter, missingUserName, fixUser.Name)
                 If Not c.UserPickListFilter.Contains("," & fixUser.UserID & ",") Then
                     c.UserPickListFilter = c.UserPickListFilter & "," & fixUser.UserID & ","
                 End If
             End If
         Next
     End Sub
+
+    Private Shared Function ReplaceNameToken(list As String, oldName As String, newName As String) As String
+        Dim parts As String() = list.Split(","c)
+        For i As Integer = 0 To parts.Length - 1
+            If parts(i) = oldName Then parts(i) = newName
+        Next
+        Return String.Join(",", parts)
+    End Function
 
     Public Shared Sub ConnectionFixGroup(conns As List(Of DiagramDesigner.Connection), missingGroupName As String, fixGroup As Group)
         For Each c As DiagramDesigner.Connection In conns
@@ -171,18 +179,21 @@ Public Class StencilFunctions
 
 
     ''' <summary>
-    ''' This works on the shared Business.Groups collection, so its Name filter stays set to
-    ''' groupName after the call.
+    ''' This works on the shared Business.Groups collection and restores its previous Name filter
+    ''' before refilling it.
     ''' </summary>
     Public Shared Function CheckGroupExists(groupName As String, Context As RoutingRuleContext) As Boolean
 
         Dim gcoll As GroupCollection = Context.Business.Groups
+        Dim previousName As String = gcoll.Filter.Name
         gcoll.Filter.Name = groupName
         Context.Business.GetCollection(gcoll)
         If gcoll.TotalCount < 1 Then
+            gcoll.Filter.Name = previousName
             gcoll.Fill()
             Return False
         Else
+            gcoll.Filter.Name = previousName
             gcoll.Fill()
             Return True
         End If
