@@ -110,9 +110,10 @@ Imports JalneVan.Filter
             RowCount += 1
 
             ' Add a new object to the object collection
-            Add(New SubDivider)
-            ' Relies on Add having appended the new item at the end of the list.
-            With Me(Count - 1)
+            Dim NewItem As New SubDivider
+            Add(NewItem)
+            ' Fills the item that was passed to Add, whether or not Add kept it.
+            With NewItem
 
                 ' Loop through each of the columns in the datarow creating properties (columns) along the way
                 If FBFunctions.IsValidColumn(row, "SubDividerID") Then
