@@ -262,11 +262,13 @@ Public Class Template
 
         ' Set the audit info
         With Me
-            ' Audit fields are written to the members, bypassing the setters. Created and
-            ' modified are both set to now on every save.
+            ' Audit fields are written to the members, bypassing the setters. Modified is
+            ' set to now on every save, created only on the first save.
             .m_LastModified = Now
-            .m_DateCreated = Now
-            .m_UserCreated = objBusiness.LoggedInUser.UserID
+            If .m_ObjectID = 0 Then
+                .m_DateCreated = Now
+                .m_UserCreated = objBusiness.LoggedInUser.UserID
+            End If
             .m_UserLastModified = objBusiness.LoggedInUser.UserID
         End With
 
@@ -359,7 +361,7 @@ Public Class Template
 
             ' Takes the text after the last dot. For example, "form.tif" gives "tif". A path
             ' that starts or ends with the dot keeps the previous extension.
-            If inPath.LastIndexOf(".") > 0 And _
+            If inPath.LastIndexOf(".") > inPath.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1 And _
                 inPath.LastIndexOf(".") < inPath.Length - 1 Then
                 m_Extension = inPath.Substring(inPath.LastIndexOf(".") + 1)
             End If
