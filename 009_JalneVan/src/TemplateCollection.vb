@@ -118,10 +118,11 @@ Public Class TemplateCollection
             Dim count As Long = 0
             For Each dr As DataRow In ds.Tables(0).Rows
                 count += 1
-                Me.Add(New Template)
-                ' Item(Count - 1) reads the template just appended. This holds only while no
-                ' ItemAdded handler cancels the add.
-                With Me.Item(Me.Count - 1)
+                Dim objTemplate As New Template
+                Me.Add(objTemplate)
+                ' The fields are set on the new template itself, so a cancelled add never
+                ' touches a template already in the list.
+                With objTemplate
                     ' A missing or invalid column leaves the Template default for that field.
                     If FBFunctions.IsValidColumn(dr, "ProjectID") Then .ProjectID = CLng(dr("ProjectID"))
                     If FBFunctions.IsValidColumn(dr, "TemplateID") Then .TemplateID = CLng(dr("TemplateID"))
