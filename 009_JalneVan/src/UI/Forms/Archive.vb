@@ -16,6 +16,7 @@ Public Class Archive
             MyBase.FBObjectUpdate()
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Archive_String2)
+            Return DialogResult.Cancel
         End Try
 
         Return DialogResult.OK
