@@ -75,7 +75,7 @@ Public Class ColdOverlays
 
 
         ' The base update is applied before the chosen image is read into the overlay. Any
-        ' exception is reported, but the method still returns OK.
+        ' exception is reported and the method returns Cancel.
         Try
             MyBase.FBObjectUpdate()
             With MyControl
@@ -88,6 +88,7 @@ Public Class ColdOverlays
 
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Resources.Cold_Overlays_String3)
+            Return DialogResult.Cancel
         End Try
 
         Return DialogResult.OK
@@ -119,7 +120,7 @@ Public Class ColdOverlays
 
             _picData = Image.FromFile(_Image)
 
-            Me.picBox.Image = Image.FromFile(_Image)
+            Me.picBox.Image = _picData
 
             With MyControl
                 ' The leading dot is dropped, so "scan.jpg" gives "jpg".
