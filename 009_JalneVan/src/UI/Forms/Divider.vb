@@ -77,6 +77,7 @@ Partial Public Class Divider
             MyBase.FBObjectUpdate()
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Resources.Divider_String2)
+            Return DialogResult.Cancel
         End Try
         Return DialogResult.OK
     End Function
@@ -150,7 +151,7 @@ Partial Public Class Divider
             ' Each template is filled only when empty, so edited text is kept. The header opens
             ' the table, each entry adds rows, and the footer closes it.
             If (MasterSheetHeader.Text = String.Empty) Then
-                MasterSheetHeader.Text = "<html><head><title>Master Sheet</title></head><body bgcolor=ffffff><center><font face=string.EmptyVerdanastring.Empty size=5><b><u>Master Sheet</u></b></font><br><br><table width=100% cellpadding=0 cellspacing=0 border=0>"
+                MasterSheetHeader.Text = "<html><head><title>Master Sheet</title></head><body bgcolor=ffffff><center><font face=""Verdana"" size=5><b><u>Master Sheet</u></b></font><br><br><table width=100% cellpadding=0 cellspacing=0 border=0>"
             End If
             If (MasterSheetEntry.Text = String.Empty) Then
                 MasterSheetEntry.Text = "<tr><td width=150><b><!--DATE--></b></td><td><b><!--USER--></b></td></tr><tr><td colspan=2><!--TEXT--></td></tr><tr><td colspan=2><hr></td></tr>"
