@@ -43,6 +43,7 @@ Public Class DocLocation
                 MyBase.FBObjectUpdate()
             Catch ex As Exception
                 FBFunctions.HandleError("Error in Saving Doc Locations", ex)
+                Return Windows.Forms.DialogResult.Cancel
             End Try
             Return Windows.Forms.DialogResult.OK
         End If
