@@ -158,7 +158,7 @@ Public Class Document
             End If
         End If
 
-        If Not m_Project.DividerLabel Is String.Empty Then
+        If Not String.IsNullOrEmpty(m_Project.DividerLabel) Then
             Me.Label2.Text = m_Project.DividerLabel
         Else
             Me.Label2.Text = My.Resources.Divider_String2
@@ -197,7 +197,7 @@ Public Class Document
             ' separator is listed.
             Dim SepRelationValue As String = "~"
 
-            If Not m_Project.SeparatorLabel Is String.Empty Then
+            If Not String.IsNullOrEmpty(m_Project.SeparatorLabel) Then
                 Me.Label1.Text = m_Project.SeparatorLabel
             Else
                 Me.Label1.Text = My.Resources.Separator_String2
@@ -302,6 +302,7 @@ Public Class Document
 
         Catch ex As Exception
             FBFunctions.HandleError("Error in Document control update", ex)
+            Return DialogResult.Cancel
 
         End Try
 
