@@ -84,11 +84,11 @@ Public Class EformGroup
         End If
         m_CaptionTitle = My.Resources.Eform_Group_String1
 
-        ' The business, project and owning eform are found from the bound object; the fill
+        ' The business, project and owning eform are found from the edited object; the fill
         ' routines read these fields.
-        m_FBBusiness = m_FBObject.FindParent(FBEnumerations.ObjectType.Business)
-        _FBProject = CType(m_FBObject.FindParent(FBEnumerations.ObjectType.Project), JalneVan.Project)
-        _FBEForm = CType(m_FBObject.FindParent(FBEnumerations.ObjectType.Eform), JalneVan.Eform)
+        m_FBBusiness = MyControl.FindParent(FBEnumerations.ObjectType.Business)
+        _FBProject = CType(MyControl.FindParent(FBEnumerations.ObjectType.Project), JalneVan.Project)
+        _FBEForm = CType(MyControl.FindParent(FBEnumerations.ObjectType.Eform), JalneVan.Eform)
 
 
     End Sub
