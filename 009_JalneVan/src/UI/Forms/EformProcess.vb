@@ -23,7 +23,7 @@ Public Class EformProcess
             MyControl = CType(m_FBObject, JalneVan.EformProcess)
         End If
         m_CaptionTitle = My.Resources.Eform_Process_String1
-        _FBProject = CType(m_FBObject.FindParent(FBEnumerations.ObjectType.Project), JalneVan.Project)
+        _FBProject = CType(MyControl.FindParent(FBEnumerations.ObjectType.Project), JalneVan.Project)
 
     End Sub
     Protected Overrides Sub GetProperties()
@@ -68,8 +68,9 @@ Public Class EformProcess
 
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Eform_Process_String1)
+            Return windows.forms.DialogResult.Cancel
         End Try
-        ' Also reached after a caught exception has been reported.
+        ' Reached only when the save completed without an exception.
         Return windows.forms.DialogResult.OK
     End Function
 End Class
