@@ -45,7 +45,7 @@ Public Class EformProcessStep
 
         m_CaptionTitle = My.Resources.Eform_Process_Step_String1
 
-        _FBProject = m_FBObject.FindParent(FBEnumerations.ObjectType.Project)
+        _FBProject = MyControl.FindParent(FBEnumerations.ObjectType.Project)
 
         fillPrinters()
 
@@ -58,6 +58,8 @@ Public Class EformProcessStep
 
 		With MyControl
 			cboDefaultPrinter.Text = .DefaultPrinter
+			' A new step has no project yet, so it lists no routes.
+			If _FBProject Is Nothing Then Exit Sub
 
 			oList = New Dictionary(Of Integer, String)
 			' Key 0 with empty text means no route, which matches a step whose RouteID is 0.
@@ -164,9 +166,10 @@ Public Class EformProcessStep
 
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Eform_Process_Step_String1)
+            Return DialogResult.Cancel
         End Try
 
-        ' Only a failed check returns Cancel; after a caught exception this still returns OK.
+        ' A failed check or a caught exception returns Cancel.
         Return DialogResult.OK
     End Function
 
