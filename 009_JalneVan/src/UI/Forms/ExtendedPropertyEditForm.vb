@@ -85,7 +85,7 @@ Public Class ExtendedPropertyEditForm
 
     Private Sub EditXP(ByVal XP As ExtendedProperty)
         Try
-            Dim Dlg As New ExtendedPropertyEditFormDetail
+            Using Dlg As New ExtendedPropertyEditFormDetail
             Dlg.XP = XP
             Dlg.txtPropertyKey.Text = XP.PropertyKey
             Dlg.txtPropertyValue.Text = XP.PropertyValue
@@ -107,11 +107,12 @@ Public Class ExtendedPropertyEditForm
 
             ' Fields are copied back only on OK; any other result leaves the property as it was.
             If Dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                ' A non-numeric ID throws into the Catch below before any field has been
+                ' written, so the property keeps all its old values.
+                Dim RefID As Long = Long.Parse(Dlg.txtReferenceObjectID.Text)
                 XP.PropertyKey = Dlg.txtPropertyKey.Text
                 XP.PropertyValue = Dlg.txtPropertyValue.Text
-                ' A non-numeric ID throws into the Catch below after key and value have already
-                ' been written, and the remaining fields keep their old values.
-                XP.ReferenceObjectID = Long.Parse(Dlg.txtReferenceObjectID.Text)
+                XP.ReferenceObjectID = RefID
                 XP.ReferenceObjectType = Dlg.cboReferenceObjectType.SelectedIndex
                 XP.KeyGroup1 = Dlg.txtKeyGroup1.Text
                 XP.KeyGroup2 = Dlg.txtKeyGroup2.Text
@@ -126,6 +127,7 @@ Public Class ExtendedPropertyEditForm
 
                 LoadItems(XP.PropertyKey)
             End If
+            End Using
         Catch ex As Exception
             MessageBox.Show(My.Resources.Resources.Ext_Prop_String3 & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
