@@ -65,10 +65,11 @@ Partial Public Class ExtendedPropertyEditFormDetail
         ' With no XP set, the button does nothing.
         If Me.m_XP IsNot Nothing Then
 
-            Dim EPED As New ExtendedPropertyEditForm
-            EPED.FBBase = Me.m_XP
-            If EPED.ShowDialog = DialogResult.OK Then
-            End If
+            Using EPED As New ExtendedPropertyEditForm
+                EPED.FBBase = Me.m_XP
+                If EPED.ShowDialog = DialogResult.OK Then
+                End If
+            End Using
 
         End If
 
