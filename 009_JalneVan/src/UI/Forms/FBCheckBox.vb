@@ -48,7 +48,7 @@ Public Class FBCheckBox
         Dim lTempProperty As String = mm_FBProperty
 
         ' A name like Flags("Active") gives property Flags and key Active, with the quotes
-        ' removed. A numeric key such as Flags(3) goes to lKeyValue and leaves key as Nothing.
+        ' removed. A numeric key such as Flags(3) goes to lKeyValue and is also used as key.
         If mm_FBProperty.ToString.Contains("(") Then
             ' We need to split the property into an array key.
             Dim sData() As String = mm_FBProperty.ToString.Split("(")
@@ -63,6 +63,7 @@ Public Class FBCheckBox
             ' the property's data.
             If IsNumeric(sData(0)) Then
                 lKeyValue = CLng(sData(0))
+                key = lKeyValue
             ElseIf TypeOf sData(0) Is String Then
                 key = sData(0).Replace("""", "")
             End If
@@ -83,7 +84,7 @@ Public Class FBCheckBox
 
                         If key Is Nothing Then
                             ' Upper-casing lets "true" and "True" match the tests below.
-                            data = property_loopVariable.GetValue(mm_FBBase, Nothing).ToString.ToUpper
+                            data = Convert.ToString(property_loopVariable.GetValue(mm_FBBase, Nothing)).ToUpper
                             blnLoaded = True
                         Else
                             ' If the keyed getter throws, data stays empty and Checked keeps its
@@ -113,6 +114,7 @@ Public Class FBCheckBox
                 End Select
             End If
         Next
+        mm_FBProperty = lTempProperty
     End Sub
 
     ''' <summary>
@@ -140,6 +142,7 @@ Public Class FBCheckBox
             ' the property's data.
             If IsNumeric(sData(0)) Then
                 lKeyValue = CLng(sData(0))
+                key = lKeyValue
             ElseIf TypeOf sData(0) Is String Then
                 key = sData(0).Replace("""", "")
             End If
@@ -166,7 +169,7 @@ Public Class FBCheckBox
 
                     Case "System.Int16", "Int16"
                         If IsNumeric(Me.Text) Then _
-                            property_loopVariable.SetValue(mm_FBBase, CInt(Me.Text), Nothing)
+                            property_loopVariable.SetValue(mm_FBBase, CShort(Me.Text), Nothing)
 
                     Case "System.String", "String"
                         If key Is Nothing Then
