@@ -112,9 +112,8 @@ Public Class FBCollectionCombo
                 ElseIf TypeOf (m_FBCollection) Is String _
                         AndAlso m_FBCollection.trim <> "" Then
                     If Not m_FBBaseObject Is Nothing Then
-                        ' By now FBFindParent has already cut a dotted name down to the part after
-                        ' the dot, so only that part reaches MakeObjectItem.
-                        m_Obj = m_FBBusiness.MakeObjectItem(CStr(FBCollection), m_FBBaseObject)
+                        ' For a dotted name only the part after the dot reaches MakeObjectItem.
+                        m_Obj = m_FBBusiness.MakeObjectItem(If(CStr(FBCollection).Contains("."), CStr(FBCollection).Split(".")(1), CStr(FBCollection)), m_FBBaseObject)
                         m_BaseCol = TryCast(m_Obj, BaseCollection)
                     End If
                 End If
@@ -183,7 +182,7 @@ Public Class FBCollectionCombo
                             SelectedIndex = FindStringExact(CStr(m_PropInfo.GetValue(m_FBObject, Nothing)))
                             m_FBelse = True
                         Case "System.Boolean", "Boolean"
-                            If mm_FBProperty = 1 Or mm_FBProperty = True Then
+                            If CBool(m_PropInfo.GetValue(m_FBObject, Nothing)) Then
                                 SelectedValue = CBool(m_PropInfo.GetValue(m_FBObject, Nothing))
                                 m_FBelse = True
                             Else
@@ -340,7 +339,7 @@ Public Class FBCollectionCombo
                 If m_FBCollection IsNot Nothing Then
                     Select Case m_PropInfo.PropertyType.ToString
                         Case "System.Boolean", "Boolean"
-                            If mm_FBProperty = 1 Or mm_FBProperty = True Then
+                            If Convert.ToString(Me.SelectedValue) = "1" OrElse Convert.ToString(Me.SelectedValue).ToUpper = "TRUE" Then
                                 m_PropInfo.SetValue(m_FBObject, True, Nothing)
                                 m_FBelse = True
                             Else
@@ -376,7 +375,7 @@ Public Class FBCollectionCombo
                             End If
                             If IsNumeric(tVal) Then
                                 RaiseEvent FBBeforeSetValue(Me)
-                                m_PropInfo.SetValue(m_FBObject, CInt(Me.SelectedValue), Nothing)
+                                m_PropInfo.SetValue(m_FBObject, CShort(Me.SelectedValue), Nothing)
                                 m_FBelse = True
                             End If
                         Case "System.String", "String"
@@ -407,7 +406,7 @@ Public Class FBCollectionCombo
                         Case "System.String[]", "String[]"
                             Try
                                 RaiseEvent FBBeforeSetValue(Me)
-                                If Not Me.SelectedValue Is Nothing Or Me.SelectedValue = -1 Then
+                                If Not Me.SelectedValue Is Nothing OrElse Me.SelectedValue = -1 Then
                                     Dim m_Val() As String
                                     ' The array is read, one element replaced and the whole array
                                     ' written back through SetValue. Errors are swallowed, and
@@ -447,7 +446,7 @@ Public Class FBCollectionCombo
                     If Items.Count > 0 Then
                         Select Case m_PropInfo.PropertyType.ToString
                             Case "System.Boolean", "Boolean"
-                                If mm_FBProperty = 1 Or mm_FBProperty = True Then
+                                If Text.Trim = "1" OrElse Text.Trim.ToUpper = "TRUE" Then
                                     RaiseEvent FBBeforeSetValue(Me)
                                     m_PropInfo.SetValue(m_FBObject, True, Nothing)
                                     m_FBelse = True
@@ -473,7 +472,7 @@ Public Class FBCollectionCombo
                             Case "System.Int16", "Int16"
                                 If IsNumeric(Text.Trim) Then
                                     RaiseEvent FBBeforeSetValue(Me)
-                                    m_PropInfo.SetValue(m_FBObject, CInt(Text.Trim), Nothing)
+                                    m_PropInfo.SetValue(m_FBObject, CShort(Text.Trim), Nothing)
                                     m_FBelse = True
                                 End If
                             Case "System.String", "String"
@@ -556,17 +555,17 @@ Public Class FBCollectionCombo
                 If s2.Contains(".") Then
                     sFBArray = m_FBCollection.Split(".")
                     s = sFBArray(0)
-                    ' This rewrites the FBCollection field itself, so after the first bind only
-                    ' the part after the dot is kept and a later call no longer sees the prefix.
-                    ' For "Parent.Items", s is "Parent" and the field becomes "Items"; any further
+                    ' The FBCollection field keeps its full text, so a later call still sees the
+                    ' prefix.
+                    ' For "Parent.Items", s is "Parent" and the name is "Items"; any further
                     ' segments are dropped.
-                    m_FBCollection = sFBArray(1)
+                    Dim sName As String = sFBArray(1)
 
 
                     ' Both checks are substring matches on the full type name, so the object is
                     ' used as is when its type name contains both the prefix and the collection
                     ' name.
-                    If m_FBObject.GetType.ToString.Contains(s) AndAlso m_FBObject.GetType.ToString.Contains(m_FBCollection) Then
+                    If m_FBObject.GetType.ToString.Contains(s) AndAlso m_FBObject.GetType.ToString.Contains(sName) Then
                         m_Obj = m_FBObject
                     Else
                         Dim t As Object
@@ -583,7 +582,7 @@ Public Class FBCollectionCombo
                         If Not m_FBObject.parent Is Nothing AndAlso Not t Is Nothing AndAlso
                                 m_FBObject.parent.GetType Is t.GetType Then
                             m_Obj = m_FBObject.parent
-                        ElseIf Not m_FBObject.parent.parent Is Nothing AndAlso Not t Is Nothing AndAlso
+                        ElseIf Not m_FBObject.parent Is Nothing AndAlso Not m_FBObject.parent.parent Is Nothing AndAlso Not t Is Nothing AndAlso
                                 m_FBObject.parent.parent.GetType Is t.GetType Then
                             m_Obj = m_FBObject.parent.parent
                         Else
@@ -617,7 +616,7 @@ Public Class FBCollectionCombo
 
                                 If Not m_FBObject.parent Is Nothing AndAlso m_FBObject.parent.GetType Is tobj.GetType Then
                                     m_Obj = m_FBObject.parent
-                                ElseIf Not m_FBObject.parent.parent Is Nothing AndAlso
+                                ElseIf Not m_FBObject.parent Is Nothing AndAlso Not m_FBObject.parent.parent Is Nothing AndAlso
                                         m_FBObject.parent.parent.GetType Is tobj.GetType Then
                                     m_Obj = m_FBObject.parent.parent
                                 Else
