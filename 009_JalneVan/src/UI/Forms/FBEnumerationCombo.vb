@@ -63,6 +63,7 @@ Public Class FBEnumerationCombo
             str = str(1).Split(New Char() {")"})
             If IsNumeric(str(0)) Then
                 index = str(0)
+                PropertyFld = index
             ElseIf TypeOf str(0) Is String Then
                 PropertyFld = str(0).Replace("""", "")
             End If
@@ -127,10 +128,12 @@ Public Class FBEnumerationCombo
                             Found = True
                         End If
                 End Select
+                m_FBProperty = PropertyToControl
                 Exit Sub
             End If
 
         Next
+        m_FBProperty = PropertyToControl
 
     End Sub
 
@@ -175,6 +178,7 @@ Public Class FBEnumerationCombo
             str = str(1).Split(New Char() {")"})
             If IsNumeric(str(0)) Then
                 index = str(0)
+                PropertyFld = index
             ElseIf TypeOf str(0) Is String Then
                 PropertyFld = str(0).Replace("""", "")
             End If
@@ -184,8 +188,8 @@ Public Class FBEnumerationCombo
             If m_FBProperty.ToUpper.Trim = EnumObject.Name.ToUpper.Trim Then
                 Select Case EnumObject.PropertyType.ToString
                     Case "System.Boolean", "Boolean"
-                        ' This compares the property text, not the selected value.
-                        If m_FBProperty = 1 Or m_FBProperty = True Then
+                        ' This compares the selected value.
+                        If Me.SelectedValue = 1 Or Me.SelectedValue = True Then
                             EnumObject.SetValue(m_FBObject, True, Nothing)
                         Else
                             EnumObject.SetValue(m_FBObject, False, Nothing)
@@ -207,6 +211,8 @@ Public Class FBEnumerationCombo
                                 indexer(0) = PropertyFld
                                 EnumObject.SetValue(m_FBObject, Me.SelectedValue, indexer)
                             Catch ex As Exception
+                                ' Reported, not thrown, so the form's other controls are still written.
+                                FBFunctions.HandleError(ex, ex.Message)
 
                             Finally
                                 m_FBProperty = PropertyToControl
@@ -216,7 +222,7 @@ Public Class FBEnumerationCombo
                         If EnumObject.PropertyType.ToString.Contains("Enum") = True Then
                             ' The selected Long is converted back into the property's own enum
                             ' type, so the setter gets a typed value.
-                            EnumObject.SetValue(m_FBObject, System.[Enum].ToObject(EnumObject.PropertyType, CType(Me.SelectedValue, Long)), Nothing)
+                            If IsNumeric(Me.SelectedValue) Then EnumObject.SetValue(m_FBObject, System.[Enum].ToObject(EnumObject.PropertyType, CType(Me.SelectedValue, Long)), Nothing)
                         End If
                 End Select
                 ' Found is set for any name match, even when no case wrote a value.
@@ -225,6 +231,7 @@ Public Class FBEnumerationCombo
             End If
 
         Next
+        m_FBProperty = PropertyToControl
 
     End Function
 
@@ -251,7 +258,7 @@ Public Class FBEnumerationCombo
         If m_FBEnumeration Is Nothing Then Exit Sub
         ' Text such as "Type.Name" is split at the dot, and the part after it replaces
         ' FBEnumeration for later binds.
-        If m_FBEnumeration.Contains(".") Then
+        If TypeOf m_FBEnumeration Is String AndAlso m_FBEnumeration.Contains(".") Then
             SplitFB = m_FBEnumeration.Split(".")
             ObjType = SplitFB(0)
             m_FBEnumeration = SplitFB(1)
@@ -265,7 +272,7 @@ Public Class FBEnumerationCombo
         Else
             ' Recursion ends when the parent type matches the built parent, or when the built
             ' parent's full type name equals the enumeration text.
-            If tmpBaseObject.GetType.ToString <> m_FBEnumeration Then
+            If tmpBaseObject.GetType.ToString <> m_FBEnumeration.ToString Then
                 FBFindParent(tmpBaseObject)
             End If
         End If
