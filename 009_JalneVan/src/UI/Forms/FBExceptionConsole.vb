@@ -5,6 +5,8 @@ Namespace UI.Forms
 Public Class FBExceptionConsole
 
     Private m_FBBusiness As BaseBusiness
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (hIcon As IntPtr) As Boolean
     Public Property FBBusiness() As BaseBusiness
         Get
             Return m_FBBusiness
@@ -41,7 +43,7 @@ Public Class FBExceptionConsole
         parm.Size = 4000
         ' ToShortDateString uses the current culture, so the date string sent depends on the
         ' machine's regional settings.
-        parm.Value = dtPickerStartDate.Value.ToShortDateString()
+        parm.Value = If(dtPickerStartDate.Checked, dtPickerStartDate.Value.ToShortDateString(), String.Empty)
 
         rSysErrors.ReportParms.Add(parm)
 
@@ -51,7 +53,7 @@ Public Class FBExceptionConsole
         parm.Description = "Filter"
         parm.Type = FBEnumerations.ReportParmType.DateField
         parm.Size = 4000
-        parm.Value = dtPickerEndDate.Value.ToShortDateString()
+        parm.Value = If(dtPickerEndDate.Checked, dtPickerEndDate.Value.ToShortDateString(), String.Empty)
 
         rSysErrors.ReportParms.Add(parm)
 
@@ -108,7 +110,8 @@ Public Class FBExceptionConsole
         Dim frm As New Form()
 
         '// Set icon and parms
-        frm.Icon = Icon.FromHandle(My.Resources.FB_Admin_16.GetHicon())
+        Dim hIcon As IntPtr = My.Resources.FB_Admin_16.GetHicon()
+        frm.Icon = Icon.FromHandle(hIcon)
         frm.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
         frm.StartPosition = FormStartPosition.CenterParent
         frm.MaximizeBox = False
@@ -129,6 +132,8 @@ Public Class FBExceptionConsole
         errrView.txtStackTrace.Text = row.Cells("StackTrace").Value.ToString()
 
         frm.ShowDialog()
+        frm.Dispose()
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcon)
     End Sub
 End Class
 End Namespace
