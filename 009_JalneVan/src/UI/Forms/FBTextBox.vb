@@ -28,8 +28,8 @@ Public Class FBTextBox
         dim bFound as Boolean = False
         Dim oIndex as Integer = 0
         Dim oName as object = Nothing
-        ' Parsing overwrites m_FBProperty with the bare name. The saved expression is what the
-        ' Finally blocks put back.
+        ' Parsing overwrites m_FBProperty with the bare name. The saved expression is put back
+        ' after the search.
         Dim origProperty As String = m_FBProperty
         'See if we have an index on the array property
         If m_FBProperty.ToString().Contains("(") Then
@@ -98,7 +98,7 @@ Public Class FBTextBox
                             Me.Text = CDate(oProperty.GetValue(m_FBBase, Nothing)).ToString()
                             ' The date text comes from the current culture's format, so this match
                             ' depends on that culture.
-                            If Me.Text.Contains("1/1/1990") Then
+                            If Me.Text.StartsWith("1/1/1990") Then
                                 Me.Text = ""
                             End If
                         Catch ex As Exception
@@ -130,13 +130,14 @@ Public Class FBTextBox
                                     ' Show Prompt in list
                                     Me.Text = ""
                                 Else
-                                ' Every entry gets a trailing comma, and then ",," is removed. For
-                                ' example, {"A","B",""} gives "A,B,," and then "A,B", while
-                                ' {"A","B"} keeps "A,B,".
+                                ' Every entry gets a trailing comma, and then the comma of one
+                                ' trailing empty entry and the last comma are removed. For
+                                ' example, {"A","B",""} and {"A","B"} both give "A,B".
                                 For Each sStr As String In aStr
                                     sValue += sStr + ","
                                 Next
-                                Me.Text = sValue.Replace(",,", "")
+                                If sValue.EndsWith(",,") Then sValue = sValue.Substring(0, sValue.Length - 1)
+                                Me.Text = sValue.Substring(0, sValue.Length - 1)
                                 End If
                             End If
                             bFound = true
@@ -146,6 +147,7 @@ Public Class FBTextBox
                 Exit For
             End If
         Next
+        m_FBProperty = origProperty
         ' Listeners are notified only when the property was found and its type was handled.
         If bFound = True Then
             RaiseEvent FBAfterGetValue(Me)
@@ -182,6 +184,7 @@ Public Class FBTextBox
                             oProperty.SetValue(m_FBBase, True, Nothing)
                             bFound = True
                         Else        
+                            RaiseEvent FBBeforeSetValue(Me)
                             oProperty.SetValue(m_FBBase, False, Nothing)
                             bFound = True
                         End If
@@ -281,6 +284,9 @@ Public Class FBTextBox
                 Exit For
             End If
         Next
+        m_FBProperty = OrigProperty
+        If bFound Then Return DialogResult.OK
+        Return DialogResult.None
     End Function
 
     ''' <summary>
