@@ -27,7 +27,7 @@ Partial Public Class Project
     ''' Matches names of two or more characters whose first and last character is a letter, digit or
     ''' '#', so a one-character name fails.
     ''' </summary>
-    Private SpecialCharacterRegx As String = "^[A-Za-z0-9#][A-Za-z0-9'-. _#]*[A-Za-z0-9#]$"
+    Private SpecialCharacterRegx As String = "^[A-Za-z0-9#][A-Za-z0-9'\-. _#]*[A-Za-z0-9#]$"
 
     'Required by the Windows Form Designer
 
