@@ -167,7 +167,7 @@ Partial Public Class Project
                     'Get the width of the longest (horizontally) item  
                     'in the ComboBox. Start by saving the size of the  
                     'drawing area of the ComboBox. 
-                    Dim g As Graphics = cboDocRouting.CreateGraphics()
+                    Using g As Graphics = cboDocRouting.CreateGraphics()
                     Dim font As Font = cboDocRouting.Font
                     Dim widthAdjust As Integer
 
@@ -195,6 +195,7 @@ Partial Public Class Project
                             dropWidth = newWidth
                         End If
                     Next key
+                    End Using
 
                     'Assign the new drop-down-list width to the combo's DropDownWidth property. 
                     cboDocRouting.DropDownWidth = dropWidth
@@ -417,7 +418,7 @@ Partial Public Class Project
         End If
 
         Try
-            Dim lfrmAddAccessCodes As New frmNewAccessCode
+            Using lfrmAddAccessCodes As New frmNewAccessCode
 
             If lfrmAddAccessCodes.ShowDialog = DialogResult.OK Then
 
@@ -448,6 +449,7 @@ Partial Public Class Project
                     Next
                 Next
             End If
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -469,7 +471,7 @@ Partial Public Class Project
                 End If
             Next
         Catch ex As Exception
-            Dim val As String = String.Empty
+            MessageBox.Show(ex.Message)
         End Try
 
         FillSearchPortalAccessCodes()
@@ -602,7 +604,9 @@ Partial Public Class Project
                         Next
                     End If
 
-                    .SearchPortalSecurityMode = CType(FBSecurityModes.SelectedIndex, FBEnumerations.PortalSecurityMode)
+                    If FBSecurityModes.SelectedIndex >= 0 Then
+                        .SearchPortalSecurityMode = CType(FBSecurityModes.SelectedIndex, FBEnumerations.PortalSecurityMode)
+                    End If
                 End With
 
             Catch ex As System.Exception
