@@ -11,11 +11,12 @@ Public Class Reason
         ErrorProvider1.SetError(ReasonName, String.Empty)
 
         Try
-            ' A save failure is reported, but OK is still returned, so the caller cannot tell it
+            ' A save failure is reported and Cancel is returned, so the caller can tell it
             ' apart from success.
             MyBase.FBObjectUpdate()
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Reason_String1)
+            Return Windows.Forms.DialogResult.Cancel
         End Try
 
         Return DialogResult.OK
