@@ -26,11 +26,12 @@ Public Class Route
             ' SelectedValue is Nothing and CLng gives 0.
             MyControl.ExceptionStepUserID = CLng(cb_exceptionStepUserID.SelectedValue)
             MyBase.FBObjectUpdate()
-            ' Skipped if the base update throws. Any failure is reported, but OK is still
+            ' Skipped if the base update throws. Any failure is reported and Cancel is
             ' returned.
             CustomEmail1.SaveSettings(Me.MyControl)
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Route_String2)
+            Return DialogResult.Cancel
         End Try
 
         Return DialogResult.OK
