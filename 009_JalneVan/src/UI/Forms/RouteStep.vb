@@ -95,6 +95,7 @@ Public Class RouteStep
 
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Route_Step_String3)
+            Return DialogResult.Cancel
         End Try
 
         Try
