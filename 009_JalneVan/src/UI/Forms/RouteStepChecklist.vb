@@ -49,6 +49,7 @@ Public Class RouteStepChecklist : Inherits BaseControl
             MyBase.FBObjectUpdate()
         Catch exp As Exception
             FBFunctions.HandleError("Error in Route Step Check List Update", exp)
+            Return DialogResult.Cancel
         End Try
 
         Return DialogResult.OK
