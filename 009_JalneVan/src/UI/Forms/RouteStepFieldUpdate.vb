@@ -86,7 +86,8 @@ Public Class RouteStepFieldUpdate
         Try
             MyBase.FBObjectUpdate()
         Catch ex As Exception
-
+            FBFunctions.HandleError(My.Resources.Route_Step_FieldUpdate_String1)
+            Return DialogResult.Cancel
         End Try
 
         If rdoStepCompleted.Checked Then
