@@ -183,11 +183,13 @@ Public Class SendForSignature
             ' show the signers of the envelope
             NonTemplateSigners = New List(Of Envelope_Signer)()
 
-            For Each signer As Envelope_Signer In recipientInfo.signers
-                ' Adding rows here raises both RowsAdded handlers.
-                dgvRecipients.Rows.Add(signer.name, signer.email, signer.role)
-                NonTemplateSigners.Add(signer)
-            Next
+            If Not IsNothing(recipientInfo) AndAlso Not IsNothing(recipientInfo.signers) Then
+                For Each signer As Envelope_Signer In recipientInfo.signers
+                    ' Adding rows here raises both RowsAdded handlers.
+                    dgvRecipients.Rows.Add(signer.name, signer.email, signer.role)
+                    NonTemplateSigners.Add(signer)
+                Next
+            End If
 
 
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -223,7 +225,7 @@ Public Class SendForSignature
             ddlTemplates.DisplayMember = "name"
             ddlTemplates.ValueMember = "templateId"
 
-            If availableTemplates.envelopeTemplates.Any Then
+            If Not IsNothing(availableTemplates.envelopeTemplates) AndAlso availableTemplates.envelopeTemplates.Any Then
                 ' Binding DataSource replaces the items added manually above, including the "None"
                 ' entry.
                 ddlTemplates.DataSource = availableTemplates.envelopeTemplates
@@ -342,8 +344,7 @@ Public Class SendForSignature
 
                         End If
 
-                        ' Stops at the first row that satisfies the role.
-                        If roleNameInGrid Then Exit For
+                        ' Every row is checked, so a role chosen on several rows is rejected above.
                     Next
 
                     If Not roleNameInGrid Then
@@ -628,7 +629,7 @@ Public Class SendForSignature
             If HelloSignHelper IsNot Nothing AndAlso HelloSignHelper.EnabledHelloSignIntegration Then
                 _lastTemplateId = (DirectCast(Me.ddlTemplates.SelectedItem, JalneVan.FBHelloSign.Template)).TemplateID
             Else
-                _lastTemplateId = (DirectCast(Me.ddlTemplates.SelectedItem, EnvelopeTemplate)).templateId
+                If Me.ddlTemplates.SelectedItem IsNot Nothing Then _lastTemplateId = (DirectCast(Me.ddlTemplates.SelectedItem, EnvelopeTemplate)).templateId
             End If
 
             Me.UpdateRecipientDataGrid(_lastTemplateId)
