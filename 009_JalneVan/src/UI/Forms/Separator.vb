@@ -66,6 +66,7 @@ Public Class Separator
             MyBase.FBObjectUpdate()
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Separator_String2)
+            Return DialogResult.Cancel
         End Try
 
         Return DialogResult.OK
