@@ -39,6 +39,7 @@ Public Class Server
             MyBase.FBObjectUpdate()
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Server_String1)
+            Return DialogResult.Cancel
         End Try
 
         Return DialogResult.OK
