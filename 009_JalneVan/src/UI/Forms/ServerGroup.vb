@@ -75,11 +75,12 @@ Public Class ServerGroup
             End If
         End If
         ErrorProvider1.SetError(Me.ServerGroupName, String.Empty)
-        ' Errors from the base update are reported, but OK is still returned.
+        ' Errors from the base update are reported, and Cancel is returned.
         Try
             MyBase.FBObjectUpdate()
         Catch ex As Exception
             FBFunctions.HandleError("Automation Server Group")
+            Return DialogResult.Cancel
         End Try
         Return DialogResult.OK
 
