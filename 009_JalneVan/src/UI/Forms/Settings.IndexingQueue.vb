@@ -60,6 +60,7 @@ Namespace UI.Forms
                 End If
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message)
             End Try
 
             ' Every edit menu item uses image 15 and every delete item uses image 11.
@@ -208,11 +209,10 @@ Namespace UI.Forms
             End If
 
             'Save Global Indexing Queue setting
-            Dim iUser As Integer = Convert.ToInt32(FBUsers.SelectedValue.ToString)
-
             ' The queue user is stored and synced only when a user is selected, before the other
             ' settings.
             If FBUsers.SelectedItem IsNot Nothing Then
+                Dim iUser As Integer = Convert.ToInt32(FBUsers.SelectedValue.ToString)
                 MyControl.Settings.SetPropertyValue("GlobalIndexingQueueUser", CStr(iUser))
                 ' Every setting is marked Internal before each Sync.
                 For Each loopSetting As Setting In MyControl.Settings
