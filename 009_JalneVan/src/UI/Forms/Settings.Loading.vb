@@ -282,9 +282,10 @@ Partial Class Settings
 
         ' Without a web address the version check is skipped and bIIS7SSL stays True.
         If Not String.IsNullOrEmpty(sWebUrl) AndAlso sWebUrl.ToLower() <> "not a web connection" Then
-            iis.Url = sWebUrl & "Process/IISInfo.asmx"
+            Dim sVersion As String = String.Empty
+            Try : iis.Url = sWebUrl & "Process/IISInfo.asmx" : sVersion = iis.GetVersion(True) : Catch ex As Exception : End Try
             Dim iTestNum As Double = 0
-            If Double.TryParse(iis.GetVersion(True), iTestNum) Then
+            If Double.TryParse(sVersion, iTestNum) Then
                 ' Below version 7 the SSL check is skipped through bIIS7SSL, so only one message
                 ' shows. A version that does not parse as a number skips this block.
                 If Not iTestNum >= 7 Then
