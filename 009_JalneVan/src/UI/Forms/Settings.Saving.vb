@@ -439,9 +439,9 @@ Namespace UI.Forms
 
                 Dim ProjectSelection As FBEnumerations.ProjectSelection = FBEnumerations.ProjectSelection.None
 
-                ' One search portal radio button must be checked. With none, Name throws and the
-                ' outer Catch skips all project saves, including the FBDrive changes made above.
-                Select Case DirectCast(o_SelectedRadioButton, RadioButton).Name
+                ' With no search portal radio button checked (its tab removed at load, or a stored
+                ' value matching none), the portal flags and the stored selection stay as they are.
+                Select Case If(o_SelectedRadioButton Is Nothing, String.Empty, DirectCast(o_SelectedRadioButton, RadioButton).Name)
                     Case "rb_SearchPortal_None"
                         For Each proj As JalneVan.Project In MyControl.Projects
                             proj.SearchPortal = False
@@ -466,10 +466,11 @@ Namespace UI.Forms
                 Next
 
                 ' With "None" checked, the selection stays None and its integer is stored.
-                MyControl.Settings.SetPropertyValue("SearchPortalProjectSelection", CStr((CType(ProjectSelection, Integer))))
+                If o_SelectedRadioButton IsNot Nothing Then MyControl.Settings.SetPropertyValue("SearchPortalProjectSelection", CStr((CType(ProjectSelection, Integer))))
 
-            Catch
-
+            Catch ex As Exception
+                FBFunctions.HandleError("Error in saving Settings", ex)
+                Return DialogResult.Cancel
             End Try
 
             ' OK is returned even when individual settings failed, because most failures are
