@@ -526,24 +526,24 @@ Partial Public Class Settings
     End Sub
 
     ''' <summary>
-    ''' When settings are not yet filled, this call only fills them and does not apply the stored
-    ''' audit level. The stored level is shown only on a call made after settings are filled.
+    ''' When settings are not yet filled, this call fills them first and then applies the stored
+    ''' audit level.
     ''' </summary>
     Private Sub FillActivityAudit()
         Dim settings As SettingCollection
         If Not MyControl.Settings.Filled Then
-            m_FBBusiness.Settings.Fill()
+            MyControl.Settings.Fill()
             settings = MyControl.Settings
         Else
             settings = MyControl.Settings
-            If Not String.IsNullOrEmpty(settings.GetPropertyValue("ActivityAuditLevel")) Then
-                ' A non-numeric stored value makes Convert.ToInt32 throw. A value outside the
-                ' track bar's Minimum to Maximum makes the Value assignment throw.
-                Dim ActivityAuditLevel As Integer = Convert.ToInt32(settings.GetPropertyValue("ActivityAuditLevel"))
+        End If
+        If Not String.IsNullOrEmpty(settings.GetPropertyValue("ActivityAuditLevel")) Then
+            ' A non-numeric stored value makes Convert.ToInt32 throw. A value outside the
+            ' track bar's Minimum to Maximum makes the Value assignment throw.
+            Dim ActivityAuditLevel As Integer = Convert.ToInt32(settings.GetPropertyValue("ActivityAuditLevel"))
 
-                tcbAuditLevel.Value = ActivityAuditLevel
-                DescribeLevels(ActivityAuditLevel)
-            End If
+            tcbAuditLevel.Value = ActivityAuditLevel
+            DescribeLevels(ActivityAuditLevel)
         End If
     End Sub
 
