@@ -27,6 +27,7 @@ Public Class Stamp
             End With
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Stamp_String2)
+            Return Windows.Forms.DialogResult.Cancel
         End Try
 
         Return Windows.Forms.DialogResult.OK
@@ -85,7 +86,11 @@ Public Class Stamp
         End With
         If FileOpen.ShowDialog = DialogResult.OK Then
             _FileName = FileOpen.FileName
-            picBox.Image = System.Drawing.Image.FromFile(_FileName)
+            Dim oldImage As System.Drawing.Image = picBox.Image
+            Using img As System.Drawing.Image = System.Drawing.Image.FromFile(_FileName)
+                picBox.Image = New System.Drawing.Bitmap(img)
+            End Using
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         Else
         End If
 
