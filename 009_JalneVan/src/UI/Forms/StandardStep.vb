@@ -1746,13 +1746,14 @@ Public Class StandardStep
     Private Sub cboStepType_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboStepType.SelectedIndexChanged
         ' Remove tab if Multivote has been set
         If Me.cboStepType.SelectedItem.ToString.ToUpper = "MULTI-VOTE" Then
-            ' Multi-Vote with reminders asks first. OK clears only the list box and removes the
-            ' tab, leaving m_RouteStep.Reminders as it is. Cancel reverts to index 0, which raises
+            ' Multi-Vote with reminders asks first. OK clears the list box and
+            ' m_RouteStep.Reminders and removes the tab. Cancel reverts to index 0, which raises
             ' this handler again. With no reminders, the tab stays.
             If Me.lstReminderActions.Items.Count > 0 Then
                 If MessageBox.Show("Escalations are not compatible with the Multi-Vote option.  Set anyways and delete all escalations?",
                                    "Step Compatibility Conflict", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
                     Me.lstReminderActions.Items.Clear()
+                    Me.m_RouteStep.Reminders.Clear()
                     Me.TabControl1.TabPages.Remove(Me.tabReminders)
                 Else
                     cboStepType.SelectedIndex = 0
