@@ -44,11 +44,11 @@ Public Class SubDividerDialog
 
     Private Sub SubDividerDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        _mFile.SubDividers.Fill()
-
         If _mFile.SubDividers Is Nothing Then
             Exit Sub
         End If
+
+        _mFile.SubDividers.Fill()
 
         For Each sd As JalneVan.SubDivider In _mFile.SubDividers
 
