@@ -88,7 +88,7 @@ Public Class User
                     Me.UserLoginExpires.Text = "1/1/1990"
                 End If
 
-                If FBBusiness IsNot Nothing AndAlso FBBusiness.Settings.Filled Then
+                If FBBusiness IsNot Nothing AndAlso Not FBBusiness.Settings.Filled Then
                     FBBusiness.Settings.Fill()
                 End If
 
@@ -124,11 +124,12 @@ Public Class User
                 End If
                 
                 ' An exception from the base update is reported through HandleError, and the
-                ' result is OK either way.
+                ' result is then Cancel.
                 Try
                     MyBase.FBObjectUpdate()
                 Catch ex As Exception
                     FBFunctions.HandleError(My.Resources.User_String1)
+                    Return DialogResult.Cancel
                 End Try
                 Return DialogResult.OK
 
