@@ -66,7 +66,8 @@ Partial Public Class Vendor
             End With
 
         Catch ex As Exception
-            FBFunctions.HandleError(My.Resources.Vendor_String2)
+            FBFunctions.HandleError(My.Resources.Vendor_String2, ex)
+            Return Windows.Forms.DialogResult.Cancel
         Finally
         End Try
         Return DialogResult.OK
