@@ -36,6 +36,7 @@ Public Class Widget
     Protected Overrides Sub InitData()
         If m_FBObject Is Nothing Then
             MyControl = New JalneVan.Widget
+            m_FBObject = MyControl
         Else
             MyControl = CType(m_FBObject, JalneVan.Widget)
         End If
@@ -92,6 +93,7 @@ Public Class Widget
             End With
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Project_String1)
+            Return Windows.Forms.DialogResult.Cancel
         End Try
         Return Windows.Forms.DialogResult.OK
     End Function
