@@ -14,6 +14,7 @@ Public Class ctlLookupTextBox
         If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtMatchZone.Text = frm.txtPreviewText.Text
         End If
+        frm.Dispose()
 
     End Sub
 
