@@ -93,7 +93,10 @@ Public Class BaseControl
         Catch
         End Try
 
-        Return fb.ShowDialog
+        Dim result As System.Windows.Forms.DialogResult = fb.ShowDialog
+        If fb.Contains(Me) Then Me.Parent = Nothing
+        fb.Dispose()
+        Return result
     End Function
 
     Protected Overridable Sub HandleError(ByRef InControl As Control, ByVal ErrorString As String)
@@ -158,9 +161,8 @@ Public Class BaseControl
             If TypeOf thisControl Is EditControlInterface Then
                 Dim FBControl As EditControlInterface = _
                 CType(thisControl, EditControlInterface)
-                ' Trim is called on FBProperty, so it must not be Nothing here, unlike in
-                ' BindControls.
-                If Not String.IsNullOrEmpty(FBControl.FBProperty.Trim) Then
+                ' Controls with no FBProperty, or a blank one, are skipped.
+                If FBControl.FBProperty IsNot Nothing AndAlso Not String.IsNullOrEmpty(FBControl.FBProperty.Trim) Then
                     FBControl.FBObject = m_FBObject
                     FBControl.FBUpdate()
                 End If
@@ -173,7 +175,7 @@ Public Class BaseControl
         If MyControls.Count = 0 Then
             If TypeOf ctl Is EditControlInterface Then
                 Dim ThisControl As EditControlInterface = CType(ctl, EditControlInterface)
-                If Not String.IsNullOrEmpty(ThisControl.FBProperty.Trim) Then
+                If ThisControl.FBProperty IsNot Nothing AndAlso Not String.IsNullOrEmpty(ThisControl.FBProperty.Trim) Then
                     ThisControl.FBObject = m_FBObject
                     ThisControl.FBUpdate()
                 End If
