@@ -192,6 +192,7 @@ Partial Public Class frmCombineTemplateSetup
         Else
             If Not SaveIndexFields() Then
                 e.Cancel = True
+                Exit Sub
             End If
 
         End If
