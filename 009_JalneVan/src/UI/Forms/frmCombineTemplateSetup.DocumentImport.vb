@@ -377,7 +377,9 @@ Partial Public Class frmCombineTemplateSetup
         Try
             Dim setupProcess As Process = Process.Start(dirPath & "\setup.exe")
         Catch
-
+            MessageBox.Show("Could not download or start the OCR engine installer.",
+                            m_AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         Environment.Exit(0)
@@ -551,6 +553,8 @@ Partial Public Class frmCombineTemplateSetup
         If Not CurrentTemplate.Parent Is Nothing Then
             Me.m_FBBBusiness = CurrentTemplate.FindParent(FBEnumerations.ObjectType.Business)
         End If
+        ' A template with no business among its parents takes its project's.
+        If Me.m_FBBBusiness Is Nothing Then Me.m_FBBBusiness = CurrentProject.FindParent(FBEnumerations.ObjectType.Business)
         Me.m_AppTitle =
             String.Format(My.Resources.CentralAdminTitle,
             Me.m_FBBBusiness.SystemName)
@@ -754,6 +758,7 @@ Partial Public Class frmCombineTemplateSetup
         Me.Cursor = Cursors.WaitCursor
         Application.DoEvents()
 
+        Dim converter As Aspose.Pdf.Facades.PdfConverter = Nothing
         Try
             ShowStatus("Loading PDF Document for Conversion")
 
@@ -766,7 +771,7 @@ Partial Public Class frmCombineTemplateSetup
             asposeLicense.SetLicense(licenseStream)
 
             ' Get an Aspose.PDF converter
-            Dim converter As New Aspose.Pdf.Facades.PdfConverter
+            converter = New Aspose.Pdf.Facades.PdfConverter
             ' set the Resolution of output image to 300 DPI
             ' without resolution specified image conversion does not complete
             ' and image file is not being saved
@@ -797,6 +802,7 @@ Partial Public Class frmCombineTemplateSetup
             Return strConvertedFilePath
 
         Catch ex As Exception
+            If Not converter Is Nothing Then converter.Close()
             ShowStatus("")
             Me.Cursor = Cursors.Default
             Return String.Empty
