@@ -52,7 +52,7 @@ Partial Public Class frmCombineTemplateSetup
                     SaveOptions = New ImageSaveOptions(SaveFormat.Tiff)
                     SaveOptions.Resolution = 160.0F
                     SaveOptions.PageIndex = i
-                    wordDoc.Save(TiffFile)
+                    If i = 0 Then wordDoc.Save(TiffFile, SaveOptions)
                 Next
             Catch ex As Exception
                 Throw New Exception(My.Resources.Aspose_ConversionError)
@@ -250,7 +250,11 @@ Partial Public Class frmCombineTemplateSetup
         Else
             ' Once OCR is installed, the leftover tempOCR folder and everything in it are removed.
             If Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\JalneVan\tempOCR") Then
-                Directory.Delete(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\JalneVan\tempOCR", True)
+                Try
+                    Directory.Delete(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\JalneVan\tempOCR", True)
+                Catch ex As Exception
+
+                End Try
             End If
         End If
         If CurrentTemplateScreenMode = FBEnumerations.TemplateScreenMode.MatchingValues Then
