@@ -6,6 +6,7 @@ Namespace UI.Forms
 Public Class frmFieldDisplayOrder
     Private m_Fields As FieldCollection
     Private m_FieldsSave As FieldCollection
+    Private m_ListMap As New System.Collections.Generic.List(Of Integer)
     Public Sub New(ByVal Fields As FieldCollection)
         m_FieldsSave = Fields
         m_Fields = New FieldCollection
@@ -19,6 +20,7 @@ Public Class frmFieldDisplayOrder
     End Sub
     Private Sub PopulateListView()
         ListBox1.Items.Clear()
+        m_ListMap.Clear()
         ' Sorting by Order then Number and renumbering from 1 turns duplicate or gapped orders
         ' into distinct consecutive values, e.g. 5, 5, 9 become 1, 2, 3, which the Up and Down
         ' swaps rely on.
@@ -27,6 +29,7 @@ Public Class frmFieldDisplayOrder
         For Each oField As Field In m_Fields
             If oField.Name <> String.Empty Then
                 ListBox1.Items.Add(oField.Name)
+                m_ListMap.Add(oField.Order - 1)
             End If
         Next
     End Sub
@@ -62,9 +65,9 @@ Public Class frmFieldDisplayOrder
         If ListBox1.SelectedIndex > 0 Then
 
             ' Swapping Order values and re-sorting moves the field one place up.
-            Dim iTempOrder As Integer = m_Fields.Item(ListBox1.SelectedIndex - 1).Order
-            m_Fields.Item(ListBox1.SelectedIndex - 1).Order = m_Fields.Item(ListBox1.SelectedIndex).Order
-            m_Fields.Item(ListBox1.SelectedIndex).Order = iTempOrder
+            Dim iTempOrder As Integer = m_Fields.Item(m_ListMap(ListBox1.SelectedIndex - 1)).Order
+            m_Fields.Item(m_ListMap(ListBox1.SelectedIndex - 1)).Order = m_Fields.Item(m_ListMap(ListBox1.SelectedIndex)).Order
+            m_Fields.Item(m_ListMap(ListBox1.SelectedIndex)).Order = iTempOrder
             PopulateListView()
             ' The list was rebuilt, so the moved item is reselected at its new position.
             ListBox1.SelectedIndex = index - 1
@@ -80,9 +83,9 @@ Public Class frmFieldDisplayOrder
         If ListBox1.SelectedIndex >= 0 AndAlso ListBox1.SelectedIndex < ListBox1.Items.Count - 1 Then
 
 
-            Dim iTempOrder As Integer = m_Fields.Item(ListBox1.SelectedIndex + 1).Order
-            m_Fields.Item(ListBox1.SelectedIndex + 1).Order = m_Fields.Item(ListBox1.SelectedIndex).Order
-            m_Fields.Item(ListBox1.SelectedIndex).Order = iTempOrder
+            Dim iTempOrder As Integer = m_Fields.Item(m_ListMap(ListBox1.SelectedIndex + 1)).Order
+            m_Fields.Item(m_ListMap(ListBox1.SelectedIndex + 1)).Order = m_Fields.Item(m_ListMap(ListBox1.SelectedIndex)).Order
+            m_Fields.Item(m_ListMap(ListBox1.SelectedIndex)).Order = iTempOrder
             PopulateListView()
             ListBox1.SelectedIndex = index + 1
             ListBox1.Focus()
