@@ -21,7 +21,7 @@ Partial Public Class frmIndexing
 
     Private tmrReloadCombo As System.Windows.Forms.Timer
 
-    Private Shared FocusedCascadeCombo As ComboBox
+    Private FocusedCascadeCombo As ComboBox
 
 #End Region
 
@@ -317,6 +317,7 @@ Partial Public Class frmIndexing
                     End If
                 End If
             Catch ex As Exception
+                MessageBox.Show(ex.Message)
 
             End Try
 
@@ -419,8 +420,8 @@ Partial Public Class frmIndexing
     End Sub
 
     Private Sub startTimer(ByVal currentControl As ComboBox)
-        ' FocusedCascadeCombo is Shared, so only the combo that most recently armed the timer is
-        ' searched, across all instances of this form.
+        ' FocusedCascadeCombo belongs to this form, so only the combo on this form that most
+        ' recently armed the timer is searched.
         FocusedCascadeCombo = currentControl
         tmrCascadeAutoComplete.Interval = 3000
         tmrCascadeAutoComplete.Enabled = True
@@ -485,6 +486,7 @@ Partial Public Class frmIndexing
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
 
         End Try
     End Sub
@@ -530,6 +532,7 @@ Partial Public Class frmIndexing
         Dim allowed As Boolean = True
 
         For Each f As Field In Project.Fields
+            allowed = True
             If Not group.FieldSecurities.Filled Then
                 group.FieldSecurities.Fill()
             End If
@@ -545,7 +548,7 @@ Partial Public Class frmIndexing
             ' Only the first RelatedLookupFields entry is used, so the list must hold at least
             ' one. The loop ends after the first matching project field, and if none matches the
             ' "Loading..." placeholder stays.
-            If f.Number = RelatedLookupFields(0).RelatedProjectField AndAlso Not LookupProject Is Nothing Then
+            If f.Number = RelatedLookupFields(0).RelatedProjectField AndAlso Not LookupProject Is Nothing AndAlso allowed Then
                 Dim field = LookupProject.Fields.FindField(RelatedLookupFields(0).LookupProjectField)
 
                 LookupProject.Files.Filter.Sort = ("Field" & field.Number.ToString())
