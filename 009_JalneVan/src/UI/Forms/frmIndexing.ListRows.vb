@@ -94,6 +94,9 @@ Namespace UI.Forms
 
             'Saves the listview values back to the file
             For Each fileToSave As File In FilesToSave
+                If fileDeleteError Then
+                    Exit For
+                End If
                 ' File fields are numbered 1 to 20, while Project.Fields is zero-based, hence i -
                 ' 1.
                 For i As Integer = 1 To 20
@@ -466,6 +469,7 @@ Namespace UI.Forms
                 Try
                     ' On first run the key is created and the saved layout step is skipped.
                     Dim newKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\JalneVan\LineItemIndexing")
+                    newKey.Close()
                     ' Transform Subkey into Key
                 Catch
                 End Try
@@ -478,7 +482,7 @@ Namespace UI.Forms
                 Dim LastState As String = CType(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\JalneVan\LineItemIndexing", "LastViewState", Me.WindowState), String)
 
                 'Get the last form size and screen position
-                Dim FormPos As String = CStr(Registry.CurrentUser.OpenSubKey("Software\JalneVan\LineItemIndexing", False).GetValue("FormPos", "0,0,640,480"))
+                Dim FormPos As String = CStr(userKey.GetValue("FormPos", "0,0,640,480"))
 
                 Dim Pos As New Point(0, 0)
                 Dim Size As Size = Me.Size
@@ -511,6 +515,8 @@ Namespace UI.Forms
                 Me.WindowState = CType(LastState, FormWindowState)
 
             Catch ex As Exception
+            Finally
+                userKey.Close()
             End Try
         End Sub
 
@@ -555,7 +561,9 @@ Namespace UI.Forms
                 ' Registry.SetValue above creates the key if it is missing, so this OpenSubKey
                 ' finds it. Any write failure is swallowed, and the view state already written is
                 ' kept.
-                Registry.CurrentUser.OpenSubKey("Software\JalneVan\LineItemIndexing", True).SetValue("FormPos", PosString)
+                Using formKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\JalneVan\LineItemIndexing", True)
+                    formKey.SetValue("FormPos", PosString)
+                End Using
             Catch ex As Exception
             End Try
         End Sub
