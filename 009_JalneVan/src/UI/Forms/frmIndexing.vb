@@ -385,7 +385,7 @@ Partial Public Class frmIndexing
                         End If
                     Else
                         Dim idx As Integer = cb.FindStringExact(strValue)
-                        If idx > 0 Then
+                        If idx >= 0 Then
                             cb.SelectedIndex = idx
                         End If
                     End If
@@ -682,12 +682,13 @@ Partial Public Class frmIndexing
         For i As Integer = 0 To lvLineItems.Columns.Count - 1
             Dim fld As Field = CType(lvLineItems.Columns(i).Tag, Field)
             If fld IsNot Nothing AndAlso fld.DefaultValue.Trim() <> String.Empty Then
+                Dim defaultValue As String = fld.DefaultValue
                 If fld.Type = FBEnumerations.FieldType.DateField Then
                     ' For date fields, the $$DATE$$ token is replaced here, matching case as
                     ' written, before the general substitution.
-                    fld.DefaultValue = fld.DefaultValue.Replace("$$DATE$$", DateTime.Now.ToShortDateString())
+                    defaultValue = defaultValue.Replace("$$DATE$$", DateTime.Now.ToShortDateString())
                 End If
-                sFile.Field(fld.Number) = SetFieldDefaults(fld.DefaultValue)
+                sFile.Field(fld.Number) = SetFieldDefaults(defaultValue)
             End If
         Next
 
