@@ -108,7 +108,8 @@ Public Class frmOptions
         If Not CurrentProject.EnableSeparators Then
             lblDefaultSeparator.Visible = False
             cmdDefaultSeparators.Visible = False
-        Else
+        End If
+        If True Then ' Dividers are bound whether or not separators are on, as OK always saves the divider.
             CurrentProject.Dividers.Fill()
             CurrentProject.ExtendedProperties.Fill()
 
