@@ -43,6 +43,9 @@ Public Class frmPreviewText
         Dim i As Integer
 
         txtPreviewText.Text = String.Empty
+        While tblExpressionText.Controls.Count > 0
+            tblExpressionText.Controls(0).Dispose()
+        End While
         tblExpressionText.Controls.Clear()
 
         ' Nothing or an empty string gives one empty box followed by one "OR" label.
@@ -118,8 +121,8 @@ Public Class frmPreviewText
         m_PreviewText = String.Empty
 
         Dim count As Integer = 0
-        ' The array starts with three slots and grows once more boxes are found. Slots left
-        ' unfilled join as empty entries.
+        ' The array starts with three slots and grows once more boxes are found. It is cut to the
+        ' number of boxes before joining.
         Dim arr(2) As String
         Dim i As Integer
 
@@ -138,9 +141,10 @@ Public Class frmPreviewText
             End If
         Next
 
+        ReDim Preserve arr(count - 1)
         m_PreviewText = String.Join("|", arr)
-        ' Trailing separators from unfilled slots are trimmed for display. For example, one box
-        ' holding "a" joins as "a||" and shows "a".
+        ' Separators from empty boxes at either end are trimmed for display. For example, boxes
+        ' holding "a" and "" join as "a|" and show "a".
         txtPreviewText.Text = m_PreviewText.Trim.Trim("|"c)
     End Sub
 
@@ -152,14 +156,14 @@ Public Class frmPreviewText
     Handles lnkAdd.LinkClicked
         tblExpressionText.RowCount += 2
 
-        Dim iRowIndex As Integer = tblExpressionText.RowCount
+        Dim iRowIndex As Integer = tblExpressionText.Controls.Count
 
         Dim txt As New TextBox
         txt.Name = String.Format(m_RowColumnValue, iRowIndex, 0)
         txt.Size = New System.Drawing.Size(154, 20)
         AddHandler txt.TextChanged, AddressOf txt_TextChanged
         AddHandler txt.KeyPress, AddressOf txt_KeyPress
-        tblExpressionText.Controls.Add(txt, 0, iRowIndex - 1)
+        tblExpressionText.Controls.Add(txt, 0, iRowIndex)
         txt.Focus()
 
         Dim lbl As New Label
@@ -167,7 +171,7 @@ Public Class frmPreviewText
         lbl.Size = New System.Drawing.Size(154, 20)
         lbl.Text = "OR"
         lbl.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        tblExpressionText.Controls.Add(lbl, 0, iRowIndex)
+        tblExpressionText.Controls.Add(lbl, 0, iRowIndex + 1)
     End Sub
 
     Private Sub txt_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
