@@ -199,11 +199,15 @@ Public Class frmZonalOCRTemplateSetup
                 local = (String.Format(local, m_FBBusiness.WebURL(), TemplateID.ToString(), m_FBBusiness.LoggedInUser.FBGUID.ToString()))
                 wb.UploadFile(local, UniqueFolder)
                 ' The temporary folder is removed after a successful upload and also in the Catch
-                ' block, so no serialized copy is left behind either way. The dialog closes
-                ' whether or not the upload worked.
+                ' block, so no serialized copy is left behind either way. The dialog stays open
+                ' when the upload fails.
                 Directory.Delete(Path.GetDirectoryName(UniqueFolder), True)
             Catch ex As Exception
                 Directory.Delete(Path.GetDirectoryName(UniqueFolder), True)
+                MessageBox.Show(ex.Message, m_AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            Finally
+                wb.Dispose()
             End Try
             Me.Close()
             Windows.Forms.Application.DoEvents()
@@ -482,7 +486,9 @@ Public Class frmZonalOCRTemplateSetup
         If (keyData = Keys.Escape) Then
             Me.Close()
             Application.DoEvents()
+            Return True
         End If
+        Return MyBase.ProcessCmdKey(msg, keyData)
 
     End Function
 End Class
