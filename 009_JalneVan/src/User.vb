@@ -697,7 +697,7 @@ Public Class User
             'check to see if email exist.
             Dim tmpUser As User = Users.FindUser(m_Email, FBBusiness.LoggedInUser)
             If tmpUser Is Nothing = False Then
-                If Users(0).UserID <> UserID Then Throw New FBException(FBEnumerations.ErrorCodes.User_Email_Already_Exists, New Exception("Email " & m_Email & " already exists in the system. Please choose a different email address."), FBBusiness)
+                If tmpUser.UserID <> UserID Then Throw New FBException(FBEnumerations.ErrorCodes.User_Email_Already_Exists, New Exception("Email " & m_Email & " already exists in the system. Please choose a different email address."), FBBusiness)
             End If
         End If
 
