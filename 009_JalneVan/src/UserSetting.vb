@@ -188,7 +188,7 @@ Public Class UserSetting
             Me.UserID = oUserObject.UserID
         Catch ex As Exception
             oUserObject = oParent.LoggedInUser
-            Me.UserID = oParent.LoggedInUser.UserID
+            If Not (oUserObject Is Nothing) Then Me.UserID = oUserObject.UserID
         End Try
 
         ' Throws when neither source yields a user.
