@@ -101,11 +101,11 @@ Public Class UserSettingsCollection
 
             lRowCount = lRowCount + 1
 
-            Me.Add(New UserSetting)
+            Dim oNewItem As New UserSetting
+            Me.Add(oNewItem)
 
-            ' Relies on Add appending to the end of the list, so the last item is the one just
-            ' created.
-            With Me.Item(Me.Count - 1)
+            ' Works on the item just created, so a cancelled add leaves the list untouched.
+            With oNewItem
 
                 ' Columns that are missing or fail IsValidColumn keep the constructor defaults.
                 If FBFunctions.IsValidColumn(oRow, "UserSettingID") Then .UserSettingID = CType(oRow("UserSettingID"), Integer)
