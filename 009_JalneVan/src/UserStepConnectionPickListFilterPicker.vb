@@ -76,6 +76,9 @@ Public Class UserStepConnectionPickListFilterPicker
 
         Catch ex As Exception
 
+            MessageBox.Show(Me, ex.Message, "Selector", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+
         End Try
 
         With frmUser
