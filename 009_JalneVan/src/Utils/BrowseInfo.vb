@@ -43,6 +43,7 @@ Namespace Utils
 		<MarshalAs(UnmanagedType.FunctionPtr)> _
 		Public callback As BrowseCallBackProc
 		Public lparam As IntPtr
+		Public image As Integer
 	End Structure
 
 	Public Delegate Sub FolderSelChangedEventHandler(sender As Object, e As FolderSelChangedEventArgs)
