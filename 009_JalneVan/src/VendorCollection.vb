@@ -112,8 +112,9 @@ Public Class VendorCollection
         For Each oRow In ds.Tables(0).Rows
             lRowCount = lRowCount + 1
 
-            Me.Add(New Vendor)
-            With Me.Item(Me.Count - 1)
+            Dim oVendor As New Vendor
+            Me.Add(oVendor)
+            With oVendor
 
                 If FBFunctions.IsValidColumn(oRow, "VendorID") Then .VendorID = CType(oRow("VendorID"), Long)
                 If FBFunctions.IsValidColumn(oRow, "Name") Then .Name = CType(oRow("Name"), String)
