@@ -52,6 +52,10 @@ Public Class VerticalLabel
         e.Graphics.RotateTransform(270)
         ' The translate must come before the rotate so the text turns about its own origin.
         e.Graphics.DrawString(labelText, Me.Font, txtbrush, 0, 0)
+        txtbrush.Dispose()
+        pen.Dispose()
+        brush.Dispose()
+        myfont.Dispose()
 
     End Sub
 
