@@ -202,7 +202,7 @@ Public Class ProjectDesigner
 
             ' Move all other fields down
             For Each existingField As Field In m_Project.Fields
-                If existingField.Number > projectField.Number Then existingField.Number += 1
+                If existingField.Number > projectField.Number Then existingField.Number -= 1
             Next
 
             ' An ID of 0 marks a field never saved. Such a field can be dropped outright, while a
