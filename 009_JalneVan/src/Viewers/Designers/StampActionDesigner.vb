@@ -97,10 +97,14 @@ Public Class StampActionDesigner
         ElseIf m_StampType.Equals("User") AndAlso Not String.IsNullOrEmpty(m_UserName) Then
             m_Context.Business.Users.Filter.Name = m_UserName
             m_Context.Business.Users.Fill()
-            ' The first user that the name filter returns is used.
+            ' The first user that the name filter returns is used; Item gives Nothing when none does.
             Dim user As User = m_Context.Business.Users.Item(0)
-            user.Stamps.Fill()
-            m_Stamp = user.Stamps.FindStamp(m_StampName)
+            If user IsNot Nothing Then
+                user.Stamps.Fill()
+                m_Stamp = user.Stamps.FindStamp(m_StampName)
+            Else
+                m_Stamp = Nothing
+            End If
         Else
             m_Stamp = Nothing
         End If
@@ -155,8 +159,10 @@ Public Class StampActionDesigner
             Dim ImageStream As New MemoryStream
             ' Only the first page is rendered into the image stream.
             TiffDevice.Process(doc, 1, 1, ImageStream)
+            ImageStream.Position = 0
 
             sampleImage = Bitmap.FromStream(ImageStream)
+            doc.Dispose()
 
         ElseIf m_SampleDoc.Extension.ToUpper.Equals("TIF") OrElse m_SampleDoc.Extension.ToUpper.Equals("TIFF") Then
             sampleImage = m_SampleDoc.GetBITMAP(False)
@@ -183,8 +189,12 @@ Public Class StampActionDesigner
         Dim g As Graphics = Graphics.FromImage(scaledBMP)
 
         g.DrawImage(sampleImage, 0, 0, scaledBMP.Width + 1, scaledBMP.Height + 1)
+        g.Dispose()
+        sampleImage.Dispose()
 
+        Dim oldSampleImage As Image = pictureSampleDoc.Image
         pictureSampleDoc.Image = scaledBMP
+        If oldSampleImage IsNot Nothing Then oldSampleImage.Dispose()
         pictureSampleDoc.Invalidate()
         Me.Cursor = Cursors.Default
     End Sub
@@ -242,8 +252,12 @@ Public Class StampActionDesigner
         Else
             g.DrawImage(stampImage, 0, 0, scaledStampBMP.Width, scaledStampBMP.Height)
         End If
+        g.Dispose()
+        If stampImage IsNot Nothing Then stampImage.Dispose()
 
+        Dim oldStampImage As Image = pictureStamp.Image
         pictureStamp.Image = scaledStampBMP
+        If oldStampImage IsNot Nothing Then oldStampImage.Dispose()
         pictureStamp.Invalidate()
         DrawResizer()
     End Sub
