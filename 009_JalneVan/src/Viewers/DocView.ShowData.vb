@@ -95,6 +95,9 @@ Partial Public Class DocView
                 m_FileName = m_TempFolder & m_Document.ID.ToString & "." & m_Document.Extension
 
                 If SetViewerDirectory(m_FileName) = False Then
+                    Me.ResumeLayout()
+                    Me.Enabled = True
+                    RaiseEvent DocumentShowError(New System.Exception(My.Resources.Doc_View_String1))
                     Return False
                 End If
 
@@ -625,12 +628,12 @@ Partial Public Class DocView
                                             Else
                                                 ' Non-structured eforms open in the web designer
                                                 ' view, signed on with the user's FBGUID.
-                                                Dim imgURL As String = m_DocumentViewer.SiteURL & "LogOn.aspx?FBGUID=" & FBBusiness.LoggedInUser.FBGUID & "&ReturnUrl=EformDesigner/View?EformId=" & DocEform.EformID & "&DocumentID=" & m_DocumentID
+                                                Dim imgURL As String = m_DocumentViewer.SiteURL & "LogOn.aspx?FBGUID=" & FBBusiness.LoggedInUser.FBGUID & "&ReturnUrl=" & System.Web.HttpUtility.UrlEncode("EformDesigner/View?EformId=" & DocEform.EformID & "&DocumentID=" & m_DocumentID)
                                                 WebBrowser_Doc.Navigate(imgURL)
                                                 WebBrowser_Doc.Visible = True
                                             End If
                                         Else
-                                            Dim imgURL As String = m_DocumentViewer.SiteURL & "LogOn.aspx?FBGUID=" & FBBusiness.LoggedInUser.FBGUID & "&ReturnUrl=EformDesigner/View?EformId=" & m_Document.EformID & "&DocumentID=" & m_DocumentID
+                                            Dim imgURL As String = m_DocumentViewer.SiteURL & "LogOn.aspx?FBGUID=" & FBBusiness.LoggedInUser.FBGUID & "&ReturnUrl=" & System.Web.HttpUtility.UrlEncode("EformDesigner/View?EformId=" & m_Document.EformID & "&DocumentID=" & m_DocumentID)
                                             WebBrowser_Doc.Navigate(imgURL)
                                             WebBrowser_Doc.Visible = True
                                         End If
