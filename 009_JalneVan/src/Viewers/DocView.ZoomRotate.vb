@@ -218,10 +218,10 @@ Partial Public Class DocView
             End Try
             Exit Sub
         End If
-        ' AutoScrollPosition reads back negative offsets but is set with positive ones, so the Y
-        ' read is negated. A positive Delta moves toward the top, e.g. 300 px down with Delta 120
+        ' AutoScrollPosition reads back negative offsets but is set with positive ones, so both
+        ' reads are negated. A positive Delta moves toward the top, e.g. 300 px down with Delta 120
         ' gives 180.
-        ViewPanel.AutoScrollPosition = New Point(ViewPanel.AutoScrollPosition.X, -ViewPanel.AutoScrollPosition.Y - Delta)
+        ViewPanel.AutoScrollPosition = New Point(-ViewPanel.AutoScrollPosition.X, -ViewPanel.AutoScrollPosition.Y - Delta)
     End Sub
 
 #End Region
@@ -478,10 +478,10 @@ Partial Public Class DocView
                 If Not m_StartPoint.X = e.X And Not m_StartPoint.Y = e.Y Then
                     Dim RECT As Rectangle
                     If m_StartPoint.X < m_EndPoint.X Then
-                        RECT = New Rectangle(m_StartPoint.X, m_StartPoint.Y, m_EndPoint.X - m_StartPoint.X, m_EndPoint.Y - m_StartPoint.Y)
+                        RECT = New Rectangle(m_StartPoint.X, Math.Min(m_StartPoint.Y, m_EndPoint.Y), m_EndPoint.X - m_StartPoint.X, Math.Abs(m_EndPoint.Y - m_StartPoint.Y))
 
                     Else
-                        RECT = New Rectangle(m_EndPoint.X, m_EndPoint.Y, m_StartPoint.X - m_EndPoint.X, m_StartPoint.Y - m_EndPoint.Y)
+                        RECT = New Rectangle(m_EndPoint.X, Math.Min(m_StartPoint.Y, m_EndPoint.Y), m_StartPoint.X - m_EndPoint.X, Math.Abs(m_StartPoint.Y - m_EndPoint.Y))
                     End If
                     m_CurrentWords = FindWords(RECT)
                     Dim WE As New FBEventArgs.WordsClickEventArgs
