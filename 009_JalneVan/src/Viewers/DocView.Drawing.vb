@@ -74,6 +74,7 @@ Namespace Viewers
                             Dim lcolor As Color = Color.Black
                             Dim pen As New Pen(Color.FromArgb(255, lcolor), 3)
                             g.DrawPath(pen, mousePath)
+                            pen.Dispose()
                         Catch
                         End Try
                     Case AnnoType.Redaction
@@ -96,6 +97,7 @@ Namespace Viewers
                             ' and the measured size of the text.
                             m_CurrentAnno.Position = txt
                             g.DrawString(m_CurrentAnno.Text, f, m_CurrentAnno.GetBrush, New Point(txt.Left, txt.Top))
+                            f.Dispose()
                         Catch ex As Exception
                         End Try
                 End Select
@@ -140,12 +142,12 @@ Namespace Viewers
                                 For Each s As String In FullTextWords
                                     If Not String.IsNullOrEmpty(s.Trim) AndAlso w.buv.ToUpper.Trim = s.ToUpper.Trim Then
                                         Try
-                                            If w.Page = i Then
+                                            If w.Page = i AndAlso i = m_CurrentPage - 1 Then
                                                 bDiff = True
                                                 ' Thumbnails are indexed by zero-based page. When
                                                 ' thumbnails exist, hits are painted only for
-                                                ' selected pages; with no thumbnails, every hit is
-                                                ' painted.
+                                                ' selected pages; with no thumbnails, every hit on
+                                                ' the current page is painted.
                                                 If lstThumbs.Items.Count > 0 Then
                                                     If Not lstThumbs.Items(Convert.ToInt32(i)).Selected() Then
                                                         bDiff = False
@@ -156,6 +158,7 @@ Namespace Viewers
                                                 Dim r As New Rectangle(w.Left * Factor, w.Top * Factor, w.Width * Factor, w.Height * Factor)
                                                 Dim sb As New SolidBrush(Color.FromArgb(150, Color.Yellow))
                                                 pe.Graphics.FillRectangle(sb, r)
+                                                sb.Dispose()
                                                 ' This reset stops the next term or word from
                                                 ' reusing this word's decision.
                                                 bDiff = False
@@ -282,10 +285,10 @@ Namespace Viewers
                     rect = New Rectangle(pts(0).X, pts(0).Y, rect.Height, rect.Width)
                 Case 180
                     myMatrix.Rotate(180, System.Drawing.Drawing2D.MatrixOrder.Append)
-                    myMatrix.Translate(PictureBox1.Image.Width - rect.Height, 0, System.Drawing.Drawing2D.MatrixOrder.Append)
+                    myMatrix.Translate(PictureBox1.Image.Width - rect.Width, PictureBox1.Image.Height - rect.Height, System.Drawing.Drawing2D.MatrixOrder.Append)
                     pts = sourcePath.PathPoints
                     myMatrix.TransformPoints(pts)
-                    rect = New Rectangle(pts(0).X, pts(0).Y, rect.Height, rect.Width)
+                    rect = New Rectangle(pts(0).X, pts(0).Y, rect.Width, rect.Height)
                 Case 270
                     For a As Int32 = 0 To 2
                         Select Case a
@@ -325,14 +328,30 @@ Namespace Viewers
                     If anno.Type = AnnoType.Stamp Then
                         myBitmap = anno.GetBITMAP
 
-                        myBitmap.RotateFlip(RotateFlipType.Rotate90FlipNone)
+                        Select Case rotate
+                            Case 1
+                                myBitmap.RotateFlip(RotateFlipType.Rotate180FlipX)
+                            Case 90
+                                myBitmap.RotateFlip(RotateFlipType.Rotate90FlipNone)
+                            Case 180
+                                myBitmap.RotateFlip(RotateFlipType.Rotate180FlipNone)
+                            Case 270
+                                myBitmap.RotateFlip(RotateFlipType.Rotate270FlipNone)
+                        End Select
                         anno.SetBITMAP(myBitmap)
                     ElseIf anno.Type = AnnoType.Freehand Then
                         Dim myMatrix As New System.Drawing.Drawing2D.Matrix()
                         myMatrix.Rotate(rotate, Drawing.Drawing2D.MatrixOrder.Append)
-                        ' Freehand paths rotate about the origin and then shift right by the
-                        ' rotated image width, so they stay on the page.
-                        myMatrix.Translate(PictureBox1.Image.Width, 0, Drawing.Drawing2D.MatrixOrder.Append)
+                        ' Freehand paths rotate about the origin and then shift by the
+                        ' rotated image size, so they stay on the page.
+                        Select Case rotate
+                            Case 180
+                                myMatrix.Translate(PictureBox1.Image.Width, PictureBox1.Image.Height, Drawing.Drawing2D.MatrixOrder.Append)
+                            Case 270
+                                myMatrix.Translate(0, PictureBox1.Image.Height, Drawing.Drawing2D.MatrixOrder.Append)
+                            Case Else
+                                myMatrix.Translate(PictureBox1.Image.Width, 0, Drawing.Drawing2D.MatrixOrder.Append)
+                        End Select
                         Dim gPath As Drawing.Drawing2D.GraphicsPath = anno.GetGraphicsPath
                         If Not gPath Is Nothing Then
                             gPath.Transform(myMatrix)
@@ -412,7 +431,6 @@ Namespace Viewers
 
             End Select
 
-            Dim tmpBitmap As New Bitmap(PictureBox1.Width, PictureBox1.Height)
             ' This runs after the image rotation because TransFormDrawing reads the new image
             ' width; ZoomToWidth then recomputes the scale for the new shape.
             TransFormAnnotation(degrees)
@@ -468,9 +486,9 @@ Namespace Viewers
             Dim NewRTB As RichTextBox = New RichTextBox()
             NewRTB.BorderStyle = 0
             NewRTB.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
-            If Not m_CurrentAnno Is Nothing Then
-                NewRTB.BackColor = System.Drawing.Color.FromName(m_CurrentAnno.FillColor.ToString)
-                NewRTB.ForeColor = m_CurrentAnno.Font.Color
+            If Not Anno Is Nothing Then
+                NewRTB.BackColor = System.Drawing.Color.FromName(Anno.FillColor.ToString)
+                NewRTB.ForeColor = Anno.Font.Color
             End If
             Anno.Tag = NewRTB
             AddHandler NewRTB.GotFocus, AddressOf OnStickyActivated
