@@ -248,7 +248,7 @@ Namespace Viewers
                     ' Might be an old app?
                 End Try
             Catch ex As Exception
-
+                RaiseEvent DocumentShowError(ex)
             End Try
 
         End Sub
@@ -314,7 +314,7 @@ Namespace Viewers
                 picViewerGuide.Top = picViewerGuide.Top + e.Y
                 Debug.Print("End:" & picViewerGuide.Top)
                 Application.DoEvents()
-                m_ViewerGuideMoving = True
+                If Control.MouseButtons <> MouseButtons.None Then m_ViewerGuideMoving = True
             End If
         End Sub
 
@@ -421,10 +421,10 @@ Namespace Viewers
 
                 LogPoint_Int("DocView : " & DateTime.Now.ToString & " - " & "Deleting all sub directories from content.fb - Start")
 
-                ' m_TempFolder ends in "\", so GetParent returns the per-instance folder itself
-                ' and .Parent is the base temp folder. For example, "C:\base\1234…\" gives
-                ' "C:\base", and every subfolder under it is removed, not only this control's.
-                Dim SubDirs As DirectoryInfo() = Directory.GetParent(m_TempFolder).Parent.GetDirectories()
+                ' m_TempFolder ends in "\", so GetParent returns the per-instance folder itself.
+                ' For example, "C:\base\1234…\" gives "C:\base\1234…", and only its subfolders
+                ' are removed; folders of other controls under the base are kept.
+                Dim SubDirs As DirectoryInfo() = Directory.GetParent(m_TempFolder).GetDirectories()
                 For Each SubDir As DirectoryInfo In SubDirs
                     If SubDir.Exists Then
                         SubDir.Delete(True)
