@@ -197,15 +197,18 @@ Namespace Viewers
                     s = InText.Split(" ")
                 End If
 
+                ' One bold font for all hits, not disposed: the box keeps drawing with it.
+                Dim font1 As New Drawing.Font(rtfFullText.Font, FontStyle.Bold)
                 For Each si In s
                     ' The first search starts at 0 with no whole-word rule. Each later search
                     ' starts one character past the last hit, so the loop ends when Find returns
                     ' -1.
                     Dim iPos As Integer = rtfFullText.Find(si, 0, RichTextBoxFinds.NoHighlight)
                     While iPos <> -1
-                        rtfFullText.SelectionStart = rtfFullText.Find(si, iPos, RichTextBoxFinds.WholeWord)
+                        Dim iWord As Integer = rtfFullText.Find(si, iPos, RichTextBoxFinds.WholeWord)
+                        If iWord = -1 Then Exit While
+                        rtfFullText.SelectionStart = iWord
                         rtfFullText.SelectionColor = Color.Red
-                        Dim font1 As New Drawing.Font(rtfFullText.Font, FontStyle.Bold)
                         rtfFullText.SelectionFont = font1
                         iPos = rtfFullText.Find(si, iPos + 1, RichTextBoxFinds.WholeWord)
                     End While
@@ -255,9 +258,9 @@ Namespace Viewers
                     ' The text shown depends on whether the current document is the relation's
                     ' parent.
                     If dr.ParentDocumentID = m_Document.ID Then
-                        li.SubItems.Add(String.Format(My.Resources.Document_Viewer_String79, dr.ParentDocumentID.ToString))
+                        li.SubItems.Add(String.Format(My.Resources.Document_Viewer_String79, dr.DocumentID.ToString))
                     Else
-                        li.SubItems.Add(String.Format(My.Resources.Document_Viewer_String80, dr.DocumentID.ToString))
+                        li.SubItems.Add(String.Format(My.Resources.Document_Viewer_String80, dr.ParentDocumentID.ToString))
                     End If
                     ' The tag keeps the DocumentRel so it can be reached from the list item.
                     li.Tag = dr
@@ -438,9 +441,13 @@ Namespace Viewers
         Sub SplitScreenSingle() Implements Interfaces.Viewers.iDocumentViewer.SplitScreenSingle
             ' Returning to one view always makes view 1 current, whichever view had focus.
             m_CurrentDocView = m_DocView1
+            m_InactiveDocView = m_DocView2
             m_CurrentDocPanel = pnlZoomBar1
             m_CurrentDocTrackBar = TrackBar1
             Me.SplitView.Panel2Collapsed = True
+            m_Document = m_CurrentDocView.Document
+            SetToolbarDisplay()
+            RefreshDocumentInfo()
             btnSplitVertical.Checked = False
             btnSplitHorizontal.Checked = False
         End Sub
