@@ -37,6 +37,9 @@ Partial Public Class DocumentViewer
         ' The item and buttons are reset before any early exit, so an earlier document's tasks
         ' never stay on screen. On those exits the panel's visibility is left as it was.
         m_RoutedItem = Nothing
+        For i As Integer = pnlTasks.Controls.Count - 1 To 0 Step -1
+            pnlTasks.Controls(i).Dispose()
+        Next
         pnlTasks.Controls.Clear()
 
         ' An unsaved document (ID 0) cannot be routed.
@@ -330,21 +333,22 @@ Partial Public Class DocumentViewer
         End If
 
         'Check for checklists
-        Dim FormChecklist As New Forms.frmRouteStepChecklist
-        FormChecklist.RequiredOK = True
-        FormChecklist.RoutedItemToProcess = RoutedItem
+        Using FormChecklist As New Forms.frmRouteStepChecklist
+            FormChecklist.RequiredOK = True
+            FormChecklist.RoutedItemToProcess = RoutedItem
 
-        If m_RoutedItem.RouteStepID > 0 Then
-            FormChecklist.RouteStep = m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.RouteStep, m_RoutedItem.RouteStepID)
-            FormChecklist.RouteStep.Checklist.Fill()
+            If m_RoutedItem.RouteStepID > 0 Then
+                FormChecklist.RouteStep = m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.RouteStep, m_RoutedItem.RouteStepID)
+                FormChecklist.RouteStep.Checklist.Fill()
 
-            ' The checklist dialog opens only when the step has checklist entries.
-            If FormChecklist.RouteStep.Checklist.Count > 0 Then
-                If FormChecklist.ShowDialog = DialogResult.Cancel Then
-                    Return DialogResult.Cancel
+                ' The checklist dialog opens only when the step has checklist entries.
+                If FormChecklist.RouteStep.Checklist.Count > 0 Then
+                    If FormChecklist.ShowDialog = DialogResult.Cancel Then
+                        Return DialogResult.Cancel
+                    End If
                 End If
             End If
-        End If
+        End Using
 
         If m_RoutedItem.Authenticate Then
             ' Exit Function returns the default DialogResult, None (0), not Cancel or No. Callers
@@ -573,45 +577,46 @@ Partial Public Class DocumentViewer
         ' With no business object, Exit Function returns False.
         If m_FBBusiness Is Nothing Then Exit Function
 
-        Dim pickerForm As New frmUserListPicker
-        pickerForm.PickListFilter = Filter
-        pickerForm.RouteStepTask = Task
-        pickerForm.FBBusiness = m_FBBusiness
+        Using pickerForm As New frmUserListPicker
+            pickerForm.PickListFilter = Filter
+            pickerForm.RouteStepTask = Task
+            pickerForm.FBBusiness = m_FBBusiness
 
-        ' An empty filter returns False without showing the picker.
-        If String.IsNullOrEmpty(Filter) Then Return False
-        pickerForm.GetListOption(Filter)
-        If pickerForm.SkipPickList Then
-            m_RoutedItem.SetPickList(pickerForm.PickedList)
-            SetWorkflow()
-            ShowToolbars()
-            Return True
-        End If
-
-        'Only process the old picklist user if all they want is a single user and not a group of users
-        Dim parts As String() = Filter.Split(",")
-        ' A single entry that does not start with "G" is resolved without the dialog. "A,B" has
-        ' two parts, so it opens the dialog.
-        If parts.Length = 1 Then
-            If Not Filter.StartsWith("G") Then
-                pickerForm.GetListOption(Filter)
+            ' An empty filter returns False without showing the picker.
+            If String.IsNullOrEmpty(Filter) Then Return False
+            pickerForm.GetListOption(Filter)
+            If pickerForm.SkipPickList Then
                 m_RoutedItem.SetPickList(pickerForm.PickedList)
                 SetWorkflow()
                 ShowToolbars()
                 Return True
             End If
-        End If
 
-        If Not m_Project Is Nothing Then pickerForm.Project = m_Project
-        pickerForm.FBBusiness = m_FBBusiness
-        If pickerForm.ShowDialog = DialogResult.Cancel Then
+            'Only process the old picklist user if all they want is a single user and not a group of users
+            Dim parts As String() = Filter.Split(",")
+            ' A single entry that does not start with "G" is resolved without the dialog. "A,B" has
+            ' two parts, so it opens the dialog.
+            If parts.Length = 1 Then
+                If Not Filter.StartsWith("G") Then
+                    pickerForm.GetListOption(Filter)
+                    m_RoutedItem.SetPickList(pickerForm.PickedList)
+                    SetWorkflow()
+                    ShowToolbars()
+                    Return True
+                End If
+            End If
+
+            If Not m_Project Is Nothing Then pickerForm.Project = m_Project
+            pickerForm.FBBusiness = m_FBBusiness
+            If pickerForm.ShowDialog = DialogResult.Cancel Then
+                ShowToolbars()
+                Return False
+            End If
+            m_RoutedItem.SetPickList(pickerForm.PickedList)
+            SetWorkflow()
             ShowToolbars()
-            Return False
-        End If
-        m_RoutedItem.SetPickList(pickerForm.PickedList)
-        SetWorkflow()
-        ShowToolbars()
-        Return True
+            Return True
+        End Using
 
     End Function
 
