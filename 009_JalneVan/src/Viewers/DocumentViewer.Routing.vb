@@ -47,7 +47,7 @@ Namespace Viewers
             Dim PluginToProcess As Long = 0
 
             'prompt for password if flagged
-            If m_RoutedItem.Authenticate Then
+            If Not m_RoutedItem Is Nothing AndAlso m_RoutedItem.Authenticate Then
                 ' The password is checked before any other prompt, so a failed or cancelled check
                 ' leaves nothing half done.
                 If Not CheckPassword() Then Exit Sub
@@ -353,6 +353,8 @@ Namespace Viewers
                 End If
                 opt.Dispose()
             Else
+                opt.Dispose()
+                ShowToolbars()
                 Exit Sub
             End If
 
@@ -406,8 +408,14 @@ Namespace Viewers
                 If rn.CountActive > 0 Then
                     ' The label stores the ID that the approve and dismiss buttons read back with
                     ' Convert.ToInt64. The value -1 is stored when no notification is active.
-                    lblRecordNotificationID.Text = rn.Item(0).RecordNotificationID
-                    pnlRecordNotification.Visible = True
+                    lblRecordNotificationID.Text = -1
+                    For Each n As RecordNotification In rn
+                        If n.Status <> FBEnumerations.RecordNotificationStatus.InActive Then
+                            lblRecordNotificationID.Text = n.RecordNotificationID
+                            Exit For
+                        End If
+                    Next
+                    pnlRecordNotification.Visible = lblRecordNotificationID.Text <> "-1"
                 Else
                     lblRecordNotificationID.Text = -1
                     pnlRecordNotification.Visible = False
@@ -539,6 +547,7 @@ Namespace Viewers
 
             If m_SiteURL = String.Empty Then
                 MessageBox.Show(My.Resources.Document_Viewer_String103, My.Resources.Document_Viewer_String104, MessageBoxButtons.OK, MessageBoxIcon.Warning)  'Cannot Start Plugin Without Site URL. Please Set the Site URL in the Registry.
+                Exit Sub
             End If
 
             Dim FileID As Long = 0
