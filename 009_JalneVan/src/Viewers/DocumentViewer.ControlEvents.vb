@@ -137,13 +137,16 @@ Partial Public Class DocumentViewer
 #End Region
 #Region " TrackBar1 "
 
+    Private m_TrackBar1StartValue As Integer
+
     Private Sub TrackBar1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrackBar1.GotFocus
+        m_TrackBar1StartValue = Me.TrackBar1.Value
         SwitchViewerFocus(m_DocView1)
     End Sub
 
     ''' <summary>
     ''' Guards against re-entry in case zooming raises Scroll again. The static last value is shared
-    ''' by all calls and seeded from the slider on the first call. A lower value than last time
+    ''' by all calls and seeded from the slider value recorded when it got focus. A lower value than last time
     ''' zooms in, and any other change zooms out.
     ''' </summary>
     Private Sub TrackBar1_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrackBar1.Scroll
@@ -151,7 +154,7 @@ Partial Public Class DocumentViewer
         If Running Then Return
         Running = True
 
-        Static iLastValue As Integer = Me.TrackBar1.Value
+        Static iLastValue As Integer = m_TrackBar1StartValue
         If iLastValue > Me.TrackBar1.Value Then
             m_DocView1.ZoomIn()
         Else
@@ -199,6 +202,7 @@ Partial Public Class DocumentViewer
 
         ' Disabled during the dialog and print so a second click cannot start another job.
         picPrintNotes.Enabled = False
+        Try
 
         Dim doc As New System.Drawing.Printing.PrintDocument
         Using doc
@@ -218,13 +222,15 @@ Partial Public Class DocumentViewer
 
         End Using
 
-        picPrintNotes.Enabled = True
+        Finally
+            picPrintNotes.Enabled = True
+        End Try
 
     End Sub
 
     Private Sub PrintPageHandler(ByVal sender As Object, ByVal args As System.Drawing.Printing.PrintPageEventArgs)
 
-        Dim font As New System.Drawing.Font("Microsoft San Serif", 10)
+        Using font As New System.Drawing.Font("Microsoft San Serif", 10)
 
         'This determines the working size of the page
         Dim Area As RectangleF
@@ -236,7 +242,10 @@ Partial Public Class DocumentViewer
         Area.Y = 50
         Area.Width -= 50
 
-        args.Graphics.DrawString(Me.txtDocNotes.Text, New System.Drawing.Font(font, FontStyle.Regular), Brushes.Black, Area)
+        Using drawFont As New System.Drawing.Font(font, FontStyle.Regular)
+            args.Graphics.DrawString(Me.txtDocNotes.Text, drawFont, Brushes.Black, Area)
+        End Using
+        End Using
 
     End Sub
 
@@ -321,13 +330,13 @@ Partial Public Class DocumentViewer
         sURL &= "&Field"
         sURL &= sField
         sURL &= "="
-        sURL &= SearchTerm
+        sURL &= HttpUtility.UrlEncode(SearchTerm)
 
         sURL &= "&Field"
         sURL &= sField
         sURL &= "To"
         sURL &= "="
-        sURL &= SearchTerm
+        sURL &= HttpUtility.UrlEncode(SearchTerm)
 
         Try
             ' A failed browser launch is ignored silently.
@@ -484,6 +493,7 @@ Partial Public Class DocumentViewer
     Private Sub picVisualWorkflow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picVisualWorkflow.Click
         ' A new modal workflow window is created only when none is showing.
         If IsNothing(VisualWorkflowView) OrElse Not VisualWorkflowView.Visible Then
+            If VisualWorkflowView IsNot Nothing Then VisualWorkflowView.Dispose()
             VisualWorkflowView = New frmVisualWorkflow(m_RoutedItem, FBBusiness, m_SiteURL)
             VisualWorkflowView.ShowDialog()
         End If
@@ -662,7 +672,7 @@ Partial Public Class DocumentViewer
             End If
             SetupLineItemIndexing(m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Project, RevisionProjectID))
         Else
-            Me.pnlSplitRelatedFiles.Visible = True
+            Me.pnlSplitRelatedFiles.Visible = False
             Me.btnPanelRelFiles.Visible = False
             Me.splitPanelRelFiles.Visible = False
             Me.btnPanelRelFiles.Checked = False
