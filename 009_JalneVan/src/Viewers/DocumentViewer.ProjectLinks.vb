@@ -682,7 +682,7 @@ Namespace Viewers
                     End If
 
                     If Len > 0 Then
-                        If validMinMaxLengths AndAlso Len > MaxLen Then
+                        If validMinMaxLengths AndAlso MaxLen > 0 AndAlso Len > MaxLen Then
                             Msg &= Me.m_LineItemFields(FC).Name & " has a Maximum length of " & MaxLen.ToString
                             MessageBox.Show(Msg, "Error Saving File", MessageBoxButtons.OK, MessageBoxIcon.Stop)
                             Result = False
