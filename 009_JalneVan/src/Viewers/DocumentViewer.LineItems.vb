@@ -62,6 +62,7 @@ Namespace Viewers
             m_LineItemProject.Files.Fill()
 
             Dim dblInvoiceTotal As Double
+            Dim itemSaveFailed As Boolean = False
             Dim intRelatedTotalField As Long = 0
             If m_FileRelation IsNot Nothing Then
                 If m_FileRelation.RelatedTotalField <> 0 Then
@@ -118,7 +119,7 @@ Namespace Viewers
                             dblInvoiceTotal += GetDoubleVal(lineItemFile.Field(intRelatedTotalField))
                         End If
                     Catch ex As Exception
-
+                        itemSaveFailed = True
                         MessageBox.Show(ex.Message.ToString, "Error saving file", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                     End Try
@@ -157,6 +158,7 @@ Namespace Viewers
                                 dblInvoiceTotal += GetDoubleVal(lineItemFile.Field(intRelatedTotalField))
                             End If
                         Catch ex As Exception
+                            itemSaveFailed = True
                             MessageBox.Show(ex.Message.ToString, "Error saving file", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                         End Try
@@ -168,8 +170,8 @@ Namespace Viewers
 
             CacheLineItems()
             SetupListViewMode()
-            ' The unsaved flag is cleared even when some item saves failed.
-            m_HasUnsavedData = False
+            ' The unsaved flag is cleared only when every item save succeeded.
+            If Not itemSaveFailed Then m_HasUnsavedData = False
 
             ' When the save comes from hiding the form, the list row tags, the parent total, the
             ' status and the recalculation are all skipped.
@@ -632,7 +634,7 @@ Namespace Viewers
                             End If
                         Else
                             item.SubItems.Add("")
-                            item.SubItems(i).Tag = New FieldKeyValue(m_LineItemFields(i - 1), String.Empty, "VIEW FILE", 0)
+                            item.SubItems(i).Tag = Nothing
                         End If
                     Next
                     ' The file ID goes in as the last subitem after the field columns and also as
