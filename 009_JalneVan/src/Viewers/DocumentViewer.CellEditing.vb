@@ -66,7 +66,9 @@ Namespace Viewers
 
                     End Try
 
-                    SetText(sender)
+                    If SetText(sender) Then
+                        m_HasUnsavedData = True
+                    End If
                     SetNextColumn(sender)
                 ElseIf e.KeyCode = Keys.Escape Then
 
@@ -195,7 +197,7 @@ Namespace Viewers
                     ' Text that is blank or does not parse counts as zero. For example, quantity
                     ' "3" and amount "2.5" give a total of 7.5, while quantity "abc" gives 0.
                     TotalValue = QtyValue * AmtValue
-                    If IsNumeric(TotalValue) Then
+                    If IsNumeric(TotalValue) AndAlso TotalFieldIndex > 0 Then
                         CurrentLineItem.SubItems(TotalFieldIndex).Text = TotalValue
                     End If
 
@@ -534,7 +536,7 @@ Namespace Viewers
 
                 ' The new form is taken to be last in OpenForms, so the one before it becomes the
                 ' owner.
-                If Application.OpenForms.Count > 2 Then
+                If Application.OpenForms.Count > 1 Then
                     Dim mainForm As Form = Application.OpenForms(Application.OpenForms.Count - 2)
                     If Not mainForm Is Nothing Then
                         m_AdvanceIndexingForm.Owner = mainForm
