@@ -180,6 +180,7 @@ Namespace Viewers
         GetSettings()
         RaiseEvent FB_DocView_SavedSettings()
       End If
+      frm.Dispose()
     End Sub
 #End Region
 
@@ -307,6 +308,9 @@ Namespace Viewers
             ArchivePath = m_LastArchiveLoc & FileName.ToString.Trim.PadLeft(8, CChar("0")).Substring(0, 5) & "000\"
 
             ArchivePath &= (FileName.ToString) & "." & m_Document.Extension
+            If Not My.Computer.FileSystem.FileExists(ArchivePath) AndAlso My.Computer.FileSystem.FileExists(m_LastArchiveLoc & m_Document.DocumentID & "." & m_Document.Extension) Then
+              ArchivePath = m_LastArchiveLoc & m_Document.DocumentID & "." & m_Document.Extension
+            End If
           End If
 
           RaiseEvent FB_GetArchivePath(ArchivePath)
@@ -421,7 +425,7 @@ Namespace Viewers
               Try
                 m_Document.LoadFromDisk(ArchivePath, True)
               Catch ex As Exception
-
+                MessageBox.Show(ex.Message, My.Resources.Resources.Document_Viewer_String8, MessageBoxButtons.OK, MessageBoxIcon.Error)
               End Try
             End If
 
@@ -460,7 +464,9 @@ Namespace Viewers
         m_CurrentDocTrackBar.Value = 50
       End If
 
-      _isReadOnlyDocument = FBFunctions.IsReadOnlyDocument(Project, Document, FBBusiness.GetAppliedGroup(FBBusiness.LoggedInUser.UserID, m_Project.ProjectID))
+      If Not m_Project Is Nothing AndAlso Not m_FBBusiness Is Nothing Then
+        _isReadOnlyDocument = FBFunctions.IsReadOnlyDocument(Project, Document, FBBusiness.GetAppliedGroup(FBBusiness.LoggedInUser.UserID, m_Project.ProjectID))
+      End If
       Dim docusignHelper = New DocuSign.Helpers.FBHelper
       If Not IsNothing(m_Project) AndAlso docusignHelper.IntegrationEnabled(m_FBBusiness, m_Project.ProjectID) Then
         m_DocuSignEnabled = True
@@ -566,13 +572,13 @@ Namespace Viewers
       End Try
     End Sub
     ''' <summary>
-    ''' No value is ever assigned, so callers always receive False.
+    ''' Returns the current view's result, True when it zoomed; with no view or on error, False.
     ''' </summary>
     Public Function ZoomTo(ByVal factor As Single) As Boolean Implements Interfaces.Viewers.iDocumentViewer.ZoomTo
 
       Try
         If Not m_CurrentDocView Is Nothing Then
-          m_CurrentDocView.ZoomTo(factor)
+          Return m_CurrentDocView.ZoomTo(factor)
         End If
       Catch ex As Exception
 
