@@ -368,7 +368,7 @@ Namespace Viewers
             End If
 
             '.Check Project Flag for Adhoc Routing
-            If Not m_Project.EnableAdhocRouting Then
+            If Not m_Project Is Nothing AndAlso Not m_Project.EnableAdhocRouting Then
                 btnWorkflowUser.Enabled = False
             End If
 
@@ -453,7 +453,7 @@ Namespace Viewers
             If Not btnOptions Is Nothing Then btnOptions.Visible = m_ShowToolbarOptions
             ' Save is enabled only when the toolbar option allows it, the document is not
             ' read-only and nobody holds its lock.
-            If Not btnSave Is Nothing Then btnSave.Enabled = (m_ShowToolbarSave AndAlso Not _isReadOnlyDocument AndAlso m_Document.LockedBy = 0)
+            If Not btnSave Is Nothing Then btnSave.Enabled = (btnSave.Enabled AndAlso m_ShowToolbarSave AndAlso Not _isReadOnlyDocument AndAlso m_Document.LockedBy = 0)
             If Not btnPrint Is Nothing Then btnPrint.Visible = m_ShowToolbarPrint
             If Not btnEmail Is Nothing Then btnEmail.Visible = m_ShowToolbarEmail
             If Not btnWorkflow Is Nothing Then btnWorkflow.Visible = m_ShowToolbarWorkflow
