@@ -61,7 +61,7 @@ Namespace Viewers
                 AnnoColor.Enabled = Not (Anno.Type = FBEnumerations.AnnoType.Stamp)
                 ' Only text and sticky annotations have a font.
                 AnnoFont.Enabled = Anno.Type = FBEnumerations.AnnoType.Text OrElse Anno.Type = FBEnumerations.AnnoType.Sticky
-                AnnoOpacity.Enabled = Anno.Type <> FBEnumerations.AnnoType.Redaction OrElse Not (Anno.Type = FBEnumerations.AnnoType.Stamp)
+                AnnoOpacity.Enabled = AnnoOpacity.Enabled AndAlso Anno.Type <> FBEnumerations.AnnoType.Redaction AndAlso Not (Anno.Type = FBEnumerations.AnnoType.Stamp)
                 AnnoDelete.Enabled = True
             End If
         End Sub
@@ -446,6 +446,14 @@ Namespace Viewers
 
         Private Sub picSaveFullText_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picSaveFullText.Click
 
+            Dim args As FBEventArgs.LockingRightArgs = LockEventRaiser(m_Document)
+
+            If args.Cancel Then
+                rtfFullText.Text = m_Document.FullText
+                If TypeOf args.Tag Is String Then MessageBox.Show(CStr(args.Tag), My.Resources.Document_Viewer_String42, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return
+            End If
+
             If (Not Me.m_AppliedGroup Is Nothing) AndAlso (Me.m_AppliedGroup.DocEdit = False) Then
                 MessageBox.Show(My.Resources.Document_Viewer_InsufficientPermissions_Document_Save, _
                     My.Resources.Document_Viewer_InsufficientPermissions_Title, MessageBoxButtons.OK, _
@@ -490,6 +498,8 @@ Namespace Viewers
             End If
         End Sub
 
+        Private m_SigToolTip As ToolTip
+
         ''' <summary>
         ''' Rebuilds the signature list and sets the sign button to sign or unsign for the logged-in
         ''' user. ClearOnly just empties the list.
@@ -527,7 +537,8 @@ Namespace Viewers
 
                 Me.picSign.Image = Me.picSignImage.Image
 
-                Dim ToolTip1 As New ToolTip()
+                If m_SigToolTip Is Nothing Then m_SigToolTip = New ToolTip()
+                Dim ToolTip1 As ToolTip = m_SigToolTip
 
                 ToolTip1.RemoveAll()
                 ToolTip1.SetToolTip(Me.picSign, "   Sign Document  ")
@@ -653,6 +664,8 @@ Namespace Viewers
 
                 Catch ex As Exception
 
+                    MessageBox.Show(ex.Message, _
+                        "Document Signature", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                 End Try
             Else
@@ -708,6 +721,8 @@ Namespace Viewers
             Me.lvRev.Clear()
 
             If ClearOnly = True Then Exit Sub
+
+            If Me.m_Document Is Nothing Then Exit Sub
 
             ' Master sheets never show revisions. When revisions are off, the panel is hidden,
             ' unchecked and the layout is redone.
