@@ -101,8 +101,10 @@ Namespace Viewers
               liLV.SubItems(index).Text = selectedDisplay
               index += 1
             Else
-              If (lineField.Display AndAlso String.IsNullOrEmpty(liLV.SubItems(index).Text)) Then
-                liLV.SubItems(index).Text = SetFieldDefaults(lineField.DefaultValue)
+              If lineField.Display Then
+                If String.IsNullOrEmpty(liLV.SubItems(index).Text) Then
+                  liLV.SubItems(index).Text = SetFieldDefaults(lineField.DefaultValue)
+                End If
                 index += 1
               End If
             End If
@@ -219,10 +221,11 @@ Namespace Viewers
       m_LineItemColumn = 1
       Dim LNS As New List(Of String)
       LNS.Add("")
+      Dim rowCount As Integer = m_LineItemControl.lvLineItems.Items.Count
       AddLineItems(LNS)
       ' The editor opens on the last row of the grid.
       Dim LI As ListViewItem = m_LineItemControl.lvLineItems.Items(m_LineItemControl.lvLineItems.Items.Count - 1)
-      LI.Tag = "0"             ' so we can tell the field is a line item when save to avoid server communication
+      If m_LineItemControl.lvLineItems.Items.Count > rowCount Then LI.Tag = "0"             ' so we can tell the field is a line item when save to avoid server communication
       ShowEditField(LI, LI.SubItems(1))
       m_AddToNextRow = False
     End Sub
@@ -295,9 +298,9 @@ Namespace Viewers
 
             If Tx Is Nothing Then Return
 
-            ' Replaces whatever the cell's Tag held with a FieldKeyValue for F; txtEdit_KeyPress
+            ' Gives the cell's Tag a FieldKeyValue for F unless it already holds one; txtEdit_KeyPress
             ' and FilterCascadeCombobox read it back from there.
-            SI.Tag = New FieldKeyValue(F, String.Empty, String.Empty, 0)
+            If Not TypeOf SI.Tag Is FieldKeyValue Then SI.Tag = New FieldKeyValue(F, String.Empty, String.Empty, 0)
             ' One editor control per column, held in Co.Tag, is moved over the clicked cell. Top
             ' adds the list view's offset because SI.Bounds is relative to the list view.
             m_LineItemControl.Controls.Add(Tx)
@@ -470,10 +473,10 @@ Namespace Viewers
       Dim previousCascadeLevelLabelTextValue As String = String.Empty
       Try
         For index As Integer = 0 To L.SubItems.Count - 1
-          ' A Tag that is not a FieldKeyValue throws here, and so do two cells with the same
-          ' level, because Dictionary.Add rejects duplicate keys. The Catch then returns an empty
+          ' A Tag that is not a FieldKeyValue is skipped. Two cells with the same level throw,
+          ' because Dictionary.Add rejects duplicate keys. The Catch then returns an empty
           ' string.
-          Dim fieldInfo As FieldKeyValue = CType(L.SubItems(index).Tag, FieldKeyValue)
+          Dim fieldInfo As FieldKeyValue = TryCast(L.SubItems(index).Tag, FieldKeyValue)
           If fieldInfo IsNot Nothing AndAlso fieldInfo.CascadeLevel > 0 Then
             cascadeLevels.Add(fieldInfo.CascadeLevel, fieldInfo.KeyValue)
           End If
