@@ -292,12 +292,13 @@ Partial Public Class FileViewer
                         If selectDocumentRecord Is Nothing Then
                             recordOfCurrentDoc.Filter.MultiDocumentID.Add(m_Document.DocumentID)
                             recordOfCurrentDoc.Fill()
-                            selectDocumentRecord = recordOfCurrentDoc.Item(0)
+                            selectDocumentRecord = recordOfCurrentDoc.FindRecordByDocumentID(m_Document.DocumentID)
                         End If
                     End If
                 End If
             End If
             If selectDocumentRecord IsNot Nothing Then
+                If nodeText IsNot Nothing Then
                 If selectDocumentRecord.Status <> FBEnumerations.RecordStatus.UnDeclare Then
                     ' Any status other than UnDeclare tints the node (alpha 1 of 255); an
                     ' UnDeclare record clears the tint unless the node is orange, so an orange
@@ -307,6 +308,7 @@ Partial Public Class FileViewer
                     If nodeText.BackColor <> Color.Orange Then
                         nodeText.BackColor = Color.Transparent
                     End If
+                End If
                 End If
 
                 If ((FBBusiness.LoggedInUser.RecordManagementRights = FBEnumerations.RecordManagementRights.RecordAdministrator _
@@ -552,7 +554,6 @@ Partial Public Class FileViewer
                                     docItem.Divider = doc.Divider
                                 End If
                                 docItem.DocumentDate = doc.DocumentDate
-                                docItem.Description = doc.Description
                                 docItem.Notes = doc.Notes
                                 ' SkipRevision saves these heading and name edits without creating
                                 ' a revision.
