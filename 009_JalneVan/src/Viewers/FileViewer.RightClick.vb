@@ -75,7 +75,8 @@ Namespace Viewers
             Dim UsedEform As Eform = Nothing
             Try
                 UsedEform = Me.FindEform
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, My.Resources.File_Viewer_String49, MessageBoxButtons.OK, MessageBoxIcon.Stop)
             End Try
             If UsedEform IsNot Nothing Then
                 If UsedEform.Type = FBEnumerations.EformType.Web Then
@@ -119,14 +120,18 @@ Namespace Viewers
                 UsedEformProcess = Me.FindEformProcess
                 Me.LogPoint_Int("Get Eform Process Steps - Start")
                 ' When FindEformProcess returns Nothing (no processes, cancel, or no choice), this
-                ' call throws and the empty Catch absorbs it. UsedEformProcess stays Nothing and
+                ' call throws and the Catch absorbs it. UsedEformProcess stays Nothing and
                 ' the whole process is skipped.
                 UsedEformProcess.Steps.Fill()
                 ' Steps are sorted by StepNumber so documents are merged, routed and printed in
                 ' step order.
                 UsedEformProcess.Steps.Sort("StepNumber")
                 Me.LogPoint_Int("Get Eform Process Steps - End")
-            Catch
+            Catch ex As Exception
+                If UsedEformProcess IsNot Nothing Then
+                    MessageBox.Show(ex.Message, My.Resources.File_Viewer_String43, MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                    UsedEformProcess = Nothing
+                End If
             End Try
             If UsedEformProcess IsNot Nothing Then
                 ' A fresh filter collects every step's EformID, so a single Fill loads all the
@@ -148,7 +153,7 @@ Namespace Viewers
                     If UsedEform IsNot Nothing Then
                         newDoc = Me.MergeEform(UsedEform, True)
                     End If
-                    If FEPStep.RouteID <> 0 Then
+                    If FEPStep.RouteID <> 0 AndAlso newDoc IsNot Nothing Then
                         newDoc.Route(FEPStep.RouteID)
                     End If
                     ' AutoRun = 2 prints each merged document straight away, without a print
@@ -186,8 +191,11 @@ Namespace Viewers
                             If printForm.PrintJobName = String.Empty Then
                                 printForm.PrintJobName = My.Resources.File_Viewer_String50
                             End If
-                            printForm.PrintDocuments()
-                            printForm.Dispose()
+                            Try
+                                printForm.PrintDocuments()
+                            Finally
+                                printForm.Dispose()
+                            End Try
 
                         End If
                     End If
@@ -506,10 +514,10 @@ Namespace Viewers
             Me.mnuUnlockSubdivider.Visible = False
             Me.mnuSubdivChange.Visible = False
             If subDivider.LockedBy <> 0 Then
-                ' Unlock shows when m_Document is locked by the logged-in user, when the applied
+                ' Unlock shows when the subdivider is locked by the logged-in user, when the applied
                 ' group is project admin, or when the user is a system admin. The test reads
-                ' m_Document's lock owner, not the subdivider's.
-                If Not (Me.m_Document.LockedBy <> Me.m_FBBusiness.LoggedInUser.ID AndAlso Me.m_AppliedGroup.ProjectAdmin = False) OrElse Me.m_FBBusiness.LoggedInUser.Admin Then
+                ' the subdivider's lock owner.
+                If Not (subDivider.LockedBy <> Me.m_FBBusiness.LoggedInUser.ID AndAlso Me.m_AppliedGroup.ProjectAdmin = False) OrElse Me.m_FBBusiness.LoggedInUser.Admin Then
                     Me.mnuUnlockSubdivider.Visible = True
                 End If
             Else
@@ -681,12 +689,13 @@ Namespace Viewers
                         newFile.Documents.Add(CurDoc)
                         Try
                             CurDoc.Save(False)
+                            ' The document is removed from the panel only after its Save succeeded.
+                            Me.m_FileViewerPanel.RemoveDocument(Me.m_File, CurDoc)
 
                         Catch ex As Exception
 
+                            System.Windows.Forms.MessageBox.Show(ex.Message, My.Resources.File_Viewer_String56, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
-                        ' The document is removed from the panel even if its Save threw.
-                        Me.m_FileViewerPanel.RemoveDocument(Me.m_File, CurDoc)
                     End If
                 Next
                 Me.m_Files.Add(newFile)
