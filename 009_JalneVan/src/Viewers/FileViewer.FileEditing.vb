@@ -270,7 +270,8 @@ Namespace Viewers
                             End If
                         End If
                     Next
-                Catch
+                Catch ex As Exception
+                    FBFunctions.HandleError(ex, "Error filling edit panel", FBBusiness)
                 Finally
                     Cursor = Cursors.Default
                 End Try
@@ -609,9 +610,9 @@ Namespace Viewers
 
                         eDoc.PhysicalLocation = tempFileName
 
-                        Dim wClient As New WebClient()
-
-                        wClient.DownloadFile(returnUrl, tempFileName)
+                        Using wClient As New WebClient()
+                            wClient.DownloadFile(returnUrl, tempFileName)
+                        End Using
 
                         eDoc.LoadFromDisk(tempFileName, True)
                     End If
@@ -647,8 +648,6 @@ Namespace Viewers
                 End If
 
                 m_FileViewerPanel.AddDocument(m_File, eDoc, True)
-                RemoveHandler m_FBBusiness.MergeProgress, AddressOf MergeProgress
-                RemoveHandler m_FBBusiness.Status, AddressOf ShowStatus
 
                 ShowStatus(String.Empty)
             Catch ex1 As FBException
@@ -656,6 +655,8 @@ Namespace Viewers
             Catch ex2 As Exception
                 FBFunctions.HandleError(ex2, "Error generating Form")
             Finally
+                RemoveHandler m_FBBusiness.MergeProgress, AddressOf MergeProgress
+                RemoveHandler m_FBBusiness.Status, AddressOf ShowStatus
                 UseWaitCursor = False
                 Enabled = True
             End Try
