@@ -97,7 +97,7 @@ Namespace Viewers
 
                 ' The subdivider is saved before any page arrives. Each new page then takes its ID
                 ' through m_subDividerIdFromScan.
-                If ScanSubdivider Then
+                If ScanSubdivider AndAlso m_File IsNot Nothing Then
                     Dim scanSD As New SubDivider
                     FBBusiness.WireObject(scanSD)
                     scanSD.FileId = m_File.FileID
@@ -224,6 +224,7 @@ Namespace Viewers
                             Else
                                 Dim pdfOutput As Stream = New MemoryStream
                                 PdfDoc.Save(pdfOutput)
+                                pdfOutput.Position = 0
                                 Dim doc As New Document
                                 doc.BinaryData = GetStreamAsByteArray(pdfOutput)
                                 doc.Separator = m_Separator
@@ -311,6 +312,12 @@ Namespace Viewers
                     doc.SetBITMAP(bmp)
                 Catch ex As Exception
                     ShowStatus(ex.Message)
+                    Try
+                        bmp.Dispose()
+                    Catch
+                    End Try
+                    m_ReplaceDoc = False
+                    Cursor.Current = System.Windows.Forms.Cursors.Default
                     Exit Sub
                 End Try
                 ' Barcode lookup runs only in DocID barcode mode. A file not yet loaded is
@@ -385,7 +392,7 @@ Namespace Viewers
                     ShowStatus(ex.Message)
                 End Try
                 If Not Handled Then
-                    If m_File IsNot Nothing Then
+                    If m_File IsNot Nothing OrElse m_ReplaceDoc OrElse multiPageBarcodePDf Then
                         ' Save over the document being replaced. When a multi-page PDF is pending,
                         ' the page is instead left for BatchComplete.
                         If m_ReplaceDoc AndAlso Not multiPageBarcodePDf Then
@@ -538,8 +545,8 @@ Namespace Viewers
 
                 LogPoint_Int("ShowData - End")
             Catch ex As Exception
-                ' The error message is shown only while the control has no window handle.
-                If Me.IsHandleCreated = False Then
+                ' The error message is shown only while the control has a window handle.
+                If Me.IsHandleCreated Then
                     MessageBox.Show(My.Resources.Resources.Document_Viewer_String125)
                 End If
             End Try
@@ -593,6 +600,7 @@ Namespace Viewers
 
             If Not m_AppliedGroup.DocEdit Then
                 MessageBox.Show(My.Resources.Resources.File_Viewer_String69)
+                Exit Sub
             End If
             Dim Notes As String = String.Empty
             Using frm As New frmPrompt()
@@ -660,16 +668,19 @@ Namespace Viewers
         End Sub
 
         Private Sub PrintPageHandler(sender As Object, args As System.Drawing.Printing.PrintPageEventArgs)
-            Dim fnt As New Font("Microsoft San Serif", 10)
+            Using fnt As New Font("Microsoft San Serif", 10)
 
-            ' Create a printable area for .net 8.5 x 11 page with 1/2" margins
-            Dim rect As RectangleF = args.PageSettings.PrintableArea
-            ' Offsets are in hundredths of an inch, so 50 is half an inch. DrawString wraps inside
-            ' the rectangle, and HasMorePages is never set, so only one page prints.
-            rect.X = 50
-            rect.Y = 50
-            rect.Width -= 50
-            args.Graphics.DrawString(txtFileNotes.Text, New Font(fnt, FontStyle.Regular), Brushes.Black, rect)
+                ' Create a printable area for .net 8.5 x 11 page with 1/2" margins
+                Dim rect As RectangleF = args.PageSettings.PrintableArea
+                ' Offsets are in hundredths of an inch, so 50 is half an inch. DrawString wraps inside
+                ' the rectangle, and HasMorePages is never set, so only one page prints.
+                rect.X = 50
+                rect.Y = 50
+                rect.Width -= 50
+                Using regularFnt As New Font(fnt, FontStyle.Regular)
+                    args.Graphics.DrawString(txtFileNotes.Text, regularFnt, Brushes.Black, rect)
+                End Using
+            End Using
 
         End Sub
 
