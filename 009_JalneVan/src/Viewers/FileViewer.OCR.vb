@@ -502,6 +502,7 @@ Namespace Viewers
                         Dim selectedRoute As Base = New Route
                         Dim prompt As New frmPrompt
                         If prompt.GetListOption(m_Project.Routes, selectedRoute, My.Resources.File_Viewer_String99) = Windows.Forms.DialogResult.Cancel Then
+                            prompt.Dispose()
                             Exit Sub
                         End If
                         prompt.Dispose()
@@ -509,6 +510,7 @@ Namespace Viewers
                         Dim Notes As String = String.Empty
                         prompt = New frmPrompt
                         If prompt.GetNotes(Notes, My.Resources.Workflow_RouteStep_TaskConnection_DefaultPromptTitle) = Windows.Forms.DialogResult.Cancel Then
+                            prompt.Dispose()
                             Exit Sub
                         End If
                         prompt.Dispose()
