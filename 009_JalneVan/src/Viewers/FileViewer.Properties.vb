@@ -483,6 +483,7 @@ Namespace Viewers
             End If
             m_ConvertCOLDToTIFF = False
             sKey = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer", "Doc-ConvertCOLDToTIFF", "1"))
+            If String.IsNullOrEmpty(sKey) Then sKey = "1"
             If sKey = "1" Then
                 m_ConvertCOLDToTIFF = True
             Else
@@ -608,6 +609,7 @@ Namespace Viewers
                 m_Project.WireCollection(m_Files)
                 ' FindFile can return Nothing when m_FileID is 0 or not in the collection. The
                 ' lines after the branch then fall back to the first file.
+                If m_FileID = 0 AndAlso m_File IsNot Nothing Then m_FileID = m_File.ID
                 m_File = m_Files.FindFile(m_FileID)
             End If
 
@@ -695,11 +697,11 @@ Namespace Viewers
                     m_FileViewerPanel.ShowData()
                 End If
             Catch ex As Exception
-
+                FBFunctions.HandleError(ex, "Error Adding Files")
+                Return 0
             End Try
 
-            ' This is the number of files fetched, returned even if adding them to the collection
-            ' threw.
+            ' This is the number of files fetched. A failure while adding them returns 0 instead.
             Return newFiles.Count
         End Function
 
@@ -754,10 +756,12 @@ Namespace Viewers
                                 If d.ShowDialog() = Windows.Forms.DialogResult.OK Then
                                     Try
                                         ' The new file becomes the current file and is added to
-                                        ' m_Files before Save is called.
+                                        ' m_Files once Save succeeds. Adding it would have set its
+                                        ' ProjectID, so that is set here before the save.
+                                        newFile.ProjectID = m_Project.ID
+                                        newFile.Save()
                                         m_File = newFile
                                         m_Files.Add(newFile)
-                                        newFile.Save()
 
                                         ' The panel is refreshed and the new file shown before the
                                         ' separator and divider are added to it.
@@ -780,9 +784,10 @@ Namespace Viewers
                             End Using
                         Else
                             Try
+                                newFile.ProjectID = m_Project.ID
+                                newFile.Save()
                                 m_File = newFile
                                 m_Files.Add(newFile)
-                                newFile.Save()
                                 m_FileViewerPanel.ShowData()
                                 m_FileViewerPanel.ShowFile(newFile)
                                 Return newFile.FileID
