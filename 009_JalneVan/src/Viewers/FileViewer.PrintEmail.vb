@@ -470,9 +470,11 @@ Namespace Viewers
 
 			If "HTM,HTML".Contains(FBDoc.Extension.Trim().ToUpper()) AndAlso FBDoc.EformID > 0 Then
 				FBEform = CType(FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Eform, FBDoc.EformID), Eform)
+				Dim eformType As FBEnumerations.EformType = FBEform.Type
+				FBEform.Dispose()
 
 				' Eform types other than Web and Structured fall through and return 0.
-				Select Case FBEform.Type
+				Select Case eformType
 					Case FBEnumerations.EformType.Web
 						Return 2
 					Case FBEnumerations.EformType.Structured
