@@ -113,6 +113,7 @@ Partial Public Class FileViewer
             ' Packaging progress reaches the progress form through this handler. It is removed
             ' near the end and must stay paired with this call.
             AddHandler FBFunctions.PackagingPage, AddressOf fprogress.ShowStatus
+            Try
             fprogress.ProgressBar1.Style = ProgressBarStyle.Marquee
             fprogress.lblStatus.Text = "Export Process"
             fprogress.Show()
@@ -147,6 +148,7 @@ Partial Public Class FileViewer
             Dim line = String.Empty
             Dim csvContent = String.Empty
             Dim pages As New List(Of String)
+            Dim sourcePages As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
             Dim csvFile As [File] = Nothing
             'link csv
             For Each item As KeyValuePair(Of String, List(Of Document)) In result
@@ -244,6 +246,7 @@ Partial Public Class FileViewer
                                         fprogress.lblStatus.Text = String.Format("Adding document {0} of {1} to compression list.", idx, frmProgres_filecount)
                                         ShowStatus(String.Format("Adding document {0} of {1} to compression list.", idx, frmProgres_filecount))
                                         pages.Add(filex.FullName)
+                                        sourcePages.Add(filex.FullName)
                                     Else
                                         fprogress.lblStatus.Text = String.Format("Copying Document {0} of {1}.", idx, frmProgres_filecount)
                                         ShowStatus(String.Format("Copying Document {0} of {1}.", idx, frmProgres_filecount))
@@ -318,7 +321,7 @@ Partial Public Class FileViewer
                             pages.Add(System.IO.Path.Combine(Path, docName))
                             ' This writes the text data under the .tiff name. The copy step after
                             ' the branches deletes that file and puts the temp TIFF in its place
-                            ' when docLocation is set and totalSize is under 100,000,000.
+                            ' when docLocation is set.
                             doctxt.SaveToDisk(System.IO.Path.Combine(Path, docName))
                             csvContent &= line & ",""" & docName & """"
 
@@ -359,7 +362,7 @@ Partial Public Class FileViewer
                 ' Only outputs built in the temp folder reach Path here. An existing target is
                 ' deleted first because CopyFile does not overwrite. A failed copy is ignored and
                 ' the next item goes on.
-                If Not String.IsNullOrEmpty(docLocation) AndAlso totalSize < 100000000 Then
+                If Not String.IsNullOrEmpty(docLocation) Then
 
                     Try
                         Dim target = String.Empty
@@ -438,9 +441,10 @@ Partial Public Class FileViewer
                 FBFunctions.ZIPFiles(pages, fullpath, frmPass.Password)
                 fprogress.lblStatus.Text = "Deleting source files"
                 ShowStatus("Deleting source files")
-                ' After zipping, every listed file is deleted, including the index. The first
-                ' failed delete stops the loop, and the remaining files stay.
+                ' After zipping, every listed file except stored page files is deleted, including
+                ' the index. The first failed delete stops the loop, and the remaining files stay.
                 For Each itemx In pages
+                    If sourcePages.Contains(itemx) Then Continue For
                     Try
                         System.IO.File.Delete(itemx)
                     Catch
@@ -451,13 +455,14 @@ Partial Public Class FileViewer
             ' Listeners get the folder, not the zip file path.
             RaiseEvent FB_DocExportComplete(Path)
 
-            RemoveHandler FBFunctions.PackagingPage, AddressOf fprogress.ShowStatus
-
             ' Documents is disposed here and must not be used after this point.
             Documents.Dispose()
+            Finally
+            RemoveHandler FBFunctions.PackagingPage, AddressOf fprogress.ShowStatus
 
             fprogress.Close()
             fprogress.Dispose()
+            End Try
             MessageBox.Show(String.Format(My.Resources.Resources.File_Viewer_String18, Path), My.Resources.Resources.File_Viewer_String19, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.UseWaitCursor = False
         End If
