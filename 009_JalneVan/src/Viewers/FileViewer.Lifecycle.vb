@@ -52,9 +52,10 @@ Partial Public Class FileViewer
 #Region "LABELS"
 
             ElseIf TypeOf ctl Is Label Then
-                If fld IsNot Nothing Then
-                    If fld.Type = FBEnumerations.FieldType.AutoCounter AndAlso
-                       fld.Type = FBEnumerations.FieldType.AutoText AndAlso
+                ' A LinkLabel is the field's caption, not its value, so it is left out.
+                If fld IsNot Nothing AndAlso Not TypeOf ctl Is LinkLabel Then
+                    If fld.Type = FBEnumerations.FieldType.AutoCounter OrElse
+                       fld.Type = FBEnumerations.FieldType.AutoText OrElse
                        fld.Type = FBEnumerations.FieldType.DateField Then
                         m_File.Field(fld.Number) = CType(ctl, Label).Text
                     End If
@@ -289,6 +290,7 @@ Partial Public Class FileViewer
             'Wire the events of m_FileViewerPanel to the handlers of this viewer.
             'This operation only needs to be performed once for the viewer.
             '----------------------------------------------------------------------------------------------
+            If m_FileViewerPanel IsNot Nothing Then
             AddHandler m_FileViewerPanel.FB_RightClick_Top, AddressOf RightClick_Top
             ' These handlers, like the one just above, are attached only when the panel is first
             ' created, so running InitViewer again does not attach them twice. DisposeViewer
@@ -311,6 +313,7 @@ Partial Public Class FileViewer
             AddHandler m_FileViewerPanel.FB_GetSelectedDocuments_After, AddressOf FB_GetSelectedDocuments_After_Int
             AddHandler m_FileViewerPanel.FB_UnindexedDocumentAssign_Before, AddressOf FB_UnindexedDocumentAssign_Before_Int
             AddHandler m_FileViewerPanel.FB_UnindexedDocumentAssign_After, AddressOf FB_UnindexedDocumentAssign_After_Int
+            End If
             '--------------------------------------------------
         End If
 
@@ -363,25 +366,30 @@ Partial Public Class FileViewer
         RemoveHandler m_FBBusiness.MergeProgress, AddressOf MergeProgress
         RemoveHandler m_FBBusiness.Status, AddressOf ShowStatus
 
-        RemoveHandler FBScanner.BatchComplete, AddressOf BatchComplete
-        RemoveHandler FBScanner.PageScanned, AddressOf PageScanned
-        RemoveHandler FBScanner.ScanError, AddressOf ScanError
+        If FBScanner IsNot Nothing Then
+            RemoveHandler FBScanner.BatchComplete, AddressOf BatchComplete
+            RemoveHandler FBScanner.PageScanned, AddressOf PageScanned
+            RemoveHandler FBScanner.ScanError, AddressOf ScanError
+        End If
 
         ' The viewer is disabled and layout is suspended before child controls are disposed, so no
         ' input or relayout touches half-disposed controls.
         Me.Enabled = False
         Me.SuspendLayout()
 
-        m_File.CARs.Clear()
-        m_File.Checklist.Clear()
-        m_File.Checkouts.Clear()
-        m_File.Documents.Clear()
+        If m_File IsNot Nothing Then
+            m_File.CARs.Clear()
+            m_File.Checklist.Clear()
+            m_File.Checkouts.Clear()
+            m_File.Documents.Clear()
+        End If
         m_Files.Clear()
         m_Files.Dispose()
 
         m_FullTextDocumentIDs.Clear()
         m_FullTextDocumentIDs = Nothing
 
+        If m_Document IsNot Nothing Then
         If m_Document.Annotations IsNot Nothing Then
             m_Document.Annotations.Clear()
             m_Document.Annotations = Nothing
@@ -395,6 +403,7 @@ Partial Public Class FileViewer
         If m_Document.Words IsNot Nothing Then
             m_Document.Words.Clear()
             m_Document.Words = Nothing
+        End If
         End If
         ' The datasets are disposed before the list is cleared. The cascade timer is stopped only
         ' when the list exists.
@@ -599,6 +608,7 @@ Partial Public Class FileViewer
     ''' </summary>
     Private Sub FileViewer_HandleDestroyed(sender As Object, e As EventArgs) Handles Me.HandleDestroyed
         SaveSettings()
+        If Me.RecreatingHandle Then Exit Sub
         tmrShowData.Stop()
         tmrShowData.Enabled = False
         tmrShowData.Dispose()
