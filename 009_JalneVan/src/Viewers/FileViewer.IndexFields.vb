@@ -17,6 +17,13 @@ Partial Public Class FileViewer
 
 #Region " Private Methods "
 
+    Private Sub ClearFieldInputs()
+        For Each c As Control In FlowLayoutPanel1.Controls.Cast(Of Control)().ToList()
+            c.Dispose()
+        Next
+        FlowLayoutPanel1.Controls.Clear()
+    End Sub
+
     Private Sub SetCurrentFile(ByVal forceReset As Boolean)
         m_FileViewerPanel.SetCurrentFile()
 
@@ -50,7 +57,7 @@ Partial Public Class FileViewer
             ' are refreshed by SetCurrentFileInfo either way.
             If FlowLayoutPanel1.Controls.Count = 0 OrElse forceReset Then
 
-                FlowLayoutPanel1.Controls.Clear()
+                ClearFieldInputs()
                 FileDetailEditableFields.Clear()
                 If m_Project IsNot Nothing Then
                     If m_Project.Fields Is Nothing OrElse Not m_Project.Fields.Filled Then
@@ -78,7 +85,7 @@ Partial Public Class FileViewer
                         Dim specificSecurity As FieldSecurity = Nothing
                         ' Specific security is looked up only when the project enables field
                         ' security. The first entry matching the field number wins.
-                        If m_Project.EnableFieldSecurity Then
+                        If m_Project.EnableFieldSecurity AndAlso m_AppliedGroup IsNot Nothing Then
                             If m_AppliedGroup.FieldSecurities IsNot Nothing Then
                                 For Each fldSecurity As FieldSecurity In m_AppliedGroup.FieldSecurities
                                     If fldSecurity.FieldNumber = Fld.Number Then
@@ -102,7 +109,7 @@ Partial Public Class FileViewer
                             LinkLabel.TabStop = False
                             LinkLabel.Tag = Fld
                             LinkLabel.AutoSize = True
-                            LinkLabel.Enabled = m_AppliedGroup.FileSearch
+                            LinkLabel.Enabled = m_AppliedGroup IsNot Nothing AndAlso m_AppliedGroup.FileSearch
                             AddHandler LinkLabel.LinkClicked, AddressOf FileLinkClicked
 
                             Select Case Fld.Type
@@ -249,7 +256,7 @@ Partial Public Class FileViewer
             ' the existing inputs.
             FBBusiness.LogActivityAudit(m_File.FileID, FBEnumerations.ObjectType.File, FBBusiness.LoggedInUser.UserID, Date.Now, FBEnumerations.ChangeLogType.View)
         Else
-            FlowLayoutPanel1.Controls.Clear()
+            ClearFieldInputs()
             txtFileNotes.Text = String.Empty
         End If
     End Sub
