@@ -71,6 +71,7 @@ Partial Public Class FileViewer
         Dim f As frmPrompt = New frmPrompt
 
         If f.GetListOption(CType(m_FBBusiness.Users, BaseCollection), UserFramework, My.Resources.Resources.File_Viewer_String107) = DialogResult.Cancel Then
+            f.Dispose()
             Exit Sub
         End If
 
@@ -79,6 +80,7 @@ Partial Public Class FileViewer
         f = New frmPrompt
 
         If f.GetNotes(s, My.Resources.Resources.File_Viewer_String108) = DialogResult.Cancel Then
+            f.Dispose()
             Exit Sub
         End If
 
@@ -89,6 +91,7 @@ Partial Public Class FileViewer
         Dim frmAdhocOptions As frmAdhocOptions = New frmAdhocOptions
 
         If frmAdhocOptions.ShowDialog <> Windows.Forms.DialogResult.OK Then
+            frmAdhocOptions.Dispose()
             Exit Sub
         End If
 
