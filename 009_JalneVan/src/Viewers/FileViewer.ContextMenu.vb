@@ -103,13 +103,13 @@ Partial Public Class FileViewer
         url &= "&Field"
         url &= f
         url &= "="
-        url &= SearchTerm
+        url &= Uri.EscapeDataString(If(SearchTerm, String.Empty))
 
         url &= "&Field"
         url &= f
         url &= "To"
         url &= "="
-        url &= SearchTerm
+        url &= Uri.EscapeDataString(If(SearchTerm, String.Empty))
 
         Try
             ' Failures to start the browser are ignored without a message.
@@ -382,7 +382,7 @@ Partial Public Class FileViewer
                     End If
 
                     If flag Then
-                        Dim decRecords As DeclareAsRecord = New DeclareAsRecord
+                        Using decRecords As DeclareAsRecord = New DeclareAsRecord
                         decRecords.Label1.Text = "Which Record Series should the documents be assigned to?"
                         Project.Policies.Filter.MultiStatusID.Add(CInt(FBEnumerations.PolicyStatus.Active))
                         Project.Policies.Fill()
@@ -443,6 +443,7 @@ Partial Public Class FileViewer
                                 MessageBox.Show("Please select Record Series.", "Declare Record")
                             End If
                         End If
+                        End Using
                     Else
                         If MessageBox.Show("Are you sure you want to remove the Record(s) from their Record Series?", "Record Removal Confirmation", MessageBoxButtons.YesNo) = DialogResult.Yes Then
                             Dim r As Record = New Record
@@ -506,7 +507,7 @@ Partial Public Class FileViewer
                     End If
 
                     If flag Then
-                        Dim frmApplyHold As frmApplyHold = New frmApplyHold
+                        Using frmApplyHold As frmApplyHold = New frmApplyHold
                         If frmApplyHold.ShowDialog() = DialogResult.OK Then
                             ' An empty reason aborts after the dialog has closed, so the user has
                             ' to start again.
@@ -525,8 +526,9 @@ Partial Public Class FileViewer
                                 MessageBox.Show("Record(s) have successfully been put on hold", "Apply Hold")
                             End If
                         End If
+                        End Using
                     Else
-                        Dim frmRemoveRecordFromHold As frmRemoveRecordFromHold = New frmRemoveRecordFromHold
+                        Using frmRemoveRecordFromHold As frmRemoveRecordFromHold = New frmRemoveRecordFromHold
                         frmRemoveRecordFromHold.lblMessage.Text = "You have removed this item from hold; it will be return to their Record Series. Would you like to also return it to it's current destruction schedule or do you prefer to change it's destruction date?"
                         If frmRemoveRecordFromHold.ShowDialog() = DialogResult.OK Then
                             Dim r As Record = New Record
@@ -555,6 +557,7 @@ Partial Public Class FileViewer
                                 MessageBox.Show("Record(s) have successfully been removed from hold.", "Remove Hold")
                             End If
                         End If
+                        End Using
 
                     End If
 
