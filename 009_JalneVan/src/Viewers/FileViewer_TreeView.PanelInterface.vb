@@ -311,8 +311,8 @@ Partial Friend Class FileViewer_TreeView
         If m_FileID = 0 And NewLoad Then
             'If the Files loaded load then
             If FilesNode.Nodes.Count > 0 Then
-                If TypeOf FilesNode.Nodes(0).FirstNode.Tag Is File Then
-                    m_FileID = CType(FilesNode.Nodes(0).FirstNode.Tag, File).FileID
+                If TypeOf FilesNode.Nodes(0).Tag Is File Then
+                    m_FileID = CType(FilesNode.Nodes(0).Tag, File).FileID
                 End If
             End If
         End If
@@ -533,10 +533,10 @@ Partial Friend Class FileViewer_TreeView
     Private Sub RestoreTreeViewState(Node As TreeNode, Nodes As String)
 
         For Each subNode As TreeNode In Node.Nodes
-            ' A node counts as saved when "|" & its Name appears anywhere in the saved string,
-            ' ignoring case, so "F1" also matches a saved "|F12". Collapsed nodes are still
-            ' searched, because the recursion visits every child.
-            If InStr(Nodes, "|" & subNode.Name, CompareMethod.Text) > 0 Then
+            ' A node counts as saved when "|" & its Name & "|" appears in the saved string with a
+            ' closing "|" appended, ignoring case, so "F1" does not match a saved "|F12".
+            ' Collapsed nodes are still searched, because the recursion visits every child.
+            If InStr(Nodes & "|", "|" & subNode.Name & "|", CompareMethod.Text) > 0 Then
                 subNode.Expand()
             End If
             RestoreTreeViewState(subNode, Nodes)
