@@ -158,11 +158,11 @@ Partial Friend Class FileViewer_TreeView
                 Dim SepNode As TreeNode = Nothing
                 Dim DivNode As TreeNode = Nothing
 
-                If Not m_AvailableSeparators.Contains(Sep.Name.ToUpper) AndAlso Sep.Required Then
+                If Not m_AvailableSeparators.Contains(Sep.Name, StringComparer.CurrentCultureIgnoreCase) AndAlso Sep.Required Then
                     'separator doesnt exist in the file, need to create it with the dividers (if satisfied)
                     SepNode = AddSeparator_Int([File], Sep.Name) 'sep needed to be added to file
                     SepNode.BackColor = System.Drawing.Color.Red 'temp mark until divider check is completed
-                ElseIf m_AvailableSeparators.Contains(Sep.Name.ToUpper) AndAlso Sep.Required Then
+                ElseIf m_AvailableSeparators.Contains(Sep.Name, StringComparer.CurrentCultureIgnoreCase) AndAlso Sep.Required Then
                     SepNode = AddSeparator_Int([File], Sep.Name)
                     SepNode.BackColor = System.Drawing.Color.Transparent
                 Else
@@ -178,8 +178,8 @@ Partial Friend Class FileViewer_TreeView
                     ' Separator is checked under every separator.
                     If Sep.Name.ToUpper.Trim = Div.Separator.ToUpper.Trim Or String.IsNullOrEmpty(Div.Separator.Trim) Then
                         'present in this seperator
-                        If Not m_AvailableDividers.Contains(Div.Name.ToUpper) AndAlso Div.Required Then
-                            DivNode = AddDivider_Int([File], Div.Separator, Div.Name)
+                        If Not m_AvailableDividers.Contains(Div.Name, StringComparer.CurrentCultureIgnoreCase) AndAlso Div.Required Then
+                            DivNode = AddDivider_Int([File], Sep.Name, Div.Name)
                             ' Only a divider node with no children is marked red. A node that
                             ' already holds documents is left alone.
                             If DivNode.Nodes.Count = 0 Then
@@ -199,7 +199,7 @@ Partial Friend Class FileViewer_TreeView
             For Each Div As Divider In m_Dividers
                 Dim DivNode As TreeNode = Nothing
 
-                If Not m_AvailableDividers.Contains(Div.Name.ToUpper) AndAlso Div.Required Then
+                If Not m_AvailableDividers.Contains(Div.Name, StringComparer.CurrentCultureIgnoreCase) AndAlso Div.Required Then
                     'divider doesnt exist in the file, need to create it
                     DivNode = AddDivider_Int([File], String.Empty, Div.Name)
                     If DivNode.Nodes.Count = 0 Then DivNode.BackColor = System.Drawing.Color.Red
@@ -558,7 +558,11 @@ Partial Friend Class FileViewer_TreeView
             End If
         End If
 
-        If WasCheckBoxOn Then Me.TreeView1.CheckBoxes = False
+        If WasCheckBoxOn Then
+            Me.CheckAllChildNodes(Me.TreeView1.SelectedNode, False)
+            Me.TreeView1.CheckBoxes = False
+            RaiseEvent FB_MultiSelectChanged(Me.TreeView1.CheckBoxes)
+        End If
 
         Me.ResumeLayout(False)
         RaiseEvent FB_GetSelectedDocuments_After(Docs)
