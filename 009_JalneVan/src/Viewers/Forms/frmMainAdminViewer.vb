@@ -96,8 +96,6 @@ Public Class frmMainAdminViewer
 
         ' Add any initialization after the InitializeComponent() call.
 
-        RaiseEvent ViewerLoaded()
-
     End Sub
 
     Public Function ShowData() As Boolean
@@ -145,6 +143,8 @@ Public Class frmMainAdminViewer
         If String.IsNullOrEmpty(FBBusiness.Settings.GetPropertyValue("SystemName")) = False AndAlso FBBusiness.Settings.GetPropertyValue("SystemName").Trim.ToUpper() <> "JalneVan".ToUpper() Then
             Me.Text = String.Format(My.Resources.CentralAdminTitle, FBBusiness.SystemName)
         End If
+
+        RaiseEvent ViewerLoaded()
     End Sub
 
     Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
