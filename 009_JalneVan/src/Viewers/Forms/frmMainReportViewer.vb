@@ -35,7 +35,7 @@ Public Class frmMainReportViewer
     Public Function ShowData(ShowModal As Boolean) As Boolean
         ' StayModal stays set, so later parameterless ShowData calls reuse this mode.
         Me.StayModal = ShowModal
-        Me.ShowData()
+        Return Me.ShowData()
     End Function
 
 
@@ -58,7 +58,9 @@ Public Class frmMainReportViewer
 
     Private Sub frmMainReportViewer_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If Me.AutoPosition Then
-            Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\ReportViewer", "LastViewPos-Top", Me.Top.ToString)
+            If Me.WindowState <> FormWindowState.Minimized Then
+                Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\ReportViewer", "LastViewPos-Top", Me.Top.ToString)
+            End If
             Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\ReportViewer", "LastViewPos-Left", Me.Left.ToString)
             ' Size is saved only in the Normal state, so closing while maximized or minimized
             ' keeps the last restored size.
