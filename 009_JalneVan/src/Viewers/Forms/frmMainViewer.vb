@@ -81,7 +81,7 @@ Public Class frmMainViewer
     Public Function ShowData(ShowModal As Boolean) As Boolean
         ' ShowModal is kept in StayModal, so it also applies to later ShowData calls.
         m_StayModal = ShowModal
-        ShowData()
+        Return ShowData()
     End Function
 
     Public Event FB_DocumentSave_Before(ByRef Document As Document, ByRef Cancel As Boolean)
@@ -115,17 +115,21 @@ Public Class frmMainViewer
         If tmpJD IsNot Nothing Then
             tmpJD.CloseLineItem()
             tmpJD.SaveDocViewerSetting()
-            tmpJD.Dispose()
-            tmpJD = Nothing
+            If m_DisposeOnClose Then
+                tmpJD.Dispose()
+                tmpJD = Nothing
+            End If
         End If
         Dim tmpFV As FileViewer
         tmpFV = FullViewer.FileViewer
         If tmpFV IsNot Nothing Then
             tmpFV.SaveFileViewerSetting()
-            tmpFV.Dispose()
-            tmpFV = Nothing
+            If m_DisposeOnClose Then
+                tmpFV.Dispose()
+                tmpFV = Nothing
+            End If
         End If
-        If FullViewer IsNot Nothing Then
+        If m_DisposeOnClose AndAlso FullViewer IsNot Nothing Then
             FullViewer = Nothing
         End If
         If m_DisposeOnClose Then
