@@ -137,8 +137,9 @@ Friend Class frmRouteStepChecklist
             End If
 
         Catch ex As Exception
-            'Do Nothing..
-
+            'Report the failure and block saving from an incomplete checklist.
+            FBFunctions.HandleError("Could not set checklist.  " & ex.Message)
+            OK_Button.Enabled = False
         End Try
 
     End Sub
