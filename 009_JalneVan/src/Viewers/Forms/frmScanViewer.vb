@@ -53,8 +53,10 @@ Public Class frmScanViewer
     End Sub
     Private Sub frmScanViewer_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If m_AutoPosition = True Then
-            Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\ScanViewer", "LastViewPos-Top", Me.Top.ToString())
-            Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\ScanViewer", "LastViewPos-Left", Me.Left.ToString())
+            If Me.WindowState <> FormWindowState.Minimized Then
+                Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\ScanViewer", "LastViewPos-Top", Me.Top.ToString())
+                Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\ScanViewer", "LastViewPos-Left", Me.Left.ToString())
+            End If
             ' Size is saved only in the normal state, so a maximized size never replaces the
             ' restored size.
             If Me.WindowState = FormWindowState.Normal Then
