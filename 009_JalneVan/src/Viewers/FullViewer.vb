@@ -657,7 +657,7 @@ Partial Public Class FullViewer
             End If
         Catch Ex As Exception
             ' In certain cases the messagebox will kick in before the window is completely loaded- we'll ignore that error
-            If Not Me.IsHandleCreated Then
+            If Me.IsHandleCreated Then
                 MessageBox.Show(My.Resources.Document_Viewer_String125)
             End If
         End Try
@@ -668,6 +668,10 @@ Partial Public Class FullViewer
     ''' collection that the project and the file viewer share.
     ''' </summary>
     Private Sub FullViewer_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If Not m_KeyForm Is Nothing Then
+            RemoveHandler m_KeyForm.KeyDown, AddressOf ParentKeyDown
+            m_KeyForm = Nothing
+        End If
         If Not m_Files Is Nothing Then
             m_Files.Clear()
             m_Files = Nothing
@@ -874,15 +878,22 @@ Partial Public Class FullViewer
 
 #Region " Keyboard Shortcuts "
 
+    Private m_KeyForm As System.Windows.Forms.Form = Nothing
+
     ''' <summary>
     ''' KeyPreview lets the form see keys before the focused control, so the shortcuts work wherever
     ''' focus is. Exceptions are ignored, for example when the new parent is not on a form.
     ''' </summary>
     Private Sub FullViewer_ParentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ParentChanged
+        If Not m_KeyForm Is Nothing Then
+            RemoveHandler m_KeyForm.KeyDown, AddressOf ParentKeyDown
+            m_KeyForm = Nothing
+        End If
         If Not Me.Parent Is Nothing Then
             Try
                 Me.ParentForm.KeyPreview = True
                 AddHandler Me.ParentForm.KeyDown, AddressOf ParentKeyDown
+                m_KeyForm = Me.ParentForm
             Catch ex As Exception
             End Try
         End If
