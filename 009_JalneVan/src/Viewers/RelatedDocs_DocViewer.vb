@@ -156,7 +156,7 @@ Public Class RelatedDocs_DocViewer
             Try
                 ' When the panel is not ready, the comparison is skipped, so the control's File is
                 ' never read before anything was loaded.
-                If isPanelReady AndAlso CType(m_WFP, ucRelated).File.FileID = CType(e.Node.Tag, Document).FileID Then
+                If isPanelReady AndAlso CType(m_WFP, ucRelated).File IsNot Nothing AndAlso CType(m_WFP, ucRelated).File.FileID = CType(e.Node.Tag, Document).FileID Then
                     Return
                 End If
 
@@ -164,8 +164,8 @@ Public Class RelatedDocs_DocViewer
                 newFile = m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.File, CType(e.Node.Tag, Document).FileID)
 
                 CType(m_WFP, ucRelated).loadRelated(m_FBBusiness, m_FileViewer.Project, newFile)
-            Catch
-                'do nothing
+            Catch ex As Exception
+                FBFunctions.HandleError(ex.Message, ex)
             End Try
         End If
     End Sub
