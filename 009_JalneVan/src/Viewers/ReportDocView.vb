@@ -62,9 +62,11 @@ Partial Friend Class ReportDocView
     End Sub
 
     Public Function ShowDocument(ByVal Document As Document) As Boolean Implements Interfaces.iDocViewPlugin.ShowDocument
-        ' ASCIIEncoding turns every byte above 127 into "?".
-        Dim enc As New System.Text.ASCIIEncoding
+        ' The system ANSI code page keeps bytes above 127 as their characters.
+        Dim enc As System.Text.Encoding = System.Text.Encoding.Default
+        m_Document = Document
         RichTextBox1.Text = enc.GetString(Document.BinaryData)
+        RichTextBox1.Visible = True
     End Function
 
     Public Property TempFolder() As String Implements Interfaces.iDocViewPlugin.TempFolder
@@ -77,8 +79,8 @@ Partial Friend Class ReportDocView
     End Property
 
     Public Function UpdateDocument() As Boolean Implements Interfaces.iDocViewPlugin.UpdateDocument
-        Dim enc As New System.Text.ASCIIEncoding
-        ' Characters outside ASCII are written back as "?".
+        Dim enc As System.Text.Encoding = System.Text.Encoding.Default
+        ' Text is written back in the same code page it was read with.
         m_Document.BinaryData = enc.GetBytes(RichTextBox1.Text)
     End Function
 
@@ -120,7 +122,7 @@ Partial Friend Class ReportDocView
                     Dim vals() As String = strLine.Split(CChar(" "))
                     For ctr As Integer = 0 To vals.Length - 1
                         If vals(ctr).Trim <> String.Empty AndAlso IsNumeric(vals(ctr)) Then
-                            If Decimal.Parse(vals(ctr)) >= decValueFrom And Decimal.Parse(vals(ctr)) <= decValueTo Then
+                            If CDec(vals(ctr)) >= decValueFrom And CDec(vals(ctr)) <= decValueTo Then
                                 ' Each value is wrapped in space or tab on both sides, so Find
                                 ' matches only whole tokens and not the same digits inside a
                                 ' longer number. A value that touches the start or end of its line
@@ -160,6 +162,8 @@ Partial Friend Class ReportDocView
             ToCol = Integer.MaxValue
         End If
 
+        ' One bold font for all hits, not disposed: the box keeps drawing with it.
+        Dim MyFont As New Font(RichTextBox1.Font, FontStyle.Bold)
         For Each Text As String In ToHighlight
             Dim index As Integer = RichTextBox1.Find(Text, 0, RichTextBoxFinds.NoHighlight)
             While (Not (index = -1))
@@ -180,7 +184,6 @@ Partial Friend Class ReportDocView
 
                     RichTextBox1.SelectionColor = Color.Red
 
-                    Dim MyFont As New Font(RichTextBox1.Font, FontStyle.Bold)
                     RichTextBox1.SelectionFont = MyFont
                 End If
                 ' The next search starts one character after the last match, so the loop always
