@@ -53,6 +53,8 @@ Friend Class frmPromptDocEdit
             'Determine if list is editable or locked
             If Proj.EnableManualSeparatorEntry = False Then
                 cmbSep.DropDownStyle = ComboBoxStyle.DropDownList
+            Else
+                cmbSep.DropDownStyle = ComboBoxStyle.DropDown
             End If
 
             cmbSep.AutoCompleteSource = AutoCompleteSource.ListItems
@@ -61,6 +63,7 @@ Friend Class frmPromptDocEdit
             TableLayoutPanel2.Controls.Add(cmbSep)
             cmbSep.Dock = System.Windows.Forms.DockStyle.Fill
             ' The empty entry lets a locked list clear the value; sorting keeps it first.
+            cmbSep.Items.Clear()
             cmbSep.Items.Add(String.Empty)
 
             For Each Sep As Separator In Proj.Separators
@@ -78,6 +81,8 @@ Friend Class frmPromptDocEdit
         If Proj IsNot Nothing AndAlso
            Proj.EnableManualDividerEntry = False Then
             cmbDiv.DropDownStyle = ComboBoxStyle.DropDownList
+        Else
+            cmbDiv.DropDownStyle = ComboBoxStyle.DropDown
         End If
 
         cmbDiv.AutoCompleteSource = AutoCompleteSource.ListItems
@@ -85,6 +90,7 @@ Friend Class frmPromptDocEdit
         cmbDiv.Sorted = True
         TableLayoutPanel2.Controls.Add(cmbDiv)
         cmbDiv.Dock = System.Windows.Forms.DockStyle.Fill
+        cmbDiv.Items.Clear()
 
         If Proj IsNot Nothing Then
             Proj.Dividers.Filter = New DividerFilter
