@@ -243,6 +243,7 @@ Public Class frmUserListPicker
         ' "FB_SavedPickLists", with the selection name in KeyGroup1 and the route step task ID in
         ' KeyGroup2.
         m_FBBusiness.LoggedInUser.ExtendedProperties.Filter.PropertyKey = "FB_SavedPickLists"
+        m_FBBusiness.LoggedInUser.ExtendedProperties.Filter.KeyGroup1 = String.Empty
         m_FBBusiness.LoggedInUser.ExtendedProperties.Filter.KeyGroup2 = m_RouteStepTask.ID.ToString
         m_FBBusiness.LoggedInUser.ExtendedProperties.Fill()
 
@@ -310,8 +311,8 @@ Public Class frmUserListPicker
                 If FBGroups.Count = 1 Then
                     If m_PickedList Is Nothing Then
                         m_PickedList = New PickList
-                        m_PickedList.Business = m_FBBusiness
                     End If
+                    m_PickedList.Business = m_FBBusiness
                     m_PickedList.Groups = FBGroups
                 ElseIf FBGroups.Count > 1 Then
                     FBGroups.Sort()
@@ -438,8 +439,6 @@ Public Class frmUserListPicker
     End Sub
 
     Private Sub OK_Button_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
-        Dim FBSaveSelectionForm As New frmSaveSelection
-
         Dim FBUsers As New UserCollection
         Dim FBGroups As New GroupCollection
 
@@ -479,22 +478,29 @@ Public Class frmUserListPicker
         m_PickedList.Groups = FBGroups
 
         If chkSaveSelection.Checked Then
-            If FBSaveSelectionForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                m_FBBusiness.LoggedInUser.ExtendedProperties.Filter.PropertyKey = "FB_SavedPickLists"
-                m_FBBusiness.LoggedInUser.ExtendedProperties.Filter.KeyGroup1 = FBSaveSelectionForm.SelectionName
-                m_FBBusiness.LoggedInUser.ExtendedProperties.Filter.KeyGroup2 = m_RouteStepTask.ID.ToString
-                m_FBBusiness.LoggedInUser.ExtendedProperties.Fill()
+            Using FBSaveSelectionForm As New frmSaveSelection
+                If FBSaveSelectionForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    m_FBBusiness.LoggedInUser.ExtendedProperties.Filter.PropertyKey = "FB_SavedPickLists"
+                    m_FBBusiness.LoggedInUser.ExtendedProperties.Filter.KeyGroup1 = FBSaveSelectionForm.SelectionName
+                    m_FBBusiness.LoggedInUser.ExtendedProperties.Filter.KeyGroup2 = m_RouteStepTask.ID.ToString
+                    m_FBBusiness.LoggedInUser.ExtendedProperties.Fill()
 
-                With m_FBBusiness.LoggedInUser.ExtendedProperties
-                    Dim TempProperty As ExtendedProperty = .AddNew
-                    TempProperty.PropertyKey = "FB_SavedPickLists"
-                    TempProperty.KeyGroup1 = FBSaveSelectionForm.SelectionName
-                    TempProperty.KeyGroup2 = m_RouteStepTask.ID.ToString
-                    ' This stored value is what GetSavedSelection later splits on commas.
-                    TempProperty.PropertyValue = m_PickedList.ToString()
-                    .Sync()
-                End With
-            End If
+                    With m_FBBusiness.LoggedInUser.ExtendedProperties
+                        Dim TempProperty As ExtendedProperty
+                        If .Count > 0 Then
+                            TempProperty = m_FBBusiness.LoggedInUser.ExtendedProperties(0)
+                        Else
+                            TempProperty = .AddNew
+                        End If
+                        TempProperty.PropertyKey = "FB_SavedPickLists"
+                        TempProperty.KeyGroup1 = FBSaveSelectionForm.SelectionName
+                        TempProperty.KeyGroup2 = m_RouteStepTask.ID.ToString
+                        ' This stored value is what GetSavedSelection later splits on commas.
+                        TempProperty.PropertyValue = m_PickedList.ToString()
+                        .Sync()
+                    End With
+                End If
+            End Using
         End If
 
         ' DialogResult is set before Close so the caller sees OK.
