@@ -72,8 +72,9 @@ Public Class VisualReportCollection
 
   For Each row As DataRow In ds.Tables(0).Rows
    cnt += 1
-   Me.Add(New VisualReport)
-   With Me.Item(Me.Count - 1)
+   Dim newReport As New VisualReport
+   Me.Add(newReport)
+   With newReport
     If FBFunctions.IsValidColumn(row, "VisualReportID") Then .VisualReportID = CLng(row.Item("VisualReportID"))
     If FBFunctions.IsValidColumn(row, "EFormID") Then .EFormID = CLng(row.Item("EFormID"))
     If FBFunctions.IsValidColumn(row, "ProjectID") Then .ProjectID = CLng(row.Item("ProjectID"))
