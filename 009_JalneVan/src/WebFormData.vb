@@ -331,7 +331,7 @@ Public Class WebFormData
                     linkId = linkNode.Attributes("data-projectlinkid").Value
                 End If
 
-                If linkId = "" Then
+                If linkId = "" AndAlso linkNode.Attributes("value") IsNot Nothing Then
                     linkId = linkNode.Attributes("value").Value
                 End If
 
