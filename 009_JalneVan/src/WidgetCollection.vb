@@ -93,8 +93,9 @@ Imports System.Collections.Generic
         currentCount = 0
         For Each dr In ds.Tables(0).Rows
             currentCount = currentCount + 1
-            Me.Add(New Widget)
-            With Me.Item(Me.Count - 1)
+            Dim newWidget As New Widget
+            Me.Add(newWidget)
+            With newWidget
                 If FBFunctions.IsValidColumn(dr, "WidgetID") Then .WidgetID = CType(dr("WidgetID"), Long)
                 If FBFunctions.IsValidColumn(dr, "WidgetGUID") Then .WidgetGUID = CType(dr("WidgetGUID"), String)
                 If FBFunctions.IsValidColumn(dr, "Name") Then .Name = CType(dr("Name"), String)
