@@ -61,7 +61,7 @@ Public Class frmRunAutomationTests
         'set the ServerGroupID if one was set from the caller or set it to first in the list
         If m_ServerGroupID > 0 Then
             Me.cmbServerGroup.SelectedValue = m_ServerGroupID
-        Else
+        ElseIf Me.cmbServerGroup.Items.Count > 0 Then
             ' Needs at least one group left after filtering, or index 0 does not exist.
             Me.cmbServerGroup.SelectedIndex = 0
         End If
