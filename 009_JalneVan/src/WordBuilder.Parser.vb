@@ -65,7 +65,7 @@ Public Class Parser
         Dim l_tagClose As List(Of Integer) = paragraph.FindAll(endTag)
 
         ' Pair nested tags together to link start/end
-        For x As Integer = 0 To l_tagOpen.Count - 1
+        For x As Integer = l_tagOpen.Count - 1 To 0 Step -1
             Dim l_idxStart As Integer = l_tagOpen(x)
             Dim l_idxEnd As Integer = l_tagClose.FindIndex(Function(i) i > l_idxStart)
             If l_idxEnd > -1 Then
@@ -86,7 +86,7 @@ Public Class Parser
                         l_tag.ExpressionText = l_tag.Text.Replace(startTag, "").Replace(endTag, "")
 
                 End Select
-                l_tags.Add(l_tag)
+                l_tags.Insert(0, l_tag)
                 ' Remove this closing tag
                 l_tagClose.RemoveAt(l_idxEnd)
             End If
