@@ -499,7 +499,7 @@ Public MustInherit Class Base
                         strReturn = Mid(InVal, lngCounter, 1) & strReturn
                         If lngCounter = 1 Then
                             Exit For
-                        ElseIf lngCoinCounter Mod 3 = 0 Then
+                        ElseIf lngCoinCounter Mod 3 = 0 AndAlso Not (lngCounter = 2 AndAlso Left(InVal, 1) = "-") Then
                             strReturn = "," & strReturn
                         End If
                     Next
@@ -724,13 +724,13 @@ Public MustInherit Class Base
                 Me.m_PrivateTag = Nothing
                 Me.m_Parent = Nothing
                 Me.ExtendedProperties = Nothing
-                [Delegate].RemoveAll(Me.FB_Delete, Me.FB_Delete)
-                [Delegate].RemoveAll(Me.FB_Save, Me.FB_Save)
-                [Delegate].RemoveAll(Me.FB_GetObject, Me.FB_GetObject)
-                [Delegate].RemoveAll(Me.FB_GetObjectData, Me.FB_GetObjectData)
-                [Delegate].RemoveAll(Me.FB_Search, Me.FB_Search)
-                [Delegate].RemoveAll(Me.FB_Sync, Me.FB_Sync)
-                [Delegate].RemoveAll(Me.FB_SaveObjectData, Me.FB_SaveObjectData)
+                Me.FB_Delete = DirectCast([Delegate].RemoveAll(Me.FB_Delete, Me.FB_Delete), FB_DeleteInternal)
+                Me.FB_Save = DirectCast([Delegate].RemoveAll(Me.FB_Save, Me.FB_Save), FB_SaveInternal)
+                Me.FB_GetObject = DirectCast([Delegate].RemoveAll(Me.FB_GetObject, Me.FB_GetObject), FB_GetObjectInternal)
+                Me.FB_GetObjectData = DirectCast([Delegate].RemoveAll(Me.FB_GetObjectData, Me.FB_GetObjectData), FB_GetObjectDataInternal)
+                Me.FB_Search = DirectCast([Delegate].RemoveAll(Me.FB_Search, Me.FB_Search), FB_SearchInternal)
+                Me.FB_Sync = DirectCast([Delegate].RemoveAll(Me.FB_Sync, Me.FB_Sync), FB_SyncInternal)
+                Me.FB_SaveObjectData = DirectCast([Delegate].RemoveAll(Me.FB_SaveObjectData, Me.FB_SaveObjectData), FB_SaveObjectDataInternal)
             End If
         End If
         ' The flag is set even for a non-disposing call, so a later Dispose(True) does
@@ -828,7 +828,8 @@ Public MustInherit Class Base
         lngReturnID = FB_Save(Sender)
         If lngReturnID > 0 Then
             ' The field is written directly, so ItemSyncStateChange is not raised here.
-            m_SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
+            Dim savedItem As Base = TryCast(Sender, Base)
+            If savedItem IsNot Nothing Then savedItem.m_SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
         End If
         Return lngReturnID
     End Function
