@@ -30,7 +30,10 @@ Public Class clsFunctions
         vbCode = Replace(vbCode, "$$DATE$$", DateTime.Now.ToShortDateString)
         ' Without a sign the text must be a bare date. This branch returns early only when a time
         ' resolution is requested; otherwise the text falls through to the final IsDate check.
-        If Not (vbCode.Contains("+") Or vbCode.Contains("-")) Then
+        ' A date followed by a sign and a number reads as a date too, the number taken as a time
+        ' zone; only a date read without one is a bare date.
+        Dim IsPlainDate As Boolean = DateTime.TryParse(vbCode, onDate) AndAlso onDate.Kind = DateTimeKind.Unspecified
+        If IsPlainDate OrElse Not (vbCode.Contains("+") Or vbCode.Contains("-")) Then
             If IsDate(vbCode) Then
                 If DaysOffset <> 0 Then
                     vbCode = String.Format("{0}", DateAdd(DateInterval.Day, DaysOffset, Convert.ToDateTime(vbCode)).ToString("d"))
@@ -50,14 +53,13 @@ Public Class clsFunctions
                 End If
             End If
         End If
-        ' A space before each sign lets the first space split date from offset. For example,
-        ' "$$DATE$$-7" becomes today's date plus " -7", and the offset is then stripped to "-7".
-        vbCode = Replace(vbCode, "-", " -")
-        vbCode = Replace(vbCode, "+", " +")
+        ' The last sign splits date from offset, so separators inside the date are kept. For example,
+        ' "$$DATE$$-7" becomes today's date plus "-7", and the offset is then stripped of spaces.
+        Dim SignPos As Integer = vbCode.LastIndexOfAny(New Char() {"-"c, "+"c})
 
-        If (vbCode.Contains(" -") Or vbCode.Contains(" +")) Then
-            Dim InitDate As String = vbCode.Substring(0, vbCode.IndexOf(" "))
-            Dim OffSet As String = vbCode.Substring(vbCode.IndexOf(" ")).Replace(" ", String.Empty)
+        If SignPos >= 0 AndAlso Not IsPlainDate Then
+            Dim InitDate As String = vbCode.Substring(0, SignPos)
+            Dim OffSet As String = vbCode.Substring(SignPos).Replace(" ", String.Empty)
             ' Failure returns the text "Not a date" instead of throwing, so callers must compare
             ' the result.
             If IsDate(InitDate) = False OrElse IsNumeric(OffSet) = False Then
