@@ -303,7 +303,9 @@ Namespace StencilExtensions
             End If
             action.Context = Me.Context
             BaseRule.Conditions.Add(New JalneVan.Conditions.AlwaysTrue())
-            BaseRule.Actions.Add(action)
+            If Not BaseRule.Actions.Contains(action) Then
+                BaseRule.Actions.Add(action)
+            End If
             Me.m_RecycleBinCleanerStencil.RuleData = FBFunctions.SerializeToString(BaseRule)
             If (action Is Nothing) Then
                 Throw New Exception("Recycle Bin Cleaner Stencil has not been configured.")
