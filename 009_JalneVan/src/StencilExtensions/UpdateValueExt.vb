@@ -107,6 +107,7 @@ Friend Class UpdateValueExt
                     End If
                 End If
             End If
+            If oRule Is Nothing Then oRule = New Rule
             If oAction Is Nothing Then
                 oAction = New Actions.UpdateValue
                 oRule.Actions.Add(oAction)
@@ -126,6 +127,7 @@ Friend Class UpdateValueExt
             Else
                 ' nop
             End If
+            oForm.Dispose()
         End If
     End Sub
 #Region "Compiler"
