@@ -109,8 +109,8 @@ Public Class StencilFunctions
 
     Public Shared Sub ConnectionFixGroup(conns As List(Of DiagramDesigner.Connection), missingGroupName As String, fixGroup As Group)
         For Each c As DiagramDesigner.Connection In conns
-            If c.GroupNamePickListFilter.Contains(missingGroupName) Then
-                c.GroupNamePickListFilter = c.GroupNamePickListFilter.Replace(missingGroupName, fixGroup.Name)
+            If Array.IndexOf(c.GroupNamePickListFilter.Split(","c), missingGroupName) >= 0 Then
+                c.GroupNamePickListFilter = ReplaceNameToken(c.GroupNamePickListFilter, missingGroupName, fixGroup.Name)
                 If Not c.UserPickListFilter.Contains(",G" & fixGroup.GroupID & ",") Then
                     c.UserPickListFilter = c.UserPickListFilter & ",G" & fixGroup.GroupID & ","
                 End If
