@@ -532,7 +532,7 @@ Public MustInherit Class Base
                         strReturn = Mid(InVal, lngCounter, 1) & strReturn
                         If lngCounter = 1 Then
                             Exit For
-                        ElseIf lngCoinCounter <> 0 And lngCoinCounter Mod 3 = 0 Then
+                        ElseIf lngCoinCounter <> 0 And lngCoinCounter Mod 3 = 0 AndAlso Not (lngCounter = 2 AndAlso Left(InVal, 1) = "-") Then
                             strReturn = "," & strReturn
                         End If
                     Next
