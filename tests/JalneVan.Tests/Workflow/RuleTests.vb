@@ -109,4 +109,16 @@ Public Class RuleTests
         Assert.Equal(2, ctx.GoToStepNumber)
         Directory.Delete(Dir, True)
     End Sub
+
+    <Fact>
+    Public Sub DateTokenWithOffsetReadsADateWrittenWithDashes()
+        Dim Before As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        ' Dutch short dates read d-M-yyyy, so today's date itself holds two dashes.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("nl-NL")
+        Try
+            Assert.Equal(Date.Today.AddDays(-7).ToString("d"), clsFunctions.EvalDate("$$DATE$$-7"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Before
+        End Try
+    End Sub
 End Class
