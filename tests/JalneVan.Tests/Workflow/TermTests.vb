@@ -33,4 +33,31 @@ Public Class TermTests
         Assert.Equal("checked", Doc.Notes)
         Directory.Delete(Dir, True)
     End Sub
+
+    <Fact>
+    Public Sub SavingATemplateAgainKeepsWhenAndByWhomItWasCreated()
+        Dim Dir As String = SampleArchive.WritableCopy("jvtmpl")
+        Dim Biz = SampleArchive.Login(Dir)
+        Dim T As New Template With {.TemplateName = "Invoice", .ProjectID = Biz.Projects(0).ProjectID}
+        Biz.Projects(0).Templates.Add(T)
+        ' A stored template, created by another user.
+        T.TemplateID = 5
+        T.DateCreated = #1/2/2020#
+        T.UserCreated = 77
+        T.Save()
+        Assert.Equal(#1/2/2020#, T.DateCreated)
+        Assert.Equal(77L, T.UserCreated)
+        Directory.Delete(Dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub TemplateFileWithoutExtensionInADottedFolderKeepsNoExtension()
+        Dim Dir As String = Path.Combine(Path.GetTempPath(), "jv.tmpl" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Dir)
+        System.IO.File.WriteAllBytes(Path.Combine(Dir, "invoice"), {1, 2, 3})
+        Dim T As New Template
+        T.LoadFromDisk(Path.Combine(Dir, "invoice"), False)
+        Assert.Equal("", T.Extension)
+        Directory.Delete(Dir, True)
+    End Sub
 End Class
