@@ -60,4 +60,10 @@ Public Class TermTests
         Assert.Equal("", T.Extension)
         Directory.Delete(Dir, True)
     End Sub
+
+    <Fact>
+    Public Sub CurrencyMaskPutsNoCommaAfterTheMinusSign()
+        Assert.Equal("$-123,456", New Vendor().MaskField("-123456", "$"))
+        Assert.Equal("$-123,456.50", New Vendor().MaskField("-123456.5", "$."))
+    End Sub
 End Class
