@@ -204,6 +204,7 @@ Public Class FBCheckBox
                 Exit For
             End If
         Next
+        mm_FBProperty = lTempProperty
 
     End Function
 #End Region
