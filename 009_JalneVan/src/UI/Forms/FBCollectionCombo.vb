@@ -257,6 +257,7 @@ Public Class FBCollectionCombo
             ' m_FBelse marks that the property was found and applied; it ends the search.
             If m_FBelse = True Then Exit For
         Next
+        mm_FBProperty = m_TempProp
 
 
         If m_FBelse = False Then
@@ -510,6 +511,7 @@ Public Class FBCollectionCombo
                 .ExtendedProperties.SetPropertyValue(mm_FBProperty, Text.Trim)
             End With
         End If
+        mm_FBProperty = m_TempProp
 
     End Function
 
