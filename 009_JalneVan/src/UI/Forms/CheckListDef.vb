@@ -11,6 +11,7 @@ Public Class CheckListDef
             MyBase.FBObjectUpdate()
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.CheckListDef_String1)
+            Return DialogResult.Cancel
         End Try
         Return DialogResult.OK
     End Function
