@@ -11,6 +11,7 @@ Public Class ExtProp
             MyBase.FBObjectUpdate()
         Catch ex As Exception
             FBFunctions.HandleError(My.Resources.Ext_Prop_String1)
+            Return System.Windows.Forms.DialogResult.Cancel
         End Try
         Return System.Windows.Forms.DialogResult.OK
     End Function
