@@ -211,11 +211,12 @@ Public Class RouteStepTask
 
         ErrorProvider1.SetError(TaskName, String.Empty)
 
-        ' Errors from the base update are reported, but the radio choices are still written.
+        ' Errors from the base update are reported and cancel the save.
         Try
             MyBase.FBObjectUpdate()
         Catch ex As Exception
             FBFunctions.HandleError("Error in Route Step Task Update", ex)
+            Return Windows.Forms.DialogResult.Cancel
         End Try
 
         If rdoNoAction.Checked Then
