@@ -118,7 +118,7 @@ Public Class FBCheckBox
     End Sub
 
     ''' <summary>
-    ''' No value is ever returned, so callers always receive DialogResult.None.
+    ''' Returns OK when the property was found, else DialogResult.None.
     ''' </summary>
     <ComponentModel.Description("Update JalneVan Property with the control value.")> _
     Function FBUpdate() As System.Windows.Forms.DialogResult _
@@ -205,6 +205,8 @@ Public Class FBCheckBox
             End If
         Next
         mm_FBProperty = lTempProperty
+        If blnLoaded Then Return DialogResult.OK
+        Return DialogResult.None
 
     End Function
 #End Region
