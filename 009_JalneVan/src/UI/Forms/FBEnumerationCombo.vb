@@ -232,6 +232,8 @@ Public Class FBEnumerationCombo
 
         Next
         m_FBProperty = PropertyToControl
+        If Found Then Return DialogResult.OK
+        Return DialogResult.None
 
     End Function
 
