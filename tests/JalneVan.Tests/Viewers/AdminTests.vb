@@ -57,4 +57,13 @@ Public Class AdminTests
         Assert.Equal(42L, policy.UserCreated)
     End Sub
 
+    ''' <summary>A field's option list with an empty entry in the middle shows in its text box as it is stored.</summary>
+    <Fact>
+    Public Sub OptionListWithAnEmptyMiddleEntryShowsUnmerged()
+        Dim f As New JalneVan.Field With {.FieldOptions = New System.Collections.ArrayList From {"A", "", "B", ""}}
+        Dim box As New JalneVan.UI.Forms.FBTextBox With {.FBObject = f, .FBProperty = "FieldOptions"}
+        box.FBBind()
+        Assert.Equal("A,,B", box.Text)
+    End Sub
+
 End Class
