@@ -66,4 +66,15 @@ Public Class AdminTests
         Assert.Equal("A,,B", box.Text)
     End Sub
 
+    ''' <summary>A collection combo without a collection writes the chosen text to a Boolean property.</summary>
+    <Fact>
+    Public Sub CollectionComboWritesTheChosenBoolean()
+        Dim f As New JalneVan.Field
+        Dim combo As New JalneVan.UI.Forms.FBCollectionCombo With {.FBObject = f, .FBProperty = "Required"}
+        combo.Items.AddRange(New Object() {"True", "False"})
+        combo.SelectedIndex = 0
+        combo.FBUpdate()
+        Assert.True(f.Required)
+    End Sub
+
 End Class
