@@ -77,4 +77,13 @@ Public Class AdminTests
         Assert.True(f.Required)
     End Sub
 
+    ''' <summary>An enumeration combo with nothing selected keeps the stored enum value.</summary>
+    <Fact>
+    Public Sub EnumerationComboWithoutSelectionKeepsTheStoredValue()
+        Dim f As New JalneVan.Field With {.Type = JalneVan.FBEnumerations.FieldType.OptionList}
+        Dim combo As New JalneVan.UI.Forms.FBEnumerationCombo With {.FBObject = f, .FBProperty = "Type"}
+        combo.FBUpdate()
+        Assert.Equal(JalneVan.FBEnumerations.FieldType.OptionList, f.Type)
+    End Sub
+
 End Class
