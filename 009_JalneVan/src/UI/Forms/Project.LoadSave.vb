@@ -611,11 +611,10 @@ Partial Public Class Project
 
             Catch ex As System.Exception
                 FBFunctions.HandleError(My.Resources.Project_String1)
+                Return DialogResult.Cancel
             End Try
 
 
-            ' OK is returned even when the block above caught an exception; that error is reported
-            ' only through HandleError.
             Return DialogResult.OK
 
         End If
