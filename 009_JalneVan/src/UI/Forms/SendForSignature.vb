@@ -627,7 +627,7 @@ Public Class SendForSignature
             Me.ddlTemplates.Enabled = True
             Me.IsTemplateChecked = True
             If HelloSignHelper IsNot Nothing AndAlso HelloSignHelper.EnabledHelloSignIntegration Then
-                _lastTemplateId = (DirectCast(Me.ddlTemplates.SelectedItem, JalneVan.FBHelloSign.Template)).TemplateID
+                If Me.ddlTemplates.SelectedItem IsNot Nothing Then _lastTemplateId = (DirectCast(Me.ddlTemplates.SelectedItem, JalneVan.FBHelloSign.Template)).TemplateID
             Else
                 If Me.ddlTemplates.SelectedItem IsNot Nothing Then _lastTemplateId = (DirectCast(Me.ddlTemplates.SelectedItem, EnvelopeTemplate)).templateId
             End If
@@ -646,7 +646,7 @@ Public Class SendForSignature
     ''' refetches a DocuSign template.
     ''' </summary>
     Private Sub dgvRecipients_RowsAdded(sender As Object, e As EventArgs) Handles dgvRecipients.RowsAdded
-        If Me.CheckBox1.Checked Then
+        If Me.CheckBox1.Checked AndAlso ddlTemplates.SelectedItem IsNot Nothing Then
             If HelloSignHelper IsNot Nothing AndAlso HelloSignHelper.EnabledHelloSignIntegration Then
                 UpdateRecipientDataGrid((CType(ddlTemplates.SelectedItem, JalneVan.FBHelloSign.Template)).TemplateID)
             Else
