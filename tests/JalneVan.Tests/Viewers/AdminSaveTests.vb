@@ -55,4 +55,37 @@ Public Class AdminSaveTests
         Assert.Equal("", Range.TOParmValue)
     End Sub
 
+    ''' <summary>Saving the sample project, whose Search Portal tab is removed (no licence), keeps its portal security mode.</summary>
+    <Fact>
+    Public Sub SavingAProjectWithoutItsSearchPortalTabKeepsItsPortalSecurityMode()
+        Dim P As JalneVan.Project = SaveProject(Sub(Prj, Frm) Prj.SearchPortalSecurityMode = JalneVan.FBEnumerations.PortalSecurityMode.AccessCode)
+        Assert.Equal(JalneVan.FBEnumerations.PortalSecurityMode.AccessCode, P.SearchPortalSecurityMode)
+    End Sub
+
+    ''' <summary>A separator label with a parenthesis is refused, as the label's message says.</summary>
+    <Fact>
+    Public Sub ASeparatorLabelWithAParenthesisIsRefused()
+        Dim P As JalneVan.Project = SaveProject(Sub(Prj, Frm) Frm.Controls.Find("txtSeparatorLabel", True)(0).Text = "A(B")
+        Assert.NotEqual("A(B", P.SeparatorLabel)
+    End Sub
+
+    ''' <summary>The sample project opened in the admin viewer, changed and saved with its Save.</summary>
+    Private Function SaveProject(ByVal Change As Action(Of JalneVan.Project, Form)) As JalneVan.Project
+        Dim frm As New JalneVan.Viewers.Forms.frmMainAdminViewer With {.AutoPosition = False, .FBBusiness = SampleArchive.Login(SampleArchive.WritableCopy("jvprjsave"))}
+        Try
+            frm.ShowData()
+            Dim viewer = CType(frm.Controls.Find("AdminViewer", True)(0), JalneVan.Viewers.Forms.AdminViewer)
+            viewer.TreeView.SelectedNode = viewer.TreeView.Nodes(0).Nodes(0)
+            Application.DoEvents()
+            Dim P = CType(viewer.TreeView.SelectedNode.Tag, JalneVan.Project)
+            ' The sample project has no type, which a save requires.
+            CType(frm.Controls.Find("cboProjectType", True)(0), ComboBox).SelectedIndex = 0
+            Change(P, frm)
+            viewer.Controls.OfType(Of ToolStrip)().Single().Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Save").PerformClick()
+            Return P
+        Finally
+            frm.Close()
+        End Try
+    End Function
+
 End Class
