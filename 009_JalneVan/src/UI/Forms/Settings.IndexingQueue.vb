@@ -124,12 +124,12 @@ Namespace UI.Forms
 
             Dim oSetting As SettingCollection
 
-            ' The conversion radios are set only when settings were already filled, which InitData
-            ' normally ensures.
+            ' When settings are not yet filled, they are filled first and the conversion radios are
+            ' then set from them.
             If Not MyControl.Settings.Filled Then
-                m_FBBusiness.Settings.Fill()
-                oSetting = MyControl.Settings
-            Else
+                MyControl.Settings.Fill()
+            End If
+            If MyControl.Settings.Filled Then
                 oSetting = MyControl.Settings
                 If Not String.IsNullOrEmpty(oSetting.GetPropertyValue("IndexingQueueConversion")) Then
                     ' 1 = keep original, 2 = convert to TIFF. Any other positive value leaves both
