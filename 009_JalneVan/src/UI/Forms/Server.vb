@@ -10,6 +10,7 @@ Public Class Server
     Protected Overrides Sub InitData()
         If m_FBObject Is Nothing Then
             MyControl = New JalneVan.Server
+            m_FBObject = MyControl
         Else
             MyControl = CType(m_FBObject, JalneVan.Server)
         End If
@@ -38,7 +39,7 @@ Public Class Server
         Try
             MyBase.FBObjectUpdate()
         Catch ex As Exception
-            FBFunctions.HandleError(My.Resources.Server_String1)
+            FBFunctions.HandleError(My.Resources.Server_String1, ex)
             Return DialogResult.Cancel
         End Try
 
