@@ -25,6 +25,7 @@ Public Class ServerGroup
     Protected Overrides Sub InitData()
         If m_FBObject Is Nothing Then
             MyControl = New JalneVan.ServerGroup
+            m_FBObject = MyControl
         Else
             MyControl = CType(m_FBObject, JalneVan.ServerGroup)
         End If
@@ -79,7 +80,7 @@ Public Class ServerGroup
         Try
             MyBase.FBObjectUpdate()
         Catch ex As Exception
-            FBFunctions.HandleError("Automation Server Group")
+            FBFunctions.HandleError("Automation Server Group", ex)
             Return DialogResult.Cancel
         End Try
         Return DialogResult.OK
