@@ -26,7 +26,7 @@ Public Class Stamp
                 End If
             End With
         Catch ex As Exception
-            FBFunctions.HandleError(My.Resources.Stamp_String2)
+            FBFunctions.HandleError(My.Resources.Stamp_String2, ex)
             Return Windows.Forms.DialogResult.Cancel
         End Try
 
@@ -45,6 +45,7 @@ Public Class Stamp
         ' With no object supplied, the editor creates a new stamp.
         If m_FBObject Is Nothing Then
             MyControl = New JalneVan.Stamp
+            m_FBObject = MyControl
         Else
             MyControl = CType(m_FBObject, JalneVan.Stamp)
         End If
