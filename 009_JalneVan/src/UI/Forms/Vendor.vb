@@ -23,6 +23,7 @@ Partial Public Class Vendor
         'Object_Properties
         If m_FBObject Is Nothing Then
             MyControl = New JalneVan.Vendor
+            m_FBObject = MyControl
         Else
             MyControl = CType(m_FBObject, JalneVan.Vendor)
         End If
