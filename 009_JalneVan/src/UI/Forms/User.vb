@@ -128,7 +128,7 @@ Public Class User
                 Try
                     MyBase.FBObjectUpdate()
                 Catch ex As Exception
-                    FBFunctions.HandleError(My.Resources.User_String1)
+                    FBFunctions.HandleError(My.Resources.User_String1, ex)
                     Return DialogResult.Cancel
                 End Try
                 Return DialogResult.OK
