@@ -92,7 +92,7 @@ Public Class Widget
                 MyBase.FBObjectUpdate()
             End With
         Catch ex As Exception
-            FBFunctions.HandleError(My.Resources.Project_String1)
+            FBFunctions.HandleError(My.Resources.Project_String1, ex)
             Return Windows.Forms.DialogResult.Cancel
         End Try
         Return Windows.Forms.DialogResult.OK
