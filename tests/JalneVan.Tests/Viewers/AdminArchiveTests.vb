@@ -88,4 +88,20 @@ Public Class AdminArchiveTests
         End Using
     End Sub
 
+    ''' <summary>The widget editor given no widget edits a new one: the typed name is in it after OK.</summary>
+    <Fact>
+    Public Sub WidgetEditorWithoutAWidgetWritesIntoItsNewWidget()
+        ' An error report, if any, is closed.
+        Dim Answer As New Timer With {.Interval = 200}
+        AddHandler Answer.Tick, Sub() Application.OpenForms.Cast(Of Form).ToList().ForEach(Sub(f) f.Close())
+        Answer.Start()
+        Dim W As New JalneVan.UI.Forms.Widget With {.FBObject = Nothing}
+        W.Controls.Find("txtWidgetName", True)(0).Text = "Clock"
+        W.Controls.Find("txtWidgetTitle", True)(0).Text = "Time"
+        Dim Result As DialogResult = W.FBObjectUpdate()
+        Answer.Stop()
+        Assert.Equal(DialogResult.OK, Result)
+        Assert.Equal("Clock", CType(W.FBObject, JalneVan.Widget).Name)
+    End Sub
+
 End Class
