@@ -248,6 +248,7 @@ Partial Public Class frmCombineTemplateSetup
         Dim frm As New frmPreviewText
         frm.PreviewText = iz.ScriptText
         If frm.ShowDialog() = DialogResult.OK Then iz.ScriptText = frm.txtPreviewText.Text
+        frm.Dispose()
     End Sub
 
     ''' <summary>The next words chosen on the document become this row's zone, its keyword unchanged.</summary>
