@@ -3752,13 +3752,14 @@ Public Class Document
             license.SetLicense(oStream3)
             Dim data2 As New MemoryStream(BinaryData)
             Dim tmpPdfPath As String = System.IO.Path.GetTempFileName
+            Dim sw As Aspose.Pdf.Facades.PdfConverter = Nothing
             Try
 
               ' The PDF is converted from a temporary copy on disk. Both temp files are deleted in
               ' Finally, whether or not the conversion succeeds.
               SaveToDisk(tmpPdfPath)
 
-              Dim sw As New Aspose.Pdf.Facades.PdfConverter
+              sw = New Aspose.Pdf.Facades.PdfConverter
               sw.Resolution = New Aspose.Pdf.Devices.Resolution(Resolution)
               sw.BindPdf(tmpPdfPath)
               sw.DoConvert()
@@ -3774,6 +3775,7 @@ Public Class Document
               doc.Path = String.Empty
               System.IO.File.Delete(tmpFile)
             Catch ex As Exception
+              If Not sw Is Nothing Then sw.Close()
               Throw New JalneVan.FBException(JalneVan.FBEnumerations.ErrorCodes.Error_None, ex)
             Finally
               System.IO.File.Delete(tmpFile)
