@@ -120,15 +120,14 @@ Namespace Viewers
 #Region " Declarations "
 
         ''' <summary>
-        ''' One instance per viewer, unlike the Shared FocusedCascadeCombo below.
+        ''' One instance per viewer, like FocusedCascadeCombo below.
         ''' </summary>
         Private LItemAppliedGroup As Group 'Instance Variable
         ''' <summary>
-        ''' Shared, so there is one slot for every DocumentViewer in the process. With two viewers
-        ''' open, whichever sets it last wins, and each one reads what the other stored. The
+        ''' Belongs to this viewer, so its cascade timer searches only this viewer's combo. The
         ''' reference also keeps that ComboBox reachable until it is replaced or set to Nothing.
         ''' </summary>
-        Private Shared FocusedCascadeCombo As ComboBox 'Shared Function help to track viewer's focused combobox
+        Private FocusedCascadeCombo As ComboBox 'Helps track this viewer's focused combobox
 
         ' Holds information about file delete right on current document viewer user
         Private m_HasFileDeleteRight As Boolean
