@@ -70,4 +70,69 @@ Public Class CoreTests
         Assert.Equal("15-01-2024", JalneVan.FBFunctions.GetDateForServerTimeZone(Nothing, At, Nothing, False, "dd-mm-yyyy", "0"))
     End Sub
 
+    Private Shared Function Member(owner As Object, name As String) As Object
+        Return owner.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(owner)
+    End Function
+
+    <Fact>
+    Public Sub EditorUpdateSkipsAnEditControlWithNoProperty()
+        Using Panel As New JalneVan.UI.Forms.BaseControl()
+            Panel.Controls.Add(New JalneVan.UI.Forms.FBTextBox())
+            Panel.FBObjectUpdate()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FieldOrderDownSwapsTheListedFieldsPastAnUnnamedOne()
+        Dim Fields As New JalneVan.FieldCollection
+        Fields.Add(New JalneVan.Field With {.Name = "", .Number = 1, .Order = 1})
+        Fields.Add(New JalneVan.Field With {.Name = "A", .Number = 2, .Order = 2})
+        Fields.Add(New JalneVan.Field With {.Name = "B", .Number = 3, .Order = 3})
+        Using Frm As New JalneVan.UI.Forms.frmFieldDisplayOrder(Fields)
+            Frm.Show()
+            CType(Member(Frm, "ListBox1"), System.Windows.Forms.ListBox).SelectedIndex = 0
+            CType(Member(Frm, "btnDown"), System.Windows.Forms.Button).PerformClick()
+            CType(Member(Frm, "btnOK"), System.Windows.Forms.Button).PerformClick()
+        End Using
+        Assert.Equal({"", "B", "A"}, Fields.Cast(Of JalneVan.Field).Select(Function(f) f.Name).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub NewLineItemLeavesTheDateTokenInTheFieldDefault()
+        Dim b As JalneVan.Business.Standard = SampleArchive.Login(SampleArchive.WritableCopy("jvcore"))
+        Dim p As JalneVan.Project = b.Projects(0)
+        p.Fields.Fill()
+        p.Files.Fill()
+        Dim Fld As JalneVan.Field = p.Fields(0)
+        Fld.Type = JalneVan.FBEnumerations.FieldType.DateField
+        Fld.DefaultValue = "$$DATE$$"
+        Using Frm As New JalneVan.UI.Forms.frmIndexing()
+            Frm.ShowData(b, p, p.Files(0), New JalneVan.FileRelation With {.ProjectID = p.ProjectID, .RelatedProjectID = p.ProjectID})
+            Dim NewFile = CType(GetType(JalneVan.UI.Forms.frmIndexing).GetMethod("CreateNewFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Frm, Nothing), JalneVan.File)
+            Assert.Equal(DateTime.Now.ToShortDateString(), NewFile.Field(Fld.Number))
+        End Using
+        Assert.Equal("$$DATE$$", Fld.DefaultValue)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsOkWithSeparatorsOffSavesTheListedDivider()
+        Dim b As JalneVan.Business.Standard = SampleArchive.Login(SampleArchive.WritableCopy("jvcore"))
+        Dim p As JalneVan.Project = b.Projects(0)
+        p.EnableSeparators = False
+        b.SaveObjectItem(New JalneVan.Divider("Invoices") With {.ProjectID = p.ProjectID})
+        Using Frm As New JalneVan.UI.Forms.frmOptions With {.CurrentProject = p}
+            Frm.Show()
+            CType(Member(Frm, "btnOk"), System.Windows.Forms.Button).PerformClick()
+        End Using
+        Assert.Equal("Invoices", p.ExtendedProperties.FindExtendedProperty("FB_DefaultDividerUnMatchedDocuments").PropertyValue)
+    End Sub
+
+    <Fact>
+    Public Sub RunTestListsNoServerGroupWhereThereIsNone()
+        Using Frm As New JalneVan.WindowsUI.frmRunAutomationTests()
+            Frm.LoadServerGroupControl(LoggedIn())
+            Assert.Equal(0L, Frm.ServerGroupID)
+        End Using
+    End Sub
+
 End Class
