@@ -125,6 +125,7 @@ Namespace Viewers
                             Dim r As New Rectangle(w.Left * Factor, w.Top * Factor, w.Width * Factor, w.Height * Factor)
                             Dim sb As New SolidBrush(Color.FromArgb(150, Color.Green))
                             pe.Graphics.FillRectangle(sb, r)
+                            sb.Dispose()
                         Catch ex As Exception
                         End Try
                     Next
