@@ -170,7 +170,10 @@ Partial Public Class DocumentViewer
 #End Region
 #Region " TrackBar2 "
 
+    Private m_TrackBar2StartValue As Integer
+
     Private Sub TrackBar2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrackBar2.GotFocus
+        m_TrackBar2StartValue = Me.TrackBar2.Value
         SwitchViewerFocus(m_DocView2)
     End Sub
 
@@ -182,7 +185,7 @@ Partial Public Class DocumentViewer
         If Running Then Return
         Running = True
 
-        Static iLastValue As Integer = Me.TrackBar2.Value
+        Static iLastValue As Integer = m_TrackBar2StartValue
         If iLastValue > Me.TrackBar2.Value Then
             m_DocView2.ZoomIn()
         Else
