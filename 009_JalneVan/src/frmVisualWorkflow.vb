@@ -14,7 +14,7 @@ Public Class frmVisualWorkflow
         vwfWebBrowser.ScrollBarsEnabled = False
 
         ' Add any initialization after the InitializeComponent() call.
-        url = siteUrl & "LogOn.aspx?FBGUID=" & business.LoggedInUser.FBGUID & "&ReturnUrl=VisualWorkflow/" & routeItem.ID.ToString() & "?partial=false&includeJquery=true&includeJqueryUI=true"
+        url = siteUrl & "LogOn.aspx?FBGUID=" & business.LoggedInUser.FBGUID & "&ReturnUrl=" & System.Web.HttpUtility.UrlEncode("VisualWorkflow/" & routeItem.ID.ToString() & "?partial=false&includeJquery=true&includeJqueryUI=true")
         ' Loading begins in the constructor, before the form is shown.
         vwfWebBrowser.Navigate(url)
     End Sub
