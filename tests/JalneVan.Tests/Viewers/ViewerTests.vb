@@ -175,4 +175,22 @@ Public Class ViewerTests
         End Try
     End Sub
 
+    Private Shared Function Member(owner As Object, name As String) As Object
+        Return owner.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(owner)
+    End Function
+
+    ''' <summary>Two viewers open: closing one leaves the other's temp folder in place.</summary>
+    <Fact>
+    Public Sub ClosingOneViewerKeepsTheTempFolderOfAnother()
+        Dim first = OpenViewer(NewArchive())
+        Dim second = OpenViewer(NewArchive())
+        Try
+            Dim kept As String = CStr(Member(second.FullViewer.DocumentViewer.CurrentDocView, "m_TempFolder"))
+            first.Close()
+            Assert.True(Directory.Exists(kept))
+        Finally
+            second.Close()
+        End Try
+    End Sub
+
 End Class
