@@ -179,6 +179,17 @@ Public Class ViewerTests
         Return owner.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(owner)
     End Function
 
+    ''' <summary>Pumps messages until the current view has drawn its page, and returns the view.</summary>
+    Private Shared Function PageShown(frm As JalneVan.Viewers.Forms.frmMainViewer) As Object
+        Dim view As Object = frm.FullViewer.DocumentViewer.CurrentDocView
+        Dim until As Date = Now.AddSeconds(20)
+        Do While Now < until AndAlso CType(Friendly(view, "PictureBox1"), PictureBox).Image Is Nothing
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return view
+    End Function
+
     ''' <summary>Two viewers open: closing one leaves the other's temp folder in place.</summary>
     <Fact>
     Public Sub ClosingOneViewerKeepsTheTempFolderOfAnother()
@@ -190,6 +201,25 @@ Public Class ViewerTests
             Assert.True(Directory.Exists(kept))
         Finally
             second.Close()
+        End Try
+    End Sub
+
+    ''' <summary>View 2 has focus on the other file's page; back to one view, view 1's page is current.</summary>
+    <Fact>
+    Public Sub SingleViewMakesViewOnesDocumentCurrent()
+        Dim frm = OpenViewer(NewArchive("B-200"))
+        Try
+            PageShown(frm)
+            Dim dv As Object = frm.FullViewer.DocumentViewer
+            Dim shown As Long = dv.Document.DocumentID
+            Dim view2 As Object = Member(dv, "m_DocView2")
+            view2.Document = dv.Document.FindParent(JalneVan.FBEnumerations.ObjectType.Business).GetObjectItem(JalneVan.FBEnumerations.ObjectType.Document, If(shown = 7, 8L, 7L))
+            CType(Friendly(dv, "SplitView"), SplitContainer).Panel2Collapsed = False
+            dv.GetType().GetMethod("SwitchViewerFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dv, New Object() {view2})
+            dv.SplitScreenSingle()
+            Assert.Equal(shown, CLng(dv.Document.DocumentID))
+        Finally
+            frm.Close()
         End Try
     End Sub
 
