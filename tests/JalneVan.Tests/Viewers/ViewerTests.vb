@@ -223,4 +223,21 @@ Public Class ViewerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ScrollingTheWheelKeepsTheHorizontalScroll()
+        Dim frm = OpenViewer(NewArchive())
+        Try
+            Dim view As Object = PageShown(frm)
+            For i As Integer = 1 To 20
+                view.ZoomTo(1.3F)
+            Next
+            Dim panel = CType(Friendly(view, "ViewPanel"), Panel)
+            panel.AutoScrollPosition = New Point(100, 100)
+            view.ScrollDoc(-20)
+            Assert.Equal(-100, panel.AutoScrollPosition.X)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
 End Class
