@@ -240,4 +240,15 @@ Public Class ViewerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ZoomToReportsAZoomMade()
+        Dim frm = OpenViewer(NewArchive())
+        Try
+            Dim dv As Object = frm.FullViewer.DocumentViewer
+            Assert.True(CBool(dv.ZoomTo(1.1F)))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
 End Class
