@@ -251,4 +251,34 @@ Public Class ViewerTests
         End Try
     End Sub
 
+    ''' <summary>ProjectDesigner: removing field 1 of 1, 2, 3 (answering Yes) leaves 1 and 2.</summary>
+    <Fact>
+    Public Sub RemovingAFieldMovesTheLaterFieldsUp()
+        Dim prj As JalneVan.Project = SampleArchive.Login(NewArchive()).Projects(0)
+        prj.Fields.Fill()
+        prj.Fields.Add(New JalneVan.Field("B", 2))
+        prj.Fields.Add(New JalneVan.Field("C", 3))
+        Dim designer As New JalneVan.Viewers.Designers.ProjectDesigner With {.Project = prj}
+        Dim host As New Form
+        host.Controls.Add(designer)
+        host.Show()
+        designer.ShowData()
+        CType(Friendly(designer, "lvFields"), ListView).Items(0).Selected = True
+        Dim answering As New Timer With {.Interval = 100}
+        AddHandler answering.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms
+                    If f.Modal Then f.DialogResult = If(f.Text = "Remove Field", DialogResult.Yes, DialogResult.No) : Exit For
+                Next
+            End Sub
+        answering.Start()
+        Try
+            designer.GetType().GetMethod("btnFieldDelete_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(designer, New Object() {Nothing, EventArgs.Empty})
+            Assert.Equal({1, 2}, prj.Fields.Cast(Of JalneVan.Field).Where(Function(f) f.Name <> "Policy").Select(Function(f) CInt(f.Number)))
+        Finally
+            host.Close()
+            answering.Stop()
+        End Try
+    End Sub
+
 End Class
