@@ -87,9 +87,10 @@ Friend Class ctlGeneral
             bCheckQueuePrompt = False
         End If
         ' Unlike the other flags, this one defaults to "1", so a missing value turns conversion
-        ' on. If the whole Viewer key is missing, GetValue returns Nothing instead, and the flag
-        ' stays False.
+        ' on. If the whole Viewer key is missing, GetValue returns Nothing instead, which is
+        ' read as the default too.
         strValue = CStr(Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer", "Doc-ConvertCOLDToTIFF", "1"))
+        If String.IsNullOrEmpty(strValue) Then strValue = "1"
         If strValue = "1" Then
             bConvertCOLDToTIFF = True
         End If
