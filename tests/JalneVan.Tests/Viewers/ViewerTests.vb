@@ -39,7 +39,7 @@ Public Class ViewerTests
     End Function
 
     ''' <summary>Opens the archive the way 008 does and pumps messages until the viewer has drawn.</summary>
-    Private Shared Function OpenViewer(dir As String) As JalneVan.Viewers.Forms.frmMainViewer
+    Friend Shared Function OpenViewer(dir As String) As JalneVan.Viewers.Forms.frmMainViewer
         Dim biz = SampleArchive.Login(dir)
         biz.Projects(0).Fields.Fill()
         biz.Projects(0).Files.Fill()
