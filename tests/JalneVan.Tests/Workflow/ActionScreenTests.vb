@@ -97,4 +97,18 @@ Public Class ActionScreenTests
             Assert.Equal(1, frm.PerformanceOCR)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A user picker filter naming only the archive's one group, whose one member is picked without
+    ''' the dialog (as DocumentViewer.ShowPickList asks): the picked list keeps the business object.
+    ''' </summary>
+    <Fact>
+    Public Sub OneGroupWithOneMemberIsPickedWithItsBusiness()
+        Dim ctx As RoutingRuleContext = ArchiveContext()
+        Using picker As New JalneVan.Viewers.frmUserListPicker With {.FBBusiness = ctx.Business, .RouteStepTask = New RouteStepTask}
+            picker.GetListOption("G1")
+            Assert.True(picker.SkipPickList)
+            Assert.Same(ctx.Business, picker.PickedList.Business)
+        End Using
+    End Sub
 End Class
