@@ -108,4 +108,25 @@ Public Class MailAndUpdateTests
         Assert.Equal("/x", read(2).AppCommandLine)
     End Sub
 
+    ''' <summary>
+    ''' The report viewer plugin (ReportDocView): a report shown after another was closed is visible,
+    ''' and its text, non-ASCII included, is written back to the document unchanged.
+    ''' </summary>
+    <Fact>
+    Public Sub AReportShownAgainIsVisibleAndWrittenBackUnchanged()
+        Dim plugin = CType(Activator.CreateInstance(GetType(JalneVan.FBFunctions).Assembly.GetType("JalneVan.Viewers.ReportDocView")), JalneVan.Interfaces.iDocViewPlugin)
+        Dim data As Byte() = Text.Encoding.Default.GetBytes("Z" & ChrW(252) & "rich  1250.00" & vbCrLf)
+        Dim doc As New JalneVan.Document With {.BinaryData = data}
+        Using frm As New Form
+            frm.Controls.Add(CType(plugin, Control))
+            frm.Show()
+            plugin.ShowDocument(New JalneVan.Document With {.BinaryData = data})
+            plugin.CloseDocument()
+            plugin.ShowDocument(doc)
+            Assert.True(CType(plugin, Control).Controls.OfType(Of RichTextBox).Single().Visible)
+            plugin.UpdateDocument()
+            Assert.Equal(data, doc.BinaryData)
+        End Using
+    End Sub
+
 End Class
