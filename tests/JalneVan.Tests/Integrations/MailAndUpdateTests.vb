@@ -129,4 +129,20 @@ Public Class MailAndUpdateTests
         End Using
     End Sub
 
+    ''' <summary>A FullViewer moved into a panel of its form answers each key of the form once.</summary>
+    <Fact>
+    Public Sub AFullViewerMovedOnItsFormTakesEachKeyOnce()
+        Using frm As New Form
+            Dim viewer As New JalneVan.Viewers.FullViewer
+            Dim keys As Integer = 0
+            AddHandler viewer.FB_KeyDown, Sub(e) keys += 1
+            Dim pnl As New Panel
+            frm.Controls.Add(pnl)
+            frm.Controls.Add(viewer)
+            pnl.Controls.Add(viewer)
+            GetType(Form).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {New KeyEventArgs(Windows.Forms.Keys.F12)})
+            Assert.Equal(1, keys)
+        End Using
+    End Sub
+
 End Class
