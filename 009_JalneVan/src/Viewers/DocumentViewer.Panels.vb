@@ -235,8 +235,8 @@ Namespace Viewers
 
 
             Catch ex As Exception
-                ' The message is shown only when the control has no window handle.
-                If Not Me.IsHandleCreated() Then
+                ' The message is shown only once the control has its window handle.
+                If Me.IsHandleCreated() Then
                     MessageBox.Show(My.Resources.Document_Viewer_String125)
                 End If
             End Try
