@@ -32,10 +32,11 @@ Namespace Viewers
 
             '.Initialize ConvertCOLDToTIFF
             m_ConvertCOLDToTIFF = False
-            ' The default passed is "1", so a missing value turns the conversion on. The False
-            ' assigned above holds only when something other than "1" is stored or the key is
-            ' absent.
+            ' The default passed is "1", so a missing value turns the conversion on, as does an
+            ' absent key. The False assigned above holds only when something other than "1" is
+            ' stored.
             strTemp = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer", "Doc-ConvertCOLDToTIFF", "1"))
+            If String.IsNullOrEmpty(strTemp) Then strTemp = "1"
             If strTemp = "1" Then m_ConvertCOLDToTIFF = True
 
             '.Initialize ZoomBar
