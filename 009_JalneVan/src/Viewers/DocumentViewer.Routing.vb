@@ -241,6 +241,7 @@ Namespace Viewers
 
             Dim p As New frmPrompt
             If p.GetListOption(CType(m_Project.Routes, BaseCollection), rt, My.Resources.Document_Viewer_String98) = DialogResult.Cancel Then 'Please select a Route:
+                p.Dispose()
                 ShowToolbars()
                 Exit Sub
             Else
@@ -250,6 +251,7 @@ Namespace Viewers
             Dim Notes As String = String.Empty
             p = New frmPrompt
             If p.GetNotes(Notes, My.Resources.Document_Viewer_String94) = DialogResult.Cancel Then 'Please Provide Some Notes:
+                p.Dispose()
                 ShowToolbars()
                 Exit Sub
             Else
@@ -324,6 +326,7 @@ Namespace Viewers
             Dim p As New frmPrompt
 
             If p.GetListOption(CType(m_FBBusiness.Users, BaseCollection), NewUser, My.Resources.Document_Viewer_String89) = DialogResult.Cancel Then 'Please select a User:
+                p.Dispose()
                 ShowToolbars()
                 Exit Sub
             Else
@@ -333,6 +336,7 @@ Namespace Viewers
             Dim Notes As String = String.Empty
             p = New frmPrompt
             If p.GetNotes(Notes, My.Resources.Document_Viewer_String99) = DialogResult.Cancel Then 'Please Describe The Purpose Of Routing This Document:
+                p.Dispose()
                 ShowToolbars()
                 Exit Sub
             Else
