@@ -324,7 +324,7 @@ Namespace Viewers
                     End If
                 End If
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message)
             End Try
         End Sub
 
