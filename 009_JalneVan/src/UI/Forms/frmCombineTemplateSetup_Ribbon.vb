@@ -47,13 +47,10 @@ Partial Public Class frmCombineTemplateSetup
             Try
                 'Load Word Document From local file into Document object
                 wordDoc = New Aspose.Words.Document(wordStream)
-                Dim SaveOptions As ImageSaveOptions
-                For i As Integer = 0 To wordDoc.PageCount - 1
-                    SaveOptions = New ImageSaveOptions(SaveFormat.Tiff)
-                    SaveOptions.Resolution = 160.0F
-                    SaveOptions.PageIndex = i
-                    If i = 0 Then wordDoc.Save(TiffFile, SaveOptions)
-                Next
+                ' One save from page 0 writes every page into the TIFF.
+                Dim SaveOptions As New ImageSaveOptions(SaveFormat.Tiff)
+                SaveOptions.Resolution = 160.0F
+                wordDoc.Save(TiffFile, SaveOptions)
             Catch ex As Exception
                 Throw New Exception(My.Resources.Aspose_ConversionError)
             End Try
