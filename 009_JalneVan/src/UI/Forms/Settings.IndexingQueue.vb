@@ -129,35 +129,33 @@ Namespace UI.Forms
             If Not MyControl.Settings.Filled Then
                 MyControl.Settings.Fill()
             End If
-            If MyControl.Settings.Filled Then
-                oSetting = MyControl.Settings
-                If Not String.IsNullOrEmpty(oSetting.GetPropertyValue("IndexingQueueConversion")) Then
-                    ' 1 = keep original, 2 = convert to TIFF. Any other positive value leaves both
-                    ' unchecked but enabled. Zero or less clears and disables both. Non-numeric
-                    ' text throws.
-                    Dim retMaintainSetting As Integer = Convert.ToInt32(oSetting.GetPropertyValue("IndexingQueueConversion"))
-                    If retMaintainSetting > 0 Then
-                        If retMaintainSetting = 1 Then
-                            rbMaintainOriginal.Checked = True
-                        Else
-                            rbMaintainOriginal.Checked = False
-                        End If
+            oSetting = MyControl.Settings
+            If Not String.IsNullOrEmpty(oSetting.GetPropertyValue("IndexingQueueConversion")) Then
+                ' 1 = keep original, 2 = convert to TIFF. Any other positive value leaves both
+                ' unchecked but enabled. Zero or less clears and disables both. Non-numeric
+                ' text throws.
+                Dim retMaintainSetting As Integer = Convert.ToInt32(oSetting.GetPropertyValue("IndexingQueueConversion"))
+                If retMaintainSetting > 0 Then
+                    If retMaintainSetting = 1 Then
+                        rbMaintainOriginal.Checked = True
+                    Else
+                        rbMaintainOriginal.Checked = False
+                    End If
 
-                        If retMaintainSetting = 2 Then
-                            rbMaintainAsTiff.Checked = True
-                        Else
-                            rbMaintainAsTiff.Checked = False
-                        End If
-
-                        rbMaintainOriginal.Enabled = True
-                        rbMaintainAsTiff.Enabled = True
+                    If retMaintainSetting = 2 Then
+                        rbMaintainAsTiff.Checked = True
                     Else
                         rbMaintainAsTiff.Checked = False
-                        rbMaintainOriginal.Checked = False
-
-                        rbMaintainOriginal.Enabled = False
-                        rbMaintainAsTiff.Enabled = False
                     End If
+
+                    rbMaintainOriginal.Enabled = True
+                    rbMaintainAsTiff.Enabled = True
+                Else
+                    rbMaintainAsTiff.Checked = False
+                    rbMaintainOriginal.Checked = False
+
+                    rbMaintainOriginal.Enabled = False
+                    rbMaintainAsTiff.Enabled = False
                 End If
             End If
 

@@ -533,10 +533,8 @@ Partial Public Class Settings
         Dim settings As SettingCollection
         If Not MyControl.Settings.Filled Then
             MyControl.Settings.Fill()
-            settings = MyControl.Settings
-        Else
-            settings = MyControl.Settings
         End If
+        settings = MyControl.Settings
         If Not String.IsNullOrEmpty(settings.GetPropertyValue("ActivityAuditLevel")) Then
             ' A non-numeric stored value makes Convert.ToInt32 throw. A value outside the
             ' track bar's Minimum to Maximum makes the Value assignment throw.
