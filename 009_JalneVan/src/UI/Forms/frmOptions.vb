@@ -109,41 +109,40 @@ Public Class frmOptions
             lblDefaultSeparator.Visible = False
             cmdDefaultSeparators.Visible = False
         End If
-        If True Then ' Dividers are bound whether or not separators are on, as OK always saves the divider.
-            CurrentProject.Dividers.Fill()
-            CurrentProject.ExtendedProperties.Fill()
+        ' Dividers are bound whether or not separators are on, as OK always saves the divider.
+        CurrentProject.Dividers.Fill()
+        CurrentProject.ExtendedProperties.Fill()
 
-            'add an a value for default divider that is not part of the project
-            If CurrentProject.ExtendedProperties.Count > 0 Then
-                Dim defaultSeparator As ExtendedProperty = CurrentProject.ExtendedProperties.FindExtendedProperty("FB_DefaultDividerUnMatchedDocuments")
-                defaultSeparator = CurrentProject.ExtendedProperties.FindExtendedProperty("FB_DefaultDividerUnMatchedDocuments")
-                If Not defaultSeparator Is Nothing Then
-                    Dim sep As New JalneVan.Divider(defaultSeparator.PropertyValue)
-                    CurrentProject.Dividers.Add(sep)
-                    currentDefaultSeparator = defaultSeparator.PropertyValue
-                End If
+        'add an a value for default divider that is not part of the project
+        If CurrentProject.ExtendedProperties.Count > 0 Then
+            Dim defaultSeparator As ExtendedProperty = CurrentProject.ExtendedProperties.FindExtendedProperty("FB_DefaultDividerUnMatchedDocuments")
+            defaultSeparator = CurrentProject.ExtendedProperties.FindExtendedProperty("FB_DefaultDividerUnMatchedDocuments")
+            If Not defaultSeparator Is Nothing Then
+                Dim sep As New JalneVan.Divider(defaultSeparator.PropertyValue)
+                CurrentProject.Dividers.Add(sep)
+                currentDefaultSeparator = defaultSeparator.PropertyValue
             End If
-
-            cmbDefaultDividers.DisplayMember = "Name"
-            cmbDefaultDividers.ValueMember = "Name"
-            cmbDefaultDividers.DataSource = CurrentProject.Dividers
-
-
-            ' The divider's style follows the same manual separator entry setting as the separator
-            ' list.
-            If CurrentProject.EnableManualSeparatorEntry Then
-                cmbDefaultDividers.DropDownStyle = ComboBoxStyle.DropDown
-                If Not String.IsNullOrEmpty(currentDefaultSeparator) Then
-                    cmbDefaultDividers.Text = currentDefaultSeparator
-                End If
-            Else
-                cmbDefaultDividers.DropDownStyle = ComboBoxStyle.DropDownList
-                If Not String.IsNullOrEmpty(currentDefaultSeparator) Then
-                    cmbDefaultDividers.SelectedValue = currentDefaultSeparator
-                End If
-            End If
-
         End If
+
+        cmbDefaultDividers.DisplayMember = "Name"
+        cmbDefaultDividers.ValueMember = "Name"
+        cmbDefaultDividers.DataSource = CurrentProject.Dividers
+
+
+        ' The divider's style follows the same manual separator entry setting as the separator
+        ' list.
+        If CurrentProject.EnableManualSeparatorEntry Then
+            cmbDefaultDividers.DropDownStyle = ComboBoxStyle.DropDown
+            If Not String.IsNullOrEmpty(currentDefaultSeparator) Then
+                cmbDefaultDividers.Text = currentDefaultSeparator
+            End If
+        Else
+            cmbDefaultDividers.DropDownStyle = ComboBoxStyle.DropDownList
+            If Not String.IsNullOrEmpty(currentDefaultSeparator) Then
+                cmbDefaultDividers.SelectedValue = currentDefaultSeparator
+            End If
+        End If
+
     End Sub
 
 End Class
