@@ -409,21 +409,17 @@ Namespace Viewers
                 rn.Filter.DocumentID = m_Document.DocumentID
                 rn.Fill()
 
-                If rn.CountActive > 0 Then
-                    ' The label stores the ID that the approve and dismiss buttons read back with
-                    ' Convert.ToInt64. The value -1 is stored when no notification is active.
-                    lblRecordNotificationID.Text = -1
-                    For Each n As RecordNotification In rn
-                        If n.Status <> FBEnumerations.RecordNotificationStatus.InActive Then
-                            lblRecordNotificationID.Text = n.RecordNotificationID
-                            Exit For
-                        End If
-                    Next
-                    pnlRecordNotification.Visible = lblRecordNotificationID.Text <> "-1"
-                Else
-                    lblRecordNotificationID.Text = -1
-                    pnlRecordNotification.Visible = False
-                End If
+                ' The label stores the ID that the approve and dismiss buttons read back with
+                ' Convert.ToInt64. The value -1 is stored when no notification is active.
+                Dim ActiveID As Long = -1
+                For Each n As RecordNotification In rn
+                    If n.Status <> FBEnumerations.RecordNotificationStatus.InActive Then
+                        ActiveID = n.RecordNotificationID
+                        Exit For
+                    End If
+                Next
+                lblRecordNotificationID.Text = ActiveID
+                pnlRecordNotification.Visible = ActiveID <> -1
             Else
                 pnlRecordNotification.Visible = False
 
