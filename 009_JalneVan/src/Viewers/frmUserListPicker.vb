@@ -488,7 +488,7 @@ Public Class frmUserListPicker
                     With m_FBBusiness.LoggedInUser.ExtendedProperties
                         Dim TempProperty As ExtendedProperty
                         If .Count > 0 Then
-                            TempProperty = m_FBBusiness.LoggedInUser.ExtendedProperties(0)
+                            TempProperty = .Item(0)
                         Else
                             TempProperty = .AddNew
                         End If
