@@ -410,12 +410,11 @@ Partial Public Class ExchangeMailboxImportUC
             Dim frmTests As New frmRunTests
             frmTests.Show()
             Dim lvItem As ListViewItem
-            ' This client is replaced inside the Try, so a bad server name or port is reported on
+            ' This client is created inside the Try, so a bad server name or port is reported on
             ' the "Connect to mail" row rather than as an unhandled error.
-            Dim POPClient As New Aspose.Email.Clients.Pop3.Pop3Client
+            Dim POPClient As Aspose.Email.Clients.Pop3.Pop3Client = Nothing
             lvItem = frmTests.ListView1.Items.Add("Connect to mail", "Question")
             Try
-                POPClient.Dispose()
                 POPClient = New Aspose.Email.Clients.Pop3.Pop3Client(txtPOPOMailServer.Text, txtPOPOUserName.Text, txtPOPOPassword.Text)
                 POPClient.Port = Convert.ToInt32(txtPOPOPort.Text)
                 If chkPOPOSSL.Checked Then
@@ -424,7 +423,7 @@ Partial Public Class ExchangeMailboxImportUC
             Catch ex As Exception
                 lvItem.SubItems.Add(ex.Message)
                 lvItem.ImageKey = "Fail"
-                POPClient.Dispose()
+                If POPClient IsNot Nothing Then POPClient.Dispose()
                 Exit Sub
             End Try
             lvItem.SubItems.Add("Passed")

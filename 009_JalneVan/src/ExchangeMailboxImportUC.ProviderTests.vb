@@ -294,10 +294,9 @@ Partial Public Class ExchangeMailboxImportUC
         Dim frm As New frmRunTests
         frm.Show()
 
-        Dim popClient As New Aspose.Email.Clients.Pop3.Pop3Client
+        Dim popClient As Aspose.Email.Clients.Pop3.Pop3Client = Nothing
         Dim itm As ListViewItem = frm.ListView1.Items.Add("Connect to mail", "Question")
         Try
-            popClient.Dispose()
             popClient = New Aspose.Email.Clients.Pop3.Pop3Client(txtPOPMailServer.Text, txtPOPUserName.Text, txtPOPPassword.Text)
             popClient.Port = 995
             If chkPOPSSL.Checked = True Then
@@ -306,7 +305,7 @@ Partial Public Class ExchangeMailboxImportUC
         Catch ex As Exception
             itm.SubItems.Add(ex.Message)
             itm.ImageKey = "Fail"
-            popClient.Dispose()
+            If popClient IsNot Nothing Then popClient.Dispose()
             Exit Sub
         End Try
 
