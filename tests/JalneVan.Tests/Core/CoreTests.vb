@@ -70,10 +70,6 @@ Public Class CoreTests
         Assert.Equal("15-01-2024", JalneVan.FBFunctions.GetDateForServerTimeZone(Nothing, At, Nothing, False, "dd-mm-yyyy", "0"))
     End Sub
 
-    Private Shared Function Member(owner As Object, name As String) As Object
-        Return owner.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(owner)
-    End Function
-
     <Fact>
     Public Sub EditorUpdateSkipsAnEditControlWithNoProperty()
         Using Panel As New JalneVan.UI.Forms.BaseControl()
@@ -90,9 +86,9 @@ Public Class CoreTests
         Fields.Add(New JalneVan.Field With {.Name = "B", .Number = 3, .Order = 3})
         Using Frm As New JalneVan.UI.Forms.frmFieldDisplayOrder(Fields)
             Frm.Show()
-            CType(Member(Frm, "ListBox1"), System.Windows.Forms.ListBox).SelectedIndex = 0
-            CType(Member(Frm, "btnDown"), System.Windows.Forms.Button).PerformClick()
-            CType(Member(Frm, "btnOK"), System.Windows.Forms.Button).PerformClick()
+            CType(ViewerTests.Friendly(Frm, "ListBox1"), System.Windows.Forms.ListBox).SelectedIndex = 0
+            CType(ViewerTests.Friendly(Frm, "btnDown"), System.Windows.Forms.Button).PerformClick()
+            CType(ViewerTests.Friendly(Frm, "btnOK"), System.Windows.Forms.Button).PerformClick()
         End Using
         Assert.Equal({"", "B", "A"}, Fields.Cast(Of JalneVan.Field).Select(Function(f) f.Name).ToArray())
     End Sub
@@ -122,7 +118,7 @@ Public Class CoreTests
         b.SaveObjectItem(New JalneVan.Divider("Invoices") With {.ProjectID = p.ProjectID})
         Using Frm As New JalneVan.UI.Forms.frmOptions With {.CurrentProject = p}
             Frm.Show()
-            CType(Member(Frm, "btnOk"), System.Windows.Forms.Button).PerformClick()
+            CType(ViewerTests.Friendly(Frm, "btnOk"), System.Windows.Forms.Button).PerformClick()
         End Using
         Assert.Equal("Invoices", p.ExtendedProperties.FindExtendedProperty("FB_DefaultDividerUnMatchedDocuments").PropertyValue)
     End Sub

@@ -112,7 +112,7 @@ Public Class ViewerTests
         End Try
     End Sub
 
-    Private Shared Function Friendly(owner As Object, name As String) As Object
+    Friend Shared Function Friendly(owner As Object, name As String) As Object
         Return owner.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(owner)
     End Function
 
