@@ -36,7 +36,9 @@ Imports JalneVan.Interfaces.Viewers
         ' If the OLETypes key does not exist, OpenSubKey returns Nothing and GetValueNames throws.
         ' The empty catch then leaves OLEValues as Nothing, so the list stays empty.
         Try
-            OLEValues = Registry.CurrentUser.OpenSubKey("Software\JalneVan\OLETypes").GetValueNames
+            Using oleKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\JalneVan\OLETypes")
+                OLEValues = oleKey.GetValueNames
+            End Using
         Catch ex As Exception
 
         End Try
@@ -75,15 +77,20 @@ Imports JalneVan.Interfaces.Viewers
         '
         Dim OLEValues() As String
         OLEValues = Nothing
-        OLEValues = Registry.CurrentUser.OpenSubKey("Software\JalneVan\OLETypes").GetValueNames
+        Using oleKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\JalneVan\OLETypes")
+            If oleKey IsNot Nothing Then OLEValues = oleKey.GetValueNames
+        End Using
+        If OLEValues Is Nothing Then Return True
         For Each strVal As String In OLEValues
             Dim strData As String = ""
             strData = CStr(Registry.GetValue("HKEY_CURRENT_USER\Software\JalneVan\OLETypes", strVal, ""))
             If strData <> "" Then
-                If lstOLE.Items.Contains(strVal) = False Then
+                If lstOLE.Items.Contains(strVal.ToUpper()) = False Then
                     ' This handle is opened writable because the one used for GetValueNames is
                     ' read-only. Passing False means a value that is already gone raises no error.
-                    Registry.CurrentUser.OpenSubKey("Software\JalneVan\OLETypes", True).DeleteValue(strVal, False)
+                    Using writeKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\JalneVan\OLETypes", True)
+                        writeKey.DeleteValue(strVal, False)
+                    End Using
                 End If
             End If
         Next
