@@ -49,6 +49,7 @@ Public Class ctlPDFExport
         If (PDFExport = "0") Then radExportPDFNone.Checked = True Else If (PDFExport = "1") Then radExportPDFPrompt.Checked = True Else If (PDFExport = "2") Then radExportPDFAutomatic.Checked = True
         ' Scans use only "0" for no conversion and "1" for save as PDF.
         If (ScanPDF = "0") Then radScanToPDFNone.Checked = True Else If (ScanPDF = "1") Then radScanToPDFConvert.Checked = True
+        Return True
     End Function
 
     Public Function SaveSettings() As Boolean Implements iViewerSettings.SaveSettings
@@ -65,6 +66,7 @@ Public Class ctlPDFExport
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer", "Doc-PDFExport", PDFExport)
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer", "Doc-PDFEmail", PDFEmail)
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer", "Doc-PDFScan", ScanPDF)
+        Return True
     End Function
 
     Public Function SecurityBypass(Business As JalneVan.Business.Standard, AppliedGroup As JalneVan.Group) As Boolean Implements iViewerSettings.SecurityBypass
