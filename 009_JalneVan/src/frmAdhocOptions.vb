@@ -24,5 +24,6 @@ Public Class frmAdhocOptions
         DateTimePicker1.MaxDate = Date.Parse("2100-12-31")
         ' Value is set after the range because a value outside MinDate/MaxDate throws.
         DateTimePicker1.Value = Date.Now
+        DateTimePicker1.Enabled = chkDueDate.Checked
     End Sub
 End Class
