@@ -81,6 +81,7 @@ Public Class frmAutomationProcessSchedule
         ' iCalendar keeps its previous value when the schedule fails validation.
         If Not EditSchedTaskUC1.Validate() Then
             Me.Cursor = Cursors.Default
+            Me.DialogResult = DialogResult.None
         Else
             m_iCalendar = EditSchedTaskUC1.iCalendarText.Text
         End If
