@@ -174,6 +174,7 @@ Public Class frmAutomationProcessSetup
         ' iCalendar keeps its previous value when the schedule fails validation.
         If Not EditSchedTaskUC1.Validate() Then
             Me.Cursor = Cursors.Default
+            Me.DialogResult = Windows.Forms.DialogResult.None
         Else
             m_iCalendar = EditSchedTaskUC1.iCalendarText.Text
         End If
