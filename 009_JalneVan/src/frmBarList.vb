@@ -27,6 +27,7 @@ Public Class frmBarList
                 For Each value As String In StringCollection
                     bitMap = barCreator.GetBarcode(value)
                     bitMap.Save(m_tempPath & "\JalneVanBarList_GIF" & m_inc.ToString & ".GIF", Drawing.Imaging.ImageFormat.Gif)
+                    bitMap.Dispose()
                     m_inc += 1
                 Next
 
@@ -72,7 +73,11 @@ Public Class frmBarList
             For Each dinfo As System.IO.DirectoryInfo In di.GetDirectories
                 clearTemps(dinfo.FullName)
             Next
-            System.IO.Directory.Delete(dirpath)
+            Try
+                System.IO.Directory.Delete(dirpath)
+            Catch ex As Exception
+
+            End Try
         End If
     End Sub
 
@@ -89,7 +94,7 @@ Public Class frmBarList
         Try
             web_barList.ShowPrintDialog()
         Catch ex As Exception
-
+            MessageBox.Show(ex.ToString)
         End Try
     End Sub
 End Class
