@@ -202,7 +202,7 @@ Public Class frmConnectionSettings
                 tmpDC.DateBlankValue = CDate(IIf(IsDate(txtDateBlankValue.Text), txtDateBlankValue.Text, "1/1/1990"))
 
                 ' set rel name
-                tmpDC.RelName = m_DCRelName
+                tmpDC.RelName = Me.txtRelationsName.Text
 
             Catch ex As Exception
                 ' Any failure while reading the controls discards the whole result.
@@ -308,7 +308,9 @@ Public Class frmConnectionSettings
                 m_SkipNameChanges = False
 
             Catch ex As Exception
-
+                m_SkipNameChanges = False
+                MessageBox.Show("The settings of the selected related project could not be loaded.", "Invalid Setting", MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                Me.cmbRelatedProj.SelectedIndex = -1
             End Try
         End If
 
@@ -729,52 +731,53 @@ Public Class frmConnectionSettings
     Private Sub btnCreateProject_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateProject.Click
 
         ' display the dialog
-        Dim dlg As diagNewProj = New diagNewProj()
-        If (dlg.ShowDialog() = DialogResult.OK) Then
+        Using dlg As diagNewProj = New diagNewProj()
+            If (dlg.ShowDialog() = DialogResult.OK) Then
 
-            Try
-                Dim prjNew As JalneVan.Project = New JalneVan.Project
-                prjNew.Name = dlg.txtProjName.Text
-                prjNew.Hidden = dlg.chkHidden.Checked
+                Try
+                    Dim prjNew As JalneVan.Project = New JalneVan.Project
+                    prjNew.Name = dlg.txtProjName.Text
+                    prjNew.Hidden = dlg.chkHidden.Checked
 
-                ' Add our project to the biz
-                m_Biz.Projects.Add(prjNew)
+                    ' Add our project to the biz
+                    m_Biz.Projects.Add(prjNew)
 
-                ' Save our project to the server
-                Dim prjID As Long = prjNew.Save
+                    ' Save our project to the server
+                    Dim prjID As Long = prjNew.Save
 
-                ' Now add the fields
-                For i As Integer = 0 To 2
-                    ' Manually add the column names from the first name to the second name
-                    Dim fldNew As New JalneVan.Field
-                    fldNew.Type = JalneVan.FBEnumerations.FieldType.Text
-                    ' Each pass adds a pair of fields. For i = 1, the numbers are 3 and 4 and the
-                    ' names are VALUE_1_1 and VALUE_1_2, so the loop gives numbers 1 to 6.
-                    fldNew.Number = (i * 2) + 1
-                    fldNew.Name = String.Format("VALUE_{0}_{1}", i, 1)
-                    prjNew.Fields.Add(fldNew)
-                    fldNew.Save()
+                    ' Now add the fields
+                    For i As Integer = 0 To 2
+                        ' Manually add the column names from the first name to the second name
+                        Dim fldNew As New JalneVan.Field
+                        fldNew.Type = JalneVan.FBEnumerations.FieldType.Text
+                        ' Each pass adds a pair of fields. For i = 1, the numbers are 3 and 4 and the
+                        ' names are VALUE_1_1 and VALUE_1_2, so the loop gives numbers 1 to 6.
+                        fldNew.Number = (i * 2) + 1
+                        fldNew.Name = String.Format("VALUE_{0}_{1}", i, 1)
+                        prjNew.Fields.Add(fldNew)
+                        fldNew.Save()
 
-                    fldNew = New JalneVan.Field
-                    fldNew.Type = JalneVan.FBEnumerations.FieldType.Text
-                    fldNew.Number = (i * 2) + 2
-                    fldNew.Name = String.Format("VALUE_{0}_{1}", i, 2)
-                    prjNew.Fields.Add(fldNew)
-                    fldNew.Save()
-                Next
+                        fldNew = New JalneVan.Field
+                        fldNew.Type = JalneVan.FBEnumerations.FieldType.Text
+                        fldNew.Number = (i * 2) + 2
+                        fldNew.Name = String.Format("VALUE_{0}_{1}", i, 2)
+                        prjNew.Fields.Add(fldNew)
+                        fldNew.Save()
+                    Next
 
-                ' Now get the project and add it to the ComboBox
-                prjNew = CType(Me.m_Biz.GetObjectItem(JalneVan.FBEnumerations.ObjectType.Project, prjID), JalneVan.Project)
-                cmbRelatedProj.Items.Add(prjNew)
-                cmbLinkerProject.Items.Add(prjNew)
-                cmbLinkerProject.SelectedItem = prjNew
+                    ' Now get the project and add it to the ComboBox
+                    prjNew = CType(Me.m_Biz.GetObjectItem(JalneVan.FBEnumerations.ObjectType.Project, prjID), JalneVan.Project)
+                    cmbRelatedProj.Items.Add(prjNew)
+                    cmbLinkerProject.Items.Add(prjNew)
+                    cmbLinkerProject.SelectedItem = prjNew
 
 
-            Catch ex As Exception
-                MessageBox.Show(My.Resources.RelatedDocs_Error_CouldNotCreateProject & ex.Message, My.Resources.Settings_String22, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            End Try
+                Catch ex As Exception
+                    MessageBox.Show(My.Resources.RelatedDocs_Error_CouldNotCreateProject & ex.Message, My.Resources.Settings_String22, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
 
-        End If
+            End If
+        End Using
 
     End Sub
 
@@ -866,8 +869,8 @@ Public Class frmConnectionSettings
 #End Region
 
     ''' <summary>
-    ''' Only edits made while m_SkipNameChanges is False reach m_DCRelName, which the DocConnection
-    ''' getter stores as RelName.
+    ''' Only edits made while m_SkipNameChanges is False reach m_DCRelName. The DocConnection
+    ''' getter stores the text of txtRelationsName as RelName.
     ''' </summary>
     Private Sub txtRelationsName_TextChanged(sender As Object, e As EventArgs) Handles txtRelationsName.TextChanged
         If Not Me.m_SkipNameChanges Then
