@@ -155,8 +155,8 @@ Public Class frmDocumentsInProcess
         '1. get the step that there going to move it too...
         Dim pRoute As Base = New Route
         pRoute.ViewerContext = Core.Models.Enums.ViewerContextType.Security
-        ' objpromptb is disposed only after a choice is made.
-        If objpromptb.GetListOption(m_Project.Routes, pRoute, My.Resources.Admin_Viewer_String216) = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
+        ' objpromptb is disposed whether or not a choice is made.
+        If objpromptb.GetListOption(m_Project.Routes, pRoute, My.Resources.Admin_Viewer_String216) = System.Windows.Forms.DialogResult.Cancel Then objpromptb.Dispose() : Exit Sub
 
         objpromptb.Dispose()
 
@@ -188,7 +188,9 @@ Public Class frmDocumentsInProcess
 
             pStep.ViewerContext = Core.Models.Enums.ViewerContextType.Security
 
-            If objPrompt.GetListOption(psteps, pStep, "Please Select a Process Step") = DialogResult.Cancel Then Exit Sub
+            If objPrompt.GetListOption(psteps, pStep, "Please Select a Process Step") = DialogResult.Cancel Then objPrompt.Dispose() : Exit Sub
+
+            objPrompt.Dispose()
 
             If TypeOf (pStep) Is RouteStep Then
                 Dim pstepReal As RouteStep = CType(pStep, Global.JalneVan.RouteStep)
@@ -217,9 +219,11 @@ Public Class frmDocumentsInProcess
                 Catch ex As Exception
                     ' The loop stops at the first failure. Items already cancelled stay cancelled,
                     ' and the restart still runs for the pathways gathered so far.
+                    cc = disi.Distinct.Count
                     MessageBox.Show(String.Format(My.Resources.Admin_Viewer_String213, cc, step1.Name) + Environment.NewLine + "Error:" + ex.Message, My.Resources.Admin_Viewer_String215, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
+                cc = disi.Distinct.Count
                 Dim cc2 As Integer = 0
                 Try
                     'Foreach Pathway cancelled (now restart)
