@@ -7,6 +7,10 @@ Public Class frmIntegrationEditRESTEndpointPathParam
 
     Private Sub frmIntegrationEditRESTEndpointPathParam_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
+        If Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then
+            Return
+        End If
+
         ' Name holds the one-based position; with nothing selected this writes "0".
         Me.internalIntegrationParam.Name = String.Format("{0}", Me.cboOrder.SelectedIndex + 1)
         Me.internalIntegrationParam.Value = Me.txtDefault.Text
