@@ -49,11 +49,13 @@ Public Class frmSS_ValRange
 
         ' The target cell is the last one the pointer entered, because a right-click does not
         ' change the current cell.
+        If mouseLocation Is Nothing OrElse mouseLocation.RowIndex < 0 OrElse mouseLocation.ColumnIndex < 0 Then Exit Sub
         DataGridView1.Rows(mouseLocation.RowIndex).Cells(mouseLocation.ColumnIndex).Value = infinityTSItem.Text.ToString
     End Sub
 
     Private Sub neginfTSItem_Click(sender As Object, args As EventArgs) Handles neginfTSItem.Click
 
+        If mouseLocation Is Nothing OrElse mouseLocation.RowIndex < 0 OrElse mouseLocation.ColumnIndex < 0 Then Exit Sub
         DataGridView1.Rows(mouseLocation.RowIndex).Cells(mouseLocation.ColumnIndex).Value = neginfTSItem.Text.ToString
     End Sub
 
@@ -176,6 +178,7 @@ Public Class frmSS_ValRange
                 combo.DropDownStyle = ComboBoxStyle.DropDownList
             Else
                 Dim newtxt As TextBox = CType(e.Control, TextBox)
+                RemoveHandler newtxt.KeyPress, AddressOf TextBox_KeyPress
                 AddHandler newtxt.KeyPress, New KeyPressEventHandler(AddressOf TextBox_KeyPress)
             End If
         End If
