@@ -60,11 +60,11 @@ Public Class frmSearchResults
                             Finally
                                 pf = Nothing
                             End Try
-                            If p = 0 Then
-                                i.Text = val
-                            Else
-                                i.SubItems.Add(val)
-                            End If
+                        End If
+                        If p = 0 Then
+                            i.Text = val
+                        Else
+                            i.SubItems.Add(val)
                         End If
                         p += 1
                     ElseIf (f.Type = FBEnumerations.FieldType.Cascade) Then
