@@ -74,7 +74,7 @@ Public Class frmUseVariables
             Dim fromDate As String = clsFunctions.EvalDate(txtFrom.Text)
             Dim toDate As String = clsFunctions.EvalDate(txtTo.Text)
 
-            If Not fromDate.ToUpper.Equals("NOT A DATE") OrElse Not toDate.ToUpper.Equals("NOT A DATE") Then
+            If Not fromDate.ToUpper.Equals("NOT A DATE") AndAlso Not toDate.ToUpper.Equals("NOT A DATE") Then
                 ' Converting through the short date string drops any time of day, so 14:30 on a
                 ' date becomes midnight of that date.
                 m_FromValue = Convert.ToDateTime(fromDate).ToShortDateString
@@ -141,7 +141,7 @@ Public Class frmUseVariables
             Dim filters() As String = New String(2) {}
 
             If Not Me.m_ReportParm Is Nothing Then
-                filters = m_ReportParm.Tag.Split("|")
+                If Not String.IsNullOrEmpty(m_ReportParm.Tag) Then filters = m_ReportParm.Tag.Split("|")
 
 
             ElseIf Not m_FileFilter Is Nothing Then
