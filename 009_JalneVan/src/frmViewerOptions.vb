@@ -30,16 +30,24 @@ Public Class frmViewerOptions
             End If
         Next
 
+        Dim liFailed As ListViewItem = Nothing
         For Each li As ListViewItem In Me.lstCategories.Items
             If TypeOf (li.Tag) Is iViewerSettings Then
                 Dim t As iViewerSettings = DirectCast(li.Tag, iViewerSettings)
 
-                ' The save result does not stop the dialog from closing with OK.
+                ' A failed save keeps the dialog open with the first failing plugin selected.
                 If t.SaveSettings = False Then
                     'errors were encountered
+                    If liFailed Is Nothing Then liFailed = li
                 End If
             End If
         Next
+
+        If liFailed IsNot Nothing Then
+            liFailed.Selected = True
+            MessageBox.Show("The settings could not be saved.", My.Resources.Forms_Viewer_Options_String1, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
 
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
