@@ -25,6 +25,10 @@ Public Class ucAssnMgmt
         ' handler does nothing in that case.
         Me.cmbUser.DataBindings.Clear()
         Me.cmbUser.DataSource = Nothing
+        Me.cmbWorkFlowRoute.DataBindings.Clear()
+        Me.cmbWorkFlowRoute.DataSource = Nothing
+        Me.cmbWorkFlowStep.DataBindings.Clear()
+        Me.cmbWorkFlowStep.DataSource = Nothing
         Dim sViewTemp As System.Data.DataView = Nothing
 
 
@@ -73,7 +77,7 @@ Public Class ucAssnMgmt
         Try
 
             If Not Me.ReportParmDataSet Is Nothing Then
-                If Not Me.ReportParmDataSet.Tables(0) Is Nothing Then
+                If Me.ReportParmDataSet.Tables.Count > 0 AndAlso Not Me.ReportParmDataSet.Tables(0) Is Nothing Then
                     sTableTemp = Me.ReportParmDataSet.Tables(0)
                 End If
             End If
