@@ -64,25 +64,26 @@ Public Class ucFileDocAnalysis
             Try
                 Dim newWidth As Integer
                 Dim width As Integer = .DropDownWidth
-                Dim g = .CreateGraphics()
-                Dim font = .Font
-                Dim vertScrollBarWidth As Integer
+                Using g = .CreateGraphics()
+                    Dim font = .Font
+                    Dim vertScrollBarWidth As Integer
 
-                ' A scroll bar appears only when there are more items than MaxDropDownItems, for
-                ' example 10 items against 8, so its width is added only then.
-                If (.Items.Count > .MaxDropDownItems) Then
-                    vertScrollBarWidth = SystemInformation.VerticalScrollBarWidth
-                Else
-                    vertScrollBarWidth = 0
-                End If
-                For i As Integer = 0 To m_GeneralParameters.ProjectList.Count - 1
-                    newWidth = Convert.ToInt32(g.MeasureString(Convert.ToString(m_GeneralParameters.ProjectList.Item(i)), font).Width) + vertScrollBarWidth
-                    ' The drop-down only widens to fit the widest name and never shrinks below its
-                    ' current width.
-                    If (width < newWidth) Then
-                        width = newWidth
+                    ' A scroll bar appears only when there are more items than MaxDropDownItems, for
+                    ' example 10 items against 8, so its width is added only then.
+                    If (.Items.Count > .MaxDropDownItems) Then
+                        vertScrollBarWidth = SystemInformation.VerticalScrollBarWidth
+                    Else
+                        vertScrollBarWidth = 0
                     End If
-                Next
+                    For i As Integer = 0 To m_GeneralParameters.ProjectList.Count - 1
+                        newWidth = Convert.ToInt32(g.MeasureString(Convert.ToString(m_GeneralParameters.ProjectList.Item(i)), font).Width) + vertScrollBarWidth
+                        ' The drop-down only widens to fit the widest name and never shrinks below its
+                        ' current width.
+                        If (width < newWidth) Then
+                            width = newWidth
+                        End If
+                    Next
+                End Using
                 ' This is set only after every name is measured, so any measuring failure leaves
                 ' the drop-down width unchanged.
                 .DropDownWidth = width
@@ -131,26 +132,28 @@ Public Class ucFileDocAnalysis
             Try
                 Dim newWidth As Integer
                 Dim width As Integer = .DropDownWidth
-                Dim g = .CreateGraphics()
-                Dim font = .Font
-                Dim vertScrollBarWidth As Integer
+                Using g = .CreateGraphics()
+                    Dim font = .Font
+                    Dim vertScrollBarWidth As Integer
 
-                If (.Items.Count > .MaxDropDownItems) Then
-                    vertScrollBarWidth = SystemInformation.VerticalScrollBarWidth
-                Else
-                    vertScrollBarWidth = 0
-                End If
-                For i As Integer = 0 To m_GeneralParameters.ProjectList.Count - 1
-                    newWidth = Convert.ToInt32(g.MeasureString(Convert.ToString(m_GeneralParameters.ProjectList.Item(i)), font).Width) + vertScrollBarWidth
-                    If (width < newWidth) Then
-                        width = newWidth
+                    If (.Items.Count > .MaxDropDownItems) Then
+                        vertScrollBarWidth = SystemInformation.VerticalScrollBarWidth
+                    Else
+                        vertScrollBarWidth = 0
                     End If
-                Next
+                    For i As Integer = 0 To listFilters.Count - 1
+                        newWidth = Convert.ToInt32(g.MeasureString(Convert.ToString(listFilters(i)), font).Width) + vertScrollBarWidth
+                        If (width < newWidth) Then
+                            width = newWidth
+                        End If
+                    Next
+                End Using
                 .DropDownWidth = width
             Catch ex As Exception
 
             End Try
             .DropDownStyle = ComboBoxStyle.DropDown
+            RemoveHandler cmbFilterBy.KeyPress, AddressOf FBFunctions.AutoComplete_ComboBox_KeyPress
             AddHandler cmbFilterBy.KeyPress, AddressOf FBFunctions.AutoComplete_ComboBox_KeyPress
         End With
         LoadSeparators()
@@ -219,7 +222,7 @@ Public Class ucFileDocAnalysis
             End If
         End If
         ' This rebinds the separator and divider combo boxes to the lists just assigned above.
-        LoadFilterBy()
+        If (cmb.SelectedValue IsNot Nothing) Then LoadFilterBy()
     End Sub
 
     ''' <summary>
