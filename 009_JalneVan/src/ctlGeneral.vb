@@ -190,6 +190,7 @@ Friend Class ctlGeneral
 
         End If
         lblConnectedServer.Text = "Connected Web Server: " & webserver
+        Return True
     End Function
     ''' <summary>
     ''' save the settings back to the registry.
@@ -213,6 +214,7 @@ Friend Class ctlGeneral
         ' The path is saved even with logging off, so turning logging back on restores it.
         Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer", "LogFile", tbLogFilePath.Text)
 
+        Return True
     End Function
     ''' <summary>
     ''' Verify that the setting form is properly filled out.
