@@ -832,8 +832,10 @@ Public Class Document
         ' The value names under this HKCU key are the allowed extensions, and a missing key leaves
         ' the list empty. The match against Extension is case-sensitive and Extension is
         ' upper-case, so the names only match when stored in upper case.
-        arrExt = Registry.CurrentUser.OpenSubKey(
-          "Software\JalneVan\OLETypes").GetValueNames
+        Using oleKey As RegistryKey = Registry.CurrentUser.OpenSubKey(
+          "Software\JalneVan\OLETypes")
+          arrExt = oleKey.GetValueNames
+        End Using
         For j = 0 To arrExt.Length - 1
           arrOLE.Add(arrExt(j))
         Next
