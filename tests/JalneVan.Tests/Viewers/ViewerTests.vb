@@ -281,4 +281,91 @@ Public Class ViewerTests
         End Try
     End Sub
 
+    ''' <summary>Shows the Options dialog with the PDF page and an optional page added as
+    ''' DocumentViewer.ShowOptions adds them, presses OK, answers a message that comes with OK and then
+    ''' cancels the dialog. Returns whether the dialog closed with OK and whether a message came. (The
+    ''' plug-ins page is left out: its scan of the loaded assemblies leaves Mono unable to list this
+    ''' library's types for a later test.)</summary>
+    Private Shared Function OptionsAfterOK(Optional page As JalneVan.Interfaces.Viewers.iViewerSettings = Nothing) As Boolean()
+        Dim told As Boolean = False, pressed As Boolean = False
+        Using options As New JalneVan.frmViewerOptions
+            options.AddPlugin(New JalneVan.ctlPDFExport)
+            If page IsNot Nothing Then options.AddPlugin(page)
+            Dim answering As New Timer With {.Interval = 100}
+            AddHandler answering.Tick,
+                Sub()
+                    Dim message = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal AndAlso f IsNot options)
+                    If message IsNot Nothing Then
+                        told = True
+                        message.DialogResult = DialogResult.OK
+                        Exit Sub
+                    End If
+                    Dim button = CType(Friendly(options, If(pressed, "Cancel_Button", "OK_Button")), Button)
+                    options.BeginInvoke(New MethodInvoker(AddressOf button.PerformClick))
+                    pressed = True
+                End Sub
+            answering.Start()
+            Try
+                Return {options.ShowDialog() = DialogResult.OK, told}
+            Finally
+                answering.Stop()
+            End Try
+        End Using
+    End Function
+
+    ''' <summary>OK with the viewer's own PDF page saves it and closes with no message.</summary>
+    <Fact>
+    Public Sub OptionsOKSavesTheViewersOwnPages()
+        Assert.Equal({True, False}, OptionsAfterOK())
+    End Sub
+
+    ''' <summary>A settings page added through FB_LoadCustomSettings whose save fails: OK tells so and
+    ''' the dialog stays open.</summary>
+    <Fact>
+    Public Sub OptionsOKWithAPageThatFailsToSaveTellsAndStaysOpen()
+        Assert.Equal({False, True}, OptionsAfterOK(New UnsavedPage()))
+    End Sub
+
+    Private Class UnsavedPage
+        Inherits UserControl
+        Implements JalneVan.Interfaces.Viewers.iViewerSettings
+
+        Public ReadOnly Property Category As String Implements JalneVan.Interfaces.Viewers.iViewerSettings.Category
+            Get
+                Return "Custom"
+            End Get
+        End Property
+
+        Public ReadOnly Property PluginName As String Implements JalneVan.Interfaces.Viewers.iViewerSettings.PluginName
+            Get
+                Return "Unsaved"
+            End Get
+        End Property
+
+        Public ReadOnly Property Image As Bitmap Implements JalneVan.Interfaces.Viewers.iViewerSettings.Image
+            Get
+                Return Nothing
+            End Get
+        End Property
+
+        Public Sub Init(DocumentViewer As JalneVan.Interfaces.Viewers.iDocumentViewer) Implements JalneVan.Interfaces.Viewers.iViewerSettings.Init
+        End Sub
+
+        Public Function SecurityBypass(Business As JalneVan.Business.Standard, AppliedGroup As JalneVan.Group) As Boolean Implements JalneVan.Interfaces.Viewers.iViewerSettings.SecurityBypass
+            Return False
+        End Function
+
+        Public Function GetSettings() As Boolean Implements JalneVan.Interfaces.Viewers.iViewerSettings.GetSettings
+            Return True
+        End Function
+
+        Public Function SaveSettings() As Boolean Implements JalneVan.Interfaces.Viewers.iViewerSettings.SaveSettings
+            Return False
+        End Function
+
+        Public Function VerifySettings(ByRef ErrorMessage As String) As Boolean Implements JalneVan.Interfaces.Viewers.iViewerSettings.VerifySettings
+            Return True
+        End Function
+    End Class
+
 End Class
