@@ -1233,7 +1233,7 @@ Public Class GenericReport
                                 ' A "from|to" variable string in Tag is evaluated through
                                 ' EvalDate, and each half is applied only if it yields a valid
                                 ' date.
-                                If FBRP.Tag IsNot Nothing Then
+                                If Not String.IsNullOrEmpty(FBRP.Tag) Then
                                     Dim sTemp() As String = FBRP.Tag.Split("|")
                                     Dim sVal As String
                                     If dtP.Name = FBRP.TOParmName Then
