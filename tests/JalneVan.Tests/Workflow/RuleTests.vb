@@ -121,4 +121,23 @@ Public Class RuleTests
             Threading.Thread.CurrentThread.CurrentCulture = Before
         End Try
     End Sub
+
+    <Fact>
+    Public Sub SymbolPickedOverTheColumnHeaderFillsNoCell()
+        Dim Dir As String = SampleArchive.WritableCopy("jvrule")
+        Dim ctx As RoutingRuleContext = NewContext()
+        ctx.Business = SampleArchive.Login(Dir)
+        ctx.Project = ctx.Business.Projects(0)
+        ctx.Project.Fields.Fill()
+        Using Frm As New frmSS_ValRange(ctx)
+            Frm.Show()
+            Dim Grid = CType(ViewerTests.Friendly(Frm, "DataGridView1"), System.Windows.Forms.DataGridView)
+            ' The To column's menu also opens over its header, the last cell the pointer entered.
+            GetType(frmSS_ValRange).GetMethod("dataGridView_CellMouseEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                .Invoke(Frm, New Object() {Grid, New System.Windows.Forms.DataGridViewCellEventArgs(1, -1)})
+            CType(ViewerTests.Friendly(Frm, "infinityTSItem"), System.Windows.Forms.ToolStripItem).PerformClick()
+            Assert.Null(Grid(1, 0).Value)
+        End Using
+        Directory.Delete(Dir, True)
+    End Sub
 End Class
