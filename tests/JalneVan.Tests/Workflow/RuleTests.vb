@@ -140,4 +140,15 @@ Public Class RuleTests
         End Using
         Directory.Delete(Dir, True)
     End Sub
+
+    <Fact>
+    Public Sub DateVariablesWithOneUnreadableDatePassOkWithoutAnError()
+        Dim Parm As New ReportParm With {.Name = "Start", .TOParmName = "End", .Type = FBEnumerations.ReportParmType.DateField}
+        Using Frm As New frmUseVariables With {.ReportParameter = Parm}
+            Frm.Show()
+            CType(ViewerTests.Friendly(Frm, "txtFrom"), System.Windows.Forms.TextBox).Text = "$$DATE$$-7"
+            CType(ViewerTests.Friendly(Frm, "txtTo"), System.Windows.Forms.TextBox).Text = "next week"
+            Assert.Null(Xunit.Record.Exception(Sub() CType(ViewerTests.Friendly(Frm, "btnOK"), System.Windows.Forms.Button).PerformClick()))
+        End Using
+    End Sub
 End Class
