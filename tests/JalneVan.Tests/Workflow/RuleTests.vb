@@ -151,4 +151,23 @@ Public Class RuleTests
             Assert.Null(Xunit.Record.Exception(Sub() CType(ViewerTests.Friendly(Frm, "btnOK"), System.Windows.Forms.Button).PerformClick()))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ReportDateRangeWithClearedVariablesLoadsUnchecked()
+        Dim Parm As New ReportParm With {.Name = "Start", .TOParmName = "End", .Type = FBEnumerations.ReportParmType.DateField}
+        Dim Rpt As New Report
+        Rpt.ReportParms.Add(Parm)
+        ' Clearing both boxes of the variables dialog empties the parameter's Tag.
+        Using Frm As New frmUseVariables With {.ReportParameter = Parm}
+            Frm.Show()
+            CType(ViewerTests.Friendly(Frm, "btnOK"), System.Windows.Forms.Button).PerformClick()
+        End Using
+        Using Panel As New System.Windows.Forms.FlowLayoutPanel
+            Dim Screen As New GenericReport With {.FBReport = Rpt}
+            Screen.LoadControls(Panel)
+            Dim Pickers = Panel.Controls.OfType(Of System.Windows.Forms.FlowLayoutPanel).Single().Controls.OfType(Of System.Windows.Forms.DateTimePicker)()
+            Assert.Equal({"Start", "End"}, Pickers.Select(Function(d) d.Name).ToArray())
+            Assert.All(Pickers, Sub(d) Assert.False(d.Checked))
+        End Using
+    End Sub
 End Class
