@@ -84,4 +84,16 @@ Public Class IntegrationsTests
         Dim doc As New Document With {.Extension = "TIF", .BinaryData = Tiff(3)}
         Assert.Equal(3, Rendition.CountPagesPDF(FBFunctions.ConvertToPDF(doc)))
     End Sub
+
+    ''' <summary>A path parameter edited and then cancelled keeps its stored value.</summary>
+    <Fact>
+    Public Sub CancellingThePathParameterEditorKeepsTheParameter()
+        Dim param As New Integration.IntegrationParam With {.Name = "2", .Value = "invoices"}
+        Dim frm As New frmIntegrationEditRESTEndpointPathParam With {.internalIntegrationParam = param}
+        frm.Show()
+        CType(ViewerTests.Friendly(frm, "txtDefault"), System.Windows.Forms.TextBox).Text = "orders"
+        CType(ViewerTests.Friendly(frm, "btnCancel"), System.Windows.Forms.Button).PerformClick()
+        frm.Close()
+        Assert.Equal("invoices", param.Value)
+    End Sub
 End Class

@@ -86,4 +86,39 @@ Public Class AdminTests
         Assert.Equal(JalneVan.FBEnumerations.FieldType.OptionList, f.Type)
     End Sub
 
+    ''' <summary>A new relationship whose name is left as offered is saved under that name.</summary>
+    <Fact>
+    Public Sub NewConnectionKeepsTheOfferedRelationName()
+        Dim biz = SampleArchive.Login(SampleArchive.WritableCopy("jvconn"))
+        Dim project As JalneVan.Project = biz.Projects(0)
+        Dim frm As New JalneVan.frmConnectionSettings With {.Project = project, .Biz = biz}
+        Try
+            frm.Show()
+            CType(ViewerTests.Friendly(frm, "cmbRelatedProj"), ComboBox).SelectedIndex = 0
+            Assert.Equal(project.Name & " to " & project.Name, frm.DocConnection.RelName)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    ''' <summary>An empty project link before the last column leaves the later cells under their own headers.</summary>
+    <Fact>
+    Public Sub SearchResultsKeepCellsUnderTheirColumnsAfterAnEmptyProjectLink()
+        Dim project As New JalneVan.Project
+        project.Fields.Add(New JalneVan.Field With {.Name = "Invoice No", .Number = 1, .Order = 1, .Display = True})
+        project.Fields.Add(New JalneVan.Field With {.Name = "Order", .Number = 2, .Order = 2, .Display = True, .Type = JalneVan.FBEnumerations.FieldType.ProjectLink})
+        project.Fields.Add(New JalneVan.Field With {.Name = "Customer", .Number = 3, .Order = 3, .Display = True})
+        Dim file As New JalneVan.File
+        file.Field(1) = "INV-1"
+        file.Field(3) = "Acme"
+        Dim frm As New JalneVan.frmSearchResults With {.Project = project, .Files = New JalneVan.FileCollection From {file}}
+        Try
+            frm.Show()
+            Dim row As ListViewItem = CType(ViewerTests.Friendly(frm, "ListView1"), ListView).Items(0)
+            Assert.Equal({"INV-1", "", "Acme"}, row.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
 End Class
