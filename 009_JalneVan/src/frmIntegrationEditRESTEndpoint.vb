@@ -29,9 +29,13 @@ Public Class frmIntegrationEditRESTEndpoint
     End Sub
 
     ''' <summary>
-    ''' Copies the name and sample data back on every close, whether OK or Cancel.
+    ''' Copies the name and sample data back when the form closes with OK.
     ''' </summary>
     Private Sub frmIntegrationEditRESTEndpoint_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+
+        If Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then
+            Return
+        End If
 
         internalIntegrationResource.Name = txtName.Text
 
