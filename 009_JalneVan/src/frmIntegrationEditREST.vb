@@ -20,6 +20,9 @@ Public Class frmIntegrationEditREST
     End Sub
 
     Private Sub frmIntegrationEditREST_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        If Me.DialogResult <> DialogResult.OK Then
+            Return
+        End If
         internalIntegration.MiscSetting1 = cboURL.Text
         internalIntegration.Name = txtIntegrationName.Text
     End Sub
