@@ -104,4 +104,22 @@ Public Class AdminArchiveTests
         Assert.Equal("Clock", CType(W.FBObject, JalneVan.Widget).Name)
     End Sub
 
+    ''' <summary>The file and document analysis panel takes a project selection that is cleared; the filter options stay listed.</summary>
+    <Fact>
+    Public Sub AnalysisPanelTakesAClearedProjectSelection()
+        Dim Dir As String = SampleArchive.WritableCopy("jvanalysis")
+        Dim Panel As New FlowLayoutPanel
+        Dim Report As New JalneVan.Report With {.Source = "FBREPORT_FILEDOCUMENTANALYSIS"}
+        Report.ReportParms.Add(New JalneVan.ReportParm With {.Name = "AnalysisOn", .FieldOptions = New ArrayList From {"Divider", "Documents"}})
+        Dim Custom As New JalneVan.CustomStaticReport With {.FBBusiness = Login(Dir), .SetContainer = Panel, .FBReport = Report}
+        Custom.Init()
+        Using frm As New Form
+            frm.Controls.Add(Panel)
+            frm.Show()
+            CType(Panel.Controls.Find("cmbProjects", True)(0), ComboBox).SelectedIndex = -1
+            Assert.Equal(2, CType(Panel.Controls.Find("cmbFilterBy", True)(0), ComboBox).Items.Count)
+        End Using
+        Directory.Delete(Dir, True)
+    End Sub
+
 End Class
