@@ -87,6 +87,13 @@
         Return Nothing
     End Function
 
+    Public Function FindReport(ByVal Name As String) As Report
+        For Each o As Report In Me
+            If UCase(Trim(o.Name)) = UCase(Trim(Name)) Then Return o
+        Next
+        Return Nothing
+    End Function
+
     Public Overrides Function Fill() As Long
         Dim p As Object = FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
         If TypeOf p Is Group Then
