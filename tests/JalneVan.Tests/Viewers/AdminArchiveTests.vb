@@ -122,4 +122,22 @@ Public Class AdminArchiveTests
         Directory.Delete(Dir, True)
     End Sub
 
+    <Fact>
+    Public Sub AssignmentPanelLoadsWithoutItsSettingsReport()
+        Dim Dir As String = SampleArchive.WritableCopy("jvassignment")
+        Dim Panel As New FlowLayoutPanel
+        Dim Custom As New JalneVan.CustomStaticReport With {.FBBusiness = Login(Dir), .SetContainer = Panel, .FBReport = New JalneVan.Report With {.Source = "FBREPORT_ASSIGNMENTMANAGEMENT"}}
+        Custom.Init()
+        Dim LoadError As Exception = Nothing
+        Dim OnError As Threading.ThreadExceptionEventHandler = Sub(s, a) LoadError = a.Exception
+        AddHandler Application.ThreadException, OnError
+        Using frm As New Form
+            frm.Controls.Add(Panel)
+            frm.Show()
+        End Using
+        RemoveHandler Application.ThreadException, OnError
+        Assert.Null(LoadError)
+        Directory.Delete(Dir, True)
+    End Sub
+
 End Class
