@@ -223,6 +223,7 @@ Public Class frmDocumentsInProcess
                     MessageBox.Show(String.Format(My.Resources.Admin_Viewer_String213, cc, step1.Name) + Environment.NewLine + "Error:" + ex.Message, My.Resources.Admin_Viewer_String215, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
+                ' Reports pathways cancelled, which can exceed cc2 when a restart failed.
                 cc = disi.Distinct.Count
                 Dim cc2 As Integer = 0
                 Try
@@ -272,9 +273,6 @@ Public Class frmDocumentsInProcess
                 Catch ex As Exception
                     MessageBox.Show(String.Format(My.Resources.Admin_Viewer_String214, cc, cc2, step1.Name) + Environment.NewLine + "Error:" + ex.Message, My.Resources.Admin_Viewer_String215, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
-
-                ' Reports pathways cancelled, which can exceed cc2 when a restart failed.
-                cc = disi.Distinct.Count
 
                 'Message
                 MessageBox.Show(String.Format(My.Resources.Admin_Viewer_String212, cc, prouteReal.DisplayName), My.Resources.Admin_Viewer_String215, MessageBoxButtons.OK, MessageBoxIcon.Information)
