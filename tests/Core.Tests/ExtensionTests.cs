@@ -3,7 +3,7 @@ using Xunit;
 
 namespace Core.Tests
 {
-    // J54: serialized text of Core.Extensions.
+    // Serialized text of Core.Extensions.
     public class ExtensionTests
     {
         [Fact]

@@ -10,7 +10,7 @@ using Xunit;
 
 namespace Core.Tests
 {
-    // J54: FBHashTable and Field rules of Core.Models with the extensions of Core.Extensions.
+    // FBHashTable and Field rules of Core.Models with the extensions of Core.Extensions.
     public class ModelTests
     {
         [Fact]

@@ -14,7 +14,7 @@ using DocStatusCriteria = CyreRa.DocumentSearchCriteria.StatusCriteria;
 
 namespace Core.Tests
 {
-    // J55, J54: criteria of CyreRa build their SQL and parameters; Core.DAL puts them into the search.
+    // Criteria of CyreRa build their SQL and parameters; Core.DAL puts them into the search.
     public class SearchTests
     {
         static string FileQuery(List<Field> fields, params IFileSearchCriteria[] criteria) =>

@@ -7,7 +7,7 @@ using Xunit;
 
 namespace Core.Tests
 {
-    // J56: multi-page TIFF read and written by EvraLin.
+    // Multi-page TIFF read and written by EvraLin.
     public class TiffTests
     {
         // A one-page, one-pixel, uncompressed grey TIFF whose single strip holds the byte value.

@@ -1,4 +1,4 @@
-' J1: the updater run as a program on a command file written by its own serializer. Needs mono and
+' The updater run as a program on a command file written by its own serializer. Needs mono and
 ' xvfb-run; `timeout` ends a run that a failing step leaves waiting on its MessageBox.
 Public Class AutoUpdateTests
     Implements IDisposable

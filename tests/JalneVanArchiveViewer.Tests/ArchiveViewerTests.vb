@@ -1,4 +1,4 @@
-' J2: the viewer program started on a folder, as `mono JalneVanArchiveViewer.exe <folder>` starts it.
+' The viewer program started on a folder, as `mono JalneVanArchiveViewer.exe <folder>` starts it.
 Public Class ArchiveViewerTests
     Inherits ProgramTest
 

@@ -1,4 +1,4 @@
-' J6: the example host started as `mono JalneVanExample.exe <window> <connection>` starts it.
+' The example host started as `mono JalneVanExample.exe <window> <connection>` starts it.
 Public Class ExampleTests
     Inherits ProgramTest
 
@@ -7,7 +7,7 @@ Public Class ExampleTests
         Dim Out As String = Run("viewer", Dir)
         Assert.Contains("form: JalneVan.Viewers.Forms.frmMainViewer", Out)
         Assert.Contains("node: INV-1001", Out)
-        ' J8: the second file picked in the tree shows its document and its index fields.
+        ' The second file picked in the tree shows its document and its index fields.
         Assert.Contains("node: Invoice INV-1002", Out)
         Assert.Contains("text: Blue Ltd", Out)
         Assert.EndsWith("exit 0", Out)

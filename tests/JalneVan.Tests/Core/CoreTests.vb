@@ -1,5 +1,5 @@
 ''' <summary>
-''' Business core of 009: licence refusal (J7) on a folder archive, and the form merge and field
+''' Business core of 009: licence refusal on a folder archive, and the form merge and field
 ''' calculation rules. Paths are built with backslashes by the code under test (MONO_IOMAP=all).
 ''' </summary>
 Public Class CoreTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The folder archive (Data.DataArchive) as the archive viewer opens it (J2). The code under test joins
+''' The folder archive (Data.DataArchive) as the archive viewer opens it. The code under test joins
 ''' paths with backslashes: run under Mono with MONO_IOMAP=all, as the programs are, so the archive is a folder.
 ''' </summary>
 Public Class DataArchiveTests

@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports JalneVan
 
 ''' <summary>
-''' Barcode sheets read back (J27) and TIFF to PDF conversion (J50), through
+''' Barcode sheets read back and TIFF to PDF conversion, through
 ''' Document.ReadBarcodes and FBFunctions.ConvertToPDF.
 ''' </summary>
 Public Class IntegrationsTests

@@ -2,8 +2,8 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The mail import settings control (J28) under Mono and Xvfb, and the auto-update command
-''' file that 009 writes and 007 reads (J1).
+''' The mail import settings control under Mono and Xvfb, and the auto-update command
+''' file that 009 writes and 007 reads.
 ''' </summary>
 Public Class MailAndUpdateTests
 
@@ -82,7 +82,7 @@ Public Class MailAndUpdateTests
         End Try
     End Sub
 
-    ''' <summary>J1: the command list 009 serializes is read back by 007's own Functions.Deserialize.</summary>
+    ''' <summary>The command list 009 serializes is read back by 007's own Functions.Deserialize.</summary>
     <Fact>
     Public Sub AutoUpdateCommandsWrittenBy009AreReadBy007()
         Dim list As New JalneVan.AutoUpdate.AutoUpdateCommandCollection

@@ -6,7 +6,7 @@ Imports PdfSharp.Pdf.IO
 Imports JalneVan
 
 ''' <summary>
-''' PDFs the program writes (J50, FBFunctions.ConvertToPDF) and PDF e-forms merged by EformMerge (J43).
+''' PDFs the program writes (FBFunctions.ConvertToPDF) and PDF e-forms merged by EformMerge.
 ''' </summary>
 Public Class PdfTests
 

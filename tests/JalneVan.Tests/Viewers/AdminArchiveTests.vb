@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' J3 from central administration: the admin tree of the sample archive has the project's archive
+''' Archive creation from central administration: the admin tree of the sample archive has the project's archive
 ''' branch, which opens UI.Forms.ArchiveCreator; Create writes an archive that opens as 008 opens it.
 ''' Run under Mono with Xvfb and MONO_IOMAP=all.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Central administration (J51): frmMainAdminViewer over a small folder archive fills a project's
+''' Central administration: frmMainAdminViewer over a small folder archive fills a project's
 ''' branches when it is expanded, then opens its editor, UI.Forms.Project, which lists the
 ''' project's fields. Run under Mono with Xvfb and MONO_IOMAP=all.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 
-''' <summary>The zonal OCR template setup window (J24). Run under Mono with Xvfb.</summary>
+''' <summary>The zonal OCR template setup window. Run under Mono with Xvfb.</summary>
 Public Class TemplateSetupTests
 
     Private Shared Function Member(owner As Object, name As String) As Object

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' The archive viewer's window (Viewers.Forms.frmMainViewer with a FullViewer) over a small
-''' folder archive, opened as 008 opens it (J2, J8, J12). Run under Mono with Xvfb and
+''' folder archive, opened as 008 opens it. Run under Mono with Xvfb and
 ''' MONO_IOMAP=all.
 ''' </summary>
 Public Class ViewerTests
@@ -116,7 +116,7 @@ Public Class ViewerTests
         Return owner.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(owner)
     End Function
 
-    ''' <summary>J13: AnnoRect, a drag on the page, a colour item and AnnoSave.</summary>
+    ''' <summary>AnnoRect, a drag on the page, a colour item and AnnoSave.</summary>
     <Fact>
     Public Sub RectangleDrawnThroughAnnoRectIsSavedWithItsColour()
         Dim frm = OpenViewer(NewArchive())

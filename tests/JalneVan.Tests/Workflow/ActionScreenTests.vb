@@ -3,7 +3,7 @@ Imports JalneVan
 Imports JalneVan.Actions
 
 ''' <summary>
-''' Rule editors (J35): each action of a step's rules opens its screen in the editors' dialog
+''' Rule editors: each action of a step's rules opens its screen in the editors' dialog
 ''' (FBFunctions.GetEditForm), passes its OK, and keeps what was set through ConfigSave, the rule's
 ''' XML and the next opening of the screen. Run under Mono with Xvfb and MONO_IOMAP=all.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports JalneVan
 
 ''' <summary>
-''' Routing a file on a three-step Regular route (J33): RouteNext to a step assigned to a user
+''' Routing a file on a three-step Regular route: RouteNext to a step assigned to a user
 ''' leaves an active item for that user at that step. The folder archive keeps no routes, so the
 ''' route, its steps and path, and the items routed are held in memory by the archive below.
 ''' </summary>

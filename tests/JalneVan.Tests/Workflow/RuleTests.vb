@@ -3,7 +3,7 @@ Imports JalneVan.Actions
 Imports JalneVan.Conditions
 
 ''' <summary>
-''' Routing rules as the routing loop runs them (J33, J35): Rule.Process evaluates the condition
+''' Routing rules as the routing loop runs them: Rule.Process evaluates the condition
 ''' terms, and MoveToStep leaves the target step in GoToStepNumber for RouteMainLoop.
 ''' </summary>
 Public Class RuleTests

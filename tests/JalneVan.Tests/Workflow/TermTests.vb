@@ -2,7 +2,7 @@ Imports JalneVan
 Imports JalneVan.Conditions
 
 ''' <summary>
-''' Terms as the routing rules run them (J33): a condition comparing two terms, and an output term
+''' Terms as the routing rules run them: a condition comparing two terms, and an output term
 ''' writing the routed document.
 ''' </summary>
 Public Class TermTests
