@@ -143,8 +143,7 @@ Public Class StandardStep
                     '' there is an issue with the LoadProperties with Workflow Actions in that the destination steps
                     '' do not pick up on the 'changes' to the WRM. This is a bandaid fix to blow away the WRM whenever
                     '' the step gets updated. The problem with this is that anyone that has tasks, checklist items on
-                    '' WRM will have to reset the value since if will be blown away when the step is updated. See case
-                    '' 3144 for more details. 2009.3.0.120
+                    '' WRM will have to reset the value since if will be blown away when the step is updated.
 
                     .RouteStepTasks.Clean()
                     .Checklist.Items.Clean()
@@ -155,7 +154,6 @@ Public Class StandardStep
                         Me.m_RouteStep.QueueItemsSortOrder = 0
                     End If
 
-                    ' Case 3060
                     Try
                         ' Only MULTI-ALL and MULTI-LOAD, compared case-insensitively, map to their
                         ' own types; every other item maps to Standard. With nothing selected,
@@ -456,7 +454,6 @@ Public Class StandardStep
 
         End With
 
-        ' Case 3060
         If Me.cboStepType IsNot Nothing AndAlso Me.cboStepType.SelectedItem IsNot Nothing Then
             If cboStepType.SelectedItem.ToString().ToUpper().Equals("MULTI-ALL") Then
                 Me.m_RouteStep.StepType = FBEnumerations.RouteStepType.MultiAll
@@ -828,7 +825,6 @@ Public Class StandardStep
                         ' The owning step takes its StepType from the combo before the task editor
                         ' opens, using the same mapping as FBObjectUpdate.
                         Dim oStep As JalneVan.RouteStep = DirectCast(oTaskcoll.Parent, JalneVan.RouteStep)
-                        ' Case 3060
                         If cboStepType IsNot Nothing AndAlso cboStepType.SelectedItem IsNot Nothing Then
                             If cboStepType.SelectedItem.ToString().ToUpper().Equals("MULTI-ALL") Then
                                 oStep.StepType = FBEnumerations.RouteStepType.MultiAll
@@ -959,7 +955,7 @@ Public Class StandardStep
             EditRouteStepChecklist(o)
             FillRouteStepChecklistListBox()
 
-            ' 3/26/10 - Case  4724 - Adding Checklist to RS must add Show Checklist Task
+            ' Adding Checklist to RS must add Show Checklist Task
             AddChecklistTask()
 
         End With
@@ -969,7 +965,7 @@ Public Class StandardStep
             EditRouteStepChecklist(CType(Me.lstChklst.SelectedItems(0).Tag, JalneVan.RouteStepChecklist))
             FillRouteStepChecklistListBox()
 
-            ' 3/26/10 - Case  4724 - Adding Checklist to RS must add Show Checklist Task
+            ' Adding Checklist to RS must add Show Checklist Task
             AddChecklistTask()
 
         End If
@@ -1779,7 +1775,6 @@ Public Class StandardStep
             End If
 
         End If
-        ' Case 3060
         Try
             ' Multi-Vote and Single User both map to Standard here.
             If cboStepType.SelectedItem.ToString().ToUpper().Equals("MULTI-ALL") Then
