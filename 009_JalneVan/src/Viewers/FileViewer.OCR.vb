@@ -115,7 +115,6 @@ Namespace Viewers
                         currentFile.SubDividers.Fill()
                         Dim fileProject As Project = FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Project, currentFile.ProjectID)
                         fileProject.Fields.Fill()
-                        'FBD-4020
                         If Lock Then
                             currentFile.LockedBy = m_FBBusiness.LoggedInUser.ID
                             For i As Integer = 0 To (currentFile.SubDividers.Count - 1)
@@ -127,7 +126,7 @@ Namespace Viewers
                                 currentFile.SubDividers(i).LockedBy = 0
                             Next
                         End If
-                        'FBD-1578, convert date field to database format before saving record
+                        'convert date field to database format before saving record
                         Dim fieldValue As String = String.Empty
                         ' Date fields are re-parsed and written back in database date format
                         ' before the save. Only years 1753 to 9999 are converted. Blank values,
@@ -165,7 +164,7 @@ Namespace Viewers
                     End If
                     FBBusiness.WireCollection(documents)
                     LogPoint_Int(String.Concat("Locking Entities - Document count (including master sheets) = ", documents.TotalCount.ToString))
-                    'FBD-1995 - check if document is contained in a read only subdivider
+                    'check if document is contained in a read only subdivider
                     Dim readonlyDocumentCount As Integer = 0
                     ' Master sheets are never locked or unlocked. Documents that are read-only for
                     ' this group are counted and left untouched, so a single summary message
@@ -278,14 +277,13 @@ Namespace Viewers
                 End If
             End If
 
-            'FBD-1147
             mnuDeclareRecords.Visible = False
             mnuUnDeclareRecords.Visible = False
             mnuApplyHold.Visible = False
             mnuRemoveHold.Visible = False
 
             If FBBusiness.LicenseRecordsManagement Then ShowHideLegalHoldMenu()
-            'FBD-1995 - prevent users from modifying file/document if they don't have rights
+            'prevent users from modifying file/document if they don't have rights
             If _
                 FBFunctions.IsReadOnlyDocument(Project, m_Document, m_AppliedGroup) _
                 OrElse (m_File.LockedBy <> 0 AndAlso m_Project.LockingRights = FBEnumerations.LockingRights.FileLock) _
@@ -357,7 +355,6 @@ Namespace Viewers
                     ' The previous text is kept so a document whose text did not change is counted
                     ' as a success without being saved.
                     Dim fulltext As String = doc.FullText
-                    'FBD2436
                     Dim hasError As Boolean = False
                     Try
                         doc.FullText = FBFunctions.GetFullText(doc)
@@ -404,7 +401,7 @@ Namespace Viewers
                 DocSelected(m_Document, False)
 
                 Cursor.Current = Cursors.Default
-                'FBD2436 - added showing number of successful and failed ocrs
+                'added showing number of successful and failed ocrs
                 MessageBox.Show(My.Resources.File_Viewer_String89 & " " & String.Format(My.Resources.File_Viewer_String90, successcount.ToString, IIf(docs.Count > 1, "s'", "'s")) & "  " & _
                                 String.Format(My.Resources.File_Viewer_String91, errorcount.ToString, IIf(docs.Count > 1, "s'", "'s")), My.Resources.File_Viewer_String85, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -417,10 +414,8 @@ Namespace Viewers
 
         End Sub
 
-        'FBD-3367
         Private Function GetCopyBuffer() As String
             Try
-                'FBD-3373
                 Return Registry.GetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer\CopyBuffer\" & GetRegistryPath() & "\" & m_Project.ID.ToString, "CopyBuffer", String.Empty)
             Catch ex As Exception
 
@@ -428,10 +423,8 @@ Namespace Viewers
             Return String.Empty
         End Function
 
-        'FBD-3367
         Private Sub SetCopyBuffer(ByVal Pages As String)
             Try
-                'FBD-3373
                 Registry.SetValue("HKEY_CURRENT_USER\Software\JalneVan\Viewer\CopyBuffer\" & GetRegistryPath() & "\" & m_Project.ID.ToString, "CopyBuffer", Pages)
             Catch ex As Exception
 
@@ -439,7 +432,6 @@ Namespace Viewers
         End Sub
 
 
-        'FBD-3036
         'Open a checklist sheet for a File
         Private Sub mnuFileChecklist_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileChecklist.Click
             Dim frmChecklistFile As New Forms.frmChecklist
@@ -468,7 +460,6 @@ Namespace Viewers
             For Each doc As Document In docs
                 If doc.IsMasterSheet Then masterSheetCount += 1
             Next
-            'FBD-1816
             If masterSheetCount > 0 Then
                 MessageBox.Show(My.Resources.FileViewer_RouteDocs_Msg_CannotRouteMasterSheet, _
                                 My.Resources.FileViewer_RouteDocs_TitleMsg_CannotRouteMasterSheet, _
@@ -523,7 +514,6 @@ Namespace Viewers
                                 Try
                                     doc.Route(selectedRoute, Notes)
                                 Catch ex As Exception
-                                    'FBD-1430
                                     errorcount += 1
                                     ' The two newline arguments fill line-break placeholders in
                                     ' the resource text. Answering No stops routing of the
