@@ -339,10 +339,8 @@ Namespace Viewers
                     ' FieldKeyValue whose Fields gives the column's field.
                     Dim FieldToValidate As Field = CType(Ctrl, ComboBox).Tag.Tag.Fields
 
-                    '[BK#4464]Start
                     'Tried updating the text of the Subitem with blank.
                     'This was happening when user tries to edit a cascade field in a row whose values has already been entered with a greater number of rows.    
-                    '[BK#4464]End
                     If FieldToValidate.Type = FBEnumerations.FieldType.Cascade Then
                         Dim strText As String = String.Empty
                         ' The placeholder text or a missing selection is stored as a blank cell,
@@ -359,7 +357,7 @@ Namespace Viewers
                         ElseIf CType(Ctrl, ComboBox).SelectedValue IsNot Nothing Then
                             strkey = CType(Ctrl, ComboBox).SelectedValue.ToString
                         End If
-                        LastSubItem.Text = strText ' BK#4962
+                        LastSubItem.Text = strText
                         Dim CurrentLookups As FieldKeyValue = LastSubItem.Tag
                         ' The cell's Tag is replaced so the selected key, not only the visible
                         ' text, travels with the cell. LineItemMode is reset to an empty string.

@@ -133,7 +133,7 @@ Namespace Viewers
                                 AddHandler tmpCombo.KeyDown, AddressOf txtEdit_KeyDown
                                 AddHandler tmpCombo.LostFocus, AddressOf txtEdit_LostFocus
                             Case FBEnumerations.FieldType.Cascade
-                                'TOM-3489 Support cascading fields in line items
+                                'Support cascading fields in line items
                                 Dim tmpCombo As New ComboBox With {
                                     .DropDownStyle = ComboBoxStyle.DropDown,
                                     .Left = 5,

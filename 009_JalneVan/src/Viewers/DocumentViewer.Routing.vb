@@ -497,7 +497,7 @@ Namespace Viewers
 
             If FBBusiness.Plugins.Count > 0 Then
                 For Each P As Plugin In FBBusiness.Plugins
-                    'FB-4518 Include enabled only plugins
+                    'Include enabled only plugins
                     If P.ViewerDisplay <> FBEnumerations.Plugins.ViewerDisplay.DoNotDisplay And P.Hidden <> FBEnumerations.Plugins.PluginVisibility.Hidden And P.EnablePlugin = FBEnumerations.Plugins.PluginEnabledState.FullyEnabled Then
                         Dim btn As New Button
                         btn.Height = 45

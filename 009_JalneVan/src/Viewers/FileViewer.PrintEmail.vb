@@ -104,7 +104,7 @@ Namespace Viewers
 						LogPoint_Int("Find File - Start")
 						m_FBBusiness.WireCollection(tmpFiles)
 						tmpFiles.Filter = tmpFileFilter
-						'INC0020174 -  Changes to find file dialog box
+						'Changes to find file dialog box
 						For Each fld As Field In Project.Fields
 							' For date fields, both the from and to values are converted to the
 							' database date format; empty values are left unchanged.
@@ -118,7 +118,7 @@ Namespace Viewers
 							End If
 						Next
 						tmpFiles.Filter.Sort = String.Format("Field{0} ASC", Me.Project.Fields.SortField.Number)
-						'INC0021519 & INC0022333 changed tmpfiles.fill to BeginFill
+						'changed tmpfiles.fill to BeginFill
 						tmpFiles.BeginFill(AddressOf SearchFiles, tmpFiles)
 						Return tmpFiles.Count
 
@@ -237,7 +237,7 @@ Namespace Viewers
 				' Only TIFFs with pages and no content loaded yet are populated, with the chosen
 				' annotation setting.
 				If (doc.IsTIFF AndAlso doc.Pages >= 1 AndAlso doc.BinaryData Is Nothing) Then
-					' FILEB-402 need to lazy load the big blob columns only when a user wants some action on the doc
+					' need to lazy load the big blob columns only when a user wants some action on the doc
 					doc.PopulateDocument(printAnnotations)
 				End If
 
@@ -249,7 +249,7 @@ Namespace Viewers
 					masterSheets += 1
 				End If
 
-				' FILEB-1379 Capture web forms so we can show error message
+				' Capture web forms so we can show error message
 				If doc.EformID > 0 Then
 
 					Dim fbEform As Eform = CType(m_FBBusiness.GetObjectItem(FBEnumerations.ObjectType.Eform, doc.EformID), Eform)
@@ -357,13 +357,13 @@ Namespace Viewers
 			'this will retrieve the settings for the current user from the database
 			GetSettings()
 
-			'FILEB-1136, FILEB-1370 Issue where doc ids could exceed array size
+			'Issue where doc ids could exceed array size
 			FBDocs = GetSelectedDocuments_Int(True, False, True, DocIDs, True, FileID)
 
 			' No selection means no audit entry, no events and no email.
 			If FBDocs Is Nothing Then Exit Sub
 
-			' FILEB-1379 Master Sheets can't be emailed
+			' Master Sheets can't be emailed
 			Dim masterSheets = FBDocs.Cast(Of Document)().Count(Function(x) x.IsMasterSheet)
 			If masterSheets > 0 Then
 				MessageBox.Show(My.Resources.FileViewer_ExportDocs_Msg_CannotExportMasterSheet,

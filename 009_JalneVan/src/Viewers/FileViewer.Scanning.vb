@@ -286,7 +286,7 @@ Namespace Viewers
             End If
             doc.Extension = "TIF"
 
-            ' DMS-4440 - Remove the Existing extension from the file and append the scanned file format
+            ' Remove the Existing extension from the file and append the scanned file format
             If doc.Path IsNot Nothing AndAlso doc.Path.Length > 0 Then
                 Dim orgExt As String = My.Computer.FileSystem.GetFileInfo(doc.Path).Extension.ToUpper.Trim().Replace(".", String.Empty)
                 Dim tmpPath As String = doc.Path

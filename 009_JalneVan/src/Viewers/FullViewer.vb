@@ -153,7 +153,7 @@ Partial Public Class FullViewer
     ''' be followed by one of them or the file tree stays disabled.
     ''' </summary>
     Private Sub FB_ShowDocumentStart_Int()
-        'Disable the FileViewer to prevent it from being used while another document loads - for RMB-3033 
+        'Disable the FileViewer to prevent it from being used while another document loads
         FileViewer1.Enabled = False
         RaiseEvent FB_ShowDocumentStart()
     End Sub
@@ -429,7 +429,7 @@ Partial Public Class FullViewer
             ' project.
             If Not m_Fields Is Nothing Then
                 If m_Fields.Count > 0 Then
-                    If m_Fields.Parent IsNot Project Then ' (RMB-3009) RMSTEST-45 - to avoid adding past prefilled fields as they are already added to library after call from search grid (to avoid duplicates)
+                    If m_Fields.Parent IsNot Project Then ' to avoid adding past prefilled fields as they are already added to library after call from search grid (to avoid duplicates)
                         For Each fld As Field In m_Fields
                             Project.Fields.Add(fld.Clone)
                         Next
@@ -516,7 +516,7 @@ Partial Public Class FullViewer
                             If Not m_Files.Parent Is Project Then
                                 For Each File As File In m_Files
                                     Dim newFile As File = DirectCast(File.Clone, File)
-                                    newFile.Documents = File.Documents ' (RMB-3009) RMSTEST-45 - no need to reload documents again as it was calculated on search grid and added to prefilled documents collection
+                                    newFile.Documents = File.Documents ' no need to reload documents again as it was calculated on search grid and added to prefilled documents collection
                                     Project.Files.Add(newFile)
                                 Next
                             End If
