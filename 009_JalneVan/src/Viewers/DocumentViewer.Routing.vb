@@ -237,7 +237,7 @@ Namespace Viewers
 
             m_Project.Routes.Sort()
             Dim rt As Base = New Route
-            rt = CType(CObj(rt), Route)
+            rt = CType(rt, Route)
 
             Dim p As New frmPrompt
             If p.GetListOption(CType(m_Project.Routes, BaseCollection), rt, My.Resources.Document_Viewer_String98) = DialogResult.Cancel Then 'Please select a Route:
@@ -263,7 +263,7 @@ Namespace Viewers
                 ' DoEvents lets the wait cursor appear before the blocking Route call.
                 Application.DoEvents()
                 Try
-                    m_Document.Route(CType(CObj(rt), Route), Notes)
+                    m_Document.Route(CType(rt, Route), Notes)
                     SetWorkflow()
                     MessageBox.Show(My.Resources.Document_Viewer_String83, My.Resources.Document_Viewer_String84, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Catch ex As Exception
@@ -321,7 +321,7 @@ Namespace Viewers
 
 
             Dim NewUser As Base = New User
-            NewUser = CType(CObj(NewUser), User)
+            NewUser = CType(NewUser, User)
 
             Dim p As New frmPrompt
 
@@ -367,7 +367,7 @@ Namespace Viewers
                 Me.UseWaitCursor = True
                 Application.DoEvents()
                 Try
-                    m_Document.RouteToUser(CType(CObj(NewUser), User), DeclineReturn, DueDate, Notes)
+                    m_Document.RouteToUser(CType(NewUser, User), DeclineReturn, DueDate, Notes)
                     SetWorkflow()
                     If Not m_DisableConfirmationPrompt Then
                         MessageBox.Show(My.Resources.Document_Viewer_String83, My.Resources.Document_Viewer_String84, MessageBoxButtons.OK, MessageBoxIcon.Information)
