@@ -35,7 +35,7 @@ Partial Public Class DocView
         End If
         ' While set, the DocumentShowComplete near the end is not raised. Each branch that
         ' navigates WebBrowser_Doc sets it before calling Navigate.
-        Dim Stupid As Boolean = False
+        Dim BrowserNavigating As Boolean = False
 
         pnlUnsupported.Dock = DockStyle.Fill
         LogPoint_Int("Document ShowData - Start")
@@ -486,10 +486,10 @@ Partial Public Class DocView
                                     If Me.WebBrowser_Doc IsNot Nothing Then
                                         Try
                                             ' If Navigate throws, the file opens in its associated
-                                            ' program. Stupid is already True, so completion is
+                                            ' program. BrowserNavigating is already True, so completion is
                                             ' not raised for that fallback.
                                             UpdateDocument()
-                                            Stupid = True
+                                            BrowserNavigating = True
                                             WebBrowser_Doc.Navigate(Me.m_FileName)
                                             WebBrowser_Doc.Visible = True
                                         Catch ex As Exception
@@ -542,7 +542,7 @@ Partial Public Class DocView
                                 ' signed on with the user's FBGUID. ReturnUrl is URL-encoded and
                                 ' asks the site not to log the view.
                                 If WebBrowser_Doc IsNot Nothing Then
-                                    Stupid = True
+                                    BrowserNavigating = True
                                     Dim imgURL As String = String.Format("{0}LogOn.aspx?FBGUID={1}&ReturnUrl={2}", m_DocumentViewer.SiteURL, FBBusiness.LoggedInUser.FBGUID, System.Web.HttpUtility.UrlEncode(String.Format("Output/InlineImages.ashx?DocumentID={0}&Viewer=0&skipLogEntry=true", m_DocumentID)))
                                     WebBrowser_Doc.Navigate(imgURL)
                                     WebBrowser_Doc.Visible = True
@@ -573,7 +573,7 @@ Partial Public Class DocView
                                 If WebBrowser_Doc IsNot Nothing Then
                                     Try
                                         UpdateDocument()
-                                        Stupid = True
+                                        BrowserNavigating = True
                                         WebBrowser_Doc.Navigate(Me.m_FileName)
                                         WebBrowser_Doc.Visible = True
                                     Catch ex As Exception
@@ -586,7 +586,7 @@ Partial Public Class DocView
                                 SetupBrowser()
 
                                 If WebBrowser_Doc IsNot Nothing Then
-                                    Stupid = True
+                                    BrowserNavigating = True
 
                                     Dim ParentFile As File = Nothing
 
@@ -665,7 +665,7 @@ Partial Public Class DocView
 
                                         If WebBrowser_Doc IsNot Nothing Then
                                             Try
-                                                Stupid = True
+                                                BrowserNavigating = True
                                                 WebBrowser_Doc.Navigate(m_FileName & ".htm")
                                                 WebBrowser_Doc.Visible = True
                                             Catch ex As Exception
@@ -700,7 +700,7 @@ Partial Public Class DocView
                 Return True
             End If
 
-            If Not Stupid Then RaiseEvent DocumentShowComplete()
+            If Not BrowserNavigating Then RaiseEvent DocumentShowComplete()
 
             Me.Enabled = True
 
