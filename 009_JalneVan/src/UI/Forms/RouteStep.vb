@@ -883,9 +883,9 @@ AfterCheck:
         If _FBProject.Fields.Filled = False Then _FBProject.Fields.Fill()
 
         For i As Integer = 0 To FBFieldUpdates.Count - 1
-            ' Updates flagged 3 and updates without a target field are hidden. Each row's Tag
+            ' Updates flagged Delete and updates without a target field are hidden. Each row's Tag
             ' holds its update object for the edit and remove buttons.
-            If FBFieldUpdates.Item(i).UpdateFieldNumber <> 0 And FBFieldUpdates.Item(i).SyncFlag <> 3 Then
+            If FBFieldUpdates.Item(i).UpdateFieldNumber <> 0 And FBFieldUpdates.Item(i).SyncFlag <> Core.Models.Enums.ObjectSyncFlag.Delete Then
 
                 dvFieldUpdate.Rows.Add()
 
@@ -908,9 +908,9 @@ AfterCheck:
         m_RouteStep.RouteStepTasks.Sort("TaskOrder")
         Me.ListBox1.Items.Clear()
         For Each c As JalneVan.RouteStepTask In m_RouteStep.RouteStepTasks
-            ' Tasks flagged 3 are hidden. The list index therefore counts only visible tasks, and
+            ' Tasks flagged Delete are hidden. The list index therefore counts only visible tasks, and
             ' the move buttons swap with the next visible task.
-            If c.SyncFlag <> 3 Then
+            If c.SyncFlag <> Core.Models.Enums.ObjectSyncFlag.Delete Then
                 Me.ListBox1.Items.Add(c)
             End If
         Next
@@ -1107,7 +1107,7 @@ AfterCheck:
         m_RouteStep.Checklist.Sort("ChecklistOrder")
         Me.lstChklst.Items.Clear()
         For Each c As JalneVan.RouteStepChecklist In m_RouteStep.Checklist
-            If c.SyncFlag <> 3 Then
+            If c.SyncFlag <> Core.Models.Enums.ObjectSyncFlag.Delete Then
                 Dim litem As New ListViewItem
                 litem.Text = c.Name
                 litem.Tag = c

@@ -124,7 +124,7 @@ Public Class RouteStepFieldUpdate
 
         'first, remove all already selected fields
         For Each f In _FBFUCol
-            If f.SyncFlag = 3 Then Continue For
+            If f.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Delete Then Continue For
             If f.UpdateFieldNumber = MyControl.UpdateFieldNumber Then Continue For 'remember not to remove the field for this object
             ' Only the first row matching each number is deleted; a duplicate Number row would
             ' stay listed.
