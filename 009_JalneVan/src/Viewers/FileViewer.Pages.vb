@@ -314,11 +314,11 @@ Partial Public Class FileViewer
                 If ((FBBusiness.LoggedInUser.RecordManagementRights = FBEnumerations.RecordManagementRights.RecordAdministrator _
                            Or FBBusiness.LoggedInUser.RecordManagementRights = FBEnumerations.RecordManagementRights.RecordManager)) Then
                     ' Declare is offered only for an undeclared record and only when the project
-                    ' allows manual declaration (value 1); Undeclare for any other non-zero
-                    ' status.
+                    ' allows manual declaration (value 1); Undeclare for any other status
+                    ' but InActive.
                     If selectDocumentRecord.Status = FBEnumerations.RecordStatus.UnDeclare Then
                         mnuDeclareRecords.Visible = (m_Project.AllowManualDeclaration = 1)
-                    ElseIf selectDocumentRecord.Status <> 0 _
+                    ElseIf selectDocumentRecord.Status <> FBEnumerations.RecordStatus.InActive _
                     Then
                         mnuUnDeclareRecords.Visible = True
                     End If

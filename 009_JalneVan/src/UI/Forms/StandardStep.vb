@@ -120,7 +120,7 @@ Public Class StandardStep
             Me.ErrorProvider1.SetError(Me.StepName, String.Empty)
             ' Reads StepType as it stands before the combo value is written back further down.
             ' cboStepType_SelectedIndexChanged keeps it current while the user edits.
-            If CInt(Me.m_RouteStep.StepType) = 0 AndAlso Me.cmbNameUser.SelectedItem Is Nothing Then
+            If Me.m_RouteStep.StepType = FBEnumerations.RouteStepType.Standard AndAlso Me.cmbNameUser.SelectedItem Is Nothing Then
                 frmCurrent = Me.cmbNameUser
                 HandleError(frmCurrent, My.Resources.Route_Step_String2)
                 Return DialogResult.Cancel
