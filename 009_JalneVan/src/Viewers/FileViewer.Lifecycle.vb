@@ -173,7 +173,7 @@ Partial Public Class FileViewer
                             newFrminputBox.InputMessage = message
                             If newFrminputBox.ShowDialog = Windows.Forms.DialogResult.OK Then
                                 ' Both sides are trimmed and uppercased, so " abc" confirms "ABC".
-                                If newFrminputBox.InputValue.Trim.ToUpper = m_File.Field(fld.Number).Trim.ToUpper.ToString Then
+                                If newFrminputBox.InputValue.Trim.ToUpper = m_File.Field(fld.Number).Trim.ToUpper Then
                                     ' A later success resets the flag, so it reflects only the
                                     ' last field checked.
                                     m_DoubleEntryFails = False

@@ -156,8 +156,8 @@ Public Class frmZonalOCRTemplateSetup
                 CurrentOCRTemplate.TemplateMap.IndexZones.Clear()
                 CurrentOCRTemplate.TemplateMap.MatchingValuesDynamic.Clear()
                 ' The edit path trims the name, while the add path stores the text as typed.
-                TemplateClone.TemplateName = txtTemplateName.Text.ToString.Trim
-                CurrentOCRTemplate.TemplateName = txtTemplateName.Text.ToString.Trim
+                TemplateClone.TemplateName = txtTemplateName.Text.Trim
+                CurrentOCRTemplate.TemplateName = txtTemplateName.Text.Trim
                 CurrentOCRTemplate.TemplateMap.Type = TemplateClone.TemplateMap.Type
                 CurrentOCRTemplate.TemplateMap.Page = TemplateClone.TemplateMap.Page
                 CurrentOCRTemplate.UserCreated = FBBusiness.LoggedInUser.ID
