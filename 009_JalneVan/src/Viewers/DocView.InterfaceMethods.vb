@@ -92,8 +92,7 @@ Namespace Viewers
                 ' PictureBox1 only receives a blank bitmap of the page's size; the page content is
                 ' kept in m_OrigBitmap.
                 PictureBox1.Image = New Bitmap(bmp.Width, bmp.Height)
-                Dim newBMP As Bitmap = New Bitmap(stm)
-                m_OrigBitmap = newBMP
+                m_OrigBitmap = New Bitmap(stm)
                 PictureBox1.Visible = True
                 picResize.BringToFront()
                 ZoomToWidth()
