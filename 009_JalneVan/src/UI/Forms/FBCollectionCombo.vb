@@ -79,7 +79,7 @@ Public Class FBCollectionCombo
             End Try
         End If
 
-        Dim m_FBelse As Boolean = False
+        Dim m_PropertyFound As Boolean = False
 
         Dim m_Idx As Integer = 0
         ' The full text, index included, is kept so the String[] branches can put it back in their
@@ -172,22 +172,22 @@ Public Class FBCollectionCombo
                     Select Case m_PropInfo.PropertyType.ToString
                         Case "System.Int64", "Int64"
                             SelectedValue = CLng(m_PropInfo.GetValue(m_FBObject, Nothing))
-                            m_FBelse = True
+                            m_PropertyFound = True
                         Case "System.Int32", "Int32"
                             SelectedValue = CInt(m_PropInfo.GetValue(m_FBObject, Nothing))
-                            m_FBelse = True
+                            m_PropertyFound = True
                         Case "System.String", "String"
                             ' Strings are matched against the display text, not the value column;
                             ' no match leaves no selection (-1).
                             SelectedIndex = FindStringExact(CStr(m_PropInfo.GetValue(m_FBObject, Nothing)))
-                            m_FBelse = True
+                            m_PropertyFound = True
                         Case "System.Boolean", "Boolean"
                             If CBool(m_PropInfo.GetValue(m_FBObject, Nothing)) Then
                                 SelectedValue = CBool(m_PropInfo.GetValue(m_FBObject, Nothing))
-                                m_FBelse = True
+                                m_PropertyFound = True
                             Else
                                 SelectedValue = CBool(m_PropInfo.GetValue(m_FBObject, Nothing))
-                                m_FBelse = True
+                                m_PropertyFound = True
                             End If
                         Case "System.String[]", "String[]"
                             Try
@@ -206,7 +206,7 @@ Public Class FBCollectionCombo
                                 mm_FBProperty = m_TempProp
                             End Try
 
-                            m_FBelse = True
+                            m_PropertyFound = True
                         Case "System.Collections.ArrayList", "ArrayList"
                             ' Only FieldOptions is handled for ArrayList: a first entry like
                             ' "P|42" selects the item whose display text is "42".
@@ -220,7 +220,7 @@ Public Class FBCollectionCombo
                                     End If
 
                                 End If
-                                m_FBelse = True
+                                m_PropertyFound = True
                             End If
 
                     End Select
@@ -244,7 +244,7 @@ Public Class FBCollectionCombo
                             Finally
                                 mm_FBProperty = m_TempProp
                             End Try
-                            m_FBelse = True
+                            m_PropertyFound = True
                         Case Else
                             If Me.Items.Count > 0 Then
                                 SelectedIndex = FindStringExact(CStr(m_PropInfo.GetValue(m_FBObject, Nothing)))
@@ -254,17 +254,17 @@ Public Class FBCollectionCombo
 
             End If
 
-            ' m_FBelse marks that the property was found and applied; it ends the search.
-            If m_FBelse = True Then Exit For
+            ' m_PropertyFound marks that the property was found and applied; it ends the search.
+            If m_PropertyFound = True Then Exit For
         Next
         mm_FBProperty = m_TempProp
 
 
-        If m_FBelse = False Then
+        If m_PropertyFound = False Then
         End If
 
         ' FBAfterGetValue fires only when a value was applied to the list.
-        If m_FBelse Then
+        If m_PropertyFound Then
             RaiseEvent FBAfterGetValue(Me)
         End If
     End Sub
@@ -320,7 +320,7 @@ Public Class FBCollectionCombo
 
         m_PropertyInfoArray = m_FBObject.GetType.GetProperties
 
-        Dim m_FBelse As Boolean = False
+        Dim m_PropertyFound As Boolean = False
         Dim m_Idx As Integer = 0
         Dim m_TempProp As String = mm_FBProperty
         Dim m_Parts() As String
@@ -342,10 +342,10 @@ Public Class FBCollectionCombo
                         Case "System.Boolean", "Boolean"
                             If Convert.ToString(Me.SelectedValue) = "1" OrElse Convert.ToString(Me.SelectedValue).ToUpper = "TRUE" Then
                                 m_PropInfo.SetValue(m_FBObject, True, Nothing)
-                                m_FBelse = True
+                                m_PropertyFound = True
                             Else
                                 m_PropInfo.SetValue(m_FBObject, False, Nothing)
-                                m_FBelse = True
+                                m_PropertyFound = True
                             End If
                         Case "System.Int64", "Int64"
                             ' A Nothing selection passes the numeric check as 0, and CLng(Nothing)
@@ -357,7 +357,7 @@ Public Class FBCollectionCombo
                             If IsNumeric(tVal) Then
                                 RaiseEvent FBBeforeSetValue(Me)
                                 m_PropInfo.SetValue(m_FBObject, CLng(Me.SelectedValue), Nothing)
-                                m_FBelse = True
+                                m_PropertyFound = True
                             End If
                         Case "System.Int32", "Int32"
                             Dim tVal = Me.SelectedValue
@@ -367,7 +367,7 @@ Public Class FBCollectionCombo
                             If IsNumeric(tVal) Then
                                 RaiseEvent FBBeforeSetValue(Me)
                                 m_PropInfo.SetValue(m_FBObject, CInt(Me.SelectedValue), Nothing)
-                                m_FBelse = True
+                                m_PropertyFound = True
                             End If
                         Case "System.Int16", "Int16"
                             Dim tVal = Me.SelectedValue
@@ -377,7 +377,7 @@ Public Class FBCollectionCombo
                             If IsNumeric(tVal) Then
                                 RaiseEvent FBBeforeSetValue(Me)
                                 m_PropInfo.SetValue(m_FBObject, CShort(Me.SelectedValue), Nothing)
-                                m_FBelse = True
+                                m_PropertyFound = True
                             End If
                         Case "System.String", "String"
                             RaiseEvent FBBeforeSetValue(Me)
@@ -386,10 +386,10 @@ Public Class FBCollectionCombo
                                 ' rather than as its text.
                                 If SelectedValue = "Current Date" Then
                                     m_PropInfo.SetValue(m_FBObject, "$$DATE$$", Nothing)
-                                    m_FBelse = True
+                                    m_PropertyFound = True
                                 Else
                                     m_PropInfo.SetValue(m_FBObject, CType(Me.SelectedValue, String), Nothing)
-                                    m_FBelse = True
+                                    m_PropertyFound = True
                                 End If
                             Else
                                 ' A non-string value falls back to Text and then to "", so the
@@ -402,7 +402,7 @@ Public Class FBCollectionCombo
                                     m_Str = ""
                                 End If
                                 m_PropInfo.SetValue(m_FBObject, m_Str, Nothing)
-                                m_FBelse = True
+                                m_PropertyFound = True
                             End If
                         Case "System.String[]", "String[]"
                             Try
@@ -423,14 +423,14 @@ Public Class FBCollectionCombo
                                 RaiseEvent FBAfterSetValue(Me)
                             End Try
 
-                            m_FBelse = True
+                            m_PropertyFound = True
                         Case "JalneVan.FBEnumerations+EformSecurityMode"
                             Try
                                 RaiseEvent FBBeforeSetValue(Me)
                                 ' The list position SelectedIndex is written, not SelectedValue;
                                 ' errors are swallowed and FBAfterSetValue still fires.
                                 m_PropInfo.SetValue(m_FBObject, Me.SelectedIndex, Nothing)
-                                m_FBelse = True
+                                m_PropertyFound = True
                             Catch ex As Exception
 
                             Finally
@@ -438,7 +438,7 @@ Public Class FBCollectionCombo
                                 RaiseEvent FBAfterSetValue(Me)
                             End Try
 
-                            m_FBelse = True
+                            m_PropertyFound = True
                     End Select
 
                     Exit For
@@ -450,11 +450,11 @@ Public Class FBCollectionCombo
                                 If Text.Trim = "1" OrElse Text.Trim.ToUpper = "TRUE" Then
                                     RaiseEvent FBBeforeSetValue(Me)
                                     m_PropInfo.SetValue(m_FBObject, True, Nothing)
-                                    m_FBelse = True
+                                    m_PropertyFound = True
                                 Else
                                     RaiseEvent FBBeforeSetValue(Me)
                                     m_PropInfo.SetValue(m_FBObject, False, Nothing)
-                                    m_FBelse = True
+                                    m_PropertyFound = True
                                 End If
                             Case "System.Int64", "Int64"
                                 ' Non-numeric text leaves the property unchanged and lets the
@@ -462,24 +462,24 @@ Public Class FBCollectionCombo
                                 If IsNumeric(Text.Trim) Then
                                     RaiseEvent FBBeforeSetValue(Me)
                                     m_PropInfo.SetValue(m_FBObject, CLng(Text.Trim), Nothing)
-                                    m_FBelse = True
+                                    m_PropertyFound = True
                                 End If
                             Case "System.Int32", "Int32"
                                 If IsNumeric(Text.Trim) Then
                                     RaiseEvent FBBeforeSetValue(Me)
                                     m_PropInfo.SetValue(m_FBObject, CInt(Text.Trim), Nothing)
-                                    m_FBelse = True
+                                    m_PropertyFound = True
                                 End If
                             Case "System.Int16", "Int16"
                                 If IsNumeric(Text.Trim) Then
                                     RaiseEvent FBBeforeSetValue(Me)
                                     m_PropInfo.SetValue(m_FBObject, CShort(Text.Trim), Nothing)
-                                    m_FBelse = True
+                                    m_PropertyFound = True
                                 End If
                             Case "System.String", "String"
                                 RaiseEvent FBBeforeSetValue(Me)
                                 m_PropInfo.SetValue(m_FBObject, Text.Trim, Nothing)
-                                m_FBelse = True
+                                m_PropertyFound = True
                             Case "System.String[]", "String[]"
                                 Try
                                     RaiseEvent FBBeforeSetValue(Me)
@@ -496,7 +496,7 @@ Public Class FBCollectionCombo
                                     RaiseEvent FBAfterSetValue(Me)
                                 End Try
 
-                                m_FBelse = True
+                                m_PropertyFound = True
                         End Select
                     End If
                 End If
@@ -505,7 +505,7 @@ Public Class FBCollectionCombo
 
         ' Runs when no property of that name exists or no branch wrote a value; the trimmed text
         ' is stored under the name in ExtendedProperties, so m_FBObject must expose it.
-        If m_FBelse = False Then
+        If m_PropertyFound = False Then
             With m_FBObject
                 RaiseEvent FBBeforeSetValue(Me)
                 .ExtendedProperties.SetPropertyValue(mm_FBProperty, Text.Trim)
