@@ -236,14 +236,14 @@ Namespace Viewers
       Dim F As Field = Nothing
       Dim Co As ColumnHeader = Nothing
       Dim DropDownIndex As Integer = -1
-      For ColName As Integer = 0 To L.SubItems.Count - 1
+      For ColIndex As Integer = 0 To L.SubItems.Count - 1
         Try
-          If L.SubItems(ColName) Is SI Then
-            Co = m_LineItemControl.lvLineItems.Columns(ColName)
+          If L.SubItems(ColIndex) Is SI Then
+            Co = m_LineItemControl.lvLineItems.Columns(ColIndex)
             ' Columns are offset by one from m_LineItemFields because column 0 has no field; the
             ' Catch absorbs the failure for column 0.
             F = m_LineItemFields(Co.Index - 1)
-            DropDownIndex = ColName
+            DropDownIndex = ColIndex
             Exit For
           End If
         Catch ex As Exception
