@@ -237,7 +237,6 @@ Namespace Viewers
 
             m_Project.Routes.Sort()
             Dim rt As Base = New Route
-            rt = CType(rt, Route)
 
             Dim p As New frmPrompt
             If p.GetListOption(CType(m_Project.Routes, BaseCollection), rt, My.Resources.Document_Viewer_String98) = DialogResult.Cancel Then 'Please select a Route:
@@ -321,7 +320,6 @@ Namespace Viewers
 
 
             Dim NewUser As Base = New User
-            NewUser = CType(NewUser, User)
 
             Dim p As New frmPrompt
 

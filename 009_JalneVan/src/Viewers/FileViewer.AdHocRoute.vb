@@ -67,7 +67,6 @@ Partial Public Class FileViewer
         Next
 
         Dim UserFramework As Base = New User
-        UserFramework = CType(UserFramework, User)
         Dim f As frmPrompt = New frmPrompt
 
         If f.GetListOption(CType(m_FBBusiness.Users, BaseCollection), UserFramework, My.Resources.Resources.File_Viewer_String107) = DialogResult.Cancel Then

@@ -262,7 +262,6 @@ Partial Public Class FileViewer
 
         Dim UserFramework As Base = New User
 
-        UserFramework = CType(UserFramework, User)
         ' Using disposes the prompt on the cancel path as well.
         Using f As New frmPrompt()
             If f.GetListOption(CType(m_FBBusiness.Users, BaseCollection), UserFramework, My.Resources.Resources.File_Viewer_String122) = DialogResult.Cancel Then

@@ -23,7 +23,6 @@ Namespace Viewers
 
             Me.m_Project.EformProcesses.Sort()
             Dim SS As Base = New EformProcess
-            SS = CType(SS, EformProcess)
             Using frmPrompt As New frmPrompt
                 ' Both a cancelled prompt and an empty selection return Nothing.
                 If frmPrompt.GetListOption(Me.m_Project.EformProcesses, SS, My.Resources.File_Viewer_String44) = DialogResult.Cancel Then
@@ -50,7 +49,6 @@ Namespace Viewers
             End If
 
             Dim S As Base = New Eform
-            S = CType(S, Eform)
             Using frmPrompt As New frmPrompt
                 If frmPrompt.GetListOption(eformList, S, My.Resources.File_Viewer_String47) = DialogResult.Cancel Then
                     Return Nothing
