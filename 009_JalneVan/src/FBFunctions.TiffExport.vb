@@ -550,16 +550,16 @@ Partial Public Class FBFunctions
                 Docs(0).PopulateDocument(False, True)
             End If
         End If
-        Dim cyviFen As EvraLin.Models.Document
+        Dim tiffDocument As EvraLin.Models.Document
         Try
             ' If the data cannot be read as TIFF, it is re-encoded through Compression and read
             ' once more. A second failure propagates.
-            cyviFen = EvraLin.TIFF.Read(Docs(0).BinaryData)
+            tiffDocument = EvraLin.TIFF.Read(Docs(0).BinaryData)
         Catch ex As Exception
             Dim recoded As Byte() = Compression(Docs(0)).ToArray
             Docs(0).BinaryData = Nothing
             Docs(0).BinaryData = recoded
-            cyviFen = EvraLin.TIFF.Read(Docs(0).BinaryData)
+            tiffDocument = EvraLin.TIFF.Read(Docs(0).BinaryData)
         End Try
 
         ' Any failure on a later document is swallowed, and that document is left out of the
@@ -574,18 +574,18 @@ Partial Public Class FBFunctions
                             Docs(n).PopulateDocument()
                         End If
                     End If
-                    Dim cyviFen2 As EvraLin.Models.Document
+                    Dim nextTiffDocument As EvraLin.Models.Document
                     Try
-                        cyviFen2 = EvraLin.TIFF.Read(Docs(n).BinaryData)
+                        nextTiffDocument = EvraLin.TIFF.Read(Docs(n).BinaryData)
                     Catch ex As Exception
                         Dim recoded As Byte() = Compression(Docs(n)).ToArray
                         Docs(n).BinaryData = Nothing
                         Docs(n).BinaryData = recoded
-                        cyviFen2 = EvraLin.TIFF.Read(Docs(n).BinaryData)
+                        nextTiffDocument = EvraLin.TIFF.Read(Docs(n).BinaryData)
                     End Try
-                    EvraLin.TIFF.Append(cyviFen, cyviFen2)
+                    EvraLin.TIFF.Append(tiffDocument, nextTiffDocument)
                     'These should not be needed since the declaration in inside the if. The GC will take care of it
-                    cyviFen2 = Nothing
+                    nextTiffDocument = Nothing
                     Docs(n).BinaryData = Nothing
                 End If
             Catch
@@ -593,8 +593,8 @@ Partial Public Class FBFunctions
         Next
         ' An existing file at ToFile is replaced.
         If System.IO.File.Exists(ToFile) Then System.IO.File.Delete(ToFile)
-        EvraLin.TIFF.Write(cyviFen, ToFile)
-        cyviFen = Nothing
+        EvraLin.TIFF.Write(tiffDocument, ToFile)
+        tiffDocument = Nothing
         ' Forces a collection of all three generations after the large TIFF buffers are dropped.
         GC.Collect(0, GCCollectionMode.Forced)
         GC.Collect(1, GCCollectionMode.Forced)
@@ -666,16 +666,16 @@ Partial Public Class FBFunctions
         End Try
 
         Using ms As New MemoryStream()
-            Dim cyviFen = EvraLin.TIFF.Read(tifDocs(0).BinaryData)
+            Dim tiffDocument = EvraLin.TIFF.Read(tifDocs(0).BinaryData)
             For n As Integer = 1 To tifDocs.Count - 1
                 If tifDocs(n).IsTIFF Then
-                    Dim cyviFen2 = EvraLin.TIFF.Read(tifDocs(n).BinaryData)
-                    EvraLin.TIFF.Append(cyviFen, cyviFen2)
+                    Dim nextTiffDocument = EvraLin.TIFF.Read(tifDocs(n).BinaryData)
+                    EvraLin.TIFF.Append(tiffDocument, nextTiffDocument)
                     ' Each appended document's data is released once it has been merged.
                     tifDocs(n).BinaryData = Nothing
                 End If
             Next
-            EvraLin.TIFF.Write(cyviFen, ms)
+            EvraLin.TIFF.Write(tiffDocument, ms)
             bFile = ms.ToArray
         End Using
         Return bFile
