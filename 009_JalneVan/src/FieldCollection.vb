@@ -14,8 +14,8 @@ Public Event ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean)
 Private m_Filter As New FieldFilter
 
     Public Sub New()
-        m_ObjectType = 66
-        m_ChildObjectType = 24
+        m_ObjectType = FBEnumerations.ObjectType.FieldCollection
+        m_ChildObjectType = FBEnumerations.ObjectType.Field
         m_IsData = False
         m_IsTransactional = False
     End Sub

@@ -84,7 +84,7 @@ Public Class FileSecurity
       MyBase.New()
 
       ' This must match m_ChildObjectType in FileSecurityCollection.
-      m_ObjectType = 98
+      m_ObjectType = FBEnumerations.ObjectType.FileSecurity
 
       'events must be wired up
       WireCollections()

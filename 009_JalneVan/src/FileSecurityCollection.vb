@@ -201,8 +201,8 @@ Public Class FileSecurityCollection
       MyBase.New()
 
       ' The child type must equal the m_ObjectType that FileSecurity sets (98).
-      m_ObjectType = 99
-      m_ChildObjectType = 98
+      m_ObjectType = FBEnumerations.ObjectType.FileSecurityCollection
+      m_ChildObjectType = FBEnumerations.ObjectType.FileSecurity
 
    End Sub
 
