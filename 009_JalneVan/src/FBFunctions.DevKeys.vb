@@ -537,8 +537,7 @@ Partial Public Class FBFunctions
         rpt.Run()
 
         If rpt.DataSet IsNot Nothing AndAlso rpt.DataSet.Tables(0) IsNot Nothing AndAlso rpt.DataSet.Tables(0).Rows.Count > 0 Then
-            Dim returnList = (From dr As DataRow In rpt.DataSet.Tables(0) Select New KeyValuePair(Of Long, Long)(CLng(dr("FileID")), CLng(dr("DocumentCount")))).ToList
-            Return returnList
+            Return (From dr As DataRow In rpt.DataSet.Tables(0) Select New KeyValuePair(Of Long, Long)(CLng(dr("FileID")), CLng(dr("DocumentCount")))).ToList
         Else
             Return Nothing
         End If
