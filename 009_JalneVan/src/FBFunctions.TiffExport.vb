@@ -375,10 +375,7 @@ Partial Public Class FBFunctions
             If x IsNot Nothing Then x.Dispose()
         End Try
 
-        Dim b() As Byte
-        b = ms.ToArray
-
-        Return b
+        Return ms.ToArray
     End Function
 
 
@@ -394,7 +391,6 @@ Partial Public Class FBFunctions
     Public Shared Function SaveToMultiPageTIFFwithAnnotation(Docs As List(Of Document), IncludeAnnotations As Boolean) As Byte()
         If Docs Is Nothing Then Throw New ArgumentNullException("Docs cannot be null")
         If Docs.Count = 0 Then Throw New FBException("Docs must have at least one entry")
-        Dim bFile As Byte()
 
         Dim ms As New MemoryStream()
         Dim EncoderParams As System.Drawing.Imaging.EncoderParameters
@@ -533,8 +529,7 @@ Partial Public Class FBFunctions
             If x IsNot Nothing Then x.Dispose()
         End Try
 
-        bFile = ms.ToArray
-        Return bFile
+        Return ms.ToArray
     End Function
 
     ''' <summary>
