@@ -89,14 +89,14 @@ Partial Public Class FBFunctions
         Dim EncoderParams3 As System.Drawing.Imaging.EncoderParameters
         Dim myEncoderCompression As System.Drawing.Imaging.Encoder = System.Drawing.Imaging.Encoder.Compression
         Dim myEncoderSave As System.Drawing.Imaging.Encoder = System.Drawing.Imaging.Encoder.SaveFlag
-        Dim bitdepth1bit As Boolean = False
+        Dim bitdepthOver1bit As Boolean = False
 
         Dim iTemp As Integer
         ' If any image from index 1 up is not 1bpp indexed, every page is written with LZW. Only
         ' when all are 1bpp indexed is CCITT4 used.
         For iTemp = 1 To UBound(bmp)
             If Not (bmp(iTemp).PixelFormat = Imaging.PixelFormat.Format1bppIndexed) Then
-                bitdepth1bit = True
+                bitdepthOver1bit = True
                 Exit For
             End If
         Next iTemp
@@ -106,7 +106,7 @@ Partial Public Class FBFunctions
         EncoderParams2 = New System.Drawing.Imaging.EncoderParameters(2)
         EncoderParams3 = New System.Drawing.Imaging.EncoderParameters(1)
 
-        If bitdepth1bit Then
+        If bitdepthOver1bit Then
             EncoderParams2.Param(0) = New System.Drawing.Imaging.EncoderParameter(myEncoderCompression, System.Drawing.Imaging.EncoderValue.CompressionLZW)
             EncoderParams1.Param(0) = New System.Drawing.Imaging.EncoderParameter(myEncoderCompression, System.Drawing.Imaging.EncoderValue.CompressionLZW)
         Else
@@ -186,12 +186,12 @@ Partial Public Class FBFunctions
         Dim EncoderParams3 As System.Drawing.Imaging.EncoderParameters
         Dim myEncoderCompression As System.Drawing.Imaging.Encoder = System.Drawing.Imaging.Encoder.Compression
         Dim myEncoderSave As System.Drawing.Imaging.Encoder = System.Drawing.Imaging.Encoder.SaveFlag
-        Dim bitdepth1bit As Boolean = False
+        Dim bitdepthOver1bit As Boolean = False
 
         Dim iTemp As Integer
         For iTemp = 1 To UBound(bmp)
             If Not (bmp(iTemp).PixelFormat = Imaging.PixelFormat.Format1bppIndexed) Then
-                bitdepth1bit = True
+                bitdepthOver1bit = True
                 Exit For
             End If
         Next iTemp
@@ -201,7 +201,7 @@ Partial Public Class FBFunctions
         EncoderParams2 = New System.Drawing.Imaging.EncoderParameters(2)
         EncoderParams3 = New System.Drawing.Imaging.EncoderParameters(1)
 
-        If bitdepth1bit Then
+        If bitdepthOver1bit Then
             EncoderParams2.Param(0) = New System.Drawing.Imaging.EncoderParameter(myEncoderCompression,
                 System.Drawing.Imaging.EncoderValue.CompressionLZW)
             EncoderParams1.Param(0) = New System.Drawing.Imaging.EncoderParameter(myEncoderCompression,
@@ -309,19 +309,19 @@ Partial Public Class FBFunctions
         Dim EncoderParams1 As System.Drawing.Imaging.EncoderParameters
         Dim EncoderParams2 As System.Drawing.Imaging.EncoderParameters
         Dim EncoderParams3 As System.Drawing.Imaging.EncoderParameters
-        Dim bitdepth1bit As Boolean = False
+        Dim bitdepthOver1bit As Boolean = False
         Dim iTemp As Integer
         Dim x As Bitmap = Nothing
         Dim abit As Bitmap = Nothing
         Try
-            bitdepth1bit = False
+            bitdepthOver1bit = False
             ' Only image or text documents decide the compression: one non-1bpp bitmap switches
             ' every page to LZW.
             For Each doc As Document In Docs
                 If doc.IsImage OrElse doc.IsText Then
                     abit = doc.GetBITMAP(True)
                     If Not (abit.PixelFormat = Imaging.PixelFormat.Format1bppIndexed) Then
-                        bitdepth1bit = True
+                        bitdepthOver1bit = True
                         Exit For
                     End If
                     abit.Dispose() : abit = Nothing
@@ -331,7 +331,7 @@ Partial Public Class FBFunctions
 
             Dim myEncoderInfo = FBImaging.GetEncoderInfo("image/tiff")
             EncoderParams = New System.Drawing.Imaging.EncoderParameters(2)
-            If bitdepth1bit Then
+            If bitdepthOver1bit Then
                 EncoderParams.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Compression, EncoderValue.CompressionLZW)
             Else
                 EncoderParams.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Compression, EncoderValue.CompressionCCITT4)
@@ -397,12 +397,12 @@ Partial Public Class FBFunctions
         Dim EncoderParams1 As System.Drawing.Imaging.EncoderParameters
         Dim EncoderParams2 As System.Drawing.Imaging.EncoderParameters
         Dim EncoderParams3 As System.Drawing.Imaging.EncoderParameters
-        Dim bitdepth1bit As Boolean = False
+        Dim bitdepthOver1bit As Boolean = False
         Dim iTemp As Integer
         Dim x As Bitmap = Nothing
         Dim abit As Bitmap = Nothing
         Try
-            bitdepth1bit = False
+            bitdepthOver1bit = False
             ' This pass only picks the compression and stops at the first non-1bpp bitmap.
             ' Pages are rendered again below for the actual output.
             For Each doc As Document In Docs
@@ -449,7 +449,7 @@ Partial Public Class FBFunctions
                 End If
 
                 If Not (abit.PixelFormat = Imaging.PixelFormat.Format1bppIndexed) Then
-                    bitdepth1bit = True
+                    bitdepthOver1bit = True
                     Exit For
                 End If
                 abit.Dispose() : abit = Nothing
@@ -458,7 +458,7 @@ Partial Public Class FBFunctions
 
             Dim myEncoderInfo = FBImaging.GetEncoderInfo("image/tiff")
             EncoderParams = New System.Drawing.Imaging.EncoderParameters(2)
-            If bitdepth1bit Then
+            If bitdepthOver1bit Then
                 EncoderParams.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Compression, EncoderValue.CompressionLZW)
             Else
                 EncoderParams.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Compression, EncoderValue.CompressionCCITT4)
