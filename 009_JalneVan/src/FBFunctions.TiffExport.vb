@@ -20,11 +20,11 @@ Partial Public Class FBFunctions
         ' The licence key is assigned before any Xceed object is built in this method.
         Xceed.Zip.Licenser.LicenseKey = "YOUR-XCEED-ZIP-LICENSE-KEY"
 
-        Dim zipdirectory As New Xceed.FileSystem.DiskFile(zipFilename)
-        If Not zipdirectory.Exists Then
-            zipdirectory.Create()
+        Dim zipDiskFile As New Xceed.FileSystem.DiskFile(zipFilename)
+        If Not zipDiskFile.Exists Then
+            zipDiskFile.Create()
         End If
-        Dim zipFile As New Xceed.Zip.ZipArchive(zipdirectory)
+        Dim zipFile As New Xceed.Zip.ZipArchive(zipDiskFile)
         zipFile.DefaultCompressionMethod = Xceed.Compression.CompressionMethod.Deflated
         ' The password is set whatever its value, unlike ZIPFiles, which skips blank or whitespace
         ' passwords.
@@ -51,11 +51,11 @@ Partial Public Class FBFunctions
     Friend Shared Sub ZIPFiles(fileList As List(Of String), zipFilename As String, password As String)
         Xceed.Zip.Licenser.LicenseKey = "YOUR-XCEED-ZIP-LICENSE-KEY"
 
-        Dim zipdirectory As New Xceed.FileSystem.DiskFile(zipFilename)
-        If Not zipdirectory.Exists Then
-            zipdirectory.Create()
+        Dim zipDiskFile As New Xceed.FileSystem.DiskFile(zipFilename)
+        If Not zipDiskFile.Exists Then
+            zipDiskFile.Create()
         End If
-        Dim zipFile As New Xceed.Zip.ZipArchive(zipdirectory)
+        Dim zipFile As New Xceed.Zip.ZipArchive(zipDiskFile)
         zipFile.DefaultCompressionMethod = Xceed.Compression.CompressionMethod.Deflated
         ' A blank or whitespace password leaves the entries unencrypted.
         If (Not String.IsNullOrWhiteSpace(password)) Then zipFile.DefaultEncryptionPassword = password
