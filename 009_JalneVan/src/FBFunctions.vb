@@ -401,7 +401,7 @@ Partial Public Class FBFunctions
       ' Append mode creates the file if it is absent. The bytes are written raw, with no length
       ' prefix, after any existing content.
       Dim fs As New FileStream(FileName, FileMode.Append, FileAccess.Write)
-      Dim bw As New BinaryWriter(DirectCast(fs, Stream))
+      Dim bw As New BinaryWriter(fs)
       bw.Write(InData)
       bw.Close()
       fs.Close()
