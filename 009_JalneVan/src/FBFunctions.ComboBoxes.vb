@@ -550,24 +550,24 @@ Partial Public Class FBFunctions
 
     Public Shared Sub HandleError(Exception As System.Exception, Title As String)
         Dim frmE As New frmErrors()
-        Dim FBExc As FBException = New FBException(FBEnumerations.ErrorCodes.Error_None, ((Exception)), Nothing)
+        Dim FBExc As FBException = New FBException(FBEnumerations.ErrorCodes.Error_None, Exception, Nothing)
         frmE.AddError(FBExc)
         frmE.ShowDialog()
     End Sub
     Public Shared Sub HandleError(Title As String, Exception As System.Exception)
         Dim frmE As New frmErrors()
-        Dim FBExc As FBException = New FBException(FBEnumerations.ErrorCodes.Error_None, ((Exception)), Nothing)
+        Dim FBExc As FBException = New FBException(FBEnumerations.ErrorCodes.Error_None, Exception, Nothing)
         frmE.AddError(FBExc)
         frmE.ShowDialog()
     End Sub
     Public Shared Sub HandleError(Exception As System.Exception, Title As String, m_FBBusiness As JalneVan.Business.BaseBusiness)
-        Dim FBExc As FBException = New FBException(FBEnumerations.ErrorCodes.Error_None, ((Exception)), m_FBBusiness)
+        Dim FBExc As FBException = New FBException(FBEnumerations.ErrorCodes.Error_None, Exception, m_FBBusiness)
         Dim frmE As frmErrors = New frmErrors()
         frmE.AddError(FBExc)
         frmE.ShowDialog()
     End Sub
     Public Shared Sub HandleError(Title As String, Exception As System.Exception, m_FBBusiness As JalneVan.Business.BaseBusiness)
-        Dim FBExc As FBException = New FBException(FBEnumerations.ErrorCodes.Error_None, ((Exception)), m_FBBusiness)
+        Dim FBExc As FBException = New FBException(FBEnumerations.ErrorCodes.Error_None, Exception, m_FBBusiness)
         Dim frmE As frmErrors = New frmErrors()
         frmE.AddError(FBExc)
         frmE.ShowDialog()
