@@ -193,24 +193,24 @@ Partial Public Class FBFunctions
         End If
 
         'Now can filter the list using rangeBegin and rangeLength
-        Dim m_sortItems = New List(Of DocumentSortItem)()
+        Dim rangeSortItems = New List(Of DocumentSortItem)()
 
         If (rangeLength > 0) Then
 
             ' For example, rangeBegin 11 with rangeLength 10 returns items 11 to 20. A rangeBegin
             ' of 1 or less skips nothing. Both Long values are narrowed to Integer for Skip and
             ' Take, which throws OverflowException above Integer.MaxValue.
-            m_sortItems = (sortItems.Skip(rangeBegin - 1).Take(rangeLength)).ToList
+            rangeSortItems = (sortItems.Skip(rangeBegin - 1).Take(rangeLength)).ToList
 
         Else
             ' The sorted list is used as it is, so every item is returned.
-            m_sortItems = sortItems
+            rangeSortItems = sortItems
         End If
 
         ' Only the Document of each sort item is returned; its group and sort order are dropped.
-        For i = 0 To m_sortItems.Count - 1
+        For i = 0 To rangeSortItems.Count - 1
 
-            sortedDocs.Add(m_sortItems(i).Document)
+            sortedDocs.Add(rangeSortItems(i).Document)
 
         Next
 
