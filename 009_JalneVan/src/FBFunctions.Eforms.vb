@@ -43,8 +43,7 @@ Partial Public Class FBFunctions
         Dim ds As DataSet = GetWorkflowCountForUsers(UserID.ToString(), business)
 
         If ds IsNot Nothing AndAlso ds.Tables(0) IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
-            Dim li As Long = ds.Tables(0).Select().FirstOrDefault()("WFItemsCount")
-            Return li
+            Return ds.Tables(0).Select().FirstOrDefault()("WFItemsCount")
         Else
             Return False
         End If
@@ -617,7 +616,7 @@ Partial Public Class FBFunctions
         business.GetCollection(eformsPossiblyWorks)
 
         Dim eformsThatWontWork As New EformCollection
-        Dim result As Eform = Nothing
+
 
         'find eforms that are not Active or not Published.  Those are Unpublished
         For Each ef As Eform In eformsPossiblyWorks
@@ -641,9 +640,7 @@ Partial Public Class FBFunctions
         Next
 
         If eformsPossiblyWorks.Count = 0 Then Return Nothing
-        result = GetLatestPublishedRevision(eformsPossiblyWorks)
-
-        Return result
+        Return GetLatestPublishedRevision(eformsPossiblyWorks)
     End Function
 
     ''' <summary>
