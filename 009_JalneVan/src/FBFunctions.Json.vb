@@ -673,7 +673,6 @@ Partial Public Class FBFunctions
       value = value.Replace(vbTab, "    ")
 
       ' New Lines are intentionally replaced multiple times in order to take care of Windows/Mac/Unix
-      ' Jira 2260
       ' Extra escape characters need to be replaced for the Javascript engine to know to interpret it as a single escape
       ' needs "\\n" instead of "\n"
 
