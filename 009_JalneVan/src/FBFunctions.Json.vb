@@ -590,15 +590,15 @@ Partial Public Class FBFunctions
       Dim allTimeZones As List(Of TimeZoneInfo) = TimeZoneInfo.GetSystemTimeZones().ToList()
 
 
-      Dim navajoTimeZone As New TimeSpan(-6, 0, 0)
-      Dim alaskianTimeZone As New TimeSpan(-8, 0, 0)
+      Dim centralTimeZone As New TimeSpan(-6, 0, 0)
+      Dim pacificTimeZone As New TimeSpan(-8, 0, 0)
       Dim eastTimeZone As New TimeSpan(-5, 0, 0)
 
       ' These three offsets map to named zones so daylight saving is applied. Any other offset
       ' takes the first system zone whose base offset matches.
-      If timezoneOffSet = navajoTimeZone Then
+      If timezoneOffSet = centralTimeZone Then
          timezone = allTimeZones.FirstOrDefault(Function(x) x.Id = "Central Standard Time")
-      ElseIf timezoneOffSet = alaskianTimeZone Then
+      ElseIf timezoneOffSet = pacificTimeZone Then
          timezone = allTimeZones.FirstOrDefault(Function(x) x.Id = "Pacific Standard Time")
       ElseIf timezoneOffSet = eastTimeZone Then
          timezone = allTimeZones.FirstOrDefault(Function(x) x.Id = "Eastern Standard Time")
