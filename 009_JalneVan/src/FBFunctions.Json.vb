@@ -407,7 +407,7 @@ Partial Public Class FBFunctions
                {
                   .PropertyKey = My.Resources.UserSettings_ExtendedProperty_RecentFiles,
                   .ReferenceObjectType = ObjectType.Project,
-                  .ReferenceObjectID = CLng(projectId.ToString)
+                  .ReferenceObjectID = projectId
                }
             Dim userSettings As ExtendedPropertyCollection = fbBusiness.LoggedInUser.ExtendedProperties
             userSettings.Fill()
@@ -467,7 +467,7 @@ Partial Public Class FBFunctions
                      .PropertyKey = My.Resources.UserSettings_ExtendedProperty_RecentFiles,
                      .PropertyValue = fileNumber,
                      .ReferenceObjectType = ObjectType.Project,
-                     .ReferenceObjectID = CLng(projectId.ToString),
+                     .ReferenceObjectID = projectId,
                      .KeyGroup1 = file.FileID.ToString,
                      .KeyGroup2 = GetKeyGroupDate()
                   })
