@@ -709,10 +709,10 @@ Partial Public Class FBFunctions
                         Dim pic As New Aspose.Pdf.Image
 
                         ' The following code assumes that the image isn't in CMYK color space.
-                        Dim lngPicHeight As Integer = CInt(pdfPage.PageInfo.Width)
-                        If BITMAP.Width > lngPicHeight Then
-                            pic.FixWidth = lngPicHeight
-                            pic.FixHeight = (BITMAP.Height * lngPicHeight) / pic.FixWidth
+                        Dim lngPicWidth As Integer = CInt(pdfPage.PageInfo.Width)
+                        If BITMAP.Width > lngPicWidth Then
+                            pic.FixWidth = lngPicWidth
+                            pic.FixHeight = (BITMAP.Height * lngPicWidth) / pic.FixWidth
                         End If
 
                         ' Get image ratio
