@@ -129,8 +129,7 @@ Partial Public Class FBFunctions
 
     If Type = JTokenType.String Then
       Try
-        Dim value As String = JSONparse.SelectToken(Token, True)
-        Return value
+        Return JSONparse.SelectToken(Token, True)
       Catch ex As Exception
         Throw New Exception($"Error finding '{ Token }': { ex.Message }")
       End Try
@@ -440,8 +439,7 @@ Partial Public Class FBFunctions
     If Not IsNothing(wex.Response) Then
       Using errorResponse As HttpWebResponse = wex.Response
         Using reader As StreamReader = New StreamReader(errorResponse.GetResponseStream())
-          Dim text As String = reader.ReadToEnd()
-          Return text
+          Return reader.ReadToEnd()
         End Using
       End Using
     Else
