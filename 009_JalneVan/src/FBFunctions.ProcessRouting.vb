@@ -666,7 +666,6 @@ Partial Public Class FBFunctions
         ' ProcessID = "1234".
         Dim Query As String = "Select * from Win32_Process Where ProcessID = " & Chr(34) & processID & Chr(34)
         Using searcher As New ManagementObjectSearcher(Query)
-        Dim Retval As String
         Using ManObjCol As ManagementObjectCollection = searcher.Get()
         For Each P As ManagementObject In ManObjCol
             Using P
@@ -675,8 +674,7 @@ Partial Public Class FBFunctions
             ' success. Any other code skips this process object.
             Dim RetVal1 As Integer = Convert.ToInt32(P.InvokeMethod("GetOwner", Info))
             If RetVal1 = 0 Then
-                Retval = Info(1) + "\" + Info(0)
-                Return Retval
+                Return Info(1) + "\" + Info(0)
             End If
             End Using
         Next
