@@ -895,7 +895,7 @@ Public Class FBEnumerations
     ''' </summary>
     <System.ComponentModel.Description("Recycle processing")> Recycle_Processing = 700
 
-    <System.ComponentModel.Description("Quality Control")> QualityControl = 800 'FS-1606 Quality Control stage for document separation and document recognition
+    <System.ComponentModel.Description("Quality Control")> QualityControl = 800 'Quality Control stage for document separation and document recognition
 
     'values used in searches
     <System.ComponentModel.Description("Indexing all (for internal use only)")> Indexing_All = -5
@@ -2342,7 +2342,7 @@ Public Class FBEnumerations
     ''' </summary>
     CouldNotSave_File_FileSecurity = 105023
 
-    'FileCopyRelations EVD-1604
+    'FileCopyRelations
     FileCopyRelation_List_Error = 105024
     ''' <summary>
     ''' FileCopyRelation runs 105024 to 105036 one after another; DataType follows at 105037 and
@@ -2368,7 +2368,7 @@ Public Class FBEnumerations
     FileFieldValue_Commit_Error = 105050
     FileFieldValue_Delete_Error = 105051
 
-    'Throw a 'if ice is broken' exeption - FS-1034
+    'Throw a 'if ice is broken' exeption
     Null_Argument = 11001
     Null_Reference = 11002
 
@@ -2464,7 +2464,7 @@ Public Class FBEnumerations
     <System.ComponentModel.Description("Scanned")>Scanned = DocumentStatus.Scanned
     <System.ComponentModel.Description("Recycled")>Recycled = DocumentStatus.Recycled
     <System.ComponentModel.Description("Recycle processing")>Recycle_Processing = DocumentStatus.Recycle_Processing
-    <System.ComponentModel.Description("Quality Control")>QualityControl = DocumentStatus.QualityControl 'FS-1606 Quality Control stage for document separation and document recognition
+    <System.ComponentModel.Description("Quality Control")>QualityControl = DocumentStatus.QualityControl 'Quality Control stage for document separation and document recognition
     <System.ComponentModel.Description("Record destruction processing (for internal use only)")> RecordsDestruction_Processing = DocumentStatus.RecordsDestruction_Processing
     ''' <summary>
     ''' The value is the negation of Active, so -1. It is not DocumentStatus.Unindexed (5), and a
@@ -2994,7 +2994,7 @@ Public Class FBEnumerations
     'AD Sync for Groups
     <System.ComponentModel.Description("AD Sync - Groups")> ADSyncGroups = 219
 
-    'FileCopyRelationship EVD-1454
+    'FileCopyRelationship
     <System.ComponentModel.Description("File Copy Relationship")> FileCopyRelationship = 220
     <System.ComponentModel.Description("File Copy Relationship Collection")> FileCopyRelationshipCollection = 221
     <System.ComponentModel.Description("File Copy Relationship Match")> FileCopyRelationshipMatch = 222 'has no collection version - means don't sync
