@@ -98,7 +98,7 @@ Public Class frmSS_ValRange
             ' Only number, date and counter fields are offered.
             If fld.Type = FBEnumerations.FieldType.Number Or
                fld.Type = FBEnumerations.FieldType.DateField Or
-               fld.Type = FBEnumerations.FieldType.AutoCounter Then   '' VI-39650
+               fld.Type = FBEnumerations.FieldType.AutoCounter Then
                 cb_optionToCheck.Items.Add(fld)
             End If
         Next
