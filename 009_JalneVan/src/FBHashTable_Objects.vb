@@ -83,8 +83,7 @@ Public Class FBHashTable_Objects
 
     Default Public Property Item(FieldNumber As Integer) As String
         Get
-            Dim ob = GetValue(FieldNumber)
-            Return ob
+            Return GetValue(FieldNumber)
         End Get
         Set(value As String)
             SetValue(FieldNumber, value)
@@ -92,9 +91,7 @@ Public Class FBHashTable_Objects
     End Property
 
     Public Function Count() As Integer
-        Dim i As Integer = 0
-        i = KeyValues.Count
-        Return i
+        Return KeyValues.Count
     End Function
 
     Public Sub Clear()
