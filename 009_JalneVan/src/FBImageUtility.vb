@@ -179,8 +179,8 @@ Public Class FBImageUtility
             Dim CT As TIFFLib.Models.CompressionType = TIFFLib.TIFF.GetCompression(FilePath)
             ' Any of these four compression codes counts as JPEG-encoded. Any other code, or a
             ' failed read, gives False.
-            Return CT = 7 _
-                OrElse CT = 6 _
+            Return CT = TIFFLib.Models.CompressionType.COMPRESSION_NEW_JPEG _
+                OrElse CT = TIFFLib.Models.CompressionType.COMPRESSION_OLD_JPEG _
                 OrElse CT = 34712 _
                 OrElse CT = 34661
 
@@ -194,8 +194,8 @@ Public Class FBImageUtility
 
         Try
             Dim CT As TIFFLib.Models.CompressionType = TIFFLib.TIFF.GetCompression(m_BinaryData)
-            Return CT = 7 _
-                OrElse CT = 6 _
+            Return CT = TIFFLib.Models.CompressionType.COMPRESSION_NEW_JPEG _
+                OrElse CT = TIFFLib.Models.CompressionType.COMPRESSION_OLD_JPEG _
                 OrElse CT = 34712 _
                 OrElse CT = 34661
 
@@ -215,8 +215,8 @@ Public Class FBImageUtility
             Dim arBinaryData As Byte() = BR.ReadBytes(MS.Length)
             MS.Position = startPosition
             Dim CT As TIFFLib.Models.CompressionType = TIFFLib.TIFF.GetCompression(arBinaryData)
-            Return CT = 7 _
-                OrElse CT = 6 _
+            Return CT = TIFFLib.Models.CompressionType.COMPRESSION_NEW_JPEG _
+                OrElse CT = TIFFLib.Models.CompressionType.COMPRESSION_OLD_JPEG _
                 OrElse CT = 34712 _
                 OrElse CT = 34661
 
