@@ -311,17 +311,17 @@ Public Class FBImageUtility
 
             Dim eInfo As System.Drawing.Imaging.ImageCodecInfo = JalneVan.FBImaging.GetEncoderInfo("image/tiff")
             Dim eParams As System.Drawing.Imaging.EncoderParameters = New System.Drawing.Imaging.EncoderParameters(2)
-            Dim bIsWhiteBlack As Boolean = False
+            Dim bIsNotWhiteBlack As Boolean = False
 
-            ' One bitmap that is not 1bpp indexed sets bIsWhiteBlack. Only when every
+            ' One bitmap that is not 1bpp indexed sets bIsNotWhiteBlack. Only when every
             ' bitmap is 1bpp indexed does the second compression value apply.
             For Each bit As System.Drawing.Bitmap In m_BitmapList
                 If Not (bit.PixelFormat = System.Drawing.Imaging.PixelFormat.Format1bppIndexed) Then
-                    bIsWhiteBlack = True
+                    bIsNotWhiteBlack = True
                     Exit For
                 End If
             Next
-            If bIsWhiteBlack Then
+            If bIsNotWhiteBlack Then
                 eParams.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Compression, System.Drawing.Imaging.EncoderValue.CompressionLZW)
             Else
                 eParams.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Compression, System.Drawing.Imaging.EncoderValue.CompressionCCITT4)
