@@ -139,10 +139,10 @@ Public Class FBImaging
 
 			' iBits receives the address of the DIB section's pixel storage, which GetDIBits then
 			' writes into.
-			hBmpDIB = CType(CreateDIBSection(((hDCBits)).ToInt32, dibHeaderInfo, 0, iBits, 0, 0), IntPtr)
+			hBmpDIB = CType(CreateDIBSection(hDCBits.ToInt32, dibHeaderInfo, 0, iBits, 0, 0), IntPtr)
 			' The previously selected object is kept so it can be selected back before the DIB is
 			' deleted.
-			hBmpDIBPtr = CType(SelectObject(((hDCBits)).ToInt32, hBmpDIB.ToInt32), IntPtr)
+			hBmpDIBPtr = CType(SelectObject(hDCBits.ToInt32, hBmpDIB.ToInt32), IntPtr)
 
 			iSuccess = GetDIBits(hDCBits.ToInt32, hBmp.ToInt32, 0, gdiBitmapIinfo.bmHeight, iBits, dibHeaderInfo, DIB_PAL_COLORS)
 			' Completes pending GDI work on the DIB section before GDI+ reads it.
@@ -194,7 +194,7 @@ Public Class FBImaging
 			If hBmp <> IntPtr.Zero Then DeleteObject(hBmp.ToInt32)
 			' A bitmap cannot be deleted while selected; selecting the old object back returns the
 			' DIB handle, which is then deleted.
-			If hBmpDIB <> IntPtr.Zero Then DeleteObject(SelectObject(((hDCBits)).ToInt32, hBmpDIBPtr.ToInt32))
+			If hBmpDIB <> IntPtr.Zero Then DeleteObject(SelectObject(hDCBits.ToInt32, hBmpDIBPtr.ToInt32))
 			If hDCBits <> IntPtr.Zero Then DeleteDC(hDCBits.ToInt32)
 
 		End Try
