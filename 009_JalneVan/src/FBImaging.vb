@@ -160,9 +160,8 @@ Public Class FBImaging
 				Dim enc As Encoder = New Encoder(TiffCodec.Clsid)
 				Dim encPara As New EncoderParameters(1)
 
-				' Compression value 4 is EncoderValue.CompressionCCITT4, which GDI+ accepts only
-				' for bilevel images.
-				encPara.Param(0) = New EncoderParameter(Encoder.Compression, 4L)
+				' GDI+ accepts CompressionCCITT4 only for bilevel images.
+				encPara.Param(0) = New EncoderParameter(Encoder.Compression, CLng(EncoderValue.CompressionCCITT4))
 
 				' Now convert it to tiff in a memory stream
 				Dim strmBitmap As Stream = New MemoryStream
