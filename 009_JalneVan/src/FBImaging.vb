@@ -474,8 +474,6 @@ Public Class FBImaging
   ''' per PageWidth/PageHeight unit is created and stored in BinaryData; 8.5 x 11 gives 850 x 1100.
   ''' </summary>
   Public Shared Function GetTextBitmap(ByVal Overlay As Overlay, ByVal PageText As String) As Bitmap
-    Dim bReturn As Bitmap = Nothing
-
     If Overlay Is Nothing Then
       Return Nothing
     End If
@@ -554,13 +552,11 @@ Public Class FBImaging
     ' The white background becomes transparent so only the text overlays the template.
     bmpOverlaysTmp.MakeTransparent(Color.White)
 
-    bReturn = bmpOverlaysTmp
-
     brush.Dispose()
     font.Dispose()
     g.Dispose()
 
-    Return bReturn
+    Return bmpOverlaysTmp
   End Function
 
   ''' <summary>
