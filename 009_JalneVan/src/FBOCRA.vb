@@ -623,9 +623,7 @@ Public Class FBOCRA
 
     Private Function OCRText(ByVal FileName As String) As String
 
-        Dim ReturnText As String = String.Empty
-        ReturnText = GetFileContents(FileName)
-        Return ReturnText
+        Return GetFileContents(FileName)
 
     End Function
 
