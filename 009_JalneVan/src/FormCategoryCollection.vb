@@ -69,12 +69,12 @@
     ''' <remarks></remarks>
     Public Function AddNew() As FormCategory
         Dim Cancel As Boolean = False
-        Dim Displine = New FormCategory
-        RaiseEvent ItemAdded(Displine, Cancel)
+        Dim NewFormCategory = New FormCategory
+        RaiseEvent ItemAdded(NewFormCategory, Cancel)
         If Not Cancel Then
-            Me.WireChild(Displine)
-            Me.List.Add(Displine)
-            Return Displine
+            Me.WireChild(NewFormCategory)
+            Me.List.Add(NewFormCategory)
+            Return NewFormCategory
         Else
             ' Callers must check for Nothing, which comes back when a handler cancels.
             Return Nothing
