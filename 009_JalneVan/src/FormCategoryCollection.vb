@@ -136,11 +136,11 @@
     End Function
 
     Public Function FindFormCategory(ByVal Name As String) As FormCategory
-        For Each Formategory As FormCategory In Me
+        For Each FormCategory As FormCategory In Me
             ' Ignores case and leading or trailing spaces, so " forms " matches "Forms". The first
             ' match wins.
-            If UCase$(Trim$(Formategory.Name)) = UCase$(Trim$(Name)) Then
-                Return Formategory
+            If UCase$(Trim$(FormCategory.Name)) = UCase$(Trim$(Name)) Then
+                Return FormCategory
             End If
         Next
         Return Nothing
