@@ -345,21 +345,21 @@ Public Class frmConnectionSettings
                 Dim strGroupArr() As String = Me.m_DC.Groups.Split(","c)
                 For Each lvi As ListViewItem In Me.lvGroups.Items
 
-                    For Each strGroupization As String In strGroupArr
+                    For Each strGroupName As String In strGroupArr
                         ' This is an end split issue
-                        If String.IsNullOrEmpty(strGroupization) Then
+                        If String.IsNullOrEmpty(strGroupName) Then
                             Continue For
                         End If
 
                         Try
-                            If CType(lvi.Tag, JalneVan.Group).Name = strGroupization Then
+                            If CType(lvi.Tag, JalneVan.Group).Name = strGroupName Then
                                 lvi.Checked = True
                                 Exit For
                             End If
                         Catch ex As Exception
 
                         End Try
-                    Next strGroupization
+                    Next strGroupName
 
                 Next lvi
 
