@@ -762,8 +762,7 @@ Public Class File
 	''' </summary>
 	Public Overloads Overrides Function Save() As Long
 		DateChanged = Now()
-		Dim lngSaveID As Long = MyBase.Save
-		Return lngSaveID
+		Return MyBase.Save
 	End Function
 
 	''' <summary>
