@@ -1374,9 +1374,7 @@ Public Class Field
 		P.Size = 250
 		R.ReportParms.Add(P)
 
-		Dim resultset As DataSet = FBBusiness.RunReport(R)
-
-		Return resultset
+		Return FBBusiness.RunReport(R)
 
 	End Function
 
