@@ -55,7 +55,7 @@ Public Class FileSecurityCollection
       RaiseEvent ItemAdded(NewObject, Cancel)
 
       If Cancel = False Then
-         WireChild(CType(NewObject, Base))
+         WireChild(NewObject)
          MyBase.List.Add(NewObject)
          Return NewObject
       Else
