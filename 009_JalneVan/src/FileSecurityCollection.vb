@@ -176,8 +176,8 @@ Public Class FileSecurityCollection
          Dim p As Group = CType(o, Group)
          m_Filter.GroupID = p.m_ObjectID
       ElseIf TypeOf o Is Project Then
-         Dim file As Project = CType(o, Project)
-         m_Filter.ProjectID = file.m_ObjectID
+         Dim prj As Project = CType(o, Project)
+         m_Filter.ProjectID = prj.m_ObjectID
       End If
 
       Dim result As Long = 0
