@@ -118,7 +118,7 @@ Public Class FileSecurityCollection
                .FieldNumber = CType(dr("FieldNumber"), Long)
             End If
             ' Clears the edit state the setters just set, so loaded rows count as unchanged.
-            .SyncFlag = 0
+            .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
 
          End With
 
