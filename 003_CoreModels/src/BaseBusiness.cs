@@ -24,7 +24,6 @@ namespace Core.Models {
         public Dictionary<string, string> MaskFormatList = new Dictionary<string, string>();
 
 
-        //PBI#10509
         private List<CachedAppliedGroup> LocalCachedAppliedGroupsCollection = null;
 
         public List<Route> AutomationProcesses { get; set; }
@@ -145,7 +144,6 @@ namespace Core.Models {
         private string m_IPAddress { get; set; }
 
         #region Local Cache Globals and Fields
-        //PBI#31131
         private List<Models.Enums.ObjectType> m_CacheTypes { get; set; }
         #endregion
 

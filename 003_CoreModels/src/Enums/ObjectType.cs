@@ -233,7 +233,7 @@ namespace Core.Models.Enums
         [Description("AD Sync - Admins")] ADSyncAdmins = 218,
         //AD Sync for Groups
         [Description("AD Sync - Groups")] ADSyncGroups = 219,
-        //FileCopyRelationship EVD-1454
+        //FileCopyRelationship
         [Description("File Copy Relationship")] FileCopyRelationship = 220,
         [Description("File Copy Relationship Collection")] FileCopyRelationshipCollection = 221,
         [Description("File Copy Relationship Match")] FileCopyRelationshipMatch = 222, //has no collection version - means don't sync
