@@ -36,8 +36,7 @@ namespace Core.DAL.Factories
             // The correlated count gives each row the number of documents sharing its DocSetGUID.
             // The quoted literal in the SQL text is a two-character string, so an empty GUID is
             // not excluded by it.
-            var selectString = " D.DocumentID, D.FileID, D.Name, D.Divider, D.Separator, D.RelProjectID, D.ArchiveID, D.Status, D.CreatedByID, D.CreatedDate, D.ModifiedByID, D.ModifiedDate, D.Description, D.Extension, D.Pages, D.SortOrder, D.RevDocumentID, D.DocSetRole, D.DocSetGUID, D.DocumentSizeInBytes, D.LastView, D.AnnotationSize, D.EformID, D.EformDue, D.EformComplete, D.ProcessStepID, D.LockedBy, D.DocPtr, D.BatchDate, D.DocumentDate, D.RemoteID, D.Cleaned, D.Encrypted, D.Secured, IsNull(D.IsRecordDeclared,0) AS IsRecordDeclared, A.Archive, CASE U.Contact WHEN '' THEN CASE WHEN U.[Status] = 0 THEN U.UserName + ' (Deleted User)' ELSE U.UserName END ELSE CASE WHEN U.[Status] = 0 THEN U.Contact + ' (Deleted User)' ELSE U.Contact END END AS UserNameCreated, CASE U2.Contact WHEN '' THEN CASE WHEN U2.[Status] = 0 THEN U2.UserName + ' (Deleted User)' ELSE U2.UserName END ELSE CASE WHEN U2.Status = 0 THEN U2.Contact + ' (Deleted User)' ELSE U2.Contact END END AS UserNameFiled, DocumentNote.Value as Notes, IsNull(DFT.Value,'') as FullText,(select count(*) from Document where Document.DocSetGUID=d.DocSetGUID and Document.DocSetGUID <>'''' ) DocSetCount";
-            return selectString;
+            return " D.DocumentID, D.FileID, D.Name, D.Divider, D.Separator, D.RelProjectID, D.ArchiveID, D.Status, D.CreatedByID, D.CreatedDate, D.ModifiedByID, D.ModifiedDate, D.Description, D.Extension, D.Pages, D.SortOrder, D.RevDocumentID, D.DocSetRole, D.DocSetGUID, D.DocumentSizeInBytes, D.LastView, D.AnnotationSize, D.EformID, D.EformDue, D.EformComplete, D.ProcessStepID, D.LockedBy, D.DocPtr, D.BatchDate, D.DocumentDate, D.RemoteID, D.Cleaned, D.Encrypted, D.Secured, IsNull(D.IsRecordDeclared,0) AS IsRecordDeclared, A.Archive, CASE U.Contact WHEN '' THEN CASE WHEN U.[Status] = 0 THEN U.UserName + ' (Deleted User)' ELSE U.UserName END ELSE CASE WHEN U.[Status] = 0 THEN U.Contact + ' (Deleted User)' ELSE U.Contact END END AS UserNameCreated, CASE U2.Contact WHEN '' THEN CASE WHEN U2.[Status] = 0 THEN U2.UserName + ' (Deleted User)' ELSE U2.UserName END ELSE CASE WHEN U2.Status = 0 THEN U2.Contact + ' (Deleted User)' ELSE U2.Contact END END AS UserNameFiled, DocumentNote.Value as Notes, IsNull(DFT.Value,'') as FullText,(select count(*) from Document where Document.DocSetGUID=d.DocSetGUID and Document.DocSetGUID <>'''' ) DocSetCount";
         }
 
         private string Select_DocumentRange()
@@ -45,20 +44,17 @@ namespace Core.DAL.Factories
             // Columns are read from the derived table DocumentRange. DocumentSizeInBytes is
             // renamed to DocumentSize, and ModifiedByID and ModifiedDate are repeated as UserFiled
             // and DateFiled.
-            var selectString = " DocumentRange.DocumentID, DocumentRange.FileID, DocumentRange.Name, DocumentRange.Divider, DocumentRange.Separator, DocumentRange.RelProjectID, DocumentRange.ArchiveID, DocumentRange.Archive, DocumentRange.Status, DocumentRange.CreatedByID, DocumentRange.CreatedDate, DocumentRange.ModifiedByID, DocumentRange.ModifiedDate, DocumentRange.Description, DocumentRange.Extension,  DocumentRange.Pages, DocumentRange.SortOrder, DocumentRange.RevDocumentID, DocumentRange.DocSetRole, DocumentRange.DocSetGUID, DocumentRange.DocumentSizeInBytes AS DocumentSize, DocumentRange.LastView, DocumentRange.AnnotationSize, DocumentRange.EformID, DocumentRange.EformDue, DocumentRange.EformComplete, DocumentRange.ProcessStepID, DocumentRange.LockedBy, DocumentRange.DocPtr, DocumentRange.BatchDate, DocumentRange.DocumentDate, DocumentRange.RemoteID, DocumentRange.Cleaned, DocumentRange.Encrypted, DocumentRange.Secured, IsNull(DocumentRange.IsRecordDeclared,0) AS IsRecordDeclared, DocumentRange.ModifiedByID AS UserFiled, DocumentRange.ModifiedDate AS DateFiled,DocumentRange.UserNameCreated,DocumentRange.UserNameFiled ,DocumentRange.FullText, DocumentRange.Notes,DocumentRange.DocSetCount ";
-            return selectString;
+            return " DocumentRange.DocumentID, DocumentRange.FileID, DocumentRange.Name, DocumentRange.Divider, DocumentRange.Separator, DocumentRange.RelProjectID, DocumentRange.ArchiveID, DocumentRange.Archive, DocumentRange.Status, DocumentRange.CreatedByID, DocumentRange.CreatedDate, DocumentRange.ModifiedByID, DocumentRange.ModifiedDate, DocumentRange.Description, DocumentRange.Extension,  DocumentRange.Pages, DocumentRange.SortOrder, DocumentRange.RevDocumentID, DocumentRange.DocSetRole, DocumentRange.DocSetGUID, DocumentRange.DocumentSizeInBytes AS DocumentSize, DocumentRange.LastView, DocumentRange.AnnotationSize, DocumentRange.EformID, DocumentRange.EformDue, DocumentRange.EformComplete, DocumentRange.ProcessStepID, DocumentRange.LockedBy, DocumentRange.DocPtr, DocumentRange.BatchDate, DocumentRange.DocumentDate, DocumentRange.RemoteID, DocumentRange.Cleaned, DocumentRange.Encrypted, DocumentRange.Secured, IsNull(DocumentRange.IsRecordDeclared,0) AS IsRecordDeclared, DocumentRange.ModifiedByID AS UserFiled, DocumentRange.ModifiedDate AS DateFiled,DocumentRange.UserNameCreated,DocumentRange.UserNameFiled ,DocumentRange.FullText, DocumentRange.Notes,DocumentRange.DocSetCount ";
         }
 
         private string SelectStringLimited()
         {
-            var selectString = " D.DocumentID, D.FileID, D.Name, D.Divider, D.Separator, D.RelProjectID, D.ArchiveID, D.Archive, D.Status, D.CreatedByID, D.CreatedDate, D.ModifiedByID, D.ModifiedDate, D.Description, D.Extension, D.Pages, D.SortOrder, D.RevDocumentID, D.DocSetRole, D.DocSetGUID, D.DocumentSizeInBytes, D.LastView, D.AnnotationSize, D.EformID, D.EformDue, D.EformComplete, D.ProcessStepID, D.LockedBy, D.DocPtr, D.BatchDate, D.DocumentDate, D.RemoteID, D.Cleaned, D.Encrypted, D.Secured, IsNull(D.IsRecordDeclared,0) AS IsRecordDeclared";
-            return selectString;
+            return " D.DocumentID, D.FileID, D.Name, D.Divider, D.Separator, D.RelProjectID, D.ArchiveID, D.Archive, D.Status, D.CreatedByID, D.CreatedDate, D.ModifiedByID, D.ModifiedDate, D.Description, D.Extension, D.Pages, D.SortOrder, D.RevDocumentID, D.DocSetRole, D.DocSetGUID, D.DocumentSizeInBytes, D.LastView, D.AnnotationSize, D.EformID, D.EformDue, D.EformComplete, D.ProcessStepID, D.LockedBy, D.DocPtr, D.BatchDate, D.DocumentDate, D.RemoteID, D.Cleaned, D.Encrypted, D.Secured, IsNull(D.IsRecordDeclared,0) AS IsRecordDeclared";
         }
 
         private string FromString()
         {
-            var fromString = "FROM Document D ";
-            return fromString;
+            return "FROM Document D ";
         }
 
         /// <summary>
@@ -81,8 +77,7 @@ namespace Core.DAL.Factories
         {
             // Every join is LEFT, so documents without an archive, users, note or full text still
             // appear. NOLOCK allows reading uncommitted rows.
-            var joinString = "LEFT JOIN Archives A WITH (NOLOCK) ON D.ArchiveID = a.ArchiveID \r\n                      LEFT JOIN [Users] U WITH(NOLOCK) ON U.UserID = D.ModifiedByID \r\n                      LEFT JOIN [Users] U2 WITH (NOLOCK) ON U2.UserID = D.CreatedByID \r\n                      LEFT JOIN DocumentNote WITH (NOLOCK) ON DocumentNote.DocumentID = D.DocumentID \r\n                      LEFT JOIN DocumentFullText DFT WITH (NOLOCK) ON DFT.DocumentID = D.DocumentID";
-            return joinString;
+            return "LEFT JOIN Archives A WITH (NOLOCK) ON D.ArchiveID = a.ArchiveID \r\n                      LEFT JOIN [Users] U WITH(NOLOCK) ON U.UserID = D.ModifiedByID \r\n                      LEFT JOIN [Users] U2 WITH (NOLOCK) ON U2.UserID = D.CreatedByID \r\n                      LEFT JOIN DocumentNote WITH (NOLOCK) ON DocumentNote.DocumentID = D.DocumentID \r\n                      LEFT JOIN DocumentFullText DFT WITH (NOLOCK) ON DFT.DocumentID = D.DocumentID";
         }
 
 
@@ -1557,8 +1552,7 @@ namespace Core.DAL.Factories
             if (test) return null; //DEBUG ONLY
             using (var connection = new SqlConnection(sqlconn))
             {
-                var docsList =  connection.Query<Document>(sql, new { }).ToList();
-                return docsList;
+                return connection.Query<Document>(sql, new { }).ToList();
             }
         }
 
