@@ -979,9 +979,7 @@ namespace Core.DAL.Factories
             }
             sbSelectStatement.AppendLine("ORDER BY FileRange.RowNum");
 
-            var sbSelectStatementString = sbSelectStatement.ToString();
-
-            return sbSelectStatementString;
+            return sbSelectStatement.ToString();
         }
 
         /// <summary>
