@@ -136,9 +136,7 @@ namespace Core.Extensions.Models
             // E.g. 2.349 with 2 decimals: 234.9 truncates to 234, giving 2.34; negatives move
             // toward zero, -2.349 gives -2.34.
             var modifier = (decimal)Math.Pow(10.0, decimals);
-            var result = Math.Truncate(modifier * value) / modifier;
-
-            return result;
+            return Math.Truncate(modifier * value) / modifier;
         }
     }
 }
