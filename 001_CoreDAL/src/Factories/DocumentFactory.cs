@@ -1143,8 +1143,8 @@ namespace Core.DAL.Factories
             var dataSet = new DataSet();
             using (var conn = new SqlConnection(sqlconn))
             {
-                var sqlQueryTest = preStatements + cr + GetDocumentsSQL(documentFilter) + cr + postStatements;
-                using (var sqlCommand = new SqlCommand(sqlQueryTest, conn))
+                var sqlQuery = preStatements + cr + GetDocumentsSQL(documentFilter) + cr + postStatements;
+                using (var sqlCommand = new SqlCommand(sqlQuery, conn))
                 {
                     SqlMapper.IParameterLookup lookup = dp;
                     var parameters = dp.ParameterNames;
@@ -1266,8 +1266,8 @@ namespace Core.DAL.Factories
                 // returns an empty list; a null MultiIDs throws.
                 var resultList = documentFilter.MultiIDs.Take(1000);
                 searchList.Add("@resultList", resultList);
-                var sqlQueryTest = "SELECT " + SelectStringExpanded() + " " + FromString() + " " + JoinString() + " WHERE D.DocumentID in @resultList";
-                return conn.Query<Document>(sqlQueryTest,searchList).ToList();
+                var sqlQuery = "SELECT " + SelectStringExpanded() + " " + FromString() + " " + JoinString() + " WHERE D.DocumentID in @resultList";
+                return conn.Query<Document>(sqlQuery,searchList).ToList();
             }
         }
 
