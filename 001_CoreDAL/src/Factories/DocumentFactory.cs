@@ -1119,25 +1119,25 @@ namespace Core.DAL.Factories
             var dp = new DynamicParameters();
             var preStatements = new StringBuilder();
             var postStatements = new StringBuilder();
-            var preStatement = string.Empty;
+            var statement = string.Empty;
 
             foreach (var searchCriteria in documentFilter.DocumentSearchCriterias)
             {
                 // Pre-statements run before the SELECT and post-statements run after it in the
                 // same batch. This lets a criterion declare or fill objects that its Where() or
                 // Join() text refers to.
-                preStatement = searchCriteria.PreStatement();
-                if (!string.IsNullOrEmpty(preStatement))
+                statement = searchCriteria.PreStatement();
+                if (!string.IsNullOrEmpty(statement))
                 {
-                    preStatements.AppendLine(preStatement);
+                    preStatements.AppendLine(statement);
                 }
                 // BuildParameters must be called for each criterion, because its Where() and
                 // Join() text refer to parameter names that only this call adds.
                 searchCriteria.BuildParameters(dp);
-                preStatement = searchCriteria.PostStatement();
-                if (!string.IsNullOrEmpty(preStatement))
+                statement = searchCriteria.PostStatement();
+                if (!string.IsNullOrEmpty(statement))
                 {
-                    postStatements.AppendLine(preStatement);
+                    postStatements.AppendLine(statement);
                 }
             }
             var dataSet = new DataSet();
@@ -1229,20 +1229,20 @@ namespace Core.DAL.Factories
             var dp = new DynamicParameters();
             var preStatements = new StringBuilder();
             var postStatements = new StringBuilder();
-            var preStatement = string.Empty;
+            var statement = string.Empty;
 
             foreach (var searchCriteria in documentFilter.DocumentSearchCriterias)
             {
-                preStatement = searchCriteria.PreStatement();
-                if (!string.IsNullOrEmpty(preStatement))
+                statement = searchCriteria.PreStatement();
+                if (!string.IsNullOrEmpty(statement))
                 {
-                    preStatements.AppendLine(preStatement);
+                    preStatements.AppendLine(statement);
                 }
                 searchCriteria.BuildParameters(dp);
-                preStatement = searchCriteria.PostStatement();
-                if (!string.IsNullOrEmpty(preStatement))
+                statement = searchCriteria.PostStatement();
+                if (!string.IsNullOrEmpty(statement))
                 {
-                    postStatements.AppendLine(preStatement);
+                    postStatements.AppendLine(statement);
                 }
             }
 
