@@ -15,15 +15,15 @@ namespace Core.Extensions
 
         public static void ReadXML(this FBHashTable fBHashTable, XmlReader Reader)
         {
-            string LoadType = "";
+            string keyValuesXml = "";
             // A missing or empty attribute leaves the current KeyValues as they are.
-            LoadType = Reader.GetAttribute("KeyValues");
+            keyValuesXml = Reader.GetAttribute("KeyValues");
 
-            if (!string.IsNullOrEmpty(LoadType))
+            if (!string.IsNullOrEmpty(keyValuesXml))
             {
                 Type type = fBHashTable.KeyValues.GetType();
                 fBHashTable.KeyValues =
-                    (FBHashTable.StructKeyValue[]) StringFunctions.DeserializeFromString(LoadType, type);
+                    (FBHashTable.StructKeyValue[]) StringFunctions.DeserializeFromString(keyValuesXml, type);
             }
             // Moves the reader past the element whose attribute was just read.
             Reader.Read();

@@ -27,18 +27,18 @@ namespace Core.Extensions
 
         public static void ReadXML(this FBHashTable_Objects fBHashTable, XmlReader Reader)
         {
-            string LoadType = "";
-            LoadType = Reader.GetAttribute("KeyValues");
+            string keyValuesXml = "";
+            keyValuesXml = Reader.GetAttribute("KeyValues");
 
             // Blank or whitespace text is ignored, which is stricter than the FBHashTable reader
             // that only skips null or empty.
-            if (!string.IsNullOrWhiteSpace(LoadType))
+            if (!string.IsNullOrWhiteSpace(keyValuesXml))
             {
                 // The target type is taken from the current KeyValues instance, so KeyValues must
                 // not be null at this point.
                 Type type = fBHashTable.KeyValues.GetType();
                     fBHashTable.KeyValues =
-                        (FBHashTable_Objects.StructKeyValue[]) StringFunctions.DeserializeFromString(LoadType, type);
+                        (FBHashTable_Objects.StructKeyValue[]) StringFunctions.DeserializeFromString(keyValuesXml, type);
             }
             // Advances past the element read here, whether or not anything was loaded.
             Reader.Read();
