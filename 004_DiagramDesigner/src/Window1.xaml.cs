@@ -191,8 +191,7 @@ namespace DiagramDesigner
                 GroupBox g = t.Items[0] as GroupBox;
                 StackPanel s = g.Content as StackPanel;
                 //listview will be the first child of the stack panel
-                ListView l = s.Children[0] as ListView;
-                return l;
+                return s.Children[0] as ListView;
             }
         }
         
@@ -205,8 +204,7 @@ namespace DiagramDesigner
                 GroupBox g = t.Items[1] as GroupBox;
                 StackPanel s = g.Content as StackPanel;
                 //textblock will be the second child of the stack panel
-                TextBlock tb = s.Children[1] as TextBlock;
-                return tb;
+                return s.Children[1] as TextBlock;
             }
         }
 
@@ -223,8 +221,7 @@ namespace DiagramDesigner
                 TabControl t = DesignerDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[0] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
 
@@ -235,8 +232,7 @@ namespace DiagramDesigner
                 TabControl t = DesignerDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[1] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
 
@@ -247,8 +243,7 @@ namespace DiagramDesigner
                 TabControl t = DesignerDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[2] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
         public Grid designerEscalations
@@ -258,8 +253,7 @@ namespace DiagramDesigner
                 TabControl t = DesignerDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[3] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
 
@@ -270,8 +264,7 @@ namespace DiagramDesigner
                 TabControl t = DesignerDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[4] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
 
@@ -313,8 +306,7 @@ namespace DiagramDesigner
                 TabControl t = DebugDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[0] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
 
@@ -325,8 +317,7 @@ namespace DiagramDesigner
                 TabControl t = DebugDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[1] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
 
@@ -337,8 +328,7 @@ namespace DiagramDesigner
                 TabControl t = DebugDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[2] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
 
@@ -349,8 +339,7 @@ namespace DiagramDesigner
                 TabControl t = DebugDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[3] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
 
@@ -361,8 +350,7 @@ namespace DiagramDesigner
                 TabControl t = DebugDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[4] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
 
@@ -373,8 +361,7 @@ namespace DiagramDesigner
                 TabControl t = DebugDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[5] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
 
@@ -385,8 +372,7 @@ namespace DiagramDesigner
                 TabControl t = DebugDetailsExpander.Content as TabControl;
                 TabItem i = t.Items[6] as TabItem;
                 ScrollViewer s = i.Content as ScrollViewer;
-                Grid g = s.Content as Grid;
-                return g;
+                return s.Content as Grid;
             }
         }
        
