@@ -600,7 +600,7 @@ namespace DiagramDesigner
                 else
                 {
                     //okay, user is really done with it
-                    //clear our stacks per discussion of 4 March
+                    //clear our stacks
                     designerCanvas.UndoRedoController.ClearStacks();
                     // The No answer also cancels the close and only hides the window. The unsaved
                     // changes are dropped from the undo history but stay on the canvas.
