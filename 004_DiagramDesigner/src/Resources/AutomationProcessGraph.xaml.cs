@@ -87,18 +87,18 @@ namespace DiagramDesigner.Resources
 
                     if (getdata != null)
                     {
-                        AutomationEvents evu = new AutomationEvents();
-                        evu.dataGrid1.ItemsSource = getdata.Tables[0].DefaultView;
-                        evu.MenuVisibility_ReQueue(Visibility.Visible);
-                        evu.MenuVisibility_Cancel(Visibility.Collapsed);
-                        evu.MenuVisibility_ResetPriority(Visibility.Collapsed);
-                        evu.MenuVisibility_ChangeServerGroup(Visibility.Collapsed);
+                        AutomationEvents eventsWindow = new AutomationEvents();
+                        eventsWindow.dataGrid1.ItemsSource = getdata.Tables[0].DefaultView;
+                        eventsWindow.MenuVisibility_ReQueue(Visibility.Visible);
+                        eventsWindow.MenuVisibility_Cancel(Visibility.Collapsed);
+                        eventsWindow.MenuVisibility_ResetPriority(Visibility.Collapsed);
+                        eventsWindow.MenuVisibility_ChangeServerGroup(Visibility.Collapsed);
                         // The dialog gets the per-slice clone and the same host handler, so its
                         // own queries go to the host directly with the slice's filter.
-                        evu.AutomationEventFilter = aefs;
-                        evu.Event_GetAEData += this.Event_GetAEData;
-                        evu.Event_SetAEData += this.Event_SetAEData;
-                        evu.ShowDialog();
+                        eventsWindow.AutomationEventFilter = aefs;
+                        eventsWindow.Event_GetAEData += this.Event_GetAEData;
+                        eventsWindow.Event_SetAEData += this.Event_SetAEData;
+                        eventsWindow.ShowDialog();
                     }
                 }
             }
