@@ -490,23 +490,23 @@ namespace DiagramDesigner
 
 		public static Collection<LookupPair> CreateWeekDayOccurrenceList()
 		{
-			Collection<LookupPair> dayOfWeekList = new Collection<LookupPair>();
+			Collection<LookupPair> weekDayOccurrenceList = new Collection<LookupPair>();
 
 			// Only first and last are offered when choosing a weekday or weekend day.
-			dayOfWeekList.Add(new LookupPair("first", 1));
-			dayOfWeekList.Add(new LookupPair("last", -1));
+			weekDayOccurrenceList.Add(new LookupPair("first", 1));
+			weekDayOccurrenceList.Add(new LookupPair("last", -1));
 
-			return dayOfWeekList;
+			return weekDayOccurrenceList;
 		}
 
 		public static Collection<LookupPair> CreateWeekDayTypeList()
 		{
-			Collection<LookupPair> dayOfWeekList = new Collection<LookupPair>();
+			Collection<LookupPair> weekDayTypeList = new Collection<LookupPair>();
 
-			dayOfWeekList.Add(new LookupPair("weekday", (int)WeekDayType.WeekDay));
-			dayOfWeekList.Add(new LookupPair("weekend day", (int)WeekDayType.WeekendDay));
+			weekDayTypeList.Add(new LookupPair("weekday", (int)WeekDayType.WeekDay));
+			weekDayTypeList.Add(new LookupPair("weekend day", (int)WeekDayType.WeekendDay));
 
-			return dayOfWeekList;
+			return weekDayTypeList;
 		}
 
 		public static Collection<LookupPair> CreateDayOfWeekList()
