@@ -33,13 +33,13 @@ namespace CyreRa.FileSearchCriteria
 
             // Suffix '~' requests an exact match and prefix '!' a negated match. Both markers are
             // removed before binding, so "!abc~" binds "abc" and "abc%".
-            var nameContains = Name.EndsWith("~");
+            var nameExact = Name.EndsWith("~");
             var nameNegation = Name.StartsWith("!");
-            var nameWithouteTilda = Name.TrimEnd(new char[] { '~' });
-            nameWithouteTilda = nameWithouteTilda.TrimStart(new char[] { '!' });
+            var nameWithoutTilde = Name.TrimEnd(new char[] { '~' });
+            nameWithoutTilde = nameWithoutTilde.TrimStart(new char[] { '!' });
 
-            dynamicParameters.Add($"Name_{UniqueID}", $"{nameWithouteTilda}", System.Data.DbType.String);
-            dynamicParameters.Add($"NameAndPercent_{UniqueID}", $"{nameWithouteTilda}%", System.Data.DbType.String);
+            dynamicParameters.Add($"Name_{UniqueID}", $"{nameWithoutTilde}", System.Data.DbType.String);
+            dynamicParameters.Add($"NameAndPercent_{UniqueID}", $"{nameWithoutTilde}%", System.Data.DbType.String);
         }
 
         public override string Where()
@@ -53,28 +53,28 @@ namespace CyreRa.FileSearchCriteria
             // Documents with status 0 or 7 are left out.
             sb.AppendLine("	WHERE D.Status>0 AND D.Status <>7");
 
-            var nameContains = Name.EndsWith("~");
+            var nameExact = Name.EndsWith("~");
             var nameNegation = Name.StartsWith("!");
-            var nameWithouteTilda = Name.TrimEnd(new char[] { '~' });
-            nameWithouteTilda = Name.TrimStart(new char[] { '!' });
+            var nameWithoutTilde = Name.TrimEnd(new char[] { '~' });
+            nameWithoutTilde = Name.TrimStart(new char[] { '!' });
 
             // '~' gives equality. Without it the name is a prefix LIKE, so "rep" matches "report".
-            if (nameContains == true && nameNegation == false)
+            if (nameExact == true && nameNegation == false)
             {
                 sb.AppendLine("	AND D.Name = @Name_" + UniqueID);
             }
-            else if (nameContains == true && nameNegation == true)
+            else if (nameExact == true && nameNegation == true)
             {
                 // Negation keeps the positive subquery and sets phrase to Not; whoever combines
                 // the criteria has to apply the exclusion.
                 phrase = FileSearchCriteriaPhraseType.Not;
                 sb.AppendLine("	AND D.Name = @Name_" + UniqueID);
             }
-            else if (nameContains == false && nameNegation == false)
+            else if (nameExact == false && nameNegation == false)
             {
                 sb.AppendLine("	AND D.Name LIKE @NameAndPercent_" + UniqueID);
             }
-            else if (nameContains == false && nameNegation == true)
+            else if (nameExact == false && nameNegation == true)
             {
                 phrase = FileSearchCriteriaPhraseType.Not;
                 sb.AppendLine("	AND D.Name LIKE @Name_" + UniqueID);
