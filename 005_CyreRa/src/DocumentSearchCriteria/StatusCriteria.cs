@@ -34,7 +34,7 @@ namespace CyreRa.DocumentSearchCriteria
 				throw new ArgumentNullException(nameof(dynamicParameters));
 
 			//-1 = none, so do nothing
-			if ((int)Status != -1)
+			if (Status != DocumentStatus.None)
 				dynamicParameters.Add("Status_" + UniqueID, (int)Status, DbType.Int32);
 		}
 
