@@ -614,8 +614,8 @@ namespace EvraLin
                             throw new Exception("Error writing {0}, corrupt TIFF, STRIP_OFFSETS not before JPEG_IF_OFFSET");
                         }
                         entry.Values.Offset = entryStrip.Values.Offset;
-                        Directory_TIFF qt = null;
-                        Directory_TIFF dct = null;
+                        Directory_TIFF jpegProcEntry = null;
+                        Directory_TIFF jpegIFByteCountEntry = null;
                         Directory_TIFF strip_byte = null;
                         Directory_TIFF jpeg_if = null;
                         Directory_TIFF entryBefore = null;
@@ -624,37 +624,37 @@ namespace EvraLin
                         for (Directory_TIFF entryC = page.FirstDirEntry; entryC != null; entryC = entryC.Next)
                         {
                             if (entryC.Values.Tag == 512)
-                                qt = entryC;
+                                jpegProcEntry = entryC;
                             if (entryC.Values.Tag == 514)
-                                dct = entryC;
+                                jpegIFByteCountEntry = entryC;
                             if (entryC.Values.Tag == 279)
                                 strip_byte = entryC;
                             if (entryC.Values.Tag == 513)
                                 jpeg_if = entryBefore;
                             entryBefore = entryC;
                         }
-                        if (qt == null)
+                        if (jpegProcEntry == null)
                         {
                             Directory_TIFF place = jpeg_if.Next;
-                            Directory_TIFF jpegq = new Directory_TIFF();
-                            jpegq.Values.Tag = 512;
-                            jpegq.Values.Type = 3;
-                            jpegq.Values.Count = 1;
-                            jpegq.Values.Offset = 1;
-                            jpeg_if.Next = jpegq;
-                            jpegq.Next = place;
+                            Directory_TIFF newJpegProcEntry = new Directory_TIFF();
+                            newJpegProcEntry.Values.Tag = 512;
+                            newJpegProcEntry.Values.Type = 3;
+                            newJpegProcEntry.Values.Count = 1;
+                            newJpegProcEntry.Values.Offset = 1;
+                            jpeg_if.Next = newJpegProcEntry;
+                            newJpegProcEntry.Next = place;
                             page.DirEntryCount = (ushort)(page.DirEntryCount + 1);
                         }
-                        if (dct == null)
+                        if (jpegIFByteCountEntry == null)
                         {
                             Directory_TIFF place = entry.Next;
-                            Directory_TIFF jpegdc = new Directory_TIFF();
-                            jpegdc.Values.Tag = 514;
-                            jpegdc.Values.Type = 4;
-                            jpegdc.Values.Count = 1;
-                            jpegdc.Values.Offset = strip_byte.Values.Offset;
-                            entry.Next = jpegdc;
-                            jpegdc.Next = place;
+                            Directory_TIFF newJpegIFByteCountEntry = new Directory_TIFF();
+                            newJpegIFByteCountEntry.Values.Tag = 514;
+                            newJpegIFByteCountEntry.Values.Type = 4;
+                            newJpegIFByteCountEntry.Values.Count = 1;
+                            newJpegIFByteCountEntry.Values.Offset = strip_byte.Values.Offset;
+                            entry.Next = newJpegIFByteCountEntry;
+                            newJpegIFByteCountEntry.Next = place;
                             page.DirEntryCount = (ushort)(page.DirEntryCount + 1);
                         }
                     }
