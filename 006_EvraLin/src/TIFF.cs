@@ -33,8 +33,8 @@ namespace EvraLin
 
             UInt32 Entry_Offset;
             UInt32 Strip_Pos;
-            UInt32 JpegIFOffset;
-            UInt32 JpegIFByteCount;
+            UInt32 SingleStripOffset;
+            UInt32 SingleStripByteCount;
             UInt32 UnsignedIntElement;
             UInt32 UnsignedIntInt;
 
@@ -116,8 +116,8 @@ namespace EvraLin
 
                 // These two carry a single-value strip offset and byte count between entries of
                 // one directory, so they are cleared at the start of each page.
-                JpegIFOffset = 0;
-                JpegIFByteCount = 0;
+                SingleStripOffset = 0;
+                SingleStripByteCount = 0;
                 entryPrevious = null;
 
                 workUInt16 = new UShort(tiffBytes, Entry_Offset);
@@ -444,21 +444,21 @@ namespace EvraLin
                         // been seen, in either order.
                         if (entry.Values.Tag == 273 | entry.Values.Tag == 324)
                         {
-                            JpegIFOffset = entry.Values.Offset;
+                            SingleStripOffset = entry.Values.Offset;
                             entryStrip = entry;
-                            if (JpegIFOffset > tiffBytes.Length)
+                            if (SingleStripOffset > tiffBytes.Length)
                             {
                                 throw new Exception("Error reading {0}, corrupt TIFF, DataStartPoint past end of data");
                             }
                         }
                         else if (entry.Values.Tag == 279 | entry.Values.Tag == 325)
                         {
-                            JpegIFByteCount = entry.Values.Offset;
-                            if (JpegIFOffset != 0)
+                            SingleStripByteCount = entry.Values.Offset;
+                            if (SingleStripOffset != 0)
                             {
                                 // The sum is in UInt32 and can wrap for very large values;
                                 // CheckRange below repeats the test in 64-bit arithmetic.
-                                if (JpegIFOffset + JpegIFByteCount > tiffBytes.Length)
+                                if (SingleStripOffset + SingleStripByteCount > tiffBytes.Length)
                                 {
                                     throw new Exception("Error reading {0}, corrupt TIFF, DataStartPoint + DataLength past end of data");
                                 }
@@ -504,14 +504,14 @@ namespace EvraLin
                         // Fires once both the offset and the count of a single strip are known;
                         // both are then cleared so a later entry in the same directory does not
                         // copy the data again.
-                        if (JpegIFOffset > 0 && JpegIFByteCount != 0)
+                        if (SingleStripOffset > 0 && SingleStripByteCount != 0)
                         {
-                            CheckRange(tiffBytes, (ulong)JpegIFOffset, (ulong)JpegIFByteCount);
-                            entryStrip.DataLength = JpegIFByteCount;
+                            CheckRange(tiffBytes, (ulong)SingleStripOffset, (ulong)SingleStripByteCount);
+                            entryStrip.DataLength = SingleStripByteCount;
                             entryStrip.Data = new byte[entryStrip.DataLength];
-                            Array.Copy(tiffBytes, JpegIFOffset, entryStrip.Data, 0, entryStrip.DataLength);
-                            JpegIFByteCount = 0;
-                            JpegIFOffset = 0;
+                            Array.Copy(tiffBytes, SingleStripOffset, entryStrip.Data, 0, entryStrip.DataLength);
+                            SingleStripByteCount = 0;
+                            SingleStripOffset = 0;
                         }
                     }
 
