@@ -33,8 +33,8 @@ namespace RenvoTec
 
         public string TasktoPerform = "Install";
 
-        bool _iiSinstalledandValid;
-        bool _smtPinstalled;
+        bool _iisInstalledAndValid;
+        bool _smtpInstalled;
         bool _validOSinstalled;
         bool _powershellinstalled;
         int _currentIisVersion;
@@ -123,7 +123,7 @@ namespace RenvoTec
             // IIS
             CheckIis();
 
-            if (_iiSinstalledandValid)
+            if (_iisInstalledAndValid)
                 imgIIS.Source = GetImage(_imgOk);
             else
                 imgIIS.Source = GetImage(_imgCancel);
@@ -131,7 +131,7 @@ namespace RenvoTec
             // SMTP
             CheckSmtp();
 
-            if (_smtPinstalled)
+            if (_smtpInstalled)
                 imgSMTP.Source = GetImage(_imgOk);
             else
                 imgSMTP.Source = GetImage(_imgCancel);
@@ -172,7 +172,7 @@ namespace RenvoTec
                 imgDBCompatibility.Source = GetImage(_imgCancel);
 
             // SMTP always passes, because CheckSmtp sets it true unconditionally.
-            if (isNetVersionFound && _iiSinstalledandValid && _smtPinstalled && _validOSinstalled && _powershellinstalled && dBCompatibility)
+            if (isNetVersionFound && _iisInstalledAndValid && _smtpInstalled && _validOSinstalled && _powershellinstalled && dBCompatibility)
             {
                 btnNext.IsEnabled = true;
                 btnNext.Visibility = Visibility.Visible;
@@ -350,7 +350,7 @@ namespace RenvoTec
         }
 
         /// <summary>
-        /// When inetmgr.exe is missing, _iiSinstalledandValid keeps its previous value, which
+        /// When inetmgr.exe is missing, _iisInstalledAndValid keeps its previous value, which
         /// starts as false. A Retry does not clear an earlier true.
         /// </summary>
         private void CheckIis()
@@ -361,11 +361,11 @@ namespace RenvoTec
                 // registry values still passes.
                 if (GetIisVersion().Major >= 6)
                 {
-                    _iiSinstalledandValid = true;
+                    _iisInstalledAndValid = true;
                 }
                 else
                 {
-                    _iiSinstalledandValid = false;
+                    _iisInstalledAndValid = false;
                     DisplayErrorInfoText("IIS version is not supported");
                 }
             }
@@ -373,7 +373,7 @@ namespace RenvoTec
 
         private void CheckSmtp()
         {
-            _smtPinstalled = true;
+            _smtpInstalled = true;
         }
 
         private void CheckOsVersion()
