@@ -275,15 +275,15 @@ namespace RenvoTec.Controls
                     else if (!dic["InstallationType"].Equals("DefaultWebsite")) //dedicated = dedicated website
                     {
                         Process p = new Process();
-                        ProcessStartInfo _p5 = new ProcessStartInfo();
-                        _p5.WindowStyle = ProcessWindowStyle.Hidden;
-                        _p5.FileName = Environment.SystemDirectory + "\\cscript.exe";
-                        _p5.WorkingDirectory = Environment.SystemDirectory;
+                        ProcessStartInfo startInfo = new ProcessStartInfo();
+                        startInfo.WindowStyle = ProcessWindowStyle.Hidden;
+                        startInfo.FileName = Environment.SystemDirectory + "\\cscript.exe";
+                        startInfo.WorkingDirectory = Environment.SystemDirectory;
                         // Example arguments: /create "C:\JalneVan\Site" "Site" /ap "Site" /b
                         // "8080". The worker waits for the script to exit before writing the
                         // shortcut.
-                        _p5.Arguments = "iisweb.vbs /create \"" + _InstallationLocation + "\" \"" + _SiteName + "\" /ap \"" + _SiteName + "\" /b \"" + dic["PortNumber"] + "\"";
-                        p.StartInfo = _p5;
+                        startInfo.Arguments = "iisweb.vbs /create \"" + _InstallationLocation + "\" \"" + _SiteName + "\" /ap \"" + _SiteName + "\" /b \"" + dic["PortNumber"] + "\"";
+                        p.StartInfo = startInfo;
                         p.StartInfo.UseShellExecute = false;
                         p.StartInfo.RedirectStandardOutput = true;
                         p.Start();
@@ -1094,12 +1094,12 @@ namespace RenvoTec.Controls
                             }
                             while (!endflag)
                             {
-                                XmlNode _nextsib = sibling.NextSibling;
+                                XmlNode nextSibling = sibling.NextSibling;
                                 if (sibling.NodeType != XmlNodeType.Comment)
                                 {
                                     HTTPCommentSection.Add(sibling);
                                 }
-                                sibling = _nextsib;
+                                sibling = nextSibling;
                                 if (sibling == null)
                                 {
                                     break;
@@ -1121,12 +1121,12 @@ namespace RenvoTec.Controls
                             }
                             while (!endflag)
                             {
-                                XmlNode _nextsib = sibling.NextSibling;
+                                XmlNode nextSibling = sibling.NextSibling;
                                 if (sibling.NodeType == XmlNodeType.Comment)
                                 {
                                     HTTPSCommentSection.Add(sibling);
                                 }
-                                sibling = _nextsib;
+                                sibling = nextSibling;
                                 if (sibling == null)
                                 {
                                     break;
