@@ -1211,9 +1211,9 @@ namespace RenvoTec.Controls
                         content = content.Substring(0, content.Length - 3);
 
                     XmlReader innerreader = XmlReader.Create(new StringReader("<root>" + content + "</root>"));
-                    XmlNode comment = xml.ReadNode(innerreader);
+                    XmlNode root = xml.ReadNode(innerreader);
 
-                    node.ParentNode.ReplaceChild(comment.FirstChild, node);
+                    node.ParentNode.ReplaceChild(root.FirstChild, node);
 
                 }
             }
@@ -1388,9 +1388,9 @@ namespace RenvoTec.Controls
         {
             try
             {
-                using (DirectoryEntry children = new DirectoryEntry(path))
+                using (DirectoryEntry entry = new DirectoryEntry(path))
                 {
-                    return children.Guid != Guid.Empty;
+                    return entry.Guid != Guid.Empty;
                 }
             }
             catch
