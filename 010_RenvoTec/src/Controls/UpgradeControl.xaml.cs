@@ -389,7 +389,7 @@ namespace RenvoTec.Controls
             string cultureSetting = null;
             string massUploadFolder = null;
             string webApiUrl = null;
-            string myTitle = null;
+            string installationPath = null;
             bool fbDriveAttached = false;
             bool siteishosted = false;
             ServerManager manager = new ServerManager();
@@ -433,7 +433,7 @@ namespace RenvoTec.Controls
             {
                 databasename = Fbinst.MyDatabase;
                 webconfigfile = Fbinst.MyInstallationPath + "\\Web.config";
-                myTitle = Fbinst.MyInstallationPath;
+                installationPath = Fbinst.MyInstallationPath;
             });
 
             if (File.Exists(webconfigfile))
@@ -483,35 +483,35 @@ namespace RenvoTec.Controls
             DownloadJalneVanFile(selectedFBFile);
             string downloadlocation = windrive + "JalneVan\\JalneVan Versions\\" + selectedFBFile.Field[3] + " " + selectedFBFile.KeyValue.ToString() + ".zip";
             UpgradeWorker.ReportProgress(24);
-            DirectoryInfo directoryDestination = new DirectoryInfo(myTitle);
+            DirectoryInfo directoryDestination = new DirectoryInfo(installationPath);
             UpgradeWorker.ReportProgress(10);
-            directoryDestination = new DirectoryInfo(myTitle);
-            CopyZippedFile(downloadlocation, myTitle + ".zip");
+            directoryDestination = new DirectoryInfo(installationPath);
+            CopyZippedFile(downloadlocation, installationPath + ".zip");
             UpgradeWorker.ReportProgress(25);
 
             //delete existing directory
             filesToPreserveThroughUpgrade = new List<string>
             {
-                myTitle + "\\saml.config"
+                installationPath + "\\saml.config"
             };
             directoriesToPreserveThroughUpgrade = new List<string>
             {
-                myTitle + "\\Plugins",
-                myTitle + "\\Custom",
-                myTitle + "\\Output",
-                myTitle + "\\Process"
+                installationPath + "\\Plugins",
+                installationPath + "\\Custom",
+                installationPath + "\\Output",
+                installationPath + "\\Process"
             };
-            ClearDirectory(myTitle, myTitle, false);
-            if (!VerifyDirectory(myTitle))
+            ClearDirectory(installationPath, installationPath, false);
+            if (!VerifyDirectory(installationPath))
             {
                 //hit a locked file:
                 //brute force attempt again.
-                ClearDirectory(myTitle, myTitle, false);
+                ClearDirectory(installationPath, installationPath, false);
             }
-            ExtractZippedFolder(downloadlocation, myTitle);
+            ExtractZippedFolder(downloadlocation, installationPath);
             UpgradeWorker.ReportProgress(50);
-            SQLScriptsPath = myTitle + "\\SQL";
-            File.Delete(myTitle + ".zip");
+            SQLScriptsPath = installationPath + "\\SQL";
+            File.Delete(installationPath + ".zip");
             CreateTable();
             UpgradeWorker.ReportProgress(60);
             SQLUpdates();
