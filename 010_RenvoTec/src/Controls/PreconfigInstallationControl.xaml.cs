@@ -105,7 +105,7 @@ namespace RenvoTec.Controls
                 // and when it gets loaded into the jalnevan project those values will change
                 string databasename = null;
                 string webconfigfile = null;
-                string myTitle = null;
+                string installationPath = null;
                 string pathToFile = null;
                 // FBInst is read through the dispatcher, and the local variables are filled before
                 // the worker goes on.
@@ -113,7 +113,7 @@ namespace RenvoTec.Controls
                 {
                     databasename = this.FBInst.MyDatabase;
                     webconfigfile = this.FBInst.MyInstallationPath + "\\Web.config";
-                    myTitle = this.FBInst.MyInstallationPath;
+                    installationPath = this.FBInst.MyInstallationPath;
                     pathToFile = this.FBInst.MyInstallationPath + "\\App\\Web.Config";
                 }));
 
