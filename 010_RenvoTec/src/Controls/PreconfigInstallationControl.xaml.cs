@@ -136,9 +136,9 @@ namespace RenvoTec.Controls
                 //Get Connection String FBALL
                 if (System.IO.File.Exists(webconfigfile))
                 {
-                    var LocalFB = new System.Xml.XmlDocument();
-                    LocalFB.Load(webconfigfile);
-                    System.Xml.XmlNode selectSingle = LocalFB.SelectSingleNode("/configuration/connectionStrings/add[@name='FBAll']/@connectionString");
+                    var webConfig = new System.Xml.XmlDocument();
+                    webConfig.Load(webconfigfile);
+                    System.Xml.XmlNode selectSingle = webConfig.SelectSingleNode("/configuration/connectionStrings/add[@name='FBAll']/@connectionString");
                     sqlConnectionString = selectSingle.Value;
                 }
                 //*********** End ***********
