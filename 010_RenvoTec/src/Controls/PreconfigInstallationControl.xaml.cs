@@ -163,7 +163,7 @@ namespace RenvoTec.Controls
                 //Need to track which project field is being replaced and what it is being replaced with
                 List<ImportObject> importedField = new List<ImportObject>();
 
-                ImportObject successPageEFormCheck = null;
+                ImportObject matchingImportObject = null;
 
 
                 //start loop trough preconfigs
@@ -335,12 +335,12 @@ namespace RenvoTec.Controls
                                     // Only forms imported for the same project are searched. A
                                     // success page that points to a form in another project is
                                     // left unchanged.
-                                    successPageEFormCheck = importedEForm.Where(io => io.Type == ImportObjectType.EForm & io.ID == toBeReplacedEForm.SuccessPageFormID).FirstOrDefault();
-                                    if (successPageEFormCheck != null)
+                                    matchingImportObject = importedEForm.Where(io => io.Type == ImportObjectType.EForm & io.ID == toBeReplacedEForm.SuccessPageFormID).FirstOrDefault();
+                                    if (matchingImportObject != null)
                                     {
                                         // DestinationID is narrowed to int here because
                                         // SuccessPageFormID is set from this cast.
-                                        lprEForm.SuccessPageFormID = (int)successPageEFormCheck.DestinationID;
+                                        lprEForm.SuccessPageFormID = (int)matchingImportObject.DestinationID;
                                         LocalJalneVan.SaveObjectItem(lprEForm);
                                     }
                                 }
@@ -405,10 +405,10 @@ namespace RenvoTec.Controls
                                         {
                                             ImportObject newimpField = new ImportObject { ID = fld.ID, Type = ImportObjectType.Field, Name = fld.Name, Number = fld.Number, ProjectID = fld.ProjectID };
                                             //Check here whether the new projectLinkID targets a project in the places project list
-                                            successPageEFormCheck = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == fld.ProjectLinkID).FirstOrDefault();
-                                            if (successPageEFormCheck != null)
+                                            matchingImportObject = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == fld.ProjectLinkID).FirstOrDefault();
+                                            if (matchingImportObject != null)
                                             {
-                                                fld.ProjectLinkID = successPageEFormCheck.DestinationID;
+                                                fld.ProjectLinkID = matchingImportObject.DestinationID;
                                                 newimpField.DestinationID = LocalJalneVan.SaveObjectItem(fld);
                                                 importedField.Add(newimpField);
                                             }
@@ -464,10 +464,10 @@ namespace RenvoTec.Controls
                                     // Every project in a group must be part of the same preconfig.
                                     // Otherwise the exception ends the whole install, and only the
                                     // status label reports it.
-                                    successPageEFormCheck = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == groupProject.ProjectID).FirstOrDefault();
-                                    if (successPageEFormCheck != null)
+                                    matchingImportObject = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == groupProject.ProjectID).FirstOrDefault();
+                                    if (matchingImportObject != null)
                                     {
-                                        groupProject.ID = successPageEFormCheck.DestinationID;
+                                        groupProject.ID = matchingImportObject.DestinationID;
                                         // Only entries flagged Sync are written by the Sync call
                                         // after this loop, so the flag must be set after the ID is
                                         // replaced.
@@ -503,25 +503,25 @@ namespace RenvoTec.Controls
 
                         // Each of the four project references is replaced only when it names a
                         // project in this preconfig. Any other reference keeps its source ID.
-                        successPageEFormCheck = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relation.GLProjectID).FirstOrDefault();
-                        if (successPageEFormCheck != null)
+                        matchingImportObject = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relation.GLProjectID).FirstOrDefault();
+                        if (matchingImportObject != null)
                         {
-                            relation.GLProjectID = successPageEFormCheck.DestinationID;
+                            relation.GLProjectID = matchingImportObject.DestinationID;
                         }
-                        successPageEFormCheck = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relation.LookupProjectID).FirstOrDefault();
-                        if (successPageEFormCheck != null)
+                        matchingImportObject = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relation.LookupProjectID).FirstOrDefault();
+                        if (matchingImportObject != null)
                         {
-                            relation.LookupProjectID = successPageEFormCheck.DestinationID;
+                            relation.LookupProjectID = matchingImportObject.DestinationID;
                         }
-                        successPageEFormCheck = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relation.RelatedProjectID).FirstOrDefault();
-                        if (successPageEFormCheck != null)
+                        matchingImportObject = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relation.RelatedProjectID).FirstOrDefault();
+                        if (matchingImportObject != null)
                         {
-                            relation.RelatedProjectID = successPageEFormCheck.DestinationID;
+                            relation.RelatedProjectID = matchingImportObject.DestinationID;
                         }
-                        successPageEFormCheck = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relation.UpdateProjectID).FirstOrDefault();
-                        if (successPageEFormCheck != null)
+                        matchingImportObject = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relation.UpdateProjectID).FirstOrDefault();
+                        if (matchingImportObject != null)
                         {
-                            relation.UpdateProjectID = successPageEFormCheck.DestinationID;
+                            relation.UpdateProjectID = matchingImportObject.DestinationID;
                         }
                         // The relation is saved before its groups are synced, so the groups attach
                         // to the relation's new local ID.
@@ -531,10 +531,10 @@ namespace RenvoTec.Controls
                         {
                             // Group references not in this preconfig are left unflagged, so the
                             // Sync call does not write them.
-                            successPageEFormCheck = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Group & io.ID == relationGroup.GroupID).FirstOrDefault();
-                            if (successPageEFormCheck != null)
+                            matchingImportObject = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Group & io.ID == relationGroup.GroupID).FirstOrDefault();
+                            if (matchingImportObject != null)
                             {
-                                relationGroup.GroupID = successPageEFormCheck.DestinationID;
+                                relationGroup.GroupID = matchingImportObject.DestinationID;
                                 relationGroup.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Sync;
                             }
                         }
@@ -553,10 +553,10 @@ namespace RenvoTec.Controls
                         relationship.FileCopyRelationshipID = 0;
                         relationship.ProjectID = localProject.ID;
 
-                        successPageEFormCheck = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relationship.MatchedProjectID).FirstOrDefault();
-                        if (successPageEFormCheck != null)
+                        matchingImportObject = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relationship.MatchedProjectID).FirstOrDefault();
+                        if (matchingImportObject != null)
                         {
-                            relationship.MatchedProjectID = successPageEFormCheck.DestinationID;
+                            relationship.MatchedProjectID = matchingImportObject.DestinationID;
                         }
                         // This save assigns relationship.ID, which the mappings and matches below
                         // copy as their parent ID, so it must run before those loops.
@@ -567,10 +567,10 @@ namespace RenvoTec.Controls
                             relationshipMapping.ID = 0;
                             relationshipMapping.FileCopyRelationshipMappingID = 0;
                             relationshipMapping.FileCopyRelationshipID = relationship.ID;
-                            successPageEFormCheck = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relationshipMapping.ParentRelatedProjectID).FirstOrDefault();
-                            if (successPageEFormCheck != null)
+                            matchingImportObject = preconfig.ImportObjects.Where(io => io.Type == ImportObjectType.Project & io.ID == relationshipMapping.ParentRelatedProjectID).FirstOrDefault();
+                            if (matchingImportObject != null)
                             {
-                                relationshipMapping.ParentRelatedProjectID = successPageEFormCheck.DestinationID;
+                                relationshipMapping.ParentRelatedProjectID = matchingImportObject.DestinationID;
                             }
                             // Mappings are flagged whether or not their parent project was
                             // resolved, so unresolved ones are synced with their source project
