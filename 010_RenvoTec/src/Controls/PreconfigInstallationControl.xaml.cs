@@ -294,11 +294,11 @@ namespace RenvoTec.Controls
                                 long ChildID = newLocEForm.ID;
 
                                 // Touch Html replace fields
-                                List<ReplaceField> replacefilelist = new List<ReplaceField>();
+                                List<ReplaceField> replaceFieldList = new List<ReplaceField>();
                                 // Occurrences of FBPROJECTID in the form HTML are given the new
                                 // local project ID.
-                                replacefilelist.Add(new ReplaceField() { FieldName = "FBPROJECTID", NewValue = preconfigProject.ID.ToString()});
-                                newLocEForm.BinaryData = HTMLHelper.GetHTMLAttribute(newLocEForm.BinaryData, replacefilelist);
+                                replaceFieldList.Add(new ReplaceField() { FieldName = "FBPROJECTID", NewValue = preconfigProject.ID.ToString()});
+                                newLocEForm.BinaryData = HTMLHelper.GetHTMLAttribute(newLocEForm.BinaryData, replaceFieldList);
                                 
                                 //Finally Saves the EForm on the local site
                                 newLocEForm.Save();
@@ -325,11 +325,11 @@ namespace RenvoTec.Controls
                                 }
                             }//End of EForm create, save and queue for later replacing success page
                             //Replaces the EForm's success page
-                            foreach (JalneVan.Eform lprEForm in eforms)
+                            foreach (JalneVan.Eform localEForm in eforms)
                             {
                                 // The lookup goes by local form ID, which the saves above have
                                 // already assigned to each form in this list.
-                                ReplaceEForm toBeReplacedEForm = ReplaceEForm.FirstOrDefault(f => f.EFormID == lprEForm.ID);
+                                ReplaceEForm toBeReplacedEForm = ReplaceEForm.FirstOrDefault(f => f.EFormID == localEForm.ID);
                                 if (toBeReplacedEForm != null)
                                 {
                                     // Only forms imported for the same project are searched. A
@@ -340,8 +340,8 @@ namespace RenvoTec.Controls
                                     {
                                         // DestinationID is narrowed to int here because
                                         // SuccessPageFormID is set from this cast.
-                                        lprEForm.SuccessPageFormID = (int)matchingImportObject.DestinationID;
-                                        LocalJalneVan.SaveObjectItem(lprEForm);
+                                        localEForm.SuccessPageFormID = (int)matchingImportObject.DestinationID;
+                                        LocalJalneVan.SaveObjectItem(localEForm);
                                     }
                                 }
                             }//End of replacing success page
