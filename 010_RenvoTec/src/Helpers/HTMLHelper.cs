@@ -19,22 +19,22 @@ namespace RenvoTec.Helpers
             {
                 // If no tag matches, this stays empty and the replace below finds nothing to
                 // change.
-                string newIpAddressElement = string.Empty;
+                string newInputElement = string.Empty;
 
                 // FieldName goes into the pattern unescaped, so regex characters in it change the
                 // match; "[^>]*" keeps each match within a single input tag.
                 foreach (var input in GetTags(htmlCode, "<input[^>]*name=\"" + field.FieldName + "\".*?>"))
                 {
-                    string oldIpAddress = GetAttribute(input, "value");
+                    string oldValue = GetAttribute(input, "value");
 
                     // With several matching tags, only the last one's rewrite is kept and used for
                     // every match below.
-                    newIpAddressElement = Regex.Replace(input, @" value=""(.*?)""", @" value=""" + field.NewValue + @"""");
+                    newInputElement = Regex.Replace(input, @" value=""(.*?)""", @" value=""" + field.NewValue + @"""");
                 }
 
                 // Matches case-insensitively in GetTags but case-sensitively here, so a tag
                 // differing only in case is listed yet not replaced.
-                htmlCode = Regex.Replace(htmlCode, "<input[^>]*name=\"" + field.FieldName + "\".*?>", newIpAddressElement);
+                htmlCode = Regex.Replace(htmlCode, "<input[^>]*name=\"" + field.FieldName + "\".*?>", newInputElement);
             }
 
             binaryData = ByteArrayHelper.ConvertStringToByteArray(htmlCode);
