@@ -207,8 +207,8 @@ namespace RenvoTec.Controls
                                             int siteCount = objServerManager.Sites.Count();
                                             for (int i = 0; i < siteCount; i++)
                                             {
-                                                ConfigurationElementCollection bindingssCollection = objServerManager.Sites[i].GetCollection("bindings");
-                                                foreach (ConfigurationElement binding in bindingssCollection)
+                                                ConfigurationElementCollection bindingsCollection = objServerManager.Sites[i].GetCollection("bindings");
+                                                foreach (ConfigurationElement binding in bindingsCollection)
                                                 {
                                                     String protocol = (string)binding["protocol"];
                                                     String information = (string)binding["bindingInformation"];
