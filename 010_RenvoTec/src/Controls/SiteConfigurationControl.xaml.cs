@@ -318,18 +318,18 @@ namespace RenvoTec.Controls
                 // Later steps read InstallationType. It is one of DefaultWebsite, VirtualWebsite
                 // or NewWebsite, and NewWebsite is used when neither of the other two radio
                 // buttons is checked.
-                string strUpgradeSetup = string.Empty;
+                string strInstallationType = string.Empty;
                 if (this.rbtnDefaultWebsite.IsChecked == true)
                 {
-                  strUpgradeSetup = "DefaultWebsite";
+                  strInstallationType = "DefaultWebsite";
                 }
                 else if (this.rbtnVirtualWebsite.IsChecked == true)
                 {
-                  strUpgradeSetup = "VirtualWebsite";
+                  strInstallationType = "VirtualWebsite";
                 }
                 else
                 {
-                  strUpgradeSetup = "NewWebsite";
+                  strInstallationType = "NewWebsite";
 
                 }
 
@@ -337,7 +337,7 @@ namespace RenvoTec.Controls
                 {
                     dic.Remove("InstallationType");
                 }
-                dic.Add("InstallationType", strUpgradeSetup);
+                dic.Add("InstallationType", strInstallationType);
                 
                 // The next step replaces the content of this control's root grid, so this
                 // control's own fields stay on screen hidden beneath it only as long as the grid
