@@ -176,8 +176,8 @@ namespace RenvoTec.Controls {
                 // If either check above returns, files keeps its earlier value. On the first run
                 // that is null, so the list stays empty.
                 files = new List<object>();
-                DirectoryInfo List = new DirectoryInfo(windrive + "JalneVan\\JalneVan Versions\\");
-                var list = List.GetFiles("*.zip");
+                DirectoryInfo versionsFolder = new DirectoryInfo(windrive + "JalneVan\\JalneVan Versions\\");
+                var list = versionsFolder.GetFiles("*.zip");
                 if (list.Length < 1) {
                     System.Windows.MessageBox.Show("You have no previously downloaded versions of JalneVan.");
                     return;
