@@ -27,10 +27,10 @@ namespace RenvoTec.Controls
                 grdCancelWindow.Children.Clear();
                 grdCancelWindow.Children.Add(new MainScreenControl());
             }
-            catch (Exception bt)
+            catch (Exception ex)
             {
-                LogHelper.Log(bt.Message + Environment.NewLine + bt.StackTrace.ToString());
-                MessageBox.Show(bt.Message);
+                LogHelper.Log(ex.Message + Environment.NewLine + ex.StackTrace.ToString());
+                MessageBox.Show(ex.Message);
             }
         }
 

@@ -78,10 +78,10 @@ namespace RenvoTec.Controls
                 grdPreconfigSelectionWindow.Children.Clear();
                 grdPreconfigSelectionWindow.Children.Add(new PreconfigInstallationControl(preconfigViewModel, FBInst, loginWindow));
             }
-            catch (Exception bt)
+            catch (Exception ex)
             {
-                LogHelper.Log(bt.Message + Environment.NewLine + bt.StackTrace.ToString());
-                MessageBox.Show(bt.Message);
+                LogHelper.Log(ex.Message + Environment.NewLine + ex.StackTrace.ToString());
+                MessageBox.Show(ex.Message);
             }
         }
 
@@ -92,10 +92,10 @@ namespace RenvoTec.Controls
                 grdPreconfigSelectionWindow.Children.Clear();
                 grdPreconfigSelectionWindow.Children.Add(new MainScreenControl());
             }
-            catch (Exception bt)
+            catch (Exception ex)
             {
-                LogHelper.Log(bt.Message + Environment.NewLine + bt.StackTrace.ToString());
-                MessageBox.Show(bt.Message);
+                LogHelper.Log(ex.Message + Environment.NewLine + ex.StackTrace.ToString());
+                MessageBox.Show(ex.Message);
             }
 
         }
