@@ -66,7 +66,7 @@ namespace RenvoTec.ViewModels
                 Title = "Preconfig 2"
             };
 
-            var prconfigDTSX = new Preconfig()
+            var preconfigDTSX = new Preconfig()
             {
                 IsSelected = true,
                 Title = "Preconfig 3"
@@ -74,7 +74,7 @@ namespace RenvoTec.ViewModels
 
             // Replaces the empty collection the base class starts with, so bindings must read
             // Preconfigs after construction.
-            Preconfigs = new System.Collections.ObjectModel.ObservableCollection<Preconfig>() { preconfigFullInstall, preconfigAPKG, prconfigDTSX };
+            Preconfigs = new System.Collections.ObjectModel.ObservableCollection<Preconfig>() { preconfigFullInstall, preconfigAPKG, preconfigDTSX };
         }
     }
 }
