@@ -61,7 +61,7 @@ namespace Core.Models
             Notes = string.Empty;
             // Type code for documents; ExtendedProperty uses 40, so the code tells records apart
             // and must stay in step with whatever reads it.
-            ObjectType = 6;
+            ObjectType = (int)Enums.ObjectType.Document;
             Pages = 0;
             ProcessStepID = 0;
             RelProjectID = 0;

@@ -39,7 +39,7 @@ namespace Core.Models
             SyncFlag = ObjectSyncFlag.NoChange;
             ViewerContext = ViewerContextType.None;
             // Type code 40 marks this record as an extended property; Document uses 6.
-            ObjectType = 40;
+            ObjectType = (int)Enums.ObjectType.ExtendedProperty;
         }
 
         public string CustomSort { get; set; }

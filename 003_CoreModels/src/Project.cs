@@ -91,7 +91,7 @@ namespace Core.Models
 			ViewerContext = ViewerContextType.None;
 			// Every new Project reports object type 2; other models here leave ObjectType at its
 			// default of 0.
-			ObjectType = 2;
+			ObjectType = (int)Enums.ObjectType.Project;
 			SubDividerLabel = string.Empty;
 			// Ad-hoc routing, add content and single file viewing start enabled, unlike the other
 			// Enable flags, which start off.

@@ -398,7 +398,7 @@ namespace Core.Models
             // ObjectType is fixed at 38 for every routed item and is marked read-only in the
             // designer. It must stay in step with whatever code maps object type numbers to
             // models.
-            ObjectType = 38;
+            ObjectType = (int)Enums.ObjectType.RoutedItem;
             // Zero in the parent, calling and sibling routed item IDs means there is no linked
             // routed item.
             ParentRoutedItemId = 0;
