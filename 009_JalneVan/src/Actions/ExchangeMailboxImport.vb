@@ -1125,7 +1125,7 @@ Namespace Actions
 
                                         If (m_DiagnosticLevel >= 0) Then SetDiagnostics(String.Format("Mailbox Import: Found attachments on email."), "PASS")
                                         Try
-                                            'EPM-1216 get inline attachments that are pictures, drop all others
+                                            'get inline attachments that are pictures, drop all others
                                             For Each emailAttachment As Microsoft.Exchange.WebServices.Data.Attachment In email.Attachments
                                                 Dim ImageAtt As Boolean = False
                                                 ' Against the 2007 SP1 schema the code takes a
@@ -1151,11 +1151,10 @@ Namespace Actions
                                                         ' Content is fetched here, after the type check, so
                                                         ' skipped attachments are never downloaded.
                                                         emailAttachment.Load()
-                                                        'EPM-713.  NOTE: see comment at bottom of this file
+                                                        'NOTE: see comment at bottom of this file
                                                         Dim attExtension As String = LookupExtension(fileAtt)
                                                         'GC.Collect is a workaround to the OutOfMemory Exception when running mass imports.
                                                         'Memory management may still need a more complete solution.
-                                                        '(See EPM-435)
                                                         System.GC.Collect()
                                                         System.GC.WaitForPendingFinalizers()
                                                         Dim newDoc As New Document
@@ -1698,7 +1697,7 @@ Namespace Actions
 
 
 #Region "Lookup Extension"
-        'EPM-713: lookup the attachment name extension
+        'lookup the attachment name extension
 
         Private Function LookupExtension(Att As FileAttachment) As String
             If String.IsNullOrEmpty(Att.Name) = False Then
@@ -1761,7 +1760,7 @@ Namespace Actions
             End If
 
 
-            'EPM-713: lookup the attachment content type extension
+            'lookup the attachment content type extension
             Dim newExt As String = "bin"
             If String.IsNullOrEmpty(Att.ContentType) = False Then
                 If m_ContentTypeLookup.ContainsKey(Att.ContentType) Then newExt = CType(m_ContentTypeLookup.Item(Att.ContentType), String)
@@ -1835,7 +1834,7 @@ Namespace Actions
             End If
 
 
-            'EPM-713: lookup the attachment content type extension
+            'lookup the attachment content type extension
             Dim newExt As String = "bin"
             If String.IsNullOrEmpty(Att.ContentType.ToString) = False Then
                 If m_ContentTypeLookup.ContainsKey(Att.ContentType.MediaType) Then newExt = CType(m_ContentTypeLookup.Item(Att.ContentType.MediaType), String)
@@ -1871,7 +1870,7 @@ Namespace Actions
             If (FBDoc.IsAutoIndexable = True) Then
                 Return FBEnumerations.DocumentStatus.Unindexed
             Else
-                Return FBEnumerations.DocumentStatus.Indexing_Manual ' Changed Status to Indexing_Manual from Unindexed by FB-435
+                Return FBEnumerations.DocumentStatus.Indexing_Manual ' Changed Status to Indexing_Manual from Unindexed
             End If
         End Function
 
@@ -2166,11 +2165,10 @@ Namespace Actions
                     End If
                     For Each att As Aspose.Email.Attachment In Email.Attachments
                         Dim mailAttachment As Aspose.Email.Attachment = att
-                        'EPM-713.  NOTE: see comment at bottom of this file
+                        'NOTE: see comment at bottom of this file
                         Dim attExtension As String = LookupExtension(mailAttachment)
                         'GC.Collect is a workaround to the OutOfMemory Exception when running mass imports.
                         'Memory management may still need a more complete solution.
-                        '(See EPM-435)
                         System.GC.Collect()
                         System.GC.WaitForPendingFinalizers()
                         Dim newDoc As New Document
@@ -2315,7 +2313,7 @@ Namespace Actions
 
 End Namespace
 
-'EPM-713: http://www.webdeveloper.com/forum/showthread.php?165990-quot-File-Download-quot-contentType-values
+'http://www.webdeveloper.com/forum/showthread.php?165990-quot-File-Download-quot-contentType-values
 '<MediaTypeNames.Application.Octet>     ;"application/octet-stream" "bin"
 'HACK TO SOLVE THE ATTACHMENT EXTENTION PROBLEM
 'We needed a way to make sure the viewer application sees each attachment to an email 
