@@ -522,7 +522,7 @@ Public Class ESign
                         Context.Document.EformData.Fill()
                         For Each _cf As CustomField In template.CustomFields
                             Dim _found As Boolean = False
-                            Dim _hscf As New CustomField 'Change done as part of Defect 12370 CustomField should be in the format F<n>
+                            Dim _hscf As New CustomField 'CustomField should be in the format F<n>
                             ' Names like "F7" or "F12" (an F plus one or two characters) read file
                             ' field 7 or 12 by number. Any other name falls through to the
                             ' ExtraData search below.

@@ -666,7 +666,7 @@ Public Class FindAction
                             If m_RouteAction <> 0 Then
                                 If m_RouteAction = FBEnumerations.WorkflowOptions.GenEformAndRoute Then
                                     Dim SWRoutedItemFiles As New FileCollection
-                                    'KROUT-2211 Generate eForm and Route: If a file has already been routed and has a eForm attached to it already, don't route it again.
+                                    'Generate eForm and Route: If a file has already been routed and has a eForm attached to it already, don't route it again.
                                     If m_DoNotRouteAgain Then
                                         Dim fileIDList As ArrayList = New ArrayList()
                                         For Each f As JalneVan.File In scheduledWorkflowFiles
@@ -968,14 +968,14 @@ Public Class FindAction
                     'If the Documents is not processed as a companion Doc from the index page
                     'When the Doc is not completely indexed i.e. Status != 3 from the index page
                     'Set those docs to be indexed by issuing a bulk docsave, if its DocSetRole = 'First Doc of DocSet' or 'Not Part of a Docset'
-                    'KROUT-2219: Index docs that are not locked but are set in auto-index routes.
+                    'Index docs that are not locked but are set in auto-index routes.
                     If docToIndex.DocSetRole = FBEnumerations.DocSetRole.FirstDoc_Included Or
                        docToIndex.DocSetRole = FBEnumerations.DocSetRole.FirstDoc_Excluded Or
                        docToIndex.DocSetRole = FBEnumerations.DocSetRole.None Then
                         docToIndex.DocSet.Fill()
                         For Each docsetdoc As Document In docToIndex.DocSet
                             docsetdoc.Status = FBEnumerations.DocumentStatus.Indexing_Queued
-                            'KROUT-2219: Index docs that are not locked but are set in auto-index routes.
+                            'Index docs that are not locked but are set in auto-index routes.
                             docsetdoc.SaveStyle = FBEnumerations.DocumentSaveStyle.OverrideLock
                             docsetdoc.Save()
                             ' This counts DocSet members queued, not documents found. A found
@@ -1213,7 +1213,7 @@ Public Class FindAction
                 sendEmail.Execute()
             End If
         End Try
-        'KROUT-2362: Send Processed Count shown in Email Notification should be the same as set in FB_ItemsProcessed
+        'Send Processed Count shown in Email Notification should be the same as set in FB_ItemsProcessed
         FBFunctions.SetContextVariable("FB_ItemsProcessed", Me.m_FindDocCount.ToString, FBEnumerations.ObjectType.RoutePath, Me.Context)
         ' This tail runs after the outer Try whether a branch finished or its error was handled.
         ' FB_ItemsProcessed therefore holds whatever partial count was reached before a failure.
