@@ -30,7 +30,7 @@ Namespace Conditions
             <Description(">= (Numeric & Date)")> GreaterThanOrEqual
             <Description("< (Numeric & Date)")> LessThan
             <Description("<= (Numeric & Date)")> LessThanOrEqual
-            <Description("In")> InRange 'ADD 06072018 - FBM-611
+            <Description("In")> InRange
         End Enum
 
         ''' <summary>
@@ -41,7 +41,7 @@ Namespace Conditions
         Public Enum TermConditionOperatorList
             <Description("=")> EqualsString = 0
             <Description("Contains")> Contains = 2
-            <Description("In")> InRange = 11 'ADD 06072018 - FBM-611
+            <Description("In")> InRange = 11
         End Enum
 
         ''' <summary>
