@@ -471,7 +471,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
                     End If
                 Next
             Next
-            'CACTI-3727 Remove the tasks that were added for the connections
+            'Remove the tasks that were added for the connections
             Dim tobedeleted As New List(Of RouteStepTask)
             ' The connection tasks only exist while the dialog is open. Their order is copied onto
             ' the connection and the tasks are removed before the tree is saved. The compiler
@@ -646,7 +646,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
     ''' clears RS.Reminders, so it must run after every child.
     ''' </summary>
     Public Overrides Sub Compiler_Build_RouteStep_ChildConnection(ByVal RS As JalneVan.RouteStep, ByVal Rules As List(Of JalneVan.Rule), ByVal ChildConnection As DiagramDesigner.Connection, ByVal Child As DiagramDesigner.DesignerItem, ByVal ChildRS As JalneVan.RouteStep)
-        'CACTI-18715 Always create a Move Task regardless of Connection Type
+        'Always create a Move Task regardless of Connection Type
         _Children += 1
         _ChildRS = ChildRS
         _ChildConnection = ChildConnection
@@ -800,7 +800,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
             RS.StepType = CType(routeStepType, FBEnumerations.RouteStepType)
         End If
 
-        'THIS IS A FIX TO SUPPORT FIRE FB-213.. If user does not have access to the old FBW, 
+        'If user does not have access to the old FBW, 
         'they may have configured the anonymous stencil in the new FB using the Form, 
         'which leaves the Anonymous user with a user id. Make sure Anonymous steps are compiled 
         'correctlyso that they are not configured to run this way.
@@ -1017,7 +1017,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
                 If remx.ActionType = Reminder.ReminderType.SendCustomEmail Then
                     Try
                         'check to see if emailattachments are configured to exist in the target project
-                        'CACTI-11689 Not configuring .ImportResolveRequest(lineItems, dItem.ID) for Importing ===> CAUSE of Bug
+                        'Not configuring .ImportResolveRequest(lineItems, dItem.ID) for Importing ===> CAUSE of Bug
                         Dim se As SendEmail = CType(remx.Rule.Actions.Item(0), SendEmail)
                         se.Context = Me.Context
                         se.ImportRequest(lineItems, dItem.ID)
@@ -1088,7 +1088,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
                 StencilFunctions.ConnectionFixGroup(checklist, ili.ItemName, gx)
             End If
 
-            'cycle through the reminders .. what this also accounts for is the CACTI-11638 Custom Email and Custom To Step  rules as the reminder is attached to the RS
+            'cycle through the reminders .. what this also accounts for is the Custom Email and Custom To Step  rules as the reminder is attached to the RS
             'must load the automation servergroup here in case it is missing.
             If RS.Reminders.Count > 0 Then
                 For Each remx As Reminder In RS.Reminders

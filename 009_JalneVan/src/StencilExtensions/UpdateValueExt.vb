@@ -94,7 +94,6 @@ Friend Class UpdateValueExt
             End If
             oForm.Dispose()
         Else
-            'FB-1803
 
             Dim oAction As Actions.UpdateValue = Nothing
             Dim oRule As New Rule
@@ -189,7 +188,6 @@ Friend Class UpdateValueExt
             oAction.Order = 1
             rl.Actions.Add(oAction)
         Else
-            'FB-1803
 
             Dim oAction As Actions.UpdateValue = Nothing
             If m_UpdateValueStencil.RuleData IsNot Nothing AndAlso m_UpdateValueStencil.RuleData.Length > 0 Then
@@ -256,7 +254,6 @@ Friend Class UpdateValueExt
                 m_UpdateValueStencil.RuleData = FBFunctions.SerializeToString(oRule)
             End If
         Else
-            'FB-1803
             Dim oAction As Actions.UpdateValue = Nothing
             Dim oRule As New Rule
             If m_UpdateValueStencil.RuleData IsNot Nothing AndAlso m_UpdateValueStencil.RuleData.Length > 0 Then
@@ -298,7 +295,6 @@ Friend Class UpdateValueExt
                 oAction.ImportRequest(lineItems, dItem.ID)
             End If
         Else
-            'FB-1803
             Dim oAction As Actions.UpdateValue = Nothing
             Dim oRule As New Rule
             If m_UpdateValueStencil.RuleData IsNot Nothing AndAlso m_UpdateValueStencil.RuleData.Length > 0 Then
@@ -340,7 +336,6 @@ Friend Class UpdateValueExt
             ' serialized empty Rule.
             m_UpdateValueStencil.RuleData = FBFunctions.SerializeToString(oRule)
         Else
-            'FB-1803
             Dim oAction As Actions.UpdateValue = Nothing
             Dim oRule As New Rule
             If m_UpdateValueStencil.RuleData IsNot Nothing AndAlso m_UpdateValueStencil.RuleData.Length > 0 Then
