@@ -345,8 +345,7 @@ Public Class ChildRoute
 
     Public Overrides Function ToString() As String
         ' For example, RouteID 42 gives "Child Process: ID = '42'".
-        Dim S As String = String.Format("Child Process: ID = '{0}'", CStr(m_RouteID))
-        Return S
+        Return String.Format("Child Process: ID = '{0}'", CStr(m_RouteID))
     End Function
 
     ''' <summary>

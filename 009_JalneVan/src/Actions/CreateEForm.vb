@@ -316,8 +316,7 @@ Public Class CreateEForm
     End Property
 
     Public Overrides Function ToString() As String
-        Dim retVal As String = String.Format("Create Form: ID = '{0}'", _eFormId)
-        Return retVal
+        Return String.Format("Create Form: ID = '{0}'", _eFormId)
     End Function
 
 #End Region

@@ -86,8 +86,7 @@ Public Class DebugAction
     End Property
 
     Public Overrides Function ToString() As String
-        Dim S As String = String.Format("{0}", ShortDescription)
-        Return S
+        Return String.Format("{0}", ShortDescription)
     End Function
 
 End Class

@@ -600,8 +600,7 @@ Public Class ValueCheck
         End If
     End Function
     Private Function FieldStringFormat(i As Integer, fieldName As String) As String
-        Dim f As String = String.Format("F{0}: {1}", i, fieldName)
-        Return f
+        Return String.Format("F{0}: {1}", i, fieldName)
     End Function
 #End Region
 #Region "Properties"
