@@ -2088,8 +2088,7 @@ Namespace Actions
                     End If
                 End If
                 Context.Business.WireObject(NewFile)
-                Dim NewFileID As Long = NewFile.Save
-                Return NewFileID
+                Return NewFile.Save
             Catch ex As Exception
                 Throw New Exception("Cannot create file : " & ex.Message)
             End Try
