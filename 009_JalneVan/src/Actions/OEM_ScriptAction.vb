@@ -273,12 +273,12 @@ Public Class OEM_ScriptAction
                                                     If Int32.TryParse(vbResult, iConv) Then
                                                         oProp.SetValue(fbObject, iConv)
                                                     Else
-                                                        oProp.SetValue(fbObject, CType(0, Integer))
+                                                        oProp.SetValue(fbObject, 0)
                                                     End If
                                                 Else
                                                     ' Any other property type receives the script result
                                                     ' as text.
-                                                    oProp.SetValue(fbObject, CType(vbResult, String))
+                                                    oProp.SetValue(fbObject, vbResult)
                                                 End If
                                             End If
                                         End If
