@@ -352,7 +352,7 @@ Public Class OEM_UpdateValue
 
             If designerList.Count > 0 Then
                 For Each di As DiagramDesigner.DesignerItem In designerList
-                    Dim loopDI As DiagramDesigner.Loop = CType(CType(di, System.Windows.Controls.ContentControl).Content, DiagramDesigner.Loop)
+                    Dim loopDI As DiagramDesigner.Loop = CType(di.Content, DiagramDesigner.Loop)
                     Select Case loopDI.LoopOption
                         Case DiagramDesigner.Loop.LoopOptionEnum.LineItem
                             ' If the related project cannot be found, the error is logged and
@@ -365,7 +365,7 @@ Public Class OEM_UpdateValue
                                     Dim wf As New WrappedField(fld)
                                     ' The loop title goes ahead of the field's own text, so the
                                     ' same field offered by different loops can be told apart.
-                                    wf.ToStringPrefix = String.Format("{0} : ", CType(loopDI, DiagramDesigner.ProcessStep).TitleText)
+                                    wf.ToStringPrefix = String.Format("{0} : ", loopDI.TitleText)
                                     wf.GUID = di.ID
                                     wf.LoopOption = loopDI.LoopOption
                                     .cboUpdateObject.Items.Add(wf)
