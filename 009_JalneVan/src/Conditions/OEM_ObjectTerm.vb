@@ -283,7 +283,7 @@ Public Class OEM_ObjectTerm
                         Context.Project.ExtendedProperties.Filter.PropertyKey = "FBOEM_OtherProp"
                         Context.Project.ExtendedProperties.Fill()
                         For Each exProp As ExtendedProperty In Context.Project.ExtendedProperties
-                            If CStr(exProp.PropertyValue) = m_ItemName Then
+                            If exProp.PropertyValue = m_ItemName Then
                                 exists = True
                                 Exit For
                             End If

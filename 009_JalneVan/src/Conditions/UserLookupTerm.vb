@@ -29,7 +29,7 @@ Public Class UserLookupTerm
             For i As Integer = 0 To 2
                 If ProjectFields(i) > 0 AndAlso Not String.IsNullOrEmpty(OtherFields(i)) Then
                     Dim userValue As Object = CallByName(u, OtherFields(i), CallType.Get)
-                    If Not String.Equals(CStr(userValue & ""), CStr(Context.File.Field(ProjectFields(i)) & ""), StringComparison.OrdinalIgnoreCase) Then ok = False
+                    If Not String.Equals(CStr(userValue & ""), Context.File.Field(ProjectFields(i)) & "", StringComparison.OrdinalIgnoreCase) Then ok = False
                 End If
             Next
             If ok Then matches.Add(u)
