@@ -75,7 +75,7 @@ Friend Class EformStencilExt
         Dim R As New Rule
         ' Appending Nothing turns a null RuleData into "", so null and empty both mean not yet
         ' configured, and deserializing is skipped.
-        If CStr(m_EformStencil.RuleData & Nothing) <> "" Then
+        If (m_EformStencil.RuleData & Nothing) <> "" Then
             R = FBFunctions.DeserializeFromString(m_EformStencil.RuleData, R.GetType)
             ' Only the first action is used, and only when it is a CreateEForm; otherwise a new
             ' CreateEForm is appended to the rule.
@@ -154,7 +154,7 @@ Friend Class EformStencilExt
 
         Dim CSF As CreateEForm = Nothing
         Dim SR As New Rule
-        If CStr(m_EformStencil.RuleData & Nothing) <> "" Then
+        If (m_EformStencil.RuleData & Nothing) <> "" Then
             SR = FBFunctions.DeserializeFromString(m_EformStencil.RuleData, SR.GetType)
             If Not SR Is Nothing AndAlso SR.Actions.Count > 0 AndAlso TypeOf SR.Actions(0) Is CreateEForm Then
                 CSF = CType(SR.Actions(0), CreateEForm)
@@ -188,7 +188,7 @@ Friend Class EformStencilExt
     Public Sub DesignerItemExportRequest(dItem As DiagramDesigner.DesignerItem) Implements IARRStencil_ExportImport.DesignerItemExportRequest
         Dim CSF As CreateEForm = Nothing
         Dim R As New Rule
-        If CStr(m_EformStencil.RuleData & Nothing) <> "" Then
+        If (m_EformStencil.RuleData & Nothing) <> "" Then
             R = FBFunctions.DeserializeFromString(m_EformStencil.RuleData, R.GetType)
             If Not R Is Nothing AndAlso R.Actions.Count > 0 AndAlso TypeOf R.Actions(0) Is CreateEForm Then
                 CSF = CType(R.Actions(0), CreateEForm)
@@ -207,7 +207,7 @@ Friend Class EformStencilExt
     Public Sub DesignerItemImportRequest(dItem As DiagramDesigner.DesignerItem, lineItems As ImportErrorLineItemCollection) Implements IARRStencil_ExportImport.DesignerItemImportRequest
         Dim CSF As CreateEForm = Nothing
         Dim R As New Rule
-        If CStr(m_EformStencil.RuleData & Nothing) <> "" Then
+        If (m_EformStencil.RuleData & Nothing) <> "" Then
             R = FBFunctions.DeserializeFromString(m_EformStencil.RuleData, R.GetType)
             If Not R Is Nothing AndAlso R.Actions.Count > 0 AndAlso TypeOf R.Actions(0) Is CreateEForm Then
                 CSF = CType(R.Actions(0), CreateEForm)
@@ -226,7 +226,7 @@ Friend Class EformStencilExt
     Public Sub DesignerItemImportResolveRequest(dItem As DiagramDesigner.DesignerItem, lineItem As ImportErrorLineItem) Implements IARRStencil_ExportImport.DesignerItemImportResolveRequest
         Dim CSF As CreateEForm = Nothing
         Dim R As New Rule
-        If CStr(m_EformStencil.RuleData & Nothing) <> "" Then
+        If (m_EformStencil.RuleData & Nothing) <> "" Then
             R = FBFunctions.DeserializeFromString(m_EformStencil.RuleData, R.GetType)
             If Not R Is Nothing AndAlso R.Actions.Count > 0 AndAlso TypeOf R.Actions(0) Is CreateEForm Then
                 CSF = CType(R.Actions(0), CreateEForm)
