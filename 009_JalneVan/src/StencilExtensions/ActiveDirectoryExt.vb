@@ -64,8 +64,8 @@ Namespace StencilExtensions
             ' RuleData is the rule saved by the properties dialog. Only its first action is used,
             ' and only if it is an ADSynchAction. Empty RuleData or any other first action leaves
             ' act as Nothing, which fails below as "not configured".
-            If Not String.IsNullOrEmpty(CType(Me.m_ActiveDirectoryStencil, DiagramDesigner.ProcessStep).RuleData) Then
-                r = DirectCast(FBFunctions.DeserializeFromString(CType(Me.m_ActiveDirectoryStencil, DiagramDesigner.ProcessStep).RuleData, r.GetType()), Rule)
+            If Not String.IsNullOrEmpty(Me.m_ActiveDirectoryStencil.RuleData) Then
+                r = DirectCast(FBFunctions.DeserializeFromString(Me.m_ActiveDirectoryStencil.RuleData, r.GetType()), Rule)
                 If r IsNot Nothing AndAlso r.Actions.Count > 0 Then
                     If TypeOf r.Actions(0) Is ADSynchAction Then
                         act = DirectCast(r.Actions(0), ADSynchAction)
@@ -100,7 +100,7 @@ Namespace StencilExtensions
         End Sub
         Public Overrides Function Compiler_Restore_RouteStep() As RouteStep
             Dim RS As New RouteStep
-            RS.Name = CType(m_ActiveDirectoryStencil, DiagramDesigner.ProcessStep).TitleText
+            RS.Name = m_ActiveDirectoryStencil.TitleText
             If String.IsNullOrEmpty(RS.Name) Then
                 RS.Name = "AD Sync"
             End If
@@ -144,8 +144,8 @@ Namespace StencilExtensions
         Public Overrides Sub DesignerItemPropertiesRequest(dItem As DiagramDesigner.DesignerItem)
             Dim act As ADSynchAction = Nothing
             Dim r = New Rule
-            If Not String.IsNullOrEmpty(CType(Me.m_ActiveDirectoryStencil, DiagramDesigner.ProcessStep).RuleData) Then
-                r = DirectCast(FBFunctions.DeserializeFromString(CType(Me.m_ActiveDirectoryStencil, DiagramDesigner.ProcessStep).RuleData, r.GetType()), Rule)
+            If Not String.IsNullOrEmpty(Me.m_ActiveDirectoryStencil.RuleData) Then
+                r = DirectCast(FBFunctions.DeserializeFromString(Me.m_ActiveDirectoryStencil.RuleData, r.GetType()), Rule)
                 If r IsNot Nothing AndAlso r.Actions.Count > 0 Then
                     If TypeOf r.Actions(0) Is ADSynchAction Then
                         act = DirectCast(r.Actions(0), ADSynchAction)

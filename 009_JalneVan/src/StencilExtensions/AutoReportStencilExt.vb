@@ -58,8 +58,8 @@ Namespace StencilExtensions
 
             ' Only a first action of type AutoReportAction counts as configured. Anything else
             ' throws below.
-            If Not String.IsNullOrEmpty(CType(Me.m_AutoReportStencil, ProcessStep).RuleData) Then
-                r = DirectCast(FBFunctions.DeserializeFromString(CType(Me.m_AutoReportStencil, ProcessStep).RuleData, r.GetType()), Rule)
+            If Not String.IsNullOrEmpty(Me.m_AutoReportStencil.RuleData) Then
+                r = DirectCast(FBFunctions.DeserializeFromString(Me.m_AutoReportStencil.RuleData, r.GetType()), Rule)
                 If r IsNot Nothing AndAlso r.Actions.Count > 0 Then
                     If TypeOf r.Actions(0) Is AutoReportAction Then
                         act = DirectCast(r.Actions(0), AutoReportAction)
@@ -98,7 +98,7 @@ Namespace StencilExtensions
         End Sub
         Public Overrides Function Compiler_Restore_RouteStep() As RouteStep
             Dim RS = New RouteStep
-            RS.Name = CType(m_AutoReportStencil, DiagramDesigner.ProcessStep).TitleText
+            RS.Name = m_AutoReportStencil.TitleText
             If String.IsNullOrEmpty(RS.Name) Then
                 RS.Name = "Auto-Report"
             End If
@@ -141,8 +141,8 @@ Namespace StencilExtensions
         Public Overrides Sub DesignerItemPropertiesRequest(dItem As DiagramDesigner.DesignerItem)
             Dim act As AutoReportAction = Nothing
             Dim r = New Rule
-            If Not String.IsNullOrEmpty(CType(Me.m_AutoReportStencil, ProcessStep).RuleData) Then
-                r = DirectCast(FBFunctions.DeserializeFromString(CType(Me.m_AutoReportStencil, ProcessStep).RuleData, r.GetType()), Rule)
+            If Not String.IsNullOrEmpty(Me.m_AutoReportStencil.RuleData) Then
+                r = DirectCast(FBFunctions.DeserializeFromString(Me.m_AutoReportStencil.RuleData, r.GetType()), Rule)
                 If r IsNot Nothing AndAlso r.Actions.Count > 0 Then
                     If TypeOf r.Actions(0) Is AutoReportAction Then
                         act = DirectCast(r.Actions(0), AutoReportAction)
@@ -158,7 +158,7 @@ Namespace StencilExtensions
 
 
             act.Context = Me.Context
-            act.Title = CType(m_AutoReportStencil, DiagramDesigner.ProcessStep).TitleText
+            act.Title = m_AutoReportStencil.TitleText
             If String.IsNullOrEmpty(act.EmailAddress) Then
                 act.EmailAddress = Me.m_AutoReportStencil.ToEmail
             End If

@@ -294,7 +294,7 @@ Namespace StencilExtensions
     Public Overrides Function Compiler_Restore_RouteStep() As RouteStep
         Dim RS As New RouteStep
         ' Falls back to "Find" when the title is empty.
-        RS.Name = CType(m_Find, DiagramDesigner.ProcessStep).TitleText
+        RS.Name = m_Find.TitleText
         If String.IsNullOrEmpty(RS.Name) Then
             RS.Name = "Find"
         End If

@@ -35,7 +35,7 @@ Namespace StencilExtensions
     Public Overrides Sub DesignerItemPropertiesRequest(dItem As DesignerItem)
         Dim OCR = DirectCast(dItem.Content, DiagramDesigner.OCR)
         Dim ITPS = New OCRForm
-        Dim R = DirectCast(FBFunctions.DeserializeFromString(CType(OCR, ProcessStep).RuleData, GetType(Rule)), Rule)
+        Dim R = DirectCast(FBFunctions.DeserializeFromString(OCR.RuleData, GetType(Rule)), Rule)
         ' RouteType must be set before ShowDialog, because the form's Load handler uses it to
         ' decide what the checkbox means and whether the overwrite controls show.
         ITPS.RouteType = Context.Route.RouteType
@@ -152,7 +152,7 @@ Namespace StencilExtensions
         ' Success is required, so at most one Exception connection can sit beside it.
         If _Children < 1 Or _Children > 2 Then Throw New Exception("OCR Stencil must have one or two out-going connections.")
         If _ChildRS Is Nothing Then Throw New Exception("OCR Stencil could not find RouteStep for child connection.")
-        Dim R = DirectCast(FBFunctions.DeserializeFromString(CType(_OCR, ProcessStep).RuleData, GetType(Rule)), Rule)
+        Dim R = DirectCast(FBFunctions.DeserializeFromString(_OCR.RuleData, GetType(Rule)), Rule)
         Dim OCRAction As Actions.OCRAction = Nothing
         If R IsNot Nothing Then
             OCRAction = R.Actions.FirstOrDefault(Function(a) TypeOf (a) Is JalneVan.Actions.OCRAction)
@@ -171,7 +171,7 @@ Namespace StencilExtensions
     End Sub
     Public Overrides Function Compiler_Restore_RouteStep() As RouteStep
         Dim RS = New RouteStep
-        RS.Name = CType(_OCR, ProcessStep).TitleText
+        RS.Name = _OCR.TitleText
         ' An empty title falls back to "OCR" for the step name.
         If String.IsNullOrEmpty(RS.Name) Then RS.Name = "OCR"
         Return RS

@@ -68,7 +68,7 @@ Namespace StencilExtensions
         End Sub
         Public Overrides Function Compiler_Restore_RouteStep() As RouteStep
             ' An empty step title falls back to the default name.
-            Dim RS = New RouteStep() With {.Name = CType(m_WFSummaryEmailsStencil, DiagramDesigner.ProcessStep).TitleText}
+            Dim RS = New RouteStep() With {.Name = m_WFSummaryEmailsStencil.TitleText}
             If String.IsNullOrEmpty(RS.Name) Then
                 RS.Name = "Workflow Summary Email"
             End If
