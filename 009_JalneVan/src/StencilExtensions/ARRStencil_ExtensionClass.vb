@@ -330,7 +330,7 @@ Public Class RecordsDestructionStencilExt
         Dim sendAction = New Actions.SendEmail With {.Order = 2, .ToEmail = emailTo, .Subject = emailSub, .Body = emailBody}
         sendAction.IncludeItems = New List(Of String)
         sendAction.IncludeItems.Add("URL Link to Document")
-        r.Actions.Add(CType(sendAction, Action))
+        r.Actions.Add(sendAction)
       End If
       r.Actions.Add(ma)
       r.EvaluationType = FBEnumerations.RoutingRuleEvaluationType.And

@@ -518,9 +518,9 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
             updateAnonymousAction.DontWait = a_Form.chkAnonymousDontWait.Checked
             updateAnonymousAction.SetVisitEmail = a_Form.chkSetVisitEmail.Checked
             updateAnonymousAction.AnonEmailTerm = a_Form.termNewVisitEmail.Term
-            cuRule.Actions.Add(CType(updateEmailSubjectAction, Action))
-            cuRule.Actions.Add(CType(updateEmailBodyAction, Action))
-            If a_Form.cboForms.SelectedIndex >= 0 Then cuRule.Actions.Add(CType(updateAnonymousAction, Action))
+            cuRule.Actions.Add(updateEmailSubjectAction)
+            cuRule.Actions.Add(updateEmailBodyAction)
+            If a_Form.cboForms.SelectedIndex >= 0 Then cuRule.Actions.Add(updateAnonymousAction)
             Me.m_Anonymous.RuleData = FBFunctions.SerializeToString(cuRule)
 
             Me.m_Anonymous.TitleText = RS.Name
@@ -586,7 +586,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
             aeRule.Name = "AutomationEvent_Rule"
             aeRule.Order = 0
             aeRule.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
-            aeRule.Conditions.Add(CType(acond, Condition))
+            aeRule.Conditions.Add(acond)
 
             For Each rmd As Reminder In RS.Reminders
                 ' Move-to reminders are skipped here. They need the child's step number and are
@@ -624,11 +624,11 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
                     ise.RuleKey = m_reminderCount
                     ise.BusinessDays = rmd.BusinessDays
                     m_reminderCount += 1
-                    remRule.Conditions.Add(CType(tc, Condition))
+                    remRule.Conditions.Add(tc)
 
                     ' All SetAutomationEvent actions go on the one aeRule. It always runs on
                     ' entering the step, so every reminder timer is scheduled together.
-                    aeRule.Actions.Add(CType(ise, Action))
+                    aeRule.Actions.Add(ise)
 
                     Rules.Add(remRule)
                 End If
@@ -688,8 +688,8 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
                         mse.RuleKey = m_reminderCount
                         mse.BusinessDays = rmt.BusinessDays
                         m_reminderCount += 1
-                        mtsRule.Conditions.Add(CType(mtc, Condition))
-                        aeRule.Actions.Add(CType(mse, Action))
+                        mtsRule.Conditions.Add(mtc)
+                        aeRule.Actions.Add(mse)
                         Rules.Add(mtsRule)
                         If rmt.TaskButtonVisible Then
                             Dim m_task As RouteStepTask = RS.RouteStepTasks.AddNew
@@ -823,9 +823,9 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
         escapeAnonymousRule.Order = -1
         escapeAnonymousRule.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
         Dim afe As New AlwaysTrue
-        escapeAnonymousRule.Conditions.Add(CType(afe, Condition))
-        If updateEmailSubjectActionR.ValueTerm IsNot Nothing Then escapeAnonymousRule.Actions.Add(CType(updateEmailSubjectActionR, Action))
-        If updateEmailBodyActionR.ValueTerm IsNot Nothing Then escapeAnonymousRule.Actions.Add(CType(updateEmailBodyActionR, Action))
+        escapeAnonymousRule.Conditions.Add(afe)
+        If updateEmailSubjectActionR.ValueTerm IsNot Nothing Then escapeAnonymousRule.Actions.Add(updateEmailSubjectActionR)
+        If updateEmailBodyActionR.ValueTerm IsNot Nothing Then escapeAnonymousRule.Actions.Add(updateEmailBodyActionR)
 
         ' The custom email rule is only added when a subject term exists. A body term with no
         ' subject is not emitted.
@@ -840,7 +840,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
         Dim AnonymousRule As Rule = New Rule()
         AnonymousRule.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
         Dim atrue As New AlwaysTrue
-        AnonymousRule.Conditions.Add(CType(atrue, Condition))
+        AnonymousRule.Conditions.Add(atrue)
         updateAnonymousAction.Order = -101
 
         AnonymousRule.Actions.Add(updateAnonymousAction)
@@ -856,7 +856,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
             End If
             moveAnonymous.ToStepNumber = _ChildRS.StepNumber
             moveAnonymous.Order = 2
-            AnonymousRule.Actions.Add(CType(moveAnonymous, Action))
+            AnonymousRule.Actions.Add(moveAnonymous)
 
         End If
 
@@ -875,7 +875,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
                 drule.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
                 Dim dcon As New AlwaysTrue
 
-                drule.Conditions.Add(CType(dcon, Condition))
+                drule.Conditions.Add(dcon)
 
                 Dim daction As New DebugAction
                 If di.PauseButtonPressed Then
@@ -884,7 +884,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
 
                     daction.DebugEvent = DebugAction.DebugEventEnum.Continue
                 End If
-                drule.Actions.Add(CType(daction, Action))
+                drule.Actions.Add(daction)
 
 
                 Rules.Add(drule)

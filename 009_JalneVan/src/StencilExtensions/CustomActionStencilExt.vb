@@ -100,7 +100,7 @@ Namespace StencilExtensions
                                 SCRIPT.VariableName = VBScript.VariableName
                                 SCRIPT.ObjectName = VBScript.ObjectName
                                 SCRIPT.PropertyName = VBScript.PropertyName
-                                lstActions.Add(DirectCast(SCRIPT, JalneVan.Action))
+                                lstActions.Add(SCRIPT)
                             Else
                                 lstActions.Add(_act)
                             End If

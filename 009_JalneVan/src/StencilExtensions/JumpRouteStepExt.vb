@@ -177,7 +177,7 @@ Namespace StencilExtensions
             Dim Rule As New Rule
             Dim AlwaysTrue As New JalneVan.Conditions.AlwaysTrue
             AlwaysTrue.Order = 1
-            Rule.Conditions.Add(DirectCast(AlwaysTrue, Condition))
+            Rule.Conditions.Add(AlwaysTrue)
             Dim jumpRS As JumpRouteStepAction = Nothing
             Dim JumpRouteStepRule As New Rule
             If Not String.IsNullOrEmpty(m_JumpRouteStep.RuleData) Then
@@ -233,10 +233,10 @@ Namespace StencilExtensions
                     r.Order = 2
                     r.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
                     Dim a = New JalneVan.Conditions.AlwaysTrue
-                    r.Conditions.Add(DirectCast(a, Condition))
+                    r.Conditions.Add(a)
                     Dim DebugAction As DebugAction = New DebugAction
                     DebugAction.DebugEvent = Actions.DebugAction.DebugEventEnum.Pause
-                    r.Actions.Add(DirectCast(DebugAction, Action))
+                    r.Actions.Add(DebugAction)
                     Rules.Add(r)
                     ' The task's caption, icon and order come from the last connection recorded in
                     ' Compiler_Build_RouteStep_ChildConnection.
