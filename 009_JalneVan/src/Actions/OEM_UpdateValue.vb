@@ -257,7 +257,7 @@ Public Class OEM_UpdateValue
         Dim MyUC As OEM_UpdateValueUC = CType(UC, OEM_UpdateValueUC)
         'save settings here
         m_LoopGUID = Guid.Empty
-        m_ContextChangeType = CType(0, FBEnumerations.RoutingRule_LoopOptionEnum)
+        m_ContextChangeType = FBEnumerations.RoutingRule_LoopOptionEnum.Unknown
 
         Dim updatefield As String
 
@@ -440,7 +440,7 @@ Public Class OEM_UpdateValue
 
         ' A non-zero change type means the target was picked inside a loop. The current loop item
         ' must then be found before the value can be written.
-        If Not m_ContextChangeType = 0 Then
+        If Not m_ContextChangeType = FBEnumerations.RoutingRule_LoopOptionEnum.Unknown Then
             If Context.RoutePath Is Nothing Then
                 Throw New Exception("Cannot Update Value on Loop, Routepath Not Set")
             End If
