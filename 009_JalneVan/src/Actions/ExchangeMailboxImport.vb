@@ -1160,7 +1160,7 @@ Namespace Actions
                                                         Dim newDoc As New Document
                                                         Dim SavedDocs As New List(Of Document)
                                                         'create new document setroles to get each cell of a doxcollection
-                                                        If (m_BreakType <> 0) And ("PDF,TIF,TIFF".Contains(attExtension.ToUpper)) Then
+                                                        If (m_BreakType <> FBEnumerations.BreakTypeEnum.NoBreaking) And ("PDF,TIF,TIFF".Contains(attExtension.ToUpper)) Then
                                                             Dim DocColl As DocumentCollection
 
                                                             'Convert F404+1 sort = 2
@@ -2177,7 +2177,7 @@ Namespace Actions
                         ' takes a fresh copy of those bytes.
                         mailAttachment.Save(attStream)
                         'create new document setroles to get each cell of a DocColl
-                        If (m_BreakType <> 0) And ("PDF,TIF,TIFF").Contains(attExtension.ToUpper) Then
+                        If (m_BreakType <> FBEnumerations.BreakTypeEnum.NoBreaking) And ("PDF,TIF,TIFF").Contains(attExtension.ToUpper) Then
                             Dim DocColl As DocumentCollection
 
                             'Convert F404+1 sort = 2
