@@ -663,7 +663,7 @@ Public Class FindAction
                         scheduledWorkflowFiles = scheduledWorkflowProject.Files
                         If m_TypeSelection = StencilExtensions.FindForm.RoutedObjectType.File Then
                             ' A RouteAction of 0 routes nothing and leaves the count at 0.
-                            If m_RouteAction <> 0 Then
+                            If m_RouteAction <> FBEnumerations.WorkflowOptions.None Then
                                 If m_RouteAction = FBEnumerations.WorkflowOptions.GenEformAndRoute Then
                                     Dim SWRoutedItemFiles As New FileCollection
                                     'Generate eForm and Route: If a file has already been routed and has a eForm attached to it already, don't route it again.
@@ -769,7 +769,7 @@ Public Class FindAction
                                                 Dim existingRoutedItems As New RoutedItemCollection
                                                 file.Documents.Filter.NotRoutedBy = publishedProcessID
                                                 existingRoutedItems.Filter.RoutedObjectID = firstDoc.DocumentID
-                                                existingRoutedItems.Filter.Status = 0
+                                                existingRoutedItems.Filter.Status = FBEnumerations.RoutedItemStatus.Inactive
                                                 Me.Context.Business.WireCollection(existingRoutedItems)
                                                 existingRoutedItems.Fill()
                                                 If existingRoutedItems.Count > 0 Then
@@ -841,7 +841,7 @@ Public Class FindAction
                                                 Dim existingRoutedItems As New RoutedItemCollection
                                                 file.Documents.Filter.NotRoutedBy = publishedProcessID
                                                 existingRoutedItems.Filter.RoutedObjectID = firstdocinfile.DocumentID
-                                                existingRoutedItems.Filter.Status = 0
+                                                existingRoutedItems.Filter.Status = FBEnumerations.RoutedItemStatus.Inactive
                                                 Me.Context.Business.WireCollection(existingRoutedItems)
                                                 existingRoutedItems.Fill()
                                                 If existingRoutedItems.Count > 0 Then
