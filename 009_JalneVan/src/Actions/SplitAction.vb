@@ -458,7 +458,7 @@ Namespace Actions
                 Case FBEnumerations.SplitStencilRole.Cancel
                     Dim siblings As New RoutedItemCollection
                     siblings.Filter.RoutePathID = Context.RoutedItem.RoutePathID
-                    siblings.Filter.Status = 1
+                    siblings.Filter.Status = FBEnumerations.RoutedItemStatus.Active
                     Context.Business.GetCollection(siblings)
 
                     Dim selectedSiblings As New List(Of RoutedItem)
