@@ -329,7 +329,7 @@ Public Class ESign
         uc.cbPriority.DataSource = [Enum].GetValues(GetType(EnumPriority))
         ' Only the three EnumPriority values are searched for. Any other stored value falls back
         ' to the first entry, Normal.
-        If _esignCheckReminder IsNot Nothing AndAlso (_esignCheckReminder.Priority = 1 Or _esignCheckReminder.Priority = 10 Or _esignCheckReminder.Priority = 100) Then
+        If _esignCheckReminder IsNot Nothing AndAlso (_esignCheckReminder.Priority = EnumPriority.Normal Or _esignCheckReminder.Priority = EnumPriority.High Or _esignCheckReminder.Priority = EnumPriority.Critical) Then
             For i As Integer = 0 To uc.cbPriority.Items.Count - 1
                 uc.cbPriority.SelectedIndex = i
                 If uc.cbPriority.SelectedItem = _esignCheckReminder.Priority Then
