@@ -174,14 +174,14 @@ Namespace Actions
                         Dim newCode As String = System.Guid.NewGuid.ToString
                         ' With no child steps nothing is sent out. The list must not be Nothing.
                         Dim paths As Integer = _childStepNumbers.Count - 1
-                        For randor As Integer = 0 To paths
+                        For pathIndex As Integer = 0 To paths
                             'check for restart at exception
-                            If restartAtException AndAlso randor <> startException Then
+                            If restartAtException AndAlso pathIndex <> startException Then
                                 Continue For
                             End If
 
                             Context.RoutePath.ExtendedProperties.Fill()
-                            Dim newStep As Integer = _childStepNumbers(randor)
+                            Dim newStep As Integer = _childStepNumbers(pathIndex)
                             Context.GoToStepNumber = newStep
                             ' Every branch starts from the same item object, with its StreamGUID
                             ' and status set again on each pass, whatever the previous
@@ -198,9 +198,9 @@ Namespace Actions
                                     ' joined by "|". One guid is shared by every branch of this
                                     ' split, so branches differ only in the index, e.g. parent
                                     ' "A:g1:0" gives "A:g1:0|B:g2:0" and "A:g1:0|B:g2:1".
-                                    Context.RoutedItem.StreamGUID = String.Format("{0}:{1}:{2}", _code, newCode, randor)
+                                    Context.RoutedItem.StreamGUID = String.Format("{0}:{1}:{2}", _code, newCode, pathIndex)
                                 Else
-                                    Context.RoutedItem.StreamGUID = parentStreamGuid & "|" & String.Format("{0}:{1}:{2}", _code, newCode, randor)
+                                    Context.RoutedItem.StreamGUID = parentStreamGuid & "|" & String.Format("{0}:{1}:{2}", _code, newCode, pathIndex)
                                 End If
                             End If
 
@@ -221,7 +221,7 @@ Namespace Actions
                             ' be sent out, and it is removed just before the last one goes. A
                             ' branch that reaches the Join earlier sees the flag and waits, even
                             ' if no sibling item is active yet.
-                            If randor = _childStepNumbers.Count - 1 OrElse restartAtException Then
+                            If pathIndex = _childStepNumbers.Count - 1 OrElse restartAtException Then
                                 If pendingStreams Is Nothing Then
                                 ElseIf pendingStreams IsNot Nothing Then
                                     pendingStreams.Delete()
@@ -268,13 +268,13 @@ Namespace Actions
                             Context.RoutePath.ExtendedProperties.Sync()
 
                             Dim paths As Integer = _childStepNumbers.Count - 1
-                            For randor As Integer = 0 To paths
+                            For pathIndex As Integer = 0 To paths
                                 'check for restart at exception
-                                If restartAtException AndAlso randor <> startException Then
+                                If restartAtException AndAlso pathIndex <> startException Then
                                     Continue For
                                 End If
 
-                                Dim newStep As Integer = _childStepNumbers(randor)
+                                Dim newStep As Integer = _childStepNumbers(pathIndex)
                                 Context.GoToStepNumber = newStep
                                 Context.RoutedItem = routedItem
                                 Dim newPathComment As String = ""
@@ -284,9 +284,9 @@ Namespace Actions
                                 ' if no exceptions, build parallel route identifier
                                 If Not restartAtException Then
                                     If String.IsNullOrEmpty(parentStreamGuid) Then
-                                        Context.RoutedItem.StreamGUID = String.Format("{0}:{1}:{2}", _code, newCode, randor)
+                                        Context.RoutedItem.StreamGUID = String.Format("{0}:{1}:{2}", _code, newCode, pathIndex)
                                     Else
-                                        Context.RoutedItem.StreamGUID = parentStreamGuid & "|" & String.Format("{0}:{1}:{2}", _code, newCode, randor)
+                                        Context.RoutedItem.StreamGUID = parentStreamGuid & "|" & String.Format("{0}:{1}:{2}", _code, newCode, pathIndex)
                                     End If
                                 End If
 
@@ -302,7 +302,7 @@ Namespace Actions
                                 ' In multi-stream mode the flag is cleared only on the last branch
                                 ' of the last stream, or on a restarted branch, so the Join waits
                                 ' for all streams.
-                                If (randor = _childStepNumbers.Count - 1 AndAlso i = multiStreamList.Count - 1) OrElse restartAtException Then
+                                If (pathIndex = _childStepNumbers.Count - 1 AndAlso i = multiStreamList.Count - 1) OrElse restartAtException Then
                                     If pendingStreams Is Nothing Then
                                     ElseIf pendingStreams IsNot Nothing Then
                                         pendingStreams.Delete()
