@@ -96,7 +96,7 @@ Friend Class SendEmailStencilExt
 
 
                 Dim enrule As New Rule
-                Dim terraction As Object = Nothing
+                Dim emailAction As Object = Nothing
 
 
                 If Not String.IsNullOrEmpty(m_SendEmailStencil.RuleData) Then      'DeSerialize Email Action
@@ -106,12 +106,12 @@ Friend Class SendEmailStencilExt
                     ' below.
                     If Not enrule Is Nothing AndAlso enrule.Actions.Count > 0 AndAlso _
                             (TypeOf enrule.Actions(0) Is Actions.SendEmail Or TypeOf enrule.Actions(0) Is Actions.OEM_SendEmail) Then
-                        terraction = enrule.Actions(0)
+                        emailAction = enrule.Actions(0)
                     End If
                 End If
 
 
-                If terraction Is Nothing Then '   If What should be an email could not be Deserialized or there is no action
+                If emailAction Is Nothing Then '   If What should be an email could not be Deserialized or there is no action
                     Throw New Exception("Send E-mail Stencil has not been configured.")
                 Else
 
@@ -119,13 +119,13 @@ Friend Class SendEmailStencilExt
                         Dim term As New Conditions.LiteralTerm
                         term.LiteralValue = m_SendEmailStencil.ToEmail
                         term.EvalType = FBEnumerations.RoutingRuleTermEvaluationType.String
-                        ' terraction is typed Object, so these member accesses are late-bound.
+                        ' emailAction is typed Object, so these member accesses are late-bound.
                         ' Both SendEmail and OEM_SendEmail must expose each member used, or the
                         ' call fails at run time.
-                        terraction.ToEmail = term
+                        emailAction.ToEmail = term
                     End If
 
-                    terraction.DiagnosticLevel = m_SendEmailStencil.DiagnosticLevel
+                    emailAction.DiagnosticLevel = m_SendEmailStencil.DiagnosticLevel
 
                     Try
                         Dim AR As DiagramDesigner.AutoReport = Nothing
@@ -149,9 +149,9 @@ Friend Class SendEmailStencilExt
                                 A = DirectCast(arrule.Actions(0), Actions.AutoReportAction)
                             End If
 
-                            terraction.FBReport = A.FBReport
-                            terraction.SendErrorNotification = A.SendErrorNotification
-                            terraction.ErrorNotificationAddress = A.EmailAddress
+                            emailAction.FBReport = A.FBReport
+                            emailAction.SendErrorNotification = A.SendErrorNotification
+                            emailAction.ErrorNotificationAddress = A.EmailAddress
 
                         End If
                     Catch ex As Exception
@@ -162,12 +162,12 @@ Friend Class SendEmailStencilExt
                     ' when the stencil is enabled; otherwise the rule keeps its condition but has
                     ' no action.
                     If Not Context.Route.IsAutomationProcess Then 'send email if not automation process
-                        terraction.Order = 1
-                        rl.Actions.Add(terraction)
+                        emailAction.Order = 1
+                        rl.Actions.Add(emailAction)
                     Else
                         If Me.m_SendEmailStencil.Enabled And Context.Route.IsAutomationProcess Then
-                            terraction.Order = 1
-                            rl.Actions.Add(terraction)
+                            emailAction.Order = 1
+                            rl.Actions.Add(emailAction)
                         End If
                     End If
 
@@ -275,13 +275,13 @@ Friend Class SendEmailStencilExt
             Dim summaryForm As New SendSummaryForm
             If Me.Context.Route.RouteType = FBEnumerations.RouteType.AutoReport Then
                 Try
-                    Dim terraction As Object = Nothing
+                    Dim emailAction As Object = Nothing
                     Dim enrule As New Rule
                     If Not String.IsNullOrEmpty(m_SendEmailStencil.RuleData) Then      'DeSerialize Email Action
                         enrule = FBFunctions.DeserializeFromString(m_SendEmailStencil.RuleData, enrule.GetType)
                         If Not enrule Is Nothing AndAlso enrule.Actions.Count > 0 AndAlso _
                             TypeOf enrule.Actions(0) Is Actions.SendEmail Then
-                            terraction = enrule.Actions(0)
+                            emailAction = enrule.Actions(0)
                         End If
 
                     End If
@@ -290,10 +290,10 @@ Friend Class SendEmailStencilExt
                     summaryForm.RouteType = Me.Context.Route.RouteType
                     summaryForm.ToEmail = sendEmailStencal.ToEmail
                     summaryForm.SendEmail = sendEmailStencal.Enabled
-                    If terraction IsNot Nothing Then
-                        If terraction.ReportFormat = Actions.SendEmail.ReportType.CSV Then
+                    If emailAction IsNot Nothing Then
+                        If emailAction.ReportFormat = Actions.SendEmail.ReportType.CSV Then
                             summaryForm.rdCSV.Checked = True
-                        ElseIf terraction.ReportFormat = Actions.SendEmail.ReportType.PDF Then
+                        ElseIf emailAction.ReportFormat = Actions.SendEmail.ReportType.PDF Then
                             summaryForm.rdPDF.Checked = True
                         End If
                     End If
@@ -360,43 +360,43 @@ Friend Class SendEmailStencilExt
 
         Else
 
-            Dim terraction As Object = Nothing
+            Dim emailAction As Object = Nothing
             Dim enrule As New Rule   'Deserialize Send Email stencal's rule
             If Not String.IsNullOrEmpty(m_SendEmailStencil.RuleData) Then
                 enrule = FBFunctions.DeserializeFromString(m_SendEmailStencil.RuleData, enrule.GetType)
                 If Not enrule Is Nothing AndAlso enrule.Actions.Count > 0 AndAlso _
                     (TypeOf enrule.Actions(0) Is Actions.SendEmail Or TypeOf enrule.Actions(0) Is Actions.OEM_SendEmail) Then
-                    terraction = enrule.Actions(0)
+                    emailAction = enrule.Actions(0)
                 End If
             End If
 
-            If terraction Is Nothing Then
+            If emailAction Is Nothing Then
                 ' The project type is compared in upper case, so "oem" also selects OEM_SendEmail.
                 If Context.Project.ProjectType.ToUpper = "OEM" Then
-                    terraction = New Actions.OEM_SendEmail
+                    emailAction = New Actions.OEM_SendEmail
                 Else
-                    terraction = New Actions.SendEmail
+                    emailAction = New Actions.SendEmail
                 End If
                 ' Appended so that serializing enrule on OK stores the new action.
-                enrule.Actions.Add(terraction) 'add action to rule
+                enrule.Actions.Add(emailAction) 'add action to rule
             End If
 
 
-            terraction.Context = Context
-            terraction.Title = m_SendEmailStencil.TitleText
+            emailAction.Context = Context
+            emailAction.Title = m_SendEmailStencil.TitleText
 
-            Dim enuc As UserControl = terraction.ConfigScreen
+            Dim enuc As UserControl = emailAction.ConfigScreen
             Dim frm As Form = FBFunctions.GetEditForm(enuc, "Send E-Mail")
-            frm.Icon = FBFunctions.CreateIcon(terraction.Image16x16)
+            frm.Icon = FBFunctions.CreateIcon(emailAction.Image16x16)
             Dim result As DialogResult = frm.ShowDialog()
 
             If result = Windows.Forms.DialogResult.OK Then
                 ' RuleData and the title change only on OK. On cancel, Context and Title were set
                 ' only on the in-memory action.
-                terraction.ConfigSave(enuc)
+                emailAction.ConfigSave(enuc)
 
                 m_SendEmailStencil.RuleData = FBFunctions.SerializeToString(enrule)    'Serialize Send Email stencal's rule
-                m_SendEmailStencil.TitleText = terraction.Title
+                m_SendEmailStencil.TitleText = emailAction.Title
                 dItem.IsDirty = True
             End If
         End If
