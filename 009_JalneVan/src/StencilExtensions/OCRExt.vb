@@ -34,30 +34,30 @@ Namespace StencilExtensions
     ''' </summary>
     Public Overrides Sub DesignerItemPropertiesRequest(dItem As DesignerItem)
         Dim OCR = DirectCast(dItem.Content, DiagramDesigner.OCR)
-        Dim ITPS = New OCRForm
+        Dim frm = New OCRForm
         Dim R = DirectCast(FBFunctions.DeserializeFromString(OCR.RuleData, GetType(Rule)), Rule)
         ' RouteType must be set before ShowDialog, because the form's Load handler uses it to
         ' decide what the checkbox means and whether the overwrite controls show.
-        ITPS.RouteType = Context.Route.RouteType
+        frm.RouteType = Context.Route.RouteType
         If R IsNot Nothing Then
             Dim OCRAction As JalneVan.Actions.OCRAction = R.Actions.FirstOrDefault(Function(a) TypeOf (a) Is JalneVan.Actions.OCRAction)
-            ITPS.StoreOCRSearch = OCRAction.FullTextSearching
-            ITPS.StoreWords = OCRAction.PointAndClickSupport
-            ITPS.OverwriteDocument = OCRAction.OverwriteDocument
+            frm.StoreOCRSearch = OCRAction.FullTextSearching
+            frm.StoreWords = OCRAction.PointAndClickSupport
+            frm.OverwriteDocument = OCRAction.OverwriteDocument
         End If
-        ITPS.ToEmail = OCR.ToEmail
-        ITPS.SendErrorNotification = OCR.SendErrorEmail
+        frm.ToEmail = OCR.ToEmail
+        frm.SendErrorNotification = OCR.SendErrorEmail
 
-        If ITPS.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            OCR.EmailActive = ITPS.EmailActive
-            OCR.SendErrorEmail = ITPS.SendErrorNotification
-            OCR.ToEmail = ITPS.ToEmail
+        If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            OCR.EmailActive = frm.EmailActive
+            OCR.SendErrorEmail = frm.SendErrorNotification
+            OCR.ToEmail = frm.ToEmail
             dItem.IsDirty = True
             Dim OCRAction = New JalneVan.Actions.OCRAction
             Dim R2 = New Rule
-            OCRAction.FullTextSearching = ITPS.StoreOCRSearch
-            OCRAction.PointAndClickSupport = ITPS.StoreWords
-            OCRAction.OverwriteDocument = ITPS.OverwriteDocument
+            OCRAction.FullTextSearching = frm.StoreOCRSearch
+            OCRAction.PointAndClickSupport = frm.StoreWords
+            OCRAction.OverwriteDocument = frm.OverwriteDocument
             R2.Actions.Add(OCRAction)
             ' The stored rule has no conditions, order or name yet; Compiler_Finalize_RouteStep
             ' adds them.
