@@ -45,13 +45,13 @@ Public Class RenditionAction
         Dim Result As New DocumentCollection
 
         'Use the report to collect the documents that need to be rendered, and the pages for which to create renditions.
-        Dim InsuranceLookupReport As Report = FBBusiness.Reports.Item(0)
-        InsuranceLookupReport.ReportParms.Fill()
+        Dim DocumentsForRenderReport As Report = FBBusiness.Reports.Item(0)
+        DocumentsForRenderReport.ReportParms.Fill()
 
         Dim ReportParm As ReportParm
 
         'Set the Report Parameter for Range Begin.
-        ReportParm = InsuranceLookupReport.ReportParms.Item("RangeBegin")
+        ReportParm = DocumentsForRenderReport.ReportParms.Item("RangeBegin")
         ' Each parameter is set only if the report defines it; otherwise the report's own value
         ' stands.
         If ReportParm IsNot Nothing Then
@@ -59,35 +59,35 @@ Public Class RenditionAction
         End If
 
         'Set the Report Parameter for Range Length.
-        ReportParm = InsuranceLookupReport.ReportParms.Item("RangeLength")
+        ReportParm = DocumentsForRenderReport.ReportParms.Item("RangeLength")
         If ReportParm IsNot Nothing Then
             ' The first 1000 rows by DocumentID, which matches the cap applied in Execute.
             ReportParm.Value = "1000"
         End If
 
         'Set the Report Parameter for Sort.
-        ReportParm = InsuranceLookupReport.ReportParms.Item("Sort")
+        ReportParm = DocumentsForRenderReport.ReportParms.Item("Sort")
         If ReportParm IsNot Nothing Then
             ReportParm.Value = "DocumentID"
         End If
 
         'Set the Report Parameter for ProjectID.
-        ReportParm = InsuranceLookupReport.ReportParms.Item("ProjectID")
+        ReportParm = DocumentsForRenderReport.ReportParms.Item("ProjectID")
         If ReportParm IsNot Nothing Then
             ReportParm.Value = ProjectID.ToString
         End If
 
         'Set the Report Parameter for SkipExtensions.
-        ReportParm = InsuranceLookupReport.ReportParms.Item("SkipExtensions")
+        ReportParm = DocumentsForRenderReport.ReportParms.Item("SkipExtensions")
         If ReportParm IsNot Nothing Then
             ReportParm.Value = ""
         End If
 
         'Run the report.
-        InsuranceLookupReport.Run()
+        DocumentsForRenderReport.Run()
 
         'Populate the Results into the Result Document Collection.
-        Result.Populate(InsuranceLookupReport.DataSet)
+        Result.Populate(DocumentsForRenderReport.DataSet)
 
         'Return the Result Document Collection.
         Return Result
