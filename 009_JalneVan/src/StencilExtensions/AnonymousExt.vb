@@ -30,7 +30,7 @@ Public Class AnonymousExt : Inherits ARRStencil_ExtensionClass : Implements IARR
     ''' This is the Anonymous step object from the DiagramDesigner dll. It is what
     ''' has to be used to create a GUI, instead of a form.
     ''' </summary>
-    Public Property bux() As DiagramDesigner.Anonymous
+    Public Property AnonymousStencil() As DiagramDesigner.Anonymous
         Get
             Return m_Anonymous
         End Get
