@@ -14,7 +14,7 @@ Friend Class SendEmailStencilExt
     Private m_EmailAddress As String
 
 #Region "Properties"
-    Public Property EFormProcessStencil() As DiagramDesigner.SendEmail
+    Public Property SendEmailStencil() As DiagramDesigner.SendEmail
         Get
             Return m_SendEmailStencil
         End Get
