@@ -305,9 +305,7 @@ Namespace Actions
         End Property
 
         Public Overrides Function ToString() As String
-            Dim s As String
-            s = String.Format("Anonymous Form: ID = '{0}'", _eFormId)
-            Return s
+            Return String.Format("Anonymous Form: ID = '{0}'", _eFormId)
         End Function
 
 #Region "IARR_ExportImport"
