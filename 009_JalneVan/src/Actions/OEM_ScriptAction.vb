@@ -177,19 +177,19 @@ Public Class OEM_ScriptAction
                     Select Case ep.ReferenceObjectType
                         Case -101, -100
                             Context.Dictionary.Add("CURLOOP_OBJECT", ep.PropertyValue)
-                        Case 5
+                        Case FBEnumerations.ObjectType.File
                             Dim fx As File = Context.Business.GetObjectItem(FBEnumerations.ObjectType.File, CType(ep.PropertyValue, Long))
                             Context.Dictionary.Add("CURLOOP_OBJECT", fx)
-                        Case 6
+                        Case FBEnumerations.ObjectType.Document
                             Dim fd As Document = Context.Business.GetObjectItem(FBEnumerations.ObjectType.Document, CType(ep.PropertyValue, Long))
                             Context.Dictionary.Add("CURLOOP_OBJECT", fd)
-                        Case 4
+                        Case FBEnumerations.ObjectType.User
                             Dim fu As User = Context.Business.GetObjectItem(FBEnumerations.ObjectType.User, CType(ep.PropertyValue, Long))
                             Context.Dictionary.Add("CURLOOP_OBJECT", fu)
-                        Case 2
+                        Case FBEnumerations.ObjectType.Project
                             Dim fp As Project = Context.Business.GetObjectItem(FBEnumerations.ObjectType.Project, CType(ep.PropertyValue, Long))
                             Context.Dictionary.Add("CURLOOP_OBJECT", fp)
-                        Case 3
+                        Case FBEnumerations.ObjectType.Group
                             Dim fg As Group = Context.Business.GetObjectItem(FBEnumerations.ObjectType.Group, CType(ep.PropertyValue, Long))
                             Context.Dictionary.Add("CURLOOP_OBJECT", fg)
                     End Select

@@ -548,7 +548,7 @@ Public Class OEM_UpdateValue
                             End If
                         Case -100
                             customListItemString = myExtendedProperty.PropertyValue
-                        Case 5
+                        Case FBEnumerations.ObjectType.File
                             Dim customListItemFile As File = Nothing
                             Try
                                 customListItemFile = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.File, CLng(myExtendedProperty.PropertyValue)), File)
@@ -556,7 +556,7 @@ Public Class OEM_UpdateValue
                             Catch ex As Exception
                                 Throw New Exception(String.Format("Cannot Loop Custom List, File Not Found {0}", myExtendedProperty.PropertyValue), ex)
                             End Try
-                        Case 6
+                        Case FBEnumerations.ObjectType.Document
                             Dim customListItemDocument As Document = Nothing
                             Try
                                 customListItemDocument = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Document, CLng(myExtendedProperty.PropertyValue)), Document)
@@ -564,7 +564,7 @@ Public Class OEM_UpdateValue
                             Catch ex As Exception
                                 Throw New Exception(String.Format("Cannot Loop Custom List, Document Not Found {0}", myExtendedProperty.PropertyValue), ex)
                             End Try
-                        Case 4
+                        Case FBEnumerations.ObjectType.User
                             Dim customListItemUser As User = Nothing
                             Try
                                 customListItemUser = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.User, CLng(myExtendedProperty.PropertyValue)), User)
@@ -572,7 +572,7 @@ Public Class OEM_UpdateValue
                             Catch ex As Exception
                                 Throw New Exception(String.Format("Cannot Loop Custom List, User Not Found {0}", myExtendedProperty.PropertyValue), ex)
                             End Try
-                        Case 2
+                        Case FBEnumerations.ObjectType.Project
                             Dim customListItemProject As Project = Nothing
                             Try
                                 customListItemProject = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Project, CLng(myExtendedProperty.PropertyValue)), Project)
@@ -580,7 +580,7 @@ Public Class OEM_UpdateValue
                             Catch ex As Exception
                                 Throw New Exception(String.Format("Cannot Loop Custom List, Project Not Found {0}", myExtendedProperty.PropertyValue), ex)
                             End Try
-                        Case 3
+                        Case FBEnumerations.ObjectType.Group
                             Dim customListItemGroup As Group = Nothing
                             Try
                                 customListItemGroup = CType(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Group, CLng(myExtendedProperty.PropertyValue)), Group)
