@@ -98,10 +98,10 @@ Public Class Document
   Private _mIsDocumentFound As Boolean = True
   Private _mFileInformation As String = String.Empty
 
-  '''UAT-5105 Modified date
+  '''Modified date
   Private m_ModifiedDate As DateTime = CDate("1990/01/01")
 
-  '''UAT-5109 modified by
+  '''modified by
   Private m_ModifiedByID As Long = 0
 
 #End Region
@@ -1149,7 +1149,7 @@ Public Class Document
 
 #End Region
 
-  '''UAT-5105 Showing Modified date on document details screen.
+  '''Showing Modified date on document details screen.
   Public Property ModifiedDate() As DateTime
     Get
       Return m_ModifiedDate
@@ -1160,7 +1160,7 @@ Public Class Document
     End Set
   End Property
 
-  '''UAT-5109 Modified by name on document details screen
+  '''Modified by name on document details screen
   Public Property ModifiedByID() As Long
     Get
       Return m_ModifiedByID
@@ -1624,7 +1624,6 @@ Public Class Document
 
     End Try
 
-    ' change done for FB Enhanagement #940
     Try
       Dim oProj As Project
       oProj = CType(Me.FindParent(FBEnumerations.ObjectType.Project), Project)
@@ -3323,7 +3322,6 @@ Public Class Document
   '' <param name="business"></param>
   '' <param name="eform"></param>
   '' <returns></returns>
-  '' <remarks>Changes done for UAT-4012</remarks>
   Private Function GetEformDataVariables(ByVal forPrinting As Boolean, _
                                      ByVal business As Business.BaseBusiness, _
                                      ByVal eform As Eform) As List(Of FBEFData)
@@ -3860,7 +3858,7 @@ Public Class Document
           Me.DocSet.RemoveAt(0)
 
           For i As Integer = 0 To Me.DocSet.Count - 1
-            Me.DocSet(i).SortOrder = i + 2 ' change done for UAT-3071
+            Me.DocSet(i).SortOrder = i + 2
           Next
         Else 'where first page was excluded AND not a TIFF
 

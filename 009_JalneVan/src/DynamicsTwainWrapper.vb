@@ -165,7 +165,7 @@ Public Class DynamicsTwainWrapper
             ' must copy it first.
             raisedImage = args.ScannedImage
             RaiseEvent PageScanned(Me, args)
-            'FB-2339 Dispose bitmap to unlock the files on image. 
+            'Dispose bitmap to unlock the files on image. 
             args.ScannedImage.Dispose()
         Catch ex As Exception
             If raisedImage IsNot Nothing Then
