@@ -528,9 +528,9 @@ Public Class AdvancedOverlay
             End Function
 
             Public Function IsTrue(ByVal Parent As clsAdvOverlay) As Boolean
-                Dim But() As String = Inputs.Split(" ")
+                Dim InputConditions() As String = Inputs.Split(" ")
                 Dim LocalTruth As Boolean = True
-                For Each t In But
+                For Each t In InputConditions
                     If t <> "" Then
                         LocalTruth = Parent.Eval(t)
                         If LocalTruth = Me.TrueIfAny Then Exit For
