@@ -157,7 +157,7 @@ Public Class MonitorCollection
                 ' Each setter moves the sync flag from NoChange to Edit, so the flag is reset
                 ' once all columns are applied. Setting it before the loop would not survive
                 ' the setters.
-                .SyncFlag = 0
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
             End With
         Next drRow
         ' The base Populate runs only after every row has become a monitor. The return value
@@ -495,7 +495,7 @@ Public Class DocumentRelCollection
                 If FBFunctions.IsValidColumn(dr, "UserID") Then .UserID = dr("UserID")
                 If FBFunctions.IsValidColumn(dr, "RelDate") Then .RelDate = dr("RelDate")
                 ' Resets the flag that the setters above raised to Edit.
-                .SyncFlag = 0
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
             End With
         Next dr
         MyBase.Populate(ds)

@@ -96,7 +96,7 @@ Public Class DataTypeCollection
                 ' InvalidCastException. Columns that fail IsValidColumn keep their default.
                 If FBFunctions.IsValidColumn(row, "Name") Then .Name = row("Name").ToString
                 If FBFunctions.IsValidColumn(row, "Description") Then .Description = CStr(row("Description"))
-                .SyncFlag = 0
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
 
             End With
         Next

@@ -96,7 +96,7 @@ Public Class DevKeyCollection
                 If FBFunctions.IsValidColumn(row, "Monitor") Then .Monitor = CType(row("Monitor"), Boolean)
                 If FBFunctions.IsValidColumn(row, "Required") Then .Required = CType(row("Required"), Boolean)
                 ' Set after the fields so that each loaded item ends with SyncFlag 0.
-                .SyncFlag = 0
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
             End With
         Next
 

@@ -115,7 +115,7 @@ Public Class DevKeyMonitoringCollection
                 ' This must stay after the assignments. Each setter above moves the flag from
                 ' NoChange to Edit, and this line resets it to 0. If it ran earlier, loaded rows
                 ' would stay flagged Edit.
-                .SyncFlag = 0
+                .SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
             End With
         Next
 

@@ -140,7 +140,7 @@ Public Class EformProcessStepCollection
 
             ' The setters above move an unchanged step to Edit. Resetting here keeps freshly
             ' loaded rows from looking edited.
-            .SyncFlag = 0
+            .SyncFlag = FBEnumerations.ObjectSyncFlag.NoChange
 
          End With
 
