@@ -145,7 +145,7 @@ Public Class AnonVisit
     'constructors
     Public Sub New()
         MyBase.New()
-        Me.m_ObjectType = 204
+        Me.m_ObjectType = FBEnumerations.ObjectType.AnonVisit
 
         Me.WireCollections()
     End Sub

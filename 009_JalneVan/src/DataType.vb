@@ -108,9 +108,9 @@ Public Class DataTypeCollection
 
     Public Sub New()
         MyBase.New()
-        ' 256 must match the m_ObjectType set in the DataType constructor.
-        Me.m_ObjectType = 257
-        Me.m_ChildObjectType = 256
+        ' The child type must match the m_ObjectType set in the DataType constructor.
+        Me.m_ObjectType = FBEnumerations.ObjectType.DataTypeCollection
+        Me.m_ChildObjectType = FBEnumerations.ObjectType.DataType
 
     End Sub
 
@@ -188,7 +188,7 @@ Public Class DataType
 
     Public Sub New()
         MyBase.New()
-        Me.m_ObjectType = 256
+        Me.m_ObjectType = FBEnumerations.ObjectType.DataType
 
         Me.WireCollections()
     End Sub

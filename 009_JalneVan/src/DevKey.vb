@@ -107,9 +107,9 @@ Public Class DevKeyCollection
 
     Public Sub New()
         MyBase.New()
-        ' 190 must match the m_ObjectType set in the DevKey constructor.
-        Me.m_ObjectType = 191
-        Me.m_ChildObjectType = 190
+        ' The child type must match the m_ObjectType set in the DevKey constructor.
+        Me.m_ObjectType = FBEnumerations.ObjectType.DevKeyCollection
+        Me.m_ChildObjectType = FBEnumerations.ObjectType.DevKey
     End Sub
 
     Public Overrides Function Fill() As Long
@@ -195,7 +195,7 @@ Public Class DevKey
 
     Public Sub New()
         MyBase.New()
-        Me.m_ObjectType = 190
+        Me.m_ObjectType = FBEnumerations.ObjectType.DevKey
 
         Me.WireCollections()
     End Sub

@@ -145,9 +145,9 @@ Public Class DevKeyMonitoringCollection
 
     Public Sub New()
         MyBase.New()
-        ' 192 must match the m_ObjectType that DevKeyMonitoring sets for itself.
-        Me.m_ObjectType = 193
-        Me.m_ChildObjectType = 192
+        ' The child type must match the m_ObjectType that DevKeyMonitoring sets for itself.
+        Me.m_ObjectType = FBEnumerations.ObjectType.DevKeyMonitoringCollection
+        Me.m_ChildObjectType = FBEnumerations.ObjectType.DevKeyMonitoring
     End Sub
 End Class
 
@@ -289,8 +289,8 @@ Public Class DevKeyMonitoring
         Me._dateLogged = New Date
         Me._trafficHeader = String.Empty
 
-        ' The collection expects 192 as its child type.
-        Me.m_ObjectType = 192
+        ' The collection expects this as its child type.
+        Me.m_ObjectType = FBEnumerations.ObjectType.DevKeyMonitoring
         Me.WireCollections()
     End Sub
 

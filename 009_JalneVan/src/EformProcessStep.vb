@@ -127,7 +127,7 @@ Public Class EformProcessStep
       MyBase.New()
 
       ' This must match m_ChildObjectType in EformProcessStepCollection.
-      m_ObjectType = 94
+      m_ObjectType = FBEnumerations.ObjectType.EformProcessStep
 
       'events must be wired up
       WireCollections()
@@ -141,7 +141,7 @@ Public Class EformProcessStep
       'just call the base to initialize our object
       MyBase.New()
 
-      m_ObjectType = 94
+      m_ObjectType = FBEnumerations.ObjectType.EformProcessStep
 
       ' set the initial propertie
       m_Name = Name

@@ -217,9 +217,9 @@ Public Class EformProcessStepCollection
       'this just calls the base.
       MyBase.New()
 
-      ' The child type must equal the m_ObjectType that EformProcessStep sets (94).
-      m_ObjectType = 95
-      m_ChildObjectType = 94
+      ' The child type must equal the m_ObjectType that EformProcessStep sets.
+      m_ObjectType = FBEnumerations.ObjectType.EformProcessStepCollection
+      m_ChildObjectType = FBEnumerations.ObjectType.EformProcessStep
 
    End Sub
 End Class
