@@ -101,9 +101,7 @@ Public Class DocuSignHelper
 
         Dim fStream As Stream = New MemoryStream(document.BinaryData)
 
-        Dim envelopeId = Me.EnvelopeFromTemplate(document.Name, documentContentType, fStream, template, subject, body, status, designatedSender)
-
-        Return envelopeId
+        Return Me.EnvelopeFromTemplate(document.Name, documentContentType, fStream, template, subject, body, status, designatedSender)
 
     End Function
 
@@ -173,8 +171,7 @@ Public Class DocuSignHelper
         Dim path As String = "/envelopes/" & envelopeId & "/documents/combined"
 
         Dim request As HttpWebRequest = _requestHelper.InitializeRequest(path, PathConstants.METHOD_GET, "", "", Nothing, PathConstants.CONTENT_TYPE_APPLICATION_JSON, PathConstants.CONTENT_TYPE_APPLICATION_PDF, "")
-        Dim completedDoc As DocuSign.Document = _requestHelper.GetResponseDocument(request)
-        Return completedDoc
+        Return _requestHelper.GetResponseDocument(request)
 
     End Function
 
@@ -509,8 +506,7 @@ Public Class DocuSignHelper
         Dim postData As String = JsonConvert.SerializeObject(recipient)
 
         Dim request As HttpWebRequest = _requestHelper.InitializeRequest(path, PathConstants.METHOD_PUT, postData, "", Nothing, PathConstants.CONTENT_TYPE_APPLICATION_JSON, PathConstants.CONTENT_TYPE_APPLICATION_JSON, designatedSender)
-        Dim responseBody As String = _requestHelper.GetResponseBody(request)
-        Return responseBody
+        Return _requestHelper.GetResponseBody(request)
 
     End Function
 
@@ -532,8 +528,7 @@ Public Class DocuSignHelper
         Dim postData As String = JsonConvert.SerializeObject(envList)
 
         Dim request As HttpWebRequest = _requestHelper.InitializeRequest(path, PathConstants.METHOD_PUT, postData, "", Nothing, PathConstants.CONTENT_TYPE_APPLICATION_JSON, PathConstants.CONTENT_TYPE_APPLICATION_JSON, designatedSender)
-        Dim responseBody As String = _requestHelper.GetResponseBody(request)
-        Return responseBody
+        Return _requestHelper.GetResponseBody(request)
 
     End Function
 
@@ -593,8 +588,7 @@ Public Class DocuSignHelper
         Dim postData = JsonConvert.SerializeObject(envelopeVoid)
 
         Dim request As HttpWebRequest = _requestHelper.InitializeRequest(path, PathConstants.METHOD_PUT, postData, "", Nothing, PathConstants.CONTENT_TYPE_APPLICATION_JSON, PathConstants.CONTENT_TYPE_APPLICATION_JSON, designatedSender)
-        Dim responseBody As String = _requestHelper.GetResponseBody(request)
-        Return responseBody
+        Return _requestHelper.GetResponseBody(request)
 
     End Function
 
@@ -641,8 +635,7 @@ Public Class DocuSignHelper
 
         Dim request As HttpWebRequest = _requestHelper.InitializeRequest(PathConstants.PATH_ENVELOPES, PathConstants.METHOD_POST, builder.ToString(), postTail.ToString(), documentFileStream, PathConstants.CONTENT_TYPE_MULTIPART_FORM_DATA_BOUNDARY, PathConstants.CONTENT_TYPE_APPLICATION_XML, designatedSender)
         Dim response As HttpWebResponse = request.GetResponse()
-        Dim envelopeId As String = _requestHelper.ParseDataFromResponse(response, "envelopeId")
-        Return envelopeId
+        Return _requestHelper.ParseDataFromResponse(response, "envelopeId")
 
     End Function
 
