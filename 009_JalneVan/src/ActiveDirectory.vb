@@ -55,8 +55,7 @@ Public Class ActiveDirectory
         ADsearch.SearchScope = SearchScope.Subtree
         ADsearch.Filter = filter
         Dim ADResult As SearchResult = ADsearch.FindOne
-        Dim ADUser As DirectoryEntry = New DirectoryEntry(ADResult.Path)
-        Return ADUser
+        Return New DirectoryEntry(ADResult.Path)
     End Function
 
     Public Function FindADGroup(GroupName As String) As DirectoryEntry
@@ -78,8 +77,7 @@ Public Class ActiveDirectory
         ADsearch.SearchScope = SearchScope.Subtree
         ADsearch.Filter = filter
         Dim ADResult As SearchResult = ADsearch.FindOne
-        Dim ADUser As DirectoryEntry = New DirectoryEntry(ADResult.Path)
-        Return ADUser
+        Return New DirectoryEntry(ADResult.Path)
     End Function
 
     Private Function AddToFilter(ByVal InFilter As String, ByVal InAtt As String) As String

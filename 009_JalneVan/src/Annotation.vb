@@ -311,9 +311,7 @@ Public Class Annotation
         TempStream.Position = 0
 
         ' Create a Bitmap object from the MemoryStream
-        Dim returnValue = New Bitmap(TempStream)
-
-        Return returnValue
+        Return New Bitmap(TempStream)
     End Function
 
     Public Sub SetBITMAP(ByVal bitmap As Bitmap)

@@ -821,9 +821,7 @@ Imports JalneVan.Filter
                 Throw New FBException(FBEnumerations.ErrorCodes.Error_Unknown, _
                 New Exception("ChildObjectType not found in BaseCollection.GetChildProperties"), Nothing)
         End Select
-        Dim prop() As Reflection.PropertyInfo = o.GetType.GetProperties
-
-        Return prop
+        Return o.GetType.GetProperties
     End Function
 
     Public ReadOnly Property ObjectType As Integer

@@ -3279,9 +3279,7 @@ Public Class Document
     Dim jsonString As String = FBFunctions.SerializeObjectToJson(earr)
     ' The JSON is HTML-encoded so it can be embedded in markup. The receiver must decode it before
     ' parsing.
-    Dim encodedStr As String = System.Web.HttpUtility.HtmlEncode(jsonString)
-
-    Return encodedStr
+    Return System.Web.HttpUtility.HtmlEncode(jsonString)
 
   End Function
 

@@ -454,9 +454,7 @@ Public Class DocumentSig
         ' long as the bitmap lives.
         Dim ms As New MemoryStream(sigArray.Length)
         ms.Write(sigArray, 0, sigArray.Length)
-        Dim sightmap As Bitmap = New Bitmap(ms)
-
-        Return sightmap
+        Return New Bitmap(ms)
 
     End Function
 
