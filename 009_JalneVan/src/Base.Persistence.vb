@@ -137,9 +137,7 @@ Public MustInherit Class Base
     End Property
 
     Public Overridable Function FindParent(ObjType As FBEnumerations.ObjectType) As Object
-        Dim Obj As Object = Nothing
-        Obj = FBFunctions.FindParent(Me, ObjType)
-        Return Obj
+        Return FBFunctions.FindParent(Me, ObjType)
     End Function
 
     Public Overridable Function Search(Collection As Object) As Long
@@ -835,27 +833,19 @@ Public MustInherit Class Base
     End Function
 
     Friend Function FB_DeleteFromParent(Sender As Object) As Boolean
-        Dim blnReturnValue As Boolean = False
-        blnReturnValue = FB_Delete(Sender)
-        Return blnReturnValue
+        Return FB_Delete(Sender)
     End Function
 
     Friend Function FB_SearchFromParent(Collection As Object) As Long
-        Dim lngReturnValue As Long = 0
-        lngReturnValue = FB_Search(Collection)
-        Return lngReturnValue
+        Return FB_Search(Collection)
     End Function
 
     Friend Function FB_SyncToParent(Collection As BaseCollection, ParentObject As Object, SyncType As FBEnumerations.SyncType) As Boolean
-        Dim blnReturn As Boolean = False
-        blnReturn = FB_Sync(Collection, ParentObject, SyncType)
-        Return blnReturn
+        Return FB_Sync(Collection, ParentObject, SyncType)
     End Function
 
     Friend Function FB_GetObjectFromParent(ObjectType As FBEnumerations.ObjectType, ObjectID As Long) As Object
-        Dim objReturn As Object = Nothing
-        objReturn = FB_GetObject(ObjectType, ObjectID)
-        Return objReturn
+        Return FB_GetObject(ObjectType, ObjectID)
     End Function
 
     Friend Function FB_GetObjectDataFromParent(Obj As Object, ByteOffset As Long, ByteCount As Long) As Byte()

@@ -320,9 +320,7 @@ Imports JalneVan.Filter
     'Searches for a parent object based on passed collection object Type
 
     Public Overridable Function FindParent(ByVal ObjType As FBEnumerations.ObjectType) As Object
-        Dim w As Object = Nothing
-        w = FBFunctions.FindParent(Me, ObjType)
-        Return w
+        Return FBFunctions.FindParent(Me, ObjType)
     End Function
 
     'SAVES/DELETES ALL COLLECTION ITEMS
