@@ -21,7 +21,7 @@ Public Class frmRunAutomationTests
         End Set
     End Property
 
-    Private Property m_RouteType As FBEnumerations.RouteType
+    Private m_RouteType As FBEnumerations.RouteType
     Public Property RouteType As FBEnumerations.RouteType
         Get
             Return m_RouteType
