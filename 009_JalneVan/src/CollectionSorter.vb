@@ -15,8 +15,8 @@ Public Class ObjectPropertyComparer
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
 
         'Deals with multiple sort criteria: Sort("LastName desc, FirstName")
-        Dim xfoo As Object = Nothing
-        Dim yfoo As Object = Nothing
+        Dim xValue As Object = Nothing
+        Dim yValue As Object = Nothing
 
         ' Criteria are comma-separated, e.g. "LastName desc, FirstName". Each may end in "
         ' DESC" or " ASC" in any case. Without either it sorts ascending.
@@ -79,16 +79,16 @@ Public Class ObjectPropertyComparer
                                             ' back to the raw field values below.
                                             If Decimal.TryParse(xFile.Field(FieldNum), fieldX) AndAlso Decimal.TryParse(yFile.Field(FieldNum), fieldY) Then
                                                 FileComparable = True
-                                                xfoo = fieldX
-                                                yfoo = fieldY
+                                                xValue = fieldX
+                                                yValue = fieldY
                                             End If
                                         ElseIf FieldInstance.Type = FBEnumerations.FieldType.DateField Then
                                             Dim fieldX As Date
                                             Dim fieldY As Date
                                             If Date.TryParse(xFile.Field(FieldNum), fieldX) AndAlso Date.TryParse(yFile.Field(FieldNum), fieldY) Then
                                                 FileComparable = True
-                                                xfoo = fieldX
-                                                yfoo = fieldY
+                                                xValue = fieldX
+                                                yValue = fieldY
                                             End If
 
                                         End If
@@ -104,16 +104,16 @@ Public Class ObjectPropertyComparer
                     ' outside a shared collection.
                     If FileComparable = False Then
                         'this must be done to support anyfield number.
-                        xfoo = x.Field(FieldNum)
-                        yfoo = y.Field(FieldNum)
+                        xValue = x.Field(FieldNum)
+                        yValue = y.Field(FieldNum)
                     End If
 
                     '=====================================================================================================================================
 
                 Else
                     'regular reflection for other properties.
-                    xfoo = x.GetType().GetProperty(properties(n)).GetValue(x, Nothing)
-                    yfoo = y.GetType().GetProperty(properties(n)).GetValue(y, Nothing)
+                    xValue = x.GetType().GetProperty(properties(n)).GetValue(x, Nothing)
+                    yValue = y.GetType().GetProperty(properties(n)).GetValue(y, Nothing)
                 End If
 
             Catch ex As Exception
@@ -123,35 +123,35 @@ Public Class ObjectPropertyComparer
 
             ' Nothing sorts before any value even when Desc is set. Two Nothing values defer
             ' to the next criterion.
-            If xfoo IsNot Nothing And yfoo Is Nothing Then
+            If xValue IsNot Nothing And yValue Is Nothing Then
                 Return 1
-            ElseIf xfoo Is Nothing And yfoo IsNot Nothing Then
+            ElseIf xValue Is Nothing And yValue IsNot Nothing Then
                 Return -1
-            ElseIf xfoo Is Nothing And yfoo Is Nothing Then
+            ElseIf xValue Is Nothing And yValue Is Nothing Then
                 Continue For
             End If
 
             ' Equal values defer to the next criterion.
-            If xfoo.Equals(yfoo) Then
+            If xValue.Equals(yValue) Then
                 Continue For
             End If
 
 
             If Desc Then
                 ' Negating the result reverses the order for this criterion.
-                Return CInt(CType(xfoo.CompareTo(yfoo) * -1, IComparable))
+                Return CInt(CType(xValue.CompareTo(yValue) * -1, IComparable))
             Else
-                Return CInt(CType(xfoo.CompareTo(yfoo), IComparable))
+                Return CInt(CType(xValue.CompareTo(yValue), IComparable))
             End If
 
         Next
 
         ' This is reached only when every criterion was equal, so it compares the last
         ' criterion's values.
-        If xfoo Is Nothing Then
+        If xValue Is Nothing Then
             Return 0
         End If
-        Return CInt(CType(xfoo.CompareTo(yfoo), IComparable))
+        Return CInt(CType(xValue.CompareTo(yValue), IComparable))
 
 
     End Function
