@@ -222,10 +222,10 @@ Public Class DocuSignHelper
         Dim envelopeId As String = _requestHelper.ParseDataFromResponse(response, "envelopeId")
 
         'Get the sending URL
-        Dim acceptor As New CreateEnvelope_GetEmbeddedSendingUrl_Result
-        acceptor.envelopeId = envelopeId
-        acceptor.url = GetEmbeddedSendingUrl(envelopeId, returnUrl, designatedSender)
-        Return acceptor
+        Dim result As New CreateEnvelope_GetEmbeddedSendingUrl_Result
+        result.envelopeId = envelopeId
+        result.url = GetEmbeddedSendingUrl(envelopeId, returnUrl, designatedSender)
+        Return result
 
     End Function
 
@@ -243,10 +243,10 @@ Public Class DocuSignHelper
         Dim envelopeId As String = _requestHelper.ParseDataFromResponseJson(response, "envelopeId")
 
         'Get the sending URL
-        Dim acceptor As New CreateEnvelope_GetEmbeddedSendingUrl_Result
-        acceptor.envelopeId = envelopeId
-        acceptor.url = GetEmbeddedSendingUrl(envelopeId, returnUrl, designatedSender)
-        Return acceptor
+        Dim result As New CreateEnvelope_GetEmbeddedSendingUrl_Result
+        result.envelopeId = envelopeId
+        result.url = GetEmbeddedSendingUrl(envelopeId, returnUrl, designatedSender)
+        Return result
 
     End Function
 
