@@ -1698,7 +1698,7 @@ Public Class Document
       ' -- Clear out the Binary Data from memory
       ' -- Save the Document
       ' -- Put the Document back in memory
-      Dim tme As Byte() = Me.BinaryData
+      Dim detachedData As Byte() = Me.BinaryData
 
       ' The content is detached so the Save call below writes metadata only. The Finally block
       ' puts the same array back even when the save throws. UpdatePageCount had to run above,
@@ -1717,7 +1717,7 @@ Public Class Document
       Catch ex As Exception
         Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex)
       Finally
-        Me.BinaryData = tme
+        Me.BinaryData = detachedData
       End Try
       Return id
     End If
