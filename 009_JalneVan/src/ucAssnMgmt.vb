@@ -169,27 +169,27 @@ Public Class ucAssnMgmt
             Try
                 Dim routeUser As DataRow() = routeUserTable.Select(sFilterText)
                 Dim adHoc As DataRow() = adHocTable.Select(sFilterText2)
-                Dim dtRang As New DataTable
+                Dim dtRoutes As New DataTable
                 ' The columns are added without a type, so RouteID holds strings; the route
                 ' handler's comparison with -1 relies on Visual Basic converting the value.
-                dtRang.Columns.Add("RouteID")
-                dtRang.Columns.Add("RouteName")
+                dtRoutes.Columns.Add("RouteID")
+                dtRoutes.Columns.Add("RouteName")
                 If adHoc.Count > 0 Then
                     ' The ad hoc entry goes first with RouteID -1, and it is added only when table
                     ' 4 has rows for this project and user.
-                    Dim dtrNew As DataRow = dtRang.Rows.Add()
+                    Dim dtrNew As DataRow = dtRoutes.Rows.Add()
                     dtrNew("RouteID") = "-1"
                     dtrNew("RouteName") = "Adhoc Route"
                 End If
                 For Each route As DataRow In routeUser
-                    Dim dtrNew As DataRow = dtRang.Rows.Add()
+                    Dim dtrNew As DataRow = dtRoutes.Rows.Add()
                     dtrNew("RouteID") = route("RouteID")
                     dtrNew("RouteName") = route("RouteName")
                 Next
 
                 Me.cmbWorkFlowRoute.ValueMember = "RouteID"
                 Me.cmbWorkFlowRoute.DisplayMember = "RouteName"
-                Me.cmbWorkFlowRoute.DataSource = dtRang
+                Me.cmbWorkFlowRoute.DataSource = dtRoutes
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Error_None, ex, Me.m_FBBusiness)
             End Try
