@@ -197,11 +197,7 @@ Public Class ucAssnMgmt
     End Sub
     Public Function CheckValidations() As Boolean
 
-        Dim bOK As Boolean
-        bOK = True
-
-
-        Return bOK
+        Return True
 
     End Function
 End Class
