@@ -63,7 +63,7 @@ Public Class MonitorCollection
         RaiseEvent ItemAdded(newMonitor, Cancel)
 
         If Cancel = False Then
-            WireChild(CType(newMonitor, Base))
+            WireChild(newMonitor)
             Me.List.Add(newMonitor)
             m_DataSetDirty = True
             AddNew = newMonitor
@@ -449,7 +449,7 @@ Public Class DocumentRelCollection
         RaiseEvent ItemAdded(newItem, Cancel)
 
         If Cancel = False Then
-            WireChild(CType(newItem, Base))
+            WireChild(newItem)
             Me.List.Add(newItem)
             AddNew = newItem
         Else

@@ -72,7 +72,7 @@ Public Class BoxCollection
 
         If Cancel = False Then
 
-            WireChild(CType(NewObject, Base))
+            WireChild(NewObject)
 
             Me.List.Add(NewObject)
 

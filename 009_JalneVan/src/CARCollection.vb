@@ -70,7 +70,7 @@ Public Class CARCollection
 
         If Cancel = False Then
 
-            WireChild(CType(NewObject, Base))
+            WireChild(NewObject)
 
             Me.List.Add(NewObject)
 

@@ -44,9 +44,9 @@
     Public Function AddNew() As Eform
         Dim Cancel As Boolean = False
         Dim NewItem As New Eform
-        RaiseEvent ItemAdded(DirectCast(NewItem, Base), Cancel)
+        RaiseEvent ItemAdded(NewItem, Cancel)
         If Not (Cancel) Then
-            WireChild(DirectCast(NewItem, Base))
+            WireChild(NewItem)
             List.Add(NewItem)
             Return (NewItem)
         End If

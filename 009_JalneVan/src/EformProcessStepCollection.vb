@@ -56,7 +56,7 @@ Public Class EformProcessStepCollection
       RaiseEvent ItemAdded(NewObject, Cancel)
 
       If Cancel = False Then
-         WireChild(CType(NewObject, Base))
+         WireChild(NewObject)
          MyBase.List.Add(NewObject)
          Return NewObject
       Else

@@ -27,7 +27,7 @@ Public Class IntegrationParamCollection
         Dim newParam As IntegrationParam = New IntegrationParam()
         RaiseEvent ItemAdded(newParam, cancel)
         If Not cancel Then
-            WireChild(CType(newParam, Base))
+            WireChild(newParam)
             Me.List.Add(newParam)
             Return newParam
         End If

@@ -27,7 +27,7 @@ Public Class IntegrationResourceCollection
         Dim newResource As IntegrationResource = New IntegrationResource()
         RaiseEvent ItemAdded(newResource, cancel)
         If Not cancel Then
-            WireChild(CType(newResource, Base))
+            WireChild(newResource)
             Me.List.Add(newResource)
             Return newResource
         End If
