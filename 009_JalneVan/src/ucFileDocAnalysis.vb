@@ -111,7 +111,7 @@ Public Class ucFileDocAnalysis
         End If
         ' The options are copied into a new ArrayList, so removing one here leaves the report
         ' parameter's own option list intact.
-        Dim listFilters As New ArrayList(CType(m_Report.ReportParms("AnalysisOn").FieldOptions, ICollection))
+        Dim listFilters As New ArrayList(m_Report.ReportParms("AnalysisOn").FieldOptions)
         If Not proj Is Nothing Then
             If proj.EnableSeparators = False AndAlso listFilters.Count > 0 Then
                 If listFilters.Contains("Separator") Then
