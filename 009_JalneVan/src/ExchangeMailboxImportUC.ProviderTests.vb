@@ -107,24 +107,24 @@ Partial Public Class ExchangeMailboxImportUC
 
 
         itm = frm.ListView1.Items.Add("Finding Folder to move emails to", "Question")
-        Dim blnFolderFound1 As Boolean = False
+        Dim blnMoveToFolderFound As Boolean = False
         Dim movetoFolder As Aspose.Email.Clients.Imap.ImapFolderInfo = Nothing
         Try
             ' Deleting needs no target folder, so this step passes without a server lookup and
             ' movetoFolder stays Nothing.
             If rdIMAPDeletePerm.Checked Then
-                blnFolderFound1 = True
+                blnMoveToFolderFound = True
             ElseIf rdIMAPMoveToMailboxFolder.Checked Then
                 For Each folder In MailBoxFolders
                     If String.Compare(cmbIMAPMoveToMailBoxFolder.SelectedItem.ToString, folder, True) = 0 Then
                         movetoFolder = imapClient.GetFolderInfo(folder)
-                        blnFolderFound1 = True
+                        blnMoveToFolderFound = True
                         Exit For
                     End If
                 Next
             End If
 
-            If Not blnFolderFound1 Then
+            If Not blnMoveToFolderFound Then
                 itm.SubItems.Add("Could not find folder/subfolder to move emails to")
                 itm.ImageKey = "Fail"
                 Exit Sub
@@ -555,24 +555,24 @@ Partial Public Class ExchangeMailboxImportUC
 
 
         itm = frm.ListView1.Items.Add("Finding Folder to move emails to", "Question")
-        Dim blnFolderFound1 As Boolean = False
+        Dim blnMoveToFolderFound As Boolean = False
         Dim movetoFolder As Aspose.Email.Clients.Imap.ImapFolderInfo = Nothing
         Try
             ' Deleting needs no target folder, so this step passes without a server lookup and
             ' movetoFolder stays Nothing.
             If rdIMAPYDeletePerm.Checked = True Then
-                blnFolderFound1 = True
+                blnMoveToFolderFound = True
             ElseIf rdIMAPYMoveToMailBoxFolder.Checked Then
                 For Each folder In MailBoxFolders
                     If String.Compare(cmbIMAPYMoveToMailBoxFolder.SelectedItem.ToString, folder, True) = 0 Then
                         movetoFolder = imapClient.GetFolderInfo(folder)
-                        blnFolderFound1 = True
+                        blnMoveToFolderFound = True
                         Exit For
                     End If
                 Next
             End If
 
-            If Not blnFolderFound1 Then
+            If Not blnMoveToFolderFound Then
                 itm.SubItems.Add("Could not find folder/subfolder to move emails to")
                 itm.ImageKey = "Fail"
                 Exit Sub
