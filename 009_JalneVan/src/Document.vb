@@ -3405,7 +3405,7 @@ Public Class Document
 
     For i As Integer = 0 To FieldCol.Count - 1
       Dim fieldNum As Integer = FieldCol(i).Number
-      Dim fb1 As String = "FBFIELD" & CStr(fieldNum)
+      Dim fbFieldName As String = "FBFIELD" & CStr(fieldNum)
       Dim fieldValue As String = String.Empty
       If (FieldCol(i).Type = FBEnumerations.FieldType.Cascade) Then
         Dim dtCascadeData As DataSet
@@ -3448,7 +3448,7 @@ Public Class Document
       ' FBFIELD7, F7, Field7 and FILE.FIELD7. The object initializer assigns the already escaped
       ' value directly, which skips the escaping the two-argument constructor would apply.
       dict.Add(New FBEFData() With {
-        .FieldName = fb1,
+        .FieldName = fbFieldName,
         .FieldValue = escapedValue
         })
 
