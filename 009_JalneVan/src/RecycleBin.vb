@@ -143,68 +143,68 @@ Public Class RecycleBin : Inherits BaseCollection
 
         Dim x As Integer = 0
         For Each o As Object In Items
-            Dim ikkds As DataRow = tbl.NewRow
+            Dim itemRow As DataRow = tbl.NewRow
             If TypeOf o Is Document Then
                 Dim Doc As Document = o
-                ikkds("DocumentID") = Doc.DocumentID
-                ikkds("ProjectID") = m_ItemInfo(x)("ProjectID")
-                ikkds("ProjectName") = m_ItemInfo(x)("ProjectName")
-                ikkds("FileInformation") = m_ItemInfo(x)("FileInformation")
-                ikkds("DeletedItemType") = m_ItemInfo(x)("DeletedItemType")
-                ikkds("DateDeleted") = Doc.DateFiled
-                ikkds("DocumentID") = Doc.DocumentID
-                ikkds("DeletedBy") = Doc.UserFiled
-                ikkds("FileID") = Doc.FileID
-                ikkds("RelProjectID") = Doc.RelProjectID
-                ikkds("Status") = Doc.Status
-                ikkds("ArchiveID") = Doc.ArchiveID
-                ikkds("Separator") = Doc.Separator
-                ikkds("DividerName") = Doc.Divider
-                ikkds("DateCreate") = Doc.DateCreated
-                ikkds("UserCreated") = Doc.UserCreated
-                ikkds("DateFiled") = Doc.DateFiled
-                ikkds("UserFiled") = Doc.UserFiled
-                ikkds("Description") = Doc.Description
-                ikkds("Extension") = Doc.Extension
-                ikkds("SortOrder") = Doc.SortOrder
-                ikkds("Contents") = Doc.FullText
-                ikkds("FileSize") = Doc.DocumentSize
-                ikkds("LastView") = Doc.LastView
-                ikkds("Locked") = Doc.LockedBy
-                ikkds("Notes") = Doc.Notes
-                ikkds("EFormID") = Doc.EformID
-                ikkds("EFormDue") = Doc.EFormDue
-                ikkds("EFormComplete") = Doc.EFormComplete
-                ikkds("ProcessStepID") = Doc.ProcessStepID
-                ikkds("Encrypted") = Doc.Encrypted
-                ikkds("Secured") = Doc.Secured
-                ikkds("DocText") = Doc.Name
-                ikkds("Pages") = Doc.Pages
-                ikkds("RemoteID") = Doc.RemoteID
-                ikkds("ChangedByName") = m_ItemInfo(x)("ChangedByName")
+                itemRow("DocumentID") = Doc.DocumentID
+                itemRow("ProjectID") = m_ItemInfo(x)("ProjectID")
+                itemRow("ProjectName") = m_ItemInfo(x)("ProjectName")
+                itemRow("FileInformation") = m_ItemInfo(x)("FileInformation")
+                itemRow("DeletedItemType") = m_ItemInfo(x)("DeletedItemType")
+                itemRow("DateDeleted") = Doc.DateFiled
+                itemRow("DocumentID") = Doc.DocumentID
+                itemRow("DeletedBy") = Doc.UserFiled
+                itemRow("FileID") = Doc.FileID
+                itemRow("RelProjectID") = Doc.RelProjectID
+                itemRow("Status") = Doc.Status
+                itemRow("ArchiveID") = Doc.ArchiveID
+                itemRow("Separator") = Doc.Separator
+                itemRow("DividerName") = Doc.Divider
+                itemRow("DateCreate") = Doc.DateCreated
+                itemRow("UserCreated") = Doc.UserCreated
+                itemRow("DateFiled") = Doc.DateFiled
+                itemRow("UserFiled") = Doc.UserFiled
+                itemRow("Description") = Doc.Description
+                itemRow("Extension") = Doc.Extension
+                itemRow("SortOrder") = Doc.SortOrder
+                itemRow("Contents") = Doc.FullText
+                itemRow("FileSize") = Doc.DocumentSize
+                itemRow("LastView") = Doc.LastView
+                itemRow("Locked") = Doc.LockedBy
+                itemRow("Notes") = Doc.Notes
+                itemRow("EFormID") = Doc.EformID
+                itemRow("EFormDue") = Doc.EFormDue
+                itemRow("EFormComplete") = Doc.EFormComplete
+                itemRow("ProcessStepID") = Doc.ProcessStepID
+                itemRow("Encrypted") = Doc.Encrypted
+                itemRow("Secured") = Doc.Secured
+                itemRow("DocText") = Doc.Name
+                itemRow("Pages") = Doc.Pages
+                itemRow("RemoteID") = Doc.RemoteID
+                itemRow("ChangedByName") = m_ItemInfo(x)("ChangedByName")
             ElseIf TypeOf o Is File Then
                 Dim fil As File = o
-                ikkds("DocumentID") = 0  ' This is needed for Archived Retrieval which needs the field to populate fields which allow sheet printing.
-                ikkds("ProjectID") = m_ItemInfo(x)("ProjectID")
-                ikkds("ProjectName") = m_ItemInfo(x)("ProjectName")
-                ikkds("FileInformation") = m_ItemInfo(x)("FileInformation")
-                ikkds("DeletedItemType") = m_ItemInfo(x)("DeletedItemType")
-                ikkds("BoxID") = fil.BoxID
-                ikkds("FileID") = fil.FileID
-                ikkds("ChangedBy") = fil.ChangedBy
+                itemRow("DocumentID") = 0  ' This is needed for Archived Retrieval which needs the field to populate fields which allow sheet printing.
+                itemRow("ProjectID") = m_ItemInfo(x)("ProjectID")
+                itemRow("ProjectName") = m_ItemInfo(x)("ProjectName")
+                itemRow("FileInformation") = m_ItemInfo(x)("FileInformation")
+                itemRow("DeletedItemType") = m_ItemInfo(x)("DeletedItemType")
+                itemRow("BoxID") = fil.BoxID
+                itemRow("FileID") = fil.FileID
+                itemRow("ChangedBy") = fil.ChangedBy
                 ' DateChanged holds the deletion date that Populate read from DateDeleted.
-                ikkds("DateChanged") = fil.DateChanged
-                ikkds("DateStarted") = fil.DateStarted
-                ikkds("Destruction") = fil.Destruction
-                ikkds("FilePtr") = fil.FilePtr
-                ikkds("LabelPrinted") = fil.LabelPrinted
-                ikkds("FileNotes") = fil.Notes
-                ikkds("FileRemoteID") = fil.RemoteID
-                ikkds("FileStatus") = fil.Status
-                ikkds("ChangedByName") = m_ItemInfo(x)("ChangedByName")
+                itemRow("DateChanged") = fil.DateChanged
+                itemRow("DateStarted") = fil.DateStarted
+                itemRow("Destruction") = fil.Destruction
+                itemRow("FilePtr") = fil.FilePtr
+                itemRow("LabelPrinted") = fil.LabelPrinted
+                itemRow("FileNotes") = fil.Notes
+                itemRow("FileRemoteID") = fil.RemoteID
+                itemRow("FileStatus") = fil.Status
+                itemRow("ChangedByName") = m_ItemInfo(x)("ChangedByName")
             End If
 
-            tbl.Rows.Add(ikkds)
+            tbl.Rows.Add(itemRow)
         Next
 
         ' Rows are accepted so the table starts with no pending changes. The dataset then
