@@ -72,7 +72,7 @@ Public Class Password
       MyBase.New()
 
       ' This must match m_ChildObjectType in PasswordCollection.
-      m_ObjectType = 30
+      m_ObjectType = FBEnumerations.ObjectType.Password
 
       'events must be wired up
       WireCollections()
@@ -86,7 +86,7 @@ Public Class Password
       'just call the base to initialize our object
       MyBase.New()
 
-      m_ObjectType = 30
+      m_ObjectType = FBEnumerations.ObjectType.Password
 
       ' set the initial propertie
       m_Password = Password

@@ -159,9 +159,9 @@ Public Class PasswordCollection
       'this just calls the base.
       MyBase.New()
 
-      m_ObjectType = 72
+      m_ObjectType = FBEnumerations.ObjectType.PasswordCollection
       ' The child type must equal the m_ObjectType that Password sets (30).
-      m_ChildObjectType = 30
+      m_ChildObjectType = FBEnumerations.ObjectType.Password
       m_IsData = True
       m_IsTransactional = True
 
