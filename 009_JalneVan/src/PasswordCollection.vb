@@ -111,7 +111,7 @@ Public Class PasswordCollection
                .DateChanged = CType(dr("DateChanged"), Date)
             End If
             ' Resets the edit state the setters left behind, so loaded history reads as unchanged.
-            .SyncFlag = 0
+            .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
 
          End With
 
