@@ -151,9 +151,9 @@ Public Class ScriptEval
             sTemp = CLng(sTemp.ToUpper().Replace(")", ""))
             Dim index As Integer = CLng(sTemp)
 
-            Dim ecmDoc As Project = CType(Obj, Project)
+            Dim ecmProject As Project = CType(Obj, Project)
 
-            Return ecmDoc.Fields(index).ToString()
+            Return ecmProject.Fields(index).ToString()
 
         Else
             Dim props As PropertyInfo() = Obj.GetType().GetProperties()
