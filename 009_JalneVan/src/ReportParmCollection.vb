@@ -176,8 +176,8 @@ Partial Public Class ReportParmCollection
 
                             Dim b As Long
                             For b = 0 To UBound(prts)
-                                If Not prts(b).ToString = String.Empty Then _
-                                    .FieldOptions.Add(prts(b).ToString)
+                                If Not prts(b) = String.Empty Then _
+                                    .FieldOptions.Add(prts(b))
                             Next
                         End If
                     End If
