@@ -121,7 +121,7 @@ Public Class SettingCollection
                 If IsValidColumn(drRow, "PropertyKey") Then .PropertyKey = CStr(drRow("PropertyKey"))
                 If IsValidColumn(drRow, "PropertyValue") Then .PropertyValue = CStr(drRow("PropertyValue"))
                 ' Clears any change state so loaded rows aren't treated as edits.
-                .SyncFlag = 0
+                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
             End With
         Next
         'Call base populate
