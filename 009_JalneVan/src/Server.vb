@@ -131,7 +131,7 @@ Public Class ServerCollection
                 If IsValidColumn(drRow, "ServerGUID") Then .ServerGUID = CStr(drRow("ServerGUID"))
                 ' Each setter above can move the flag from NoChange to Edit, so it is reset here.
                 ' That way rows just loaded from the database don't count as edits.
-                .SyncFlag = 0
+                .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
             End With
         Next
 

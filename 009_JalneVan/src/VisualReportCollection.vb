@@ -89,7 +89,7 @@ Public Class VisualReportCollection
     If FBFunctions.IsValidColumn(row, "HeaderContent") Then .HeaderContent = CStr(row.Item("HeaderContent"))
     ' Reset after the setters above have marked the report Edit, so freshly loaded rows count as
     ' unchanged.
-    .SyncFlag = 0
+    .SyncFlag = Core.Models.Enums.ObjectSyncFlag.NoChange
    End With
   Next
 
