@@ -260,8 +260,6 @@ Public Class Record
     End Sub
 
     Public Overrides Function Save() As Long
-        Dim RetVal As Long
-
         ' CType throws if the ancestor found is not a BaseBusiness. If there is no Business
         ' ancestor at all, the check below throws instead, before any stamp is written.
         Dim vBusiness As JalneVan.Business.BaseBusiness = CType(Me.FindParent(FBEnumerations.ObjectType.Business), JalneVan.Business.BaseBusiness)
@@ -285,9 +283,7 @@ Public Class Record
         Me.m_UserModified = vBusiness.LoggedInUser.UserID
 
         ' The stamps are set before the base save runs so that they are part of what is saved.
-        RetVal = MyBase.Save()
-
-        Return RetVal
+        Return MyBase.Save()
 
     End Function
 
