@@ -103,7 +103,7 @@ Public Class ScheduledJobsDisplay_GS
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Project Name"
 				' A missing attribute comes back as an empty string, so the item starts unchecked.
-				lviNewItem.Checked = (moduleElement.GetAttribute("ProjectName").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("ProjectName").ToUpper = "TRUE")
 				lviNewItem.Tag = "ProjectName"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -112,7 +112,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(33) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "File Key Field"
-				lviNewItem.Checked = (moduleElement.GetAttribute("FileKeyField").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("FileKeyField").ToUpper = "TRUE")
 				lviNewItem.Tag = "FileKeyField"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -121,7 +121,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(3) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "File Indexes"
-				lviNewItem.Checked = (moduleElement.GetAttribute("FileIndexes").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("FileIndexes").ToUpper = "TRUE")
 				lviNewItem.Tag = "FileIndexes"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -130,7 +130,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(2) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "File Notes"
-				lviNewItem.Checked = (moduleElement.GetAttribute("FileNotes").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("FileNotes").ToUpper = "TRUE")
 				lviNewItem.Tag = "FileNotes"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -139,7 +139,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(23) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Document Notes"
-				lviNewItem.Checked = (moduleElement.GetAttribute("DocumentNotes").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("DocumentNotes").ToUpper = "TRUE")
 				lviNewItem.Tag = "DocumentNotes"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -148,7 +148,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(24) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Separator Name"
-				lviNewItem.Checked = (moduleElement.GetAttribute("DocumentSeparator").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("DocumentSeparator").ToUpper = "TRUE")
 				lviNewItem.Tag = "DocumentSeparator"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -157,7 +157,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(25) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Divider Name"
-				lviNewItem.Checked = (moduleElement.GetAttribute("DocumentDivider").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("DocumentDivider").ToUpper = "TRUE")
 				lviNewItem.Tag = "DocumentDivider"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -166,7 +166,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(26) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Document Name"
-				lviNewItem.Checked = (moduleElement.GetAttribute("DocumentName").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("DocumentName").ToUpper = "TRUE")
 				lviNewItem.Tag = "DocumentName"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -175,7 +175,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(27) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Document Full Text"
-				lviNewItem.Checked = (moduleElement.GetAttribute("DocumentFulltext").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("DocumentFulltext").ToUpper = "TRUE")
 				lviNewItem.Tag = "DocumentFulltext"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -184,7 +184,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(30) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Form Data"
-				lviNewItem.Checked = (moduleElement.GetAttribute("EformDataFieldValue").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("EformDataFieldValue").ToUpper = "TRUE")
 				lviNewItem.Tag = "EformDataFieldValue"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -193,7 +193,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(31) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Form Details"
-				lviNewItem.Checked = (moduleElement.GetAttribute("EformDetailFieldValue").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("EformDetailFieldValue").ToUpper = "TRUE")
 				lviNewItem.Tag = "EformDetailFieldValue"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -202,7 +202,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(32) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Form Extra Data"
-				lviNewItem.Checked = (moduleElement.GetAttribute("ExtraDataValue").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("ExtraDataValue").ToUpper = "TRUE")
 				lviNewItem.Tag = "ExtraDataValue"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -211,7 +211,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(28) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Routed Item Comments"
-				lviNewItem.Checked = (moduleElement.GetAttribute("RoutedItemComment").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("RoutedItemComment").ToUpper = "TRUE")
 				lviNewItem.Tag = "RoutedItemComment"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
@@ -220,7 +220,7 @@ Public Class ScheduledJobsDisplay_GS
 			If m_FBBiz.Scopes.FindScope(29) Is Nothing = False Then
 				lviNewItem = New ListViewItem
 				lviNewItem.Text = "Text Annotations"
-				lviNewItem.Checked = (moduleElement.GetAttribute("AnnotationText").ToString.ToUpper = "TRUE")
+				lviNewItem.Checked = (moduleElement.GetAttribute("AnnotationText").ToUpper = "TRUE")
 				lviNewItem.Tag = "AnnotationText"
 				Me.lvScopes.Items.Add(lviNewItem)
 			End If
