@@ -506,9 +506,7 @@ Public Class RecordNotification
         m_UserModified = ParentBusiness.LoggedInUser.UserID
 
         'Call Base Object's Save Function
-        Dim lreturn As Int64 = MyBase.Save()
-
-        Return lreturn
+        Return MyBase.Save()
 
     End Function
 
