@@ -287,23 +287,23 @@ Public Class Page
 
 
         'Create Page and send back to thumbnail creator
-        Dim ogif As Bitmap = Nothing
+        Dim oBitmap As Bitmap = Nothing
         ' The image is decoded only to read its size, and the page keeps the original bytes.
         ' BinaryData must hold a readable image or construction throws.
         Dim oMS As New System.IO.MemoryStream(BinaryData)
-        ogif = CType(Bitmap.FromStream(oMS), Bitmap)
+        oBitmap = CType(Bitmap.FromStream(oMS), Bitmap)
         oMS.Dispose()
 
         ' The longer side is scaled to MaximumDimension and the aspect ratio is kept. A 2000x1000
         ' image with a limit of 200 gives 0.1 and a 200x100 page. Smaller images are scaled up the
         ' same way.
-        Dim decPercentage As Decimal = (MaximumDimension / IIf(ogif.Width >= ogif.Height, ogif.Width, ogif.Height))
+        Dim decPercentage As Decimal = (MaximumDimension / IIf(oBitmap.Width >= oBitmap.Height, oBitmap.Width, oBitmap.Height))
 
         ' The Decimal result is converted to Integer by rounding to nearest with halves to even,
         ' so 333 x 0.1 = 33.3 gives 33 and 25 x 0.1 = 2.5 gives 2.
-        m_Width = decPercentage * ogif.Width
-        m_Height = decPercentage * ogif.Height
-        ogif.Dispose()
+        m_Width = decPercentage * oBitmap.Width
+        m_Height = decPercentage * oBitmap.Height
+        oBitmap.Dispose()
 
         m_ObjectType = FBEnumerations.ObjectType.Page
 
