@@ -554,8 +554,7 @@ End Class
             Throw New FBException(FBEnumerations.ErrorCodes.Overlay_Name_Empty, New Exception(My.Resources.Resources.Cold_Overlays_String1), Nothing)
         End If
 
-        Dim retVal = MyBase.Save
-        Return retVal
+        Return MyBase.Save
     End Function
 
     Public Function LoadFromDisk(inPath As String) As Boolean
