@@ -457,7 +457,7 @@ End Class
     Public Function PopulateOverlay() As Boolean
         If BinaryData IsNot Nothing Then Array.Clear(BinaryData, 0, BinaryData.Length)
         Try
-            m_BinaryData = GetByteData(CObj(Me), 0, 0)
+            m_BinaryData = GetByteData(Me, 0, 0)
         Catch ex As Exception
             Throw New FBException(FBEnumerations.ErrorCodes.Document_Load_Error, ex, Nothing)
         End Try
@@ -618,7 +618,7 @@ End Class
         'Retrive binaryData from the database if we don't already have it
         If Me.BinaryData Is Nothing Then
             ' Binary data is fetched only once and then reused on later calls.
-            Me.BinaryData = GetByteData(CObj(Me), 0, 0, False)
+            Me.BinaryData = GetByteData(Me, 0, 0, False)
         End If
 
 
