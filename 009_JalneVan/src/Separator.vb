@@ -216,8 +216,8 @@ End Class
                 If m_Name.ToUpper().Contains("$$DATE$$") Then
                     Dim ShortDatePattern As String = System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat.ShortDatePattern
                     Dim BaseBiz As JalneVan.Business.BaseBusiness = FindParent(FBEnumerations.ObjectType.Business)
-                    Dim timeZoneStr As Date = FBFunctions.GetDateForServerTimeZone(BaseBiz, DateTime.UtcNow, Nothing, False, ShortDatePattern, "")
-                    Return m_Name.ToUpper.Replace("$$DATE$$", timeZoneStr.ToShortDateString)
+                    Dim serverDate As Date = FBFunctions.GetDateForServerTimeZone(BaseBiz, DateTime.UtcNow, Nothing, False, ShortDatePattern, "")
+                    Return m_Name.ToUpper.Replace("$$DATE$$", serverDate.ToShortDateString)
                 Else
                     Return m_Name
                 End If
