@@ -141,7 +141,7 @@ Public Class Route
     Public ReadOnly Property IsAutomationProcess As Boolean
         Get
             Select Case m_RouteType
-                Case 5 To 18
+                Case FBEnumerations.RouteType.GlobalSearch To FBEnumerations.RouteType.RecordsDestruction
                     Return True
                 Case Else
                     Return False
