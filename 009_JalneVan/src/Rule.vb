@@ -394,7 +394,7 @@ Public Class Rule
 					act.Context = Context
 					Dim result As FBEnumerations.RoutingRuleResult = act.Execute()
 					' In this branch any non-Normal result ends the rule and is returned.
-					If result <> 0 Then Return result
+					If result <> FBEnumerations.RoutingRuleResult.Normal Then Return result
 				Next
 			End If
 		Else
