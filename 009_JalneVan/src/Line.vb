@@ -322,13 +322,13 @@ Public Class Line
         m_WordCollection.Add(newWord)
     End Sub
 
-    Public Sub AddWord(ByVal newWord As String, ByVal m_Top As Integer, ByVal m_Left As Integer, ByVal m_Width As Integer, ByVal m_Height As Integer)
+    Public Sub AddWord(ByVal newWord As String, ByVal top As Integer, ByVal left As Integer, ByVal width As Integer, ByVal height As Integer)
         Dim word As New Word()
         word.buv = newWord
-        word.Top = m_Top
-        word.Left = m_Left
-        word.Width = m_Width
-        word.Height = m_Height
+        word.Top = top
+        word.Left = left
+        word.Width = width
+        word.Height = height
         m_WordCollection.Add(word)
     End Sub
 
