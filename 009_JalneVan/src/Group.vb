@@ -68,7 +68,7 @@ Public Class Group
     ''' Has no initializer, so it starts at the enum's zero value. Its setter, like those of
     ''' LastUpdated and LastUpdatedBy, does not flag the group as edited.
     ''' </summary>
-    Private m_DisplayIndexingQueueDocs As FBEnumerations.IndexingQueueDocs '1.8.6
+    Private m_DisplayIndexingQueueDocs As FBEnumerations.IndexingQueueDocs
     Private _lockingRights As Boolean = False
     Private _documentShareExternally As Boolean = False
     Private _fileShareExternally As Boolean = False
