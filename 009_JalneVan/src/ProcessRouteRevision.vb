@@ -158,7 +158,7 @@ Public Class ProcessRouteRevisionCollection
     Public Function GetLatestRevision() As ProcessRouteRevision
 
         Dim RouteRevision As ProcessRouteRevision
-        Dim LatestRoute As ProcessRouteRevision = Nothing
+        Dim LatestRevision As ProcessRouteRevision = Nothing
 
         ' Starting at 0.0 means a revision numbered 0.0, or with a negative number, is never
         ' chosen. If that is all the collection holds, or it is empty, Nothing is returned.
@@ -171,14 +171,14 @@ Public Class ProcessRouteRevisionCollection
             If RouteRevision.Major > CurrentMajor Then
                 CurrentMajor = RouteRevision.Major
                 CurrentMinor = RouteRevision.Minor
-                LatestRoute = RouteRevision
+                LatestRevision = RouteRevision
 
             ElseIf RouteRevision.Major = CurrentMajor Then
 
                 If RouteRevision.Minor > CurrentMinor Then
                     CurrentMajor = RouteRevision.Major
                     CurrentMinor = RouteRevision.Minor
-                    LatestRoute = RouteRevision
+                    LatestRevision = RouteRevision
 
                 End If
 
@@ -186,13 +186,13 @@ Public Class ProcessRouteRevisionCollection
 
         Next
 
-        Return LatestRoute
+        Return LatestRevision
     End Function
 
     Public Function GetLatestPublishedRevision() As ProcessRouteRevision
 
         Dim RouteRevision As ProcessRouteRevision
-        Dim LatestRoute As ProcessRouteRevision = Nothing
+        Dim LatestRevision As ProcessRouteRevision = Nothing
 
         ' Same rules as GetLatestRevision, but unpublished revisions are skipped. With 2.3
         ' unpublished and 2.1 published, 2.1 is returned.
@@ -205,14 +205,14 @@ Public Class ProcessRouteRevisionCollection
                 If RouteRevision.Major > CurrentMajor Then
                     CurrentMajor = RouteRevision.Major
                     CurrentMinor = RouteRevision.Minor
-                    LatestRoute = RouteRevision
+                    LatestRevision = RouteRevision
 
                 ElseIf RouteRevision.Major = CurrentMajor Then
 
                     If RouteRevision.Minor > CurrentMinor Then
                         CurrentMajor = RouteRevision.Major
                         CurrentMinor = RouteRevision.Minor
-                        LatestRoute = RouteRevision
+                        LatestRevision = RouteRevision
 
                     End If
 
@@ -220,7 +220,7 @@ Public Class ProcessRouteRevisionCollection
 
             End If
         Next
-        Return LatestRoute
+        Return LatestRevision
     End Function
 
     ''' <summary>
