@@ -670,7 +670,6 @@ Public Class User
 
         Dim customCode As String = String.Empty
         Dim commaSeparatedEmails As String
-        Dim savedID As Long
         Try
             If m_PrivateTag IsNot Nothing AndAlso TypeOf m_PrivateTag Is String Then
                 customCode = TryCast(m_PrivateTag, String)
@@ -702,8 +701,7 @@ Public Class User
         End If
 
         If DisplayName.Trim = String.Empty Then DisplayName = Name
-        savedID = MyBase.Save()
-        Return savedID
+        Return MyBase.Save()
     End Function
 
     Public Sub CheckSecurePassword(FBBusiness As Business.Standard, Password As String)
