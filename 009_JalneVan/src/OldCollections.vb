@@ -243,7 +243,7 @@ Public Class SyncServerGroupCollection
 
 #Region "Event Handlers"
 
-    Private Sub SyncGroupUserCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
+    Private Sub SyncServerGroupCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
         If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
@@ -299,7 +299,7 @@ Public Class SyncGroupServerCollection
 
 #Region "Event Handlers"
 
-    Private Sub SyncGroupUserCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
+    Private Sub SyncGroupServerCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
         If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
@@ -873,7 +873,7 @@ Public Class SyncFileCopyRelationGroupCollection
 
 #Region "Event Handlers"
 
-    Private Sub SyncFileRelationGroupCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
+    Private Sub SyncFileCopyRelationGroupCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
         If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 
@@ -987,7 +987,7 @@ Public Class SyncEformFormCategoryCollection
     ''' <summary>
     ''' Only items still flagged None become Add, and every add is allowed.
     ''' </summary>
-    Private Sub SyncFormCategoryEformCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
+    Private Sub SyncEformFormCategoryCollection_ItemAdded(ByVal NewItem As Base, ByRef Cancel As Boolean) Handles MyBase.ItemAdded
         If NewItem.SyncFlag = FBEnumerations.ObjectSyncFlag.None Then NewItem.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Add
     End Sub
 #End Region
