@@ -228,8 +228,8 @@ Public Class SyncServerGroupCollection
                 New Exception("Parent must be a Server"))
         End If
 
-        Dim ug = CType(m_Parent, Server)
-        If (ug.ServerID = 0) Then
+        Dim s = CType(m_Parent, Server)
+        If (s.ServerID = 0) Then
             Throw New FBException(FBEnumerations.ErrorCodes.Server_Sync_Custom_Error,
                 New Exception("Parent Server must not be zero.  Save Server first."))
         End If
@@ -284,8 +284,8 @@ Public Class SyncGroupServerCollection
                 New Exception("Parent must be a ServerGroup"))
         End If
 
-        Dim ug = CType(m_Parent, ServerGroup)
-        If (ug.ServerGroupID = 0) Then
+        Dim sg = CType(m_Parent, ServerGroup)
+        If (sg.ServerGroupID = 0) Then
             Throw New FBException(FBEnumerations.ErrorCodes.Server_Sync_Custom_Error, _
                 New Exception("Parent ServerGroup must not be zero.  Save ServerGroup first."))
         End If
@@ -721,8 +721,8 @@ Public Class RouteStepChecklistCompletes
             Throw New FBException(FBEnumerations.ErrorCodes.File_Sync_Custom_Error,
                 New Exception("Parent must be a RoutedItem"))
         End If
-        Dim BF = CType(m_Parent, RoutedItem)
-        If (BF.RoutedItemID = 0) Then
+        Dim ri = CType(m_Parent, RoutedItem)
+        If (ri.RoutedItemID = 0) Then
             Throw New FBException(FBEnumerations.ErrorCodes.File_Sync_Custom_Error,
                 New Exception("Parent RoutedItemID must not be zero.  Save RoutedItem first."))
         End If
