@@ -436,11 +436,11 @@ Public Class RoutingRules
             'set the order value to the next available posistion or 1 if this is the first Action.
             theAction.Order = If(rule.Actions.Count = 0, 1, rule.Actions.Max(Function(a) a.Order) + 1)
 
-            Dim thecondtionform As UserControl = theAction.ConfigScreen()
-            Dim EF As Form = FBFunctions.GetEditForm(thecondtionform, theAction.ShortDescription)
+            Dim theActionForm As UserControl = theAction.ConfigScreen()
+            Dim EF As Form = FBFunctions.GetEditForm(theActionForm, theAction.ShortDescription)
             Dim DR As DialogResult = EF.ShowDialog
             If DR = DialogResult.OK Then
-                theAction.ConfigSave(thecondtionform)
+                theAction.ConfigSave(theActionForm)
             ElseIf DR = DialogResult.Cancel Then
                 Exit Sub
             End If
