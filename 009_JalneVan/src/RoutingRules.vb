@@ -345,15 +345,15 @@ Public Class RoutingRules
             TheCondition.Order = If(rule.Conditions.Count = 0, 1, rule.Conditions.Max(Function(c) c.Order) + 1)
 
 
-            Dim thecondtionform As UserControl = TheCondition.ConfigScreen()
+            Dim theConditionForm As UserControl = TheCondition.ConfigScreen()
 
-            Dim EF As System.Windows.Forms.Form = FBFunctions.GetEditForm(thecondtionform, TheCondition.ShortDescription)
+            Dim EF As System.Windows.Forms.Form = FBFunctions.GetEditForm(theConditionForm, TheCondition.ShortDescription)
             EF.Icon = FBFunctions.CreateIcon(TheCondition.Image16x16)
             Dim DR As DialogResult = EF.ShowDialog
             ' Only OK saves the configuration, and Cancel leaves without adding. Any other result
             ' still adds the condition, but without ConfigSave.
             If DR = DialogResult.OK Then
-                TheCondition.ConfigSave(thecondtionform)
+                TheCondition.ConfigSave(theConditionForm)
             ElseIf DR = DialogResult.Cancel Then
                 Exit Sub
             End If
