@@ -495,7 +495,7 @@ Public Class RoutingRules
 
     Private Sub cmnu_Root_AddRule_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmnu_Root_AddRule.Click
 
-        Dim Ruleame As String = Nothing
+        Dim NewRuleName As String = Nothing
         Dim ruleNameForm As RuleName_Form
         Try
             ruleNameForm = New RuleName_Form
@@ -529,20 +529,20 @@ Public Class RoutingRules
 
             ' If the dialog is not confirmed, nothing is added to the tree or to m_Rules.
             If ruleNameForm.ShowDialog = DialogResult.OK Then
-                Ruleame = ruleNameForm.RuleName
-                ruleNode.Name = Ruleame
-                ruleNode.Text = Ruleame
+                NewRuleName = ruleNameForm.RuleName
+                ruleNode.Name = NewRuleName
+                ruleNode.Text = NewRuleName
 
                 ruleNode.ImageIndex = 1
                 ruleNode.SelectedImageIndex = 1
 
 
-                If Ruleame IsNot Nothing Then
+                If NewRuleName IsNot Nothing Then
                     m_RuleTree.TopNode.Nodes.Add(ruleNode)
                     ruleNode.EnsureVisible()
                 End If
                 Dim NewRule As New Rule()
-                NewRule.Name = Ruleame
+                NewRule.Name = NewRuleName
 
 
                 ' Only the enter and leave boxes are read when adding. PreStep and Automation
