@@ -885,7 +885,7 @@ Public Class RoutingRules
                         ' file is parsed.
                         rtXML.XmlResolver = Nothing
                         ' Malformed XML throws here and is reported, and no rules are added.
-                        rtXML.LoadXml(_Serialized.ToString)
+                        rtXML.LoadXml(_Serialized)
 
                         If rtXML IsNot Nothing Then
                             Dim TempRules As New List(Of Rule)
@@ -893,7 +893,7 @@ Public Class RoutingRules
                             'Get next rule index
                             RuleOrder = m_Rules.Count + 1
 
-                            TempRules = CType(JalneVan.FBFunctions.DeserializeFromString(_Serialized.ToString, TempRules.GetType()), List(Of Rule))
+                            TempRules = CType(JalneVan.FBFunctions.DeserializeFromString(_Serialized, TempRules.GetType()), List(Of Rule))
                             For Each theRule As Rule In TempRules
                                 ' Set before LoadRule, which copies the context down to conditions
                                 ' and actions.
