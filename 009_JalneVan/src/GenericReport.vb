@@ -1282,7 +1282,7 @@ Public Class GenericReport
                                         If (clb.Items(index).GetType.Name.IndexOf("KeyValuePair") > -1 AndAlso CType(clb.Items(index), KeyValuePair(Of String, Integer)).Value.ToString = values(j)) Then
                                             clb.SetItemChecked(index, True)
                                         Else
-                                            If clb.Items(index)(0).ToString = values(j).ToString Then
+                                            If clb.Items(index)(0).ToString = values(j) Then
                                                 clb.SetItemChecked(index, True)
                                             End If
                                         End If
