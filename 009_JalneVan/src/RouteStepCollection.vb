@@ -214,10 +214,10 @@ Public Class RouteStepCollection
         Dim Route As Object = Me.FindParent(FBEnumerations.ObjectType.AnyBase_Or_Business)
 
         If TypeOf Route Is Route Then
-            Dim NewRoute As Route = Route
+            Dim ParentRoute As Route = Route
             ' The filter is limited to the parent route before the base fill runs. When the
             ' parent is not a Route, any RouteID already on the filter is used as it stands.
-            Me.m_Filter.RouteID = NewRoute.m_ObjectID
+            Me.m_Filter.RouteID = ParentRoute.m_ObjectID
         End If
 
 
