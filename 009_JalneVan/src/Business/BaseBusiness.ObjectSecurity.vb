@@ -634,7 +634,6 @@ Partial Public MustInherit Class BaseBusiness
                     End If
                 End If
 
-                'TFS 17601 
                 'If comment is on the document security level then this is free to the user who has DocEdit permission
                 If TypeOf Obj Is DocumentComment Then
                     If Op = FBEnumerations.ObjectAccessOperation.SaveOp Or Op = FBEnumerations.ObjectAccessOperation.DelOp Then
@@ -644,7 +643,7 @@ Partial Public MustInherit Class BaseBusiness
                     End If
                 End If
 
-                'TFS19830 Users should not be able to edit a signed (or rejected) signature 
+                'Users should not be able to edit a signed (or rejected) signature 
                 If TypeOf Obj Is DocumentSig Then
                     If Op = FBEnumerations.ObjectAccessOperation.SaveOp Or Op = FBEnumerations.ObjectAccessOperation.DelOp Then
                         If Grp.DocSign Then
@@ -666,7 +665,6 @@ Partial Public MustInherit Class BaseBusiness
                     End If
                 End If
                 If TypeOf Obj Is Eform Then
-                    'TFS 10/8/2005
                     Dim a As Boolean = True 'book indexing permissions are handled in the xmlservices calls
                     Return True
                 End If
@@ -677,7 +675,7 @@ Partial Public MustInherit Class BaseBusiness
                     'then the user must have QC rights.  If the file is recycled then the user must have FileRecycle rights.
                     If Op = FBEnumerations.ObjectAccessOperation.DelOp Then
                         If FileObj.Status = FBEnumerations.FileStatus.QualityControl Then
-                            Return True 'FBPM-20
+                            Return True
                         End If
 
                         Dim RecycleBin As String = Me.Settings.GetPropertyValue("RecycleBin")
@@ -703,10 +701,9 @@ Partial Public MustInherit Class BaseBusiness
                     'If the File is being saved, if the file is in QC or Active the user must have FileEntry to save a new file 
                     'or FileEdit to save an existing file.  If the document is recycled, the user must have FileRecycle to save.
                     If Op = FBEnumerations.ObjectAccessOperation.SaveOp Then
-                        'TFS12016...The 4/21 scenario
                         'must have file entry to save a new 
                         'file security but only at site permission level
-                        'TFS 29623 Allowing direct deposit into GRP
+                        'Allowing direct deposit into GRP
                         If (FileObj.Status = FBEnumerations.FileStatus.QualityControl OrElse FileObj.Status = FBEnumerations.FileStatus.Active) AndAlso CType(Obj, File).FileID = 0 AndAlso Grp.FileEntry Then
                             If Not Me.CheckFileSecurity(Grp, CType(Obj, File)) Then
                                 Throw New FBException(FBEnumerations.ErrorCodes.CouldNotSave_File_FileSecurity, New Exception("Could not save File[1]"), Me)
@@ -728,7 +725,7 @@ Partial Public MustInherit Class BaseBusiness
                     End If
                 End If
 
-                ''Bug 940, changed the FileComment block to allow SaveOp for FileCommentID
+                ''Changed the FileComment block to allow SaveOp for FileCommentID
                 If TypeOf Obj Is FileComment Then
                     ' Deletes need FileDelete or FileRecycle. An ID of 0 is a new item and needs
                     ' FileEntry to save. An existing item needs FileEdit.
@@ -767,7 +764,6 @@ Partial Public MustInherit Class BaseBusiness
                         TypeOf Obj Is RouteStepTask OrElse
                         TypeOf Obj Is RouteStepChecklist OrElse
                         TypeOf Obj Is RouteStepFieldUpdate Then
-                    'TFS 11429 
                     'To save a Route
                     'we need to have the usersession variable.
                     If Op = FBEnumerations.ObjectAccessOperation.SaveOp Then

@@ -28,7 +28,7 @@ Namespace Business
             'Set string to replace by default
             Dim str As String = StringToReplace
 
-            '20130107 (FB-529) Reworked this routine to bring in both server URLs when available.
+            'Reworked this routine to bring in both server URLs when available.
             'Whenever there are URLs (including some users want a link in an email to go back to a project)
             'we want to return a URL that is based either on the current session (coming from a web page)
             'or the current routine using the url set during server startup configuration
@@ -239,7 +239,7 @@ Namespace Business
 
             If CurrentProject IsNot Nothing Then
                 str = Replace(str, "$$ProjectID$$", CurrentProject.ProjectID, , , CompareMethod.Text)
-                '20101201 OEM Project Name Correction (FB-375)
+                'OEM Project Name Correction
                 If CurrentProject.ProjectType.Equals("OEM") AndAlso CurrentProject.Name.StartsWith("OEM_") Then
                     str = Replace(str, "$$ProjectName$$", CurrentProject.Name.Substring(4), , , CompareMethod.Text)
                 Else
@@ -270,7 +270,7 @@ Namespace Business
 
             'First tests for document eForm data
             If str IsNot Nothing AndAlso str.IndexOf("$$document", 0, StringComparison.CurrentCultureIgnoreCase) > -1 AndAlso CurrentDocument IsNot Nothing Then
-                '20200910 Logic to eliminate duplicate subjects when appropriate (FB-1164)
+                'Logic to eliminate duplicate subjects when appropriate
                 Dim bSubjectSetByEformData As Boolean = False
                 CurrentDocument.EformData.Fill()
                 For Each e As EformData In CurrentDocument.EformData
@@ -303,7 +303,7 @@ Namespace Business
 
             'Then tests for file eForm data / extended properties
             If str IsNot Nothing AndAlso str.IndexOf("$$file", 0, StringComparison.CurrentCultureIgnoreCase) > -1 AndAlso CurrentFile IsNot Nothing Then
-                '20200910 Logic to eliminate duplicate subjects when appropriate (FB-1164)
+                'Logic to eliminate duplicate subjects when appropriate
                 Dim bSubjectSetByEformData As Boolean = False
                 CurrentFile.ExtraData.Fill()
                 For Each e As ExtraData In CurrentFile.ExtraData

@@ -1103,7 +1103,6 @@ Namespace Data
                     End Using
 
                     ' If any Revisions exist with the Document
-                    ' SB-78 1/20/2017
                     If documents IsNot Nothing Then
                         ' The collection is empty unless revisions were collected above, so this
                         ' loop then does nothing.
