@@ -166,26 +166,26 @@ Partial Public MustInherit Class BaseBusiness
 
                 ' Dividers are unioned by ID. When two groups share a divider the higher Access
                 ' wins, so Access 1 and Access 3 give 3.
-                For Each aspect As Divider In group.Dividers
-                    Dim foundGroup As Divider = appliedGroup.Dividers.FindDivider(aspect.ID)
-                    If foundGroup Is Nothing Then
-                        appliedGroup.Dividers.Add(aspect)
+                For Each divider As Divider In group.Dividers
+                    Dim found As Divider = appliedGroup.Dividers.FindDivider(divider.ID)
+                    If found Is Nothing Then
+                        appliedGroup.Dividers.Add(divider)
                     Else
-                        If foundGroup.Access < aspect.Access Then
-                            foundGroup.Access = aspect.Access
+                        If found.Access < divider.Access Then
+                            found.Access = divider.Access
                         End If
                     End If
                 Next
 
                 ' Separators follow the divider rule: added when missing, otherwise the higher
                 ' Access is kept.
-                For Each aspect As Separator In group.Separators
-                    Dim foundGroup As Separator = appliedGroup.Separators.FindSeparator(aspect.ID)
-                    If foundGroup Is Nothing Then
-                        appliedGroup.Separators.Add(aspect)
+                For Each separator As Separator In group.Separators
+                    Dim found As Separator = appliedGroup.Separators.FindSeparator(separator.ID)
+                    If found Is Nothing Then
+                        appliedGroup.Separators.Add(separator)
                     Else
-                        If foundGroup.Access < aspect.Access Then
-                            foundGroup.Access = aspect.Access
+                        If found.Access < separator.Access Then
+                            found.Access = separator.Access
                         End If
                     End If
                 Next
