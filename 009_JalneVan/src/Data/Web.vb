@@ -936,7 +936,7 @@ Namespace Data
 
             Try
                 businessObj = CType(documentSig.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
-                Dim pmBytes() As Byte = FBFunctions.Serialize(CType(documentSig, Object))
+                Dim pmBytes() As Byte = FBFunctions.Serialize(documentSig)
                 ' Code 18 matches the document signature codes used by GetCollection,
                 ' SaveObjectItem and DeleteObjectItem.
                 pmBytes = FbWebService.GetObjectData(18, byteOffset, byteCount, documentSig.DocumentID, pmBytes)
@@ -966,7 +966,7 @@ Namespace Data
 
             Try
                 businessObj = CType(eform.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
-                Dim pmBytes() As Byte = FBFunctions.Serialize(CType(eform, Object))
+                Dim pmBytes() As Byte = FBFunctions.Serialize(eform)
                 ' Code 20 matches the e-form collection, save and delete codes.
                 pmBytes = FbWebService.GetObjectData(20, byteOffset, byteCount, eform.EformID, pmBytes)
                 eform.BinaryData = pmBytes
@@ -995,7 +995,7 @@ Namespace Data
 
             Try
                 businessObj = CType(overlay.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
-                Dim pmBytes() As Byte = FBFunctions.Serialize(CType(overlay, Object))
+                Dim pmBytes() As Byte = FBFunctions.Serialize(overlay)
                 ' Code 29 matches the overlay collection, save and delete codes.
                 pmBytes = FbWebService.GetObjectData(29, byteOffset, byteCount, overlay.OverlayID, pmBytes)
                 overlay.BinaryData = pmBytes
@@ -1025,7 +1025,7 @@ Namespace Data
 
             Try
                 businessObj = CType(page.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
-                Dim pmBytes() As Byte = FBFunctions.Serialize(CType(page, Object))
+                Dim pmBytes() As Byte = FBFunctions.Serialize(page)
                 ' Code 116 matches the page collection, save and delete codes.
                 pmBytes = FbWebService.GetObjectData(116, byteOffset, byteCount, page.PageID, pmBytes)
                 page.BinaryData = pmBytes
@@ -1054,7 +1054,7 @@ Namespace Data
 
             Try
                 businessObj = CType(stamp.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
-                Dim pmBytes() As Byte = FBFunctions.Serialize(CType(stamp, Object))
+                Dim pmBytes() As Byte = FBFunctions.Serialize(stamp)
                 ' Code 37 matches the stamp collection, save and delete codes.
                 pmBytes = FbWebService.GetObjectData(37, byteOffset, byteCount, stamp.StampID, pmBytes)
                 stamp.BinaryData = pmBytes
@@ -1082,7 +1082,7 @@ Namespace Data
 
             Try
                 businessObj = CType(template.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
-                Dim pmBytes() As Byte = FBFunctions.Serialize(CType(template, Object))
+                Dim pmBytes() As Byte = FBFunctions.Serialize(template)
                 ' Code 137 matches the template collection, save and delete codes.
                 pmBytes = FbWebService.GetObjectData(137, byteOffset, byteCount, template.TemplateID, pmBytes)
                 ' The bytes are stored on the template's map document, not on the template.
@@ -1195,13 +1195,13 @@ Namespace Data
         ''' also used by SaveObjectItem_Annotation and DeleteObjectItem_Annotation.
         ''' </summary>
         Public Overrides Function GetCollection_Annotations(annotations As AnnotationCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(annotations.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(annotations.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(39, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_AnonVisits(AnonVisits As AnonVisitCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(AnonVisits.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(AnonVisits.Filter)
             ' Code 204 is shared with the AnonVisit save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(204, byteArray)
             Return dSet
@@ -1209,14 +1209,14 @@ Namespace Data
 
 
         Public Overrides Function GetCollection_AnonVisitStatus(AnonVisitStatus As AnonVisitStatusCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(AnonVisitStatus.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(AnonVisitStatus.Filter)
             ' Code 206 is shared with the AnonVisitStatus save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(206, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_AnonFormHist(AnonFormHist As AnonFormHistCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(AnonFormHist.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(AnonFormHist.Filter)
             ' Code 208 is shared with the AnonFormHist save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(208, byteArray)
             Return dSet
@@ -1224,62 +1224,62 @@ Namespace Data
 
 
         Public Overrides Function GetCollection_AnonFormHistStatus(AnonFormHistStatus As AnonFormHistStatusCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(AnonFormHistStatus.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(AnonFormHistStatus.Filter)
             ' Code 210 is shared with the AnonFormHistStatus save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(210, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_AnonFormData(AnonFormData As AnonFormDataCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(AnonFormData.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(AnonFormData.Filter)
             ' Code 226 is shared with the AnonFormData save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(226, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_AnonResetPasswordToken(AnonResetPasswordToken As AnonResetPasswordTokenCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(AnonResetPasswordToken.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(AnonResetPasswordToken.Filter)
             ' Code 212 is shared with the AnonResetPasswordToken save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(212, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Archives(archives As ArchiveCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(archives.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(archives.Filter)
             ' Code 7 is shared with the Archive save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(7, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Audits(audits As AuditCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(audits.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(audits.Filter)
             ' Code 8 is shared with SaveObjectItem_Audit.
             Dim dSet As DataSet = FbWebService.GetCollection(8, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_AutomationEvents(automationEvents As AutomationEventCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(automationEvents.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(automationEvents.Filter)
             ' Code 133 is shared with the AutomationEvent save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(133, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Batches(batches As BatchCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(batches.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(batches.Filter)
             ' Code 9 is shared with the Batch save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(9, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Boxes(boxes As BoxCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(boxes.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(boxes.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(10, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_CARs(cars As CARCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(cars.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(cars.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(11, byteArray)
             Return dSet
         End Function
@@ -1291,64 +1291,64 @@ Namespace Data
         ''' <returns>A dataset containing is the result of the function call.</returns>
         ''' <remarks></remarks>
         Public Overrides Function GetCollection_ChecklistDefs(checklistDef As ChecklistDefCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(checklistDef.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(checklistDef.Filter)
             ' Code 25 is shared with the ChecklistDef save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(25, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_ChecklistItems(checklists As ChecklistItemCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(checklists.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(checklists.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(12, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Checkouts(checkouts As CheckoutCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(checkouts.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(checkouts.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(13, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Dashboards(dashboards As DashboardCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(dashboards.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(dashboards.Filter)
             ' Code 145 is shared with the Dashboard save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(145, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_DataTypes(datatypes As DataTypeCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(datatypes.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(datatypes.Filter)
             ' Code 256 is shared with the DataType save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(256, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_DevKeyMonitoring(devKeyMonitoring As DevKeyMonitoringCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(devKeyMonitoring.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(devKeyMonitoring.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(192, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_DevKeys(devKeys As DevKeyCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(devKeys.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(devKeys.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(190, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Dividers(dividers As DividerCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(dividers.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(dividers.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(14, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_DocLocations(docLocations As DocLocationCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(docLocations.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(docLocations.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(15, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Documents(documents As DocumentCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(documents.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(documents.Filter)
             ' Code 6 is also used by SaveBinaryData, SaveObjectItem_Document and
             ' DeleteObjectItem_Document.
             Dim dSet As DataSet = FbWebService.GetCollection(6, byteArray)
@@ -1356,25 +1356,25 @@ Namespace Data
         End Function
 
         Public Overrides Function GetCollection_DocumentComments(documentComments As DocumentCommentCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(documentComments.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(documentComments.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(200, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_DocumentRels(documentRels As DocumentRelCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(documentRels.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(documentRels.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(16, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_DocumentSecs(documentSecs As DocumentSecCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(documentSecs.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(documentSecs.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(17, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_SubDividers(subDividers As SubDividerCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(subDividers.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(subDividers.Filter)
             ' Code 188 is shared with the SubDivider save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(188, byteArray)
             Return dSet
@@ -1382,149 +1382,149 @@ Namespace Data
 
 
         Public Overrides Function GetCollection_DocumentSigs(documentSigs As DocumentSigCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(documentSigs.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(documentSigs.Filter)
             ' Code 18 is also used by GetBinaryData for signatures.
             Dim dSet As DataSet = FbWebService.GetCollection(18, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Eforms(eforms As EformCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(eforms.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(eforms.Filter)
             ' Code 20 is also used by GetBinaryData for e-forms.
             Dim dSet As DataSet = FbWebService.GetCollection(20, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_EformData(eformData As EformDataCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(eformData.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(eformData.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(21, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_EformDetails(eFormDetails As EformDetailCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(eFormDetails.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(eFormDetails.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(22, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_EformGroups(eformGroups As EFormGroupCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(eformGroups.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(eformGroups.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(96, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FormCategories(formCategories As FormCategoryCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(formCategories.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(formCategories.Filter)
             ' Code 268 is shared with the FormCategory save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(268, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_EformProcesses(eformProcesses As EformProcessCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(eformProcesses.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(eformProcesses.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(92, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_EformProcessSteps(eformProcessSteps As EformProcessStepCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(eformProcessSteps.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(eformProcessSteps.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(94, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_ExtendedProperties(extendedProperties As ExtendedPropertyCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(extendedProperties.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(extendedProperties.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(40, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_ExtraDatas(extraDatas As ExtraDataCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(extraDatas.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(extraDatas.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(23, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FBSamlConfigurationCollection(FBSamlConfig As FBSamlConfigurationCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(DirectCast(FBSamlConfig.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(FBSamlConfig.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(196, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Fields(fields As FieldCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(fields.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(fields.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(24, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Files(files As FileCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(files.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(files.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(5, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FileComments(fileComments As FileCommentCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(fileComments.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(fileComments.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(202, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FileLabels(fileLabels As FileLabelCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(fileLabels.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(fileLabels.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(26, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FileRelations(fileRelations As FileRelationCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(fileRelations.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(fileRelations.Filter)
             ' Code 175 is shared with the FileRelation save and delete.
             Dim dSet As DataSet = FbWebService.GetCollection(175, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FileSecurities(fileSecurities As FileSecurityCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(fileSecurities.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(fileSecurities.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(98, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FieldSecurities(fieldSecurities As FieldSecurityCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(fieldSecurities.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(fieldSecurities.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(100, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FormTokens(formTokens As FormTokenCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(formTokens.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(formTokens.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(143, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_SecurityHeaders(securityHeaders As SecurityHeaderCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(securityHeaders.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(securityHeaders.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(197, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FormsReportStructures(formsReportStructures As FormsReportStructureCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(formsReportStructures.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(formsReportStructures.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(180, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FormsReportStructureItems(formsReportStructureItems As FormsReportStructureItemCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(formsReportStructureItems.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(formsReportStructureItems.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(182, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FormsReportStructureConfigs(formsReportStructureConfigs As FormsReportStructureConfigCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(formsReportStructureConfigs.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(formsReportStructureConfigs.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(184, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Groups(groups As GroupCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(groups.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(groups.Filter)
             ' Code 3 here is an object type code. It is separate from the SyncCollection code 3
             ' used in SyncCollection_Groups.
             Dim dSet As DataSet = FbWebService.GetCollection(3, byteArray)
@@ -1532,203 +1532,203 @@ Namespace Data
         End Function
 
         Public Overrides Function GetCollection_Integration(integrations As IntegrationCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(integrations.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(integrations.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(153, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_IntegrationParam(integrationParams As IntegrationParamCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(integrationParams.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(integrationParams.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(157, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_IntegrationResource(integrationResources As IntegrationResourceCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(integrationResources.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(integrationResources.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(155, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Labels(labels As LabelCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(labels.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(labels.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(27, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Monitors(monitors As MonitorCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(monitors.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(monitors.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(28, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Overlays(overlays As OverlayCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(overlays.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(overlays.Filter)
             ' Code 29 is also used by GetBinaryData for overlays.
             Dim dSet As DataSet = FbWebService.GetCollection(29, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Pages(pages As PageCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(pages.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(pages.Filter)
             ' Code 116 is also used by GetBinaryData for pages.
             Dim dSet As DataSet = FbWebService.GetCollection(116, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Passwords(passwords As PasswordCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(passwords.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(passwords.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(30, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Plugins(plugins As PluginCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(plugins.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(plugins.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(84, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_ProcessRouteRevisions(processRouteRevisions As ProcessRouteRevisionCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(processRouteRevisions.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(processRouteRevisions.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(124, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Projects(projects As ProjectCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(projects.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(projects.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(2, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Policy(policies As PolicyCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(policies.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(policies.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(165, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_PolicyRule(policyRules As PolicyRuleCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(policyRules.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(policyRules.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(167, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Record(records As RecordCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(records.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(records.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(169, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_RecordNotification(recordNotifications As RecordNotificationCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(recordNotifications.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(recordNotifications.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(171, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Reasons(reasons As ReasonCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(reasons.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(reasons.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(31, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_RecycleBin(recycleBin As RecycleBin) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(recycleBin.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(recycleBin.Filter)
             ' Takes the RecycleBin object itself. Only its Filter is sent.
             Dim dSet As DataSet = FbWebService.GetCollection(130, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Reports(reports As ReportCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(reports.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(reports.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(86, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_ReportParms(reportParms As ReportParmCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(reportParms.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(reportParms.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(88, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_ReportSorts(reportSorts As ReportSortCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(reportSorts.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(reportSorts.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(102, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Requests(requests As RequestCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(requests.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(requests.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(32, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Routes(routes As RouteCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(routes.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(routes.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(33, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Routesteps(routeSteps As RouteStepCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(routeSteps.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(routeSteps.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(34, byteArray)
             Return dSet
         End Function
 
 
         Public Overrides Function GetCollection_RoutePaths(routePaths As RoutePathCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(routePaths.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(routePaths.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(135, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_RouteStepChecklist(routeStepChecklist As RouteStepChecklistCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(routeStepChecklist.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(routeStepChecklist.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(118, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_RoutestepTasks(routeStepTasks As RouteStepTaskCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(routeStepTasks.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(routeStepTasks.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(35, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_RoutedItems(routedItems As RoutedItemCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(routedItems.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(routedItems.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(38, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Scopes(scopes As ScopeCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(scopes.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(scopes.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(120, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_SearchPortalAccessCodes(searchPortalAccessCodes As SearchPortalAccessCodeCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(searchPortalAccessCodes.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(searchPortalAccessCodes.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(149, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_SearchPortalFields(searchPortalFields As SearchPortalFieldCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(searchPortalFields.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(searchPortalFields.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(147, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Separators(separators As SeparatorCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(separators.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(separators.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(36, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_ServerGroups(serverGroups As ServerGroupCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(serverGroups.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(serverGroups.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(131, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Servers(servers As ServerCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(servers.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(servers.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(41, byteArray)
             Return dSet
         End Function
@@ -1769,7 +1769,7 @@ Namespace Data
                 ' and traffic headers from InitVariables.
                 OperationContext.Current.OutgoingMessageProperties(HttpRequestMessageProperty.Name) = _request
 
-                Dim byteArray() As Byte = FBFunctions.Serialize(CType(settings.Filter, Object))
+                Dim byteArray() As Byte = FBFunctions.Serialize(settings.Filter)
                 ' The call must stay inside the Using block. Once the scope ends, the properties
                 ' set above no longer apply.
                 Dim dSet As DataSet = FbWebService.GetCollection(42, byteArray)
@@ -1778,92 +1778,92 @@ Namespace Data
         End Function
 
         Public Overrides Function GetCollection_Stamps(stamps As StampCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(stamps.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(stamps.Filter)
             ' Code 37 is also used by GetBinaryData for stamps.
             Dim dSet As DataSet = FbWebService.GetCollection(37, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Users(users As UserCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(users.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(users.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(4, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Vendors(vendors As VendorCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(vendors.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(vendors.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(90, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_VisualReports(visualReports As VisualReportCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(visualReports.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(visualReports.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(177, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Widgets(widgets As WidgetCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(widgets.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(widgets.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(122, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Words(words As WordCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(words.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(words.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(110, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_RoutestepFieldUpdates(routeStepFieldUpdates As RouteStepFieldUpdateCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(routeStepFieldUpdates.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(routeStepFieldUpdates.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(108, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_ScheduledJobs(scheduledJobs As ScheduledJobCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(scheduledJobs.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(scheduledJobs.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(126, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_ScheduledJobExecs(scheduledJobExecs As ScheduledJobExecCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(scheduledJobExecs.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(scheduledJobExecs.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(128, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_Templates(templates As TemplateCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(templates.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(templates.Filter)
             ' Code 137 is also used by GetBinaryData for templates.
             Dim dSet As DataSet = FbWebService.GetCollection(137, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_FBRegexPatterns(regexPatterns As FBRegexPatternCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(regexPatterns.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(regexPatterns.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(139, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_UserGridSettings(oUserGridSettings As UserGridSettingsCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(oUserGridSettings.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(oUserGridSettings.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(142, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_UserSettings(oUserSettings As UserSettingsCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(oUserSettings.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(oUserSettings.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(152, byteArray)
             Return dSet
         End Function
 
         Public Overrides Function GetCollection_ExternalDocuments(externalDocuments As ExternalDocumentsCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(externalDocuments.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(externalDocuments.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(216, byteArray)
             Return dSet
         End Function
         Public Overrides Function GetCollection_IPAddressRange(ipaddressranges As IPAddressRangeCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(ipaddressranges.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(ipaddressranges.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(214, byteArray)
             Return dSet
         End Function
@@ -3254,9 +3254,9 @@ Namespace Data
 
             Dim byteData() As Byte
 
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(user, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(user)
 
             ' Code 0 pairs a FileCollection with a User.
             Dim ret As Boolean = FbWebService.SyncCollection(0, byteData, ByteData1)
@@ -3303,9 +3303,9 @@ Namespace Data
 
             Dim byteData() As Byte
 
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(user, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(user)
 
             ' Code 23 pairs a SubDividerCollection with a User.
             Dim ret As Boolean = FbWebService.SyncCollection(23, byteData, ByteData1)
@@ -3350,9 +3350,9 @@ Namespace Data
             End If
 
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(project, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(project)
             ' The parent picks the code. A GroupCollection uses 3 with a Project, 2 with a User,
             ' and 13 with a Report.
             Dim ret As Boolean = FbWebService.SyncCollection(3, byteData, ByteData1)
@@ -3394,9 +3394,9 @@ Namespace Data
             End If
 
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(user, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(user)
             Dim ret As Boolean = FbWebService.SyncCollection(2, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
@@ -3429,9 +3429,9 @@ Namespace Data
             End If
 
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(plugin, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(plugin)
             ' Code 11 pairs a SyncPluginGroupCollection with a Plugin. Its items must be Group
             ' objects for the loop below.
             Dim ret As Boolean = FbWebService.SyncCollection(11, byteData, ByteData1)
@@ -3467,9 +3467,9 @@ Namespace Data
             End If
 
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(widget, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(widget)
             ' Code 19 pairs a SyncWidgetGroupCollection with a Widget.
             Dim ret As Boolean = FbWebService.SyncCollection(19, byteData, ByteData1)
             If ret = True Then
@@ -3509,9 +3509,9 @@ Namespace Data
                 If total = 0 Then Return True
             End If
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(group, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(group)
             ' Code 5 pairs a ProjectCollection with a Group.
             Dim ret As Boolean = FbWebService.SyncCollection(5, byteData, ByteData1)
             If ret = True Then
@@ -3550,9 +3550,9 @@ Namespace Data
                 If total = 0 Then Return True
             End If
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(group, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(group)
             ' Code 4 pairs a UserCollection with a Group.
             Dim ret As Boolean = FbWebService.SyncCollection(4, byteData, ByteData1)
             If ret = True Then
@@ -3591,9 +3591,9 @@ Namespace Data
                 If total = 0 Then Return True
             End If
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(eform, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(eform)
             ' Code 21 pairs a FormCategoryCollection with an Eform.
             Dim ret As Boolean = FbWebService.SyncCollection(21, byteData, ByteData1)
             If ret = True Then
@@ -3632,9 +3632,9 @@ Namespace Data
                 If total = 0 Then Return True
             End If
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(formCategory, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(formCategory)
             ' Code 22 pairs an EformCollection with a FormCategory.
             Dim ret As Boolean = FbWebService.SyncCollection(22, byteData, ByteData1)
             If ret = True Then
@@ -3675,9 +3675,9 @@ Namespace Data
             End If
             Dim byteData() As Byte
 
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(document, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(document)
             ' Code 8 pairs an EformDataCollection with a Document.
             Dim ret As Boolean = FbWebService.SyncCollection(8, byteData, ByteData1)
             If ret = True Then
@@ -3717,9 +3717,9 @@ Namespace Data
             End If
             Dim byteData() As Byte
 
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(document, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(document)
             ' Code 7 pairs an EformDetailCollection with a Document.
             Dim ret As Boolean = FbWebService.SyncCollection(7, byteData, ByteData1)
             If ret = True Then
@@ -3760,9 +3760,9 @@ Namespace Data
             End If
             Dim byteData() As Byte
 
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(document, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(document)
             ' Code 15 pairs a WordCollection with a Document.
             Dim ret As Boolean = FbWebService.SyncCollection(15, byteData, ByteData1)
             If ret = True Then
@@ -3803,9 +3803,9 @@ Namespace Data
                 If total = 0 Then Return True
             End If
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(group, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(group)
             ' Code 9 pairs a SyncGroupDividerCollection with a Group. Its items must be Divider
             ' objects for the loop below.
             Dim ret As Boolean = FbWebService.SyncCollection(9, byteData, ByteData1)
@@ -3846,9 +3846,9 @@ Namespace Data
                 If total = 0 Then Return True
             End If
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(group, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(group)
             ' Code 10 pairs a SyncGroupSeparatorCollection with a Group.
             Dim ret As Boolean = FbWebService.SyncCollection(10, byteData, ByteData1)
             If ret = True Then
@@ -3887,9 +3887,9 @@ Namespace Data
                 If total = 0 Then Return True
             End If
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(serverGroups, Object))
+            byteData = FBFunctions.Serialize(serverGroups)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(server, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(server)
             ' Code 17 pairs a ServerGroupCollection with a Server.
             Dim ret As Boolean = FbWebService.SyncCollection(17, byteData, ByteData1)
             If ret = True Then
@@ -3928,9 +3928,9 @@ Namespace Data
                 If total = 0 Then Return True
             End If
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(servers, Object))
+            byteData = FBFunctions.Serialize(servers)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(serverGroup, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(serverGroup)
             ' Code 18 pairs a ServerCollection with a ServerGroup.
             Dim ret As Boolean = FbWebService.SyncCollection(18, byteData, ByteData1)
             If ret = True Then
@@ -3972,9 +3972,9 @@ Namespace Data
             End If
 
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(eform, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(eform)
             ' Code 12 pairs an EFormGroupCollection with an Eform. Its items must be EformGroup
             ' objects for the loop below.
             Dim ret As Boolean = FbWebService.SyncCollection(12, byteData, ByteData1)
@@ -4015,9 +4015,9 @@ Namespace Data
                 If total = 0 Then Return True
             End If
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(report, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(report)
             ' Code 13 pairs a GroupCollection with a Report.
             Dim ret As Boolean = FbWebService.SyncCollection(13, byteData, ByteData1)
             If ret = True Then
@@ -4060,9 +4060,9 @@ Namespace Data
             End If
 
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(routedItem, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(routedItem)
             ' Code 16 pairs RouteStepChecklistCompletes with a RoutedItem.
             Dim ret As Boolean = FbWebService.SyncCollection(16, byteData, ByteData1)
             If ret = True Then
@@ -4104,9 +4104,9 @@ Namespace Data
                 If total = 0 Then Return True
             End If
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(collection, Object))
+            byteData = FBFunctions.Serialize(collection)
 
-            Dim ByteData1() As Byte = FBFunctions.Serialize(CType(fileRelation, Object))
+            Dim ByteData1() As Byte = FBFunctions.Serialize(fileRelation)
             ' Code 20 pairs a SyncFileRelationGroupCollection with a FileRelation.
             Dim ret As Boolean = FbWebService.SyncCollection(20, byteData, ByteData1)
             If ret = True Then
@@ -4290,7 +4290,7 @@ Namespace Data
         Public Sub Html2Eform(data As FBFunctions.HTML2EformData) Implements IHtml2Eform.Html2Eform
 
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(data, Object))
+            byteData = FBFunctions.Serialize(data)
             FbWebService.HTML2EFORM(byteData)
 
         End Sub
@@ -4377,7 +4377,7 @@ Namespace Data
         ''' <returns>A DataSet containing the filtered data for the FileCopyRelationship collection passed in.</returns>
         ''' <remarks></remarks>
         Public Overrides Function GetCollection_FileCopyRelationship(fileCopyRelations As JalneVan.FileCopyRelationshipCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(fileCopyRelations.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(fileCopyRelations.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(220, byteArray)
             Return dSet
         End Function
@@ -4414,7 +4414,7 @@ Namespace Data
         ''' <returns>A DataSet containing the filtered data for the FileCopyRelationshipMatch collection passed in.</returns>
         ''' <remarks></remarks>
         Public Overrides Function GetCollection_FileCopyRelationshipMatch(fileCopyRelationshipMatch As JalneVan.FileCopyRelationshipMatchCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(fileCopyRelationshipMatch.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(fileCopyRelationshipMatch.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(222, byteArray)
             Return dSet
         End Function
@@ -4451,7 +4451,7 @@ Namespace Data
         ''' <returns>A DataSet containing the filtered data for the FileCopyRelationshipMapping collection passed in.</returns>
         ''' <remarks></remarks>
         Public Overrides Function GetCollection_FileCopyRelationshipMapping(fileCopyRelationshipMapping As JalneVan.FileCopyRelationshipMappingCollection) As DataSet
-            Dim byteArray() As Byte = FBFunctions.Serialize(CType(fileCopyRelationshipMapping.Filter, Object))
+            Dim byteArray() As Byte = FBFunctions.Serialize(fileCopyRelationshipMapping.Filter)
             Dim dSet As DataSet = FbWebService.GetCollection(224, byteArray)
             Return dSet
         End Function
