@@ -838,8 +838,7 @@ Namespace Data
                 ' Sends this chunk for the document's OriginID at byteOffset and returns the
                 ' server's Long unchanged. Code 6 is the same code used for documents by
                 ' GetCollection, SaveObjectItem and DeleteObjectItem.
-                Dim ret As Long = FbWebService.SaveObjectData(6, document.OriginID(), bytes, byteOffset)
-                Return ret
+                Return FbWebService.SaveObjectData(6, document.OriginID(), bytes, byteOffset)
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Document_Load_Error, ex, businessObj)
             End Try
@@ -1196,92 +1195,79 @@ Namespace Data
         ''' </summary>
         Public Overrides Function GetCollection_Annotations(annotations As AnnotationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(annotations.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(39, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(39, byteArray)
         End Function
 
         Public Overrides Function GetCollection_AnonVisits(AnonVisits As AnonVisitCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonVisits.Filter)
             ' Code 204 is shared with the AnonVisit save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(204, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(204, byteArray)
         End Function
 
 
         Public Overrides Function GetCollection_AnonVisitStatus(AnonVisitStatus As AnonVisitStatusCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonVisitStatus.Filter)
             ' Code 206 is shared with the AnonVisitStatus save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(206, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(206, byteArray)
         End Function
 
         Public Overrides Function GetCollection_AnonFormHist(AnonFormHist As AnonFormHistCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonFormHist.Filter)
             ' Code 208 is shared with the AnonFormHist save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(208, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(208, byteArray)
         End Function
 
 
         Public Overrides Function GetCollection_AnonFormHistStatus(AnonFormHistStatus As AnonFormHistStatusCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonFormHistStatus.Filter)
             ' Code 210 is shared with the AnonFormHistStatus save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(210, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(210, byteArray)
         End Function
 
         Public Overrides Function GetCollection_AnonFormData(AnonFormData As AnonFormDataCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonFormData.Filter)
             ' Code 226 is shared with the AnonFormData save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(226, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(226, byteArray)
         End Function
 
         Public Overrides Function GetCollection_AnonResetPasswordToken(AnonResetPasswordToken As AnonResetPasswordTokenCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonResetPasswordToken.Filter)
             ' Code 212 is shared with the AnonResetPasswordToken save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(212, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(212, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Archives(archives As ArchiveCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(archives.Filter)
             ' Code 7 is shared with the Archive save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(7, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(7, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Audits(audits As AuditCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(audits.Filter)
             ' Code 8 is shared with SaveObjectItem_Audit.
-            Dim dSet As DataSet = FbWebService.GetCollection(8, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(8, byteArray)
         End Function
 
         Public Overrides Function GetCollection_AutomationEvents(automationEvents As AutomationEventCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(automationEvents.Filter)
             ' Code 133 is shared with the AutomationEvent save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(133, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(133, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Batches(batches As BatchCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(batches.Filter)
             ' Code 9 is shared with the Batch save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(9, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(9, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Boxes(boxes As BoxCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(boxes.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(10, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(10, byteArray)
         End Function
 
         Public Overrides Function GetCollection_CARs(cars As CARCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(cars.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(11, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(11, byteArray)
         End Function
 
         ''' <summary>
@@ -1293,444 +1279,373 @@ Namespace Data
         Public Overrides Function GetCollection_ChecklistDefs(checklistDef As ChecklistDefCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(checklistDef.Filter)
             ' Code 25 is shared with the ChecklistDef save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(25, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(25, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ChecklistItems(checklists As ChecklistItemCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(checklists.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(12, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(12, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Checkouts(checkouts As CheckoutCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(checkouts.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(13, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(13, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Dashboards(dashboards As DashboardCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(dashboards.Filter)
             ' Code 145 is shared with the Dashboard save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(145, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(145, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DataTypes(datatypes As DataTypeCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(datatypes.Filter)
             ' Code 256 is shared with the DataType save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(256, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(256, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DevKeyMonitoring(devKeyMonitoring As DevKeyMonitoringCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(devKeyMonitoring.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(192, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(192, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DevKeys(devKeys As DevKeyCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(devKeys.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(190, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(190, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Dividers(dividers As DividerCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(dividers.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(14, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(14, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DocLocations(docLocations As DocLocationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(docLocations.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(15, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(15, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Documents(documents As DocumentCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(documents.Filter)
             ' Code 6 is also used by SaveBinaryData, SaveObjectItem_Document and
             ' DeleteObjectItem_Document.
-            Dim dSet As DataSet = FbWebService.GetCollection(6, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(6, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DocumentComments(documentComments As DocumentCommentCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(documentComments.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(200, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(200, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DocumentRels(documentRels As DocumentRelCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(documentRels.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(16, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(16, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DocumentSecs(documentSecs As DocumentSecCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(documentSecs.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(17, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(17, byteArray)
         End Function
 
         Public Overrides Function GetCollection_SubDividers(subDividers As SubDividerCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(subDividers.Filter)
             ' Code 188 is shared with the SubDivider save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(188, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(188, byteArray)
         End Function
 
 
         Public Overrides Function GetCollection_DocumentSigs(documentSigs As DocumentSigCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(documentSigs.Filter)
             ' Code 18 is also used by GetBinaryData for signatures.
-            Dim dSet As DataSet = FbWebService.GetCollection(18, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(18, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Eforms(eforms As EformCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eforms.Filter)
             ' Code 20 is also used by GetBinaryData for e-forms.
-            Dim dSet As DataSet = FbWebService.GetCollection(20, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(20, byteArray)
         End Function
 
         Public Overrides Function GetCollection_EformData(eformData As EformDataCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eformData.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(21, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(21, byteArray)
         End Function
 
         Public Overrides Function GetCollection_EformDetails(eFormDetails As EformDetailCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eFormDetails.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(22, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(22, byteArray)
         End Function
 
         Public Overrides Function GetCollection_EformGroups(eformGroups As EFormGroupCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eformGroups.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(96, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(96, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FormCategories(formCategories As FormCategoryCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(formCategories.Filter)
             ' Code 268 is shared with the FormCategory save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(268, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(268, byteArray)
         End Function
 
         Public Overrides Function GetCollection_EformProcesses(eformProcesses As EformProcessCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eformProcesses.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(92, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(92, byteArray)
         End Function
 
         Public Overrides Function GetCollection_EformProcessSteps(eformProcessSteps As EformProcessStepCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eformProcessSteps.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(94, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(94, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ExtendedProperties(extendedProperties As ExtendedPropertyCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(extendedProperties.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(40, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(40, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ExtraDatas(extraDatas As ExtraDataCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(extraDatas.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(23, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(23, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FBSamlConfigurationCollection(FBSamlConfig As FBSamlConfigurationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(FBSamlConfig.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(196, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(196, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Fields(fields As FieldCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fields.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(24, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(24, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Files(files As FileCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(files.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(5, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(5, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FileComments(fileComments As FileCommentCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileComments.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(202, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(202, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FileLabels(fileLabels As FileLabelCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileLabels.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(26, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(26, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FileRelations(fileRelations As FileRelationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileRelations.Filter)
             ' Code 175 is shared with the FileRelation save and delete.
-            Dim dSet As DataSet = FbWebService.GetCollection(175, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(175, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FileSecurities(fileSecurities As FileSecurityCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileSecurities.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(98, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(98, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FieldSecurities(fieldSecurities As FieldSecurityCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fieldSecurities.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(100, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(100, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FormTokens(formTokens As FormTokenCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(formTokens.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(143, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(143, byteArray)
         End Function
 
         Public Overrides Function GetCollection_SecurityHeaders(securityHeaders As SecurityHeaderCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(securityHeaders.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(197, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(197, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FormsReportStructures(formsReportStructures As FormsReportStructureCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(formsReportStructures.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(180, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(180, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FormsReportStructureItems(formsReportStructureItems As FormsReportStructureItemCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(formsReportStructureItems.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(182, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(182, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FormsReportStructureConfigs(formsReportStructureConfigs As FormsReportStructureConfigCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(formsReportStructureConfigs.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(184, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(184, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Groups(groups As GroupCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(groups.Filter)
             ' Code 3 here is an object type code. It is separate from the SyncCollection code 3
             ' used in SyncCollection_Groups.
-            Dim dSet As DataSet = FbWebService.GetCollection(3, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(3, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Integration(integrations As IntegrationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(integrations.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(153, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(153, byteArray)
         End Function
 
         Public Overrides Function GetCollection_IntegrationParam(integrationParams As IntegrationParamCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(integrationParams.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(157, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(157, byteArray)
         End Function
 
         Public Overrides Function GetCollection_IntegrationResource(integrationResources As IntegrationResourceCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(integrationResources.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(155, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(155, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Labels(labels As LabelCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(labels.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(27, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(27, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Monitors(monitors As MonitorCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(monitors.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(28, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(28, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Overlays(overlays As OverlayCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(overlays.Filter)
             ' Code 29 is also used by GetBinaryData for overlays.
-            Dim dSet As DataSet = FbWebService.GetCollection(29, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(29, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Pages(pages As PageCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(pages.Filter)
             ' Code 116 is also used by GetBinaryData for pages.
-            Dim dSet As DataSet = FbWebService.GetCollection(116, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(116, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Passwords(passwords As PasswordCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(passwords.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(30, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(30, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Plugins(plugins As PluginCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(plugins.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(84, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(84, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ProcessRouteRevisions(processRouteRevisions As ProcessRouteRevisionCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(processRouteRevisions.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(124, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(124, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Projects(projects As ProjectCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(projects.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(2, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(2, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Policy(policies As PolicyCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(policies.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(165, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(165, byteArray)
         End Function
 
         Public Overrides Function GetCollection_PolicyRule(policyRules As PolicyRuleCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(policyRules.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(167, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(167, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Record(records As RecordCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(records.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(169, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(169, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RecordNotification(recordNotifications As RecordNotificationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(recordNotifications.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(171, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(171, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Reasons(reasons As ReasonCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(reasons.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(31, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(31, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RecycleBin(recycleBin As RecycleBin) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(recycleBin.Filter)
             ' Takes the RecycleBin object itself. Only its Filter is sent.
-            Dim dSet As DataSet = FbWebService.GetCollection(130, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(130, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Reports(reports As ReportCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(reports.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(86, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(86, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ReportParms(reportParms As ReportParmCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(reportParms.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(88, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(88, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ReportSorts(reportSorts As ReportSortCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(reportSorts.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(102, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(102, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Requests(requests As RequestCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(requests.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(32, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(32, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Routes(routes As RouteCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routes.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(33, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(33, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Routesteps(routeSteps As RouteStepCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routeSteps.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(34, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(34, byteArray)
         End Function
 
 
         Public Overrides Function GetCollection_RoutePaths(routePaths As RoutePathCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routePaths.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(135, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(135, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RouteStepChecklist(routeStepChecklist As RouteStepChecklistCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routeStepChecklist.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(118, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(118, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RoutestepTasks(routeStepTasks As RouteStepTaskCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routeStepTasks.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(35, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(35, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RoutedItems(routedItems As RoutedItemCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routedItems.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(38, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(38, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Scopes(scopes As ScopeCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(scopes.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(120, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(120, byteArray)
         End Function
 
         Public Overrides Function GetCollection_SearchPortalAccessCodes(searchPortalAccessCodes As SearchPortalAccessCodeCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(searchPortalAccessCodes.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(149, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(149, byteArray)
         End Function
 
         Public Overrides Function GetCollection_SearchPortalFields(searchPortalFields As SearchPortalFieldCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(searchPortalFields.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(147, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(147, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Separators(separators As SeparatorCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(separators.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(36, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(36, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ServerGroups(serverGroups As ServerGroupCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(serverGroups.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(131, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(131, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Servers(servers As ServerCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(servers.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(41, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(41, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Settings(settings As SettingCollection) As DataSet
@@ -1772,100 +1687,84 @@ Namespace Data
                 Dim byteArray() As Byte = FBFunctions.Serialize(settings.Filter)
                 ' The call must stay inside the Using block. Once the scope ends, the properties
                 ' set above no longer apply.
-                Dim dSet As DataSet = FbWebService.GetCollection(42, byteArray)
-                Return dSet
+                Return FbWebService.GetCollection(42, byteArray)
             End Using
         End Function
 
         Public Overrides Function GetCollection_Stamps(stamps As StampCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(stamps.Filter)
             ' Code 37 is also used by GetBinaryData for stamps.
-            Dim dSet As DataSet = FbWebService.GetCollection(37, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(37, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Users(users As UserCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(users.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(4, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(4, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Vendors(vendors As VendorCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(vendors.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(90, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(90, byteArray)
         End Function
 
         Public Overrides Function GetCollection_VisualReports(visualReports As VisualReportCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(visualReports.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(177, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(177, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Widgets(widgets As WidgetCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(widgets.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(122, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(122, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Words(words As WordCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(words.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(110, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(110, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RoutestepFieldUpdates(routeStepFieldUpdates As RouteStepFieldUpdateCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routeStepFieldUpdates.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(108, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(108, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ScheduledJobs(scheduledJobs As ScheduledJobCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(scheduledJobs.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(126, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(126, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ScheduledJobExecs(scheduledJobExecs As ScheduledJobExecCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(scheduledJobExecs.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(128, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(128, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Templates(templates As TemplateCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(templates.Filter)
             ' Code 137 is also used by GetBinaryData for templates.
-            Dim dSet As DataSet = FbWebService.GetCollection(137, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(137, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FBRegexPatterns(regexPatterns As FBRegexPatternCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(regexPatterns.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(139, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(139, byteArray)
         End Function
 
         Public Overrides Function GetCollection_UserGridSettings(oUserGridSettings As UserGridSettingsCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(oUserGridSettings.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(142, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(142, byteArray)
         End Function
 
         Public Overrides Function GetCollection_UserSettings(oUserSettings As UserSettingsCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(oUserSettings.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(152, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(152, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ExternalDocuments(externalDocuments As ExternalDocumentsCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(externalDocuments.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(216, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(216, byteArray)
         End Function
         Public Overrides Function GetCollection_IPAddressRange(ipaddressranges As IPAddressRangeCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(ipaddressranges.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(214, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(214, byteArray)
         End Function
 
 #End Region
@@ -1879,141 +1778,121 @@ Namespace Data
         Public Overrides Function SaveObjectItem_Annotation(annotation As Annotation) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(annotation)
-            Dim ret As Long = FbWebService.SaveObjectItem(39, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(39, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AnonVisit(AnonVisit As JalneVan.AnonVisit) As String
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonVisit)
-            Dim ret As String = CStr(FbWebService.SaveObjectItem(204, byteData))
-            Return ret
+            Return CStr(FbWebService.SaveObjectItem(204, byteData))
         End Function
 
         Public Overrides Function SaveObjectItem_AnonVisitStatus(AnonVisitStatus As JalneVan.AnonVisitStatus) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonVisitStatus)
-            Dim ret As Long = FbWebService.SaveObjectItem(206, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(206, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AnonFormHist(AnonFormHist As JalneVan.AnonFormHist) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonFormHist)
-            Dim ret As Long = FbWebService.SaveObjectItem(208, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(208, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AnonFormHistStatus(AnonFormHistStatus As JalneVan.AnonFormHistStatus) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonFormHistStatus)
-            Dim ret As Long = FbWebService.SaveObjectItem(210, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(210, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AnonFormData(AnonFormData As JalneVan.AnonFormData) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonFormData)
-            Dim ret As Long = FbWebService.SaveObjectItem(226, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(226, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AnonResetPasswordToken(AnonResetPasswordToken As JalneVan.AnonResetPasswordToken) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonResetPasswordToken)
-            Dim ret As Long = FbWebService.SaveObjectItem(212, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(212, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Archive(archive As Archive) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(archive)
-            Dim ret As Long = FbWebService.SaveObjectItem(7, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(7, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Audit(audit As Audit) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(audit)
-            Dim ret As Long = FbWebService.SaveObjectItem(8, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(8, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AutomationEvent(automationEvent As AutomationEvent) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(automationEvent)
-            Dim ret As Long = FbWebService.SaveObjectItem(133, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(133, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Batch(batch As Batch) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(batch)
-            Dim ret As Long = FbWebService.SaveObjectItem(9, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(9, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Box(box As Box) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(box)
-            Dim ret As Long = FbWebService.SaveObjectItem(10, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(10, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_CAR(car As CAR) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(car)
-            Dim ret As Long = FbWebService.SaveObjectItem(11, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(11, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ChecklistDef(checklistDef As ChecklistDef) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(checklistDef)
-            Dim ret As Long = FbWebService.SaveObjectItem(25, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(25, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ChecklistItem(checklistItem As ChecklistItem) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(checklistItem)
-            Dim ret As Long = FbWebService.SaveObjectItem(12, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(12, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Checkout(checkout As Checkout) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(checkout)
-            Dim ret As Long = FbWebService.SaveObjectItem(13, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(13, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Dashboard(dashboard As Dashboard) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(dashboard)
-            Dim ret As Long = FbWebService.SaveObjectItem(145, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(145, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_DataType(datatype As DataType) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(datatype)
-            Dim ret As Long = FbWebService.SaveObjectItem(256, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(256, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_DevKeyMonitoring(devKeyMonitoring As DevKeyMonitoring) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(CType(devKeyMonitoring, DevKeyMonitoring))
-            Dim ret As Long = FbWebService.SaveObjectItem(192, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(192, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Divider(divider As Divider) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(divider)
-            Dim ret As Long = FbWebService.SaveObjectItem(14, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(14, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Document(document As Document) As Long
@@ -2120,512 +1999,439 @@ Namespace Data
         Public Overrides Function SaveObjectItem_DocLocation(docLocation As DocLocation) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(docLocation)
-            Dim ret As Long = FbWebService.SaveObjectItem(15, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(15, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_DocumentComment(documentComment As DocumentComment) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(documentComment)
-            Dim ret As Long = FbWebService.SaveObjectItem(200, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(200, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_DocumentRel(documentRel As DocumentRel) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(documentRel)
-            Dim ret As Long = FbWebService.SaveObjectItem(16, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(16, byteData)
         End Function
 
 
         Public Overrides Function SaveObjectItem_DocumentSec(documentSec As DocumentSec) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(documentSec)
-            Dim ret As Long = FbWebService.SaveObjectItem(17, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(17, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_SubDivider(subDivider As SubDivider) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(subDivider)
-            Dim ret As Long = FbWebService.SaveObjectItem(188, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(188, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_DocumentSig(documentSig As DocumentSig) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(documentSig)
-            Dim ret As Long = FbWebService.SaveObjectItem(18, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(18, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Eform(eform As Eform) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(eform)
-            Dim ret As Long = FbWebService.SaveObjectItem(20, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(20, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_EformProcess(eformProcess As EformProcess) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(eformProcess)
-            Dim ret As Long = FbWebService.SaveObjectItem(92, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(92, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_EformProcessStep(eformProcessStep As EformProcessStep) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(eformProcessStep)
-            Dim ret As Long = FbWebService.SaveObjectItem(94, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(94, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FormCategory(formCategory As FormCategory) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(formCategory)
-            Dim ret As Long = FbWebService.SaveObjectItem(268, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(268, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ErrorLogEntry(entry As ErrorLogEntry) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(entry)
-            Dim ret As Long = FbWebService.SaveObjectItem(194, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(194, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ExtendedProperty(extendedProperty As ExtendedProperty) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(extendedProperty)
-            Dim ret As Long = FbWebService.SaveObjectItem(40, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(40, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FBSamlConfiguration(FBSamlConfig As FBSamlConfiguration) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(FBSamlConfig)
-            Dim ret As Long = FbWebService.SaveObjectItem(195, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(195, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ExtraData(extraData As ExtraData) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(extraData)
-            Dim ret As Long = FbWebService.SaveObjectItem(23, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(23, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Field(field As Field) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(field)
-            Dim ret As Long = FbWebService.SaveObjectItem(24, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(24, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_File(file As File) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(file)
-            Dim ret As Long = FbWebService.SaveObjectItem(5, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(5, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FileComment(fileComment As FileComment) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileComment)
-            Dim ret As Long = FbWebService.SaveObjectItem(202, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(202, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FileLabel(fileLabel As FileLabel) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileLabel)
-            Dim ret As Long = FbWebService.SaveObjectItem(26, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(26, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FileRelation(fileRelation As FileRelation) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileRelation)
-            Dim ret As Long = FbWebService.SaveObjectItem(175, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(175, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FileSecurity(fileSecurity As FileSecurity) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileSecurity)
-            Dim ret As Long = FbWebService.SaveObjectItem(98, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(98, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FieldSecurity(fieldSecurity As FieldSecurity) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fieldSecurity)
-            Dim ret As Long = FbWebService.SaveObjectItem(100, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(100, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FormToken(formToken As FormToken) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(formToken)
-            Dim ret As Long = FbWebService.SaveObjectItem(143, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(143, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_SecurityHeader(securityHeader As SecurityHeader) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(securityHeader)
-            Dim ret As Long = FbWebService.SaveObjectItem(197, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(197, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FormsReportStructure(formsReportStructure As FormsReportStructure) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(formsReportStructure)
-            Dim ret As Long = FbWebService.SaveObjectItem(180, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(180, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FormsReportStructureItem(formsReportStructureItem As FormsReportStructureItem) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(formsReportStructureItem)
-            Dim ret As Long = FbWebService.SaveObjectItem(182, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(182, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FormsReportStructureConfig(formsReportStructureConfig As FormsReportStructureConfig) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(formsReportStructureConfig)
-            Dim ret As Long = FbWebService.SaveObjectItem(184, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(184, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Group(group As Group) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(group)
-            Dim ret As Long = FbWebService.SaveObjectItem(3, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(3, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Integration(integration As Integration.Integration) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(integration)
-            Dim ret As Long = FbWebService.SaveObjectItem(153, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(153, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_IntegrationParam(integrationParam As Integration.IntegrationParam) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(integrationParam)
-            Dim ret As Long = FbWebService.SaveObjectItem(157, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(157, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_IntegrationResource(integrationResource As Integration.IntegrationResource) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(integrationResource)
-            Dim ret As Long = FbWebService.SaveObjectItem(155, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(155, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Label(label As ProjectLabel) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(label)
-            Dim ret As Long = FbWebService.SaveObjectItem(27, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(27, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Monitor(monitor As Monitor) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(monitor)
-            Dim ret As Long = FbWebService.SaveObjectItem(28, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(28, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Overlay(overlay As Overlay) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(overlay)
-            Dim ret As Long = FbWebService.SaveObjectItem(29, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(29, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Page(page As Page) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(page)
-            Dim ret As Long = FbWebService.SaveObjectItem(116, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(116, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Plugin(plugin As Plugin) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(plugin)
-            Dim ret As Long = FbWebService.SaveObjectItem(84, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(84, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ProcessRouteRevision(processRouteRevision As ProcessRouteRevision) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(processRouteRevision)
-            Dim ret As Long = FbWebService.SaveObjectItem(124, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(124, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Project(project As Project) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(project)
-            Dim ret As Long = FbWebService.SaveObjectItem(2, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(2, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Policy(policy As Policy) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(policy)
-            Dim ret As Long = FbWebService.SaveObjectItem(165, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(165, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_PolicyRule(policyRule As PolicyRule) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(policyRule)
-            Dim ret As Long = FbWebService.SaveObjectItem(167, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(167, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Record(record As Record) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(record)
-            Dim ret As Long = FbWebService.SaveObjectItem(169, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(169, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RecordNotification(recordNotification As RecordNotification) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(recordNotification)
-            Dim ret As Long = FbWebService.SaveObjectItem(171, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(171, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Reason(reason As Reason) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(reason)
-            Dim ret As Long = FbWebService.SaveObjectItem(31, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(31, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Report(report As Report) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(report)
-            Dim ret As Long = FbWebService.SaveObjectItem(86, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(86, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ReportParm(reportParm As ReportParm) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(reportParm)
-            Dim ret As Long = FbWebService.SaveObjectItem(88, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(88, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ReportSort(reportSort As ReportSort) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(reportSort)
-            Dim ret As Long = FbWebService.SaveObjectItem(102, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(102, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Request(Request As Request) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(Request)
-            Dim ret As Long = FbWebService.SaveObjectItem(32, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(32, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Route(route As Route) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(route)
-            Dim ret As Long = FbWebService.SaveObjectItem(33, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(33, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RoutedItem(routedItem As RoutedItem) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(routedItem)
-            Dim ret As Long = FbWebService.SaveObjectItem(38, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(38, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStep(routeStep As RouteStep) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(routeStep)
-            Dim ret As Long = FbWebService.SaveObjectItem(34, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(34, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStepChecklist(routeStepChecklist As RouteStepChecklist) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(routeStepChecklist)
-            Dim ret As Long = FbWebService.SaveObjectItem(118, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(118, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStepTask(routeStepTask As RouteStepTask) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(routeStepTask)
-            Dim ret As Long = FbWebService.SaveObjectItem(35, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(35, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Scope(scope As Scope) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(scope)
-            Dim ret As Long = FbWebService.SaveObjectItem(120, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(120, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_SearchPortalAccessCode(searchPortalAccessCode As SearchPortalAccessCode) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(searchPortalAccessCode)
-            Dim ret As Long = FbWebService.SaveObjectItem(149, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(149, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_SearchPortalField(searchPortalField As SearchPortalField) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(searchPortalField)
-            Dim ret As Long = FbWebService.SaveObjectItem(147, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(147, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Separator(separator As Separator) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(separator)
-            Dim ret As Long = FbWebService.SaveObjectItem(36, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(36, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Server(server As Server) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(server)
-            Dim ret As Long = FbWebService.SaveObjectItem(41, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(41, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ServerGroup(serverGroup As ServerGroup) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(serverGroup)
-            Dim ret As Long = FbWebService.SaveObjectItem(131, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(131, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Setting(setting As Setting) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(setting)
-            Dim ret As Long = FbWebService.SaveObjectItem(42, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(42, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Stamp(stamp As Stamp) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(stamp)
-            Dim ret As Long = FbWebService.SaveObjectItem(37, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(37, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_User(user As User) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(user)
-            Dim ret As Long = FbWebService.SaveObjectItem(4, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(4, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Vendor(vendor As Vendor) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(vendor)
-            Dim ret As Long = FbWebService.SaveObjectItem(90, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(90, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_VisualReport(visualReport As VisualReport) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(visualReport)
-            Dim ret As Long = FbWebService.SaveObjectItem(177, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(177, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Widget(widget As Widget) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(widget)
-            Dim ret As Long = FbWebService.SaveObjectItem(122, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(122, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Word(word As Word) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(word)
-            Dim ret As Long = FbWebService.SaveObjectItem(110, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(110, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStepFieldUpdate(routeStepFieldUpdate As RouteStepFieldUpdate) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(routeStepFieldUpdate)
-            Dim ret As Long = FbWebService.SaveObjectItem(108, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(108, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ScheduledJob(scheduledJob As ScheduledJob) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(scheduledJob)
-            Dim ret As Long = FbWebService.SaveObjectItem(126, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(126, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ScheduledJobExec(scheduledJobExec As ScheduledJobExec) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(scheduledJobExec)
-            Dim ret As Long = FbWebService.SaveObjectItem(128, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(128, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Template(template As Template) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(template)
-            Dim ret As Long = FbWebService.SaveObjectItem(137, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(137, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FBRegexPattern(regexPattern As FBRegexPattern) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(regexPattern)
-            Dim ret As Long = FbWebService.SaveObjectItem(139, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(139, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_UserGridSetting(oUserGridSetting As UserGridSetting) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(oUserGridSetting)
-            Dim ret As Long = FbWebService.SaveObjectItem(141, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(141, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_UserSetting(oUserSetting As UserSetting) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(oUserSetting)
-            Dim ret As Long = FbWebService.SaveObjectItem(151, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(151, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ExternalDocument(externalDocument As ExternalDocument) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(externalDocument)
-            Dim ret As Long = FbWebService.SaveObjectItem(216, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(216, byteData)
         End Function
         Public Overrides Function SaveObjectItem_IPAddressRange(oIPAddressRange As IPAddressRange) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(oIPAddressRange)
-            Dim ret As Long = FbWebService.SaveObjectItem(214, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(214, byteData)
         End Function
 
 
@@ -3190,8 +2996,7 @@ Namespace Data
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(report)
             ' The whole Report object is serialized and sent, and the rows come back as a DataSet.
-            Dim ret As DataSet = FbWebService.RunReport(byteData)
-            Return ret
+            Return FbWebService.RunReport(byteData)
         End Function
 
 #End Region
@@ -4250,8 +4055,7 @@ Namespace Data
         ''' <returns>Returns a Boolean value stating whether the route was canceled or not.</returns>
         ''' <remarks></remarks>
         Public Function RouteCancel(routedItemId As Long) As Boolean Implements IRemoteWorkflow.RouteCancel
-            Dim returnDat As Boolean = FbWebService.RouteCancel(routedItemId)
-            Return returnDat
+            Return FbWebService.RouteCancel(routedItemId)
         End Function
 
         ''' <summary>
@@ -4266,8 +4070,7 @@ Namespace Data
         Public Function RouteNext(routedItemId As Long, direction As FBEnumerations.RoutedItemDirection, comment As String, toStep As Long, ByRef message As String) As Long Implements IRemoteWorkflow.RouteNext
             ' The server fills message through ByRef, and the direction is sent as its numeric
             ' value.
-            Dim returnDat As Long = FbWebService.RouteNext(routedItemId, CType(direction, Integer), comment, toStep, message)
-            Return returnDat
+            Return FbWebService.RouteNext(routedItemId, CType(direction, Integer), comment, toStep, message)
         End Function
 
         ''' <summary>
@@ -4279,8 +4082,7 @@ Namespace Data
         ''' <returns>Returns a Long value the StepId.</returns>
         ''' <remarks></remarks>
         Public Function RouteReassign(routedItemId As Long, comment As String, userId As Long) As Long Implements IRemoteWorkflow.RouteReassign
-            Dim returnDat As Long = FbWebService.RouteReassign(routedItemId, comment, userId)
-            Return returnDat
+            Return FbWebService.RouteReassign(routedItemId, comment, userId)
         End Function
 
 
@@ -4348,14 +4150,12 @@ Namespace Data
 
         Public Function MultiAll_AssignToMe(RoutedItemID As Long, ByRef message As String) As Long Implements IRemoteWorkflow.MultiAll_AssignToMe
             ' The server fills message through ByRef.
-            Dim returnDat As Long = FbWebService.MultiAll_AssignToMe(RoutedItemID, message)
-            Return returnDat
+            Return FbWebService.MultiAll_AssignToMe(RoutedItemID, message)
         End Function
 
         Public Function MultiAll_ReturnToAll(RoutedItemID As Long, ByRef message As String) As Long Implements IRemoteWorkflow.MultiAll_ReturnToAll
             ' The server fills message through ByRef.
-            Dim returnDat As Long = FbWebService.MultiAll_ReturnToAll(RoutedItemID, message)
-            Return returnDat
+            Return FbWebService.MultiAll_ReturnToAll(RoutedItemID, message)
         End Function
 
         ''' <summary>
@@ -4378,8 +4178,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function GetCollection_FileCopyRelationship(fileCopyRelations As JalneVan.FileCopyRelationshipCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileCopyRelations.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(220, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(220, byteArray)
         End Function
 
         ''' <summary>
@@ -4391,8 +4190,7 @@ Namespace Data
         Public Overrides Function SaveObjectItem_FileCopyRelationship(fileCopyRelationship As JalneVan.FileCopyRelationship) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileCopyRelationship)
-            Dim ret As Long = FbWebService.SaveObjectItem(220, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(220, byteData)
         End Function
 
         ''' <summary>
@@ -4415,8 +4213,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function GetCollection_FileCopyRelationshipMatch(fileCopyRelationshipMatch As JalneVan.FileCopyRelationshipMatchCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileCopyRelationshipMatch.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(222, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(222, byteArray)
         End Function
 
         ''' <summary>
@@ -4428,8 +4225,7 @@ Namespace Data
         Public Overrides Function SaveObjectItem_FileCopyRelationshipMatch(fileCopyRelationshipMatch As JalneVan.FileCopyRelationshipMatch) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileCopyRelationshipMatch)
-            Dim ret As Long = FbWebService.SaveObjectItem(222, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(222, byteData)
         End Function
 
         ''' <summary>
@@ -4452,8 +4248,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function GetCollection_FileCopyRelationshipMapping(fileCopyRelationshipMapping As JalneVan.FileCopyRelationshipMappingCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileCopyRelationshipMapping.Filter)
-            Dim dSet As DataSet = FbWebService.GetCollection(224, byteArray)
-            Return dSet
+            Return FbWebService.GetCollection(224, byteArray)
         End Function
 
         ''' <summary>
@@ -4465,8 +4260,7 @@ Namespace Data
         Public Overrides Function SaveObjectItem_FileCopyRelationshipMapping(fileCopyRelationshipMapping As JalneVan.FileCopyRelationshipMapping) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileCopyRelationshipMapping)
-            Dim ret As Long = FbWebService.SaveObjectItem(224, byteData)
-            Return ret
+            Return FbWebService.SaveObjectItem(224, byteData)
         End Function
 
     End Class
