@@ -375,8 +375,7 @@ Partial Public MustInherit Class BaseBusiness
                 Next
             End If
 
-            Dim LE As Boolean = m_DataObject.LoginError(UserName, temp)
-            Return LE
+            Return m_DataObject.LoginError(UserName, temp)
             Finally
                 If LocalOpen Then m_DataObject.CloseConnection()
             End Try

@@ -1339,28 +1339,22 @@ Namespace Data
         ''' other request in this region throws NotImplementedException.
         ''' </summary>
         Public Overrides Function Login(ByVal loginGuid As String) As Long
-            Dim lRes As Long = m_InternalData.Login(loginGuid)
-            Return lRes
+            Return m_InternalData.Login(loginGuid)
         End Function
         Public Overrides Function Login(ByVal userName As String, ByVal Password As String, ByVal IPAddress As String) As Long
-            Dim lRes As Long = m_InternalData.Login(userName, Password, IPAddress)
-            Return lRes
+            Return m_InternalData.Login(userName, Password, IPAddress)
         End Function
         Public Overrides Function Login(ByVal userName As String, ByVal Password As String, ByVal IPAddress As String, ByVal Activity As String) As Long
-            Dim lRes As Long = m_InternalData.Login(userName, Password, IPAddress)
-            Return lRes
+            Return m_InternalData.Login(userName, Password, IPAddress)
         End Function
         Public Overrides Function Login(ByVal userName As String, ByVal Password As String) As Long
-            Dim lRes As Long = m_InternalData.Login(userName, Password)
-            Return lRes
+            Return m_InternalData.Login(userName, Password)
         End Function
         Public Overrides Function LoginError(ByVal Username As String, ByVal IPAddress As String) As Boolean
-            Dim fRes As Boolean = m_InternalData.LoginError(Username, IPAddress)
-            Return fRes
+            Return m_InternalData.LoginError(Username, IPAddress)
         End Function
         Public Overrides Function Logout(ByVal loginGuid As String) As Boolean
-            Dim fRes As Boolean = m_InternalData.Logout(loginGuid)
-            Return fRes
+            Return m_InternalData.Logout(loginGuid)
         End Function
         Public Overrides Function RestoreObjectItem_Document(ByVal Document As Document) As Boolean
             Throw New NotImplementedException
