@@ -2448,544 +2448,364 @@ Namespace Data
         Public Overrides Function DeleteObjectItem_Annotation(annotation As Annotation) As Boolean
             ' Every DeleteObjectItem_ method follows this pattern. Only the type code and the
             ' object's ID are sent, and the server's Boolean is returned unchanged.
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(39, annotation.AnnotationID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(39, annotation.AnnotationID)
         End Function
 
         Public Overrides Function DeleteObjectItem_AnonVisit(AnonVisit As JalneVan.AnonVisit) As Boolean
-            Dim retCode As Boolean
             ' CLng converts the ID to the Long the service expects.
-            retCode = FbWebService.DeleteObjectItem(204, CLng(AnonVisit.AnonVisitID))
-            Return retCode
+            Return FbWebService.DeleteObjectItem(204, CLng(AnonVisit.AnonVisitID))
         End Function
 
         Public Overrides Function DeleteObjectItem_AnonVisitStatus(AnonVisitStatus As JalneVan.AnonVisitStatus) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(206, AnonVisitStatus.AnonVisitStatusID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(206, AnonVisitStatus.AnonVisitStatusID)
         End Function
 
         Public Overrides Function DeleteObjectItem_AnonFormHist(AnonFormHist As JalneVan.AnonFormHist) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(208, AnonFormHist.AnonFormHistID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(208, AnonFormHist.AnonFormHistID)
         End Function
         Public Overrides Function DeleteObjectItem_AnonFormHistStatus(AnonFormHistStatus As JalneVan.AnonFormHistStatus) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(210, AnonFormHistStatus.AnonFormHistStatusID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(210, AnonFormHistStatus.AnonFormHistStatusID)
         End Function
 
         Public Overrides Function DeleteObjectItem_AnonFormData(AnonFormData As JalneVan.AnonFormData) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(226, AnonFormData.AnonFormDataID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(226, AnonFormData.AnonFormDataID)
         End Function
 
         Public Overrides Function DeleteObjectItem_AnonResetPasswordToken(AnonResetPasswordToken As JalneVan.AnonResetPasswordToken) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(212, AnonResetPasswordToken.AnonResetPasswordTokenID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(212, AnonResetPasswordToken.AnonResetPasswordTokenID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Archive(archive As Archive) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(7, archive.ArchiveID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(7, archive.ArchiveID)
         End Function
 
         Public Overrides Function DeleteObjectItem_AutomationEvent(automationEvent As AutomationEvent) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(133, automationEvent.AutomationEventID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(133, automationEvent.AutomationEventID)
         End Function
 
 
         Public Overrides Function DeleteObjectItem_Batch(batch As Batch) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(9, batch.BatchID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(9, batch.BatchID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Box(box As Box) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(10, box.BoxID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(10, box.BoxID)
         End Function
 
         Public Overrides Function DeleteObjectItem_CAR(car As CAR) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(11, car.CARID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(11, car.CARID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ChecklistDef(checklistDef As ChecklistDef) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(25, checklistDef.ChecklistDefID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(25, checklistDef.ChecklistDefID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ChecklistItem(checklistItem As ChecklistItem) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(12, checklistItem.ChecklistItemID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(12, checklistItem.ChecklistItemID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Divider(divider As Divider) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(14, divider.DividerID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(14, divider.DividerID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Dashboard(dashboard As Dashboard) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(145, dashboard.DashboardID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(145, dashboard.DashboardID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DataType(dataType As DataType) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(256, dataType.DataTypeID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(256, dataType.DataTypeID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DevKeyMonitoring(devKeyMonitoring As DevKeyMonitoring) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(192, devKeyMonitoring.DevKeyMonitoringID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(192, devKeyMonitoring.DevKeyMonitoringID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DocLocation(docLocation As DocLocation) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(15, docLocation.DocLocationID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(15, docLocation.DocLocationID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Document(document As Document) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(6, document.DocumentID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(6, document.DocumentID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DocumentComment(documentComment As DocumentComment) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(200, documentComment.DocumentCommentID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(200, documentComment.DocumentCommentID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DocumentRel(documentRel As DocumentRel) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(16, documentRel.DocumentRelID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(16, documentRel.DocumentRelID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DocumentSec(documentSec As DocumentSec) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(17, documentSec.DocumentSecID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(17, documentSec.DocumentSecID)
         End Function
 
         Public Overrides Function DeleteObjectItem_SubDivider(subDivider As SubDivider) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(188, subDivider.SubDividerId)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(188, subDivider.SubDividerId)
         End Function
 
         Public Overrides Function DeleteObjectItem_DocumentSig(documentSig As DocumentSig) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(18, documentSig.DocumentSigID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(18, documentSig.DocumentSigID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Eform(eform As Eform) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(20, eform.EformID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(20, eform.EformID)
         End Function
 
         Public Overrides Function DeleteObjectItem_EformData(EformData As EformData) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(21, EformData.EformDataID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(21, EformData.EformDataID)
         End Function
 
         Public Overrides Function DeleteObjectItem_EformProcess(eformProcess As EformProcess) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(92, eformProcess.EformProcessID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(92, eformProcess.EformProcessID)
         End Function
 
         Public Overrides Function DeleteObjectItem_EformProcessStep(eformProcessStep As EformProcessStep) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(94, eformProcessStep.EformProcessStepID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(94, eformProcessStep.EformProcessStepID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FormCategory(formCategory As FormCategory) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(268, formCategory.FormCategoryID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(268, formCategory.FormCategoryID)
         End Function
         Public Overrides Function DeleteObjectItem_ExtendedProperty(extendedProperty As ExtendedProperty) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(40, extendedProperty.ExtendedPropertyID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(40, extendedProperty.ExtendedPropertyID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ExternalDocument(externalDocument As ExternalDocument) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(216, externalDocument.ExternalDocID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(216, externalDocument.ExternalDocID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ExtraData(extraData As ExtraData) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(23, extraData.ExtraDataID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(23, extraData.ExtraDataID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FBSamlConfiguration(FBSamlConfig As FBSamlConfiguration) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(195, FBSamlConfig.ServiceProviderSettingId)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(195, FBSamlConfig.ServiceProviderSettingId)
         End Function
 
         Public Overrides Function DeleteObjectItem_Field(Field As JalneVan.Field) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(24, Field.FieldID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(24, Field.FieldID)
         End Function
 
 
         Public Overrides Function DeleteObjectItem_File(file As File) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(5, file.FileID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(5, file.FileID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FileComment(fileComment As FileComment) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(202, fileComment.FileCommentID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(202, fileComment.FileCommentID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FileRelation(fileRelation As FileRelation) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(175, fileRelation.FileRelationID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(175, fileRelation.FileRelationID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FileSecurity(fileSecurity As FileSecurity) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(98, fileSecurity.FileSecurityID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(98, fileSecurity.FileSecurityID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FieldSecurity(fieldSecurity As FieldSecurity) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(100, fieldSecurity.FieldSecurityID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(100, fieldSecurity.FieldSecurityID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FormToken(formToken As FormToken) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(143, formToken.FormTokenID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(143, formToken.FormTokenID)
         End Function
 
         Public Overrides Function DeleteObjectItem_SecurityHeader(securityHeader As SecurityHeader) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(197, securityHeader.SecurityHeaderID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(197, securityHeader.SecurityHeaderID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FormsReportStructure(formsReportStructure As FormsReportStructure) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(180, formsReportStructure.FormsReportStructureID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(180, formsReportStructure.FormsReportStructureID)
         End Function
         Public Overrides Function DeleteObjectItem_FormsReportStructureItem(formsReportStructureItem As FormsReportStructureItem) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(182, formsReportStructureItem.FormsReportStructureItemID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(182, formsReportStructureItem.FormsReportStructureItemID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FormsReportStructureConfig(formsReportStructureConfig As FormsReportStructureConfig) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(184, formsReportStructureConfig.FormsReportStructureConfigId)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(184, formsReportStructureConfig.FormsReportStructureConfigId)
         End Function
 
 
         Public Overrides Function DeleteObjectItem_Group(group As Group) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(3, group.GroupID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(3, group.GroupID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Integration(integration As Integration.Integration) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(153, integration.IntegrationID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(153, integration.IntegrationID)
         End Function
 
         Public Overrides Function DeleteObjectItem_IntegrationParam(integrationParam As Integration.IntegrationParam) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(157, integrationParam.IntegrationParamID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(157, integrationParam.IntegrationParamID)
         End Function
 
         Public Overrides Function DeleteObjectItem_IntegrationResource(integrationResource As Integration.IntegrationResource) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(155, integrationResource.IntegrationResourceID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(155, integrationResource.IntegrationResourceID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Label(label As ProjectLabel) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(27, label.LabelID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(27, label.LabelID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Monitor(monitor As Monitor) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(28, monitor.MonitorID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(28, monitor.MonitorID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Overlay(overlay As Overlay) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(29, overlay.OverlayID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(29, overlay.OverlayID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Page(page As Page) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(116, page.PageID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(116, page.PageID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Plugin(plugin As Plugin) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(84, plugin.PluginID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(84, plugin.PluginID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ProcessRouteRevision(processRouteRevision As ProcessRouteRevision) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(124, processRouteRevision.ProcessRouteRevisionID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(124, processRouteRevision.ProcessRouteRevisionID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Project(project As Project) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(2, project.ProjectID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(2, project.ProjectID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Policy(policy As Policy) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(165, policy.PolicyID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(165, policy.PolicyID)
         End Function
 
         Public Overrides Function DeleteObjectItem_PolicyRule(policyRule As PolicyRule) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(167, policyRule.RuleID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(167, policyRule.RuleID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Record(record As Record) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(169, record.RecordID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(169, record.RecordID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RecordNotification(recordNotification As RecordNotification) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(171, recordNotification.RecordNotificationID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(171, recordNotification.RecordNotificationID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Reason(reason As Reason) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(31, reason.ReasonID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(31, reason.ReasonID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Report(report As Report) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(86, report.ReportID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(86, report.ReportID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ReportParm(reportParm As ReportParm) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(88, reportParm.ReportParmID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(88, reportParm.ReportParmID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ReportSort(reportSort As ReportSort) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(102, reportSort.ReportSortID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(102, reportSort.ReportSortID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Request(Request As Request) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(32, Request.RequestID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(32, Request.RequestID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Route(route As Route) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(33, route.RouteID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(33, route.RouteID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RoutedItem(routedItem As RoutedItem) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(38, routedItem.RoutedItemID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(38, routedItem.RoutedItemID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RouteStep(routeStep As RouteStep) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(34, routeStep.RouteStepID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(34, routeStep.RouteStepID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RouteStepChecklist(routeStepChecklist As RouteStepChecklist) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(118, routeStepChecklist.RouteStepChecklistID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(118, routeStepChecklist.RouteStepChecklistID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RouteStepTask(routeStepTask As RouteStepTask) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(35, routeStepTask.RouteStepTaskID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(35, routeStepTask.RouteStepTaskID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Scope(scope As Scope) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(120, scope.ScopeID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(120, scope.ScopeID)
         End Function
 
         Public Overrides Function DeleteObjectItem_SearchPortalAccessCode(searchPortalAccessCode As SearchPortalAccessCode) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(149, searchPortalAccessCode.SearchPortalAccessCodeID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(149, searchPortalAccessCode.SearchPortalAccessCodeID)
         End Function
 
         Public Overrides Function DeleteObjectItem_SearchPortalField(searchPortalField As SearchPortalField) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(147, searchPortalField.SearchPortalFieldID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(147, searchPortalField.SearchPortalFieldID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Separator(separator As Separator) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(36, separator.SeparatorID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(36, separator.SeparatorID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Server(server As Server) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(41, server.ServerID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(41, server.ServerID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ServerGroup(serverGroup As ServerGroup) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(131, serverGroup.ServerGroupID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(131, serverGroup.ServerGroupID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Stamp(stamp As Stamp) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(37, stamp.StampID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(37, stamp.StampID)
         End Function
 
         Public Overrides Function DeleteObjectItem_User(user As User) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(4, user.UserID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(4, user.UserID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Vendor(vendor As Vendor) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(90, vendor.VendorID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(90, vendor.VendorID)
         End Function
 
         Public Overrides Function DeleteObjectItem_VisualReport(visualReport As VisualReport) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(177, visualReport.VisualReportID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(177, visualReport.VisualReportID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Widget(widget As Widget) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(122, widget.WidgetID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(122, widget.WidgetID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Word(word As Word) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(110, word.WordID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(110, word.WordID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ScheduledJob(scheduledJob As ScheduledJob) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(126, scheduledJob.ScheduledJobID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(126, scheduledJob.ScheduledJobID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ScheduledJobExec(scheduledJobExec As ScheduledJobExec) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(128, scheduledJobExec.ScheduledJobExecID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(128, scheduledJobExec.ScheduledJobExecID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RouteStepFieldUpdate(routeStepFieldUpdate As RouteStepFieldUpdate) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(108, routeStepFieldUpdate.RouteStepFieldUpdateID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(108, routeStepFieldUpdate.RouteStepFieldUpdateID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Template(template As Template) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(137, template.TemplateID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(137, template.TemplateID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FBRegexPattern(regexPattern As FBRegexPattern) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(139, regexPattern.PatternID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(139, regexPattern.PatternID)
         End Function
 
         Public Overrides Function DeleteObjectItem_UserGridSetting(oUserGridSetting As UserGridSetting) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(141, oUserGridSetting.UserGridSettingID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(141, oUserGridSetting.UserGridSettingID)
         End Function
 
         Public Overrides Function DeleteObjectItem_UserSetting(oUserSetting As UserSetting) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(151, oUserSetting.UserSettingID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(151, oUserSetting.UserSettingID)
         End Function
 
         Public Overrides Function DeleteObjectItem_IPAddressRange(oIPAddressRange As IPAddressRange) As Boolean
-            Dim retCode As Boolean
-            retCode = FbWebService.DeleteObjectItem(214, oIPAddressRange.IPAddressRangeID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(214, oIPAddressRange.IPAddressRangeID)
         End Function
 
 #End Region
@@ -4165,10 +3985,8 @@ Namespace Data
         ''' <returns>True or False depending on if the delete was successful or not.</returns>
         ''' <remarks></remarks>
         Public Overrides Function DeleteObjectItem_FileCopyRelationship(FileCopyRelationship As JalneVan.FileCopyRelationship) As Boolean
-            Dim retCode As Boolean
             ' Code 220 is shared with the FileCopyRelationship collection and save.
-            retCode = FbWebService.DeleteObjectItem(220, FileCopyRelationship.FileCopyRelationshipID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(220, FileCopyRelationship.FileCopyRelationshipID)
         End Function
 
         ''' <summary>
@@ -4200,10 +4018,8 @@ Namespace Data
         ''' <returns>True or False depending on if the delete was successful or not.</returns>
         ''' <remarks></remarks>
         Public Overrides Function DeleteObjectItem_FileCopyRelationshipMatch(FileCopyRelationshipMatch As JalneVan.FileCopyRelationshipMatch) As Boolean
-            Dim retCode As Boolean
             ' Code 222 is shared with the FileCopyRelationshipMatch collection and save.
-            retCode = FbWebService.DeleteObjectItem(222, FileCopyRelationshipMatch.FileCopyRelationshipMatchID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(222, FileCopyRelationshipMatch.FileCopyRelationshipMatchID)
         End Function
 
         ''' <summary>
@@ -4235,10 +4051,8 @@ Namespace Data
         ''' <returns>True or False depending on if the delete was successful or not.</returns>
         ''' <remarks></remarks>
         Public Overrides Function DeleteObjectItem_FileCopyRelationshipMapping(FileCopyRelationshipMapping As JalneVan.FileCopyRelationshipMapping) As Boolean
-            Dim retCode As Boolean
             ' Code 224 is shared with the FileCopyRelationshipMapping collection and save.
-            retCode = FbWebService.DeleteObjectItem(224, FileCopyRelationshipMapping.FileCopyRelationshipMappingID)
-            Return retCode
+            Return FbWebService.DeleteObjectItem(224, FileCopyRelationshipMapping.FileCopyRelationshipMappingID)
         End Function
 
         ''' <summary>
