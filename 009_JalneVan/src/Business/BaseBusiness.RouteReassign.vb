@@ -426,10 +426,8 @@ Partial Public MustInherit Class BaseBusiness
         ' The remote call receives only the item, comment and user, so RunRules has no effect on
         ' this path.
         If Not m_DataObject.Local Then
-            Dim retval As Long
             Dim remoteObj As IRemoteWorkflow = DirectCast(Me.m_DataObject, IRemoteWorkflow)
-            retval = remoteObj.RouteReassign(RoutedItemID, Comment, UserID)
-            Return retval
+            Return remoteObj.RouteReassign(RoutedItemID, Comment, UserID)
         Else
             ' This loads at most one automation event (range begin 1, length 1) for the old item.
             ' It is loaded before the item is closed so it can be moved to the new item's ID
@@ -639,10 +637,8 @@ Partial Public MustInherit Class BaseBusiness
         End If
 
         If Not m_DataObject.Local Then
-            Dim returnvalue As Long
             Dim remoteObj As IRemoteWorkflow = DirectCast(Me.m_DataObject, IRemoteWorkflow)
-            returnvalue = remoteObj.MultiAll_AssignToMe(RoutedItemID, message)
-            Return returnvalue
+            Return remoteObj.MultiAll_AssignToMe(RoutedItemID, message)
         Else
             Dim FromTime As Date = CDate("1990/01/01")
             Dim allRemoved As Boolean = True
@@ -735,10 +731,8 @@ Partial Public MustInherit Class BaseBusiness
         End If
 
         If Not m_DataObject.Local Then
-            Dim returnvalue As Long
             Dim remoteObj As IRemoteWorkflow = DirectCast(Me.m_DataObject, IRemoteWorkflow)
-            returnvalue = remoteObj.MultiAll_ReturnToAll(RoutedItemID, message)
-            Return returnvalue
+            Return remoteObj.MultiAll_ReturnToAll(RoutedItemID, message)
         Else
             Dim FromTime As Date = CDate("1990/01/01")
             Dim allRemoved As Boolean = True
