@@ -3314,9 +3314,7 @@ Namespace Data
             Dim Ds As New DataSet()
             Try
                 Ds.ReadXml(FileName)
-                Dim dt As DataTable = Nothing
-                dt = Ds.Tables("row")
-                Return dt
+                Return Ds.Tables("row")
             Catch ex As Exception
                 Return Nothing 'File is empty
             End Try
