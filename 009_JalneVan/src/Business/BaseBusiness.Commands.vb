@@ -92,7 +92,7 @@ Partial Public MustInherit Class BaseBusiness
                                                         U.Clipboard.Filter.ProjectID = L
                                                         U.Clipboard.Fill()
                                                         For Each F As File In U.Clipboard
-                                                            F.SyncFlag = 3
+                                                            F.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Delete
                                                         Next
                                                     Next
                                                 Else
@@ -107,7 +107,7 @@ Partial Public MustInherit Class BaseBusiness
                                                         FC.Fill()
                                                         For Each F As File In FC
                                                             U.Clipboard.Add(F)
-                                                            If BS.SyncAction = FBEnumerations.BatchSyncType.Remove Then F.SyncFlag = 3
+                                                            If BS.SyncAction = FBEnumerations.BatchSyncType.Remove Then F.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Delete
                                                         Next
                                                     End If
                                                 End If
@@ -128,7 +128,7 @@ Partial Public MustInherit Class BaseBusiness
                                                     'Delete all children 
                                                     Box.Files.Fill()
                                                     For Each F As File In Box.Files
-                                                        F.SyncFlag = 3
+                                                        F.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Delete
                                                     Next
                                                 Else
                                                     'If the children are passed in then add / remove, else, do nothing
@@ -142,7 +142,7 @@ Partial Public MustInherit Class BaseBusiness
                                                         FC.Fill()
                                                         For Each F As File In FC
                                                             Box.Files.Add(F)
-                                                            If BS.SyncAction = FBEnumerations.BatchSyncType.Remove Then F.SyncFlag = 3
+                                                            If BS.SyncAction = FBEnumerations.BatchSyncType.Remove Then F.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Delete
                                                         Next
                                                     End If
                                                 End If
@@ -166,7 +166,7 @@ Partial Public MustInherit Class BaseBusiness
                                                     'Delete all children 
                                                     F.Documents.Fill()
                                                     For Each D As Document In F.Documents
-                                                        D.SyncFlag = 3
+                                                        D.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Delete
                                                     Next
                                                 Else
                                                     'If the children are passed in then add / remove, else, do nothing
@@ -180,7 +180,7 @@ Partial Public MustInherit Class BaseBusiness
                                                         DC.Fill()
                                                         For Each D As Document In DC
                                                             F.Documents.Add(D)
-                                                            If BS.SyncAction = FBEnumerations.BatchSyncType.Remove Then D.SyncFlag = 3
+                                                            If BS.SyncAction = FBEnumerations.BatchSyncType.Remove Then D.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Delete
                                                         Next
                                                     End If
                                                 End If
@@ -201,7 +201,7 @@ Partial Public MustInherit Class BaseBusiness
                                                     'Delete all children 
                                                     A.Documents.Fill()
                                                     For Each D As Document In A.Documents
-                                                        D.SyncFlag = 3
+                                                        D.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Delete
                                                     Next
                                                 Else
                                                     'If the children are passed in then add / remove, else, do nothing
@@ -215,7 +215,7 @@ Partial Public MustInherit Class BaseBusiness
                                                         DC.Fill()
                                                         For Each D As Document In DC
                                                             A.Documents.Add(D)
-                                                            If BS.SyncAction = FBEnumerations.BatchSyncType.Remove Then D.SyncFlag = 3
+                                                            If BS.SyncAction = FBEnumerations.BatchSyncType.Remove Then D.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Delete
                                                         Next
                                                     End If
                                                 End If

@@ -217,7 +217,7 @@ Partial Public MustInherit Class BaseBusiness
             If Not String.IsNullOrWhiteSpace(MyContext.RoutedItem.StreamGUID) Then
                 If Not String.IsNullOrWhiteSpace(routedItems.StreamGUID) AndAlso routedItems.StreamGUID = MyContext.RoutedItem.StreamGUID Then
                     routedItems.Status = FBEnumerations.RoutedItemStatus.Inactive
-                    routedItems.SyncFlag = 2
+                    routedItems.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Edit
                     ' The highest ID among the deactivated items is the latest one, and its step
                     ' and users go into the comment.
                     If copiedRoutedItem Is Nothing OrElse routedItems.RoutedItemID > copiedRoutedItem.RoutedItemID Then
@@ -226,7 +226,7 @@ Partial Public MustInherit Class BaseBusiness
                 End If
             Else
                 routedItems.Status = FBEnumerations.RoutedItemStatus.Inactive
-                routedItems.SyncFlag = 2
+                routedItems.SyncFlag = Core.Models.Enums.ObjectSyncFlag.Edit
                 If copiedRoutedItem Is Nothing OrElse routedItems.RoutedItemID > copiedRoutedItem.RoutedItemID Then
                     copiedRoutedItem = routedItems
                 End If
