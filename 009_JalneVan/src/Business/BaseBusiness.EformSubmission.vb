@@ -507,7 +507,7 @@ Partial Public MustInherit Class BaseBusiness
                 If currentVisit.RoutePathID > 0 Then
                     Dim ric As New RoutedItemCollection
                     ric.Filter.RoutePathID = currentVisit.RoutePathID
-                    ric.Filter.Status = 1
+                    ric.Filter.Status = FBEnumerations.RoutedItemStatus.Active
                     GetCollection(ric)
                     If ric.Count > 0 Then
                         Dim ri As RoutedItem = ric.Item(0)

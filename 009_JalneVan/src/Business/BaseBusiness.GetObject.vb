@@ -1072,7 +1072,7 @@ Partial Public MustInherit Class BaseBusiness
                 ' Status is set to the literal -999 here, while the other status-filtered branches
                 ' use an enum Unknown member. Keep this exact value unless the RoutedItem filter
                 ' is changed with it.
-                col.Filter.Status = -999
+                col.Filter.Status = FBEnumerations.RoutedItemStatus.Unknown
                 col.Filter.RangeBegin = 1
                 col.Filter.RangeLength = 1
 

@@ -43,7 +43,7 @@ Partial Public MustInherit Class BaseBusiness
                 'Later, MyContext.RoutedItem.Comment is set to ExProp.PropertyValue.
                 SaveObjectItem(ExProp)
 
-                MyRI.Filter.Status = -999
+                MyRI.Filter.Status = FBEnumerations.RoutedItemStatus.Unknown
                 MyRI.Filter.ProjectID = MyContext.Project.ProjectID()
                 MyRI.Fill()
                 'OK.  Now I have everyone from this Route_Step number.  I have to check them all
@@ -65,7 +65,7 @@ Partial Public MustInherit Class BaseBusiness
 
 
                     MyRI.Filter.SiblingRoutedItemID = MyContext.RoutedItem.SiblingRoutedItemID
-                    MyRI.Filter.Status = -999
+                    MyRI.Filter.Status = FBEnumerations.RoutedItemStatus.Unknown
                     MyRI.Filter.ProjectID = MyContext.Project.ProjectID()
                     MyRI.Fill()
                     For Each ThisRI As RoutedItem In MyRI
@@ -105,7 +105,7 @@ Partial Public MustInherit Class BaseBusiness
                         MyContext.RoutedItem.Direction = Direction
                         SaveObjectItem(MyContext.RoutedItem)
                         MyRI.Filter.SiblingRoutedItemID = MyContext.RoutedItem.SiblingRoutedItemID
-                        MyRI.Filter.Status = -999
+                        MyRI.Filter.Status = FBEnumerations.RoutedItemStatus.Unknown
                         MyRI.Filter.ProjectID = MyContext.Project.ProjectID()
                         MyRI.Fill()
                         For Each ThisRI As RoutedItem In MyRI

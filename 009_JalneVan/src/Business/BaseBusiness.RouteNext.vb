@@ -312,7 +312,7 @@ Partial Public MustInherit Class BaseBusiness
 					objEnd.PropertyKey = objRouteStep.ID
 					objEnd.PropertyValue = objEnd.PropertyValue & Me.LoggedInUser.DisplayName & ": (" & Now & ") " & Comment & ";" & vbNewLine
 					Me.SaveObjectItem(objEnd)
-					objRouteSortCollection.Filter.Status = -999
+					objRouteSortCollection.Filter.Status = FBEnumerations.RoutedItemStatus.Unknown
 					objRouteSortCollection.Filter.ProjectID = objProject.ProjectID
 					objRouteSortCollection.Fill()
 
@@ -337,7 +337,7 @@ Partial Public MustInherit Class BaseBusiness
 						Me.SaveObjectItem(objRoutedItem)
 
 						objRouteSortCollection.Filter.SiblingRoutedItemID = objRoutedItem.SiblingRoutedItemID
-						objRouteSortCollection.Filter.Status = -999
+						objRouteSortCollection.Filter.Status = FBEnumerations.RoutedItemStatus.Unknown
 						objRouteSortCollection.Filter.ProjectID = objProject.ProjectID
 						objRouteSortCollection.Fill()
 
@@ -385,7 +385,7 @@ Partial Public MustInherit Class BaseBusiness
 
 							'only get voting routed items, not yet routed items.
 							objRouteSortCollection.Filter.SiblingRoutedItemID = objRoutedItem.SiblingRoutedItemID
-							objRouteSortCollection.Filter.Status = -999
+							objRouteSortCollection.Filter.Status = FBEnumerations.RoutedItemStatus.Unknown
 							objRouteSortCollection.Filter.ProjectID = objProject.ProjectID
 							objRouteSortCollection.Fill()
 
@@ -1711,7 +1711,7 @@ Partial Public MustInherit Class BaseBusiness
 						If objRoutedItem.SiblingRoutedItemID <> 0 Then
 							Dim obj As New RoutedItemCollection
 							Me.WireCollection(obj)
-							obj.Filter.Status = 1
+							obj.Filter.Status = FBEnumerations.RoutedItemStatus.Active
 							obj.Filter.SiblingRoutedItemID = objRoutedItem.SiblingRoutedItemID
 							obj.Fill()
 							For Each coll As RoutedItem In obj

@@ -301,7 +301,7 @@ Namespace Business
                                 ' in the file's project. TempFile must be set for MultiLoad steps
                                 ' because its ProjectID is read for every user.
                                 Dim TmpCol As New RoutedItemCollection
-                                TmpCol.Filter.Status = 1
+                                TmpCol.Filter.Status = FBEnumerations.RoutedItemStatus.Active
                                 TmpCol.Filter.ProjectID = TempFile.ProjectID
                                 TmpCol.Filter.UserID = tmpUser.UserID
                                 TmpCol.Populate(m_DataObject.GetCollection_RoutedItems(TmpCol))

@@ -658,7 +658,7 @@ Partial Public MustInherit Class BaseBusiness
                 Try
                     'get their sibling that's still open
                     Dim rItemSib As RoutedItemCollection = New RoutedItemCollection()
-                    rItemSib.Filter.Status = 1
+                    rItemSib.Filter.Status = FBEnumerations.RoutedItemStatus.Active
                     rItemSib.Filter.SiblingRoutedItemID = rItem.SiblingRoutedItemID
                     Me.GetCollection(rItemSib)
                     For Each sib As RoutedItem In rItemSib
@@ -837,7 +837,7 @@ Partial Public MustInherit Class BaseBusiness
                 If rStep.StepType = RouteStepType.MultiAll AndAlso RoutedItem.SiblingRoutedItemID <> 0 Then
                     Dim rItemSib As New RoutedItemCollection
                     Me.WireCollection(rItemSib)
-                    rItemSib.Filter.Status = 1
+                    rItemSib.Filter.Status = FBEnumerations.RoutedItemStatus.Active
                     rItemSib.Filter.SiblingRoutedItemID = RoutedItem.SiblingRoutedItemID
                     rItemSib.Fill()
                     For Each sib As RoutedItem In rItemSib

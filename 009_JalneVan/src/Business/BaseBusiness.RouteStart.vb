@@ -431,7 +431,7 @@ Namespace Business
                             Dim tmpRICollection As RoutedItemCollection = New RoutedItemCollection()
                             Me.WireCollection(tmpRICollection)
                             tmpRICollection.Filter.RoutedItemID = tmpRIID
-                            tmpRICollection.Filter.Status = -999
+                            tmpRICollection.Filter.Status = FBEnumerations.RoutedItemStatus.Unknown
                             tmpRICollection.Fill()
                             If tmpRICollection.Count > 0 Then
                                 Return tmpRICollection(0)
@@ -518,7 +518,7 @@ Namespace Business
                 Try
                     Dim RICollection As New RoutedItemCollection
                     Me.WireCollection(RICollection)
-                    RICollection.Filter.Status = -999
+                    RICollection.Filter.Status = FBEnumerations.RoutedItemStatus.Unknown
                     RICollection.Filter.RoutedItemID = RoutedItemID
                     RICollection.Fill()
                     theData = Nothing
