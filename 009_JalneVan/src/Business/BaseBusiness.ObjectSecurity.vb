@@ -665,7 +665,7 @@ Partial Public MustInherit Class BaseBusiness
                     End If
                 End If
                 If TypeOf Obj Is Eform Then
-                    Dim a As Boolean = True 'book indexing permissions are handled in the xmlservices calls
+                    'book indexing permissions are handled in the xmlservices calls
                     Return True
                 End If
                 If TypeOf Obj Is File Then
@@ -755,7 +755,7 @@ Partial Public MustInherit Class BaseBusiness
                 End If
 
                 If TypeOf Obj Is Overlay Then
-                    Dim a As Boolean = True 'book indexing permissions are handled in the xmlservices calls
+                    'book indexing permissions are handled in the xmlservices calls
                     Return True
                 End If
 
