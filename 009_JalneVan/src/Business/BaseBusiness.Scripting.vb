@@ -150,7 +150,7 @@ Partial Public MustInherit Class BaseBusiness
     Public Function Scripting_Evaluate(ByVal ReplString As String, ByVal Dictionary As Hashtable, ByVal ScriptType As FBEnumerations.RoutingRule_ScriptType, ByVal Context As RoutingRuleContext) As String
 
         If ScriptType = FBEnumerations.RoutingRule_ScriptType.VBScript Then
-            ' The issue was that the scriptcontrol ref should not be used on x64. FIX #1
+            ' The issue was that the scriptcontrol ref should not be used on x64.
             If IntPtr.Size = 8 Then
                 'Setup VBScript Processor for 64bit apps
                 Dim vbsProcessor As Script64.ScriptEngine
