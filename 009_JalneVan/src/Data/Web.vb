@@ -223,35 +223,35 @@ Namespace Data
             Dim endpoint As EndpointAddress = Nothing
             If Not String.IsNullOrEmpty(Connection) Then endpoint = New EndpointAddress(url)
 
-            Dim webservice As New System.ServiceModel.BasicHttpBinding
+            Dim binding As New System.ServiceModel.BasicHttpBinding
             ' Lets the binding keep cookies the server sets, such as the ASP.NET session cookie,
             ' across calls on this client.
-            webservice.AllowCookies = True
+            binding.AllowCookies = True
             ' Buffered mode holds each whole message in memory, so the size limits below also
             ' bound the memory used per call.
-            webservice.TransferMode = System.ServiceModel.TransferMode.Buffered
+            binding.TransferMode = System.ServiceModel.TransferMode.Buffered
             ' Zero turns off buffer pooling. Each message then gets a fresh buffer that is
             ' released with it rather than kept in a pool.
-            webservice.MaxBufferPoolSize = 0
+            binding.MaxBufferPoolSize = 0
             ' With buffered transfer MaxBufferSize must equal MaxReceivedMessageSize. Both are set
             ' to the Int32 maximum, so large data sets and byte arrays are not rejected for size.
-            webservice.MaxBufferSize = Int32.MaxValue
-            webservice.MaxReceivedMessageSize = Int32.MaxValue
+            binding.MaxBufferSize = Int32.MaxValue
+            binding.MaxReceivedMessageSize = Int32.MaxValue
             ' The reader quotas limit the XML reader separately from message size. Raising only
             ' the message limit would still reject large arrays and strings.
-            webservice.ReaderQuotas.MaxArrayLength = Int32.MaxValue
-            webservice.ReaderQuotas.MaxBytesPerRead = Int32.MaxValue
-            webservice.ReaderQuotas.MaxNameTableCharCount = Int32.MaxValue
-            webservice.ReaderQuotas.MaxStringContentLength = Int32.MaxValue
+            binding.ReaderQuotas.MaxArrayLength = Int32.MaxValue
+            binding.ReaderQuotas.MaxBytesPerRead = Int32.MaxValue
+            binding.ReaderQuotas.MaxNameTableCharCount = Int32.MaxValue
+            binding.ReaderQuotas.MaxStringContentLength = Int32.MaxValue
             ' One hour for each send and receive, so long reports and large transfers are not cut
             ' off by a shorter timeout.
-            webservice.SendTimeout = TimeSpan.FromHours(1)
-            webservice.ReceiveTimeout = TimeSpan.FromHours(1)
+            binding.SendTimeout = TimeSpan.FromHours(1)
+            binding.ReceiveTimeout = TimeSpan.FromHours(1)
 
             ' The scheme check ignores case. Any other scheme keeps the binding's default security
             ' mode of None, which means plain HTTP.
             If Connection.ToUpper().StartsWith("HTTPS://") Then
-                webservice.Security.Mode = BasicHttpSecurityMode.Transport
+                binding.Security.Mode = BasicHttpSecurityMode.Transport
 
                 Dim httpTransportSecurity As HttpTransportSecurity = New HttpTransportSecurity()
                 ' No HTTP-level client credentials are sent. The user is identified by the session
@@ -259,7 +259,7 @@ Namespace Data
                 httpTransportSecurity.ClientCredentialType = HttpClientCredentialType.None
                 httpTransportSecurity.ProxyCredentialType = HttpProxyCredentialType.None
                 httpTransportSecurity.Realm = String.Empty
-                webservice.Security.Transport = httpTransportSecurity
+                binding.Security.Transport = httpTransportSecurity
 
                 ' ServicePointManager holds one callback for the whole AppDomain. Setting it here
                 ' also decides certificate checks for every other HttpWebRequest and WebClient in
@@ -268,7 +268,7 @@ Namespace Data
                 ServicePointManager.ServerCertificateValidationCallback = certificateValidate
             End If
 
-            If endpoint IsNot Nothing Then FbWebService = New JalneVanWCFClient(webservice, endpoint)
+            If endpoint IsNot Nothing Then FbWebService = New JalneVanWCFClient(binding, endpoint)
             ' A fresh header bag for each InitVariables call. Headers queued before this point are
             ' dropped.
             _request = New HttpRequestMessageProperty
