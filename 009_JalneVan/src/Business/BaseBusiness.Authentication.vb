@@ -22,11 +22,11 @@ Partial Public MustInherit Class BaseBusiness
 
             Dim serverVersionNumber As Version
             Dim data As Byte()
-            Dim whse As New JalneVan.FBIO.Web()
+            Dim web As New JalneVan.FBIO.Web()
             Try
-                data = whse.GetData(m_DataObject.Connection & "Process/GetVersion.ashx", 0, 0)
+                data = web.GetData(m_DataObject.Connection & "Process/GetVersion.ashx", 0, 0)
             Catch
-                data = whse.GetData(m_DataObject.Connection & "Process/GetVersion.aspx", 0, 0)
+                data = web.GetData(m_DataObject.Connection & "Process/GetVersion.aspx", 0, 0)
             End Try
             serverVersionNumber = New Version(FBFunctions.ByteToString(data))
             If serverVersionNumber < New Version(5, 0, 125, 6) Then
@@ -37,9 +37,9 @@ Partial Public MustInherit Class BaseBusiness
             If Not serverVersionNumber = clientDLLVersionNumber Then
 
                 Try
-                    data = whse.GetData(m_DataObject.Connection & "Process/GetDLL.ashx", 0, 0)
+                    data = web.GetData(m_DataObject.Connection & "Process/GetDLL.ashx", 0, 0)
                 Catch
-                    data = whse.GetData(m_DataObject.Connection & "Process/GetDLL.aspx", 0, 0)
+                    data = web.GetData(m_DataObject.Connection & "Process/GetDLL.aspx", 0, 0)
                 End Try
 
                 '   Save the new DLL to be updated
