@@ -838,7 +838,7 @@ Namespace Data
                 ' Sends this chunk for the document's OriginID at byteOffset and returns the
                 ' server's Long unchanged. Code 6 is the same code used for documents by
                 ' GetCollection, SaveObjectItem and DeleteObjectItem.
-                Return FbWebService.SaveObjectData(6, document.OriginID(), bytes, byteOffset)
+                Return FbWebService.SaveObjectData(FBColl.Document, document.OriginID(), bytes, byteOffset)
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Document_Load_Error, ex, businessObj)
             End Try
@@ -938,7 +938,7 @@ Namespace Data
                 Dim pmBytes() As Byte = FBFunctions.Serialize(documentSig)
                 ' Code 18 matches the document signature codes used by GetCollection,
                 ' SaveObjectItem and DeleteObjectItem.
-                pmBytes = FbWebService.GetObjectData(18, byteOffset, byteCount, documentSig.DocumentID, pmBytes)
+                pmBytes = FbWebService.GetObjectData(FBColl.DocumentSig, byteOffset, byteCount, documentSig.DocumentID, pmBytes)
                 ' The reply replaces the whole array. Nothing is merged at byteOffset.
                 documentSig.BinaryData = pmBytes
             Catch ex As Exception
@@ -967,7 +967,7 @@ Namespace Data
                 businessObj = CType(eform.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
                 Dim pmBytes() As Byte = FBFunctions.Serialize(eform)
                 ' Code 20 matches the e-form collection, save and delete codes.
-                pmBytes = FbWebService.GetObjectData(20, byteOffset, byteCount, eform.EformID, pmBytes)
+                pmBytes = FbWebService.GetObjectData(FBColl.Eform, byteOffset, byteCount, eform.EformID, pmBytes)
                 eform.BinaryData = pmBytes
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Eform_Load_Error, ex, businessObj)
@@ -996,7 +996,7 @@ Namespace Data
                 businessObj = CType(overlay.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
                 Dim pmBytes() As Byte = FBFunctions.Serialize(overlay)
                 ' Code 29 matches the overlay collection, save and delete codes.
-                pmBytes = FbWebService.GetObjectData(29, byteOffset, byteCount, overlay.OverlayID, pmBytes)
+                pmBytes = FbWebService.GetObjectData(FBColl.Overlay, byteOffset, byteCount, overlay.OverlayID, pmBytes)
                 overlay.BinaryData = pmBytes
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Overlay_Load_Error, ex, businessObj)
@@ -1026,7 +1026,7 @@ Namespace Data
                 businessObj = CType(page.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
                 Dim pmBytes() As Byte = FBFunctions.Serialize(page)
                 ' Code 116 matches the page collection, save and delete codes.
-                pmBytes = FbWebService.GetObjectData(116, byteOffset, byteCount, page.PageID, pmBytes)
+                pmBytes = FbWebService.GetObjectData(FBColl.Page, byteOffset, byteCount, page.PageID, pmBytes)
                 page.BinaryData = pmBytes
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Page_Load_Error, ex, businessObj)
@@ -1055,7 +1055,7 @@ Namespace Data
                 businessObj = CType(stamp.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
                 Dim pmBytes() As Byte = FBFunctions.Serialize(stamp)
                 ' Code 37 matches the stamp collection, save and delete codes.
-                pmBytes = FbWebService.GetObjectData(37, byteOffset, byteCount, stamp.StampID, pmBytes)
+                pmBytes = FbWebService.GetObjectData(FBColl.Stamp, byteOffset, byteCount, stamp.StampID, pmBytes)
                 stamp.BinaryData = pmBytes
             Catch ex As Exception
                 Throw New FBException(FBEnumerations.ErrorCodes.Stamp_Load_Error, ex, businessObj)
@@ -1083,7 +1083,7 @@ Namespace Data
                 businessObj = CType(template.FindParent(FBEnumerations.ObjectType.Business), Business.Standard)
                 Dim pmBytes() As Byte = FBFunctions.Serialize(template)
                 ' Code 137 matches the template collection, save and delete codes.
-                pmBytes = FbWebService.GetObjectData(137, byteOffset, byteCount, template.TemplateID, pmBytes)
+                pmBytes = FbWebService.GetObjectData(FBColl.Template, byteOffset, byteCount, template.TemplateID, pmBytes)
                 ' The bytes are stored on the template's map document, not on the template.
                 ' TemplateMap and its Document must already exist, or this throws and is reported
                 ' as Template_Load_Error.
@@ -1195,79 +1195,79 @@ Namespace Data
         ''' </summary>
         Public Overrides Function GetCollection_Annotations(annotations As AnnotationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(annotations.Filter)
-            Return FbWebService.GetCollection(39, byteArray)
+            Return FbWebService.GetCollection(FBColl.Annotation, byteArray)
         End Function
 
         Public Overrides Function GetCollection_AnonVisits(AnonVisits As AnonVisitCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonVisits.Filter)
             ' Code 204 is shared with the AnonVisit save and delete.
-            Return FbWebService.GetCollection(204, byteArray)
+            Return FbWebService.GetCollection(FBColl.AnonVisit, byteArray)
         End Function
 
 
         Public Overrides Function GetCollection_AnonVisitStatus(AnonVisitStatus As AnonVisitStatusCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonVisitStatus.Filter)
             ' Code 206 is shared with the AnonVisitStatus save and delete.
-            Return FbWebService.GetCollection(206, byteArray)
+            Return FbWebService.GetCollection(FBColl.AnonVisitStatus, byteArray)
         End Function
 
         Public Overrides Function GetCollection_AnonFormHist(AnonFormHist As AnonFormHistCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonFormHist.Filter)
             ' Code 208 is shared with the AnonFormHist save and delete.
-            Return FbWebService.GetCollection(208, byteArray)
+            Return FbWebService.GetCollection(FBColl.AnonFormHist, byteArray)
         End Function
 
 
         Public Overrides Function GetCollection_AnonFormHistStatus(AnonFormHistStatus As AnonFormHistStatusCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonFormHistStatus.Filter)
             ' Code 210 is shared with the AnonFormHistStatus save and delete.
-            Return FbWebService.GetCollection(210, byteArray)
+            Return FbWebService.GetCollection(FBColl.AnonFormHistStatus, byteArray)
         End Function
 
         Public Overrides Function GetCollection_AnonFormData(AnonFormData As AnonFormDataCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonFormData.Filter)
             ' Code 226 is shared with the AnonFormData save and delete.
-            Return FbWebService.GetCollection(226, byteArray)
+            Return FbWebService.GetCollection(FBColl.AnonFormData, byteArray)
         End Function
 
         Public Overrides Function GetCollection_AnonResetPasswordToken(AnonResetPasswordToken As AnonResetPasswordTokenCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(AnonResetPasswordToken.Filter)
             ' Code 212 is shared with the AnonResetPasswordToken save and delete.
-            Return FbWebService.GetCollection(212, byteArray)
+            Return FbWebService.GetCollection(FBColl.AnonResetPasswordToken, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Archives(archives As ArchiveCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(archives.Filter)
             ' Code 7 is shared with the Archive save and delete.
-            Return FbWebService.GetCollection(7, byteArray)
+            Return FbWebService.GetCollection(FBColl.Archive, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Audits(audits As AuditCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(audits.Filter)
             ' Code 8 is shared with SaveObjectItem_Audit.
-            Return FbWebService.GetCollection(8, byteArray)
+            Return FbWebService.GetCollection(FBColl.Audit, byteArray)
         End Function
 
         Public Overrides Function GetCollection_AutomationEvents(automationEvents As AutomationEventCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(automationEvents.Filter)
             ' Code 133 is shared with the AutomationEvent save and delete.
-            Return FbWebService.GetCollection(133, byteArray)
+            Return FbWebService.GetCollection(FBColl.AutomationEvent, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Batches(batches As BatchCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(batches.Filter)
             ' Code 9 is shared with the Batch save and delete.
-            Return FbWebService.GetCollection(9, byteArray)
+            Return FbWebService.GetCollection(FBColl.Batch, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Boxes(boxes As BoxCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(boxes.Filter)
-            Return FbWebService.GetCollection(10, byteArray)
+            Return FbWebService.GetCollection(FBColl.Box, byteArray)
         End Function
 
         Public Overrides Function GetCollection_CARs(cars As CARCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(cars.Filter)
-            Return FbWebService.GetCollection(11, byteArray)
+            Return FbWebService.GetCollection(FBColl.Car, byteArray)
         End Function
 
         ''' <summary>
@@ -1279,131 +1279,131 @@ Namespace Data
         Public Overrides Function GetCollection_ChecklistDefs(checklistDef As ChecklistDefCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(checklistDef.Filter)
             ' Code 25 is shared with the ChecklistDef save and delete.
-            Return FbWebService.GetCollection(25, byteArray)
+            Return FbWebService.GetCollection(FBColl.ChecklistDef, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ChecklistItems(checklists As ChecklistItemCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(checklists.Filter)
-            Return FbWebService.GetCollection(12, byteArray)
+            Return FbWebService.GetCollection(FBColl.ChecklistItem, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Checkouts(checkouts As CheckoutCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(checkouts.Filter)
-            Return FbWebService.GetCollection(13, byteArray)
+            Return FbWebService.GetCollection(FBColl.Checkout, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Dashboards(dashboards As DashboardCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(dashboards.Filter)
             ' Code 145 is shared with the Dashboard save and delete.
-            Return FbWebService.GetCollection(145, byteArray)
+            Return FbWebService.GetCollection(FBColl.Dashboard, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DataTypes(datatypes As DataTypeCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(datatypes.Filter)
             ' Code 256 is shared with the DataType save and delete.
-            Return FbWebService.GetCollection(256, byteArray)
+            Return FbWebService.GetCollection(FBColl.DataType, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DevKeyMonitoring(devKeyMonitoring As DevKeyMonitoringCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(devKeyMonitoring.Filter)
-            Return FbWebService.GetCollection(192, byteArray)
+            Return FbWebService.GetCollection(FBColl.DevKeyMonitoring, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DevKeys(devKeys As DevKeyCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(devKeys.Filter)
-            Return FbWebService.GetCollection(190, byteArray)
+            Return FbWebService.GetCollection(FBColl.DevKey, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Dividers(dividers As DividerCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(dividers.Filter)
-            Return FbWebService.GetCollection(14, byteArray)
+            Return FbWebService.GetCollection(FBColl.Divider, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DocLocations(docLocations As DocLocationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(docLocations.Filter)
-            Return FbWebService.GetCollection(15, byteArray)
+            Return FbWebService.GetCollection(FBColl.DocLocation, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Documents(documents As DocumentCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(documents.Filter)
             ' Code 6 is also used by SaveBinaryData, SaveObjectItem_Document and
             ' DeleteObjectItem_Document.
-            Return FbWebService.GetCollection(6, byteArray)
+            Return FbWebService.GetCollection(FBColl.Document, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DocumentComments(documentComments As DocumentCommentCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(documentComments.Filter)
-            Return FbWebService.GetCollection(200, byteArray)
+            Return FbWebService.GetCollection(FBColl.DocumentComment, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DocumentRels(documentRels As DocumentRelCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(documentRels.Filter)
-            Return FbWebService.GetCollection(16, byteArray)
+            Return FbWebService.GetCollection(FBColl.DocumentRel, byteArray)
         End Function
 
         Public Overrides Function GetCollection_DocumentSecs(documentSecs As DocumentSecCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(documentSecs.Filter)
-            Return FbWebService.GetCollection(17, byteArray)
+            Return FbWebService.GetCollection(FBColl.DocumentSec, byteArray)
         End Function
 
         Public Overrides Function GetCollection_SubDividers(subDividers As SubDividerCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(subDividers.Filter)
             ' Code 188 is shared with the SubDivider save and delete.
-            Return FbWebService.GetCollection(188, byteArray)
+            Return FbWebService.GetCollection(FBColl.SubDivider, byteArray)
         End Function
 
 
         Public Overrides Function GetCollection_DocumentSigs(documentSigs As DocumentSigCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(documentSigs.Filter)
             ' Code 18 is also used by GetBinaryData for signatures.
-            Return FbWebService.GetCollection(18, byteArray)
+            Return FbWebService.GetCollection(FBColl.DocumentSig, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Eforms(eforms As EformCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eforms.Filter)
             ' Code 20 is also used by GetBinaryData for e-forms.
-            Return FbWebService.GetCollection(20, byteArray)
+            Return FbWebService.GetCollection(FBColl.Eform, byteArray)
         End Function
 
         Public Overrides Function GetCollection_EformData(eformData As EformDataCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eformData.Filter)
-            Return FbWebService.GetCollection(21, byteArray)
+            Return FbWebService.GetCollection(FBColl.EformData, byteArray)
         End Function
 
         Public Overrides Function GetCollection_EformDetails(eFormDetails As EformDetailCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eFormDetails.Filter)
-            Return FbWebService.GetCollection(22, byteArray)
+            Return FbWebService.GetCollection(FBColl.EformDetail, byteArray)
         End Function
 
         Public Overrides Function GetCollection_EformGroups(eformGroups As EFormGroupCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eformGroups.Filter)
-            Return FbWebService.GetCollection(96, byteArray)
+            Return FbWebService.GetCollection(FBColl.EFormGroup, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FormCategories(formCategories As FormCategoryCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(formCategories.Filter)
             ' Code 268 is shared with the FormCategory save and delete.
-            Return FbWebService.GetCollection(268, byteArray)
+            Return FbWebService.GetCollection(FBColl.FormCategory, byteArray)
         End Function
 
         Public Overrides Function GetCollection_EformProcesses(eformProcesses As EformProcessCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eformProcesses.Filter)
-            Return FbWebService.GetCollection(92, byteArray)
+            Return FbWebService.GetCollection(FBColl.EformProcess, byteArray)
         End Function
 
         Public Overrides Function GetCollection_EformProcessSteps(eformProcessSteps As EformProcessStepCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(eformProcessSteps.Filter)
-            Return FbWebService.GetCollection(94, byteArray)
+            Return FbWebService.GetCollection(FBColl.EformProcessStep, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ExtendedProperties(extendedProperties As ExtendedPropertyCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(extendedProperties.Filter)
-            Return FbWebService.GetCollection(40, byteArray)
+            Return FbWebService.GetCollection(FBColl.ExtendedProperty, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ExtraDatas(extraDatas As ExtraDataCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(extraDatas.Filter)
-            Return FbWebService.GetCollection(23, byteArray)
+            Return FbWebService.GetCollection(FBColl.ExtraData, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FBSamlConfigurationCollection(FBSamlConfig As FBSamlConfigurationCollection) As DataSet
@@ -1413,239 +1413,239 @@ Namespace Data
 
         Public Overrides Function GetCollection_Fields(fields As FieldCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fields.Filter)
-            Return FbWebService.GetCollection(24, byteArray)
+            Return FbWebService.GetCollection(FBColl.Field, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Files(files As FileCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(files.Filter)
-            Return FbWebService.GetCollection(5, byteArray)
+            Return FbWebService.GetCollection(FBColl.FileCabinet, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FileComments(fileComments As FileCommentCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileComments.Filter)
-            Return FbWebService.GetCollection(202, byteArray)
+            Return FbWebService.GetCollection(FBColl.FileComment, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FileLabels(fileLabels As FileLabelCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileLabels.Filter)
-            Return FbWebService.GetCollection(26, byteArray)
+            Return FbWebService.GetCollection(FBColl.FileLabel, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FileRelations(fileRelations As FileRelationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileRelations.Filter)
             ' Code 175 is shared with the FileRelation save and delete.
-            Return FbWebService.GetCollection(175, byteArray)
+            Return FbWebService.GetCollection(FBColl.FileRelation, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FileSecurities(fileSecurities As FileSecurityCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileSecurities.Filter)
-            Return FbWebService.GetCollection(98, byteArray)
+            Return FbWebService.GetCollection(FBColl.FileSecurity, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FieldSecurities(fieldSecurities As FieldSecurityCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fieldSecurities.Filter)
-            Return FbWebService.GetCollection(100, byteArray)
+            Return FbWebService.GetCollection(FBColl.FieldSecurity, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FormTokens(formTokens As FormTokenCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(formTokens.Filter)
-            Return FbWebService.GetCollection(143, byteArray)
+            Return FbWebService.GetCollection(FBColl.FormToken, byteArray)
         End Function
 
         Public Overrides Function GetCollection_SecurityHeaders(securityHeaders As SecurityHeaderCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(securityHeaders.Filter)
-            Return FbWebService.GetCollection(197, byteArray)
+            Return FbWebService.GetCollection(FBColl.SecurityHeader, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FormsReportStructures(formsReportStructures As FormsReportStructureCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(formsReportStructures.Filter)
-            Return FbWebService.GetCollection(180, byteArray)
+            Return FbWebService.GetCollection(FBColl.FormsReportStructure, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FormsReportStructureItems(formsReportStructureItems As FormsReportStructureItemCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(formsReportStructureItems.Filter)
-            Return FbWebService.GetCollection(182, byteArray)
+            Return FbWebService.GetCollection(FBColl.FormsReportStructureItem, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FormsReportStructureConfigs(formsReportStructureConfigs As FormsReportStructureConfigCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(formsReportStructureConfigs.Filter)
-            Return FbWebService.GetCollection(184, byteArray)
+            Return FbWebService.GetCollection(FBColl.FormsReportStructureConfig, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Groups(groups As GroupCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(groups.Filter)
             ' Code 3 here is an object type code. It is separate from the SyncCollection code 3
             ' used in SyncCollection_Groups.
-            Return FbWebService.GetCollection(3, byteArray)
+            Return FbWebService.GetCollection(FBColl.Group, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Integration(integrations As IntegrationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(integrations.Filter)
-            Return FbWebService.GetCollection(153, byteArray)
+            Return FbWebService.GetCollection(FBColl.Integration, byteArray)
         End Function
 
         Public Overrides Function GetCollection_IntegrationParam(integrationParams As IntegrationParamCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(integrationParams.Filter)
-            Return FbWebService.GetCollection(157, byteArray)
+            Return FbWebService.GetCollection(FBColl.IntegrationParam, byteArray)
         End Function
 
         Public Overrides Function GetCollection_IntegrationResource(integrationResources As IntegrationResourceCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(integrationResources.Filter)
-            Return FbWebService.GetCollection(155, byteArray)
+            Return FbWebService.GetCollection(FBColl.IntegrationResource, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Labels(labels As LabelCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(labels.Filter)
-            Return FbWebService.GetCollection(27, byteArray)
+            Return FbWebService.GetCollection(FBColl.Label, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Monitors(monitors As MonitorCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(monitors.Filter)
-            Return FbWebService.GetCollection(28, byteArray)
+            Return FbWebService.GetCollection(FBColl.Monitor, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Overlays(overlays As OverlayCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(overlays.Filter)
             ' Code 29 is also used by GetBinaryData for overlays.
-            Return FbWebService.GetCollection(29, byteArray)
+            Return FbWebService.GetCollection(FBColl.Overlay, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Pages(pages As PageCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(pages.Filter)
             ' Code 116 is also used by GetBinaryData for pages.
-            Return FbWebService.GetCollection(116, byteArray)
+            Return FbWebService.GetCollection(FBColl.Page, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Passwords(passwords As PasswordCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(passwords.Filter)
-            Return FbWebService.GetCollection(30, byteArray)
+            Return FbWebService.GetCollection(FBColl.Password, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Plugins(plugins As PluginCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(plugins.Filter)
-            Return FbWebService.GetCollection(84, byteArray)
+            Return FbWebService.GetCollection(FBColl.Plugin, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ProcessRouteRevisions(processRouteRevisions As ProcessRouteRevisionCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(processRouteRevisions.Filter)
-            Return FbWebService.GetCollection(124, byteArray)
+            Return FbWebService.GetCollection(FBColl.ProcessRouteRevision, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Projects(projects As ProjectCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(projects.Filter)
-            Return FbWebService.GetCollection(2, byteArray)
+            Return FbWebService.GetCollection(FBColl.Project, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Policy(policies As PolicyCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(policies.Filter)
-            Return FbWebService.GetCollection(165, byteArray)
+            Return FbWebService.GetCollection(FBColl.Policy, byteArray)
         End Function
 
         Public Overrides Function GetCollection_PolicyRule(policyRules As PolicyRuleCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(policyRules.Filter)
-            Return FbWebService.GetCollection(167, byteArray)
+            Return FbWebService.GetCollection(FBColl.PolicyRule, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Record(records As RecordCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(records.Filter)
-            Return FbWebService.GetCollection(169, byteArray)
+            Return FbWebService.GetCollection(FBColl.Record, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RecordNotification(recordNotifications As RecordNotificationCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(recordNotifications.Filter)
-            Return FbWebService.GetCollection(171, byteArray)
+            Return FbWebService.GetCollection(FBColl.RecordNotification, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Reasons(reasons As ReasonCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(reasons.Filter)
-            Return FbWebService.GetCollection(31, byteArray)
+            Return FbWebService.GetCollection(FBColl.Reason, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RecycleBin(recycleBin As RecycleBin) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(recycleBin.Filter)
             ' Takes the RecycleBin object itself. Only its Filter is sent.
-            Return FbWebService.GetCollection(130, byteArray)
+            Return FbWebService.GetCollection(FBColl.RecycleBin, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Reports(reports As ReportCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(reports.Filter)
-            Return FbWebService.GetCollection(86, byteArray)
+            Return FbWebService.GetCollection(FBColl.Report, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ReportParms(reportParms As ReportParmCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(reportParms.Filter)
-            Return FbWebService.GetCollection(88, byteArray)
+            Return FbWebService.GetCollection(FBColl.ReportParm, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ReportSorts(reportSorts As ReportSortCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(reportSorts.Filter)
-            Return FbWebService.GetCollection(102, byteArray)
+            Return FbWebService.GetCollection(FBColl.ReportSort, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Requests(requests As RequestCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(requests.Filter)
-            Return FbWebService.GetCollection(32, byteArray)
+            Return FbWebService.GetCollection(FBColl.Request, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Routes(routes As RouteCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routes.Filter)
-            Return FbWebService.GetCollection(33, byteArray)
+            Return FbWebService.GetCollection(FBColl.Route, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Routesteps(routeSteps As RouteStepCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routeSteps.Filter)
-            Return FbWebService.GetCollection(34, byteArray)
+            Return FbWebService.GetCollection(FBColl.RouteStep, byteArray)
         End Function
 
 
         Public Overrides Function GetCollection_RoutePaths(routePaths As RoutePathCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routePaths.Filter)
-            Return FbWebService.GetCollection(135, byteArray)
+            Return FbWebService.GetCollection(FBColl.RoutePath, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RouteStepChecklist(routeStepChecklist As RouteStepChecklistCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routeStepChecklist.Filter)
-            Return FbWebService.GetCollection(118, byteArray)
+            Return FbWebService.GetCollection(FBColl.RouteStepChecklist, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RoutestepTasks(routeStepTasks As RouteStepTaskCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routeStepTasks.Filter)
-            Return FbWebService.GetCollection(35, byteArray)
+            Return FbWebService.GetCollection(FBColl.RouteStepTask, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RoutedItems(routedItems As RoutedItemCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routedItems.Filter)
-            Return FbWebService.GetCollection(38, byteArray)
+            Return FbWebService.GetCollection(FBColl.RoutedItem, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Scopes(scopes As ScopeCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(scopes.Filter)
-            Return FbWebService.GetCollection(120, byteArray)
+            Return FbWebService.GetCollection(FBColl.Scope, byteArray)
         End Function
 
         Public Overrides Function GetCollection_SearchPortalAccessCodes(searchPortalAccessCodes As SearchPortalAccessCodeCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(searchPortalAccessCodes.Filter)
-            Return FbWebService.GetCollection(149, byteArray)
+            Return FbWebService.GetCollection(FBColl.SearchPortalAccessCode, byteArray)
         End Function
 
         Public Overrides Function GetCollection_SearchPortalFields(searchPortalFields As SearchPortalFieldCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(searchPortalFields.Filter)
-            Return FbWebService.GetCollection(147, byteArray)
+            Return FbWebService.GetCollection(FBColl.SearchPortalField, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Separators(separators As SeparatorCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(separators.Filter)
-            Return FbWebService.GetCollection(36, byteArray)
+            Return FbWebService.GetCollection(FBColl.Separator, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ServerGroups(serverGroups As ServerGroupCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(serverGroups.Filter)
-            Return FbWebService.GetCollection(131, byteArray)
+            Return FbWebService.GetCollection(FBColl.ServerGroup, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Servers(servers As ServerCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(servers.Filter)
-            Return FbWebService.GetCollection(41, byteArray)
+            Return FbWebService.GetCollection(FBColl.Server, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Settings(settings As SettingCollection) As DataSet
@@ -1687,65 +1687,65 @@ Namespace Data
                 Dim byteArray() As Byte = FBFunctions.Serialize(settings.Filter)
                 ' The call must stay inside the Using block. Once the scope ends, the properties
                 ' set above no longer apply.
-                Return FbWebService.GetCollection(42, byteArray)
+                Return FbWebService.GetCollection(FBColl.Setting, byteArray)
             End Using
         End Function
 
         Public Overrides Function GetCollection_Stamps(stamps As StampCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(stamps.Filter)
             ' Code 37 is also used by GetBinaryData for stamps.
-            Return FbWebService.GetCollection(37, byteArray)
+            Return FbWebService.GetCollection(FBColl.Stamp, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Users(users As UserCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(users.Filter)
-            Return FbWebService.GetCollection(4, byteArray)
+            Return FbWebService.GetCollection(FBColl.User, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Vendors(vendors As VendorCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(vendors.Filter)
-            Return FbWebService.GetCollection(90, byteArray)
+            Return FbWebService.GetCollection(FBColl.Vendor, byteArray)
         End Function
 
         Public Overrides Function GetCollection_VisualReports(visualReports As VisualReportCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(visualReports.Filter)
-            Return FbWebService.GetCollection(177, byteArray)
+            Return FbWebService.GetCollection(FBColl.VisualReport, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Widgets(widgets As WidgetCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(widgets.Filter)
-            Return FbWebService.GetCollection(122, byteArray)
+            Return FbWebService.GetCollection(FBColl.Widget, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Words(words As WordCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(words.Filter)
-            Return FbWebService.GetCollection(110, byteArray)
+            Return FbWebService.GetCollection(FBColl.Word, byteArray)
         End Function
 
         Public Overrides Function GetCollection_RoutestepFieldUpdates(routeStepFieldUpdates As RouteStepFieldUpdateCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(routeStepFieldUpdates.Filter)
-            Return FbWebService.GetCollection(108, byteArray)
+            Return FbWebService.GetCollection(FBColl.RouteStepFieldUpdate, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ScheduledJobs(scheduledJobs As ScheduledJobCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(scheduledJobs.Filter)
-            Return FbWebService.GetCollection(126, byteArray)
+            Return FbWebService.GetCollection(FBColl.ScheduledJob, byteArray)
         End Function
 
         Public Overrides Function GetCollection_ScheduledJobExecs(scheduledJobExecs As ScheduledJobExecCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(scheduledJobExecs.Filter)
-            Return FbWebService.GetCollection(128, byteArray)
+            Return FbWebService.GetCollection(FBColl.ScheduledJobExec, byteArray)
         End Function
 
         Public Overrides Function GetCollection_Templates(templates As TemplateCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(templates.Filter)
             ' Code 137 is also used by GetBinaryData for templates.
-            Return FbWebService.GetCollection(137, byteArray)
+            Return FbWebService.GetCollection(FBColl.Template, byteArray)
         End Function
 
         Public Overrides Function GetCollection_FBRegexPatterns(regexPatterns As FBRegexPatternCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(regexPatterns.Filter)
-            Return FbWebService.GetCollection(139, byteArray)
+            Return FbWebService.GetCollection(FBColl.FBRegexPattern, byteArray)
         End Function
 
         Public Overrides Function GetCollection_UserGridSettings(oUserGridSettings As UserGridSettingsCollection) As DataSet
@@ -1760,11 +1760,11 @@ Namespace Data
 
         Public Overrides Function GetCollection_ExternalDocuments(externalDocuments As ExternalDocumentsCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(externalDocuments.Filter)
-            Return FbWebService.GetCollection(216, byteArray)
+            Return FbWebService.GetCollection(FBColl.ExternalDocument, byteArray)
         End Function
         Public Overrides Function GetCollection_IPAddressRange(ipaddressranges As IPAddressRangeCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(ipaddressranges.Filter)
-            Return FbWebService.GetCollection(214, byteArray)
+            Return FbWebService.GetCollection(FBColl.IPAddressRange, byteArray)
         End Function
 
 #End Region
@@ -1778,121 +1778,121 @@ Namespace Data
         Public Overrides Function SaveObjectItem_Annotation(annotation As Annotation) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(annotation)
-            Return FbWebService.SaveObjectItem(39, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Annotation, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AnonVisit(AnonVisit As JalneVan.AnonVisit) As String
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonVisit)
-            Return CStr(FbWebService.SaveObjectItem(204, byteData))
+            Return CStr(FbWebService.SaveObjectItem(FBColl.AnonVisit, byteData))
         End Function
 
         Public Overrides Function SaveObjectItem_AnonVisitStatus(AnonVisitStatus As JalneVan.AnonVisitStatus) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonVisitStatus)
-            Return FbWebService.SaveObjectItem(206, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.AnonVisitStatus, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AnonFormHist(AnonFormHist As JalneVan.AnonFormHist) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonFormHist)
-            Return FbWebService.SaveObjectItem(208, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.AnonFormHist, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AnonFormHistStatus(AnonFormHistStatus As JalneVan.AnonFormHistStatus) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonFormHistStatus)
-            Return FbWebService.SaveObjectItem(210, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.AnonFormHistStatus, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AnonFormData(AnonFormData As JalneVan.AnonFormData) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonFormData)
-            Return FbWebService.SaveObjectItem(226, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.AnonFormData, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AnonResetPasswordToken(AnonResetPasswordToken As JalneVan.AnonResetPasswordToken) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(AnonResetPasswordToken)
-            Return FbWebService.SaveObjectItem(212, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.AnonResetPasswordToken, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Archive(archive As Archive) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(archive)
-            Return FbWebService.SaveObjectItem(7, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Archive, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Audit(audit As Audit) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(audit)
-            Return FbWebService.SaveObjectItem(8, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Audit, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_AutomationEvent(automationEvent As AutomationEvent) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(automationEvent)
-            Return FbWebService.SaveObjectItem(133, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.AutomationEvent, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Batch(batch As Batch) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(batch)
-            Return FbWebService.SaveObjectItem(9, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Batch, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Box(box As Box) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(box)
-            Return FbWebService.SaveObjectItem(10, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Box, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_CAR(car As CAR) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(car)
-            Return FbWebService.SaveObjectItem(11, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Car, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ChecklistDef(checklistDef As ChecklistDef) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(checklistDef)
-            Return FbWebService.SaveObjectItem(25, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ChecklistDef, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ChecklistItem(checklistItem As ChecklistItem) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(checklistItem)
-            Return FbWebService.SaveObjectItem(12, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ChecklistItem, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Checkout(checkout As Checkout) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(checkout)
-            Return FbWebService.SaveObjectItem(13, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Checkout, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Dashboard(dashboard As Dashboard) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(dashboard)
-            Return FbWebService.SaveObjectItem(145, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Dashboard, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_DataType(datatype As DataType) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(datatype)
-            Return FbWebService.SaveObjectItem(256, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.DataType, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_DevKeyMonitoring(devKeyMonitoring As DevKeyMonitoring) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(CType(devKeyMonitoring, DevKeyMonitoring))
-            Return FbWebService.SaveObjectItem(192, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.DevKeyMonitoring, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Divider(divider As Divider) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(divider)
-            Return FbWebService.SaveObjectItem(14, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Divider, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Document(document As Document) As Long
@@ -1913,7 +1913,7 @@ Namespace Data
             byteData = FBFunctions.Serialize(document)
             ' The record must be saved first, because the upload URL below needs the ID the server
             ' returns.
-            Dim documentId As Long = FbWebService.SaveObjectItem(6, byteData)
+            Dim documentId As Long = FbWebService.SaveObjectItem(FBColl.Document, byteData)
             document.DocumentID = documentId
             ' Tested against the original length, which has not changed since the first check, so
             ' both checks take the same branch.
@@ -1999,439 +1999,439 @@ Namespace Data
         Public Overrides Function SaveObjectItem_DocLocation(docLocation As DocLocation) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(docLocation)
-            Return FbWebService.SaveObjectItem(15, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.DocLocation, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_DocumentComment(documentComment As DocumentComment) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(documentComment)
-            Return FbWebService.SaveObjectItem(200, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.DocumentComment, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_DocumentRel(documentRel As DocumentRel) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(documentRel)
-            Return FbWebService.SaveObjectItem(16, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.DocumentRel, byteData)
         End Function
 
 
         Public Overrides Function SaveObjectItem_DocumentSec(documentSec As DocumentSec) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(documentSec)
-            Return FbWebService.SaveObjectItem(17, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.DocumentSec, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_SubDivider(subDivider As SubDivider) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(subDivider)
-            Return FbWebService.SaveObjectItem(188, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.SubDivider, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_DocumentSig(documentSig As DocumentSig) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(documentSig)
-            Return FbWebService.SaveObjectItem(18, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.DocumentSig, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Eform(eform As Eform) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(eform)
-            Return FbWebService.SaveObjectItem(20, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Eform, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_EformProcess(eformProcess As EformProcess) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(eformProcess)
-            Return FbWebService.SaveObjectItem(92, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.EformProcess, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_EformProcessStep(eformProcessStep As EformProcessStep) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(eformProcessStep)
-            Return FbWebService.SaveObjectItem(94, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.EformProcessStep, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FormCategory(formCategory As FormCategory) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(formCategory)
-            Return FbWebService.SaveObjectItem(268, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FormCategory, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ErrorLogEntry(entry As ErrorLogEntry) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(entry)
-            Return FbWebService.SaveObjectItem(194, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ErrorLogEntry, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ExtendedProperty(extendedProperty As ExtendedProperty) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(extendedProperty)
-            Return FbWebService.SaveObjectItem(40, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ExtendedProperty, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FBSamlConfiguration(FBSamlConfig As FBSamlConfiguration) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(FBSamlConfig)
-            Return FbWebService.SaveObjectItem(195, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FBSamlConfiguration, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ExtraData(extraData As ExtraData) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(extraData)
-            Return FbWebService.SaveObjectItem(23, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ExtraData, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Field(field As Field) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(field)
-            Return FbWebService.SaveObjectItem(24, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Field, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_File(file As File) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(file)
-            Return FbWebService.SaveObjectItem(5, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FileCabinet, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FileComment(fileComment As FileComment) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileComment)
-            Return FbWebService.SaveObjectItem(202, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FileComment, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FileLabel(fileLabel As FileLabel) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileLabel)
-            Return FbWebService.SaveObjectItem(26, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FileLabel, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FileRelation(fileRelation As FileRelation) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileRelation)
-            Return FbWebService.SaveObjectItem(175, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FileRelation, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FileSecurity(fileSecurity As FileSecurity) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileSecurity)
-            Return FbWebService.SaveObjectItem(98, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FileSecurity, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FieldSecurity(fieldSecurity As FieldSecurity) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fieldSecurity)
-            Return FbWebService.SaveObjectItem(100, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FieldSecurity, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FormToken(formToken As FormToken) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(formToken)
-            Return FbWebService.SaveObjectItem(143, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FormToken, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_SecurityHeader(securityHeader As SecurityHeader) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(securityHeader)
-            Return FbWebService.SaveObjectItem(197, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.SecurityHeader, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FormsReportStructure(formsReportStructure As FormsReportStructure) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(formsReportStructure)
-            Return FbWebService.SaveObjectItem(180, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FormsReportStructure, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FormsReportStructureItem(formsReportStructureItem As FormsReportStructureItem) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(formsReportStructureItem)
-            Return FbWebService.SaveObjectItem(182, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FormsReportStructureItem, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FormsReportStructureConfig(formsReportStructureConfig As FormsReportStructureConfig) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(formsReportStructureConfig)
-            Return FbWebService.SaveObjectItem(184, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FormsReportStructureConfig, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Group(group As Group) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(group)
-            Return FbWebService.SaveObjectItem(3, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Group, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Integration(integration As Integration.Integration) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(integration)
-            Return FbWebService.SaveObjectItem(153, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Integration, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_IntegrationParam(integrationParam As Integration.IntegrationParam) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(integrationParam)
-            Return FbWebService.SaveObjectItem(157, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.IntegrationParam, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_IntegrationResource(integrationResource As Integration.IntegrationResource) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(integrationResource)
-            Return FbWebService.SaveObjectItem(155, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.IntegrationResource, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Label(label As ProjectLabel) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(label)
-            Return FbWebService.SaveObjectItem(27, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Label, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Monitor(monitor As Monitor) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(monitor)
-            Return FbWebService.SaveObjectItem(28, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Monitor, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Overlay(overlay As Overlay) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(overlay)
-            Return FbWebService.SaveObjectItem(29, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Overlay, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Page(page As Page) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(page)
-            Return FbWebService.SaveObjectItem(116, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Page, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Plugin(plugin As Plugin) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(plugin)
-            Return FbWebService.SaveObjectItem(84, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Plugin, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ProcessRouteRevision(processRouteRevision As ProcessRouteRevision) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(processRouteRevision)
-            Return FbWebService.SaveObjectItem(124, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ProcessRouteRevision, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Project(project As Project) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(project)
-            Return FbWebService.SaveObjectItem(2, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Project, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Policy(policy As Policy) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(policy)
-            Return FbWebService.SaveObjectItem(165, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Policy, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_PolicyRule(policyRule As PolicyRule) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(policyRule)
-            Return FbWebService.SaveObjectItem(167, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.PolicyRule, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Record(record As Record) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(record)
-            Return FbWebService.SaveObjectItem(169, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Record, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RecordNotification(recordNotification As RecordNotification) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(recordNotification)
-            Return FbWebService.SaveObjectItem(171, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.RecordNotification, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Reason(reason As Reason) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(reason)
-            Return FbWebService.SaveObjectItem(31, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Reason, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Report(report As Report) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(report)
-            Return FbWebService.SaveObjectItem(86, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Report, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ReportParm(reportParm As ReportParm) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(reportParm)
-            Return FbWebService.SaveObjectItem(88, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ReportParm, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ReportSort(reportSort As ReportSort) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(reportSort)
-            Return FbWebService.SaveObjectItem(102, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ReportSort, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Request(Request As Request) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(Request)
-            Return FbWebService.SaveObjectItem(32, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Request, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Route(route As Route) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(route)
-            Return FbWebService.SaveObjectItem(33, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Route, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RoutedItem(routedItem As RoutedItem) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(routedItem)
-            Return FbWebService.SaveObjectItem(38, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.RoutedItem, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStep(routeStep As RouteStep) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(routeStep)
-            Return FbWebService.SaveObjectItem(34, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.RouteStep, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStepChecklist(routeStepChecklist As RouteStepChecklist) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(routeStepChecklist)
-            Return FbWebService.SaveObjectItem(118, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.RouteStepChecklist, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStepTask(routeStepTask As RouteStepTask) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(routeStepTask)
-            Return FbWebService.SaveObjectItem(35, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.RouteStepTask, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Scope(scope As Scope) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(scope)
-            Return FbWebService.SaveObjectItem(120, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Scope, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_SearchPortalAccessCode(searchPortalAccessCode As SearchPortalAccessCode) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(searchPortalAccessCode)
-            Return FbWebService.SaveObjectItem(149, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.SearchPortalAccessCode, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_SearchPortalField(searchPortalField As SearchPortalField) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(searchPortalField)
-            Return FbWebService.SaveObjectItem(147, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.SearchPortalField, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Separator(separator As Separator) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(separator)
-            Return FbWebService.SaveObjectItem(36, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Separator, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Server(server As Server) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(server)
-            Return FbWebService.SaveObjectItem(41, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Server, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ServerGroup(serverGroup As ServerGroup) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(serverGroup)
-            Return FbWebService.SaveObjectItem(131, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ServerGroup, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Setting(setting As Setting) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(setting)
-            Return FbWebService.SaveObjectItem(42, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Setting, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Stamp(stamp As Stamp) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(stamp)
-            Return FbWebService.SaveObjectItem(37, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Stamp, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_User(user As User) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(user)
-            Return FbWebService.SaveObjectItem(4, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.User, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Vendor(vendor As Vendor) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(vendor)
-            Return FbWebService.SaveObjectItem(90, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Vendor, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_VisualReport(visualReport As VisualReport) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(visualReport)
-            Return FbWebService.SaveObjectItem(177, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.VisualReport, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Widget(widget As Widget) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(widget)
-            Return FbWebService.SaveObjectItem(122, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Widget, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Word(word As Word) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(word)
-            Return FbWebService.SaveObjectItem(110, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Word, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_RouteStepFieldUpdate(routeStepFieldUpdate As RouteStepFieldUpdate) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(routeStepFieldUpdate)
-            Return FbWebService.SaveObjectItem(108, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.RouteStepFieldUpdate, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ScheduledJob(scheduledJob As ScheduledJob) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(scheduledJob)
-            Return FbWebService.SaveObjectItem(126, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ScheduledJob, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ScheduledJobExec(scheduledJobExec As ScheduledJobExec) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(scheduledJobExec)
-            Return FbWebService.SaveObjectItem(128, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ScheduledJobExec, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_Template(template As Template) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(template)
-            Return FbWebService.SaveObjectItem(137, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.Template, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_FBRegexPattern(regexPattern As FBRegexPattern) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(regexPattern)
-            Return FbWebService.SaveObjectItem(139, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FBRegexPattern, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_UserGridSetting(oUserGridSetting As UserGridSetting) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(oUserGridSetting)
-            Return FbWebService.SaveObjectItem(141, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.UserGridSetting, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_UserSetting(oUserSetting As UserSetting) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(oUserSetting)
-            Return FbWebService.SaveObjectItem(151, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.UserSetting, byteData)
         End Function
 
         Public Overrides Function SaveObjectItem_ExternalDocument(externalDocument As ExternalDocument) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(externalDocument)
-            Return FbWebService.SaveObjectItem(216, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.ExternalDocument, byteData)
         End Function
         Public Overrides Function SaveObjectItem_IPAddressRange(oIPAddressRange As IPAddressRange) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(oIPAddressRange)
-            Return FbWebService.SaveObjectItem(214, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.IPAddressRange, byteData)
         End Function
 
 
@@ -2448,364 +2448,364 @@ Namespace Data
         Public Overrides Function DeleteObjectItem_Annotation(annotation As Annotation) As Boolean
             ' Every DeleteObjectItem_ method follows this pattern. Only the type code and the
             ' object's ID are sent, and the server's Boolean is returned unchanged.
-            Return FbWebService.DeleteObjectItem(39, annotation.AnnotationID)
+            Return FbWebService.DeleteObjectItem(FBColl.Annotation, annotation.AnnotationID)
         End Function
 
         Public Overrides Function DeleteObjectItem_AnonVisit(AnonVisit As JalneVan.AnonVisit) As Boolean
             ' CLng converts the ID to the Long the service expects.
-            Return FbWebService.DeleteObjectItem(204, CLng(AnonVisit.AnonVisitID))
+            Return FbWebService.DeleteObjectItem(FBColl.AnonVisit, CLng(AnonVisit.AnonVisitID))
         End Function
 
         Public Overrides Function DeleteObjectItem_AnonVisitStatus(AnonVisitStatus As JalneVan.AnonVisitStatus) As Boolean
-            Return FbWebService.DeleteObjectItem(206, AnonVisitStatus.AnonVisitStatusID)
+            Return FbWebService.DeleteObjectItem(FBColl.AnonVisitStatus, AnonVisitStatus.AnonVisitStatusID)
         End Function
 
         Public Overrides Function DeleteObjectItem_AnonFormHist(AnonFormHist As JalneVan.AnonFormHist) As Boolean
-            Return FbWebService.DeleteObjectItem(208, AnonFormHist.AnonFormHistID)
+            Return FbWebService.DeleteObjectItem(FBColl.AnonFormHist, AnonFormHist.AnonFormHistID)
         End Function
         Public Overrides Function DeleteObjectItem_AnonFormHistStatus(AnonFormHistStatus As JalneVan.AnonFormHistStatus) As Boolean
-            Return FbWebService.DeleteObjectItem(210, AnonFormHistStatus.AnonFormHistStatusID)
+            Return FbWebService.DeleteObjectItem(FBColl.AnonFormHistStatus, AnonFormHistStatus.AnonFormHistStatusID)
         End Function
 
         Public Overrides Function DeleteObjectItem_AnonFormData(AnonFormData As JalneVan.AnonFormData) As Boolean
-            Return FbWebService.DeleteObjectItem(226, AnonFormData.AnonFormDataID)
+            Return FbWebService.DeleteObjectItem(FBColl.AnonFormData, AnonFormData.AnonFormDataID)
         End Function
 
         Public Overrides Function DeleteObjectItem_AnonResetPasswordToken(AnonResetPasswordToken As JalneVan.AnonResetPasswordToken) As Boolean
-            Return FbWebService.DeleteObjectItem(212, AnonResetPasswordToken.AnonResetPasswordTokenID)
+            Return FbWebService.DeleteObjectItem(FBColl.AnonResetPasswordToken, AnonResetPasswordToken.AnonResetPasswordTokenID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Archive(archive As Archive) As Boolean
-            Return FbWebService.DeleteObjectItem(7, archive.ArchiveID)
+            Return FbWebService.DeleteObjectItem(FBColl.Archive, archive.ArchiveID)
         End Function
 
         Public Overrides Function DeleteObjectItem_AutomationEvent(automationEvent As AutomationEvent) As Boolean
-            Return FbWebService.DeleteObjectItem(133, automationEvent.AutomationEventID)
+            Return FbWebService.DeleteObjectItem(FBColl.AutomationEvent, automationEvent.AutomationEventID)
         End Function
 
 
         Public Overrides Function DeleteObjectItem_Batch(batch As Batch) As Boolean
-            Return FbWebService.DeleteObjectItem(9, batch.BatchID)
+            Return FbWebService.DeleteObjectItem(FBColl.Batch, batch.BatchID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Box(box As Box) As Boolean
-            Return FbWebService.DeleteObjectItem(10, box.BoxID)
+            Return FbWebService.DeleteObjectItem(FBColl.Box, box.BoxID)
         End Function
 
         Public Overrides Function DeleteObjectItem_CAR(car As CAR) As Boolean
-            Return FbWebService.DeleteObjectItem(11, car.CARID)
+            Return FbWebService.DeleteObjectItem(FBColl.Car, car.CARID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ChecklistDef(checklistDef As ChecklistDef) As Boolean
-            Return FbWebService.DeleteObjectItem(25, checklistDef.ChecklistDefID)
+            Return FbWebService.DeleteObjectItem(FBColl.ChecklistDef, checklistDef.ChecklistDefID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ChecklistItem(checklistItem As ChecklistItem) As Boolean
-            Return FbWebService.DeleteObjectItem(12, checklistItem.ChecklistItemID)
+            Return FbWebService.DeleteObjectItem(FBColl.ChecklistItem, checklistItem.ChecklistItemID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Divider(divider As Divider) As Boolean
-            Return FbWebService.DeleteObjectItem(14, divider.DividerID)
+            Return FbWebService.DeleteObjectItem(FBColl.Divider, divider.DividerID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Dashboard(dashboard As Dashboard) As Boolean
-            Return FbWebService.DeleteObjectItem(145, dashboard.DashboardID)
+            Return FbWebService.DeleteObjectItem(FBColl.Dashboard, dashboard.DashboardID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DataType(dataType As DataType) As Boolean
-            Return FbWebService.DeleteObjectItem(256, dataType.DataTypeID)
+            Return FbWebService.DeleteObjectItem(FBColl.DataType, dataType.DataTypeID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DevKeyMonitoring(devKeyMonitoring As DevKeyMonitoring) As Boolean
-            Return FbWebService.DeleteObjectItem(192, devKeyMonitoring.DevKeyMonitoringID)
+            Return FbWebService.DeleteObjectItem(FBColl.DevKeyMonitoring, devKeyMonitoring.DevKeyMonitoringID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DocLocation(docLocation As DocLocation) As Boolean
-            Return FbWebService.DeleteObjectItem(15, docLocation.DocLocationID)
+            Return FbWebService.DeleteObjectItem(FBColl.DocLocation, docLocation.DocLocationID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Document(document As Document) As Boolean
-            Return FbWebService.DeleteObjectItem(6, document.DocumentID)
+            Return FbWebService.DeleteObjectItem(FBColl.Document, document.DocumentID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DocumentComment(documentComment As DocumentComment) As Boolean
-            Return FbWebService.DeleteObjectItem(200, documentComment.DocumentCommentID)
+            Return FbWebService.DeleteObjectItem(FBColl.DocumentComment, documentComment.DocumentCommentID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DocumentRel(documentRel As DocumentRel) As Boolean
-            Return FbWebService.DeleteObjectItem(16, documentRel.DocumentRelID)
+            Return FbWebService.DeleteObjectItem(FBColl.DocumentRel, documentRel.DocumentRelID)
         End Function
 
         Public Overrides Function DeleteObjectItem_DocumentSec(documentSec As DocumentSec) As Boolean
-            Return FbWebService.DeleteObjectItem(17, documentSec.DocumentSecID)
+            Return FbWebService.DeleteObjectItem(FBColl.DocumentSec, documentSec.DocumentSecID)
         End Function
 
         Public Overrides Function DeleteObjectItem_SubDivider(subDivider As SubDivider) As Boolean
-            Return FbWebService.DeleteObjectItem(188, subDivider.SubDividerId)
+            Return FbWebService.DeleteObjectItem(FBColl.SubDivider, subDivider.SubDividerId)
         End Function
 
         Public Overrides Function DeleteObjectItem_DocumentSig(documentSig As DocumentSig) As Boolean
-            Return FbWebService.DeleteObjectItem(18, documentSig.DocumentSigID)
+            Return FbWebService.DeleteObjectItem(FBColl.DocumentSig, documentSig.DocumentSigID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Eform(eform As Eform) As Boolean
-            Return FbWebService.DeleteObjectItem(20, eform.EformID)
+            Return FbWebService.DeleteObjectItem(FBColl.Eform, eform.EformID)
         End Function
 
         Public Overrides Function DeleteObjectItem_EformData(EformData As EformData) As Boolean
-            Return FbWebService.DeleteObjectItem(21, EformData.EformDataID)
+            Return FbWebService.DeleteObjectItem(FBColl.EformData, EformData.EformDataID)
         End Function
 
         Public Overrides Function DeleteObjectItem_EformProcess(eformProcess As EformProcess) As Boolean
-            Return FbWebService.DeleteObjectItem(92, eformProcess.EformProcessID)
+            Return FbWebService.DeleteObjectItem(FBColl.EformProcess, eformProcess.EformProcessID)
         End Function
 
         Public Overrides Function DeleteObjectItem_EformProcessStep(eformProcessStep As EformProcessStep) As Boolean
-            Return FbWebService.DeleteObjectItem(94, eformProcessStep.EformProcessStepID)
+            Return FbWebService.DeleteObjectItem(FBColl.EformProcessStep, eformProcessStep.EformProcessStepID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FormCategory(formCategory As FormCategory) As Boolean
-            Return FbWebService.DeleteObjectItem(268, formCategory.FormCategoryID)
+            Return FbWebService.DeleteObjectItem(FBColl.FormCategory, formCategory.FormCategoryID)
         End Function
         Public Overrides Function DeleteObjectItem_ExtendedProperty(extendedProperty As ExtendedProperty) As Boolean
-            Return FbWebService.DeleteObjectItem(40, extendedProperty.ExtendedPropertyID)
+            Return FbWebService.DeleteObjectItem(FBColl.ExtendedProperty, extendedProperty.ExtendedPropertyID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ExternalDocument(externalDocument As ExternalDocument) As Boolean
-            Return FbWebService.DeleteObjectItem(216, externalDocument.ExternalDocID)
+            Return FbWebService.DeleteObjectItem(FBColl.ExternalDocument, externalDocument.ExternalDocID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ExtraData(extraData As ExtraData) As Boolean
-            Return FbWebService.DeleteObjectItem(23, extraData.ExtraDataID)
+            Return FbWebService.DeleteObjectItem(FBColl.ExtraData, extraData.ExtraDataID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FBSamlConfiguration(FBSamlConfig As FBSamlConfiguration) As Boolean
-            Return FbWebService.DeleteObjectItem(195, FBSamlConfig.ServiceProviderSettingId)
+            Return FbWebService.DeleteObjectItem(FBColl.FBSamlConfiguration, FBSamlConfig.ServiceProviderSettingId)
         End Function
 
         Public Overrides Function DeleteObjectItem_Field(Field As JalneVan.Field) As Boolean
-            Return FbWebService.DeleteObjectItem(24, Field.FieldID)
+            Return FbWebService.DeleteObjectItem(FBColl.Field, Field.FieldID)
         End Function
 
 
         Public Overrides Function DeleteObjectItem_File(file As File) As Boolean
-            Return FbWebService.DeleteObjectItem(5, file.FileID)
+            Return FbWebService.DeleteObjectItem(FBColl.FileCabinet, file.FileID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FileComment(fileComment As FileComment) As Boolean
-            Return FbWebService.DeleteObjectItem(202, fileComment.FileCommentID)
+            Return FbWebService.DeleteObjectItem(FBColl.FileComment, fileComment.FileCommentID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FileRelation(fileRelation As FileRelation) As Boolean
-            Return FbWebService.DeleteObjectItem(175, fileRelation.FileRelationID)
+            Return FbWebService.DeleteObjectItem(FBColl.FileRelation, fileRelation.FileRelationID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FileSecurity(fileSecurity As FileSecurity) As Boolean
-            Return FbWebService.DeleteObjectItem(98, fileSecurity.FileSecurityID)
+            Return FbWebService.DeleteObjectItem(FBColl.FileSecurity, fileSecurity.FileSecurityID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FieldSecurity(fieldSecurity As FieldSecurity) As Boolean
-            Return FbWebService.DeleteObjectItem(100, fieldSecurity.FieldSecurityID)
+            Return FbWebService.DeleteObjectItem(FBColl.FieldSecurity, fieldSecurity.FieldSecurityID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FormToken(formToken As FormToken) As Boolean
-            Return FbWebService.DeleteObjectItem(143, formToken.FormTokenID)
+            Return FbWebService.DeleteObjectItem(FBColl.FormToken, formToken.FormTokenID)
         End Function
 
         Public Overrides Function DeleteObjectItem_SecurityHeader(securityHeader As SecurityHeader) As Boolean
-            Return FbWebService.DeleteObjectItem(197, securityHeader.SecurityHeaderID)
+            Return FbWebService.DeleteObjectItem(FBColl.SecurityHeader, securityHeader.SecurityHeaderID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FormsReportStructure(formsReportStructure As FormsReportStructure) As Boolean
-            Return FbWebService.DeleteObjectItem(180, formsReportStructure.FormsReportStructureID)
+            Return FbWebService.DeleteObjectItem(FBColl.FormsReportStructure, formsReportStructure.FormsReportStructureID)
         End Function
         Public Overrides Function DeleteObjectItem_FormsReportStructureItem(formsReportStructureItem As FormsReportStructureItem) As Boolean
-            Return FbWebService.DeleteObjectItem(182, formsReportStructureItem.FormsReportStructureItemID)
+            Return FbWebService.DeleteObjectItem(FBColl.FormsReportStructureItem, formsReportStructureItem.FormsReportStructureItemID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FormsReportStructureConfig(formsReportStructureConfig As FormsReportStructureConfig) As Boolean
-            Return FbWebService.DeleteObjectItem(184, formsReportStructureConfig.FormsReportStructureConfigId)
+            Return FbWebService.DeleteObjectItem(FBColl.FormsReportStructureConfig, formsReportStructureConfig.FormsReportStructureConfigId)
         End Function
 
 
         Public Overrides Function DeleteObjectItem_Group(group As Group) As Boolean
-            Return FbWebService.DeleteObjectItem(3, group.GroupID)
+            Return FbWebService.DeleteObjectItem(FBColl.Group, group.GroupID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Integration(integration As Integration.Integration) As Boolean
-            Return FbWebService.DeleteObjectItem(153, integration.IntegrationID)
+            Return FbWebService.DeleteObjectItem(FBColl.Integration, integration.IntegrationID)
         End Function
 
         Public Overrides Function DeleteObjectItem_IntegrationParam(integrationParam As Integration.IntegrationParam) As Boolean
-            Return FbWebService.DeleteObjectItem(157, integrationParam.IntegrationParamID)
+            Return FbWebService.DeleteObjectItem(FBColl.IntegrationParam, integrationParam.IntegrationParamID)
         End Function
 
         Public Overrides Function DeleteObjectItem_IntegrationResource(integrationResource As Integration.IntegrationResource) As Boolean
-            Return FbWebService.DeleteObjectItem(155, integrationResource.IntegrationResourceID)
+            Return FbWebService.DeleteObjectItem(FBColl.IntegrationResource, integrationResource.IntegrationResourceID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Label(label As ProjectLabel) As Boolean
-            Return FbWebService.DeleteObjectItem(27, label.LabelID)
+            Return FbWebService.DeleteObjectItem(FBColl.Label, label.LabelID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Monitor(monitor As Monitor) As Boolean
-            Return FbWebService.DeleteObjectItem(28, monitor.MonitorID)
+            Return FbWebService.DeleteObjectItem(FBColl.Monitor, monitor.MonitorID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Overlay(overlay As Overlay) As Boolean
-            Return FbWebService.DeleteObjectItem(29, overlay.OverlayID)
+            Return FbWebService.DeleteObjectItem(FBColl.Overlay, overlay.OverlayID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Page(page As Page) As Boolean
-            Return FbWebService.DeleteObjectItem(116, page.PageID)
+            Return FbWebService.DeleteObjectItem(FBColl.Page, page.PageID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Plugin(plugin As Plugin) As Boolean
-            Return FbWebService.DeleteObjectItem(84, plugin.PluginID)
+            Return FbWebService.DeleteObjectItem(FBColl.Plugin, plugin.PluginID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ProcessRouteRevision(processRouteRevision As ProcessRouteRevision) As Boolean
-            Return FbWebService.DeleteObjectItem(124, processRouteRevision.ProcessRouteRevisionID)
+            Return FbWebService.DeleteObjectItem(FBColl.ProcessRouteRevision, processRouteRevision.ProcessRouteRevisionID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Project(project As Project) As Boolean
-            Return FbWebService.DeleteObjectItem(2, project.ProjectID)
+            Return FbWebService.DeleteObjectItem(FBColl.Project, project.ProjectID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Policy(policy As Policy) As Boolean
-            Return FbWebService.DeleteObjectItem(165, policy.PolicyID)
+            Return FbWebService.DeleteObjectItem(FBColl.Policy, policy.PolicyID)
         End Function
 
         Public Overrides Function DeleteObjectItem_PolicyRule(policyRule As PolicyRule) As Boolean
-            Return FbWebService.DeleteObjectItem(167, policyRule.RuleID)
+            Return FbWebService.DeleteObjectItem(FBColl.PolicyRule, policyRule.RuleID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Record(record As Record) As Boolean
-            Return FbWebService.DeleteObjectItem(169, record.RecordID)
+            Return FbWebService.DeleteObjectItem(FBColl.Record, record.RecordID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RecordNotification(recordNotification As RecordNotification) As Boolean
-            Return FbWebService.DeleteObjectItem(171, recordNotification.RecordNotificationID)
+            Return FbWebService.DeleteObjectItem(FBColl.RecordNotification, recordNotification.RecordNotificationID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Reason(reason As Reason) As Boolean
-            Return FbWebService.DeleteObjectItem(31, reason.ReasonID)
+            Return FbWebService.DeleteObjectItem(FBColl.Reason, reason.ReasonID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Report(report As Report) As Boolean
-            Return FbWebService.DeleteObjectItem(86, report.ReportID)
+            Return FbWebService.DeleteObjectItem(FBColl.Report, report.ReportID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ReportParm(reportParm As ReportParm) As Boolean
-            Return FbWebService.DeleteObjectItem(88, reportParm.ReportParmID)
+            Return FbWebService.DeleteObjectItem(FBColl.ReportParm, reportParm.ReportParmID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ReportSort(reportSort As ReportSort) As Boolean
-            Return FbWebService.DeleteObjectItem(102, reportSort.ReportSortID)
+            Return FbWebService.DeleteObjectItem(FBColl.ReportSort, reportSort.ReportSortID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Request(Request As Request) As Boolean
-            Return FbWebService.DeleteObjectItem(32, Request.RequestID)
+            Return FbWebService.DeleteObjectItem(FBColl.Request, Request.RequestID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Route(route As Route) As Boolean
-            Return FbWebService.DeleteObjectItem(33, route.RouteID)
+            Return FbWebService.DeleteObjectItem(FBColl.Route, route.RouteID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RoutedItem(routedItem As RoutedItem) As Boolean
-            Return FbWebService.DeleteObjectItem(38, routedItem.RoutedItemID)
+            Return FbWebService.DeleteObjectItem(FBColl.RoutedItem, routedItem.RoutedItemID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RouteStep(routeStep As RouteStep) As Boolean
-            Return FbWebService.DeleteObjectItem(34, routeStep.RouteStepID)
+            Return FbWebService.DeleteObjectItem(FBColl.RouteStep, routeStep.RouteStepID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RouteStepChecklist(routeStepChecklist As RouteStepChecklist) As Boolean
-            Return FbWebService.DeleteObjectItem(118, routeStepChecklist.RouteStepChecklistID)
+            Return FbWebService.DeleteObjectItem(FBColl.RouteStepChecklist, routeStepChecklist.RouteStepChecklistID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RouteStepTask(routeStepTask As RouteStepTask) As Boolean
-            Return FbWebService.DeleteObjectItem(35, routeStepTask.RouteStepTaskID)
+            Return FbWebService.DeleteObjectItem(FBColl.RouteStepTask, routeStepTask.RouteStepTaskID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Scope(scope As Scope) As Boolean
-            Return FbWebService.DeleteObjectItem(120, scope.ScopeID)
+            Return FbWebService.DeleteObjectItem(FBColl.Scope, scope.ScopeID)
         End Function
 
         Public Overrides Function DeleteObjectItem_SearchPortalAccessCode(searchPortalAccessCode As SearchPortalAccessCode) As Boolean
-            Return FbWebService.DeleteObjectItem(149, searchPortalAccessCode.SearchPortalAccessCodeID)
+            Return FbWebService.DeleteObjectItem(FBColl.SearchPortalAccessCode, searchPortalAccessCode.SearchPortalAccessCodeID)
         End Function
 
         Public Overrides Function DeleteObjectItem_SearchPortalField(searchPortalField As SearchPortalField) As Boolean
-            Return FbWebService.DeleteObjectItem(147, searchPortalField.SearchPortalFieldID)
+            Return FbWebService.DeleteObjectItem(FBColl.SearchPortalField, searchPortalField.SearchPortalFieldID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Separator(separator As Separator) As Boolean
-            Return FbWebService.DeleteObjectItem(36, separator.SeparatorID)
+            Return FbWebService.DeleteObjectItem(FBColl.Separator, separator.SeparatorID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Server(server As Server) As Boolean
-            Return FbWebService.DeleteObjectItem(41, server.ServerID)
+            Return FbWebService.DeleteObjectItem(FBColl.Server, server.ServerID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ServerGroup(serverGroup As ServerGroup) As Boolean
-            Return FbWebService.DeleteObjectItem(131, serverGroup.ServerGroupID)
+            Return FbWebService.DeleteObjectItem(FBColl.ServerGroup, serverGroup.ServerGroupID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Stamp(stamp As Stamp) As Boolean
-            Return FbWebService.DeleteObjectItem(37, stamp.StampID)
+            Return FbWebService.DeleteObjectItem(FBColl.Stamp, stamp.StampID)
         End Function
 
         Public Overrides Function DeleteObjectItem_User(user As User) As Boolean
-            Return FbWebService.DeleteObjectItem(4, user.UserID)
+            Return FbWebService.DeleteObjectItem(FBColl.User, user.UserID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Vendor(vendor As Vendor) As Boolean
-            Return FbWebService.DeleteObjectItem(90, vendor.VendorID)
+            Return FbWebService.DeleteObjectItem(FBColl.Vendor, vendor.VendorID)
         End Function
 
         Public Overrides Function DeleteObjectItem_VisualReport(visualReport As VisualReport) As Boolean
-            Return FbWebService.DeleteObjectItem(177, visualReport.VisualReportID)
+            Return FbWebService.DeleteObjectItem(FBColl.VisualReport, visualReport.VisualReportID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Widget(widget As Widget) As Boolean
-            Return FbWebService.DeleteObjectItem(122, widget.WidgetID)
+            Return FbWebService.DeleteObjectItem(FBColl.Widget, widget.WidgetID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Word(word As Word) As Boolean
-            Return FbWebService.DeleteObjectItem(110, word.WordID)
+            Return FbWebService.DeleteObjectItem(FBColl.Word, word.WordID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ScheduledJob(scheduledJob As ScheduledJob) As Boolean
-            Return FbWebService.DeleteObjectItem(126, scheduledJob.ScheduledJobID)
+            Return FbWebService.DeleteObjectItem(FBColl.ScheduledJob, scheduledJob.ScheduledJobID)
         End Function
 
         Public Overrides Function DeleteObjectItem_ScheduledJobExec(scheduledJobExec As ScheduledJobExec) As Boolean
-            Return FbWebService.DeleteObjectItem(128, scheduledJobExec.ScheduledJobExecID)
+            Return FbWebService.DeleteObjectItem(FBColl.ScheduledJobExec, scheduledJobExec.ScheduledJobExecID)
         End Function
 
         Public Overrides Function DeleteObjectItem_RouteStepFieldUpdate(routeStepFieldUpdate As RouteStepFieldUpdate) As Boolean
-            Return FbWebService.DeleteObjectItem(108, routeStepFieldUpdate.RouteStepFieldUpdateID)
+            Return FbWebService.DeleteObjectItem(FBColl.RouteStepFieldUpdate, routeStepFieldUpdate.RouteStepFieldUpdateID)
         End Function
 
         Public Overrides Function DeleteObjectItem_Template(template As Template) As Boolean
-            Return FbWebService.DeleteObjectItem(137, template.TemplateID)
+            Return FbWebService.DeleteObjectItem(FBColl.Template, template.TemplateID)
         End Function
 
         Public Overrides Function DeleteObjectItem_FBRegexPattern(regexPattern As FBRegexPattern) As Boolean
-            Return FbWebService.DeleteObjectItem(139, regexPattern.PatternID)
+            Return FbWebService.DeleteObjectItem(FBColl.FBRegexPattern, regexPattern.PatternID)
         End Function
 
         Public Overrides Function DeleteObjectItem_UserGridSetting(oUserGridSetting As UserGridSetting) As Boolean
-            Return FbWebService.DeleteObjectItem(141, oUserGridSetting.UserGridSettingID)
+            Return FbWebService.DeleteObjectItem(FBColl.UserGridSetting, oUserGridSetting.UserGridSettingID)
         End Function
 
         Public Overrides Function DeleteObjectItem_UserSetting(oUserSetting As UserSetting) As Boolean
-            Return FbWebService.DeleteObjectItem(151, oUserSetting.UserSettingID)
+            Return FbWebService.DeleteObjectItem(FBColl.UserSetting, oUserSetting.UserSettingID)
         End Function
 
         Public Overrides Function DeleteObjectItem_IPAddressRange(oIPAddressRange As IPAddressRange) As Boolean
-            Return FbWebService.DeleteObjectItem(214, oIPAddressRange.IPAddressRangeID)
+            Return FbWebService.DeleteObjectItem(FBColl.IPAddressRange, oIPAddressRange.IPAddressRangeID)
         End Function
 
 #End Region
@@ -2884,7 +2884,7 @@ Namespace Data
             Dim ByteData1() As Byte = FBFunctions.Serialize(user)
 
             ' Code 0 pairs a FileCollection with a User.
-            Dim ret As Boolean = FbWebService.SyncCollection(0, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.UserClipboard, byteData, ByteData1)
 
             ' On False nothing in the collection changes, so every item keeps its flag for a later
             ' retry.
@@ -2933,7 +2933,7 @@ Namespace Data
             Dim ByteData1() As Byte = FBFunctions.Serialize(user)
 
             ' Code 23 pairs a SubDividerCollection with a User.
-            Dim ret As Boolean = FbWebService.SyncCollection(23, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SubDividerClipboard, byteData, ByteData1)
 
             If ret = True Then
                 Dim deleted As New List(Of Base)
@@ -2980,7 +2980,7 @@ Namespace Data
             Dim ByteData1() As Byte = FBFunctions.Serialize(project)
             ' The parent picks the code. A GroupCollection uses 3 with a Project, 2 with a User,
             ' and 13 with a Report.
-            Dim ret As Boolean = FbWebService.SyncCollection(3, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncProjectGroups, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3022,7 +3022,7 @@ Namespace Data
             byteData = FBFunctions.Serialize(collection)
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(user)
-            Dim ret As Boolean = FbWebService.SyncCollection(2, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncUserGroups, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3059,7 +3059,7 @@ Namespace Data
             Dim ByteData1() As Byte = FBFunctions.Serialize(plugin)
             ' Code 11 pairs a SyncPluginGroupCollection with a Plugin. Its items must be Group
             ' objects for the loop below.
-            Dim ret As Boolean = FbWebService.SyncCollection(11, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncPluginGroups, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3096,7 +3096,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(widget)
             ' Code 19 pairs a SyncWidgetGroupCollection with a Widget.
-            Dim ret As Boolean = FbWebService.SyncCollection(19, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncWidgetGroups, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3138,7 +3138,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(group)
             ' Code 5 pairs a ProjectCollection with a Group.
-            Dim ret As Boolean = FbWebService.SyncCollection(5, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncGroupProjects, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3179,7 +3179,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(group)
             ' Code 4 pairs a UserCollection with a Group.
-            Dim ret As Boolean = FbWebService.SyncCollection(4, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncGroupUsers, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3304,7 +3304,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(document)
             ' Code 8 pairs an EformDataCollection with a Document.
-            Dim ret As Boolean = FbWebService.SyncCollection(8, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.EformData, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3346,7 +3346,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(document)
             ' Code 7 pairs an EformDetailCollection with a Document.
-            Dim ret As Boolean = FbWebService.SyncCollection(7, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.EformDetail, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3389,7 +3389,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(document)
             ' Code 15 pairs a WordCollection with a Document.
-            Dim ret As Boolean = FbWebService.SyncCollection(15, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.Words, byteData, ByteData1)
             If ret = True Then
                 ' An ArrayList instead of List(Of Base). It behaves the same way here.
                 Dim deleted As New ArrayList
@@ -3433,7 +3433,7 @@ Namespace Data
             Dim ByteData1() As Byte = FBFunctions.Serialize(group)
             ' Code 9 pairs a SyncGroupDividerCollection with a Group. Its items must be Divider
             ' objects for the loop below.
-            Dim ret As Boolean = FbWebService.SyncCollection(9, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncGroupDividers, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3475,7 +3475,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(group)
             ' Code 10 pairs a SyncGroupSeparatorCollection with a Group.
-            Dim ret As Boolean = FbWebService.SyncCollection(10, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncGroupSeparators, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3516,7 +3516,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(server)
             ' Code 17 pairs a ServerGroupCollection with a Server.
-            Dim ret As Boolean = FbWebService.SyncCollection(17, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncServerGroups, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3557,7 +3557,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(serverGroup)
             ' Code 18 pairs a ServerCollection with a ServerGroup.
-            Dim ret As Boolean = FbWebService.SyncCollection(18, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncGroupServers, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3602,7 +3602,7 @@ Namespace Data
             Dim ByteData1() As Byte = FBFunctions.Serialize(eform)
             ' Code 12 pairs an EFormGroupCollection with an Eform. Its items must be EformGroup
             ' objects for the loop below.
-            Dim ret As Boolean = FbWebService.SyncCollection(12, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.EformGroups, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3644,7 +3644,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(report)
             ' Code 13 pairs a GroupCollection with a Report.
-            Dim ret As Boolean = FbWebService.SyncCollection(13, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncReportGroups, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3689,7 +3689,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(routedItem)
             ' Code 16 pairs RouteStepChecklistCompletes with a RoutedItem.
-            Dim ret As Boolean = FbWebService.SyncCollection(16, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.RouteStepChecklistCompletes, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New ArrayList
 
@@ -3733,7 +3733,7 @@ Namespace Data
 
             Dim ByteData1() As Byte = FBFunctions.Serialize(fileRelation)
             ' Code 20 pairs a SyncFileRelationGroupCollection with a FileRelation.
-            Dim ret As Boolean = FbWebService.SyncCollection(20, byteData, ByteData1)
+            Dim ret As Boolean = FbWebService.SyncCollection(SyncCol.SyncFileRelationGroupItems, byteData, ByteData1)
             If ret = True Then
                 Dim deleted As New List(Of Base)
 
@@ -3986,7 +3986,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function DeleteObjectItem_FileCopyRelationship(FileCopyRelationship As JalneVan.FileCopyRelationship) As Boolean
             ' Code 220 is shared with the FileCopyRelationship collection and save.
-            Return FbWebService.DeleteObjectItem(220, FileCopyRelationship.FileCopyRelationshipID)
+            Return FbWebService.DeleteObjectItem(FBColl.FileCopyRelationship, FileCopyRelationship.FileCopyRelationshipID)
         End Function
 
         ''' <summary>
@@ -3996,7 +3996,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function GetCollection_FileCopyRelationship(fileCopyRelations As JalneVan.FileCopyRelationshipCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileCopyRelations.Filter)
-            Return FbWebService.GetCollection(220, byteArray)
+            Return FbWebService.GetCollection(FBColl.FileCopyRelationship, byteArray)
         End Function
 
         ''' <summary>
@@ -4008,7 +4008,7 @@ Namespace Data
         Public Overrides Function SaveObjectItem_FileCopyRelationship(fileCopyRelationship As JalneVan.FileCopyRelationship) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileCopyRelationship)
-            Return FbWebService.SaveObjectItem(220, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FileCopyRelationship, byteData)
         End Function
 
         ''' <summary>
@@ -4019,7 +4019,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function DeleteObjectItem_FileCopyRelationshipMatch(FileCopyRelationshipMatch As JalneVan.FileCopyRelationshipMatch) As Boolean
             ' Code 222 is shared with the FileCopyRelationshipMatch collection and save.
-            Return FbWebService.DeleteObjectItem(222, FileCopyRelationshipMatch.FileCopyRelationshipMatchID)
+            Return FbWebService.DeleteObjectItem(FBColl.FileCopyRelationshipMatch, FileCopyRelationshipMatch.FileCopyRelationshipMatchID)
         End Function
 
         ''' <summary>
@@ -4029,7 +4029,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function GetCollection_FileCopyRelationshipMatch(fileCopyRelationshipMatch As JalneVan.FileCopyRelationshipMatchCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileCopyRelationshipMatch.Filter)
-            Return FbWebService.GetCollection(222, byteArray)
+            Return FbWebService.GetCollection(FBColl.FileCopyRelationshipMatch, byteArray)
         End Function
 
         ''' <summary>
@@ -4041,7 +4041,7 @@ Namespace Data
         Public Overrides Function SaveObjectItem_FileCopyRelationshipMatch(fileCopyRelationshipMatch As JalneVan.FileCopyRelationshipMatch) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileCopyRelationshipMatch)
-            Return FbWebService.SaveObjectItem(222, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FileCopyRelationshipMatch, byteData)
         End Function
 
         ''' <summary>
@@ -4052,7 +4052,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function DeleteObjectItem_FileCopyRelationshipMapping(FileCopyRelationshipMapping As JalneVan.FileCopyRelationshipMapping) As Boolean
             ' Code 224 is shared with the FileCopyRelationshipMapping collection and save.
-            Return FbWebService.DeleteObjectItem(224, FileCopyRelationshipMapping.FileCopyRelationshipMappingID)
+            Return FbWebService.DeleteObjectItem(FBColl.FileCopyRelationshipMapping, FileCopyRelationshipMapping.FileCopyRelationshipMappingID)
         End Function
 
         ''' <summary>
@@ -4062,7 +4062,7 @@ Namespace Data
         ''' <remarks></remarks>
         Public Overrides Function GetCollection_FileCopyRelationshipMapping(fileCopyRelationshipMapping As JalneVan.FileCopyRelationshipMappingCollection) As DataSet
             Dim byteArray() As Byte = FBFunctions.Serialize(fileCopyRelationshipMapping.Filter)
-            Return FbWebService.GetCollection(224, byteArray)
+            Return FbWebService.GetCollection(FBColl.FileCopyRelationshipMapping, byteArray)
         End Function
 
         ''' <summary>
@@ -4074,7 +4074,7 @@ Namespace Data
         Public Overrides Function SaveObjectItem_FileCopyRelationshipMapping(fileCopyRelationshipMapping As JalneVan.FileCopyRelationshipMapping) As Long
             Dim byteData() As Byte
             byteData = FBFunctions.Serialize(fileCopyRelationshipMapping)
-            Return FbWebService.SaveObjectItem(224, byteData)
+            Return FbWebService.SaveObjectItem(FBColl.FileCopyRelationshipMapping, byteData)
         End Function
 
     End Class
