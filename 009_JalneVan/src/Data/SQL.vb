@@ -1141,7 +1141,7 @@ Namespace Data
                 Dim ProjectObject As Project = DirectCast(module_Business.GetObjectItem(FBEnumerations.ObjectType.Project, field.ProjectID), Project)
                 ProjectObject.ExtendedProperties.Filter.ObjectID = ProjectObject.ProjectID
                 ProjectObject.ExtendedProperties.Filter.PropertyKey = "FBWeb_V6AdvancedSearch"
-                ProjectObject.ExtendedProperties.Filter.ReferenceObjectType = 24
+                ProjectObject.ExtendedProperties.Filter.ReferenceObjectType = FBEnumerations.ObjectType.Field
                 ProjectObject.ExtendedProperties.Fill()
                 For Each EP As ExtendedProperty In ProjectObject.ExtendedProperties
                     If EP.PropertyValue = field.Name Then
