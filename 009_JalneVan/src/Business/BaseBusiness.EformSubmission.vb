@@ -424,7 +424,7 @@ Partial Public MustInherit Class BaseBusiness
                     End If
                 End If
                 Dim logEform As Boolean = False
-                If aEform.UsageType = 0 AndAlso aEform.RelSubmissionFormID > 0 Then
+                If aEform.UsageType = FBEnumerations.EformUsageType.ViewEdit AndAlso aEform.RelSubmissionFormID > 0 Then
                     logEform = True
                 End If
                 If aEform.UsageType = FBEnumerations.EformUsageType.Submission OrElse logEform Then
