@@ -18,7 +18,7 @@ Namespace Business
             If m_DataObject.Local Then
                 If TypeOf Fil Is DocumentFilter Then
                     Dim DF As DocumentFilter = DirectCast(Fil, DocumentFilter)
-                    If DF.ReportFieldType <> 0 Then
+                    If DF.ReportFieldType <> Core.Models.Enums.FieldType.Unknown Then
                         Dim ClosedConnection As Boolean = False
                         If Not m_DataObject.IsOpen Then
                             ClosedConnection = m_DataObject.OpenConnection() 'Open Connection
