@@ -788,7 +788,7 @@ Namespace Business
                             ' Any rendition mode other than none deletes the document's active
                             ' page images first. Only OnUpload renders new ones here, and only for
                             ' formats the browser cannot show directly.
-                            If CInt(intRendType) <> 0 Then
+                            If intRendType <> FBEnumerations.RenditionPerformed.NoRenditions Then
                                 If objDoc.DocumentID > 0 Then
                                     objDoc.PageImages.Filter.Status = FBEnumerations.PageStatus.Active
                                     objDoc.PageImages.Filter.DocumentID = objDoc.DocumentID
