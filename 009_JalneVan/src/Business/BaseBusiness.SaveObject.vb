@@ -765,7 +765,7 @@ Namespace Business
                             Dim intRendType As FBEnumerations.RenditionPerformed = FBEnumerations.RenditionPerformed.NoRenditions
                             Dim intRenEnum As FBEnumerations.RenditionAction = FBEnumerations.RenditionAction.AllPages
                             Dim theMaxDim As Integer = 800
-                            If (Not oFi Is Nothing) AndAlso (CInt(oFi.RenditionPerformed) <> 0) AndAlso (oFi.RenditionPerformed <> FBEnumerations.RenditionPerformed.MainSettings) Then
+                            If (Not oFi Is Nothing) AndAlso (oFi.RenditionPerformed <> FBEnumerations.RenditionPerformed.NoRenditions) AndAlso (oFi.RenditionPerformed <> FBEnumerations.RenditionPerformed.MainSettings) Then
                                 intRendType = oFi.RenditionPerformed
                                 intRenEnum = oFi.RenditionAction
                                 theMaxDim = oFi.RenditionMaximumDimension
