@@ -1885,7 +1885,7 @@ Namespace Data
 
         Public Overrides Function SaveObjectItem_DevKeyMonitoring(devKeyMonitoring As DevKeyMonitoring) As Long
             Dim byteData() As Byte
-            byteData = FBFunctions.Serialize(CType(devKeyMonitoring, DevKeyMonitoring))
+            byteData = FBFunctions.Serialize(devKeyMonitoring)
             Return FbWebService.SaveObjectItem(FBColl.DevKeyMonitoring, byteData)
         End Function
 
