@@ -34,43 +34,43 @@ Namespace Business
         Dim blnAllowRights As Boolean = True
         Dim myFilter As New Filter.FileFilter
         'Replace userid from Filters to Logged in user's UserId
-        For Each strtemp As FileSecurity In TmpAppliedGroup.FileSecurities
-          Dim strFields() As String = strtemp.Indexes.Trim.Split("|"c)
+        For Each tmpFileSecurity As FileSecurity In TmpAppliedGroup.FileSecurities
+          Dim strFields() As String = tmpFileSecurity.Indexes.Trim.Split("|"c)
           Dim strFinalField As New System.Text.StringBuilder()
           For j As Integer = 0 To strFields.Count - 1
             strFinalField.Append(strFields(j).Trim & "|")
           Next
-          strtemp.Indexes = strFinalField.ToString.Trim("|"c)
+          tmpFileSecurity.Indexes = strFinalField.ToString.Trim("|"c)
           ' Each step uppercases the whole filter first, so placeholders match in any case. This
           ' is safe because values and keywords are lowercased before they are compared.
-          strtemp.Indexes = strtemp.Indexes.ToUpper.Replace("$$USERNAME$$", Me.LoggedInUser.Name)
-          strtemp.Indexes = strtemp.Indexes.ToUpper.Replace("$$USERID$$", CStr(Me.LoggedInUser.UserID))
-          strtemp.Indexes = strtemp.Indexes.ToUpper.Replace("$$USERDISPLAYNAME$$", Me.LoggedInUser.DisplayName)
-          strtemp.Indexes = strtemp.Indexes.ToUpper.Replace("$$USERCUSTOM1$$", Me.LoggedInUser.Custom1)
-          strtemp.Indexes = strtemp.Indexes.ToUpper.Replace("$$USERCUSTOM2$$", Me.LoggedInUser.Custom2)
-          strtemp.Indexes = strtemp.Indexes.ToUpper.Replace("$$USERCUSTOM3$$", Me.LoggedInUser.Custom3)
-          strtemp.Indexes = strtemp.Indexes.ToUpper.Replace("$$USERCUSTOM4$$", Me.LoggedInUser.Custom4)
-          strtemp.Indexes = strtemp.Indexes.ToUpper.Replace("$$USERCUSTOM5$$", Me.LoggedInUser.Custom5)
-          strtemp.Indexes = strtemp.Indexes.ToUpper.Replace("$$USERCUSTOM6$$", Me.LoggedInUser.Custom6)
+          tmpFileSecurity.Indexes = tmpFileSecurity.Indexes.ToUpper.Replace("$$USERNAME$$", Me.LoggedInUser.Name)
+          tmpFileSecurity.Indexes = tmpFileSecurity.Indexes.ToUpper.Replace("$$USERID$$", CStr(Me.LoggedInUser.UserID))
+          tmpFileSecurity.Indexes = tmpFileSecurity.Indexes.ToUpper.Replace("$$USERDISPLAYNAME$$", Me.LoggedInUser.DisplayName)
+          tmpFileSecurity.Indexes = tmpFileSecurity.Indexes.ToUpper.Replace("$$USERCUSTOM1$$", Me.LoggedInUser.Custom1)
+          tmpFileSecurity.Indexes = tmpFileSecurity.Indexes.ToUpper.Replace("$$USERCUSTOM2$$", Me.LoggedInUser.Custom2)
+          tmpFileSecurity.Indexes = tmpFileSecurity.Indexes.ToUpper.Replace("$$USERCUSTOM3$$", Me.LoggedInUser.Custom3)
+          tmpFileSecurity.Indexes = tmpFileSecurity.Indexes.ToUpper.Replace("$$USERCUSTOM4$$", Me.LoggedInUser.Custom4)
+          tmpFileSecurity.Indexes = tmpFileSecurity.Indexes.ToUpper.Replace("$$USERCUSTOM5$$", Me.LoggedInUser.Custom5)
+          tmpFileSecurity.Indexes = tmpFileSecurity.Indexes.ToUpper.Replace("$$USERCUSTOM6$$", Me.LoggedInUser.Custom6)
           ' This replaces the whole filter, not just the placeholder, with the user's group names
           ' joined by "|". Any other entries are dropped. A user with no groups leaves the filter
           ' empty.
-          If strtemp.Indexes.Contains("$$USERGROUPS$$") Then
-            strtemp.Indexes = String.Empty
+          If tmpFileSecurity.Indexes.Contains("$$USERGROUPS$$") Then
+            tmpFileSecurity.Indexes = String.Empty
             For Each tmpGroup As Group In Me.LoggedInUser.Groups
-              If strtemp.Indexes = String.Empty Then
-                strtemp.Indexes = tmpGroup.Name
+              If tmpFileSecurity.Indexes = String.Empty Then
+                tmpFileSecurity.Indexes = tmpGroup.Name
               Else
-                strtemp.Indexes &= "|" & tmpGroup.Name
+                tmpFileSecurity.Indexes &= "|" & tmpGroup.Name
               End If
             Next
           End If
           ' Securities with the same field number are merged into one "|" list, so they act as
           ' alternatives for that field.
-          If myFilter.Field(CInt(strtemp.FieldNumber)) = String.Empty Then
-            myFilter.Field(CInt(strtemp.FieldNumber)) = strtemp.Indexes
+          If myFilter.Field(CInt(tmpFileSecurity.FieldNumber)) = String.Empty Then
+            myFilter.Field(CInt(tmpFileSecurity.FieldNumber)) = tmpFileSecurity.Indexes
           Else
-            myFilter.Field(CInt(strtemp.FieldNumber)) &= "|" & strtemp.Indexes
+            myFilter.Field(CInt(tmpFileSecurity.FieldNumber)) &= "|" & tmpFileSecurity.Indexes
           End If
         Next
         Dim i As Integer
