@@ -180,7 +180,6 @@ Namespace Business
                                 GetCollection(tmpGroup.Users)
 
                                 Dim tmpUser As User
-                                Dim tgroupList As String = String.Empty
                                 ' Empty groups and inactive members are collected only for the
                                 ' error message below. A user who is in several groups is added
                                 ' once.
