@@ -49,7 +49,6 @@ Partial Public MustInherit Class BaseBusiness
         Dim userList As [String]
         Dim RuleResult As FBEnumerations.RoutingRuleResult
         Dim SkipStep As Boolean
-        Dim DisplayName As User
         ' The comment is trimmed once here. Handlers, a step-specific comment or the stored path
         ' comment can replace it later.
         Dim TempComment As String = Trim(Comment)

@@ -2388,7 +2388,6 @@ Namespace Data
             ' calls. It is seeded once from the highest stored ID and then counts up, so IDs stay
             ' unique only while all new annotations go through this method.
             Static LastID As Long = 0
-            Dim Ret As Long
             Dim OBJ As Annotation
 
             If Annotation.AnnotationID <> 0 Then

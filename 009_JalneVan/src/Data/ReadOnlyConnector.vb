@@ -1885,7 +1885,6 @@ Namespace Data
             '   DSList holds the results of data returned by all iterations of the query had there needed to be more than one.
             '
             Dim DSList As New Collection
-            Dim DSReturn As DataSet
 
             ' Without a MultiID parameter, or with one of 4000 characters or fewer, the command
             ' runs once as given, further down.
