@@ -617,7 +617,6 @@ Partial Public Class FBFunctions
 
         Dim eformsThatWontWork As New EformCollection
 
-
         'find eforms that are not Active or not Published.  Those are Unpublished
         For Each ef As Eform In eformsPossiblyWorks
             If ef.Status <> FBEnumerations.EformStatus.Active Then
