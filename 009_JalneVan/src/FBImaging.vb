@@ -161,7 +161,7 @@ Public Class FBImaging
 				Dim encPara As New EncoderParameters(1)
 
 				' GDI+ accepts CompressionCCITT4 only for bilevel images.
-				encPara.Param(0) = New EncoderParameter(Encoder.Compression, CLng(EncoderValue.CompressionCCITT4))
+				encPara.Param(0) = New EncoderParameter(Encoder.Compression, EncoderValue.CompressionCCITT4)
 
 				' Now convert it to tiff in a memory stream
 				Dim strmBitmap As Stream = New MemoryStream
