@@ -10,7 +10,7 @@ using Xunit;
 
 namespace Core.Tests
 {
-    // FBHashTable and Field rules of Core.Models with the extensions of Core.Extensions.
+    // FBHashTable, Field and SyncType rules of Core.Models with the extensions of Core.Extensions.
     public class ModelTests
     {
         [Fact]
@@ -88,6 +88,13 @@ namespace Core.Tests
             Assert.False(field.ValidValueEntered(10.01m));
             field.MaximumValue = 1;
             Assert.True(field.ValidValueEntered(-5));
+        }
+
+        [Fact]
+        public void StoredSyncNumberReadsBackAsItsOwnKind()
+        {
+            Assert.Equal("SubDividerClipboard", ((SyncType)23).ToString());
+            Assert.Equal("FileCopyRelationshipGroups", SyncType.FileCopyRelationshipGroups.ToString());
         }
     }
 }

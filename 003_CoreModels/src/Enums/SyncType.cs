@@ -13,7 +13,7 @@ namespace Core.Models.Enums
         Clipboard = 0,
 
         /// <summary>
-        /// The numbers are explicit and run sequentially from 1 up to 23.
+        /// The numbers are explicit and run from 1 up to 24; SubDividerClipboard keeps 23.
         /// </summary>
         [Description("Extended Property")]
         ExtendedProperty = 1,
@@ -68,7 +68,7 @@ namespace Core.Models.Enums
         EformFormCategories = 22,
 
         [Description("FileCopyRelationship Groups")]
-        FileCopyRelationshipGroups = 23,
+        FileCopyRelationshipGroups = 24,
 
         SubDividerClipboard = 23,
     }
