@@ -154,11 +154,8 @@ namespace DiagramDesigner.Resources
                             // The cast needs the column to hold a 64-bit integer; an int or null
                             // value throws here and is not caught.
                             total = total + (long)row["DataPointCount"];
-                            // A null ItemsProcessed row resets the running total to zero rather
-                            // than skipping that row.
-                            if (Convert.IsDBNull(row["ItemsProcessed"] ))
-                                totalprocessed = 0;
-                            else
+                            // A null ItemsProcessed row is skipped and keeps the running total.
+                            if (!Convert.IsDBNull(row["ItemsProcessed"] ))
                                 totalprocessed = totalprocessed + (long)row["ItemsProcessed"];
                         }
                         this.ItemsProcessed.Content = totalprocessed;
