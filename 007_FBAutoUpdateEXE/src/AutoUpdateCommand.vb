@@ -32,9 +32,9 @@ Public Class AutoUpdateCommandCollection
         Catch ex as exception
         End Try
     End Sub
-    public ReadOnly Property Items() as AutoUpdateCommand
+    public ReadOnly Property Items() as System.Collections.IList
         Get
-            Return CType(List, AutoUpdateCommand)
+            Return List
         End Get
     End Property
     Public Function Serialize() As Byte()

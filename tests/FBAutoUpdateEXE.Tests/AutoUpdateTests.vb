@@ -42,6 +42,17 @@ Public Class AutoUpdateTests
         Assert.False(File.Exists(F("FBAutoUpdate.exc")))
     End Sub
 
+    <Fact>
+    Public Sub ItemsListsTheCommandsInOrder()
+        Dim List As New AutoUpdateCommandCollection
+        Dim Delete As New AutoUpdateFileDelete(F("target.txt"), False)
+        List.Add(Delete)
+        List.Add(New AutoUpdateAppStart("touch", F("started.txt"), False))
+        Dim Items As System.Collections.IList = List.Items
+        Assert.Equal(2, Items.Count)
+        Assert.Same(Delete, Items(0))
+    End Sub
+
     <Theory>
     <InlineData(False)>
     <InlineData(True)>
