@@ -33,9 +33,9 @@ Namespace AutoUpdate
             End Try
         End Sub
 
-        ReadOnly Property Items() As AutoUpdateCommand
+        ReadOnly Property Items() As IList
             Get
-                Return CType(Me.List, AutoUpdateCommand)
+                Return Me.List
             End Get
         End Property
 

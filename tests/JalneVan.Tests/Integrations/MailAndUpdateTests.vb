@@ -106,6 +106,9 @@ Public Class MailAndUpdateTests
         Assert.False(read(1).IgnoreErrors)
         Assert.Equal("C:\App\App.exe", read(2).AppToStart)
         Assert.Equal("/x", read(2).AppCommandLine)
+        Dim items As Collections.IList = list.Items
+        Assert.Equal(3, items.Count)
+        Assert.IsType(Of JalneVan.AutoUpdate.AutoUpdateAppStart)(items(2))
     End Sub
 
     ''' <summary>
