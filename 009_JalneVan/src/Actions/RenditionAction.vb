@@ -223,7 +223,7 @@ Public Class RenditionAction
                 If Not Document.IsRenderable Then Continue For
 
                 Dim PageRange As New List(Of Integer)
-                Dim PageCount As Integer = 1     'Default to one page for Image and Text Documents. 
+                Dim PageCount As Integer = 1     'Default to one page for Image and Text Documents; a TIFF counts its frames below. 
                 'Calculate the Page Count for Word Documents.
                 If Document.Extension.ToUpper = "DOC" OrElse Document.Extension.ToUpper = "DOCX" Then
                     Document.PopulateDocument(False)
@@ -235,7 +235,7 @@ Public Class RenditionAction
                         PageCount = JalneVan.Rendition.CountPagesExcel(Document.BinaryData)
                     ElseIf Document.IsImage Then
                         Document.PopulateDocument(False)
-                        PageCount = PageCount + 1
+                        PageCount = FBFunctions.GetTiffPageCount(Document)
                     End If
                 End If
 
