@@ -546,7 +546,7 @@ Public Class AdvancedOverlay
 #Region "Properties & Methods"
             Private BCW As New Vintasoft.Barcode.BarcodeWriter
 
-            Dim UndoSettings As Vintasoft.Barcode.WriterSettings
+            Dim UndoSettings As New Vintasoft.Barcode.WriterSettings
 
             Private Const V1Token As String = "&BarcodeStringV1;"
             Private EditableSettings() As String = {"AustralianPostCustomerInfoFormat",

@@ -251,6 +251,19 @@ Public Class ViewerTests
         End Try
     End Sub
 
+    ''' <summary>An overlay barcode read back as a QR code, which the writer does not support, falls back to a supported type.</summary>
+    <Fact>
+    Public Sub OverlayBarcodeFilterReplacesAnUnsupportedType()
+        Dim T As Type = GetType(JalneVan.AdvancedOverlay).GetNestedType("clsAdvOverlay", Reflection.BindingFlags.NonPublic).GetNestedType("clsAdvOverlayBarcodeV1")
+        Dim Barcode As Object = Activator.CreateInstance(T)
+        Dim Saved As String() = CStr(T.GetProperty("SaveString").GetValue(Barcode)).Split(vbTab(0))
+        Saved(3) = CLng(Vintasoft.Barcode.BarcodeType.QR).ToString()
+        T.GetProperty("SaveString").SetValue(Barcode, String.Join(vbTab, Saved))
+
+        Assert.True(CBool(T.GetMethod("FilterUnsupported").Invoke(Barcode, New Object() {False})))
+        Assert.NotEqual("QR", CStr(T.GetProperty("Description").GetValue(Barcode)))
+    End Sub
+
     ''' <summary>ProjectDesigner: removing field 1 of 1, 2, 3 (answering Yes) leaves 1 and 2.</summary>
     <Fact>
     Public Sub RemovingAFieldMovesTheLaterFieldsUp()
