@@ -494,8 +494,8 @@ Public Class Archive
         AddHandler tmpArchive.AddFile, AddressOf AddFile_Int
         AddHandler tmpArchive.AddCars_Before, AddressOf AddCars_Before_Int
         AddHandler tmpArchive.AddCars_After, AddressOf AddCars_After_Int
-        AddHandler tmpArchive.AddCars_After, AddressOf AddCars_After_Int
-        AddHandler tmpArchive.AddCars_After, AddressOf AddCars_After_Int
+        AddHandler tmpArchive.AddExtraData_Before, AddressOf AddExtraData_Before_Int
+        AddHandler tmpArchive.AddExtraData_After, AddressOf AddExtraData_After_Int
         AddHandler tmpArchive.AddDocuments_Before, AddressOf AddDocuments_Before_Int
         AddHandler tmpArchive.AddDocuments_After, AddressOf AddDocuments_After_Int
         AddHandler tmpArchive.AddDocument_Before, AddressOf AddDocument_Before_Int
@@ -526,8 +526,8 @@ Public Class Archive
         RemoveHandler tmpArchive.AddFile, AddressOf AddFile_Int
         RemoveHandler tmpArchive.AddCars_Before, AddressOf AddCars_Before_Int
         RemoveHandler tmpArchive.AddCars_After, AddressOf AddCars_After_Int
-        RemoveHandler tmpArchive.AddCars_After, AddressOf AddCars_After_Int
-        RemoveHandler tmpArchive.AddCars_After, AddressOf AddCars_After_Int
+        RemoveHandler tmpArchive.AddExtraData_Before, AddressOf AddExtraData_Before_Int
+        RemoveHandler tmpArchive.AddExtraData_After, AddressOf AddExtraData_After_Int
         RemoveHandler tmpArchive.AddDocuments_Before, AddressOf AddDocuments_Before_Int
         RemoveHandler tmpArchive.AddDocuments_After, AddressOf AddDocuments_After_Int
         RemoveHandler tmpArchive.AddDocument_Before, AddressOf AddDocument_Before_Int

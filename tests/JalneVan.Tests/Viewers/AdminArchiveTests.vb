@@ -49,6 +49,33 @@ Public Class AdminArchiveTests
         Directory.Delete(Dir, True)
     End Sub
 
+    ''' <summary>Archive.Create passes the creation's AddCars_After and AddExtraData_After on once for each file it archives.</summary>
+    <Fact>
+    Public Sub CreateRaisesTheFileEventsOncePerFile()
+        Dim Dir As String = SampleArchive.WritableCopy("jvarccars")
+        Dim Out As String = Dir & "out/"
+        Directory.CreateDirectory(Out)
+        Dim biz = Login(Dir)
+        Dim P As JalneVan.Project = biz.Projects(0)
+        Dim A As New JalneVan.Archive With {.Name = P.Name, .ProjectID = P.ProjectID}
+        biz.WireObject(A)
+        P.Files.Fill()
+        For Each F As JalneVan.File In P.Files
+            F.Documents.Fill()
+            For Each D As JalneVan.Document In F.Documents
+                A.Documents.Add(D, False)
+            Next
+        Next
+        Dim Raised As Integer = 0, ExtraRaised As Integer = 0
+        AddHandler A.AddCars_After, Sub(F As JalneVan.File, CARs As JalneVan.CARCollection) Raised += 1
+        AddHandler A.AddExtraData_After, Sub(F As JalneVan.File, X As JalneVan.ExtraDataCollection) ExtraRaised += 1
+
+        A.Create(Out)
+        Assert.Equal(3, Raised)
+        Assert.Equal(3, ExtraRaised)
+        Directory.Delete(Dir, True)
+    End Sub
+
     ''' <summary>The business object's CloseConnection closes the folder archive opened at login, which writes it back.</summary>
     <Fact>
     Public Sub BusinessCloseConnectionWritesTheArchiveBack()
