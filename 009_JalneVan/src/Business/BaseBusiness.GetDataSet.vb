@@ -525,7 +525,7 @@ Partial Public MustInherit Class BaseBusiness
 
                 ' This check runs before the cache lookup, so the request is refused even if a
                 ' result for this filter is cached.
-                If (tmpCollection.Filter.ObjectID <= 0 AndAlso tmpCollection.Filter.ObjectType <= 0) Then
+                If (tmpCollection.Filter.ObjectID <= 0 AndAlso tmpCollection.Filter.ObjectType <= 0 AndAlso tmpCollection.Filter.ExtendedPropertyID <= 0) Then
                     Throw New FBException(FBEnumerations.ErrorCodes.Error_In_FillingUp_ExtendedProperties,
                         New Exception("Both ObjectID and ObjectType have to be greater than zero when filling up ExtendedProperties."),
                         Me)

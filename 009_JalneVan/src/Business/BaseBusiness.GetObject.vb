@@ -502,12 +502,6 @@ Partial Public MustInherit Class BaseBusiness
                 Dim col As New ExtendedPropertyCollection
 
                 col.Filter.ExtendedPropertyID = ObjectID
-                ' This branch sets three keys. ExtendedPropertyID and ObjectID both get the
-                ' incoming id, and ObjectType gets this method's own ObjectType argument, which in
-                ' this branch is always ExtendedProperty. A row is returned only if it satisfies
-                ' all three filter settings together.
-                col.Filter.ObjectType = ObjectType
-                col.Filter.ObjectID = ObjectID
                 col.Filter.RangeBegin = 1
                 col.Filter.RangeLength = 1
 
