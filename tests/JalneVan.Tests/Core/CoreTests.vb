@@ -124,6 +124,25 @@ Public Class CoreTests
     End Sub
 
     <Fact>
+    Public Sub FormBarcodeFillsTheCallersFileAndDocument()
+        Dim b As JalneVan.Business.Standard = LoggedIn()
+        Dim ms As New MemoryStream
+        Using page As New System.Drawing.Bitmap(850, 300)
+            Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(page)
+                g.Clear(System.Drawing.Color.White)
+                g.DrawImage(New JalneVan.Barcode.Creator_39().GetBarcode("EF12X34"), 60, 60)
+            End Using
+            page.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim Fil As JalneVan.File = Nothing
+        Dim Doc As JalneVan.Document = Nothing
+        Dim Found = b.ParseBarcodes(New JalneVan.Document With {.Extension = "PNG", .BinaryData = ms.ToArray}, Nothing, Fil, Doc)
+        Assert.Equal(JalneVan.FBEnumerations.Barcodes.BarcodeType.EFormDocID, Found)
+        Assert.Equal(12L, Fil.ID)
+        Assert.Equal(34L, Doc.ID)
+    End Sub
+
+    <Fact>
     Public Sub RunTestListsNoServerGroupWhereThereIsNone()
         Using Frm As New JalneVan.WindowsUI.frmRunAutomationTests()
             Frm.LoadServerGroupControl(LoggedIn())

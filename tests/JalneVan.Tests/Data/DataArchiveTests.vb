@@ -23,6 +23,70 @@ Public Class DataArchiveTests
         w.CloseConnection()
     End Sub
 
+    ''' <summary>
+    ''' The archive keeps no extended properties, so the ones a database would hold are kept in memory
+    ''' here and filtered as FB_ExtendedProperty_List is asked to: by ID, owner type and ID, key and
+    ''' first key group, each where set. The table is named EXTPROPS, as the read-only connector
+    ''' names it. Its user is an administrator unless Admin is cleared.
+    ''' </summary>
+    Private Class PropertyArchive
+        Inherits JalneVan.Data.DataArchive
+
+        Public ReadOnly Properties As New List(Of JalneVan.ExtendedProperty)
+        Public Admin As Boolean = True
+
+        Public Sub New(ByVal Dir As String)
+            MyBase.New("", Dir)
+        End Sub
+
+        Public Overrides Function GetCollection_ExtendedProperties(ByVal ExtendedProperties As JalneVan.ExtendedPropertyCollection) As System.Data.DataSet
+            Dim F = ExtendedProperties.Filter
+            Dim Found As New JalneVan.ExtendedPropertyCollection
+            For Each p As JalneVan.ExtendedProperty In Properties
+                If (F.ExtendedPropertyID = 0 OrElse p.ExtendedPropertyID = F.ExtendedPropertyID) AndAlso (F.ObjectType = 0 OrElse p.OwnerType = F.ObjectType) AndAlso
+                    (F.ObjectID = 0 OrElse p.OwnerID = F.ObjectID) AndAlso (F.PropertyKey = "" OrElse p.PropertyKey = F.PropertyKey) AndAlso
+                    (String.IsNullOrEmpty(F.KeyGroup1) OrElse p.KeyGroup1 = F.KeyGroup1) Then Found.Add(p)
+            Next
+            Dim ds As System.Data.DataSet = Found.Dataset
+            ds.Tables(0).TableName = "EXTPROPS"
+            Return ds
+        End Function
+
+        Public Overrides Function GetCollection_Users(ByVal Users As JalneVan.UserCollection) As System.Data.DataSet
+            Dim ds As System.Data.DataSet = MyBase.GetCollection_Users(Users)
+            ds.Tables(0).Rows(0)("Admin") = Admin
+            Return ds
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub ExtendedPropertyIsFetchedByItsID()
+        Dim Data As New PropertyArchive(SampleArchive.WritableCopy("jvarc"))
+        Data.Properties.Add(New JalneVan.ExtendedProperty With {.ExtendedPropertyID = 9, .OwnerType = JalneVan.FBEnumerations.ObjectType.Project, .OwnerID = 1, .PropertyKey = "Note", .PropertyValue = "kept"})
+        Dim b = SampleArchive.Login(Data)
+        Dim Prop = CType(b.GetObjectItem(JalneVan.FBEnumerations.ObjectType.ExtendedProperty, 9), JalneVan.ExtendedProperty)
+        Assert.Equal("kept", Prop.PropertyValue)
+    End Sub
+
+    <Fact>
+    Public Sub PasswordChangeWithAStrangeResetTokenIsRefused()
+        Dim Data As New PropertyArchive(SampleArchive.WritableCopy("jvarc"))
+        Data.Properties.Add(New JalneVan.ExtendedProperty With {.ExtendedPropertyID = 9, .OwnerType = JalneVan.FBEnumerations.ObjectType.Business, .PropertyKey = "Forgot_Password", .PropertyValue = "stored-key",
+            .KeyGroup1 = "1", .KeyGroup2 = "archive", .KeyGroup5 = DateTime.Now.ToString("MM/dd/yyyy")})
+        Dim b = SampleArchive.Login(Data)
+        Dim Ex = Assert.Throws(Of Exception)(Function() b.ChangeFPUserPassword(b, "archive", "new-password", "not-the-token"))
+        Assert.Equal("Could not reset your password. Please initiate a new request.", Ex.Message)
+    End Sub
+
+    <Fact>
+    Public Sub NonAdminCannotSaveAPropertyOfAProjectHeDoesNotAdminister()
+        Dim b = SampleArchive.Login(New PropertyArchive(SampleArchive.WritableCopy("jvarc")) With {.Admin = False})
+        Assert.False(b.LoggedInUser.Admin)
+        Dim Prop As New JalneVan.ExtendedProperty With {.OwnerType = JalneVan.FBEnumerations.ObjectType.Project, .OwnerID = 1, .PropertyKey = "Note"}
+        Dim Ex = Assert.Throws(Of JalneVan.FBException)(Function() b.SaveObjectItem(Prop))
+        Assert.Equal(JalneVan.FBEnumerations.ErrorCodes.Security_Insufficient_Permissions, Ex.ErrorNumber)
+    End Sub
+
     <Fact>
     Public Sub ArchiveOpensThroughAutoDataAndLogin()
         Dim dir As String = NewArchive("Claims" & vbCrLf & "1" & vbCrLf & "0" & vbCrLf & "RW")
