@@ -3705,8 +3705,8 @@ Public Class FBEnumerations
   End Enum
 
   ''' <summary>
-  ''' Unknown -999, then Clipboard 0 through FileCopyRelationshipGroups 23 by position. New
-  ''' members go before the last line to keep existing numbers.
+  ''' Unknown -999, then Clipboard 0 through SubDividerClipboard 23 by position, and
+  ''' FileCopyRelationshipGroups 24. New members go after the last line to keep existing numbers.
   ''' </summary>
   <Serializable>
   Public Enum SyncType
@@ -3734,8 +3734,8 @@ Public Class FBEnumerations
     <System.ComponentModel.Description("FileRelation Groups")> FileRelationGroups
     <System.ComponentModel.Description("FormCategory Eforms")> FormCategoryEforms
     <System.ComponentModel.Description("Eform FormCategories")> EformFormCategories
-    <System.ComponentModel.Description("FileCopyRelationship Groups")> FileCopyRelationshipGroups
-    SubDividerClipboard = FileCopyRelationshipGroups
+    <System.ComponentModel.Description("FileCopyRelationship Groups")> FileCopyRelationshipGroups = 24
+    SubDividerClipboard = 23
   End Enum
 
   ''' <summary>

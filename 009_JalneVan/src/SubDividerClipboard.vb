@@ -7,7 +7,7 @@
 
 #Region " Methods "
     ''' <summary>
-    ''' The parent checks run before the sync. The sync uses the FileCopyRelationshipGroups
+    ''' The parent checks run before the sync. The sync uses the SubDividerClipboard
     ''' type, and Clean runs only when CleanCollection is True.
     ''' </summary>
     Public Overrides Function Sync(ByVal CleanCollection As Boolean) As Boolean
@@ -27,7 +27,7 @@
         End If
 
         Dim result As Boolean
-        result = FB_Sync.Invoke(Me, Me.m_Parent, FBEnumerations.SyncType.FileCopyRelationshipGroups)
+        result = FB_Sync.Invoke(Me, Me.m_Parent, FBEnumerations.SyncType.SubDividerClipboard)
         If CleanCollection Then
             Me.Clean()
         End If

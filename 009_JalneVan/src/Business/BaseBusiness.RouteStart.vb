@@ -207,7 +207,7 @@ Namespace Business
                 Select Case SyncType
                     Case FBEnumerations.SyncType.Clipboard
                         success = Me.m_DataObject.SyncCollection_Clipboard(CType(Collection, Clipboard), CType(ParentObject, User))
-                    Case FBEnumerations.SyncType.FileCopyRelationshipGroups
+                    Case FBEnumerations.SyncType.SubDividerClipboard
                         success = Me.m_DataObject.SyncCollection_SubDividersClipboard(CType(Collection, SubDividerClipboard), CType(ParentObject, User))
                     Case FBEnumerations.SyncType.ExtendedProperty
                         success = Me.m_DataObject.SyncCollection_ExtendedProperties(CType(Collection, ExtendedPropertyCollection))
