@@ -38,7 +38,7 @@ Public Class ActiveDirectory
 
         Dim filter As String = "(ObjectClass=user)"
         If mailnickname <> String.Empty Then
-            filter = AddToFilter(filter, "(mailnickname=" & mailnickname & ")")
+            filter = AddToFilter(filter, "(mailnickname=" & EscapeFilterValue(mailnickname) & ")")
         End If
 
         Dim root As DirectoryEntry
@@ -87,6 +87,11 @@ Public Class ActiveDirectory
         s += InAtt
         If InFilter <> String.Empty And InFilter.IndexOf("))") = -1 Then s += ")"
         Return s
+    End Function
+
+    ''' <summary>The value with \, *, (, ) and NUL written as \5c, \2a, \28, \29 and \00, so that it matches itself in a search filter.</summary>
+    Private Shared Function EscapeFilterValue(ByVal InValue As String) As String
+        Return InValue.Replace("\", "\5c").Replace("*", "\2a").Replace("(", "\28").Replace(")", "\29").Replace(ControlChars.NullChar, "\00")
     End Function
 
     Public Function GetADNickName() As String
