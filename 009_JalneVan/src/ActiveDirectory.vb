@@ -61,7 +61,7 @@ Public Class ActiveDirectory
     Public Function FindADGroup(GroupName As String) As DirectoryEntry
 
         Dim filter As String = "(ObjectClass=group)"
-        If GroupName <> String.Empty Then filter = AddToFilter(filter, "(CN=" & GroupName & ")")
+        If GroupName <> String.Empty Then filter = AddToFilter(filter, "(CN=" & EscapeFilterValue(GroupName) & ")")
 
         Dim root As DirectoryEntry
         If ADPath = String.Empty Then
