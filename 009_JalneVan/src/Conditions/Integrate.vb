@@ -185,7 +185,7 @@ Public Class Integrate
                     Throw New FBException(FBEnumerations.ErrorCodes.Workflow_Error_Could_Not_Route, New Exception("No Endpoint Configured"), Context.Business)
                 End If
 
-                System.Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls Or Net.SecurityProtocolType.Tls11 Or Net.SecurityProtocolType.Tls12 Or Net.SecurityProtocolType.Ssl3
+                System.Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
 
 
                 Using client As BetterWebClient = New BetterWebClient()
