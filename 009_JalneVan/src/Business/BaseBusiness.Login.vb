@@ -44,7 +44,7 @@ Partial Public MustInherit Class BaseBusiness
 		End If
 		m_LoggedIn = False
 		Dim UserID As Long = 0
-		Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Ssl3 Or Net.SecurityProtocolType.Tls Or Net.SecurityProtocolType.Tls11 Or Net.SecurityProtocolType.Tls12
+		Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
 		If Password.ToUpper = "LDAP123" Then
 			If Not m_LoggingInWithAD And Activity <> "SSO" Then
 				m_LoggingInWithAD = False

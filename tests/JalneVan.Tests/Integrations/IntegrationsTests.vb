@@ -96,4 +96,12 @@ Public Class IntegrationsTests
         frm.Close()
         Assert.Equal("invoices", param.Value)
     End Sub
+
+    ''' <summary>Logging in leaves SSL 3, TLS 1.0 and TLS 1.1 off for the web requests the process makes.</summary>
+    <Fact>
+    Public Sub LoggingInEnablesNoBrokenSslOrTlsVersion()
+        SampleArchive.Login(SampleArchive.WritableCopy("jvtls"))
+        Dim broken As Net.SecurityProtocolType = Net.SecurityProtocolType.Ssl3 Or Net.SecurityProtocolType.Tls Or Net.SecurityProtocolType.Tls11
+        Assert.Equal(0, CInt(Net.ServicePointManager.SecurityProtocol And broken))
+    End Sub
 End Class
