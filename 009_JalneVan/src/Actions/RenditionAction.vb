@@ -235,7 +235,8 @@ Public Class RenditionAction
                         PageCount = JalneVan.Rendition.CountPagesExcel(Document.BinaryData)
                     ElseIf Document.IsImage Then
                         Document.PopulateDocument(False)
-                        PageCount = FBFunctions.GetTiffPageCount(Document)
+                        Document.UpdatePageCount()
+                        PageCount = Document.Pages
                     End If
                 End If
 
