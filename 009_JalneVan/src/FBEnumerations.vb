@@ -3705,8 +3705,8 @@ Public Class FBEnumerations
   End Enum
 
   ''' <summary>
-  ''' Unknown -999, then Clipboard 0 through SubDividerClipboard 23 by position, and
-  ''' FileCopyRelationshipGroups 24. New members go after the last line to keep existing numbers.
+  ''' Unknown -999, then Clipboard 0 through EformFormCategories 22 by position, then
+  ''' FileCopyRelationshipGroups 24 and SubDividerClipboard 23. A new member takes the next free number.
   ''' </summary>
   <Serializable>
   Public Enum SyncType
