@@ -288,6 +288,7 @@ Public Class Integrate
                         responseData = ex.Message
                         statusCode = System.Net.HttpStatusCode.InternalServerError
                     End Try
+                    httpStatusCode = statusCode
 
                     'ResponseParameters - mapping elements to rules
                     For Each term As JalneVan.Integration.NameLocationParameter_REST In myEndpoint.ResponseParameters

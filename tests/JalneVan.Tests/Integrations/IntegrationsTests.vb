@@ -3,7 +3,7 @@ Imports JalneVan
 
 ''' <summary>
 ''' Barcode sheets read back and TIFF to PDF conversion, through
-''' Document.ReadBarcodes and FBFunctions.ConvertToPDF.
+''' Document.ReadBarcodes and FBFunctions.ConvertToPDF; a REST integration condition.
 ''' </summary>
 Public Class IntegrationsTests
 
@@ -103,5 +103,34 @@ Public Class IntegrationsTests
         SampleArchive.Login(SampleArchive.WritableCopy("jvtls"))
         Dim broken As Net.SecurityProtocolType = Net.SecurityProtocolType.Ssl3 Or Net.SecurityProtocolType.Tls Or Net.SecurityProtocolType.Tls11
         Assert.Equal(0, CInt(Net.ServicePointManager.SecurityProtocol And broken))
+    End Sub
+
+    ''' <summary>A REST integration condition whose endpoint maps no status code is met when the call succeeds.</summary>
+    <Fact>
+    Public Sub ASuccessfulRestCallMeetsTheConditionWithoutAStatusMapping()
+        Dim Free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Free.Start()
+        Dim Url As String = "http://127.0.0.1:" & CType(Free.LocalEndpoint, Net.IPEndPoint).Port & "/"
+        Free.Stop()
+        Dim proj As New Project
+        Dim api As New Integration.Integration With {.IntegrationID = 3, .Type = FBEnumerations.IntegrationType.REST_JSON, .MiscSetting1 = Url}
+        api.Resources.Add(New Integration.IntegrationResource With {.IntegrationResourceID = 4, .MiscSetting2 = "GET"})
+        proj.Integrations.Add(api)
+        ' The project's integration is the one above: its loading from the archive is declined.
+        AddHandler proj.Integrations.ItemBeforeCollectionSearch, Sub(c As Object, ByRef cancel As Boolean) cancel = True
+        Dim cond As New Conditions.Integrate With {.IntegrationID = 3, .IntegrationResourceID = 4}
+        cond.Context = New RoutingRuleContext With {.Business = SampleArchive.Login(SampleArchive.WritableCopy("jvrest")), .Project = proj, .Route = New Route}
+        Using Server As New Net.HttpListener
+            Server.Prefixes.Add(Url)
+            Server.Start()
+            Dim Reply = Threading.Tasks.Task.Run(Sub()
+                                                     Dim Ctx = Server.GetContext()
+                                                     Dim Body As Byte() = System.Text.Encoding.ASCII.GetBytes("{}")
+                                                     Ctx.Response.OutputStream.Write(Body, 0, Body.Length)
+                                                     Ctx.Response.Close()
+                                                 End Sub)
+            Assert.True(cond.Evaluate())
+            Assert.True(Reply.Wait(10000))
+        End Using
     End Sub
 End Class
