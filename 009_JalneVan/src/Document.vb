@@ -3346,7 +3346,7 @@ Public Class Document
       ' For web eforms, values whose field name contains "date" are parsed in the database culture
       ' and rewritten in the short date pattern of the thread culture. A value that does not parse
       ' is kept as stored.
-      If (eform.IsWeb = True AndAlso fbData.FieldName.ToLower.Contains("date") AndAlso Not String.IsNullOrEmpty(fbData.FieldValue)) Then
+      If (eform IsNot Nothing AndAlso eform.IsWeb = True AndAlso fbData.FieldName.ToLower.Contains("date") AndAlso Not String.IsNullOrEmpty(fbData.FieldValue)) Then
         Try
           Dim dateVal As DateTime = DateTime.Parse(fbData.FieldValue, webCulture)
           fbData.FieldValue = dateVal.ToString("d", threadCulture)
@@ -3442,7 +3442,7 @@ Public Class Document
       End If
 
       'formate value text as per the report designer property
-      Dim escapedValue As String = FBFunctions.EscapeValueForJSON(fieldValue, "HTML,HTM".Contains(eform.Extension.ToUpper()))
+      Dim escapedValue As String = FBFunctions.EscapeValueForJSON(fieldValue, eform Is Nothing OrElse "HTML,HTM".Contains(eform.Extension.ToUpper()))
 
       ' Each project field is exposed under four names with the same value. Field number 7 gives
       ' FBFIELD7, F7, Field7 and FILE.FIELD7. The object initializer assigns the already escaped

@@ -381,4 +381,12 @@ Public Class ViewerTests
         End Function
     End Class
 
+    ''' <summary>A document's eform data asked for without an eform lists its file's field under FBFIELD1.</summary>
+    <Fact>
+    Public Sub EformDataWithoutAnEformListsTheFileField()
+        Dim biz = SampleArchive.Login(NewArchive())
+        Dim doc = CType(biz.GetObjectItem(FBEnumerations.ObjectType.Document, 7), JalneVan.Document)
+        Dim data As List(Of JalneVan.Document.FBEFData) = doc.GetEformData(biz)
+        Assert.Contains(data, Function(d) d.FieldName = "FBFIELD1" AndAlso d.FieldValue = "A-100")
+    End Sub
 End Class
