@@ -98,9 +98,10 @@ Public Class ChecklistDefCollection
 			'
 			'Build an item for this "row"
 			'
-			Add(New ChecklistDef)
-			' Item(Count - 1) is the definition just added as long as no handler cancels it.
-			With Item(Count - 1)
+			Dim cd As New ChecklistDef
+			Add(cd)
+			' The row fills the definition offered to Add; one a handler cancels stays out of the list.
+			With cd
 				If FBFunctions.IsValidColumn(r, "ProjectID") Then .ProjectID = r("ProjectID")
 				If FBFunctions.IsValidColumn(r, "CheckListDefID") Then .ChecklistDefID = r("CheckListDefID")
 				If FBFunctions.IsValidColumn(r, "CheckCode") Then .CheckCode = r("CheckCode")

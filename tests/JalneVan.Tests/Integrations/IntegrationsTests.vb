@@ -3,7 +3,8 @@ Imports JalneVan
 
 ''' <summary>
 ''' Barcode sheets read back and TIFF to PDF conversion, through
-''' Document.ReadBarcodes and FBFunctions.ConvertToPDF; a REST integration condition.
+''' Document.ReadBarcodes and FBFunctions.ConvertToPDF; rows loaded into collections; a REST
+''' integration condition.
 ''' </summary>
 Public Class IntegrationsTests
 
@@ -103,6 +104,25 @@ Public Class IntegrationsTests
         SampleArchive.Login(SampleArchive.WritableCopy("jvtls"))
         Dim broken As Net.SecurityProtocolType = Net.SecurityProtocolType.Ssl3 Or Net.SecurityProtocolType.Tls Or Net.SecurityProtocolType.Tls11
         Assert.Equal(0, CInt(Net.ServicePointManager.SecurityProtocol And broken))
+    End Sub
+
+    ''' <summary>Checklist definitions loaded while a handler declines the second row: the first keeps its own values.</summary>
+    <Fact>
+    Public Sub ChecklistRowsLoadPastADeclinedAdd()
+        Dim ds As New DataSet
+        Dim t As DataTable = ds.Tables.Add()
+        t.Columns.Add("CheckListDefID", GetType(Long)) : t.Columns.Add("CheckCode", GetType(String))
+        t.Rows.Add(1L, "AB") : t.Rows.Add(2L, "CD")
+        Dim defs As New ChecklistDefCollection
+        Dim offered As Integer = 0
+        AddHandler defs.ItemAdded, Sub(item As Base, ByRef cancel As Boolean)
+                                       offered += 1
+                                       cancel = offered = 2
+                                   End Sub
+        defs.Populate(ds)
+        Assert.Equal(1, defs.Count)
+        Assert.Equal("AB", defs(0).CheckCode)
+        Assert.Equal(1L, defs(0).ChecklistDefID)
     End Sub
 
     ''' <summary>A REST integration condition whose endpoint maps no status code is met when the call succeeds.</summary>
