@@ -88,10 +88,11 @@ Public Class FileCopyRelationshipMappingCollection
         For Each row As DataRow In ds.Tables(0).Rows
             iRecordCount += 1
 
-            ' Add appends to the end, so Item(Count - 1) below is the object for this row.
-            Add(New FileCopyRelationshipMapping)
+            ' The row fills the object offered to Add; one a handler cancels stays out of the list.
+            Dim mapping As New FileCopyRelationshipMapping
+            Add(mapping)
 
-            With Item(Count - 1)
+            With mapping
                 If IsValidColumn(row, "FileCopyRelationshipMappingID") Then .FileCopyRelationshipMappingID = CType(row("FileCopyRelationshipMappingID"), Long)
                 If IsValidColumn(row, "FileCopyRelationshipID") Then .FileCopyRelationshipID = CType(row("FileCopyRelationshipID"), Long)
                 If IsValidColumn(row, "MatchedProjectFieldID") Then .MatchedProjectFieldID = CType(row("MatchedProjectFieldID"), Long)

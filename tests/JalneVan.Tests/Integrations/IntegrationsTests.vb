@@ -125,6 +125,25 @@ Public Class IntegrationsTests
         Assert.Equal(1L, defs(0).ChecklistDefID)
     End Sub
 
+    ''' <summary>File copy mappings loaded while a handler declines the second row: the first keeps its own IDs.</summary>
+    <Fact>
+    Public Sub FileCopyMappingRowsLoadPastADeclinedAdd()
+        Dim ds As New DataSet
+        Dim t As DataTable = ds.Tables.Add()
+        t.Columns.Add("FileCopyRelationshipMappingID", GetType(Long)) : t.Columns.Add("MatchedProjectFieldID", GetType(Long))
+        t.Rows.Add(1L, 10L) : t.Rows.Add(2L, 20L)
+        Dim maps As New FileCopyRelationshipMappingCollection
+        Dim offered As Integer = 0
+        AddHandler maps.ItemAdded, Sub(item As Base, ByRef cancel As Boolean)
+                                       offered += 1
+                                       cancel = offered = 2
+                                   End Sub
+        maps.Populate(ds)
+        Assert.Equal(1, maps.Count)
+        Assert.Equal(1L, maps(0).FileCopyRelationshipMappingID)
+        Assert.Equal(10L, maps(0).MatchedProjectFieldID)
+    End Sub
+
     ''' <summary>A REST integration condition whose endpoint maps no status code is met when the call succeeds.</summary>
     <Fact>
     Public Sub ASuccessfulRestCallMeetsTheConditionWithoutAStatusMapping()
