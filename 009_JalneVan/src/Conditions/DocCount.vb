@@ -142,6 +142,7 @@ Public Class DocCount
         ' becomes 4 (banker's rounding), while empty or non-numeric text throws
         ' InvalidCastException before anything is returned.
         Me.m_CountCompare = o.tbcount.Text
+        isComplete = True
 
         Return isComplete
 

@@ -111,4 +111,13 @@ Public Class ActionScreenTests
             Assert.Same(ctx.Business, picker.PickedList.Business)
         End Using
     End Sub
+
+    ''' <summary>The document count condition's screen, once set, is saved as complete.</summary>
+    <Fact>
+    Public Sub DocCountScreenSavedReportsComplete()
+        Dim cond As New Conditions.DocCount With {.Context = ArchiveContext()}
+        Dim uc As UserControl = cond.ConfigScreen()
+        Ctl(Of TextBox)(uc, "tbcount").Text = "2"
+        Assert.True(cond.ConfigSave(uc))
+    End Sub
 End Class
