@@ -392,7 +392,7 @@ Public Class CustomStaticReport
                             m_Report.ReportParms("RouteStepID").Value = ucCustomAssignMgt.cmbWorkFlowStep.SelectedValue.ToString()
                         End If
                     Else
-                        MessageBox.Show(ucCustom.ErrorMessage.ToString(), "Validation Message")
+                        MessageBox.Show(ucCustomAssignMgt.ErrorMessage.ToString(), "Validation Message")
                     End If
             End Select
 
