@@ -12,7 +12,8 @@ Partial Public MustInherit Class BaseBusiness
 
     ''' <summary>
     ''' Returns the RoutedItemID of the next item, -2 when the routed file or document is deleted,
-    ''' or the exception item's ID when any step throws.
+    ''' or the exception item's ID when any step throws. A context with no RoutedItem, or whose
+    ''' route cannot be loaded, throws the setup error instead.
     ''' </summary>
     Public Function RouteController(ByRef MyContext As RoutingRuleContext, Direction As FBEnumerations.RoutedItemDirection, Comment As String, ToStep As Long, ByRef Message As String) As Long
         Dim retval As Long = 0 'RoutedItemID of next Item
@@ -134,8 +135,10 @@ Partial Public MustInherit Class BaseBusiness
             End Select
 
         Catch ex As Exception
-            ' Any setup error, including a missing RoutedItem, sends the item to the exception
-            ' step, and that item's ID is returned.
+            ' Any setup error sends the item to the exception step, and that item's ID is
+            ' returned. Without a RoutedItem or its Route there is no exception step to send it
+            ' to, so the error itself is thrown to the caller.
+            If MyContext.RoutedItem Is Nothing OrElse MyContext.Route Is Nothing Then Throw
             retval = SendToExceptionStep(MyContext, ex)
             Return retval
 

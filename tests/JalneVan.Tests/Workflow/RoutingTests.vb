@@ -123,6 +123,18 @@ Public Class RoutingTests
     End Sub
 
     <Fact>
+    Public Sub RoutingAContextWithNoRoutedItemReportsThatError()
+        Dim Dir As String = SampleArchive.WritableCopy("jvnoitem")
+
+        Dim Biz = SampleArchive.Login(New RouteArchive(Dir))
+        Dim Message As String = String.Empty
+        Dim Failure As Exception = Xunit.Record.Exception(Sub() Biz.RouteController(New RoutingRuleContext, FBEnumerations.RoutedItemDirection.Forward, "", 0, Message))
+
+        Assert.Equal("RoutedItem is Nothing", Failure.Message)
+        Directory.Delete(Dir, True)
+    End Sub
+
+    <Fact>
     Public Sub ReportParmWithoutOptionsAfterOneWithOptionsLoads()
         Dim t As New DataTable()
         t.Columns.Add("Name", GetType(String))
