@@ -260,10 +260,12 @@ Namespace Business
 
         ''' <summary>
         ''' ADGroup is late-bound, so Invoke("Members") works on any DirectoryEntry. Nested
-        ''' directory groups are synced into the same FBGroup by calling this method again.
+        ''' directory groups are synced into the same FBGroup by calling this method again with the
+        ''' same lists of seen user names and groups; a group already seen is not entered again.
         ''' </summary>
-        Private Function ADSyncGroup(ByRef FBGroup As Group, ByVal ADGroup As Object) As Integer
+        Private Function ADSyncGroup(ByRef FBGroup As Group, ByVal ADGroup As Object, Optional ByVal existing As List(Of String) = Nothing, Optional ByVal seenGroups As List(Of Guid) = Nothing) As Integer
             Dim ldUsersUpdated As Integer = 0
+            Dim outermost As Boolean = existing Is Nothing
 
             Dim ADUsers As Object
             RaiseEvent Status("Getting AD Group Users for " & FBGroup.Name)
@@ -276,14 +278,18 @@ Namespace Business
             If ADUsers Is Nothing Then Throw (New FBException((FBEnumerations.ErrorCodes.Error_None), New Exception("Could not get Users from Active Directory (ADUsers undefined)"), Me))
 
             RaiseEvent Status("Synchronizing Group's User list from AD to FB")
-            ' Collects the user names seen in this directory group. The removal pass at the end
-            ' uses it.
-            Dim existing As New List(Of String)
+            ' Collects the user names seen in this directory group and the groups nested in it. The
+            ' removal pass at the end of the outermost call uses it.
+            If outermost Then
+                existing = New List(Of String)
+                seenGroups = New List(Of Guid)
+            End If
+            seenGroups.Add(ADGroup.Guid)
             For Each objADUser As Object In ADUsers
 
                 Using _ADUser As New DirectoryEntry(objADUser)
                 If _ADUser.SchemaClassName.ToUpper = "GROUP" Then
-                    ADSyncGroup(FBGroup, _ADUser)
+                    If Not seenGroups.Contains(_ADUser.Guid) Then ldUsersUpdated += ADSyncGroup(FBGroup, _ADUser, existing, seenGroups)
                 Else
                     Dim _Name As String = _ADUser.Name.Replace("CN=", String.Empty)
                     Dim _UserName As String = ActiveDirectory.GetUserNameFromADObject(_ADUser)
@@ -400,10 +406,10 @@ Namespace Business
                 End Using
             Next
 
-            ' Any group member not seen in the directory group is flagged for deletion and removed
-            ' by Sync. Names are compared without regard to case.
+            ' Any group member not seen in the directory group or a group nested in it is flagged for
+            ' deletion and removed by Sync. Names are compared without regard to case.
             For Each groupUser As User In FBGroup.Users
-                If Not existing.Exists(Function(n) String.Equals(n, groupUser.Name, StringComparison.OrdinalIgnoreCase)) Then
+                If outermost AndAlso Not existing.Exists(Function(n) String.Equals(n, groupUser.Name, StringComparison.OrdinalIgnoreCase)) Then
                     groupUser.SyncFlag = Enums.ObjectSyncFlag.Delete
                 End If
             Next
