@@ -25,10 +25,11 @@ Namespace Business
                         End If
 
                         Try
-                        For Each DR As DataRow In ReturnDS.Tables(0).Rows
+                        For Each DR As DataRow In ReturnDS.Tables(0).Select()
                             Dim boAddToCollection As Boolean = False
                             Dim Doc As New Document
                             Doc.ID = DR("DocumentID")
+                            Doc.FileID = DR("FileID")
                             Dim DocFN As String = String.Empty
                             Dim DocFNWithoutExtension As String = String.Empty
                             DocFN = m_DataObject.GetDocumentFileName(Doc, DocFNWithoutExtension)

@@ -150,4 +150,15 @@ Public Class CoreTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ReportTextSearchOnTheArchiveDropsTheDocumentsWithoutIt()
+        Dim b As JalneVan.Business.Standard = SampleArchive.Login(SampleArchive.WritableCopy("jvcore"))
+        Dim Docs As New JalneVan.DocumentCollection
+        Docs.Filter.FileID = 1
+        Docs.Filter.ReportFieldType = Core.Models.Enums.FieldType.Text
+        Docs.Filter.ReportText = "no such text"
+        b.GetCollection(Docs)
+        Assert.Equal(0, Docs.Count)
+    End Sub
+
 End Class
