@@ -436,8 +436,9 @@ Namespace Data
 
             If DocLink IsNot Nothing Then
                 ' This replaces m_Documents with the documents of the file that holds the link's
-                ' document.
+                ' document, and m_LastFileID then names that file.
                 Me.GetDocuments(Me.GetDocumentsXMLFileName(DocLink.FileID))
+                Me.m_LastFileID = DocLink.FileID
                 Return Me.m_Documents.FindDocument(DocLink.DocumentID)
             Else
                 Return Base

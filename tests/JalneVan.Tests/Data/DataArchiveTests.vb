@@ -177,4 +177,29 @@ Public Class DataArchiveTests
         Assert.Equal(bytes, doc.BinaryData)
     End Sub
 
+    <Fact>
+    Public Sub LookingUpAnotherFilesDocumentKeepsEachFilesDocuments()
+        Dim dir As String = NewArchive("Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
+        Dim w As New JalneVan.Data.DataArchive("", dir)
+        w.OpenConnection()
+        w.GetCollection_Projects(New JalneVan.ProjectCollection())
+        Dim fileA As Long = w.SaveObjectItem_File(New JalneVan.File With {.ProjectID = 1})
+        Dim fileB As Long = w.SaveObjectItem_File(New JalneVan.File With {.ProjectID = 1})
+        w.SaveObjectItem_Document(New JalneVan.Document With {.DocumentID = 7, .FileID = fileA, .Name = "A"})
+        w.SaveObjectItem_Document(New JalneVan.Document With {.DocumentID = 8, .FileID = fileB, .Name = "B"})
+        Dim docs As New JalneVan.DocumentCollection()
+        docs.Filter.FileID = fileA
+        w.GetCollection_Documents(docs)
+        Dim byID As New JalneVan.DocumentCollection()
+        byID.Filter.DocumentID = 8
+        w.GetCollection_Documents(byID)
+        w.CloseConnection()
+
+        Dim r As New JalneVan.Data.DataArchive("", dir)
+        r.OpenConnection()
+        Dim ds As System.Data.DataSet = r.GetCollection_Documents(docs)
+        Assert.Equal(1, ds.Tables(0).Rows.Count)
+        Assert.Equal(7L, CLng(ds.Tables(0).Rows(0)("DocumentID")))
+    End Sub
+
 End Class
