@@ -411,12 +411,12 @@ Namespace Data
             If filter.DocDateChangedFrom <> DefaultDate And filter.DocDateChangedTo <> DefaultDate Then
                 Dim from_ As Nullable(Of DateTime) = filter.DocDateChangedFrom
                 Dim to_ As Nullable(Of DateTime) = filter.DocDateChangedTo
-                filter.FileSearchCriterias.Add(New CyreRa.FileSearchCriteria.DocDateCriteria(from_, to_, CyreRa.FileSearchCriteria.DocDateFilterProperty.CreatedDate))
+                filter.FileSearchCriterias.Add(New CyreRa.FileSearchCriteria.DocDateCriteria(from_, to_, CyreRa.FileSearchCriteria.DocDateFilterProperty.ModifiedDate))
             End If
             If filter.DocDateCreatedFrom <> DefaultDate And filter.DocDateCreatedTo <> DefaultDate Then
                 Dim from_ As Nullable(Of DateTime) = filter.DocDateCreatedFrom
                 Dim to_ As Nullable(Of DateTime) = filter.DocDateCreatedTo
-                filter.FileSearchCriterias.Add(New CyreRa.FileSearchCriteria.DocDateCriteria(from_, to_, CyreRa.FileSearchCriteria.DocDateFilterProperty.ModifiedDate))
+                filter.FileSearchCriterias.Add(New CyreRa.FileSearchCriteria.DocDateCriteria(from_, to_, CyreRa.FileSearchCriteria.DocDateFilterProperty.CreatedDate))
             End If
             If filter.DocDateFrom <> DefaultDate And filter.DocDateTo <> DefaultDate Then
                 Dim from_ As Nullable(Of DateTime) = filter.DocDateFrom
@@ -437,14 +437,14 @@ Namespace Data
             If filter.DateChangedFrom <> DefaultDate Then from_d = filter.DateChangedFrom
             If filter.DateChangedTo <> DefaultDate Then to_d = filter.DateChangedTo
             If from_d IsNot Nothing Or to_d IsNot Nothing Then
-                filter.FileSearchCriterias.Add(New CyreRa.FileSearchCriteria.FileDateCriteria(from_d, to_d, CyreRa.FileSearchCriteria.FileDateFilterProperty.CreatedDate))
+                filter.FileSearchCriterias.Add(New CyreRa.FileSearchCriteria.FileDateCriteria(from_d, to_d, CyreRa.FileSearchCriteria.FileDateFilterProperty.ModifiedDate))
             End If
             from_d = Nothing
             to_d = Nothing
             If filter.DateCreatedFrom <> DefaultDate Then from_d = filter.DateCreatedFrom
             If filter.DateCreatedTo <> DefaultDate Then to_d = filter.DateCreatedTo
             If from_d IsNot Nothing Or to_d IsNot Nothing Then
-                filter.FileSearchCriterias.Add(New CyreRa.FileSearchCriteria.FileDateCriteria(from_d, to_d, CyreRa.FileSearchCriteria.FileDateFilterProperty.ModifiedDate))
+                filter.FileSearchCriterias.Add(New CyreRa.FileSearchCriteria.FileDateCriteria(from_d, to_d, CyreRa.FileSearchCriteria.FileDateFilterProperty.CreatedDate))
             End If
             from_d = Nothing
             to_d = Nothing
