@@ -169,10 +169,10 @@ Namespace Data
                     Me.SaveEformDetail(Me.m_EformDetail)
                     Me.SaveEforms(Me.m_Eforms)
                     Me.SaveFields(Me.m_Fields)
-                    ' Every file is written back as Active, so a Deleted status set by
-                    ' DeleteObjectItem_File hides the file only until the archive is closed.
+                    ' Every file is written back as Active, except one that DeleteObjectItem_File
+                    ' marked Deleted, which stays hidden when the archive is opened again.
                     For Each Fil As File In Me.m_Files
-                        Fil.Status = FBEnumerations.FileStatus.Active
+                        If Fil.Status <> FBEnumerations.FileStatus.Deleted Then Fil.Status = FBEnumerations.FileStatus.Active
                     Next
                     Me.SaveFiles(Me.m_Files)
                     Me.SaveOverlays(Me.m_Overlays)

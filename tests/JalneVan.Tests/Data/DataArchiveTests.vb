@@ -202,4 +202,19 @@ Public Class DataArchiveTests
         Assert.Equal(7L, CLng(ds.Tables(0).Rows(0)("DocumentID")))
     End Sub
 
+    <Fact>
+    Public Sub DeletedFileStaysDeletedAfterClose()
+        Dim dir As String = NewArchive("Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
+        Dim w As New JalneVan.Data.DataArchive("", dir)
+        w.OpenConnection()
+        w.GetCollection_Projects(New JalneVan.ProjectCollection())
+        Dim fileID As Long = w.SaveObjectItem_File(New JalneVan.File With {.ProjectID = 1})
+        Assert.True(w.DeleteObjectItem_File(New JalneVan.File With {.FileID = fileID}))
+        w.CloseConnection()
+
+        Dim r As New JalneVan.Data.DataArchive("", dir)
+        r.OpenConnection()
+        Assert.Equal(0, r.GetCollection_Files(New JalneVan.FileCollection()).Tables(0).Rows.Count)
+    End Sub
+
 End Class
