@@ -46,11 +46,11 @@ Partial Public Class FBFunctions
   Private Shared DocumentIDToPoll As Long = 0
   Private Shared tmrPollingOCRStatus As System.Windows.Forms.Timer
 
-  Public Shared Function ConvertImageFormat(ByVal RawData As Byte(), format As ImageFormat) As Boolean
+  Public Shared Function ConvertImageFormat(ByRef RawData As Byte(), format As ImageFormat) As Boolean
     Dim ms As New System.IO.MemoryStream(RawData.Length)
     ms.Write(RawData, 0, RawData.Length)
     Dim MyBitmap As New Bitmap(ms)
-    If format Is MyBitmap.RawFormat Then
+    If format.Equals(MyBitmap.RawFormat) Then
       Return True
     End If
     Dim LocalStream As New MemoryStream()
@@ -61,6 +61,7 @@ Partial Public Class FBFunctions
   Public Shared Function ConvertImageFormat(ByVal Document As Document, format As ImageFormat) As Boolean
     Dim bDat As Byte() = Document.BinaryData
     ConvertImageFormat(bDat, format)
+    If bDat IsNot Document.BinaryData Then Document.BinaryData = bDat
     Return True
   End Function
 

@@ -77,6 +77,20 @@ Public Class PdfTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ABitmapConvertedToPngHandsBackPngBytes()
+        Dim data As Byte()
+        Using bmp As New Bitmap(20, 20), ms As New MemoryStream()
+            bmp.Save(ms, Imaging.ImageFormat.Bmp)
+            data = ms.ToArray()
+        End Using
+        Dim doc As New Document With {.Extension = "BMP", .BinaryData = data}
+        Assert.True(FBFunctions.ConvertImageFormat(doc, Imaging.ImageFormat.Png))
+        Using result As New Bitmap(New MemoryStream(doc.BinaryData))
+            Assert.Equal(Imaging.ImageFormat.Png, result.RawFormat)
+        End Using
+    End Sub
+
     ''' <summary>A one-page PDF form of two text fields, written object by object with its cross-reference table.</summary>
     Private Shared Function PdfForm() As Byte()
         Dim objects As String() = {
