@@ -419,20 +419,21 @@ Inherits BaseData
                 End Try
             End If
 
-            ' Definition data is written only when present. It is saved under the name
-            ' GetOverlayFileName returns, with the mirror handled the same way.
+            ' Definition data is written only when present. It is saved under the base name
+            ' GetOverlayFileName returns with ".oovl", the name Overlay.SaveToDisk gives it, so on
+            ' S3 it does not overwrite the binary overlay file. The mirror is handled the same way.
             If overlay.DefinitionData IsNot Nothing AndAlso overlay.DefinitionData.Length > 0 Then
                 Try
                     Dim mirrorFileName As String = String.Empty
                     Dim fileName As String = GetOverlayFileName(overlay, mirrorFileName)
                     If fileName.ToUpper().StartsWith("S3:") Then
-                        JalneVan.AWS_S3.Functions.S3SaveBinaryData(overlay.DefinitionData, fileName)
+                        JalneVan.AWS_S3.Functions.S3SaveBinaryData(overlay.DefinitionData, System.IO.Path.ChangeExtension(fileName, ".oovl"))
                     Else
                         overlay.SaveToDisk(fileName)
                     End If
                     If mirrorFileName <> String.Empty Then
                         If mirrorFileName.ToUpper().StartsWith("S3:") Then
-                            JalneVan.AWS_S3.Functions.S3SaveBinaryData(overlay.DefinitionData, mirrorFileName)
+                            JalneVan.AWS_S3.Functions.S3SaveBinaryData(overlay.DefinitionData, System.IO.Path.ChangeExtension(mirrorFileName, ".oovl"))
                         Else
                             overlay.SaveToDisk(mirrorFileName)
                         End If
