@@ -156,10 +156,8 @@ Public Class DataArchiveTests
 
     <Fact>
     Public Sub DownloadRetriesAFailedFirstChunk()
-        Dim dir As String = NewArchive("Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
-        Dim w As New JalneVan.Data.DataArchive("", dir)
-        w.OpenConnection()
-        w.GetCollection_Projects(New JalneVan.ProjectCollection())
+        Dim dir As String = Nothing
+        Dim w As JalneVan.Data.DataArchive = OpenWritable(dir)
         Dim fileID As Long = w.SaveObjectItem_File(New JalneVan.File With {.ProjectID = 1})
         Dim bytes As Byte() = System.Text.Encoding.ASCII.GetBytes("page one")
         w.SaveObjectItem_Document(New JalneVan.Document With {.DocumentID = 7, .FileID = fileID, .Name = "Page 1", .Extension = "TXT", .BinaryData = bytes})
@@ -179,10 +177,8 @@ Public Class DataArchiveTests
 
     <Fact>
     Public Sub LookingUpAnotherFilesDocumentKeepsEachFilesDocuments()
-        Dim dir As String = NewArchive("Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
-        Dim w As New JalneVan.Data.DataArchive("", dir)
-        w.OpenConnection()
-        w.GetCollection_Projects(New JalneVan.ProjectCollection())
+        Dim dir As String = Nothing
+        Dim w As JalneVan.Data.DataArchive = OpenWritable(dir)
         Dim fileA As Long = w.SaveObjectItem_File(New JalneVan.File With {.ProjectID = 1})
         Dim fileB As Long = w.SaveObjectItem_File(New JalneVan.File With {.ProjectID = 1})
         w.SaveObjectItem_Document(New JalneVan.Document With {.DocumentID = 7, .FileID = fileA, .Name = "A"})
@@ -204,10 +200,8 @@ Public Class DataArchiveTests
 
     <Fact>
     Public Sub DeletedFileStaysDeletedAfterClose()
-        Dim dir As String = NewArchive("Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
-        Dim w As New JalneVan.Data.DataArchive("", dir)
-        w.OpenConnection()
-        w.GetCollection_Projects(New JalneVan.ProjectCollection())
+        Dim dir As String = Nothing
+        Dim w As JalneVan.Data.DataArchive = OpenWritable(dir)
         Dim fileID As Long = w.SaveObjectItem_File(New JalneVan.File With {.ProjectID = 1})
         Assert.True(w.DeleteObjectItem_File(New JalneVan.File With {.FileID = fileID}))
         w.CloseConnection()
@@ -216,5 +210,14 @@ Public Class DataArchiveTests
         r.OpenConnection()
         Assert.Equal(0, r.GetCollection_Files(New JalneVan.FileCollection()).Tables(0).Rows.Count)
     End Sub
+
+    ''' <summary>A new writable archive, opened with its projects loaded.</summary>
+    Private Shared Function OpenWritable(ByRef dir As String) As JalneVan.Data.DataArchive
+        dir = NewArchive("Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
+        Dim w As New JalneVan.Data.DataArchive("", dir)
+        w.OpenConnection()
+        w.GetCollection_Projects(New JalneVan.ProjectCollection())
+        Return w
+    End Function
 
 End Class

@@ -106,15 +106,16 @@ Public Class IntegrationsTests
         Assert.Equal(0, CInt(Net.ServicePointManager.SecurityProtocol And broken))
     End Sub
 
-    ''' <summary>Checklist definitions loaded while a handler declines the second row: the first keeps its own values.</summary>
+    ''' <summary>Checklist definitions and file copy mappings loaded while a handler declines the second row: the first keeps its own values.</summary>
     <Fact>
-    Public Sub ChecklistRowsLoadPastADeclinedAdd()
+    Public Sub RowsLoadPastADeclinedAdd()
         Dim ds As New DataSet
         Dim t As DataTable = ds.Tables.Add()
         t.Columns.Add("CheckListDefID", GetType(Long)) : t.Columns.Add("CheckCode", GetType(String))
-        t.Rows.Add(1L, "AB") : t.Rows.Add(2L, "CD")
-        Dim defs As New ChecklistDefCollection
+        t.Columns.Add("FileCopyRelationshipMappingID", GetType(Long)) : t.Columns.Add("MatchedProjectFieldID", GetType(Long))
+        t.Rows.Add(1L, "AB", 1L, 10L) : t.Rows.Add(2L, "CD", 2L, 20L)
         Dim offered As Integer = 0
+        Dim defs As New ChecklistDefCollection
         AddHandler defs.ItemAdded, Sub(item As Base, ByRef cancel As Boolean)
                                        offered += 1
                                        cancel = offered = 2
@@ -123,20 +124,10 @@ Public Class IntegrationsTests
         Assert.Equal(1, defs.Count)
         Assert.Equal("AB", defs(0).CheckCode)
         Assert.Equal(1L, defs(0).ChecklistDefID)
-    End Sub
-
-    ''' <summary>File copy mappings loaded while a handler declines the second row: the first keeps its own IDs.</summary>
-    <Fact>
-    Public Sub FileCopyMappingRowsLoadPastADeclinedAdd()
-        Dim ds As New DataSet
-        Dim t As DataTable = ds.Tables.Add()
-        t.Columns.Add("FileCopyRelationshipMappingID", GetType(Long)) : t.Columns.Add("MatchedProjectFieldID", GetType(Long))
-        t.Rows.Add(1L, 10L) : t.Rows.Add(2L, 20L)
         Dim maps As New FileCopyRelationshipMappingCollection
-        Dim offered As Integer = 0
         AddHandler maps.ItemAdded, Sub(item As Base, ByRef cancel As Boolean)
                                        offered += 1
-                                       cancel = offered = 2
+                                       cancel = offered = 4
                                    End Sub
         maps.Populate(ds)
         Assert.Equal(1, maps.Count)
