@@ -306,7 +306,6 @@ Public Class Integrate
                                 End If
                             Case FBEnumerations.IntegrationParamType.ResponseStatusCode
                                 'The Response code from the Endpoint URL
-                                httpStatusCode = statusCode
                                 termValue = statusCode.ToString
                             Case FBEnumerations.IntegrationParamType.Response
                                 'Use the location as a selector (XPath or JToken)
