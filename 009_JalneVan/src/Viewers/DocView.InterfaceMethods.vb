@@ -89,6 +89,7 @@ Namespace Viewers
                 ' The selected page is re-encoded to TIFF in memory and decoded again into
                 ' m_OrigBitmap.
                 bmp.Save(stm, tiffEncoder, encoder2)
+                stm.Position = 0
                 ' PictureBox1 only receives a blank bitmap of the page's size; the page content is
                 ' kept in m_OrigBitmap.
                 PictureBox1.Image = New Bitmap(bmp.Width, bmp.Height)
@@ -158,6 +159,7 @@ Namespace Viewers
                 ' Doc_View_String7.
                 Dim ms As New MemoryStream(m_Document.BinaryData.Length)
                 ms.Write(m_Document.BinaryData, 0, m_Document.BinaryData.Length)
+                ms.Position = 0
                 newBMP = New Bitmap(ms)
 
             Catch ex As Exception
