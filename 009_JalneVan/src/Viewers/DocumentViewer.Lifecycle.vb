@@ -565,9 +565,9 @@ Partial Public Class DocumentViewer
         Catch
         End Try
 
-        ' m_Project must not be Nothing here. The block above leaves it unchanged when there is no
-        ' document, no file, or a lookup throws.
-        CheckLineItemProject(m_Project.ProjectID)
+        ' The block above leaves m_Project unchanged when there is no document, no file, or a
+        ' lookup throws, so it may still be Nothing here.
+        If m_Project IsNot Nothing Then CheckLineItemProject(m_Project.ProjectID)
 
     End Sub
 

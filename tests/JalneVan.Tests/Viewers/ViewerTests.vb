@@ -148,6 +148,22 @@ Public Class ViewerTests
         End Try
     End Sub
 
+    ''' <summary>A document viewer handed only the business object, project ID and document ID (no
+    ''' document or project object) shows that document.</summary>
+    <Fact>
+    Public Sub DocumentViewerGivenOnlyIDsShowsTheDocument()
+        Dim dv As New JalneVan.Viewers.DocumentViewer With {.FBBusiness = SampleArchive.Login(NewArchive()), .ProjectID = 1, .DocumentID = 7}
+        Dim host As New Form
+        host.Controls.Add(dv)
+        host.Show()
+        Try
+            Assert.True(dv.ShowData())
+            Assert.Equal(7L, dv.Document.DocumentID)
+        Finally
+            host.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CheckingAFileNodeByMouseChecksItsPages()
         Dim frm = OpenViewer(NewArchive())
