@@ -424,11 +424,11 @@ Partial Public Class FullViewer
             End If
             
             ' Fields are cloned into the project, except when the collection already belongs to
-            ' it, since those fields were added before and copying them would duplicate them. At
-            ' this point Project is set only from m_Project, so this step relies on a supplied
-            ' project.
+            ' it, since those fields were added before and copying them would duplicate them. A
+            ' project not supplied is looked up here by m_ProjectID to receive them.
             If Not m_Fields Is Nothing Then
                 If m_Fields.Count > 0 Then
+                    If Project Is Nothing Then Project = m_FBBusiness.Projects.FindProject(m_ProjectID)
                     If m_Fields.Parent IsNot Project Then ' to avoid adding past prefilled fields as they are already added to library after call from search grid (to avoid duplicates)
                         For Each fld As Field In m_Fields
                             Project.Fields.Add(fld.Clone)

@@ -38,15 +38,16 @@ Public Class ViewerTests
         Return dir
     End Function
 
-    ''' <summary>Opens the archive the way 008 does and pumps messages until the viewer has drawn.</summary>
-    Friend Shared Function OpenViewer(dir As String) As JalneVan.Viewers.Forms.frmMainViewer
+    ''' <summary>Opens the archive the way 008 does (or with the project's ID in place of the project)
+    ''' and pumps messages until the viewer has drawn.</summary>
+    Friend Shared Function OpenViewer(dir As String, Optional ByProjectID As Boolean = False) As JalneVan.Viewers.Forms.frmMainViewer
         Dim biz = SampleArchive.Login(dir)
         biz.Projects(0).Fields.Fill()
         biz.Projects(0).Files.Fill()
         Dim frm As New JalneVan.Viewers.Forms.frmMainViewer With {.AutoPosition = False}
         Dim viewer = CType(frm.FullViewer, JalneVan.Viewers.FullViewer)
         viewer.FBBusiness = biz
-        viewer.Project = biz.Projects(0)
+        If ByProjectID Then viewer.ProjectID = 1 Else viewer.Project = biz.Projects(0)
         viewer.Fields = biz.Projects(0).Fields
         viewer.Files = biz.Projects(0).Files
         viewer.ShowFileViewer = True
@@ -161,6 +162,17 @@ Public Class ViewerTests
             Assert.Equal(7L, dv.Document.DocumentID)
         Finally
             host.Close()
+        End Try
+    End Sub
+
+    ''' <summary>The main viewer handed the project's fields and its ID, but no project, shows the page.</summary>
+    <Fact>
+    Public Sub MainViewerGivenFieldsAndProjectIDShowsThePage()
+        Dim frm = OpenViewer(NewArchive(), ByProjectID:=True)
+        Try
+            Assert.Equal(7L, frm.FullViewer.DocumentViewer.Document.DocumentID)
+        Finally
+            frm.Close()
         End Try
     End Sub
 
