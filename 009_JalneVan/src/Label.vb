@@ -94,9 +94,10 @@ Public Class LabelCollection
 		For Each r In ds.Tables(0).Rows
 			l = l + 1
 			' build an item for this "row"
-			Add(New ProjectLabel)
-			' Item(Count - 1) is the label just added as long as no ItemAdded handler cancels it.
-			With Item(Count - 1)
+			Dim lbl As New ProjectLabel
+			Add(lbl)
+			' The row fills the label offered to Add; one a handler cancels stays out of the list.
+			With lbl
 				If FBFunctions.IsValidColumn(r, "ProjectID") Then .ProjectID = r("ProjectID")
 				If FBFunctions.IsValidColumn(r, "LabelID") Then .LabelID = r("LabelID")
 				If FBFunctions.IsValidColumn(r, "Name") Then .Name = r("Name")

@@ -69,8 +69,10 @@ Public Class UserGridSettingsCollection
 
         For Each R As DataRow In ds.Tables(0).Rows
             lRowCount = lRowCount + 1 'This allows us to keep track of the number of records processed. Which is used as the "Record Number" in the business object.
-            Me.Add(New UserGridSetting)
-            With Me(Me.Count - 1)
+            ' The row fills the setting offered to Add; one a handler cancels stays out of the list.
+            Dim oSetting As New UserGridSetting
+            Me.Add(oSetting)
+            With oSetting
                 If FBFunctions.IsValidColumn(R, "UserGridSettingID") Then .UserGridSettingID = CInt(R("UserGridSettingID"))
                 If FBFunctions.IsValidColumn(R, "ProjectID") Then .ProjectID = CLng(R("ProjectID"))
                 If FBFunctions.IsValidColumn(R, "KeyGroup") Then .KeyGroup = CStr(R("KeyGroup"))
