@@ -205,6 +205,7 @@ Public Class RecycleBin : Inherits BaseCollection
             End If
 
             tbl.Rows.Add(itemRow)
+            x += 1
         Next
 
         ' Rows are accepted so the table starts with no pending changes. The dataset then

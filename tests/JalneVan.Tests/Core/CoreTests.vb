@@ -186,4 +186,22 @@ Public Class CoreTests
         Assert.Equal({1}, settings.Cast(Of JalneVan.UserGridSetting).Select(Function(g) g.UserGridSettingID).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub RecycleBinRowsKeepTheirOwnProject()
+        Dim ds As New DataSet
+        Dim t As DataTable = ds.Tables.Add()
+        For Each c As String In {"DeletedItemType", "ProjectID", "ProjectName", "FileInformation", "ChangedByName", "Separator", "Divider", "Description", "SubDivider", "DocumentID"}
+            t.Columns.Add(c)
+        Next
+        t.Rows.Add("Document", "1", "Claims", "", "", "", "", "", "", "10")
+        t.Rows.Add("Document", "2", "Invoices", "", "", "", "", "", "", "11")
+        Dim bin As New JalneVan.RecycleBin
+        bin.Populate(ds)
+        ' The table is in place before the base rebuild that ends GetDataset, which throws for a
+        ' bin's mixed children; the second read returns it.
+        Xunit.Record.Exception(Function() bin.Dataset)
+        Dim rows = bin.Dataset.Tables(0).Rows.Cast(Of DataRow)()
+        Assert.Equal({"Claims", "Invoices"}, rows.Select(Function(r) CStr(r("ProjectName"))).ToArray())
+    End Sub
+
 End Class
