@@ -101,10 +101,10 @@ Public Class UserGridSettingsCollection
         Return Nothing
     End Function
     ''' <summary>
-    ''' Returns the first setting for the project, whatever its key. A single Integer argument
+    ''' Returns the first setting for the project, whatever its key. A single Long argument
     ''' selects this overload rather than the one that looks up by ID.
     ''' </summary>
-    Public Function FindUserGridSetting(ByVal ProjectID As Int32) As UserGridSetting
+    Public Function FindUserGridSetting(ByVal ProjectID As Long) As UserGridSetting
         For Each oGridSetting As UserGridSetting In Me
             If oGridSetting.ProjectID = ProjectID Then
                 Return oGridSetting
@@ -125,10 +125,10 @@ Public Class UserGridSettingsCollection
         Return Nothing
     End Function
     ''' <summary>
-    ''' Looks up by ID. Only a Long argument reaches this overload, because an Integer selects
-    ''' the ProjectID lookup.
+    ''' Looks up by ID. An Integer argument, the type of UserGridSettingID, reaches this overload,
+    ''' because a Long selects the ProjectID lookup.
     ''' </summary>
-    Public Function FindUserGridSetting(ByVal UserGridSettingsID As Long) As UserGridSetting
+    Public Function FindUserGridSetting(ByVal UserGridSettingsID As Int32) As UserGridSetting
         For Each oGridSetting As UserGridSetting In Me
             If oGridSetting.UserGridSettingID = UserGridSettingsID Then
                 Return oGridSetting

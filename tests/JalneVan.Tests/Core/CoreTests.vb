@@ -187,6 +187,14 @@ Public Class CoreTests
     End Sub
 
     <Fact>
+    Public Sub GridSettingIsFoundByItsOwnID()
+        Dim settings As New JalneVan.UserGridSettingsCollection
+        settings.Add(New JalneVan.UserGridSetting With {.UserGridSettingID = 1, .ProjectID = 2})
+        settings.Add(New JalneVan.UserGridSetting With {.UserGridSettingID = 2, .ProjectID = 7})
+        Assert.Equal(7L, settings.FindUserGridSetting(settings(1).UserGridSettingID).ProjectID)
+    End Sub
+
+    <Fact>
     Public Sub RecycleBinRowsKeepTheirOwnProject()
         Dim ds As New DataSet
         Dim t As DataTable = ds.Tables.Add()
