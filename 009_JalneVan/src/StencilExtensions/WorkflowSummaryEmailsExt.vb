@@ -50,15 +50,14 @@ Namespace StencilExtensions
             r.Conditions.Add(New AlwaysTrue)
             r.Actions.Add(act)
 
-            ' RuleData is serialized here, before EvaluationType, RunWhen, Order and Name are set.
-            ' The stored string therefore lacks those values; only the rule added to Rules carries
-            ' them.
-            CType(m_WFSummaryEmailsStencil, DiagramDesigner.ProcessStep).RuleData = JalneVan.FBFunctions.SerializeToString(r)
-
             r.EvaluationType = FBEnumerations.RoutingRuleEvaluationType.And
             r.RunWhen = FBEnumerations.RoutingRuleRunWhen.OnEnterStepOnly
             r.Order = 1
             r.Name = "Workflow Summary Rule"
+
+            ' RuleData is serialized after EvaluationType, RunWhen, Order and Name are set, so the
+            ' stored rule is the same as the one added to Rules.
+            CType(m_WFSummaryEmailsStencil, DiagramDesigner.ProcessStep).RuleData = JalneVan.FBFunctions.SerializeToString(r)
 
             Rules.Add(r)
         End Sub
