@@ -159,8 +159,8 @@ Public Class JumpRouteStepAction
 #Region " Import Request/Response Implememntation"
 
     Public Sub ExportRequest() Implements IARR_ExportImport.ExportRequest
-        Dim rte As Route = DirectCast(Context.Business.GetObjectItem(FBEnumerations.ObjectType.Route, m_RouteStepID), Route)
-        m_RouteStepName = rte.Name
+        Dim rs As RouteStep = DirectCast(Context.Business.GetObjectItem(FBEnumerations.ObjectType.RouteStep, m_RouteStepID), RouteStep)
+        m_RouteStepName = rs.Name
 
     End Sub
 

@@ -181,4 +181,17 @@ Public Class ProcessDesignerTests
         Assert.Equal(FBEnumerations.RoutedItemStatus.Active, Routed.Status)
     End Sub
 
+    ''' <summary>An exported jump action names its step, which the import looks for among the route's steps.</summary>
+    <Fact>
+    Public Sub ExportedJumpActionNamesItsStep()
+        Dim biz = Login()
+        Dim R As Route = NewProcessRoute(biz, biz.Projects(0).Routes)
+        Dim Approve As New RouteStep With {.Name = "Approve", .StepNumber = 1, .RouteID = R.RouteID}
+        R.RouteSteps.Add(Approve)
+        Approve.Save()
+        Dim Jump As New JumpRouteStepAction With {.RouteStepID = Approve.RouteStepID, .Context = New RoutingRuleContext With {.Business = biz, .Route = R}}
+        Jump.ExportRequest()
+        Assert.Equal("Approve", Jump.RouteStepName)
+    End Sub
+
 End Class
