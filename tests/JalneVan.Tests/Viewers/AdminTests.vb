@@ -57,6 +57,19 @@ Public Class AdminTests
         Assert.Equal(42L, policy.UserCreated)
     End Sub
 
+    ''' <summary>The route editor given a new process route and the host's business builds its exception-step list.</summary>
+    <Fact>
+    Public Sub RouteEditorForANewRouteTakesTheHostsBusiness()
+        Dim biz = SampleArchive.Login(SampleArchive.WritableCopy("jvroute"))
+        ' An error report, if any, is closed.
+        Dim Answer As New Timer With {.Interval = 200}
+        AddHandler Answer.Tick, Sub() Application.OpenForms.Cast(Of Form).ToList().ForEach(Sub(f) f.Close())
+        Answer.Start()
+        Dim Editor As New JalneVan.UI.Forms.Route With {.FBBusiness = biz, .FBObject = New JalneVan.Route With {.ProjectID = biz.Projects(0).ProjectID, .RouteType = JalneVan.FBEnumerations.RouteType.Process}}
+        Answer.Stop()
+        Assert.NotNull(CType(Editor.Controls.Find("cb_exceptionStepUserID", True)(0), ComboBox).DataSource)
+    End Sub
+
     ''' <summary>A field's option list with an empty entry in the middle shows in its text box as it is stored.</summary>
     <Fact>
     Public Sub OptionListWithAnEmptyMiddleEntryShowsUnmerged()

@@ -58,11 +58,13 @@ Public Class Route
         If MyBase.FBBus Is Nothing Then
             Try
 
-                ' Any failure finding the parent business leaves FBBus unset.
+                ' A route with no parent business (a new one, or none given) takes the business
+                ' the host set.
                 MyBase.FBBus = CType(CType(MyBase.m_FBObject, Base).FindParent(FBEnumerations.ObjectType.Business), JalneVan.Business.BaseBusiness)
             Catch ex As Exception
 
             End Try
+            If MyBase.FBBus Is Nothing Then MyBase.FBBus = MyBase.m_FBBusiness
 
         End If
 
