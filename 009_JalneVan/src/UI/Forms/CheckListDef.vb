@@ -4,7 +4,7 @@ Public Class CheckListDef
     Inherits JalneVan.UI.Forms.BaseControl
 
     ''' <summary>
-    ''' Always returns OK; a base update failure is reported via HandleError, not thrown.
+    ''' Returns OK; a base update failure is reported via HandleError, not thrown, and returns Cancel.
     ''' </summary>
     Public Overrides Function FBObjectUpdate() As System.Windows.Forms.DialogResult
         Try
