@@ -454,6 +454,7 @@ Public Class DocumentSig
         ' long as the bitmap lives.
         Dim ms As New MemoryStream(sigArray.Length)
         ms.Write(sigArray, 0, sigArray.Length)
+        ms.Position = 0
         Return New Bitmap(ms)
 
     End Function

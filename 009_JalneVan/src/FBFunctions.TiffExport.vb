@@ -254,6 +254,7 @@ Partial Public Class FBFunctions
         x.SaveAdd(EncoderParams3)
         ' ms is left open because a Bitmap built from a stream needs that stream for its whole
         ' lifetime.
+        ms.Position = 0
         Return New Bitmap(ms)
     End Function
 

@@ -49,6 +49,7 @@ Partial Public Class FBFunctions
   Public Shared Function ConvertImageFormat(ByRef RawData As Byte(), format As ImageFormat) As Boolean
     Dim ms As New System.IO.MemoryStream(RawData.Length)
     ms.Write(RawData, 0, RawData.Length)
+    ms.Position = 0
     Dim MyBitmap As New Bitmap(ms)
     If format.Equals(MyBitmap.RawFormat) Then
       Return True
