@@ -301,7 +301,6 @@ namespace RenvoTec.Controls
                                 newLocEForm.BinaryData = HTMLHelper.GetHTMLAttribute(newLocEForm.BinaryData, replaceFieldList);
                                 
                                 //Finally Saves the EForm on the local site
-                                newLocEForm.Save();
                                 // The ID and revision parent are cleared so the local save creates
                                 // a new form under the local project.
                                 newLocEForm.ID = 0;
