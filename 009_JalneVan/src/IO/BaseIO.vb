@@ -79,6 +79,8 @@ Namespace FBIO
             Try 'Bug in .Net 1.1 with this following statement for specific Compact Framework devices (Sharp ZAURUS)
                 ResponseStream.BaseStream.Position = ByteOffset
             Catch ex As Exception
+                ' A network stream cannot seek: the bytes before the offset are read past instead.
+                ResponseStream.ReadBytes(CInt(ByteOffset))
             End Try
             If ByteCount = 0 Then ByteCount = WebResponseObject.ContentLength
 

@@ -211,6 +211,27 @@ Public Class DataArchiveTests
         Assert.Equal(0, r.GetCollection_Files(New JalneVan.FileCollection()).Tables(0).Rows.Count)
     End Sub
 
+    ''' <summary>A web download read from a byte offset starts there, though the response stream cannot seek.</summary>
+    <Fact>
+    Public Sub WebDataIsReadFromItsOffset()
+        Dim Free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Free.Start()
+        Dim Url As String = "http://127.0.0.1:" & CType(Free.LocalEndpoint, Net.IPEndPoint).Port & "/"
+        Free.Stop()
+        Using Server As New Net.HttpListener
+            Server.Prefixes.Add(Url)
+            Server.Start()
+            Dim Reply = Threading.Tasks.Task.Run(Sub()
+                                                     Dim Ctx = Server.GetContext()
+                                                     Dim Body As Byte() = System.Text.Encoding.ASCII.GetBytes("0123456789")
+                                                     Ctx.Response.OutputStream.Write(Body, 0, Body.Length)
+                                                     Ctx.Response.Close()
+                                                 End Sub)
+            Assert.Equal("456", System.Text.Encoding.ASCII.GetString(New JalneVan.FBIO.Web().GetData(Url & "a.txt", 4, 3)))
+            Assert.True(Reply.Wait(10000))
+        End Using
+    End Sub
+
     ''' <summary>A new writable archive, opened with its projects loaded.</summary>
     Private Shared Function OpenWritable(ByRef dir As String) As JalneVan.Data.DataArchive
         dir = NewArchive("Claims" & vbCrLf & "0" & vbCrLf & "0" & vbCrLf & "RW")
