@@ -113,11 +113,12 @@ Partial Public MustInherit Class BaseBusiness
                 oBase = Me
             ElseIf TypeOf Sender Is Document Then
                 Dim oDoc As Document = CType(Sender, Document)
-                ' Here only the indexing rights and RelProjectID decide the owner, and DocPtr is
-                ' not consulted. So the loaded owner can differ from what GetBaseObjectParentIDs
-                ' reports for the same document. Without rights, a zero FileID falls back to the
-                ' business object rather than loading File 0.
-                If CheckIndexingRights(oDoc) Then
+                ' A document in a file is owned by that file. Without a file, indexing rights and
+                ' RelProjectID decide the owner, and DocPtr is not consulted, so the loaded owner
+                ' can differ from what GetBaseObjectParentIDs reports for a document with a
+                ' DocPtr. Without rights, a zero FileID falls back to the business object rather
+                ' than loading File 0.
+                If CheckIndexingRights(oDoc) AndAlso oDoc.FileID = 0 Then
                     If oDoc.RelProjectID > 0 Then
                         oBase = GetObjectItem(FBEnumerations.ObjectType.Project, oDoc.RelProjectID)
                     Else

@@ -88,6 +88,16 @@ Public Class DataArchiveTests
     End Sub
 
     <Fact>
+    Public Sub AnUnindexedDocumentInAFileHasThatFileForParent()
+        Dim b = SampleArchive.Login(SampleArchive.WritableCopy("jvarc"))
+        Dim fil = CType(b.GetObjectItem(JalneVan.FBEnumerations.ObjectType.File, 1), JalneVan.File)
+        fil.Documents.Fill()
+        Dim doc As JalneVan.Document = fil.Documents(0)
+        doc.Status = JalneVan.FBEnumerations.DocumentStatus.Unindexed
+        Assert.Equal(1L, Assert.IsType(Of JalneVan.File)(b.MakeBaseObjectParent(doc)).FileID)
+    End Sub
+
+    <Fact>
     Public Sub ArchiveOpensThroughAutoDataAndLogin()
         Dim dir As String = NewArchive("Claims" & vbCrLf & "1" & vbCrLf & "0" & vbCrLf & "RW")
         WriteFieldAndFile(dir)
