@@ -316,7 +316,7 @@ namespace DiagramDesigner
 				case YearlyChoice.DayOfWeek:
 					{
 						// When YearlyDayOfWeek is 0 the rule stays yearly, with its month taken
-						// from YearlyWeekDayMonth. Otherwise it becomes a monthly rule whose
+						// from YearlyDayOfWeekMonth. Otherwise it becomes a monthly rule whose
 						// interval is counted in months and which ByMonth narrows to one month a
 						// year.
 						if (mTaskData.YearlyDayOfWeek == 0)
@@ -324,7 +324,7 @@ namespace DiagramDesigner
 							mRule.Frequency = Frequency.Yearly;
 							mRule.Interval = Int32.Parse(mTaskData.YearlyEveryNthYear);
 							SetMonthlyWeekDay((DayChoice)mTaskData.YearlyDayOfWeek, mTaskData.YearlyNthOccurrence);
-							mRule.ByMonth.Add(mTaskData.YearlyWeekDayMonth);
+							mRule.ByMonth.Add(mTaskData.YearlyDayOfWeekMonth);
 						}
 						else
 						{

@@ -121,6 +121,21 @@ namespace DiagramDesigner.Tests
         }
 
         [Fact]
+        public void YearlyNthDayOfMarchIsSavedInMarch()
+        {
+            TaskDefinition form = Form();
+            form.RecurrenceChoice = (int)RecurrenceChoice.Yearly;
+            form.YearlyChoice = (int)YearlyChoice.DayOfWeek;
+            form.YearlyDayOfWeek = (int)DayChoice.Day;
+            form.YearlyDayOfWeekMonth = 3;
+            form.YearlyNthOccurrence = 15;
+
+            RecurrenceRule rule = SaveAndReload(form).Pattern.RRules[0];
+            Assert.Equal(3, rule.ByMonth[0]);
+            Assert.Equal(15, rule.ByMonthDay[0]);
+        }
+
+        [Fact]
         public void PatternOfAnotherShapeIsCustomAndIsNotLoaded()
         {
             Task task = new Task("1", "Odd", "DTSTART:20240501T093000\r\nRRULE:FREQ=DAILY;BYMONTH=1");
