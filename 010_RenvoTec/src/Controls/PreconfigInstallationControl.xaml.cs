@@ -382,8 +382,12 @@ namespace RenvoTec.Controls
                                 foreach (JalneVan.SearchPortalField searchPortalField in preconfigProject.SearchPortalFields)
                                 {
                                     searchPortalField.ID = 0;
-                                    // The local project ID is written into FieldID here.
-                                    searchPortalField.FieldID = preconfigProject.ID;
+                                    // FieldID is given the local ID of the field copied above.
+                                    matchingImportObject = importedField.Where(io => io.ID == searchPortalField.FieldID).FirstOrDefault();
+                                    if (matchingImportObject != null)
+                                    {
+                                        searchPortalField.FieldID = matchingImportObject.DestinationID;
+                                    }
                                     LocalJalneVan.SaveObjectItem(searchPortalField);
                                 }
                             }
