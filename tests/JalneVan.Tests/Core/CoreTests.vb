@@ -169,19 +169,17 @@ Public Class CoreTests
         t.Rows.Add(1L, 1, "A") : t.Rows.Add(2L, 2, "B")
         ' A handler declines the second row offered; the first keeps its own values.
         Dim offered As Integer = 0
+        Dim DeclineSecond = Sub(item As JalneVan.Base, ByRef cancel As Boolean)
+                                offered += 1
+                                cancel = offered = 2
+                            End Sub
         Dim labels As New JalneVan.LabelCollection
-        AddHandler labels.ItemAdded, Sub(item As JalneVan.Base, ByRef cancel As Boolean)
-                                         offered += 1
-                                         cancel = offered = 2
-                                     End Sub
+        AddHandler labels.ItemAdded, AddressOf DeclineSecond.Invoke
         labels.Populate(ds)
         Assert.Equal({"A"}, labels.Cast(Of JalneVan.ProjectLabel).Select(Function(l) l.Name).ToArray())
         offered = 0
         Dim settings As New JalneVan.UserGridSettingsCollection
-        AddHandler settings.ItemAdded, Sub(item As JalneVan.Base, ByRef cancel As Boolean)
-                                           offered += 1
-                                           cancel = offered = 2
-                                       End Sub
+        AddHandler settings.ItemAdded, AddressOf DeclineSecond.Invoke
         settings.Populate(ds)
         Assert.Equal({1}, settings.Cast(Of JalneVan.UserGridSetting).Select(Function(g) g.UserGridSettingID).ToArray())
     End Sub

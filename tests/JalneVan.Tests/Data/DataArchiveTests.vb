@@ -224,22 +224,7 @@ Public Class DataArchiveTests
     ''' <summary>A web download read from a byte offset starts there, though the response stream cannot seek.</summary>
     <Fact>
     Public Sub WebDataIsReadFromItsOffset()
-        Dim Free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        Free.Start()
-        Dim Url As String = "http://127.0.0.1:" & CType(Free.LocalEndpoint, Net.IPEndPoint).Port & "/"
-        Free.Stop()
-        Using Server As New Net.HttpListener
-            Server.Prefixes.Add(Url)
-            Server.Start()
-            Dim Reply = Threading.Tasks.Task.Run(Sub()
-                                                     Dim Ctx = Server.GetContext()
-                                                     Dim Body As Byte() = System.Text.Encoding.ASCII.GetBytes("0123456789")
-                                                     Ctx.Response.OutputStream.Write(Body, 0, Body.Length)
-                                                     Ctx.Response.Close()
-                                                 End Sub)
-            Assert.Equal("456", System.Text.Encoding.ASCII.GetString(New JalneVan.FBIO.Web().GetData(Url & "a.txt", 4, 3)))
-            Assert.True(Reply.Wait(10000))
-        End Using
+        LocalServer.ServeOnce("0123456789", Sub(Url) Assert.Equal("456", System.Text.Encoding.ASCII.GetString(New JalneVan.FBIO.Web().GetData(Url & "a.txt", 4, 3))))
     End Sub
 
     ''' <summary>A new writable archive, opened with its projects loaded.</summary>

@@ -138,29 +138,16 @@ Public Class IntegrationsTests
     ''' <summary>A REST integration condition whose endpoint maps no status code is met when the call succeeds.</summary>
     <Fact>
     Public Sub ASuccessfulRestCallMeetsTheConditionWithoutAStatusMapping()
-        Dim Free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        Free.Start()
-        Dim Url As String = "http://127.0.0.1:" & CType(Free.LocalEndpoint, Net.IPEndPoint).Port & "/"
-        Free.Stop()
-        Dim proj As New Project
-        Dim api As New Integration.Integration With {.IntegrationID = 3, .Type = FBEnumerations.IntegrationType.REST_JSON, .MiscSetting1 = Url}
-        api.Resources.Add(New Integration.IntegrationResource With {.IntegrationResourceID = 4, .MiscSetting2 = "GET"})
-        proj.Integrations.Add(api)
-        ' The project's integration is the one above: its loading from the archive is declined.
-        AddHandler proj.Integrations.ItemBeforeCollectionSearch, Sub(c As Object, ByRef cancel As Boolean) cancel = True
-        Dim cond As New Conditions.Integrate With {.IntegrationID = 3, .IntegrationResourceID = 4}
-        cond.Context = New RoutingRuleContext With {.Business = SampleArchive.Login(SampleArchive.WritableCopy("jvrest")), .Project = proj, .Route = New Route}
-        Using Server As New Net.HttpListener
-            Server.Prefixes.Add(Url)
-            Server.Start()
-            Dim Reply = Threading.Tasks.Task.Run(Sub()
-                                                     Dim Ctx = Server.GetContext()
-                                                     Dim Body As Byte() = System.Text.Encoding.ASCII.GetBytes("{}")
-                                                     Ctx.Response.OutputStream.Write(Body, 0, Body.Length)
-                                                     Ctx.Response.Close()
-                                                 End Sub)
-            Assert.True(cond.Evaluate())
-            Assert.True(Reply.Wait(10000))
-        End Using
+        LocalServer.ServeOnce("{}", Sub(Url)
+                                        Dim proj As New Project
+                                        Dim api As New Integration.Integration With {.IntegrationID = 3, .Type = FBEnumerations.IntegrationType.REST_JSON, .MiscSetting1 = Url}
+                                        api.Resources.Add(New Integration.IntegrationResource With {.IntegrationResourceID = 4, .MiscSetting2 = "GET"})
+                                        proj.Integrations.Add(api)
+                                        ' The project's integration is the one above: its loading from the archive is declined.
+                                        AddHandler proj.Integrations.ItemBeforeCollectionSearch, Sub(c As Object, ByRef cancel As Boolean) cancel = True
+                                        Dim cond As New Conditions.Integrate With {.IntegrationID = 3, .IntegrationResourceID = 4}
+                                        cond.Context = New RoutingRuleContext With {.Business = SampleArchive.Login(SampleArchive.WritableCopy("jvrest")), .Project = proj, .Route = New Route}
+                                        Assert.True(cond.Evaluate())
+                                    End Sub)
     End Sub
 End Class
