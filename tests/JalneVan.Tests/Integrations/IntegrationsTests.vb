@@ -115,20 +115,19 @@ Public Class IntegrationsTests
         t.Columns.Add("FileCopyRelationshipMappingID", GetType(Long)) : t.Columns.Add("MatchedProjectFieldID", GetType(Long))
         t.Rows.Add(1L, "AB", 1L, 10L) : t.Rows.Add(2L, "CD", 2L, 20L)
         Dim offered As Integer = 0
+        Dim DeclineSecond = Sub(item As Base, ByRef cancel As Boolean)
+                                offered += 1
+                                cancel = offered = 2
+                            End Sub
         Dim defs As New ChecklistDefCollection
-        AddHandler defs.ItemAdded, Sub(item As Base, ByRef cancel As Boolean)
-                                       offered += 1
-                                       cancel = offered = 2
-                                   End Sub
+        AddHandler defs.ItemAdded, AddressOf DeclineSecond.Invoke
         defs.Populate(ds)
         Assert.Equal(1, defs.Count)
         Assert.Equal("AB", defs(0).CheckCode)
         Assert.Equal(1L, defs(0).ChecklistDefID)
+        offered = 0
         Dim maps As New FileCopyRelationshipMappingCollection
-        AddHandler maps.ItemAdded, Sub(item As Base, ByRef cancel As Boolean)
-                                       offered += 1
-                                       cancel = offered = 4
-                                   End Sub
+        AddHandler maps.ItemAdded, AddressOf DeclineSecond.Invoke
         maps.Populate(ds)
         Assert.Equal(1, maps.Count)
         Assert.Equal(1L, maps(0).FileCopyRelationshipMappingID)
